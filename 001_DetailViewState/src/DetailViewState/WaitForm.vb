@@ -1,0 +1,174 @@
+Namespace DetailViewState
+''' <summary>
+''' Loading dialog that shows a diagonal stripe bar, scaled by _scale and SharedState.ScaleFactor.
+''' </summary>
+Public Class WaitForm
+    Dim _stripeImage As Bitmap
+    Dim _stripeColors() As Color = {Color.Black, Color.White, _
+                          Color.Red, Color.Blue, _
+                          Color.Yellow, Color.Lime, _
+                          Color.Purple, Color.Cyan}
+    Dim _isLayouting As Boolean = False
+    Public _scale As Single = 1.0F
+
+    Private Sub WaitForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+            Handles MyBase.Load
+
+        ' Order matters: ScaleFactor must exist before the layout uses it, and the stripe bitmap
+        ' is sized from the laid-out PictureBox1.
+        Call CalculateFontRatio()
+        Call ApplyScaledLayout()
+
+        Call CreateStripeImage()
+    End Sub
+
+    Private Sub PrepareLoadingDisplay()
+
+        ' Static, so the enlargement runs once per form. With c = 2, a 248x48 box becomes 252x52,
+        ' moved 2 px up and left.
+        Static isPrepared As Boolean = False
+
+        Dim c As Integer
+
+        If isPrepared = True Then Exit Sub
+        isPrepared = True
+
+        c = 2
+        PictureBox1.Left = PictureBox1.Left - 1 * c
+        PictureBox1.Top = PictureBox1.Top - 1 * c
+        PictureBox1.Width = PictureBox1.Width + 2 * c
+        PictureBox1.Height = PictureBox1.Height + 2 * c
+        Label1.Text = "読込中"
+        Label1.Refresh()
+
+    End Sub
+
+    Private Sub CreateStripeImage()
+        Dim cl As Integer
+        Dim i As Integer
+        Dim j As Integer
+
+        Dim cl0 As Color
+
+        ' Three box widths plus 4. For example, 248x48 gives a 748x52 bitmap.
+        _stripeImage = New Bitmap(PictureBox1.Width * 3 + 1 * 4, PictureBox1.Height + 1 * 4)
+
+        Dim g As Graphics = Graphics.FromImage(_stripeImage)
+        Dim k As Integer
+        Dim l As Integer
+        Dim k0 As Integer
+        Dim l0 As Integer
+
+        k = PictureBox1.Height + 1 * 4
+        l = PictureBox1.Width + 1 * 4
+
+        k0 = 0
+        l0 = 25 * 3.6 * 1
+        cl = 180
+
+        cl0 = Color.Red
+
+        ' 2 px pen at a step of 2 leaves no gaps. Each colour is drawn four times, l apart, across
+        ' the bitmap.
+        For j = -k To PictureBox1.Width * 1 Step 2
+            ' The Integer result is 0..12, and 8..12 fold to 1..5, so the index stays within the
+            ' eight colours.
+            i = Rnd() * 12       'RND
+            If i > 7 Then
+                i = i - 7
+            End If
+            cl0 = _stripeColors(i)
+            g.DrawLine(New Pen(cl0, 2), j - l, 0, j + k - l, k)
+            g.DrawLine(New Pen(cl0, 2), j, 0, j + k, k)
+            g.DrawLine(New Pen(cl0, 2), j + l, 0, j + k + l, k)
+            g.DrawLine(New Pen(cl0, 2), j + l * 2, 0, j + k + l * 2, k)
+        Next
+
+        PictureBox1.Image = _stripeImage.Clone
+
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+                 Handles Timer1.Tick
+        PictureBox1.Refresh()
+    End Sub
+
+    Private Sub PictureBox1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) _
+    Handles PictureBox1.Paint
+
+        Static frameCount As Integer = 0
+
+        Dim w0 As Integer
+
+        ' Offset advances 1 px every fourth repaint.
+        frameCount = (frameCount + 1) Mod 4
+        w0 = PictureBox1.Width
+        ' Initializer runs only on the first paint, so later width changes do not reset it.
+        Static offsetX As Integer = -w0
+
+        If frameCount = 0 Then
+            offsetX = offsetX + 1
+            If offsetX >= PictureBox1.Width * 1 Then
+                offsetX = 0
+            End If
+        End If
+        e.Graphics.DrawImage(_stripeImage, offsetX - w0, 0, _stripeImage.Width, _stripeImage.Height)
+        e.Graphics.DrawString(CStr(offsetX), Windows.Forms.Control.DefaultFont, Brushes.Red, 5, 5)
+    End Sub
+
+    Public Sub StopSpinner()
+
+        PrepareLoadingDisplay()
+
+        PictureBox1.Image = New Bitmap(1, 1)
+        PictureBox1.Refresh()
+
+    End Sub
+
+    Private Sub CalculateFontRatio()
+        Dim img2 As Bitmap
+        Dim g As Graphics
+        Dim w2 As SizeF
+        Dim w As Single
+        Dim hm As Single
+        Dim hn As Single
+
+        img2 = New Bitmap(96, 96)
+        g = Graphics.FromImage(img2)
+        ' ScaleFactor is the reference width hn divided by this system's measured glyph width.
+        ' ListFont scales the default font by it: 9pt at 0.9 gives 8.1pt.
+        w2 = g.MeasureString("■", New Font(" ", 80))
+        hm = 312.7084 / 2
+        hn = 156.35416
+        w = w2.Width
+        SharedState.ScaleFactor = hn / w
+        w = Windows.Forms.Control.DefaultFont.Size * SharedState.ScaleFactor
+        SharedState.ListFont = New Font(Windows.Forms.Control.DefaultFont.Name, w)
+
+    End Sub
+
+    Private Sub ApplyScaledLayout()
+
+        If _isLayouting = True Then Exit Sub
+        _isLayouting = True
+
+        ' Designer size 284x62 times _scale. For example, 1.5 gives 426x93.
+        ClientSize = New Size(CInt(284.0F * _scale), CInt(62.0F * _scale))
+
+        Dim fnt As Font = New Font( _
+            Windows.Forms.Control.DefaultFont.Name, _
+            9 * SharedState.ScaleFactor * _scale)
+
+        Label1.Font = New Font("MS UI Gothic", 20 * SharedState.ScaleFactor * _scale, FontStyle.Regular, GraphicsUnit.Point, CType((128), Byte))
+        Me.Label1.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
+        Me.Label1.Size = New System.Drawing.Size(CInt((248 * _scale)), CInt((48 * _scale)))
+
+        Me.PictureBox1.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
+        Me.PictureBox1.Size = New System.Drawing.Size(CInt((248 * _scale)), CInt((48 * _scale)))
+
+        _isLayouting = False
+
+    End Sub
+
+End Class
+End Namespace

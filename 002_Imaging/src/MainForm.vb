@@ -1,0 +1,1610 @@
+Option Explicit On
+Option Infer On
+'2013-7-5改造
+Imports System.IO
+Imports System.Drawing.Imaging
+
+''' <summary>
+''' Main window. It keeps the picture list, play order and change countdown, draws the chosen
+''' picture into AppState.CurrentBitmap at working-area size, and passes it to
+''' AppState.TransparentWindow.
+''' </summary>
+Public Class MainForm
+    Public _overlayForm As New PhotoMetadata
+    Public _singleInstanceMutex As System.Threading.Mutex
+    ''' <summary>
+    ''' This is the epoch for TopOffset, Iteration and Phase. Seconds since 2000 fit an Integer
+    ''' for about 68 years (2^31 s).
+    ''' </summary>
+    Private _baseTime As DateTime = CDate("2000/01/01 00:00:00")
+
+    '解像度指定無しで最大サイズでスクリーンセーバー画面を表示するためモニタの解像度の指定を外した　2013年7/27
+    Private Sub OnFormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' A second instance in the same session finds the mutex owned. WaitOne(0) returns at
+        ' once and that process ends.
+        _singleInstanceMutex = New System.Threading.Mutex(False, "透け紙Changer140601")
+
+        If Not _singleInstanceMutex.WaitOne(CType(0, Integer), False) Then
+            _singleInstanceMutex.Close()
+
+            End
+        End If
+
+        CheckOsVersion()
+
+        Me.Show()
+        Dim na As New StartupCheckForm
+        na.ShowDialog()
+        ' The ステンドグラス subfolder of My Pictures is tried first. It is kept only when it exists
+        ' and holds three or more pictures, and ResolveStartFolder below keeps it only when
+        ' the settings file exists.
+        AppState.SaveFolder = _picturesFolder
+        AppState.SaveFolder = AppState.SaveFolder & "\ステンドグラス"
+        CountImages(AppState.SaveFolder)
+        If Not (System.IO.Directory.Exists(AppState.SaveFolder)) Or _imageCount <= 2 Then
+            AppState.SaveFolder = _picturesFolder
+        End If
+        AppState.SaveFolder = ResolveStartFolder()
+        If AppState.SaveFolder = "" Then
+            AppState.SaveFolder = _picturesFolder
+            If Not (System.IO.Directory.Exists(AppState.SaveFolder)) Then FindFallbackFolder()
+        End If
+        CountImages(AppState.SaveFolder)
+        ' Fewer than three pictures ends the program.
+        If _imageCount <= 2 Then
+            MsgBox("マイピクチャフォルダ直下に画像ファイルがないので実行できません" & ControlChars.NewLine & "マイピクチャ内に3枚以上の画像ファイルを保存して再実行して下さい")
+            End
+        End If
+
+        ' Must run before ShufflePlayOrder, which reads _randomTable, and must run only once.
+        InitializeShuffleTable()
+
+        AppState.Settings.LoadOrCreate()
+        AppState.Settings.RecoverFromFile()
+        AppState.Settings.FixEmptyDefaults()
+        Me.FolderDialog.SelectedPath = AppState.SaveFolder
+        ' LoadFileList must run before ShufflePlayOrder, which sizes _playOrder from
+        ' _imageFiles.
+        LoadFileList()
+        ShufflePlayOrder()
+        Dim now0 As DateTime = Now
+        Dim day1 As Date = CType(CType(Now.Year, String) + "/" + (CType(Now.Month, String)) + "/" + (CType(Now.Day, String)), Date)
+        _yearOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Year, day1, now0), Integer)
+
+        _baseTime = DateAdd(Microsoft.VisualBasic.DateInterval.Year, _yearOffset, _baseTime)
+        'マルチディスプレイ対応  2013/05/25
+        Dim rect1 As New Rectangle
+        ' The overlay covers the primary screen's working area. CheckScreenChange compares
+        ' against these four values each tick and rebuilds CurrentBitmap when any of them
+        ' differs.
+        rect1 = My.Computer.Screen.WorkingArea
+        AppState._frameCounter = rect1.Width
+        AppState._clickCount = rect1.Height
+        AppState.PositionX = rect1.Left
+        AppState.PositionY = rect1.Top
+        AppState.CurrentBitmap = New Bitmap(AppState._frameCounter, AppState._clickCount)
+
+        ' A picture saved by an earlier launch with an image argument pins the first display.
+        LoadSavedImage()
+
+        SelectNextImage()
+
+
+        _savedImageLocked = False
+
+        Try
+
+            ProcessCommandLine(sender, e)
+
+        Catch ex As Exception
+            MsgBox("実行時のオプションに無効な文字が含まれていて実行できません")
+            End
+
+        End Try
+
+        ' MeasureImageAlpha must run before RefreshDisplay, which scales opacity by
+        ' ElapsedCounter.
+        MeasureImageAlpha()
+        RefreshDisplay()
+
+        TransparencyBar.Value = AppState.DefaultOpacity
+        ShowCheck.Checked = AppState.AutoHide
+        RandomCheck.Checked = AppState.ShowCursor
+        ' Setting True and then False makes CheckedChanged fire at least once, so the interval
+        ' controls' Enabled state follows AppState.KeepOnTop. The handler writes KeepOnTop
+        ' back from the box only when EnableBlink is clear.
+        AutoChangeCheck.Checked = True
+        AutoChangeCheck.Checked = False
+        AutoChangeCheck.Checked = AppState.KeepOnTop
+
+        RefreshOnStartCheck.Checked = AppState.ShowDebug
+        ' Handlers that test EnableBlink skip their sounds or side effects while it is set.
+        ' Clearing it here lets later user changes take effect.
+        AppState.EnableBlink = False
+
+        AppState.TransparentWindow.Show()
+        AppState.TransparentWindow.d(AppState.CurrentBitmap)
+
+        ' IntervalSeconds holds the fit-mode code 1 to 6 used by RenderToScreen, not a time.
+        ' Checking a radio fires its handler, which re-renders.
+        Select Case AppState.IntervalSeconds
+            Case 6
+                Me.FillRadio.Checked = True
+            Case 1
+                Me.FitWidthRadio.Checked = True
+            Case 2
+                Me.FitHeightRadio.Checked = True
+            Case 3
+                Me.StretchRadio.Checked = True
+            Case 5
+                Me.CenterRadio.Checked = True
+            Case 4
+                Me.TileRadio.Checked = True
+        End Select
+
+        PreviewBox.AllowDrop = True
+        ' Iteration is the deadline for the next change. With TopOffset 1000 and FrameRate 300
+        ' the change is due at 1300.
+        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
+        ' Selecting the saved text fires OnIntervalChanged, which sets FrameRate and the first
+        ' deadline.
+        IntervalCombo.SelectedItem = AppState.IntervalText
+        SlideTimer.Enabled = True
+        SoundCheck.Checked = AppState.ShowTimer
+        'スタートアップに登録してあれば　CheckBox スタートアップ自動起動をオンにする
+        If HasStartupShortcut() Then
+            AppState.ShowBorder = True
+        Else
+            AppState.ShowBorder = False
+        End If
+
+        StartupCheck.Checked = AppState.ShowBorder
+
+
+        ' Refresh-on-start moves to a new picture 2 s after load, unless a picture came from
+        ' the command line. The sleep blocks the UI thread for those 2 s.
+        If AppState.ShowDebug Then
+            If _commandLineImage = False Then
+                System.Threading.Thread.Sleep(2000) 'フォルダ選択のない場合は　実行後２秒で画像を初期化する
+                OnNextClick(sender, e) 'これを起動時に実行する）
+            End If
+
+        End If
+        ' The marker file exists only while the program runs; OnFormClosed deletes it.
+        CreateMarkerFile()
+
+    End Sub
+
+    Private Sub OnFormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        AppState.Settings.WriteFile()
+        DeleteMarkerFile()
+    End Sub
+
+    Private Sub OnFormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Dim message As String = "透け紙チェンジャーを終了しますか" & ControlChars.NewLine & ControlChars.NewLine & "[　は　い　]　　透け紙を消して終了" & ControlChars.NewLine & "[　いいえ　]　　メニュー画面を閉じて継続"
+        ' _isClosing makes the SlideTimer tick return while the question is open.
+        _isClosing = True
+        ' A minimized form closes without asking. No cancels the close and minimizes the form
+        ' instead, leaving the overlay up.
+        If WindowState = FormWindowState.Normal Then
+            If MsgBox(message, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                _isClosing = False
+                e.Cancel = True
+                WindowState = FormWindowState.Minimized
+            End If
+        End If
+        _isClosing = False
+    End Sub
+
+    'スクリーンセーバー設定の解除をレジストリ以外のファイルの追加フォルダで　2013/05/25
+    Public Sub CreateMarkerFile()
+        Dim appName As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
+        appName = appName & "\Galrero\DragDrop"
+        If Not (System.IO.Directory.Exists(appName)) Then
+            System.IO.Directory.CreateDirectory(appName)
+        End If
+        Dim strDataPath As String = appName & "\透け紙ChangerF.dat"
+
+        ' Only the file's presence matters; its content is a single #.
+        If Not (System.IO.File.Exists(strDataPath)) Then
+            Dim fileNumber As Integer = FreeFile()
+            FileOpen(fileNumber, strDataPath, OpenMode.Output)
+
+            Print(fileNumber, "#")
+            FileClose(fileNumber)
+
+        End If
+
+    End Sub
+
+    '終了時にデータファイルを消す
+    Public Sub DeleteMarkerFile()
+        Dim appName As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
+        appName = appName & "\Galrero\DragDrop"
+        If Not (System.IO.Directory.Exists(appName)) Then
+            System.IO.Directory.CreateDirectory(appName)
+        End If
+        Dim strDataPath As String = appName & "\透け紙ChangerF.dat"
+        If System.IO.File.Exists(strDataPath) Then
+            System.IO.File.Delete(strDataPath)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' _playOrder holds indices into _imageFiles, and the two arrays must stay the same length.
+    ''' </summary>
+    Private _imageFiles() As String = New String(1) {}
+
+    Private Sub LoadFileList()
+        If Not (Directory.Exists(AppState.SaveFolder)) Then
+            CreatePlaceholderImage()
+            Exit Sub
+        End If
+
+        FolderLabel.Text = AppState.SaveFolder
+        Dim Delta As String
+        Dim str() As String = System.IO.Directory.GetFiles(AppState.SaveFolder)
+        If str.Length = 0 Then
+            CreatePlaceholderImage()
+            Exit Sub
+        End If
+
+        ' The array is sized for every file, filled with the matching ones, then trimmed to
+        ' the count. With no matches cr stays -1 and the array becomes empty.
+        ReDim _imageFiles(str.Length - 1)
+        Dim cr As Integer = -1
+        'フォルダを開く　2013/02/17
+        For Each file As String In str
+            Delta = System.IO.Path.GetExtension(file).ToLower()
+            ' The compare is lower-cased. Keep these six extensions in step with ChangeFolder
+            ' and CountImages.
+            If Delta = ".jpg" Or Delta = ".png" Or Delta = ".bmp" Or Delta = ".tif" Or Delta = ".tiff" Or Delta = ".gif" Then
+                cr += 1
+                _imageFiles(cr) = file
+            End If
+        Next
+
+        ReDim Preserve _imageFiles(cr)
+
+    End Sub
+
+    Private _spareIndices As Integer() = New Integer(1) {}
+    ''' <summary>
+    ''' 101 entries, indices 0 to 100.
+    ''' </summary>
+    Private _randomTable As Integer() = New Integer(100) {}
+
+    'マイピクチャフォルダに適性画像が１枚も発見できない問題の対処　2013/02/09
+    Private _playOrder As Integer() = New Integer(1) {}
+    Private _commandLineImage As Boolean = False
+    Private _isClosing As Boolean = False
+
+    Private _yearOffset As Integer
+
+    Private _picturesFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
+
+    ''' <summary>
+    ''' Picture used when the folder is missing or empty: an 800x600 white bitmap with a red
+    ''' circle of radius 180 centered at (400, 300). It counts as fully opaque and blocks
+    ''' SelectNextImage until a folder is chosen.
+    ''' </summary>
+    Private Sub CreatePlaceholderImage()
+        _usingPlaceholder = True
+
+        AppState.SpareBitmap = New Bitmap(800, 600)
+
+        Dim g As Graphics = Graphics.FromImage(AppState.SpareBitmap)
+
+        g.FillRectangle(Brushes.White, 0, 0, 800, 600)
+
+        Dim kk As Integer = 180
+        g.FillEllipse(Brushes.Red, 400 - kk, 300 - kk, kk + kk, kk + kk)
+
+        AppState.ElapsedCounter = 255
+        PreviewBox.Image = CType(AppState.SpareBitmap.Clone(), Image)
+
+    End Sub
+    Private _usingPlaceholder As Boolean = False
+    ''' <summary>透け紙を次のものと入れ変える</summary> 
+    Private Sub OnSlideTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlideTimer.Tick
+
+        ' The yellow marker set by SelectNextImage lasts until the next tick, about one
+        ' second.
+        FolderButton.BackColor = System.Windows.Forms.Control.DefaultBackColor
+
+        If _isClosing Then Exit Sub
+
+        CheckWindowState()
+        CheckScreenChange()
+        ' While the overlay is hidden or auto-change is off, the deadline moves one second per
+        ' tick, so the countdown holds still instead of running out.
+        If AppState.AutoHide = False Or AppState.KeepOnTop = False Then
+            AppState.Iteration += 1
+        End If
+
+        AppState.Phase = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        CountdownLabel.Text = CType(AppState.TopOffset, String) & ControlChars.NewLine & CType(AppState.Iteration, String) & ControlChars.NewLine & CType(AppState.Phase, String)
+        Dim tt As Integer
+        ' tt is the seconds left until the next change. Iteration is the deadline and Phase is
+        ' the current time, both counted in seconds since _baseTime.
+        tt = AppState.Iteration - AppState.Phase
+        CountdownLabel.Text += ControlChars.NewLine & "あと" & tt & "秒"
+
+        If tt > 0 Then Exit Sub
+
+        ' Each change advances the deadline by one interval. After a gap of several intervals,
+        ' for example 10 minutes at a 60 s interval, tt stays at or below 0 and the picture
+        ' changes on each following tick until the deadline passes Phase again.
+        AppState.Iteration += AppState.FrameRate
+        If AppState.AutoHide = False Or AppState.KeepOnTop = False Then
+            Exit Sub
+        End If
+
+        SelectNextImage()
+
+        MeasureImageAlpha()
+        RefreshDisplay()
+        If AppState.ShowTimer Then
+            My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
+        End If
+
+
+    End Sub
+
+    ''' <summary>透け紙の表示と計測し直し</summary>
+    Private Sub RefreshDisplay()
+        RenderToScreen()
+        PreviewBox.Image = CType(AppState.SpareBitmap.Clone(), Image)
+        ' ElapsedCounter is the picture's measured peak alpha, scaled by the bar percentage,
+        ' so 200 at 50 gives 100. The bar's Maximum is 109, but with the default LargeChange
+        ' of 10 the user can scroll only to 100. Higher values set in code are capped at 255
+        ' below.
+        AppState.DefaultAlpha = CType((AppState.ElapsedCounter * TransparencyBar.Value / 100), Integer)
+        If AppState.DefaultAlpha > 255 Then AppState.DefaultAlpha = 255
+        If AppState.DefaultAlpha > AppState.TransparencyPercent Then
+            AppState.DefaultAlpha = AppState.TransparencyPercent
+        End If
+        AppState.TransparentWindow.d(AppState.CurrentBitmap)
+    End Sub
+
+    Private _savedImageLocked As Boolean = False
+    ''' <summary>最小化時の頻繁な再表示と元に戻る動作を制御する　2013/05/19改造</summary> 
+    Private Sub CheckWindowState()
+
+        Static firstCheck As Boolean = True
+
+        Static lastState As Object = (Me.WindowState = Windows.Forms.FormWindowState.Maximized)
+        'ウインドー状態が()になった時１回だけ実行　２回目からは除外
+        If WindowState = FormWindowState.Minimized Then
+
+            If lastState = FormWindowState.Minimized Then Exit Sub
+
+            lastState = Me.WindowState
+
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+
+            AppState.StartTime = Now
+            firstCheck = False
+            Exit Sub
+        End If
+        '一分間に一度実行(最小化されている時は実行されない)    
+        If WindowState = FormWindowState.Normal Then
+
+            If lastState <> FormWindowState.Normal Then
+
+                lastState = Me.WindowState
+                If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+                AppState.StartTime = Now
+            End If
+        End If
+
+        If Me.WindowState <> FormWindowState.Normal Then Exit Sub
+
+        Dim tn As Date = Now
+        Dim te As Integer = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, AppState.StartTime, tn), Integer)
+
+        ' Restarting the idle clock while IsBusy is set keeps the form from minimizing under
+        ' the folder dialog.
+        If AppState.IsBusy Then
+            AppState.StartTime = Now
+            Exit Sub
+        End If
+
+        '1分毎に繰り返し実行
+        If te > 60 Then
+            If AppState.AutoHide Then Me.WindowState = FormWindowState.Minimized
+        End If
+        ' Only the first showing uses the shorter 15 s limit. firstCheck is cleared when the
+        ' form first minimizes by any route.
+        If firstCheck Then
+            If te > 15 Then
+                firstCheck = False
+                Me.WindowState = FormWindowState.Minimized
+            End If
+        End If
+
+
+    End Sub
+
+
+    Private _imageCount As Integer
+    Private Sub SelectNextImage()
+        ' The picture from CreatePlaceholderImage has no file list, so the yellow button
+        ' prompts for a folder and the index is left alone.
+        If _usingPlaceholder Then
+            FolderButton.BackColor = Color.Yellow
+            Exit Sub
+        End If
+        ' The lock is set by LoadSavedImage. OnFormLoad clears it right after its first call
+        ' here, so the saved picture is shown first.
+        If _savedImageLocked Then Exit Sub
+
+        Static pickedIndex As Integer = 0
+        Static firstCall As Boolean = True
+
+        firstCall = False
+        If firstCall Then
+            firstCall = False
+        Else
+            AppState.SnapDistance += 1
+        End If
+
+
+        ' SnapDistance advances on every call that passes the guards above and wraps to 0 at
+        ' the end of the list. The clock seed here ranges from 0 to 141 and is reduced mod 10
+        ' in ShufflePlayOrder.
+        If AppState.SnapDistance >= _imageFiles.Length Then
+            AppState.SnapDistance = 0
+            AppState.MarginTop = Now.Second + Now.Minute + Now.Hour
+
+            ShufflePlayOrder()
+            FolderButton.BackColor = Color.Yellow
+        End If
+
+        ' _playOrder must have the same length as _imageFiles. ShufflePlayOrder rebuilds it
+        ' from that length on every wrap.
+        If AppState.ShowCursor Then
+            pickedIndex = _playOrder(AppState.SnapDistance)
+        Else
+            pickedIndex = AppState.SnapDistance
+        End If
+
+        AppState.SpareBitmap = _overlayForm.LoadThumbnail(_imageFiles(pickedIndex))
+
+        StatusLabel.Text = "Random番号 =" & AppState.MarginTop & "  count =" & AppState.SnapDistance & "  c1=" & pickedIndex & " " & System.IO.Path.GetFileName(_imageFiles(pickedIndex))
+
+    End Sub
+
+    Private Sub LoadSavedImage()
+        Dim savedPath As String = AppState.UserDataFolder & "\SaveCG.png"
+        If Not (File.Exists(savedPath)) Then Exit Sub
+        _savedImageLocked = True
+        AppState.SpareBitmap = _overlayForm.LoadThumbnail(savedPath)
+    End Sub
+
+    Private Sub RenderToScreen()
+
+        ' The bitmap is cleared first because the center, fit and tile modes can leave parts
+        ' of it uncovered.
+        ClearBitmap(AppState.CurrentBitmap)
+        Dim g As Graphics = Graphics.FromImage(AppState.CurrentBitmap)
+
+        Dim sw1 As Integer = AppState.SpareBitmap.Width
+        Dim sh1 As Integer = AppState.SpareBitmap.Height
+        Dim dw1 As Integer = AppState.CurrentBitmap.Width
+        Dim dh1 As Integer = AppState.CurrentBitmap.Height
+        Dim w2 As Integer
+        Dim h2 As Integer
+        Dim xb As Integer
+        Dim yb As Integer
+
+
+        Select Case AppState.IntervalSeconds
+            Case 2 '横幅に合わせる
+                ' The scale is dw1/sw1, so the width fills the screen and the height follows
+                ' the aspect. 800x600 on 1920x1040 gives 1920x1440 at yb = -200, cropping 200
+                ' rows at top and bottom.
+                w2 = CType(dw1 / sw1 * sw1, Integer)
+                h2 = CType(dw1 / sw1 * sh1, Integer)
+                yb = CType((dh1 - h2) / 2, Integer)
+                xb = 0
+                g.DrawImage(AppState.SpareBitmap, xb, yb, w2, h2)
+
+
+            Case 1 '縦幅に合わせる
+                ' The scale is dh1/sh1. 800x600 on 1920x1040 gives w2 = 1386.67, rounded to
+                ' 1387, and xb = 266.5, which CType rounds to the even value 266.
+                w2 = CType(dh1 / sh1 * sw1, Integer)
+                h2 = CType(dh1 / sh1 * sh1, Integer)
+                xb = CType((dw1 - w2) / 2, Integer)
+                yb = 0
+                g.DrawImage(AppState.SpareBitmap, xb, yb, w2, h2)
+
+            Case 3 ' 画面に合わせて伸縮
+                g.DrawImage(AppState.SpareBitmap, 0, 0, AppState.CurrentBitmap.Width, AppState.CurrentBitmap.Height)
+
+            Case 5 '中央に表示
+                ' Native size, centered, with w2 and h2 reused as the offsets. 800x600 on
+                ' 1920x1040 lands at (560, 220). Larger pictures get negative offsets and are
+                ' cropped.
+                w2 = CType((dw1 - sw1) / 2, Integer)
+                h2 = CType((dh1 - sh1) / 2, Integer)
+                g.DrawImage(AppState.SpareBitmap, w2, h2, sw1, sh1)
+
+
+            Case 4 ' 全面に敷き詰める
+
+                ' One tile is centered, then the start steps back by whole tiles until it lies
+                ' left of and above the origin, so tiles also cover the edges. 800x600 on
+                ' 1920x1040 starts at (-240, -380).
+                Dim w3 As Integer = CType(sw1 / 2, Integer)
+                Dim h3 As Integer = CType(sh1 / 2, Integer)
+                Dim w4 As Integer = CType(AppState.CurrentBitmap.Width / 2, Integer)
+                Dim h4 As Integer = CType(AppState.CurrentBitmap.Height / 2, Integer)
+                w2 = w4 - w3
+                h2 = h4 - h3
+                Do While w2 >= 0
+                    w2 -= sw1
+                Loop
+
+                Do While h2 >= 0
+                    h2 -= sh1
+                Loop
+
+                For wz As Integer = w2 To dw1 Step sw1
+                    For hz As Integer = h2 To dh1 Step sh1
+                        g.DrawImage(AppState.SpareBitmap, wz, hz, sw1, sh1)
+                    Next
+                Next
+
+            Case 6
+                Dim TDF, PDF As Single
+                TDF = CType(AppState.CurrentBitmap.Width / AppState.CurrentBitmap.Height, Single)
+                PDF = CType(AppState.SpareBitmap.Width / AppState.SpareBitmap.Height, Single)
+
+                ' The picture's corners (0,0) and (sw1,sh1) are mapped to screen points and
+                ' drawn between them. The Single results are rounded into the Integer
+                ' variables on copy-back. 800x600 on 1920x1040 spans about x 267 to 1654 and y
+                ' 0 to 1041.
+                Call ComputeScaledPosition(0, 0, w2, h2, dw1, dh1, sw1, sh1)
+                Call ComputeScaledPosition(sw1, sh1, xb, yb, dw1, dh1, sw1, sh1)
+                g.DrawImage(AppState.SpareBitmap, w2, h2, xb - w2, yb - h2)
+        End Select
+    End Sub
+
+    '全画面黒の画像を作る　2013/03/15
+    Private Sub ClearBitmap(ByRef bmp As System.Drawing.Bitmap)
+
+        Dim data As BitmapData = bmp.LockBits(New Rectangle(0, 0, CInt(bmp.Width), CInt(bmp.Height)), ImageLockMode.ReadWrite, bmp.PixelFormat)
+
+        Dim scan0 As IntPtr = data.Scan0
+        ' This assumes 4 bytes per pixel and no row padding. New Bitmap(width, height) gives
+        ' 32bpp ARGB, whose stride is exactly width*4. Zero bytes are transparent black, so
+        ' uncovered areas stay see-through.
+        Dim length As Integer = bmp.Width * bmp.Height * 4
+        Dim buffer(length - 1) As Byte
+
+        System.Runtime.InteropServices.Marshal.Copy(scan0, buffer, 0, length)
+        Dim count As Integer = length - 1
+
+        For i As Integer = 0 To buffer.Length - 1
+            buffer(i) = 0
+        Next
+
+        System.Runtime.InteropServices.Marshal.Copy(buffer, 0, scan0, length)
+        bmp.UnlockBits(data)
+
+    End Sub
+
+    Private Sub CheckScreenChange()
+
+        Dim rect1 As New Rectangle
+        rect1 = My.Computer.Screen.WorkingArea
+        Dim w, h, areaLeft, areaTop As Integer
+        Dim changed As Boolean
+        w = rect1.Width
+        h = rect1.Height
+        areaLeft = rect1.Left
+        areaTop = rect1.Top
+        changed = False
+        If w <> AppState._frameCounter Then changed = True
+        If h <> AppState._clickCount Then changed = True
+        If areaLeft <> AppState.PositionX Then changed = True
+        If areaTop <> AppState.PositionY Then changed = True
+        If changed Then
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+            AppState._frameCounter = w
+            AppState._clickCount = h
+            AppState.PositionX = areaLeft
+            AppState.PositionY = areaTop
+            AppState.CurrentBitmap = New Bitmap(AppState._frameCounter, AppState._clickCount)
+            RenderToScreen()
+            AppState.TransparentWindow.Width = AppState._frameCounter
+            AppState.TransparentWindow.Height = AppState._clickCount
+            AppState.TransparentWindow.Left = AppState.PositionX
+            AppState.TransparentWindow.Top = AppState.PositionY
+            AppState.TransparentWindow.d(AppState.CurrentBitmap)
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' The mode handlers do not test Checked, so they also run for the button being unchecked.
+    ''' </summary>
+    Private Sub OnFitWidthChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitWidthRadio.CheckedChanged
+        AppState.IntervalSeconds = 1
+        RefreshDisplay()
+        PlayConfirmSound()
+    End Sub
+
+    Private Sub OnFitHeightChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitHeightRadio.CheckedChanged
+        AppState.IntervalSeconds = 2
+        RefreshDisplay()
+        PlayConfirmSound()
+    End Sub
+
+    Private Sub OnStretchChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StretchRadio.CheckedChanged
+        AppState.IntervalSeconds = 3
+        RefreshDisplay()
+        PlayConfirmSound()
+    End Sub
+
+    Private Sub OnTileChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TileRadio.CheckedChanged
+        AppState.IntervalSeconds = 4
+        RefreshDisplay()
+        PlayConfirmSound()
+    End Sub
+
+    Private Sub OnCenterChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CenterRadio.CheckedChanged
+        AppState.IntervalSeconds = 5
+        RefreshDisplay()
+        PlayConfirmSound()
+    End Sub
+
+    Private Sub OnFillChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FillRadio.CheckedChanged
+        AppState.IntervalSeconds = 6
+        RefreshDisplay()
+        PlayConfirmSound()
+    End Sub
+
+    Private Sub PlayConfirmSound()
+        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+    End Sub
+
+    Private Sub OnIntervalChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IntervalCombo.SelectedIndexChanged
+
+        Dim sc As String
+        sc = CType(IntervalCombo.SelectedItem, String)
+        Dim s2 As String = Mid(sc, Len(sc), 1)
+        Dim kC As Integer
+        kC = 0
+
+        ' The last character is the unit and is skipped here. Full-width digits are narrowed
+        ' before Val. For １２時間 the loop reads 1 and 2, skips 時, and 間 selects hours: 12 * 3600
+        ' = 43200 s.
+        For Ic As Integer = 1 To Len(sc) - 1
+
+            Dim ci As String = Mid(sc, Ic, 1)
+
+            If "０" <= ci And ci <= "９" Then
+                ci = StrConv(ci, VbStrConv.Narrow)
+                kC = CType(kC * 10 + Val(ci), Integer)
+            ElseIf "0" <= ci And ci <= "9" Then
+                kC = CType(kC * 10 + Val(ci), Integer)
+
+            End If
+        Next
+        ' An unknown unit leaves FrameRate as it was.
+        If s2 = "秒" Then AppState.FrameRate = kC
+        If s2 = "分" Then AppState.FrameRate = kC * 60
+        If s2 = "間" Then AppState.FrameRate = kC * 3600
+
+        ' Restarts the countdown so the new interval counts from now.
+        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
+        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+
+        AppState.IntervalText = sc
+    End Sub
+    Private Sub OnShowChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowCheck.CheckedChanged
+        AppState.AutoHide = ShowCheck.Checked
+        If AppState.AutoHide Then
+            AppState.TransparentWindow.Show()
+            Me.Show()
+            TopMost = True
+            OptionsPanel.Enabled = True
+            If AppState.EnableBlink Then Exit Sub
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+
+        Else
+            AppState.TransparentWindow.Hide()
+
+            OptionsPanel.Enabled = False
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' The first two lines sync the interval controls even while EnableBlink is set, which
+    ''' OnFormLoad relies on.
+    ''' </summary>
+    Private Sub OnAutoChangeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoChangeCheck.CheckedChanged
+        IntervalCombo.Enabled = AppState.KeepOnTop
+        IntervalLabel.Enabled = AppState.KeepOnTop
+        If AppState.EnableBlink Then Exit Sub
+        AppState.KeepOnTop = AutoChangeCheck.Checked
+        IntervalCombo.Enabled = AppState.KeepOnTop
+        IntervalLabel.Enabled = AppState.KeepOnTop
+        ' Auto-change and refresh-on-start exclude each other; OnRefreshOnStartChanged clears
+        ' this box in turn.
+        If AppState.KeepOnTop Then
+            RefreshOnStartCheck.Checked = False
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+
+        End If
+    End Sub
+
+
+    Private Sub OnRefreshOnStartChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshOnStartCheck.CheckedChanged
+        AppState.ShowDebug = RefreshOnStartCheck.Checked
+        If AppState.ShowDebug Then
+            AutoChangeCheck.Checked = False
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Estimates the picture's peak alpha into ElapsedCounter without scanning every pixel. An
+    ''' opaque top-left pixel settles it at 255.
+    ''' </summary>
+    Private Sub MeasureImageAlpha()
+        Dim kt As Integer
+        Dim cz As Color
+        cz = AppState.SpareBitmap.GetPixel(0, 0)
+        If cz.A = 255 Then AppState.ElapsedCounter = 255 : Exit Sub
+        kt = 0
+        ' When the corner is partly transparent black, only the first 31 pixels of the top row
+        ' are sampled, so the picture must be at least 31 pixels wide or GetPixel throws.
+        If cz.R = 0 And cz.G = 0 And cz.B = 0 And cz.A <> 0 Then
+
+            kt = 0
+            For ix As Integer = 0 To 30
+
+                cz = AppState.SpareBitmap.GetPixel(ix, 0)
+                If cz.A > kt Then kt = cz.A
+
+            Next
+
+            AppState.ElapsedCounter = kt
+
+            Exit Sub
+        End If
+
+        Dim kw, kh As Integer
+        kw = AppState.SpareBitmap.Width
+        kh = AppState.SpareBitmap.Height
+
+        ' Otherwise one pixel per column is read along the main diagonal, so on 800x600 column
+        ' 400 reads row 300. The clamp keeps the row in range. A fully transparent sample
+        ' leaves 0, which makes DefaultAlpha 0.
+        For wx As Integer = 0 To kw - 1
+            Dim en As Integer = wx
+            Dim hn As Integer = CType(kh * wx / kw, Integer)
+            If hn >= kh Then hn = kh - 1
+
+            cz = AppState.SpareBitmap.GetPixel(en, hn)
+            If cz.A > kt Then kt = cz.A
+
+        Next
+        AppState.ElapsedCounter = kt
+
+    End Sub
+
+    Private Sub DrawDebugValues()
+        Dim g As Graphics = Graphics.FromImage(AppState.SpareBitmap)
+
+        g.FillRectangle(Brushes.Black, 0, 0, 300, 300)
+
+        g.DrawString(CType(AppState.ElapsedCounter, String), New Font("", 100), Brushes.Yellow, 0, 0)
+        g.DrawString(CType(AppState.DefaultAlpha, String), New Font("", 100), Brushes.Yellow, 0, 100)
+    End Sub
+    Private Sub OnTransparencyScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles TransparencyBar.Scroll
+        If AppState.EnableBlink Then Exit Sub
+        AppState.DefaultOpacity = TransparencyBar.Value
+
+        RefreshDisplay()
+
+
+    End Sub
+
+    Private Sub OnFormMouseMove(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MouseMove
+        AppState.StartTime = Now
+    End Sub
+
+    Private Sub OnFolderButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FolderButton.Click
+
+        ChangeFolder("Click", " ")
+
+    End Sub
+
+    Private Sub ChangeFolder(ByVal mode As String, ByVal folderPath As String)
+
+        Dim found As Boolean
+        Dim str As String()
+        Dim str2 As String
+        If mode = "DragDrop" Then
+            AppState.IsBusy = True
+            str2 = CType(folderPath, String)
+            ' A dropped or command-line path skips the dialog, and after a failed check it
+            ' returns without asking again.
+            GoTo A0
+        End If
+A1:
+        ' IsBusy keeps CheckWindowState from minimizing the form while the dialog is open.
+        AppState.IsBusy = True
+        If FolderDialog.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+            AppState.IsBusy = False
+            Exit Sub
+        End If
+        str2 = Me.FolderDialog.SelectedPath
+
+A0:
+        found = False
+        str = System.IO.Directory.GetFiles(str2)
+        If str.Length <> 0 Then
+            Dim Delta As String
+            For Each file As String In str
+                Delta = System.IO.Path.GetExtension(file).ToLower()
+                If Delta = ".jpg" Or Delta = ".png" Or Delta = ".bmp" Or Delta = ".tif" Or Delta = ".tiff" Or Delta = ".gif" Then found = True
+            Next
+
+        End If
+        If found = False Then
+            MsgBox("選択したフォルダ内に画像ファイルが見つかりません" & ControlChars.NewLine & "別のフォルダを選択してください")
+            ' From the dialog, a folder without images reopens the dialog until the user picks
+            ' one with images or cancels. One image is enough here, unlike the three required
+            ' at startup.
+            If mode <> "DragDrop" Then GoTo A1
+            AppState.IsBusy = False
+            Exit Sub
+
+        End If
+
+        _usingPlaceholder = False
+        AppState.IsBusy = False
+        AppState.SaveFolder = str2
+        LoadFileList()
+        ' Set one short of the end so that SelectNextImage wraps to 0 and reshuffles for the
+        ' new list.
+        AppState.SnapDistance = _imageFiles.Length - 1
+        SelectNextImage()
+
+        MeasureImageAlpha()
+        RefreshDisplay()
+        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
+        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns the start folder, or "" after setting IsDirty when the viewer settings file or
+    ''' the folder it names is missing. A current AppState.SaveFolder with at least three
+    ''' pictures takes priority over the file.
+    ''' </summary>
+    Public Function ResolveStartFolder() As String
+        If Not (File.Exists(AppState.ViewerSettingsPath)) Then
+            AppState.IsDirty = True
+            Return ""
+        End If
+
+        Dim folderPath As String
+        Dim fileNumber As Integer
+        Dim baseName As String
+        Dim subPath As String
+        Dim baseFolder As String
+        If Directory.Exists(AppState.SaveFolder) Then
+            fileNumber = CountImages(AppState.SaveFolder)
+            If fileNumber >= 3 Then
+                Return AppState.SaveFolder
+            End If
+
+        End If
+
+
+        fileNumber = FreeFile()
+
+        ' The file holds two fields: a base-folder keyword and a path relative to it.
+        FileOpen(fileNumber, AppState.ViewerSettingsPath, OpenMode.Input)
+        Input(fileNumber, baseName)
+        Input(fileNumber, subPath)
+        FileClose(fileNumber)
+
+        Select Case baseName
+            Case "MyPicture"
+                baseFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+                baseFolder = _picturesFolder
+            Case "MyDocument"
+                baseFolder = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+            Case "MyMusic"
+                baseFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
+            Case "Desktop"
+                baseFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+            Case "StartupPath"
+                baseFolder = Application.StartupPath
+            ' Unknown keywords resolve against the root of drive C.
+            Case Else
+                baseFolder = "c:"
+        End Select
+
+        ' A leading backslash is dropped so the join below does not double it; MyPicture with
+        ' \Art gives the My Pictures folder plus \Art.
+        If Mid(subPath, 1, 1) = "\" Then
+            subPath = Mid(subPath, 2, Len(subPath) - 1)
+        End If
+        folderPath = baseFolder & "\" & subPath
+
+        If Not (Directory.Exists(folderPath)) Then
+            AppState.IsDirty = True
+            Return ""
+        End If
+
+
+        Return folderPath
+    End Function
+
+    ''' <summary>
+    ''' Rebuilds _playOrder as the identity over the current list, then permutes it with 1000
+    ''' swaps driven by _randomTable. With two or fewer pictures the order stays sequential.
+    ''' </summary>
+    Public Sub ShufflePlayOrder()
+
+        ReDim _playOrder(_imageFiles.Length - 1)
+        For Ix As Integer = 0 To _imageFiles.Length - 1
+            _playOrder(Ix) = Ix
+        Next
+
+        If _imageFiles.Length <= 2 Then Exit Sub
+
+
+        ' The seed, 0 to 9, picks two table entries as starting positions. The same seed with
+        ' the same table repeats the same order.
+        AppState.MarginTop = AppState.MarginTop Mod 10
+
+        Dim x1 As Integer = _randomTable(AppState.MarginTop)
+        Dim x2 As Integer = _randomTable(AppState.MarginTop + 1)
+        Dim lastIndex As Integer = _imageFiles.Length - 1
+        Dim w3, w4 As Integer
+        Dim w1, w2 As Integer
+        For Dr As Integer = 1 To 1000
+            w3 = _randomTable(x1)
+            w4 = _randomTable(x2)
+            x1 = (x1 + 1) Mod 100
+            x2 = (x2 + 1) Mod 100
+
+            ' Table values scale to list indices. With 10 pictures, a value of 57 gives
+            ' Int(0.57*9) = 5.
+            w1 = CType(Int(_randomTable(x1) / 100 * lastIndex), Integer)
+            w2 = CType(Int(_randomTable(x2) / 100 * lastIndex), Integer)
+            If w1 <> w2 Then
+                Dim W11, w22 As Integer
+                W11 = _playOrder(w1)
+                w22 = _playOrder(w2)
+
+                _playOrder(w1) = w22
+                _playOrder(w2) = W11
+            End If
+
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' Fills _randomTable with 0 to 100 and mixes it with 1000 random swaps. It must run
+    ''' exactly once, before the first ShufflePlayOrder; a second call shows a message and hits
+    ''' Stop.
+    ''' </summary>
+    Public Sub InitializeShuffleTable()
+        Dim w1, w2, w3, w4 As Integer
+        Static initialized As Boolean = False
+        If initialized = True Then MsgBox("乱数を2回設定してはいけません") : Stop
+        initialized = True
+        For dr As Integer = 0 To 100
+
+            _randomTable(dr) = dr
+        Next
+        For dr As Integer = 1 To 1000
+            w1 = CType(Int(Rnd(1) * 100), Integer)
+            w2 = CType(Int(Rnd(1) * 100), Integer)
+            If w1 <> w2 Then
+                w3 = _randomTable(w1)
+                w4 = _randomTable(w2)
+                _randomTable(w1) = w4
+                _randomTable(w2) = w3
+
+            End If
+
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' This is the inverse of ComputeScaledPosition: it maps a screen point back to picture
+    ''' coordinates with the same size-minus-one rule and centering offset. Here the output
+    ''' parameters come first; in ComputeScaledPosition they come third and fourth.
+    ''' </summary>
+    Public Sub ComputeCenteredOffsets(ByRef x As Single, ByRef y As Single, ByVal srcX As Single, ByVal srcY As Single, ByVal displayWidth As Single, ByVal displayHeight As Single, ByVal imageWidth As Single, ByVal imageHeight As Single)
+
+        displayWidth -= 1 : displayHeight -= 1 : imageWidth -= 1 : imageHeight -= 1
+
+        If imageWidth = 0 Or imageHeight = 0 Or displayWidth = 0 Or displayHeight = 0 Then MsgBox("画像の大きさが０は計算できません") : Exit Sub
+
+        Dim TDF As Single = displayWidth / displayHeight
+        Dim PDF As Single = imageWidth / imageHeight
+        Dim cT, cU As Single
+        If TDF <= PDF Then
+            Dim GDf As Single = displayHeight / displayWidth * imageWidth
+            Dim GDg As Single = (displayHeight / displayWidth * imageWidth - imageHeight) / 2
+
+            cT = (srcX) / displayWidth * imageWidth
+            cU = (srcY) / displayWidth * imageWidth
+            cU -= (displayHeight / displayWidth * imageWidth - imageHeight) / 2
+        Else
+            cT = srcX / displayHeight * imageHeight
+            cU = srcY / displayHeight * imageHeight
+            cT -= (displayWidth / displayHeight * imageHeight - imageWidth) / 2
+        End If
+        x = cT
+        y = cU
+
+        Exit Sub
+
+    End Sub
+
+    Public Sub ComputeScaledPosition(ByVal srcX As Single, ByVal srcY As Single, ByRef x As Single, ByRef y As Single, ByVal displayWidth As Single, ByVal displayHeight As Single, ByVal imageWidth As Single, ByVal imageHeight As Single)
+
+        ' Sizes are reduced by one so coordinates run over pixel indices 0 to n-1. A size of 1
+        ' becomes 0, which shows the message and returns with x and y unchanged.
+        displayWidth -= 1 : displayHeight -= 1 : imageWidth -= 1 : imageHeight -= 1
+        If imageWidth = 0 Or imageHeight = 0 Or displayWidth = 0 Or displayHeight = 0 Then MsgBox("画像の大きさが０は計算できません") : Exit Sub
+
+
+        Dim cT As Single = srcX
+        Dim cU As Single = srcY
+
+        Dim TDF As Single = displayWidth / displayHeight
+        Dim PDF As Single = imageWidth / imageHeight
+        Dim xb, yb As Single
+        ' If the screen's aspect is no wider than the picture's, the width fits and a vertical
+        ' offset centers the picture; otherwise the height fits and a horizontal offset
+        ' centers it. For example, 1919/1039 = 1.847 against 799/599 = 1.334 takes the Else
+        ' branch, with offset (1106.3 - 799)/2 = 153.7 picture pixels.
+        If TDF <= PDF Then
+            cU += (displayHeight / displayWidth * imageWidth - imageHeight) / 2
+            xb = cT / imageWidth * displayWidth
+
+            yb = cU / imageWidth * displayWidth
+
+        Else
+            cT += (displayWidth / displayHeight * imageHeight - imageWidth) / 2
+            xb = cT / imageHeight * displayHeight
+
+            yb = cU / imageHeight * displayHeight
+
+        End If
+        x = xb : y = yb
+        Exit Sub
+
+    End Sub
+
+    Private Sub OnSoundChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SoundCheck.CheckedChanged
+
+        AppState.ShowTimer = SoundCheck.Checked
+        If AppState.EnableBlink Then Exit Sub
+        If AppState.ShowTimer Then
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        End If
+    End Sub
+
+    Private Sub OnStartupChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartupCheck.CheckedChanged
+
+        If AppState.EnableBlink Then Exit Sub
+
+
+        AppState.ShowBorder = StartupCheck.Checked
+        If AppState.ShowBorder Then
+            CreateStartupShortcut()
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        Else
+            DeleteStartupShortcut()
+        End If
+        Dim str As String
+        str = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
+
+    End Sub
+
+    ''' <summary>
+    ''' The link name is the executable's file name plus の短切.lnk, matching DeleteStartupShortcut
+    ''' and HasStartupShortcut, so change all three together.
+    ''' </summary>
+    Private Sub CreateStartupShortcut()
+        Dim shortcutName, startupFolder, exePath, linkPath As String
+        Dim nameLength As Integer
+
+        exePath = Application.ExecutablePath
+        startupFolder = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
+        nameLength = Len(exePath) - Len(Application.StartupPath)
+        ' With StartupPath C:\App and exePath C:\App\Tool.exe, nameLength is 9 and
+        ' shortcutName is Tool.exe. The +2 and -1 skip the separating backslash.
+        shortcutName = Mid(exePath, Len(Application.StartupPath) + 2, nameLength - 1)
+        Dim shell As Object
+        shell = CreateObject("WScript.Shell")
+
+
+        linkPath = startupFolder & "\" & shortcutName & "の短切.lnk"
+
+        ' An existing link is left as it is.
+        If IO.File.Exists(linkPath) Then
+            Exit Sub
+        End If
+        Dim shortcut As Object = shell.createshortcut(linkPath)
+        Dim link As Object
+        link = shortcut
+        link.targetpath = exePath
+
+        ' Window style 1 opens a normal window.
+        link.windowstyle = 1
+        link.description = shortcutName & " ShortCut"
+        link.WorkingDirectory = startupFolder
+        link.save()
+
+        link = Nothing
+
+
+    End Sub
+
+    Private Sub DeleteStartupShortcut()
+        Dim exePath, shortcutName, linkPath As String
+        exePath = Application.ExecutablePath
+        linkPath = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
+
+        shortcutName = System.IO.Path.GetFileName(exePath)
+        linkPath = linkPath & "\" & shortcutName & "の短切.lnk"
+
+
+        If IO.File.Exists(linkPath) Then
+            IO.File.Delete(linkPath)
+        End If
+
+    End Sub
+
+    Private Function HasStartupShortcut() As Boolean
+        Dim strFile As String
+        Dim shortcutName, startupFolder As String
+        Dim exePath As String
+
+        exePath = Application.ExecutablePath
+        startupFolder = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
+        shortcutName = System.IO.Path.GetFileName(exePath)
+        strFile = startupFolder & "\" & shortcutName & "の短切.lnk"
+
+        If System.IO.File.Exists(strFile) Then
+
+            HasStartupShortcut = True
+
+        Else
+            HasStartupShortcut = False
+        End If
+
+        Return HasStartupShortcut
+
+    End Function
+
+    Private Sub OnResetClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetButton.Click
+
+        If MsgBox("透け紙チェンジャーの設定をリセットしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
+        ' The timer is stopped first so no tick runs while the data files are deleted.
+        SlideTimer.Enabled = False
+        Dim files As String() = System.IO.Directory.GetFiles(AppState.UserDataFolder)
+        If files.Length <> 0 Then
+            For Each file As String In files
+                Kill(file)
+            Next
+
+        End If
+        DeleteStartupShortcut()
+        ' End exits without raising FormClosed, so the settings just deleted are not written
+        ' back.
+        System.Diagnostics.Process.Start(Application.ExecutablePath)
+        End
+
+    End Sub
+
+    Private Sub OnNextClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextButton.Click
+        SelectNextImage()
+
+        MeasureImageAlpha()
+        RefreshDisplay()
+
+        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
+        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+
+    End Sub
+
+    Private Sub OnImageDragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PreviewBox.DragDrop, FolderButton.DragDrop
+
+
+        Dim str As String
+        Dim st, st2 As String
+        Dim sh3, sh4 As String
+        Dim mj1 As Boolean
+        sh3 = ""
+        ' Only the first dropped item is used, and st ends up equal to that path.
+        Dim FileList() As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
+        st2 = CType(FileList(0), String) & ControlChars.NewLine
+        st = Mid(st2, 1, Len(st2) - 2)
+
+        Dim sh1 As String = st
+        If System.IO.Path.GetExtension(sh1).ToLower() = ".lnk" Then
+            ' A shortcut is followed to its target. A file, whether dropped directly or
+            ' reached through a shortcut, contributes its folder.
+            ResolveShortcutTarget(sh1, sh3, sh4, mj1)
+
+            If System.IO.File.Exists(sh3) Then
+                sh1 = sh3
+
+            ElseIf System.IO.Directory.Exists(sh3) Then
+                sh1 = sh3
+
+            End If
+        End If
+
+        If System.IO.File.Exists(sh1) Then
+            sh1 = System.IO.Path.GetDirectoryName(sh1)
+        End If
+
+        ChangeFolder("DragDrop", CType(sh1, String))
+        ' Back to the dropped path itself: a dropped image, but not a shortcut to one, is
+        ' shown at once in place of the folder's first picture.
+        sh1 = st
+
+        If System.IO.Directory.Exists(sh1) Then Exit Sub
+        str = System.IO.Path.GetExtension(sh1).ToLower()
+        If str = ".jpg" Or str = ".png" Or str = ".bmp" Or str = ".tif" Or str = ".tiff" Or str = ".gif" Then
+
+
+            AppState.SpareBitmap = _overlayForm.LoadThumbnail(sh1)
+            RefreshDisplay()
+        End If
+
+    End Sub
+
+    Private Sub OnImageDragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PreviewBox.DragEnter, FolderButton.DragEnter
+        e.Effect = DragDropEffects.Copy
+    End Sub
+
+    Private Sub OnRandomChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RandomCheck.CheckedChanged
+        AppState.ShowCursor = Me.RandomCheck.Checked
+        If AppState.EnableBlink Then Exit Sub
+        If AppState.ShowCursor Then
+            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        End If
+    End Sub
+
+    '起動時オプションで渡されたファイルやフォルダを表示する
+    '2013/05/27改造
+    Private Sub ProcessCommandLine(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim nt As Integer
+        Dim isImage As Boolean
+
+        Dim it As String
+        '2013/05/22追加
+        Dim cg As String
+
+        ' Command() returns the raw argument text, and one pair of surrounding quotes is
+        ' stripped.
+        cg = Command()
+        nt = 0
+        If cg = "" Then Return
+
+
+        Dim gN As String = Mid(cg, 1, 1)
+
+        If gN = Chr(34) Then cg = Mid(cg, 2, Len(cg) - 1)
+        gN = Strings.Right(cg, 1)
+
+        If gN = Chr(34) Then cg = Strings.Left(cg, Len(cg) - 1)
+
+        If System.IO.Path.GetExtension(cg).ToLower() = ".lnk" Then
+            Dim sh3, sh4 As String
+            Dim mj1 As Boolean
+            sh3 = ""
+            sh4 = ""
+            ResolveShortcutTarget(cg, sh3, sh4, mj1)
+            cg = sh3
+        End If
+
+        If System.IO.Directory.Exists(cg) Then
+
+
+            Dim firstImage As String
+            firstImage = FindFirstImage(cg)
+            If firstImage = "×" Then
+                ' SlideshowTimer ends the process 3 s after it is enabled, which closes the
+                ' message unattended. The End below runs if the user dismisses the message
+                ' first.
+                SlideshowTimer.Enabled = True
+                MsgBox("フォルダ内に画像を見つけられませんでした")
+                End
+            End If
+            AppState.SaveFolder = cg
+            cg = firstImage
+            FolderLabel.Text = AppState.SaveFolder
+        End If
+
+        Dim kv As String = Strings.Right(cg, 4)
+        it = System.IO.Path.GetFileName(cg)
+
+        ' Matching is on the last four characters, so jpeg and tiff appear without the dot.
+        ' Only the listed letter cases are recognized.
+        Select Case kv
+            Case ".bmp", ".Bmp", ".BMP"
+
+                isImage = True
+            Case ".jpg", ".Jpg", ".JPG"
+
+                isImage = True
+            Case "jpeg", "Jpeg", "JPEG"
+
+                isImage = True
+            Case ".png", ".Png", ".PNG"
+
+                isImage = True
+            Case "tiff", "Tiff", "TIFF"
+
+                isImage = True
+            Case ".tif", ".Tif", ".TIF"
+
+                isImage = True
+            Case ".gif", ".Gif", ".GIF"
+
+                isImage = True
+            Case Else
+
+                ' For a file that is not an image, the message is shown and the enabled
+                ' SlideshowTimer ends the program about 3 s later.
+                SlideshowTimer.Enabled = True
+                MsgBox("このﾌｧｲﾙは画像として認識できませんでした")
+
+
+        End Select
+
+        If isImage Then
+            AppState.SaveFolder = System.IO.Path.GetDirectoryName(cg)
+            ' ChangeFolder loads the list and selects a picture first, so the argument's
+            ' picture set next is not replaced.
+            ChangeFolder("DragDrop", AppState.SaveFolder)
+            ' _commandLineImage keeps refresh-on-start from replacing this picture.
+            _commandLineImage = True
+            Dim cC As String
+            cC = cg
+            AppState.SpareBitmap = _overlayForm.LoadThumbnail(cC)
+            Dim cD As String
+            cD = cg
+            Dim sp As String
+            ' Saved so the next launch shows it first through LoadSavedImage.
+            sp = AppState.UserDataFolder & "\SaveCG.png"
+            AppState.SpareBitmap.Save(sp, System.Drawing.Imaging.ImageFormat.Png)
+            My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
+
+            If AppState.LastFolder = "XP" Then
+
+                MsgBox("このソフトはXPには対応していません")
+                End
+            End If
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns the first image in Directory.GetFiles order, or × when there is none.
+    ''' </summary>
+    Private Function FindFirstImage(ByVal folder As String) As String
+        Dim ext As String
+        Dim files As String()
+        Dim found As Boolean
+
+        found = False
+
+        files = System.IO.Directory.GetFiles(folder)
+
+        For Each file As String In files
+            ext = System.IO.Path.GetExtension(file)
+
+            Select Case ext
+
+                Case ".bmp", ".Bmp", ".BMP"
+                    found = True
+
+                Case ".jpg", ".Jpg", ".JPG"
+                    found = True
+
+                Case ".jpeg", ".Jpeg", ".JPEG"
+                    found = True
+
+                Case ".png", ".Png", ".PNG"
+                    found = True
+
+                Case ".tiff", ".Tiff", ".TIFF"
+                    found = True
+
+                Case ".tif", ".Tif", ".TIF"
+                    found = True
+
+                Case ".gif", ".Gif", ".GIF"
+                    found = True
+
+            End Select
+            If found Then Return file
+
+        Next
+
+        If found = False Then
+            Return "×"
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' Reads the major digit and the minor digit from OSVersion; 6.1.7601 gives 6 and 1, which
+    ''' is Windows7. A two-digit major reads only its first digit and stays 不明. The label goes
+    ''' into AppState.LastFolder, and XP ends the program.
+    ''' </summary>
+    Private Sub CheckOsVersion()
+        Dim w1, w2 As Integer
+        Dim gW As String
+
+        gW = My.Computer.Info.OSVersion
+        w1 = CType(Mid(gW, 1, 1), Integer)
+        w2 = CInt(Val(Mid(gW, 3, 1)))
+        gW = "不明"
+        If w1 = 5 Then
+            gW = "XP"
+        End If
+        If w1 = 6 And w2 = 0 Then
+            gW = "Vista"
+        End If
+        If w1 = 6 And w2 = 1 Then
+            gW = "Windows7"
+        End If
+        If w1 = 6 And w2 = 2 Then
+            gW = "Windows8"
+        End If
+
+        AppState.LastFolder = gW
+        If AppState.LastFolder = "XP" Then
+
+            SlideshowTimer.Enabled = True
+            MsgBox("このソフトはXPには対応していません")
+            End
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Acts as a delayed exit: enabling SlideshowTimer ends the process on its first tick.
+    ''' </summary>
+    Private Sub OnSlideshowTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlideshowTimer.Tick
+
+        End
+
+    End Sub
+    ''' <summary>
+    ''' CreateShortcut on an existing .lnk reads it without writing. targetExists reports
+    ''' whether the target is an existing file or folder.
+    ''' </summary>
+    Public Sub ResolveShortcutTarget(ByVal shortcutPath As String, ByRef targetPath As String, ByRef iconPath As String, ByRef targetExists As Boolean)
+        Dim sh As Object = CreateObject("WScript.Shell")
+
+        Dim gp As String
+        gp = shortcutPath
+        Dim it As Object
+        Dim sh2 As Object
+        it = sh
+
+        sh2 = it.createshortcut(gp)
+        targetPath = CType(sh2.targetpath, String)
+        targetExists = False
+        If System.IO.File.Exists(targetPath) Then
+            targetExists = True
+        ElseIf System.IO.Directory.Exists(targetPath) Then
+            targetExists = True
+
+        End If
+
+
+        iconPath = sh2.Iconlocation.ToString
+        Dim gO As String
+        gO = sh2.Iconlocation.ToString()
+        Dim cX As Integer
+        cX = Len(gO)
+        ' Cuts the icon index after the last comma, so C:\x\app.exe,0 gives C:\x\app.exe. With
+        ' no comma the string is kept whole. Setting eval to 1 ends the backward scan.
+        For eval As Integer = Len(gO) To 1 Step -1
+            If Mid(gO, eval, 1) = "," Then
+                cX = eval - 1
+                eval = 1
+            End If
+        Next
+        gO = Mid(gO, 1, cX)
+        iconPath = gO
+
+    End Sub
+
+    Private Sub FindFallbackFolder()
+
+        Dim no As String = ""
+    End Sub
+
+    ''' <summary>
+    ''' Also stores the count in _imageCount, which OnFormLoad reads directly. Returns 0 for a
+    ''' missing or empty folder.
+    ''' </summary>
+    Private Function CountImages(ByVal folder As String) As Integer
+        Dim gO As String
+        _imageCount = 0
+        If Not (System.IO.Directory.Exists(folder)) Then
+            _imageCount = 0
+            Return 0
+        End If
+        Dim files() As String = System.IO.Directory.GetFiles(folder)
+
+        If files.Length = 0 Then
+            _imageCount = 0
+            Return 0
+        End If
+        For Each file As String In files
+
+            gO = System.IO.Path.GetExtension(file).ToLower()
+            If gO = ".jpg" Or gO = ".png" Or gO = ".bmp" Or gO = ".gif" Or gO = ".tif" Or gO = ".tiff" Then _imageCount += 1
+        Next
+
+        Return _imageCount
+
+    End Function
+
+    ''' <summary>
+    ''' A gap of more than 4 s between one-second ticks means ticks were missed. It starts a
+    ''' 20-tick sequence that hides the overlay 14 ticks later, then re-renders and shows it 5
+    ''' ticks after that, hiding it again if display is off.
+    ''' </summary>
+    Private Sub OnPauseTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PauseTimer.Tick
+
+        Static countdown As Integer = 0
+        Static lastTick As DateTime = Now
+        Dim tm As DateTime = Now
+
+        Dim te As Integer = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, lastTick, tm), Integer)
+
+        lastTick = tm
+
+        If te > 4 Then countdown = 20
+
+        If countdown > 0 Then
+
+            countdown -= 1
+            If countdown = 5 Then AppState.TransparentWindow.Hide()
+            If countdown = 0 Then
+                RefreshDisplay()
+                AppState.TransparentWindow.Show()
+                If AppState.AutoHide Then Exit Sub
+                AppState.TransparentWindow.Hide()
+            End If
+        End If
+
+    End Sub
+End Class

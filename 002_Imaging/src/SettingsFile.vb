@@ -1,0 +1,427 @@
+''' <summary>
+''' File layout is the start line, one line per value, the end line, the value count, then 0.
+''' Reading stops at the end line.
+''' </summary>
+Public Class SettingsFile
+#Region "肝心なオプション"
+
+    ''' <summary>
+    ''' Stays a relative name until LoadOrCreate prefixes the user data folder.
+    ''' </summary>
+    Public SettingsFileName As String = "透け紙Changer.dat"
+
+#End Region
+
+    ''' <summary>
+    ''' Must match the file's first item exactly. Editing this text makes every existing file
+    ''' fail the check (StatusCode 1) and get rewritten with defaults.
+    ''' </summary>
+    Dim 開始行 As String = "＊＊＊＊　　透け紙Changer設定 14/06/01 Ver.0.9981（いじった場合の動作は保証されません）　　＊＊＊＊"
+    Dim 終了行 As String = "＊＊＊＊　　ＥＮＤ　　＊＊＊＊"
+    Public _dataFolder As String = Application.StartupPath + "\DataArea"
+    ''' <summary>
+    ''' One-based. After a read, index 0 holds the start line and the values occupy 1 to
+    ''' 全文字データ個数.
+    ''' </summary>
+    Dim 全文字データ(1) As String
+    Dim 全文字データ個数 As Integer = 0
+    Public NeedsDefaults As Boolean = True
+
+#Region "高度なオプション"
+
+    '0:正常 1:先頭行不一致 3:保存異常
+    Public StatusCode As Integer
+
+#End Region
+
+    '書き込み時点の値
+    Dim 前回保存フォルダ As String
+    Dim 前回間隔文字 As String
+    Dim 前回間隔秒 As Integer
+    Dim 前回吸着距離 As Integer
+    Dim 前回上余白 As Integer
+    Dim 前回既定不透明度 As Integer
+    Dim 前回最前面 As Boolean
+    Dim 前回タイマ表示 As Boolean
+    Dim 前回カーソル表示 As Boolean
+    Dim 前回デバッグ表示 As Boolean
+
+    Public Enum StoreMode As Integer
+        Idle = 0
+        Active = 1
+        Paused = 2
+        Stopped = 3
+    End Enum
+
+    ''' <summary>
+    ''' Call only once. Each call appends the subfolder to AppState.UserDataFolder and prefixes
+    ''' SettingsFileName again.
+    ''' </summary>
+    Public Sub LoadOrCreate()
+        AppState.UserDataFolder += "\Galrero\透け紙Changer"
+        If Not System.IO.Directory.Exists(AppState.UserDataFolder) Then
+            System.IO.Directory.CreateDirectory(AppState.UserDataFolder)
+        End If
+        SettingsFileName = AppState.UserDataFolder + "\" + SettingsFileName
+
+        If Not System.IO.File.Exists(SettingsFileName) Then
+            'もし、オプションファイルがない場合、
+            'パラメータを初期化後、ファイルも作成する
+            Call ApplyDefaults()
+            Call WriteFile()
+
+            NeedsDefaults = True
+        Else
+            NeedsDefaults = False
+            'もし、オプションファイルがある場合、
+            'パラメータをファイルから入力し更新する
+            If FileLen(SettingsFileName) = 0 Then
+                ' A zero-length file gets defaults written, then is validated and read like
+                ' any other file.
+                Call ApplyDefaults()
+                Call WriteFile()
+
+                NeedsDefaults = True
+            End If
+            ' Validation runs first, so a file with a wrong item count or a missing end line
+            ' is rewritten before RecoverFromFile reads it.
+            Call ValidateFile()
+            Call RecoverFromFile()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' ShowDebug is not reset here and keeps its current value. My.Forms.MainForm supplies the
+    ''' default folder.
+    ''' </summary>
+    Public Sub ApplyDefaults()
+        AppState.SaveFolder = My.Forms.MainForm.GetDefaultFolder()
+        AppState.IntervalText = "５秒"
+        AppState.IntervalSeconds = 6
+        AppState.DefaultOpacity = 100
+        AppState.MarginTop = 0
+        AppState.SnapDistance = 0
+        AppState.KeepOnTop = True
+        AppState.ShowTimer = True
+        AppState.ShowCursor = True
+    End Sub
+
+    Public Sub ValidateFile()
+        ' There are 10 fields. A result of -1 or -2 (missing marker) never matches, so those
+        ' files are reset too.
+        Dim 行数 As Integer = ファイル版数調査(SettingsFileName)
+        Call 全変数ファイル呼記憶()
+        'ファイルの行数が現在の項目数と異なる場合は初期化して作り直す
+        If 全文字データ個数 <> 行数 Then
+            Call ApplyDefaults()
+            Call WriteFile()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 正常保存 sets StatusCode back to 0, so a first-line mismatch found while reading is cleared
+    ''' and not acted on.
+    ''' </summary>
+    Public Sub LoadSettings()
+        Call 全変数ファイル入力()
+        Call 全ファイルから変数入力()
+        Call 正常保存()
+    End Sub
+
+    ''' <summary>
+    ''' Values are applied before the status check, so on a header mismatch they are then
+    ''' overwritten by the defaults.
+    ''' </summary>
+    Public Sub RecoverFromFile()
+        Call 全変数ファイル入力()
+        Call 全ファイルから変数入力()
+        If StatusCode <> 0 Then
+            Call ApplyDefaults()
+            Call WriteFile()
+            NeedsDefaults = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds the data from AppState, so the file holds the current values. OpenMode.Output
+    ''' replaces any existing file.
+    ''' </summary>
+    Public Sub WriteFile()
+        Call 全変数ファイル呼記憶()
+        '先頭行、データ、終端行、データ個数の順に書き込む
+        Dim file As Integer = FreeFile()
+        FileOpen(file, SettingsFileName, OpenMode.Output)
+        PrintLine(file, 開始行)
+        For カウンタ As Integer = 1 To 全文字データ個数 Step 1
+            PrintLine(file, 全文字データ(カウンタ))
+        Next カウンタ
+        PrintLine(file, 終了行)
+        PrintLine(file, 全文字データ個数)
+        PrintLine(file, 0)
+        FileClose(file)
+
+    End Sub
+
+    ''' <summary>
+    ''' Field order must match 全変数ファイル呼記憶. A short file leaves the remaining AppState values
+    ''' unchanged.
+    ''' </summary>
+    Private Sub 全ファイルから変数入力()
+        '順番にパラメータを読み込んだデータから設定する
+        Dim カウンタ As Integer = 0
+        Dim 入力時の文字 As String = ""
+
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.SaveFolder = 入力時の文字
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.IntervalText = 入力時の文字
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            ' CInt throws InvalidCastException on non-numeric text. The other numeric fields
+            ' go through ParseNumber instead.
+            AppState.IntervalSeconds = CInt(入力時の文字)
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            ' CInt rounds half to even, so a stored "2.5" becomes 2.
+            AppState.SnapDistance = CInt(ParseNumber(入力時の文字))
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.MarginTop = CInt(ParseNumber(入力時の文字))
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.DefaultOpacity = CInt(ParseNumber(入力時の文字))
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.KeepOnTop = ParseBool(入力時の文字)
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.ShowTimer = ParseBool(入力時の文字)
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.ShowCursor = ParseBool(入力時の文字)
+        End If
+        カウンタ = カウンタ + 1
+        If カウンタ <= 全文字データ個数 Then
+            入力時の文字 = 全文字データ(カウンタ)
+            AppState.ShowDebug = ParseBool(入力時の文字)
+        End If
+
+    End Sub
+
+    Private Sub 正常保存() 'データを保存する
+        Dim 保存異常 As Boolean = False
+
+        If 保存異常 Then
+            MsgBox("保存異常")
+            StatusCode = 3
+        Else
+            MsgBox("正常保存確認")
+            StatusCode = 0
+        End If
+    End Sub
+
+
+    ''' <summary>
+    ''' There is no EOF check. The file must contain the end line, or Input reads past the end
+    ''' and throws.
+    ''' </summary>
+    Private Sub 全変数ファイル入力()
+        StatusCode = 0
+        ReDim 全文字データ(100)
+        Dim file As Integer
+        Dim ウィンPTの値 As String = ""
+        file = FreeFile()
+        FileOpen(file, SettingsFileName, OpenMode.Input)
+        ' Input splits on commas, so a value containing ',' reads back as two items and shifts
+        ' every later field.
+        Input(file, ウィンPTの値)
+        '先頭行が一致しない場合は異常
+        If ウィンPTの値 <> 開始行 Then
+            StatusCode = 1
+        End If
+        全文字データ個数 = -1
+        ' Starting at -1 puts the start line in index 0 and leaves the count equal to the
+        ' number of data lines, e.g. 10.
+        Do Until ウィンPTの値 = 終了行
+            全文字データ個数 = 全文字データ個数 + 1
+            If 全文字データ.Length - 1 < 全文字データ個数 Then
+                ReDim Preserve 全文字データ(全文字データ個数 + 100)
+            End If
+            全文字データ(全文字データ個数) = ウィンPTの値
+
+            Input(file, ウィンPTの値)
+        Loop
+
+        FileClose(file)
+
+    End Sub
+
+    ''' <summary>
+    ''' This order defines the file layout. Adding a field changes the count, so older files
+    ''' fail ValidateFile and are reset.
+    ''' </summary>
+    Private Sub 全変数ファイル呼記憶()
+        ReDim 全文字データ(100)
+        全文字データ個数 = 0
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = AppState.SaveFolder
+        前回保存フォルダ = AppState.SaveFolder
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = AppState.IntervalText
+        前回間隔文字 = AppState.IntervalText
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.IntervalSeconds)
+        前回間隔秒 = AppState.IntervalSeconds
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.SnapDistance)
+        前回吸着距離 = AppState.SnapDistance
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.MarginTop)
+        前回上余白 = AppState.MarginTop
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.DefaultOpacity)
+        前回既定不透明度 = AppState.DefaultOpacity
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.KeepOnTop)
+        前回最前面 = AppState.KeepOnTop
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.ShowTimer)
+        前回タイマ表示 = AppState.ShowTimer
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.ShowCursor)
+        前回カーソル表示 = AppState.ShowCursor
+
+        全文字データ個数 = 全文字データ個数 + 1
+        全文字データ(全文字データ個数) = CStr(AppState.ShowDebug)
+        前回デバッグ表示 = AppState.ShowDebug
+    End Sub
+
+#Region "文字列からの値抽出"
+
+    '文字列から符号・小数点付きの数値を取り出す
+    Public Function ParseNumber(ByVal 数値 As String) As Double
+        ' Takes every digit anywhere in the text. The last '+' or '-' sets the sign, and each
+        ' digit after the first '.' adds a factor of 10 to the divisor. "-12.5" gives 125/10
+        ' negated = -12.5, "1.2.3" gives 1.23, and empty text gives 0.
+        Dim 検査の結果少数 As Boolean = False
+        Dim 検査の結果秒数 As Boolean = False
+        Dim b As Double = 1
+        Dim c As Double = 0
+        For a As Integer = 1 To Len(数値)
+            Dim 一字 As String
+            一字 = Mid(数値, a, 1)
+            '０～９までの間にあるかチェックすればよい
+            If "0" <= 一字 And 一字 <= "9" Then
+                c = c * 10 + Val(一字)
+                If 検査の結果秒数 = True Then b = b * 10
+            End If
+            If 一字 = "+" Then 検査の結果少数 = False
+            If 一字 = "-" Then 検査の結果少数 = True
+            If 一字 = "." Then 検査の結果秒数 = True
+        Next a
+        If 検査の結果少数 = True Then c = -c
+        If 検査の結果秒数 = True Then c = c / b
+        Return c
+
+    End Function
+
+    '文字列（TRUE/FALSE）を論理値にしたもの
+    Public Function ParseBool(ByVal 真味 As String) As Boolean
+        ' Case-insensitive prefix match. Text starting with neither "t" nor "f", including
+        ' empty text, gives False.
+        Dim c As Boolean = False
+        真味 = 真味.ToLower
+        If Mid(真味, 1, 4) = "true" Then
+            c = True
+        ElseIf Mid(真味, 1, 5) = "false" Then
+            c = False
+        Else
+            Dim t As String = Mid(真味, 1, 1)
+            If t = "t" Then c = True
+            If t = "f" Then c = False
+        End If
+        Return c
+
+    End Function
+
+#End Region
+
+    ''' <summary>
+    ''' Kill throws if the file does not exist.
+    ''' </summary>
+    Public Sub DeleteFile()
+        Kill(SettingsFileName)
+    End Sub
+
+    Private Function ファイル版数調査(ByVal ファイル名 As Object) As Integer
+        Dim file As Integer = FreeFile()
+        FileOpen(file, CStr(ファイル名), OpenMode.Input)
+        Dim 初期開始判定 As Boolean = False
+        Dim 初期終端判定 As Boolean = False
+        Dim 初期全行数 As Integer = 0     'データの内容を基本はすべて読む
+        Dim 記録データ As String = ""
+        Dim 最終行 As Integer = 0
+        Do Until EOF(file)
+            Input(file, 記録データ)
+            初期全行数 = 初期全行数 + 1
+            If 記録データ = 開始行 Then
+                初期開始判定 = True
+            End If
+            If 記録データ = 終了行 Then
+                初期終端判定 = True
+                最終行 = 初期全行数
+            End If
+        Loop
+        FileClose(file)
+
+        初期全行数 = 初期全行数 - (2 + (初期全行数 - 最終行))
+        If 初期開始判定 = False Then 初期全行数 = -1
+        ' Checked last, so a file missing both markers returns -2.
+        If 初期終端判定 = False Then 初期全行数 = -2
+
+        Return 初期全行数
+
+    End Function
+
+    Public Sub FixEmptyDefaults()
+
+        ' Directory.Exists is False for an empty or Nothing path, so an unset folder also
+        ' falls back to the default.
+        If Not System.IO.Directory.Exists(AppState.SaveFolder) Then
+            AppState.SaveFolder = My.Forms.MainForm.GetDefaultFolder()
+        End If
+
+        If AppState.IntervalText = "" Then AppState.IntervalText = "５秒"
+        If AppState.IntervalSeconds = 0 Then AppState.IntervalSeconds = 6
+
+    End Sub
+
+End Class

@@ -1,0 +1,42 @@
+Module AppState
+    '設定
+    Public GridCellSize As Integer = 16
+    ''' <summary>
+    ''' Set by hand, not derived; keep it half of GridCellSize (16 gives 8).
+    ''' </summary>
+    Public HalfCellSize As Integer = 8
+    ''' <summary>
+    ''' Module fields initialize together, so first use of any AppState member constructs these
+    ''' forms.
+    ''' </summary>
+    Public GridForm As New GridOverlayForm
+    Public CoordinateForm As New CursorCoordinateForm
+    Public GridLineColor As Color = Color.LightGray
+    Public GridAccentColor As Color = Color.Gray
+
+    '各々設定
+    Public MaxAlpha As Integer = 200
+    Public CoordinateMargin As Integer = 4
+    Public AutoHide As Boolean = True
+    Public ShowDebug As Boolean = False
+
+    '全体
+    Public TestFormInstance As New TestForm
+
+    'その他
+    Public WindowsVersion As String
+    Public GridBitmap As Bitmap
+    Public IsPaused As Boolean = False
+
+    '各種実体
+    Public GridMarginX As Integer
+    Public FrameDelay As Integer
+    Public DefaultCellSize As Integer
+    Public CellCount As Integer
+    Public ScreenWidth As Integer
+    Public ScreenHeight As Integer
+    Public GridSpacing As Integer
+    Public GridOffset As Integer
+    Public CursorPollCount As Integer
+    Public RetryCount As Integer
+End Module

@@ -1,0 +1,769 @@
+''' <summary>
+''' Settings window. It owns the overlay's state in AppState and rebuilds the grid bitmap whenever a
+''' setting or the primary screen's work area changes.
+''' </summary>
+Public Class MainForm
+    Inherits Form
+
+    ''' <summary>
+    ''' Kept in a field so the mutex taken in Load stays referenced and held for as long as this
+    ''' form lives.
+    ''' </summary>
+    Public SingleInstanceMutex As System.Threading.Mutex
+    ''' <summary>
+    ''' True until Load has filled AppState. While it is True, every value and scroll handler
+    ''' returns at once, so designer values don't trigger redraws.
+    ''' </summary>
+    Dim 初期化Prg As Boolean = True
+
+    Private Sub Form1_MenuComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MenuComplete
+        AppState.IsPaused = False
+    End Sub
+
+    ''' <summary>
+    ''' Sets AppState.IsPaused while a menu loop runs; MenuComplete clears it again.
+    ''' </summary>
+    Private Sub Form1_MenuStart(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MenuStart
+        AppState.IsPaused = True
+    End Sub
+
+    ''' <summary>
+    ''' Draws the grid into a new bitmap of CursorPollCount x RetryCount pixels. GridCellSize must
+    ''' be above zero for the Step loops, and HalfCellSize must be non-zero for the Mod tests.
+    ''' </summary>
+    Private Sub Bitmap作り()
+        AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+        Dim g As Graphics = Graphics.FromImage(AppState.GridBitmap)
+        g.DrawRectangle(New Pen(AppState.GridLineColor, AppState.CoordinateMargin), 0, 0, AppState.CursorPollCount - 2, AppState.RetryCount - 2)
+
+        '線
+        Dim 本数 As Integer = 0
+        ' Every HalfCellSize-th line is left out here and drawn in the accent colour by the later
+        ' loops. Those loops run second, so accent lines sit on top.
+        For i As Integer = 0 To AppState.ScreenWidth Step AppState.GridCellSize
+            Dim x As Integer
+            ' In work-area mode the bitmap starts at the work area's corner. Subtracting its
+            ' offset keeps lines on whole screen coordinates. For example, with a work area at x =
+            ' 40 and a pitch of 20, lines land at bitmap x = -40, -20, 0, ...
+            If AppState.AutoHide And Not (AppState.GridSpacing = 0) Then
+                x = i - AppState.GridSpacing
+            Else
+                x = i
+            End If
+            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(New Pen(AppState.GridLineColor, AppState.CoordinateMargin), x, 0, x, AppState.RetryCount)
+            本数 += 1
+        Next
+
+        本数 = 0
+        For i As Integer = 0 To AppState.RetryCount Step AppState.GridCellSize
+            Dim y As Integer
+            If AppState.AutoHide Then
+                y = i - AppState.GridOffset
+            Else
+                y = i
+            End If
+            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(New Pen(AppState.GridLineColor, AppState.CoordinateMargin), 0, y, AppState.CursorPollCount, y)
+            本数 += 1
+        Next
+
+        '区切り線
+        本数 = 0
+        For i As Integer = 0 To AppState.ScreenWidth Step AppState.GridCellSize
+            Dim x As Integer
+            If AppState.AutoHide Then
+                x = i - AppState.GridSpacing
+            Else
+                x = i
+            End If
+            ' With a pitch of 20 and a division of 5, an accent line falls every 100 px.
+            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), x, 0, x, AppState.RetryCount)
+            本数 += 1
+        Next
+
+        本数 = 0
+        For i As Integer = 0 To AppState.RetryCount Step AppState.GridCellSize
+            Dim y As Integer
+            If AppState.AutoHide Then
+                y = i - AppState.GridOffset
+            Else
+                y = i
+            End If
+            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), 0, y, AppState.CursorPollCount, y)
+            本数 += 1
+        Next
+
+        ' When the right edge lands exactly on a division, it gets an accent line two pixels
+        ' inside the bitmap. For example, a 1600-wide work area gives a bitmap 1601 wide; 1600 Mod
+        ' 100 = 0, so the line goes at x = 1599.
+        If (AppState.CursorPollCount - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
+            Dim 右線 As Integer = AppState.CursorPollCount - 2
+            g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), 右線, 0, 右線, AppState.RetryCount)
+        End If
+
+        If (AppState.RetryCount - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
+            Dim 下線 As Integer = AppState.RetryCount - 2
+            g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), 0, 下線, AppState.CursorPollCount, 下線)
+        End If
+
+        '横の座標
+        Dim 横文字 As String
+        Dim 横サイズ As SizeF
+        Dim 横値, 文字X, 文字Y, 左値, 左端X, 右端X As Integer
+
+        文字Y = 0
+        横サイズ = g.MeasureString(CStr(AppState.CursorPollCount), DefaultFont)
+        横文字 = "*" & CStr(AppState.CursorPollCount)
+        横値 = AppState.ScreenWidth
+        文字Y = 0
+        If AppState.AutoHide Then
+            If AppState.GridSpacing <> 0 Then
+                横値 = AppState.ScreenWidth
+                横文字 = "/" & CStr(横値)
+                横サイズ = g.MeasureString(横文字, DefaultFont)
+                文字X = CInt(AppState.ScreenWidth - 横サイズ.Width - AppState.GridSpacing)
+            Else
+                横値 = AppState.CursorPollCount
+                横文字 = "/" & CStr(横値 - 1)
+                横サイズ = g.MeasureString(横文字, DefaultFont)
+                文字X = CInt(AppState.CursorPollCount - 横サイズ.Width)
+            End If
+        Else
+            横値 = AppState.ScreenWidth
+            横文字 = "/" & CStr(横値)
+            横サイズ = g.MeasureString(横文字, DefaultFont)
+            文字X = CInt(AppState.ScreenWidth - 横サイズ.Width)
+        End If
+        右端X = 文字X
+
+        ' Black copies offset by one pixel in four directions, with white drawn on top, keep the
+        ' label readable over any background.
+        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 1, 文字Y + 2 - 0)
+        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X + 1, 文字Y + 2 - 0)
+        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 - 1)
+        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 + 1)
+        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.White), 文字X, 文字Y + 2)
+
+        左値 = AppState.GridSpacing
+        If AppState.AutoHide Then
+            文字X = (0 - AppState.GridSpacing) * 0
+            左値 = AppState.GridSpacing
+            横文字 = "/" & CStr(左値)
+            横サイズ = g.MeasureString(横文字, DefaultFont)
+        Else
+            文字X = 0
+            左値 = 0
+            横文字 = "/" & CStr(左値)
+            横サイズ = g.MeasureString(横文字, DefaultFont)
+        End If
+        左端X = 文字X
+
+        ' The left label is drawn only when the work area does not start at screen x = 0. It shows
+        ' that offset.
+        If 左値 <> 0 Then
+            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 1, 文字Y + 2 - 0)
+            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X + 1, 文字Y + 2 - 0)
+            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 - 1)
+            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 + 1)
+            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.White), 文字X, 文字Y + 2)
+        End If
+
+        ' The labels are right-aligned just left of each accent line.
+        For 横位置 As Integer = 0 To AppState.ScreenWidth Step AppState.HalfCellSize * AppState.GridCellSize
+            Dim 目盛り As Integer = 横位置
+            横サイズ = g.MeasureString(CStr(目盛り), DefaultFont)
+            If AppState.AutoHide Then
+                文字X = CInt(横位置 + 2 - AppState.GridSpacing - 横サイズ.Width)
+            Else
+                文字X = CInt(横位置 + 2 - 横サイズ.Width)
+            End If
+            ' A tick label is drawn only if it stays at least 15 px clear of the left and right
+            ' end labels.
+            If 左端X + 横サイズ.Width + 15 <= 文字X And 文字X <= 右端X - 横サイズ.Width - 15 Then
+                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X - 1, 2)
+                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X + 1, 2)
+                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 1)
+                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 3)
+                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.White), 文字X, 2)
+            End If
+        Next
+
+        '縦の座標
+        Dim 縦文字 As String
+        Dim 縦サイズ As SizeF
+        Dim 縦値, 縦X, 縦Y, 上値, 上端Y, 下端Y As Integer
+
+        縦文字 = "5678"
+        縦サイズ = g.MeasureString(横文字, DefaultFont)
+        縦値 = AppState.ScreenHeight
+        文字Y = 20
+        If AppState.AutoHide Then
+            If AppState.GridOffset <> 0 Then
+                縦値 = AppState.ScreenHeight
+                縦文字 = "/" & CStr(縦値)
+                縦サイズ = g.MeasureString(縦文字, DefaultFont)
+                縦Y = CInt(AppState.ScreenHeight - 縦サイズ.Height - AppState.GridOffset)
+            Else
+                縦値 = AppState.RetryCount - 1
+                縦文字 = "/" & CStr(縦値)
+                縦サイズ = g.MeasureString(縦文字, DefaultFont)
+                縦Y = CInt(AppState.RetryCount - 1 - 縦サイズ.Height)
+            End If
+        Else
+            縦値 = AppState.ScreenHeight
+            縦文字 = "/" & CStr(縦値)
+            縦サイズ = g.MeasureString(縦文字, DefaultFont)
+            縦Y = CInt(AppState.ScreenHeight - 縦サイズ.Height)
+        End If
+        下端Y = 縦Y
+
+        ' 縦X is never assigned, so it keeps the default 0 and the vertical labels sit at the left
+        ' edge.
+        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 1, 縦Y + 2 - 0)
+        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X + 1, 縦Y + 2 - 0)
+        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 - 1)
+        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 + 1)
+        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.White), 縦X, 縦Y + 2)
+
+        上値 = AppState.GridOffset
+        If AppState.AutoHide Then
+            縦Y = (0 - AppState.GridOffset) * 0
+            上値 = AppState.GridOffset
+            縦文字 = "/" & CStr(上値)
+            縦サイズ = g.MeasureString(縦文字, DefaultFont)
+        Else
+            縦Y = 0
+            上値 = 0
+            縦文字 = "/" & CStr(上値)
+            縦サイズ = g.MeasureString(縦文字, DefaultFont)
+        End If
+        上端Y = 縦Y
+
+        If 上値 <> 0 Then
+            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 1, 縦Y + 2 - 0)
+            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X + 1, 縦Y + 2 - 0)
+            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 - 1)
+            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 + 1)
+            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.White), 縦X, 縦Y + 2)
+        End If
+
+        For 縦位置 As Integer = 0 To AppState.ScreenHeight Step AppState.HalfCellSize * AppState.GridCellSize
+            Dim 縦目盛り As Integer = 縦位置
+            縦サイズ = g.MeasureString(CStr(縦目盛り), DefaultFont)
+            縦Y = 縦位置 + 2
+            If AppState.AutoHide Then
+                縦Y = CInt(縦位置 + 2 - AppState.GridOffset - 横サイズ.Height)
+            Else
+                縦Y = CInt(縦位置 + 2 - 横サイズ.Height)
+            End If
+            ' Uses the same 15 px clearance from the top and bottom end labels as the horizontal
+            ' ticks.
+            If 上端Y + 縦サイズ.Height + 15 <= 縦Y And 縦Y <= 下端Y - 縦サイズ.Height - 15 Then
+                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 2, 縦Y - 1)
+                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 2, 縦Y + 1)
+                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 1, 縦Y - 0)
+                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 3, 縦Y - 0)
+                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.White), 2, 縦Y)
+            End If
+        Next
+    End Sub
+
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+
+        ' WaitOne(0) does not wait. It returns False when another process already holds this
+        ' mutex, and End then stops this second copy.
+        SingleInstanceMutex = New System.Threading.Mutex(False, "Hougansi140409")
+        If SingleInstanceMutex.WaitOne(0, False) = False Then
+            SingleInstanceMutex.Close()
+            End
+        End If
+
+        OS調べる()
+
+        ' OS調べる sets "XP" for any OS major version 5.
+        If AppState.WindowsVersion = "XP" Then MsgBox("このソフトはXPでは使用できません") : End
+
+        AppState.ScreenWidth = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
+        AppState.ScreenHeight = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
+
+        AppState.GridSpacing = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.X
+        AppState.GridOffset = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Y
+
+        ' The grid window is made almost invisible while it is moved and resized. 透明度設定 brings it
+        ' back.
+        AppState.GridForm.Opacity = 0.01
+        AppState.GridForm.Show()
+        Dim rcWork As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
+        ' The +1 lets a line at the far edge coordinate fit. For example, a 1920-wide area gives a
+        ' bitmap 1921 wide, with columns 0 to 1920.
+        AppState.CursorPollCount = rcWork.Width + 1 : AppState.RetryCount = rcWork.Height + 1 : AppState.GridForm.Left = rcWork.Left : AppState.GridForm.Top = rcWork.Top : AppState.GridForm.Width = AppState.CursorPollCount : AppState.GridForm.Height = AppState.RetryCount : AppState.GridForm.GridPictureBox.Width = AppState.CursorPollCount : AppState.GridForm.GridPictureBox.Height = AppState.RetryCount
+
+        AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+
+        ' This snapshot of the work area is what タイマー compares against to detect screen changes.
+        AppState.GridMarginX = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
+        AppState.FrameDelay = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
+        AppState.DefaultCellSize = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Left
+        AppState.CellCount = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Top
+
+        GridCheckBox.Checked = True : WorkAreaCheckBox.Checked = True
+        ' ForeColor equals BackColor, which hides the button's own caption. The Paint handlers
+        ' draw it instead, with a contrasting halo.
+        LineColorButton.BackColor = AppState.GridLineColor : LineColorButton.ForeColor = AppState.GridLineColor
+        DivisionColorButton.BackColor = AppState.GridAccentColor : DivisionColorButton.ForeColor = AppState.GridAccentColor
+
+        SamplePictureBox.Width += 1 : SamplePictureBox.Height += 1
+
+        初期化Prg = False
+
+        ' The flag is already cleared, so each assignment below runs its handler. The handler
+        ' stores the value in AppState, syncs the scroll bar and redraws.
+        ThicknessUpDown.Value = 1
+        DivisionWidthUpDown.Value = 5
+        WidthUpDown.Value = 20
+
+        AppState.GridForm.Show() : Bitmap作り() : AppState.GridForm.GridPictureBox.Image = CType(AppState.GridBitmap, Image) : 透明度設定()
+
+        ' The designer value is 100, so this change fires the handler, which sets the grid to 0.5
+        ' opacity.
+        OpacityUpDown.Value = 50
+
+        Me.Show()
+
+        Dim dlg As New StartupCheckForm
+
+        dlg.ShowDialog()
+
+    End Sub
+
+    ''' <summary>
+    ''' Fades the grid from 0 to fully opaque, then back to 0.5. That is 152 steps of 10 ms, about
+    ''' 1.5 s, and it blocks the UI thread throughout.
+    ''' </summary>
+    Private Sub 透明度設定()
+
+        Dim For_wait As Single = 50
+
+        '表示透明度Ａ
+        For i As Integer = 0 To 100 Step 1
+            AppState.GridForm.Opacity = i / 100
+            System.Threading.Thread.Sleep(10)
+        Next
+
+        '表示透明度Ｂ
+        For i As Integer = 100 To For_wait Step -1
+            AppState.GridForm.Opacity = i / 100
+            System.Threading.Thread.Sleep(10)
+        Next
+
+    End Sub
+
+    Private Sub CheckBox方眼紙表示_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GridCheckBox.CheckedChanged
+        If Me.GridCheckBox.Checked Then
+            ' Showing the grid also re-asserts TopMost on this settings window.
+            AppState.GridForm.Show() : Me.TopMost = True
+        Else : AppState.GridForm.Hide()
+        End If
+    End Sub
+
+    Sub RefreshGrid()
+        Bitmap作り()
+        ' The picture box gets a clone, while the original bitmap goes to SetLayeredBitmap.
+        AppState.GridForm.GridPictureBox.Image = CType(AppState.GridBitmap.Clone, Image)
+        AppState.GridForm.GridPictureBox.Refresh() : AppState.GridForm.Refresh()
+        AppState.GridForm.SetLayeredBitmap(AppState.GridBitmap)
+    End Sub
+
+    Private Sub NumericUpDown幅_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WidthUpDown.ValueChanged
+        If 初期化Prg Then Exit Sub
+        AppState.GridCellSize = System.Convert.ToInt32(WidthUpDown.Value)
+
+        ' ShowDebug is True only while the scroll bar is driving this change. Skipping the
+        ' write-back here avoids fighting the scroll in progress.
+        If AppState.ShowDebug = False Then WidthScrollBar.Value = AppState.GridCellSize
+        ' Line thickness is capped at half the pitch. For example, a pitch of 20 allows at most
+        ' 10.
+        ThicknessUpDown.Maximum = Int(AppState.GridCellSize / 2)
+        ThicknessScrollBar.Maximum = Int(AppState.GridCellSize / 2)
+
+        RefreshGrid()
+    End Sub
+
+    ''' <summary>
+    ''' A scroll bar's highest reachable Value is Maximum - LargeChange + 1. Here that is 209 - 10 +
+    ''' 1 = 200, which matches the up-down maximum.
+    ''' </summary>
+    Private Sub HScrollBar幅_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles WidthScrollBar.Scroll
+        If 初期化Prg Then Exit Sub
+
+        Static 前回値 As Integer = WidthScrollBar.Value
+        前回値 = WidthScrollBar.Value
+
+        AppState.ShowDebug = True
+        Dim baisu As Integer = WidthScrollBar.Value
+        WidthUpDown.Value = baisu
+        AppState.ShowDebug = False
+    End Sub
+
+    Private Sub NumericUpDown区切り幅_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DivisionWidthUpDown.ValueChanged
+        If 初期化Prg Then Exit Sub
+
+        'NumericUpDown
+        AppState.HalfCellSize = System.Convert.ToInt32(DivisionWidthUpDown.Value)
+
+        ' Setting a scroll bar's Value in code does not raise Scroll, so this sync does not loop
+        ' back into the scroll handler.
+        DivisionScrollBar.Value = AppState.HalfCellSize
+
+        RefreshGrid()
+    End Sub
+
+    ''' <summary>
+    ''' The reachable maximum is 21 - 2 + 1 = 20, which matches the up-down range of 2 to 20.
+    ''' </summary>
+    Private Sub HScrollBar区切り幅_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles DivisionScrollBar.Scroll
+        If 初期化Prg Then Exit Sub
+
+        Dim baisu As Single = DivisionScrollBar.Value
+        DivisionWidthUpDown.Value = baisu
+    End Sub
+
+    Private Sub Button幅色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LineColorButton.Click
+
+        ' Cancel leaves the current colour unchanged.
+        If LineColorDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
+
+        AppState.GridLineColor = LineColorDialog.Color
+        RefreshGrid()
+
+        LineColorButton.BackColor = AppState.GridLineColor
+
+        SamplePictureBox.Refresh()
+
+    End Sub
+
+    ''' <summary>
+    ''' Draws the caption in the chosen colour over a 12-point halo of radius 1 and 2. The halo is
+    ''' white when R+G+B is below 384, otherwise dark grey. For example, pure red sums to 255 and
+    ''' gets a white halo.
+    ''' </summary>
+    Private Sub Button幅色_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles LineColorButton.Paint
+        Dim frt As New Font(" ", 16)
+        Dim tekisutu As String = LineColorButton.Text
+        Dim mozi大きさ As SizeF
+
+        mozi大きさ = e.Graphics.MeasureString(tekisutu, frt)
+
+        Dim Xi, Yi As Integer
+
+        Xi = (LineColorButton.Width - mozi大きさ.Width) / 2
+        Yi = (LineColorButton.Height - mozi大きさ.Height) / 2 + 1
+
+        Dim myColor As Color = AppState.GridLineColor
+        Dim r, g, b As Integer
+
+        r = myColor.R : g = myColor.G : b = myColor.B
+        If CInt(r + g + b) < 384 Then
+            r = 255 : g = 255 : b = 255
+        Else : r = 50 : g = 50 : b = 50
+        End If
+
+        myColor = Color.FromArgb(255, r, g, b)
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 1)
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi + 1)
+
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 2)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 2)
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(AppState.GridLineColor), Xi, Yi)
+
+    End Sub
+
+    Private Sub Button区切り色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DivisionColorButton.Click
+        If DivisionColorDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
+        AppState.GridAccentColor = DivisionColorDialog.Color
+        RefreshGrid()
+
+        DivisionColorButton.ForeColor = AppState.GridAccentColor
+        DivisionColorButton.BackColor = AppState.GridAccentColor
+
+        SamplePictureBox.Refresh()
+    End Sub
+
+    Private Sub Button区切り色_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DivisionColorButton.Paint
+        Dim frt As New Font(" ", 16)
+        Dim tekisutu As String = DivisionColorButton.Text
+        Dim mozi大きさ As SizeF
+
+        mozi大きさ = e.Graphics.MeasureString(tekisutu, frt)
+
+        Dim Xi, Yi As Integer
+
+        ' Both colour buttons are 104 x 48, so LineColorButton's size also centres this caption.
+        Xi = (LineColorButton.Width - mozi大きさ.Width) / 2
+        Yi = (LineColorButton.Height - mozi大きさ.Height) / 2 + 1
+
+        Xi = Int(Xi) : Yi = Int(Yi)
+
+        Dim myColor As Color = AppState.GridAccentColor
+        Dim r, g, b As Integer
+
+        r = myColor.R : g = myColor.G : b = myColor.B
+        If CInt(r + g + b) < 384 Then
+            r = 255 : g = 255 : b = 255
+        Else : r = 50 : g = 50 : b = 50
+        End If
+
+        myColor = Color.FromArgb(255, r, g, b)
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 1)
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi + 1)
+
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 2)
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 2)
+
+        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(AppState.GridAccentColor), Xi, Yi)
+
+    End Sub
+
+    Private Sub NumericUpDown透明度_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpacityUpDown.ValueChanged
+        If 初期化Prg Then Exit Sub
+        'NumericUpDown
+        AppState.MaxAlpha = System.Convert.ToInt32(OpacityUpDown.Value)
+        OpacityScrollBar.Value = AppState.MaxAlpha
+        ' The up-down works in percent. For example, 50 becomes Opacity 0.5.
+        AppState.GridForm.Opacity = AppState.MaxAlpha / 100
+        If AppState.MaxAlpha >= 100 Then AppState.MaxAlpha = 100
+        RefreshGrid()
+    End Sub
+
+    ''' <summary>
+    ''' The reachable maximum is 119 - 20 + 1 = 100.
+    ''' </summary>
+    Private Sub HScrollBar透明度_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles OpacityScrollBar.Scroll
+        If 初期化Prg Then Exit Sub
+        OpacityUpDown.Value = OpacityScrollBar.Value
+    End Sub
+
+    Private Sub CheckBox作業領域のみ_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WorkAreaCheckBox.CheckedChanged
+        If 初期化Prg Then Exit Sub
+
+        AppState.AutoHide = WorkAreaCheckBox.Checked
+
+        ' The grid is hidden while it is resized, then restored to MaxAlpha at the end.
+        AppState.GridForm.Opacity = 0.01
+
+        If AppState.AutoHide Then
+            Dim rcWork As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
+            AppState.CursorPollCount = rcWork.Width + 1 : AppState.RetryCount = rcWork.Height + 1 : AppState.GridForm.Left = rcWork.Left : AppState.GridForm.Top = rcWork.Top
+        Else
+            Dim rcWork As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
+            ' Nothing becomes 0 for these Integer properties, so the window goes to the screen's
+            ' top-left corner.
+            AppState.CursorPollCount = rcWork.Width + 1 : AppState.RetryCount = rcWork.Height + 1 : AppState.GridForm.Left = Nothing : AppState.GridForm.Top = Nothing
+        End If
+
+        AppState.GridForm.Width = AppState.CursorPollCount : AppState.GridForm.Height = AppState.RetryCount
+        AppState.GridForm.GridPictureBox.Width = AppState.CursorPollCount : AppState.GridForm.GridPictureBox.Height = AppState.RetryCount
+
+        ' The bitmap must match the new window size before RefreshGrid draws into it.
+        AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+
+        RefreshGrid()
+
+        AppState.GridForm.Opacity = AppState.MaxAlpha / 100
+    End Sub
+
+    Private Sub NumericUpDown太さ_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ThicknessUpDown.ValueChanged
+        If 初期化Prg Then Exit Sub
+
+        AppState.CoordinateMargin = System.Convert.ToInt32(ThicknessUpDown.Value)
+
+        ThicknessScrollBar.Value = AppState.CoordinateMargin
+
+        RefreshGrid()
+    End Sub
+
+    Private Sub HScrollBar太さ_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ThicknessScrollBar.Scroll
+        If 初期化Prg Then Exit Sub
+
+        ThicknessUpDown.Value = ThicknessScrollBar.Value
+    End Sub
+
+    ''' <summary>
+    ''' Writes two PNG crops of the grid, starting at (64, 64), into the current directory.
+    ''' </summary>
+    Private Sub Save()
+        Dim myBitmap64 As New Bitmap(65, 65) '64
+
+        Dim g As Graphics = Graphics.FromImage(myBitmap64)
+        g.FillRectangle(Brushes.White, 0, 0, 96, 96)
+        g.DrawImage(AppState.GridBitmap, -64, -64)
+        myBitmap64.Save("_方眼紙64.png")
+
+        Dim myBitmap96 As New Bitmap(96, 96) '96
+        g = Graphics.FromImage(myBitmap96)
+        g.DrawImage(myBitmap64, 16, 16)
+        g.FillRectangle(Brushes.White, 0, 0, 96, 96)
+        g.DrawImage(AppState.GridBitmap, -64, -64)
+        g.DrawRectangle(Pens.Blue, 0, 0, 95, 95)
+        g.DrawRectangle(Pens.Blue, 1, 1, 93, 93)
+
+        myBitmap96.Save("_方眼紙96.png")
+
+    End Sub
+
+    Private Sub ButtonSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+        Save()
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
+        タイマー()
+    End Sub
+
+
+    ''' <summary>
+    ''' Runs every 5 s. It does nothing unless the primary work area moved or resized, for example
+    ''' when the taskbar changes. Otherwise it records the new area and redraws.
+    ''' </summary>
+    Private Sub タイマー()
+        Dim sWidth, sHieght As Integer, sLeft, [sTop] As Integer
+
+
+        sWidth = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
+        sHieght = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
+        sLeft = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Left
+        [sTop] = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Top
+        ' The Else part runs only when at least one of the four values differs.
+        If sWidth = AppState.GridMarginX And sHieght = AppState.FrameDelay And sLeft = AppState.DefaultCellSize And [sTop] = AppState.CellCount Then Exit Sub Else AppState.GridForm.Opacity = 0.01
+
+        AppState.GridMarginX = sWidth
+        AppState.FrameDelay = sHieght
+        AppState.DefaultCellSize = sLeft
+        AppState.CellCount = [sTop]
+
+        With Screen.PrimaryScreen '形態判別 
+            AppState.ScreenWidth = .Bounds.Width
+            AppState.ScreenHeight = .Bounds.Height
+            AppState.GridSpacing = .WorkingArea.Left
+            AppState.GridOffset = .WorkingArea.Top
+        End With
+
+        ' Only work-area mode resizes the window. Full-screen mode keeps its size but redraws with
+        ' the new offsets.
+        If AppState.AutoHide Then
+            With AppState.GridForm
+                AppState.CursorPollCount = AppState.GridMarginX + 1 : AppState.RetryCount = AppState.FrameDelay + 1
+                .Width = AppState.GridMarginX : .Height = AppState.FrameDelay : .Left = AppState.DefaultCellSize : .Top = AppState.CellCount
+                .Width = AppState.CursorPollCount : .Height = AppState.RetryCount : .GridPictureBox.Width = AppState.CursorPollCount : .GridPictureBox.Height = AppState.RetryCount
+                AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+            End With
+
+        End If
+
+        AppState.GridForm.Opacity = AppState.MaxAlpha / 100
+
+        RefreshGrid()
+    End Sub
+
+
+    ''' <summary>
+    ''' The sample has 8 columns and 7 rows. Every third line is drawn in the accent colour:
+    ''' vertical lines at k = 1, 4, 7 and horizontal lines at k = 2, 5.
+    ''' </summary>
+    Private Sub PictureBoxサンプル_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles SamplePictureBox.Paint
+        Dim w As Integer = SamplePictureBox.Width
+        Dim h As Integer = SamplePictureBox.Height
+
+        e.Graphics.DrawRectangle(New Pen(AppState.GridLineColor), 0, 0, w - 1, h - 1)
+
+        For k = 0 To 8
+            Dim x As Integer = Int(w / 8 * k)
+            e.Graphics.DrawLine(New Pen(AppState.GridLineColor), x, 0, x, h)
+        Next
+
+        For k = 0 To 7
+            Dim y As Integer = Int(h / 7 * k)
+            e.Graphics.DrawLine(New Pen(AppState.GridLineColor), 0, y, w, y)
+        Next
+
+        For k = 1 To 8 Step 3
+            Dim x As Integer = Int(w / 8 * k)
+            e.Graphics.DrawLine(New Pen(AppState.GridAccentColor), x, 0, x, h)
+        Next
+
+        For k = 2 To 7 Step 3
+            Dim y As Integer = Int(h / 7 * k)
+            e.Graphics.DrawLine(New Pen(AppState.GridAccentColor), 0, y, w, y)
+        Next
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads only the first and third characters of the version string. For example, "6.1.7601"
+    ''' gives Windows7, and "10.0..." reads as 1 and 0, giving 不明.
+    ''' </summary>
+    Private Sub OS調べる()
+        Dim OS_Ver As String = My.Computer.Info.OSVersion
+        Dim Ver_小数点上 As Integer
+        Ver_小数点上 = CInt(Mid(OS_Ver, 1, 1))
+        Dim Ver_小数点下 As Integer
+        Ver_小数点下 = CInt(Mid(OS_Ver, 3, 1))
+
+        Dim OS As String = "不明"
+
+        If Ver_小数点上 = 5 Then OS = "XP"
+        If Ver_小数点上 = 6 And Ver_小数点下 = 0 Then OS = "Vista"
+        If Ver_小数点上 = 6 And Ver_小数点下 = 1 Then OS = "Windows7"
+        If Ver_小数点上 = 6 And Ver_小数点下 = 2 Then OS = "Windows8"
+        AppState.WindowsVersion = OS
+    End Sub
+
+    ''' <summary>
+    ''' This only minimizes the window; the overlay keeps running.
+    ''' </summary>
+    Private Sub 最大化ボタン_Click(sender As System.Object, e As System.EventArgs) Handles CloseButton.Click
+        Me.WindowState = FormWindowState.Minimized
+    End Sub
+
+    Private Sub Button終了_Click(sender As System.Object, e As System.EventArgs) Handles ExitButton.Click
+        ' End stops the process immediately, which also releases the single-instance mutex.
+        AppState.GridForm.RefreshTimer.Enabled = False : AppState.GridForm.Close()
+        Me.Close()
+        End
+    End Sub
+
+    Private Sub 座標表示チェック_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CoordinateCheckBox.CheckedChanged
+        If CoordinateCheckBox.Checked Then
+            ' The coordinate window's timer runs only while that window is shown.
+            AppState.CoordinateForm.Timer1.Enabled = True
+            AppState.CoordinateForm.Show()
+        Else : AppState.CoordinateForm.Timer1.Enabled = False : AppState.CoordinateForm.Hide()
+        End If
+    End Sub
+
+    Private Sub Form1_MouseEnter(sender As Object, e As System.EventArgs) Handles Me.MouseEnter
+        AppState.CoordinateForm.TopMost = True
+    End Sub
+End Class

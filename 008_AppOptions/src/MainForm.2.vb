@@ -1,0 +1,753 @@
+Option Explicit On
+Option Infer Off
+Imports System.IO
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    '短時間 フォーム
+    Friend WithEvents _extensionComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents MusicRepeatBox As System.Windows.Forms.NumericUpDown
+    Friend WithEvents MusicRepeatCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ExtensionLabel As System.Windows.Forms.Label
+    Friend WithEvents PositionCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents WholeSongCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents SecondLabel As System.Windows.Forms.Label
+    Friend WithEvents StartSecondLabel As System.Windows.Forms.Label
+    Friend WithEvents ShortVideoStartSecondsUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents VideoSecondsLabel As System.Windows.Forms.Label
+    Friend WithEvents BlinkLabel As System.Windows.Forms.Label
+
+    ''' <summary>
+    ''' The marker is written only when it is missing, so an existing CommandData.dat is never
+    ''' overwritten.
+    ''' </summary>
+    Private Sub EnsureCommandData(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+
+        'コマンド.datを作る
+        Dim ファイル As String = DataFolder & "\CommandData.dat"
+        If File.Exists(ファイル) Then Exit Sub
+        ' Encoding.Unicode writes UTF-16 little-endian with a byte order mark, followed by a
+        ' single space.
+        File.WriteAllText(ファイル, " ", System.Text.Encoding.Unicode)  'CommandData.dat
+    End Sub
+
+    Private Sub InitializeForm(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon(System.Windows.Forms.Application.ExecutablePath)
+
+        'ExeフォルダImageFileを作る
+        Dim フォーム As New StartupDialog
+        フォーム.ShowDialog()    '呼び出し先を後ろに持ってゆく
+
+        ' Each loader takes the icon of its program path, so these paths must name existing files
+        ' before the form loads.
+        LoadTimerSettings()
+        LoadMusicSettings()
+        LoadVideoSettings()
+        LoadSimpleSettings()
+
+        MainTabs.SelectedTab = LoggingTab   '　初期タブ 
+
+        'ImageFileマークを確定
+        PrintImage.Image = CType(My.Resources.RegisteredFileMark.Clone, Image)
+        LogoPictureBox.Image = CType(PrintImage.Image.Clone, Image)
+
+        ' These boxes take the same bounds as InputTextBox, so they sit on top of one another.
+        OutputTextBox.Location = InputTextBox.Location
+        OutputTextBox.Size = InputTextBox.Size
+        LogTextBox.Location = InputTextBox.Location     '起動用ボタン
+        LogTextBox.Size = InputTextBox.Size
+
+        '黒いファイルマークを作成して格納
+        Dim モト黒いBitmap As New Bitmap(80, 80)
+        Dim 登録黒いbit As Object = My.Resources.RegisteredFileMark.Clone
+
+        Dim g As Graphics = Graphics.FromImage(モト黒いBitmap)
+        Dim new黒ファイルサイズ As Integer = 40
+        ' Centres the 40-pixel mark using the logo box size. For an 80x80 box this gives 20,20,
+        ' the centre of the 80x80 bitmap.
+        Dim ファイル位置x As Integer = CInt(LogoPictureBox.Width / 2 - new黒ファイルサイズ / 2)
+        Dim ファイル位置y As Integer = CInt(LogoPictureBox.Height / 2 - new黒ファイルサイズ / 2)
+
+        g.DrawImage(登録黒いbit, ファイル位置x, ファイル位置y, new黒ファイルサイズ, new黒ファイルサイズ)
+        LogoPictureBox.Image = CType(モト黒いBitmap.Clone, Image)
+
+
+        '短時間ファイル Mark画像
+        Dim モト画像 As String = Application.StartupPath
+        モト画像 = System.IO.Path.GetDirectoryName(モト画像) & "\起動時刻管理02.exe"
+        ' Takes the icon of 起動時刻管理02.exe in the parent folder, or falls back to this program's own
+        ' icon.
+        If Not File.Exists(モト画像) Then モト画像 = Application.ExecutablePath
+
+        Dim MyBitmap As New Bitmap(40, 40)
+        Dim MyHicon As Bitmap = System.Drawing.Icon.ExtractAssociatedIcon(モト画像).ToBitmap
+        Dim g3 As Graphics = Graphics.FromImage(MyBitmap)
+
+        Const 中央サイズ As Integer = 40
+        Dim ファイルx As Integer = 0
+        Dim ファイルy As Integer = 0
+        g3.DrawImage(MyHicon, ファイルx, ファイルy, 中央サイズ, 中央サイズ)
+        ' The clone is kept, so the source bitmaps can be disposed on the next lines.
+        _iconBitmap = CType(MyBitmap.Clone, Bitmap)
+        MyHicon.Dispose()
+        MyBitmap.Dispose()
+
+        '非表示のコントロール
+        DetailTextBox.Location = LogTextBox.Location
+        DetailTextBox.Size = LogTextBox.Size
+        DropLabel.Text = ""
+        DropTargetLabel.Text = "＊＊　　ファイルなし　：　「ファイル読込タブ」でファイルを選択して下さい　　＊＊"
+
+        MainTabControl.SelectedTab = AboutTab
+        ProfileComboBox.SelectedItem = "登録ファイル一覧"
+        ' Runs the search once with "登録ファイル一覧" selected, so the list is filled at startup.
+        OnSearchButtonClick(sender, e)
+
+        AutoSaveCheckBox.Checked = True  '簡易画面フォルダ表示
+
+        ApplyPendingOption()
+        _initialized = False
+    End Sub
+    Private Sub EmptyHandlerOne(ByVal sender As Object, ByVal e As System.EventArgs) Handles GeneralTab2.Click
+    End Sub
+    Private Sub EmptyHandlerTwo(ByVal sender As Object, ByVal e As System.EventArgs) Handles AdvancedTab2.Click
+    End Sub
+    Private Sub EmptyHandlerThree(ByVal sender As Object, ByVal e As System.EventArgs) Handles NetworkTab.Click
+    End Sub
+    Private Sub EmptyHandlerFour(ByVal sender As Object, ByVal e As System.EventArgs) Handles LogTab.Click
+    End Sub
+
+    ''' <summary>
+    ''' Each command tab rebuilds its preview when shown. The file-dependent tabs also mark the drop
+    ''' label when no file is chosen.
+    ''' </summary>
+    Private Sub OnSelectedTabChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainTabControl.SelectedIndexChanged
+
+        'ファイル読込 タブ展開時削除
+        Dim タブ変更時のタブのテキスト As Boolean = False
+        If MainTabControl.SelectedTab.Name = Me.GeneralTab2.Name Then   'ファイル読込 タブ展開時削除 
+            UpdateTimerDisplay()
+
+            ShowShortTimerCommand()  '見た目の設定
+
+            タブ変更時のタブのテキスト = True
+        ElseIf MainTabControl.SelectedTab.Name = Me.AdvancedTab2.Name Then
+            UpdateLabels()
+
+            ShowShortMusicCommand()  '見た目の設定
+
+            タブ変更時のタブのテキスト = True
+        ElseIf MainTabControl.SelectedTab.Name = Me.NetworkTab.Name Then
+            UpdateShortVideoSettings()
+
+            ShowShortVideoCommand()  '見た目の設定
+            タブ変更時のタブのテキスト = True
+        ElseIf MainTabControl.SelectedTab.Name = Me.LogTab.Name Then
+            ShowSimpleTimerCommand()
+
+            ShowSimpleTimerCommand()  '見た目の設定
+        ElseIf MainTabControl.SelectedTab.Name = Me.GeneralTab.Name Then
+            ' Delete is enabled only when the name has at least 10 characters.
+            If NameTextBox.Text.Length < 10 Then
+                DeleteButton.Enabled = False
+            Else
+                DeleteButton.Enabled = True
+
+            End If
+
+        End If
+
+        ' Colours are reset on every switch, so a warning from one tab does not stay on the next.
+        DropTargetLabel.BackColor = Control.DefaultBackColor
+        DropTargetLabel.ForeColor = Control.DefaultForeColor
+
+        If タブ変更時のタブのテキスト = True Then
+            If DropLabel.Text = "" Then
+                DropTargetLabel.BackColor = Color.Yellow
+                DropTargetLabel.ForeColor = Color.Red
+            End If
+        End If
+
+        DropTargetLabel.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Candidates are tried in array order, and the first existing file wins. Entries after "end"
+    ''' are never tried.
+    ''' </summary>
+    Private Function FindLauncher(ByVal 拡張子 As String) As String
+        Dim 配列() As String = {"", "_", "1", "1_", "2", "2_", "3", "3_", "4", "4_", "5", "5_", "6", "6_", "7", "7_", " 8", "8_", "9", "9_", "10", "10_", "end", "", "", ""}
+        Dim localfile As String
+
+        Dim i As Integer
+        For i = 0 To 配列.Length - 1
+            If 配列(i) = "end" Then Exit For
+            localfile = Application.StartupPath & "\" & 拡張子 & 配列(i) & ".exe"
+            If File.Exists(localfile) Then
+                Return localfile
+            End If
+        Next
+
+        For i = 0 To 配列.Length - 1
+            If 配列(i) = "end" Then Exit For
+
+            ' If no plain exe exists, a shortcut in the 短切 folder is accepted instead.
+            localfile = Application.StartupPath & "\短切\" & 拡張子 & 配列(i) & ".exe - ショートカット.lnk"
+            If File.Exists(localfile) Then
+                ' localfile is passed as both the shortcut and the ByRef target, so it is replaced
+                ' by the shortcut's target path. This call also overwrites SearchText with the
+                ' shortcut's arguments.
+                ReadShortcutTarget(localfile, localfile, Nothing, Nothing)
+
+                Return localfile
+            End If
+        Next
+
+        ' End stops the whole application here, so callers never receive the empty return value.
+        MsgBox(拡張子 & ".exe" & " が見つからないので実行できません")
+        End
+        Return ""
+    End Function
+    ''' <summary>
+    ''' Late-bound WScript.Shell COM object. It returns the target, whether that target exists as a
+    ''' file or a folder, and the icon file with its index removed.
+    ''' </summary>
+    Public Sub ReadShortcutTarget(ByVal popfile As String, ByRef targetpath As String, ByRef iconに使われるファイル As String, ByRef folderFile存在Or不在 As Boolean)
+        'popfile 　必須　：　短切へrunプログラムをコピーする場合　行う。
+        'targetpath : 実行ファイル　を返す　戻り値のみ利用  popfileと0では異なる
+        'iconファイル 　: ショートカットに設定    並列コピー.exe.ico    を返す
+
+        Dim wsh, shortcut As Object
+        Dim ショートカットアドレス As String = popfile
+        wsh = CreateObject("WScript.Shell")
+        popfile = ショートカットアドレス
+        shortcut = wsh.createshortcut(popfile)
+        targetpath = shortcut.targetpath
+        SearchText = shortcut.arguments    '数字
+        folderFile存在Or不在 = False
+        If File.Exists(targetpath) Then
+            folderFile存在Or不在 = True
+        ElseIf Directory.Exists(targetpath) Then
+            folderFile存在Or不在 = True
+        End If
+
+        iconに使われるファイル = shortcut.Iconlocation.ToString
+
+        Dim ファイル As String = shortcut.Iconlocation.ToString
+        Dim データ名カウント As Integer = Len(ファイル)
+        Dim i As Integer
+
+        ' Scans from the end for the last comma. For example, "C:\a.exe,0" becomes "C:\a.exe".
+        ' Without a comma the whole text is kept. Setting i to 1 ends the loop after this pass.
+        For i = Len(ファイル) To 1 Step -1
+            If Mid(ファイル, i, 1) = "," Then
+                データ名カウント = i - 1
+                i = 1
+            End If
+        Next
+        ファイル = Mid(ファイル, 1, データ名カウント)
+        iconに使われるファイル = ファイル
+    End Sub
+     
+    Private Sub LoadTimerSettings()
+
+        _shortTimerOptions.FileName = Path.GetFileName(_shortTimerTitle)
+        _shortTimerOptions.Title = _shortTimerTitle
+        ' Height 1 and Index 2 are the cases that ShowShortTimerCommand leaves out of the command.
+        _shortTimerOptions.Height = 1
+        _shortTimerOptions.Index = 2
+        _shortTimerOptions.Category = "05:00"
+        _shortTimerOptions.Width = 180
+
+        HeaderLabel2.Text = _shortTimerOptions.FileName
+        PreviewPictureBox.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerTitle).ToBitmap, Image)
+
+    End Sub
+    Private Sub LoadMusicSettings()
+
+        _musicSettings.TrackTitle = Path.GetFileName(ProgramPath)
+        _musicSettings.Subtitle = ProgramPath
+        _musicSettings.Position = 0
+        _musicSettings.Artist = "xx:00"
+        _musicSettings.Album = "xx:00"
+        _musicSettings.Bitrate = 0
+        _musicSettings.Channels = 15
+
+        ErrorLabel2.Text = _musicSettings.TrackTitle
+        IconPictureBox.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(ProgramPath).ToBitmap, Image)
+
+        '　表示 秒時間の制御
+
+        PortInput.Value = _musicSettings.Channels
+        TimeoutInput.Value = _musicSettings.Bitrate
+        TimeoutInput.Minimum = 0
+        TimeoutInput.Maximum = _musicSettings.Channels - 1
+        PortInput.Minimum = _musicSettings.Bitrate + 1
+        PortInput.Maximum = 600   '初期化時自動入力を制限
+    End Sub
+    Private Sub LoadVideoSettings()
+        _conversionSettings.Caption = Path.GetFileName(PlayerPath)
+        _conversionSettings.Footer = PlayerPath
+
+        _conversionSettings.Seconds = 15
+        _conversionSettings.Minutes = 30
+        _conversionSettings.Hours = 10
+        _conversionSettings.Count = 50
+        _conversionSettings.Offset = 50
+        _conversionSettings.IsRepeat = False
+        _conversionSettings.IsVisible = False
+        _conversionSettings.IsActive = False
+        EmailLabel.Text = _conversionSettings.Caption
+        ThumbnailImage.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(PlayerPath).ToBitmap, Image)
+    End Sub
+    Private Sub LoadSimpleSettings()
+
+        _simpleSettings.Key = Path.GetFileName(_playerPath)
+        _simpleSettings.Value = _playerPath
+
+        StatusLabel2.Text = _simpleSettings.Key
+        CloseImage.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_playerPath).ToBitmap, Image)
+
+    End Sub
+
+    Private Sub ShowShortTimerCommand()
+        ShowShortTimerCommand("通常")
+    End Sub
+    Private Sub ShowShortTimerCommand(ByVal タブ文字変更 As String)
+        Dim 実行テキスト欄 As String = "/専用短時間タイマー"   '一般
+
+        ' In hand-edit mode the box text is shown as it stands, and no option is rebuilt from the
+        ' settings. The caller has already stored it in Author.
+        If タブ文字変更 = "Text書換から" Then
+            実行テキスト欄 = SearchTextBox.Text
+
+            GoTo 表示
+        End If
+
+        ' Width is the total in seconds. Below 59 it goes out as seconds; otherwise the mm:ss text
+        ' is used. For example, 45 gives "/秒45" and 150 gives "/時間02:30". Zero or a negative value
+        ' adds neither.
+        Select Case _shortTimerOptions.Width
+
+            Case Is > 0
+                If _shortTimerOptions.Width < 59 Then
+                    実行テキスト欄 = 実行テキスト欄 & "/秒" & _shortTimerOptions.Width
+                Else
+                    Dim 時刻指定テキスト As String = _shortTimerOptions.Category      '"08:15"
+                    If 時刻指定テキスト <> "00:00" Then
+                        実行テキスト欄 = 実行テキスト欄 & "/時間" & 時刻指定テキスト
+                    End If
+                End If
+        End Select
+
+        ' Index 2 and Height 1 add no switch. These are the defaults set in LoadTimerSettings, so
+        ' a fresh command carries no smoothness or size option.
+        Select Case _shortTimerOptions.Index
+            Case 1
+                実行テキスト欄 = 実行テキスト欄 & "/超滑らか"
+            Case 0
+                実行テキスト欄 = 実行テキスト欄 & "/滑らか"
+            Case 2
+            Case 3
+                実行テキスト欄 = 実行テキスト欄 & "/粗い"
+        End Select
+        Select Case _shortTimerOptions.Height
+            Case 3
+                実行テキスト欄 = 実行テキスト欄 & "/特大"
+            Case 2
+                実行テキスト欄 = 実行テキスト欄 & "/大"
+            Case 1
+            Case 0
+                実行テキスト欄 = 実行テキスト欄 & "/小"
+        End Select
+
+        'この時点で短時間未完成のラベルテキスト　一段目の確定　
+
+        _shortTimerOptions.Author = 実行テキスト欄
+
+        ' Author is assigned just before this write, so the TextChanged handler finds the same
+        ' text and exits instead of re-entering with the hand-edit mode.
+        SearchTextBox.Text = 実行テキスト欄   '画面隠し
+
+表示:
+        Dim Text As String = ""
+
+        ' The double quote wraps each path so that spaces in it survive. For example, "C:\a
+        ' b\t.exe".
+        Dim 引数 As String = """"
+        Text = 引数 & _shortTimerTitle & 引数
+
+        ' The preview lines are the program, the quoted file, then the options. The same two
+        ' checkboxes drop the file and the options at launch.
+        If ShowHiddenCheckBox.Checked = False Then
+            If DropLabel.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+            End If
+        End If
+
+        If CompressCheckBox.Checked = False Then
+            If SearchTextBox.Text <> "" Then
+                Text = Text & vbNewLine & "  " & SearchTextBox.Text
+            End If
+        End If
+        UnitLabel.Text = Text
+
+    End Sub
+    Private Sub ShowShortMusicCommand()
+        ShowShortMusicCommand("通常")
+    End Sub
+    Private Sub ShowShortMusicCommand(ByVal タブ文字変更 As String)
+
+        Dim 実行テキスト欄 As String = "/専用短時音楽"   '一般
+
+        If タブ文字変更 = "Text書換から" Then
+            実行テキスト欄 = FilterTextBox.Text
+
+            GoTo 表示
+        End If
+
+        Dim b As String = _musicSettings.Artist        ', 終了時刻
+        Dim e As String = _musicSettings.Album
+        If b <> "" Then 実行テキスト欄 = 実行テキスト欄 & "/開始時刻" & b
+        If e <> "" Then 実行テキスト欄 = 実行テキスト欄 & "/終了時刻" & e
+
+        ' "Play to end" replaces the duration, range, repeat and added-seconds switches, which are
+        ' emitted only when it is off.
+        If _musicSettings.IsShuffled Then
+            実行テキスト欄 = 実行テキスト欄 & "/終了まで"
+        Else
+            If _musicSettings.Duration <> 0 Then 実行テキスト欄 = 実行テキスト欄 & "/演奏秒" & _musicSettings.Duration.ToString
+
+
+            If _musicSettings.IsMuted Then
+                実行テキスト欄 = 実行テキスト欄 & "/開始位置" & _musicSettings.Bitrate
+                実行テキスト欄 = 実行テキスト欄 & "/終了位置" & _musicSettings.Channels
+            End If
+
+            If _musicSettings.IsLooping Then
+                ' A count of 1 or more is written out. Otherwise a bare repeat switch is sent.
+                If _musicSettings.TrackNumber >= 1 Then         '全曲繰り返し数
+                    実行テキスト欄 = 実行テキスト欄 & "/繰り返し" & _musicSettings.TrackNumber
+                Else
+                    実行テキスト欄 = 実行テキスト欄 & "/繰り返し"
+                End If
+            End If
+
+            If _musicSettings.IsEnabled Then 実行テキスト欄 = 実行テキスト欄 & "/開始秒加算" & _musicSettings.Volume
+        End If
+
+
+        _musicSettings.Genre = 実行テキスト欄
+
+        FilterTextBox.Text = 実行テキスト欄   '画面隠し
+
+表示:
+        Dim Text As String = ""
+
+        Dim 引数 As String = """"
+        Text = 引数 & ProgramPath & 引数
+
+        If LoggingCheckBox.Checked = False Then
+            If DropLabel.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+            End If
+        End If
+
+        If NotifyCheckBox.Checked = False Then
+            If FilterTextBox.Text <> "" Then
+                Text = Text & vbNewLine & "  " & FilterTextBox.Text
+            End If
+        End If
+        CountLabel2.Text = Text
+    End Sub
+    Private Sub ShowShortVideoCommand()
+        ShowShortVideoCommand("通常")
+    End Sub
+    Private Sub ShowShortVideoCommand(ByVal タブ文字変更 As String)
+
+        Dim 実行テキスト欄 As String = "/専用短時動画"   '一般
+
+        If タブ文字変更 = "Text書換から" Then
+            実行テキスト欄 = SearchTextBox2.Text
+
+            GoTo 表示
+        End If
+        
+        '=====動画引数
+        If _conversionSettings.Level > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/開始秒" & _conversionSettings.Level
+        End If
+
+        If _conversionSettings.Seconds > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/再生秒" & _conversionSettings.Seconds
+        End If
+
+        If _conversionSettings.Minutes > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/透明度" & _conversionSettings.Minutes
+        End If
+
+        実行テキスト欄 = 実行テキスト欄 & "/位置x" & _conversionSettings.Count & "/位置y" & _conversionSettings.Offset
+
+        ' Size is left out when original size is chosen, so the two switches never appear
+        ' together.
+        If _conversionSettings.Hours > 0 And _conversionSettings.IsVisible = False Then
+            実行テキスト欄 = 実行テキスト欄 & "/大きさ" & _conversionSettings.Hours
+        End If
+
+        If _conversionSettings.IsRepeat Then
+            実行テキスト欄 = 実行テキスト欄 & "/範囲全体"
+        End If
+
+        If _conversionSettings.IsVisible Then
+            実行テキスト欄 = 実行テキスト欄 & "/元型サイズ"
+        End If
+
+        If _conversionSettings.IsActive Then
+            実行テキスト欄 = 実行テキスト欄 & "/ミュート"
+        End If
+
+        _conversionSettings.Prefix = 実行テキスト欄
+
+        SearchTextBox2.Text = 実行テキスト欄   '画面隠し
+
+
+表示:
+        Dim Text As String = ""
+
+        Dim 引数 As String = """"
+        Text = 引数 & PlayerPath & 引数
+
+        If EnableCacheCheckBox.Checked = False Then
+            If DropLabel.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+            End If
+        End If
+
+        If EnableLoggingCheckBox.Checked = False Then
+            If SearchTextBox2.Text <> "" Then
+                Text = Text & vbNewLine & "  " & SearchTextBox2.Text
+            End If
+        End If
+        CacheSizeLabel.Text = Text
+
+    End Sub
+    Private Sub ShowSimpleTimerCommand()
+        ShowSimpleTimerCommand("通常")
+    End Sub
+    Private Sub ShowSimpleTimerCommand(ByVal タブ文字変更 As String)
+
+        Dim 実行テキスト欄 As String = "/専用簡易タイマー"   '一般
+
+        If タブ文字変更 = "Text書換から" Then
+            実行テキスト欄 = PathTextBox2.Text
+
+            GoTo 表示
+        End If
+       
+        Dim 時刻指定テキスト As String = _simpleSettings.Hint        '"08:15"
+        Dim 時刻クロック As String = _simpleSettings.Tooltip        '"08:15"
+
+        ' TIMER needs both IsRequired and an Order above zero.
+        If _simpleSettings.IsRequired = True Then
+            If _simpleSettings.Order > 0 Then  '簡易タイマー　追加09-22
+                実行テキスト欄 = 実行テキスト欄 & "/TIMER" & 時刻指定テキスト
+            End If
+        End If
+        If _simpleSettings.IsHidden = True Then
+            実行テキスト欄 = 実行テキスト欄 & "/CLOCK" & 時刻クロック
+        End If
+
+        _simpleSettings.Group = 実行テキスト欄
+        PathTextBox2.Text = 実行テキスト欄
+
+表示:
+        Dim Text As String = ""
+
+        Dim 引数 As String = """"
+        Text = 引数 & _playerPath & 引数
+
+        If ConfirmCheckBox.Checked = False Then
+            If DropLabel.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+            End If
+        End If
+
+        If ReadOnlyCheckBox2.Checked = False Then
+            If PathTextBox2.Text <> "" Then
+                Text = Text & vbNewLine & "  " & PathTextBox2.Text
+            End If
+        End If
+        CountLabel.Text = Text
+
+
+    End Sub
+    '                短時間P3RadioButtonサイズ
+    Private Sub OnTimerSizeHuge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HugeSizeRadioButton.CheckedChanged
+        _shortTimerOptions.Height = 3
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnTimerSizeLarge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LargeSizeRadioButton.CheckedChanged
+        _shortTimerOptions.Height = 2
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnTimerSizeMedium(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MediumSizeRadioButton.CheckedChanged
+        _shortTimerOptions.Height = 1
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnTimerSizeSmall(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SmallSizeRadioButton.CheckedChanged
+        _shortTimerOptions.Height = 0
+        ShowShortTimerCommand()
+    End Sub
+    '          短時間 OR 短時間P4'時間
+    Private Sub OnUltraSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UltraSmoothRadioButton.CheckedChanged
+        _shortTimerOptions.Index = 1
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SmoothRadioButton.CheckedChanged
+        _shortTimerOptions.Index = 0
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnNormalSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NormalRadioButton.CheckedChanged
+        _shortTimerOptions.Index = 2
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnRoughClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RoughRadioButton.CheckedChanged
+        _shortTimerOptions.Index = 3
+        ShowShortTimerCommand()
+    End Sub
+    '               短時音楽P2再生
+    Private Sub OnSettingsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompressCheckBox.CheckedChanged
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnOptionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowHiddenCheckBox.CheckedChanged
+        ShowShortTimerCommand()
+    End Sub
+
+    '                短時間P2タイマー秒
+    Private Sub OnMinuteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetryUpDown.ValueChanged
+        ' -1 wraps to 59 and 60 to 0. Writing Value back raises ValueChanged again, and that
+        ' second pass leaves the value unchanged.
+        Dim 秒設定 As Integer = System.Convert.ToInt32(RetryUpDown.Value)
+        If 秒設定 = -1 Then 秒設定 = 59
+        If 秒設定 = 60 Then 秒設定 = 0
+
+        RetryUpDown.Value = CType(秒設定, Decimal)
+
+        UpdateTimerDisplay()
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub OnSecondChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelayUpDown.ValueChanged
+        Dim 秒設定 As Integer = System.Convert.ToInt32(DelayUpDown.Value)
+        If 秒設定 = -1 Then 秒設定 = 50
+        If 秒設定 = 60 Then 秒設定 = 0
+
+        DelayUpDown.Value = CType(秒設定, Decimal)
+
+        UpdateTimerDisplay()
+        ShowShortTimerCommand()
+    End Sub
+    Private Sub UpdateTimerDisplay()
+        '時と分
+        Dim 終了時刻 As String = Strings.Right("00" & RetryUpDown.Value.ToString, 2) & ":" & Strings.Right("00" & DelayUpDown.Value.ToString, 2)
+        _shortTimerOptions.Category = 終了時刻
+        HintLabel.Text = "ﾀｲﾏｰ時間 " & 終了時刻
+
+        'タイマー秒へ書き込み
+        Dim タイマー秒 As Integer = System.Convert.ToInt32(RetryUpDown.Value * 60 + DelayUpDown.Value)
+        DescriptionLabel.Text = "( " & タイマー秒 & " 秒 )"
+        _shortTimerOptions.Width = タイマー秒
+
+        ShowShortTimerCommand()
+
+    End Sub
+    '                                Text書換テキスト欄
+    Private Sub OnTextAreaLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.MouseLeave
+        ' Line breaks typed into the option box are removed once the pointer leaves, and only
+        ' after an edit, so the command stays on one line.
+        If _isDirty Then
+            Dim 文字列 As String = SearchTextBox.Text
+            Dim 結果 As String = ""
+
+            For i As Integer = 1 To Len(文字列)
+                Dim 文字 As String = Mid(文字列, i, 1)
+                If 文字 = vbCr Or 文字 = vbLf Then Continue For
+                結果 &= 文字
+            Next
+            SearchTextBox.Text = 結果
+        End If
+        ' Reset after the write above, because that write raises TextChanged, which sets the flag
+        ' again whenever line breaks were removed.
+        _isDirty = False
+    End Sub
+    Private Sub OnNoteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.TextChanged
+
+        ' Programmatic writes from ShowShortTimerCommand arrive here with Author already equal, so
+        ' only a user edit gets past this check.
+        If _shortTimerOptions.Author = SearchTextBox.Text Then Exit Sub
+
+        _shortTimerOptions.Author = SearchTextBox.Text
+        ' The user's text is used as the command as it stands, so later option changes replace it
+        ' only when the preview is rebuilt.
+        ShowShortTimerCommand("Text書換から")
+        _isDirty = True
+    End Sub
+
+    '                　　ファイA
+    Private Sub OnPreviewPaint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CancelButton2.Paint
+        Dim フレーム幅 As Integer = CancelButton2.Width
+        Dim フレーム高さ As Integer = CancelButton2.Height
+
+        Const 画像サイズ As Integer = 32
+        Const ずれサイズ As Integer = 16
+        Dim フレームx As Integer = CInt(フレーム幅 / 2 * 0 + ずれサイズ + 4 - ずれサイズ)
+        Dim フレームy As Integer = CInt(フレーム高さ / 2 - 画像サイズ / 2)
+        フレームx = フレームy
+
+        e.Graphics.DrawImage(PreviewPictureBox.Image, フレームx, フレームy)
+
+    End Sub
+    '                　　起動ボタン
+    Private Sub OnLaunchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancelButton2.Click
+        _clickCount = 0
+
+        _shortTimerOptions.Description = ""     '　通信表示用
+        _shortTimerOptions.Extension = ""  '　通信実行用
+        Dim 引用符 As String = """"              '"F:\File"
+        Dim f As String = DropLabel.Text
+        ' These placeholder texts count as no file.
+        If f = "" Or f = "なし" Or f = "Fileなし" Or f = "ファイルなし" Then
+            f = ""
+        Else
+            _shortTimerOptions.Description = f      '　通信表示用
+            f = 引用符 & f & 引用符     '"F:\File"
+        End If
+
+        Dim t As String = _shortTimerOptions.Author
+        If t = "" Or t = "なし" Then
+            t = ""
+        Else
+            ' The leading space separates the quoted file from the options. For example,
+            ' "C:\a.mp3" /専用短時間タイマー/秒45.
+            t = " " & t
+        End If
+        _shortTimerOptions.Extension = t      '　通信実行用
+
+        If CompressCheckBox.Checked = True Then
+            t = ""
+            _shortTimerOptions.Extension = ""
+        End If
+        If ShowHiddenCheckBox.Checked = True Then
+            f = ""
+            _shortTimerOptions.Description = ""
+        End If
+
+        Dim 送信 As String = f & t
+
+        ' Description and Extension keep exactly what was sent, after the checkbox removals above.
+        Process.Start(_shortTimerTitle, 送信)
+
+        ExportButton.Enabled = True
+        FlashControl(ExportButton)
+    End Sub
+End Class

@@ -1,0 +1,901 @@
+Imports System.Media
+Imports System.Threading
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ExtensionComboBox As System.Windows.Forms.ComboBox
+
+    Private Sub LoadPreview(ByVal filePath As String)
+
+        If IO.File.Exists(filePath) = True Then
+            Dim bmp As New Bitmap(80, 80)
+            ' A blank 80×80 image is shown first. It is also the canvas for the icon if
+            ' Bitmap.FromFile fails before bmp is replaced.
+            LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+            Dim g As Graphics
+            Try
+
+                Dim InputImage As Bitmap = CType(Bitmap.FromFile(filePath), Bitmap)
+                'Bitmapオブジェクトを作成
+
+                bmp = New Bitmap(InputImage.Width, InputImage.Height)
+                'ImageオブジェクトのGraphicsオブジェクトを作成
+                g = Graphics.FromImage(bmp)
+                g.DrawImage(InputImage, 0, 0, InputImage.Width, InputImage.Height)
+                'リソースを解放する
+                LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                ' The PictureBox holds a clone, so source and copy can be disposed. Disposing
+                ' InputImage also releases the lock Bitmap.FromFile keeps on the file.
+                InputImage.Dispose()
+                bmp.Dispose()
+                LogoPictureBox.SizeMode = PictureBoxSizeMode.Zoom
+
+            Catch ex As System.Exception
+
+                ' Files that are not images get their associated icon, drawn 40 pixels square
+                ' in the middle of the box. Example: an 80-pixel box gives X = 40 − 20 = 20.
+                Try
+                    Dim ICON_Cast As Bitmap
+                    ICON_Cast = System.Drawing.Icon.ExtractAssociatedIcon(filePath).ToBitmap
+
+                    g = Graphics.FromImage(bmp)
+                    Dim Image_X, Image_Y As Integer
+                    Dim Image_サイズ As Integer = 16 * 2.5
+
+                    Image_X = (LogoPictureBox.Width / 2) - (Image_サイズ / 2)
+                    Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
+
+                    g.DrawImage(ICON_Cast, Image_X, Image_Y, Image_サイズ, Image_サイズ)
+
+                    LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                    ICON_Cast.Dispose()
+                    bmp.Dispose()
+
+                Catch ex2 As System.Exception
+
+                    bmp = New Bitmap(80, 80)
+                    LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+
+                    bmp.Dispose()
+                    DropLabel.Text = "ファイル使用不能"
+                End Try
+
+            End Try
+
+        Else
+            If IO.Directory.Exists(filePath) = True Then
+
+                Dim bmp As New Bitmap(80, 80)
+                Dim g As Graphics
+                Dim Image_X, Image_Y As Integer
+
+                Dim InputImage = My.Resources.Folder_Image.Clone
+
+                g = Graphics.FromImage(bmp)
+                Dim Image_サイズ As Integer = 16 * 2.5
+
+                Image_X = (LogoPictureBox.Width / 2) - (Image_サイズ / 2)
+                Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
+
+                g.DrawImage(InputImage, Image_X, Image_Y, Image_サイズ, Image_サイズ)
+
+                LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+
+            Else
+                ' A path that is neither a file nor a folder gets a red crossed 32-pixel
+                ' square, and DropLabel is cleared.
+                Dim bmp As New Bitmap(80, 80)
+                Dim g As Graphics
+                g = Graphics.FromImage(bmp)
+                '赤い四角を描く
+                Dim Image_X, Image_Y As Integer
+                Dim Image_サイズ As Integer = 16 * 2 * 1
+
+                Image_X = (LogoPictureBox.Width / 2) - (Image_サイズ / 2)
+                Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
+
+                g.DrawRectangle(Pens.Red, Image_X, Image_Y, Image_サイズ, Image_サイズ)
+                g.DrawLine(Pens.Red, Image_X, Image_Y + Image_サイズ, Image_X + Image_サイズ, Image_Y)
+                g.DrawLine(Pens.Red, Image_X, Image_Y, Image_X + Image_サイズ, Image_Y + Image_サイズ)
+
+                LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                DropLabel.Text = ""
+
+            End If
+
+        End If
+    End Sub
+
+    Private Sub OpenFileOnRightClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DetailTextBox.MouseDown
+        '右クリックでファイル起動
+
+        If e.Button = MouseButtons.Right Then
+            ' HighlightParentheses writes the path into DropLabel, so it must run before
+            ' DropLabel.Text is read.
+            HighlightParentheses(e.X, e.Y)
+            Dim path_ As String
+
+            path_ = DropLabel.Text
+
+            If Not IO.File.Exists(path_) And Not IO.Directory.Exists(path_) Then
+                Exit Sub
+            End If
+
+            ' The UI thread sleeps 2 seconds after the launch, with the box disabled until
+            ' then. Paths that are neither a file nor a folder, such as the placeholder texts,
+            ' launch nothing.
+            DetailTextBox.Enabled = False
+            Process.Start(path_)
+            Thread.Sleep(2000)
+            DetailTextBox.Enabled = True
+            DetailTextBox.Focus()
+        End If
+
+    End Sub
+
+    Private Sub FocusEditor(ByVal sender As Object, ByVal e As System.EventArgs) Handles DetailTextBox.MouseHover
+        DetailTextBox.Focus()
+    End Sub
+
+    Private Sub HandleMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DetailTextBox.MouseUp
+        HighlightParentheses(e.X, e.Y)
+    End Sub
+
+    Private Sub HighlightParentheses(ByVal x As Integer, ByVal y As Integer)
+        Dim 開始位置, 終了位置, 番号 As Integer
+        Dim 行 As String
+        Dim 文字位置, 行番号, 行頭 As Integer
+        Dim bmp As Bitmap
+        Dim i As Integer
+        Dim 一文字, 番号文字 As String
+
+        文字位置 = DetailTextBox.GetCharIndexFromPosition(New Point(x, y))
+        行頭 = DetailTextBox.GetFirstCharIndexOfCurrentLine()
+        行番号 = DetailTextBox.GetLineFromCharIndex(文字位置)
+        行頭 = DetailTextBox.GetFirstCharIndexFromLine(行番号)
+        _currentLine = 行番号
+
+        ' Lines is empty when the box has no text, so index 0 throws here. The text "ファイルなし"
+        ' is one the play buttons treat as no file.
+        Try
+            行 = DetailTextBox.Lines(行番号)
+        Catch ex As Exception
+            bmp = New Bitmap(80, 80)
+            LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+            bmp.Dispose()
+            DropLabel.Text = "ファイルなし"
+            Exit Sub
+        End Try
+
+        DetailTextBox.SelectionStart = 行頭
+        DetailTextBox.SelectionLength = Len(行)
+
+        開始位置 = 0
+        終了位置 = 0
+        ' 開始位置 ends just after the last "(" before the first ")", and the loop stops at that
+        ' ")". Example: "(12) C:\a.mp3" gives 開始位置 2 and 終了位置 3, so Mid reads "12" and
+        ' FoundFiles(12) becomes the path.
+        For i = 1 To Len(行)
+            一文字 = Mid(行, i, 1)
+            If 一文字 = "(" Then
+                開始位置 = i + 1
+            End If
+            If 一文字 = ")" Then
+                終了位置 = i - 1
+                i = 10000
+            End If
+        Next
+
+        番号 = 0
+        ' Without a "(n)" prefix, including "()", the whole line is taken as the path. A
+        ' parsed number must be a valid index into FoundFiles.
+        If 開始位置 >= 1 And 終了位置 >= 2 Then
+            番号文字 = Mid(行, 開始位置, 終了位置 - 開始位置 + 1)
+            番号 = CInt(Val(番号文字))
+            行 = FoundFiles(番号)
+        End If
+
+        DropLabel.Text = 行
+        LoadPreview(行)
+
+        ' _clickCount 0 and 1 only select and preview, while 2 to 4 also switch tabs. DoEvents
+        ' lets the new tab paint before FlashControl blocks the UI thread.
+        If _clickCount = 0 Then
+            Exit Sub
+        End If
+
+        Select Case _clickCount
+            Case 1
+            Case 2
+                MainTabControl.SelectedTab = GeneralTab2
+                Application.DoEvents()
+                FlashControl(CancelButton2)
+            Case 3
+                MainTabControl.SelectedTab = AdvancedTab2
+                WholeSongCheckBox.Checked = False
+                Application.DoEvents()
+                FlashControl(LoggingTab)
+                FlashControl(BrowseButton2)
+            Case 4
+                MainTabControl.SelectedTab = NetworkTab
+                Application.DoEvents()
+                FlashControl(RefreshButton)
+        End Select
+    End Sub
+
+    Private Sub HandleNoOp(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.Enter
+    End Sub
+
+    Private Sub RemoveSpaces(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.MouseLeave
+        'Text書換後に空白削除
+        Dim 元の文字 As String = PathTextBox.Text
+        Dim 新しい文字 As String = ""
+        Dim i As Integer
+        Dim 一文字 As String
+
+        For i = 1 To Len(元の文字)
+            一文字 = Mid(元の文字, i, 1)
+            ' The second literal is the full-width space, so both half- and full-width spaces
+            ' are removed.
+            If 一文字 = " " Or 一文字 = "　" Then
+                Continue For
+            End If
+            新しい文字 &= 一文字
+        Next
+
+        ' Text is written back only when a space was removed, since assigning it raises
+        ' TextChanged, which unchecks EnableCheckBox.
+        If 元の文字 <> 新しい文字 Then
+            My.Computer.Audio.PlaySystemSound(SystemSounds.Asterisk)
+            PathTextBox.Text = 新しい文字
+        End If
+    End Sub
+
+    Private Sub MarkCheckSuppressed(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.TextChanged
+        If _isSaving Then
+            Exit Sub
+        End If
+        _hasPendingCheck = True
+        EnableCheckBox.Checked = False
+    End Sub
+
+    Private Sub ToggleView(ByVal sender As Object, ByVal e As System.EventArgs) Handles AutoSaveCheckBox.CheckedChanged
+        Dim 選択長, 文字位置, 行番号, 表示行頭 As Integer
+        Dim 行 As String
+        Dim 現在行頭, 括弧位置, 選択長2, 文字位置2, 行番号2, 表示行頭2 As Integer
+        Dim 行2 As String
+        Dim 現在行頭2, i As Integer
+        Dim 一文字 As String
+
+        ' A failure here, such as _currentLine being past the last line, is swallowed after
+        ' the boxes have already been swapped.
+        Try
+            If AutoSaveCheckBox.Checked Then
+                DetailTextBox.Visible = True
+                LogTextBox.Visible = False
+
+                文字位置 = LogTextBox.GetCharIndexFromPosition(New Point(4, 4))
+                表示行頭 = LogTextBox.GetFirstCharIndexOfCurrentLine()
+                行番号 = LogTextBox.GetLineFromCharIndex(文字位置)
+                表示行頭 = DetailTextBox.GetFirstCharIndexFromLine(行番号)
+                現在行頭 = DetailTextBox.GetFirstCharIndexFromLine(_currentLine)
+                行 = DetailTextBox.Lines(_currentLine)
+                選択長 = Len(行)
+
+                ' Moving the caret to the end first and then back makes ScrollToCaret bring
+                ' the sampled top line to the top of the box. Line numbers carry across
+                ' unchanged, so both boxes must hold the same lines in the same order.
+                DetailTextBox.SelectionStart = DetailTextBox.Text.Length - 1
+                DetailTextBox.ScrollToCaret()
+                DetailTextBox.SelectionStart = 表示行頭
+                DetailTextBox.SelectionLength = 4
+                DetailTextBox.ScrollToCaret()
+                DetailTextBox.Focus()
+                DetailTextBox.Refresh()
+                DetailTextBox.SelectionStart = 現在行頭
+                DetailTextBox.SelectionLength = 選択長
+                DetailTextBox.Focus()
+                DetailTextBox.Refresh()
+                Exit Sub
+            End If
+
+            DetailTextBox.Visible = False
+            LogTextBox.Visible = True
+            DropLabel.Focus()
+
+            文字位置2 = DetailTextBox.GetCharIndexFromPosition(New Point(4, 4))
+            表示行頭2 = DetailTextBox.GetFirstCharIndexOfCurrentLine()
+            行番号2 = DetailTextBox.GetLineFromCharIndex(文字位置2)
+            表示行頭2 = LogTextBox.GetFirstCharIndexFromLine(行番号2)
+            現在行頭2 = LogTextBox.GetFirstCharIndexFromLine(_currentLine)
+            行2 = LogTextBox.Lines(_currentLine)
+            選択長2 = Len(行2)
+
+            括弧位置 = 1
+            For i = 1 To Len(行2)
+                一文字 = Mid(行2, i, 1)
+                If 一文字 = ")" Then
+                    括弧位置 = i
+                    i = Len(行2)
+                End If
+            Next
+
+            LogTextBox.SelectionStart = LogTextBox.Text.Length - 1
+            LogTextBox.ScrollToCaret()
+            LogTextBox.SelectionStart = 表示行頭2
+            LogTextBox.SelectionLength = 4
+            LogTextBox.ScrollToCaret()
+            LogTextBox.Refresh()
+            LogTextBox.SelectionStart = 現在行頭2
+            ' In LogTextBox only the text up to and including the first ")" is selected;
+            ' without one, just the first character.
+            LogTextBox.SelectionLength = 括弧位置
+            LogTextBox.Focus()
+            LogTextBox.Refresh()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub PlayMusic(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton2.Click
+        _clickCount = 0
+        _musicSettings.Comment = ""
+        _musicSettings.Path = ""
+
+        Dim ファイル名, オプション, 引数 As String
+        Dim 引用符 As String = """"
+
+        ファイル名 = DropLabel.Text
+        ' These four texts mean no file. Comment and Path record the file and options actually
+        ' sent, and are cleared again when a check box drops them.
+        If ファイル名 = "" Or ファイル名 = "なし" Or ファイル名 = "Fileなし" Or ファイル名 = "ファイルなし" Then
+            ファイル名 = ""
+        Else
+            _musicSettings.Comment = ファイル名
+            ファイル名 = 引用符 & ファイル名 & 引用符
+        End If
+
+        オプション = _musicSettings.Genre
+        If オプション = "" Or オプション = "なし" Then
+            オプション = ""
+        Else
+            オプション = " " & オプション
+        End If
+        _musicSettings.Path = オプション
+
+        ' NotifyCheckBox drops the options and LoggingCheckBox drops the file, so with both
+        ' checked the program runs with no arguments.
+        If NotifyCheckBox.Checked Then
+            オプション = ""
+            _musicSettings.Path = ""
+        End If
+
+        If LoggingCheckBox.Checked Then
+            ファイル名 = ""
+            _musicSettings.Comment = ""
+        End If
+
+        引数 = ファイル名 & オプション
+
+        Me.Hide()
+        Dim コマンド As String = ProgramPath & " " & 引数
+        ' Shell waits until the launched program exits, with the form hidden meanwhile. Only
+        ' then are settings changed during playback read back. Example: DropLabel C:\a.mp3 and
+        ' Genre -x give the arguments "C:\a.mp3" -x, with the path in quotes.
+        Shell(コマンド, AppWinStyle.MinimizedNoFocus, True)
+        Me.Show()
+
+        LoadSavedSettings()
+        Me.Show()
+
+        ResetButton.Enabled = True
+        AdvancedTab2.Refresh()
+        FlashControl(ResetButton)
+    End Sub
+
+    ''' <summary>
+    ''' Blocks the UI thread for about 1.5 seconds: 1000 ms, then five red flashes of 50 ms on
+    ''' and 50 ms off. The control ends on Control.DefaultBackColor, whatever color it had
+    ''' before.
+    ''' </summary>
+    Private Sub FlashControl(ByRef target As System.Windows.Forms.Control)
+        Me.Refresh()
+        Application.DoEvents()
+
+        Dim 間隔, 回数 As Integer
+        With target
+            .Refresh()
+            間隔 = 50
+            Thread.Sleep(1000)
+            .Refresh()
+            My.Computer.Audio.PlaySystemSound(SystemSounds.Beep)
+            For 回数 = 1 To 5
+                .BackColor = Color.Red
+                .Refresh()
+                Thread.Sleep(間隔)
+                .BackColor = Control.DefaultBackColor
+                .Refresh()
+                Thread.Sleep(間隔)
+            Next
+        End With
+    End Sub
+
+    Private Sub LoadSavedSettings()
+        Dim 設定ファイル As String
+        Dim ファイル番号 As Integer
+        Dim フォルダ As String = AppDataFolder & "\Galrero\DragDrop"
+
+        If Not IO.Directory.Exists(フォルダ) Then
+            Exit Sub
+        End If
+
+        設定ファイル = フォルダ & "\簡易音楽変更設定.dat"
+        If Not IO.File.Exists(設定ファイル) Then
+            Exit Sub
+        End If
+
+        ' Nothing is read unless the folder and file both exist and the user confirms.
+        If MsgBox("演奏中に修正した箇所を変更しますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+            Exit Sub
+        End If
+
+        ファイル番号 = FreeFile()
+        FileOpen(ファイル番号, 設定ファイル, OpenMode.Input)
+
+        Dim 項目 As String = Nothing, 値 As String = Nothing
+        Dim 数値 As Integer
+
+        ' The file is read as name/value pairs in fixed order: play length, start second, end
+        ' second, repeat count, one pair read and skipped, then the file path. The names are
+        ' ignored, so only position matters, and any read or range error falls to the defaults
+        ' in the Catch.
+        Try
+            Input(ファイル番号, 項目)
+            Input(ファイル番号, 値)
+            数値 = CInt(Val(値))
+            ' Maximum grows to fit the saved length and never drops below 600. Example:
+            ' maximum 300 with a saved 400 gives 600, while a saved 900 gives 900.
+            If TimeoutUpDown.Maximum <= 数値 Then
+                TimeoutUpDown.Maximum = 数値
+                If TimeoutUpDown.Maximum <= 600 Then
+                    TimeoutUpDown.Maximum = 600
+                End If
+            End If
+            TimeoutUpDown.Value = 数値
+
+            ' Both ranges are opened to 0–999 and the end value is parked at 999 before
+            ' loading. UpdateLabels, fired by ValueChanged, keeps TimeoutInput.Maximum at
+            ' PortInput−1 and PortInput.Minimum at TimeoutInput+1. So a saved start up to 998
+            ' always fits, and the saved end must then be greater than the saved start, or the
+            ' Catch defaults apply.
+            TimeoutInput.Minimum = 0
+            TimeoutInput.Maximum = 999
+            PortInput.Minimum = 0
+            PortInput.Maximum = 999
+            PortInput.Value = 999
+
+            Input(ファイル番号, 項目)
+            Input(ファイル番号, 値)
+            数値 = CInt(Val(値))
+            TimeoutInput.Value = 数値
+
+            Input(ファイル番号, 項目)
+            Input(ファイル番号, 値)
+            数値 = CInt(Val(値))
+            PortInput.Value = 数値
+
+            Input(ファイル番号, 項目)
+            Input(ファイル番号, 値)
+            数値 = CInt(Val(値))
+            MusicRepeatBox.Value = 数値
+            ' A count of 2 or more turns repeat on; smaller counts leave the check box as it
+            ' was.
+            If 数値 >= 2 Then
+                MusicRepeatCheckBox.Checked = True
+            End If
+
+            Input(ファイル番号, 項目)
+            Input(ファイル番号, 値)
+
+            Input(ファイル番号, 項目)
+            Input(ファイル番号, 値)
+            ' The stored path has surrounding quotes, and TrimQuotes strips one at each end.
+            DropLabel.Text = TrimQuotes(値)
+
+            ' Position mode is turned on and whole-song mode off, so the loaded range is
+            ' enabled and used.
+            PositionCheckBox.Checked = True
+            WholeSongCheckBox.Checked = False
+            UpdateLabels()
+            _musicSettings.Path = _musicSettings.Genre
+        Catch ex As Exception
+            ' _initialized makes UpdateLabels return at once, so the defaults below go in
+            ' without the range ties being re-applied between steps. It is cleared before the
+            ' single UpdateLabels call at the end.
+            _initialized = True
+            TimeoutInput.Minimum = 0
+            TimeoutInput.Maximum = 999
+            PortInput.Minimum = 0
+            PortInput.Maximum = 999
+            PortInput.Value = 999
+            TimeoutInput.Value = 0
+            PortInput.Value = 15
+            MusicRepeatBox.Value = 2
+            TimeoutUpDown.Value = 15
+            _initialized = False
+            UpdateLabels()
+        End Try
+
+        Try
+            ' Closed in its own Try so the file is released after both a clean read and a
+            ' failed one.
+            FileClose(ファイル番号)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Removes at most one trailing and then one leading double quote. Example: the quoted
+    ''' C:\a.mp3 gives C:\a.mp3, and a lone quote gives an empty string.
+    ''' </summary>
+    Private Function TrimQuotes(ByVal text As String) As String
+        Dim 引用符 As String = """"
+        If Mid(text, Len(text), 1) = 引用符 Then
+            text = Mid(text, 1, Len(text) - 1)
+        End If
+        If Mid(text, 1, 1) = 引用符 Then
+            text = Mid(text, 2, Len(text) - 1)
+        End If
+        Return text
+    End Function
+
+    Private Sub PaintPlayButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles BrowseButton2.Paint
+
+        Dim 左真ん中Height As Integer
+        Dim 左真ん中Width As Integer = BrowseButton2.Width
+        左真ん中Height = BrowseButton2.Height
+
+        ' X is overwritten by Y, so the icon sits as far from the left as from the top and is
+        ' vertically centered for a 32-pixel icon. Example: height 40 gives (4, 4), and height
+        ' 41 gives 20.5 − 16 = 4.5, rounded to 4.
+        Dim 左真ん中初期X As Integer = 左真ん中Width / 2 * (0) + 16 + 4 - 16
+        Dim 左真ん中初期Y As Integer = (左真ん中Height / 2) - 16
+        左真ん中初期X = 左真ん中初期Y
+
+        e.Graphics.DrawImage(IconPictureBox.Image, 左真ん中初期X, 左真ん中初期Y)
+    End Sub
+
+    Private Sub CleanLyricsText(ByVal sender As Object, ByVal e As System.EventArgs) Handles FilterTextBox.MouseLeave
+        ' Line breaks are stripped only after an edit flagged by OnTextEdited, not on every
+        ' mouse leave.
+        If _isPaused Then
+            Dim 元の文字 As String = FilterTextBox.Text
+            Dim 新しい文字 As String = ""
+            Dim i As Integer
+            Dim 一文字 As String
+
+            For i = 1 To Len(元の文字)
+                一文字 = Mid(元の文字, i, 1)
+                If 一文字 = vbCr Or 一文字 = vbLf Then
+                    Continue For
+                End If
+                新しい文字 &= 一文字
+            Next
+
+            FilterTextBox.Text = 新しい文字
+        End If
+        ' Cleared after the write-back, because the write-back goes through OnTextEdited,
+        ' which can set the flag again.
+        _isPaused = False
+    End Sub
+
+    Private Sub OnTextEdited(ByVal sender As Object, ByVal e As System.EventArgs) Handles FilterTextBox.TextChanged
+        ' Genre holds the option text that PlayMusic appends to the command line.
+        If _musicSettings.Genre <> FilterTextBox.Text Then
+            _musicSettings.Genre = FilterTextBox.Text
+            SaveMusicSettings("Text書換から")
+            _isPaused = True
+        End If
+    End Sub
+
+    Private Sub UpdateLabels()
+        If _initialized Then
+            Exit Sub
+        End If
+
+        Dim 表示文字 As String = ""
+        Dim 時 As Integer = Convert.ToInt32(OpacityUpDown.Value)
+        Dim 分 As Integer = Convert.ToInt32(ScaleUpDown.Value)
+        Dim 秒 As Integer = Convert.ToInt32(QualityUpDown.Value)
+
+        ' Hours appear only when non-zero, and any negative part shows as "xx". Example: 0 h 5
+        ' m 3 s gives "05:03", and 1 h gives "01:05:03". Values above 99 keep only their last
+        ' two digits. All zero, or the check box off, gives an empty text, shown as dashes.
+        If 時 = 0 And 分 = 0 And 秒 = 0 Then
+        ElseIf ReadOnlyCheckBox.Checked Then
+            If 時 < 0 Then
+                表示文字 &= "xx:"
+            ElseIf 時 <> 0 Then
+                表示文字 = 表示文字 & Strings.Right("00" & 時.ToString(), 2) & ":"
+            End If
+            If 分 < 0 Then
+                表示文字 &= "xx"
+            Else
+                表示文字 &= Strings.Right("00" & 分.ToString(), 2)
+            End If
+            表示文字 &= ":"
+            If 秒 < 0 Then
+                表示文字 &= "xx"
+            Else
+                表示文字 &= Strings.Right("00" & 秒.ToString(), 2)
+            End If
+        End If
+
+        If 表示文字 = "" Then
+            SuffixLabel.Text = "－　－　－　－"
+        Else
+            SuffixLabel.Text = "開始 " & 表示文字
+        End If
+        _musicSettings.Artist = 表示文字
+
+        表示文字 = ""
+        時 = Convert.ToInt32(ThresholdUpDown.Value)
+        分 = Convert.ToInt32(LimitUpDown.Value)
+        秒 = Convert.ToInt32(WindowUpDown.Value)
+
+        ' ReadOnlyCheckBox and ValidateCheckBox uncheck each other, so at most one of the
+        ' start and end texts is non-empty.
+        If 時 = 0 And 分 = 0 And 秒 = 0 Then
+        ElseIf ValidateCheckBox.Checked Then
+            If 時 < 0 Then
+                表示文字 &= "xx:"
+            ElseIf 時 <> 0 Then
+                表示文字 = 表示文字 & Strings.Right("00" & 時.ToString(), 2) & ":"
+            End If
+            If 分 < 0 Then
+                表示文字 &= "xx"
+            Else
+                表示文字 &= Strings.Right("00" & 分.ToString(), 2)
+            End If
+            表示文字 &= ":"
+            If 秒 < 0 Then
+                表示文字 &= "xx"
+            Else
+                表示文字 &= Strings.Right("00" & 秒.ToString(), 2)
+            End If
+        End If
+
+        If 表示文字 = "" Then
+            PrefixLabel.Text = "－　－　－　－"
+        Else
+            PrefixLabel.Text = "終了 " & 表示文字
+        End If
+        _musicSettings.Album = 表示文字
+
+        表示文字 = ""
+        秒 = Convert.ToInt32(TimeoutUpDown.Value)
+        ' A play length of 0 leaves the label empty but is still stored as Duration 0.
+        If 秒 >= 1 Then
+            表示文字 = "演奏時間 " & 秒 & "秒"
+        End If
+        MaximumLabel.Text = 表示文字
+        _musicSettings.Duration = 秒
+
+        表示文字 = ""
+        秒 = Convert.ToInt32(BufferUpDown.Value)
+        If RememberCheckBox.Checked Then
+            ' Zero shows as a slight correction, negatives keep their own minus sign, and
+            ' positives get an explicit "+".
+            If 秒 = 0 Then
+                表示文字 = "秒補正 微量"
+            ElseIf 秒 <= -1 Then
+                表示文字 = "秒補正 " & 秒 & "秒"
+            Else
+                表示文字 = "秒補正 +" & 秒 & "秒"
+            End If
+        Else
+            表示文字 = "－　－　－"
+        End If
+        WarningLabel.Text = 表示文字
+        _musicSettings.IsEnabled = RememberCheckBox.Checked
+        _musicSettings.Volume = 秒
+
+        _musicSettings.IsShuffled = WholeSongCheckBox.Checked
+        _musicSettings.Bitrate = Convert.ToInt32(TimeoutInput.Value)
+        _musicSettings.Channels = Convert.ToInt32(PortInput.Value)
+        ' These two bounds keep the start second below the end second. Example: start 10 and
+        ' end 30 give TimeoutInput.Maximum 29 and PortInput.Minimum 11.
+        TimeoutInput.Maximum = _musicSettings.Channels - 1
+        PortInput.Minimum = _musicSettings.Bitrate + 1
+
+        _musicSettings.IsLooping = MusicRepeatCheckBox.Checked
+        _musicSettings.TrackNumber = Convert.ToInt32(MusicRepeatBox.Value)
+
+        _musicSettings.IsMuted = PositionCheckBox.Checked
+        PositionCheckBox.Text = "位置指定 "
+        If _musicSettings.IsMuted Then
+            ' Example: start 10 and end 30 give "位置指定 10～30秒".
+            PositionCheckBox.Text &= _musicSettings.Bitrate & "～" & _musicSettings.Channels & "秒"
+        End If
+
+        SaveMusicSettings()
+    End Sub
+
+    ''' <summary>
+    ''' Each of these handlers rebuilds all labels and _musicSettings from every control, not
+    ''' only the one that changed.
+    ''' </summary>
+    Private Sub OnOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpacityUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnStartHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScaleUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnStartMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnStartSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThresholdUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnEndHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimitUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnEndMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles WindowUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnEndSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimeoutUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnDurationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimeoutInput.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnFadeInChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MusicRepeatCheckBox.CheckedChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnFadeOutChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PortInput.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnVolumeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PositionCheckBox.CheckedChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnTempoChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MusicRepeatBox.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnPitchChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyCheckBox.CheckedChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnLoopChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LoggingCheckBox.CheckedChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnFadeToggleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RememberCheckBox.CheckedChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnPositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BufferUpDown.ValueChanged
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnStartModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox.CheckedChanged
+        ' Checking one mode unchecks the other, whose own handler then runs UpdateLabels as
+        ' well.
+        If ReadOnlyCheckBox.Checked = True Then
+            ValidateCheckBox.Checked = False
+        End If
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnEndModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ValidateCheckBox.CheckedChanged
+        If ValidateCheckBox.Checked = True Then
+            ReadOnlyCheckBox.Checked = False
+        End If
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub OnDisableToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles WholeSongCheckBox.CheckedChanged
+        ' This only disables the range controls; their values are kept and still written to
+        ' _musicSettings.
+        Dim 有効 As Boolean = Not WholeSongCheckBox.Checked
+        TimeoutUpDown.Enabled = 有効
+        TimeoutInput.Enabled = 有効
+        MusicRepeatBox.Enabled = 有効
+        PortInput.Enabled = 有効
+        BufferUpDown.Enabled = 有効
+        PositionCheckBox.Enabled = 有効
+        MusicRepeatCheckBox.Enabled = 有効
+        RememberCheckBox.Enabled = 有効
+        UpdateLabels()
+        SaveMusicSettings()
+    End Sub
+
+    Private Sub PlayExternal(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
+        _clickCount = 0
+        _conversionSettings.Suffix = ""
+        _conversionSettings.Separator = ""
+
+        Dim ファイル名, オプション, 引数 As String
+        Dim 引用符 As String = """"
+
+        ファイル名 = DropLabel.Text
+        If ファイル名 = "" Or ファイル名 = "なし" Or ファイル名 = "Fileなし" Or ファイル名 = "ファイルなし" Then
+            ファイル名 = ""
+        Else
+            _conversionSettings.Suffix = ファイル名
+            ファイル名 = 引用符 & ファイル名 & 引用符
+        End If
+
+        オプション = _conversionSettings.Prefix
+        If オプション = "" Or オプション = "なし" Then
+            オプション = ""
+        Else
+            オプション = " " & オプション
+        End If
+        _conversionSettings.Separator = オプション
+
+        ' Unlike PlayMusic, this does not wait for the player or read settings back.
+        ' EnableLoggingCheckBox drops the options and EnableCacheCheckBox drops the file.
+        If EnableLoggingCheckBox.Checked Then
+            オプション = ""
+            _conversionSettings.Separator = ""
+        End If
+
+        If EnableCacheCheckBox.Checked Then
+            ファイル名 = ""
+            _conversionSettings.Suffix = ""
+        End If
+
+        引数 = ファイル名 & オプション
+
+        Process.Start(PlayerPath, 引数)
+
+        ClearButton.Enabled = True
+        FlashControl(ClearButton)
+    End Sub
+
+    Private Sub PaintIcon(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles RefreshButton.Paint
+
+        Dim 左真ん中Height As Integer
+        Dim 左真ん中Width As Integer = RefreshButton.Width
+        左真ん中Height = RefreshButton.Height
+
+        ' Same placement as PaintPlayButton: equal left and top inset, vertically centered for
+        ' a 32-pixel image.
+        Dim 左真ん中初期X As Integer = 左真ん中Width / 2 * (0) + 16 + 4 - 16
+        Dim 左真ん中初期Y As Integer = (左真ん中Height / 2) - 16
+        左真ん中初期X = 左真ん中初期Y
+
+        e.Graphics.DrawImage(ThumbnailImage.Image, 左真ん中初期X, 左真ん中初期Y)
+    End Sub
+
+End Class

@@ -1,0 +1,767 @@
+Option Strict Off
+Option Explicit On
+Imports VB = Microsoft.VisualBasic
+Imports System.IO
+Imports System.Text
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    '短時音楽
+
+    '短時動画
+
+    '簡易タイマー
+
+
+    Private Sub UpdateShortVideoSettings()
+        Dim str As String = ""
+
+        _conversionSettings.Hours = Convert.ToInt32(ColumnCountInput.Value)
+        _conversionSettings.Minutes = Convert.ToInt32(RowCountInput.Value)
+        _conversionSettings.Seconds = Convert.ToInt32(PageSizeInput.Value)
+        _conversionSettings.IsChecked = CompressPagesCheckBox.Checked
+        _conversionSettings.IsVisible = ShowTitlesCheckBox.Checked
+        _conversionSettings.IsActive = ShowThumbnailsCheckBox.Checked
+        _conversionSettings.IsRepeat = ShowDatesCheckBox.Checked
+        _conversionSettings.Level = Convert.ToInt32(OnRoughClick.Value)
+
+        Dim tempX As Int32
+        Dim tempY As Int32
+
+        ' The focus point becomes a percentage of the preview size. For example, x=100 on a
+        ' 300-pixel-wide preview gives 33.
+        tempX = CInt((Me._baseWidth / PreviewImage.Width) * 100)
+        tempY = CInt((Me._baseHeight / PreviewImage.Height) * 100)
+
+        ' When snapping is on, both percentages round down to a multiple of 5. The focus point is
+        ' then written back so the drawn box matches the snapped value. For example, 33 becomes
+        ' 30, and 30*300/100 moves the point to x=90.
+        If _conversionSettings.IsChecked Then
+            tempX = Int(tempX / 5) * 5
+            tempY = Int(tempY / 5) * 5
+            Me._baseWidth = (tempX * PreviewImage.Width) / 100
+            Me._baseHeight = (tempY * PreviewImage.Height) / 100
+        End If
+
+        _conversionSettings.Count = tempX
+        _conversionSettings.Offset = tempY
+        FooterLabel2.Text = "位置(" & _conversionSettings.Count & "," & _conversionSettings.Offset & ")"
+        ' The end time is the start (Level) plus the length (Seconds). For example, Level 90 with
+        ' Seconds 15 shows the range 90 to 105 through FormatSeconds.
+        VideoSecondsLabel.Text = "始 " & FormatSeconds(_conversionSettings.Level) & " ～ 終 " & FormatSeconds(_conversionSettings.Level + _conversionSettings.Seconds)
+        PreviewImage.Refresh()
+
+    End Sub
+
+    Private Sub StripVideoTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox2.MouseLeave
+        Dim inp As String
+        Dim outp As String
+
+        If _cleanupPending = True Then
+            inp = SearchTextBox2.Text
+            outp = ""
+            Dim i As Int32
+            Dim ch As String
+            For i = 1 To Len(inp)
+                ch = Mid(inp, i, 1)
+                If ch = vbCr Or ch = vbLf Then Continue For
+                outp = outp & ch
+            Next
+            SearchTextBox2.Text = outp
+        End If
+        ' Cleared after the assignment above, because that assignment raises TextChanged again and
+        ' sets the flag back to True.
+        _cleanupPending = False
+    End Sub
+    Private Sub OnVideoTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox2.TextChanged
+        ' The comparison stops the stripped text from rebuilding the command twice. Any real edit
+        ' marks the text for CR/LF removal when the mouse leaves.
+        If _conversionSettings.Prefix <> SearchTextBox2.Text Then
+            _conversionSettings.Prefix = SearchTextBox2.Text
+            UpdateShortVideoCommand("Text書換から")
+            _cleanupPending = True
+        End If
+    End Sub
+
+
+    Private Sub OnVideoOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles OnRoughClick.ValueChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles PageSizeInput.ValueChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged3(ByVal sender As Object, ByVal e As System.EventArgs) Handles RowCountInput.ValueChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged4(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColumnCountInput.ValueChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged5(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowThumbnailsCheckBox.CheckedChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged6(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowDatesCheckBox.CheckedChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged7(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowTitlesCheckBox.CheckedChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged8(ByVal sender As Object, ByVal e As System.EventArgs) Handles VideoOptionCheckBox.CheckedChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged9(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnableCacheCheckBox.CheckedChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+    Private Sub OnVideoOptionChanged10(ByVal sender As Object, ByVal e As System.EventArgs) Handles CompressPagesCheckBox.CheckedChanged
+        UpdateShortVideoSettings()
+        UpdateShortVideoCommand()
+    End Sub
+
+    Private Sub OnPreviewMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewImage.MouseLeave
+        _crosshairHidden = True
+        PreviewImage.Refresh()
+    End Sub
+    Private Sub OnPreviewMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PreviewImage.MouseMove
+        _crosshairHidden = False
+
+        Dim ptx As Int32 = e.X
+        Dim pty As Int32 = e.Y
+        _mouseX = e.X
+        _mouseY = e.Y
+
+        ' While a button is held the preview keeps reporting positions outside itself, so the
+        ' point is clamped to the picture bounds.
+        If _mouseX < 0 Then _mouseX = 0
+        If _mouseX > PreviewImage.Width Then _mouseX = PreviewImage.Width
+        If _mouseY < 0 Then _mouseY = 0
+        If _mouseY > PreviewImage.Height Then _mouseY = PreviewImage.Height
+        If e.Button = Windows.Forms.MouseButtons.None Then
+        ElseIf e.Button = Windows.Forms.MouseButtons.Left Then
+            _baseWidth = _mouseX
+            _baseHeight = _mouseY
+            Call UpdateShortVideoSettings()
+            Call UpdateShortVideoCommand()
+        End If
+
+        PreviewImage.Refresh()
+    End Sub
+    Private Sub OnPreviewMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PreviewImage.MouseUp
+
+    End Sub
+    Private Sub DrawPreview(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PreviewImage.Paint
+        Call DrawGridLines(e, Color.Gray)
+        Dim w As Int32
+        ' Half-extent of the box from Hours used as a percentage. For example, Hours 50 on a
+        ' 300-pixel width gives w=75, so the box spans 150 pixels, half the width.
+        w = CInt(PreviewImage.Width * (_conversionSettings.Hours / 200))
+        Dim h As Int32
+        h = CInt(PreviewImage.Height * (_conversionSettings.Hours / 200))
+        e.Graphics.FillRectangle( _
+                  System.Drawing.Brushes.DarkBlue, _
+                  _baseWidth - w, _baseHeight - h, _
+                  w * 2, h * 2 _
+        )
+        e.Graphics.DrawRectangle(Pens.White, _baseWidth - w, _baseHeight - h, w * 2, h * 2)
+        e.Graphics.DrawLine(Pens.White, _baseWidth - w, _baseHeight - h, _baseWidth + w, _baseHeight + h)
+        e.Graphics.DrawLine(Pens.White, _baseWidth + w, _baseHeight - h, _baseWidth - w, _baseHeight + h)
+        ' With the check box off, the bottom band is repainted over the box so it stays visible.
+        If ShowDatesCheckBox.Checked = False Then Call DrawGridLines(e, Color.LightGray)
+        w += 5
+        h += 5
+        e.Graphics.DrawRectangle(Pens.White, _baseWidth - w, _baseHeight - h, w * 2, h * 2)
+        ' The crosshair is drawn only while the mouse is over the preview. MouseLeave sets this
+        ' flag.
+        If _crosshairHidden = True Then Exit Sub
+        e.Graphics.DrawLine(Pens.White, 0, _mouseY, PreviewImage.Width, _mouseY)
+        e.Graphics.DrawLine(Pens.White, _mouseX, 0, _mouseX, PreviewImage.Height)
+    End Sub
+
+    Private Sub DrawGridLines(ByVal paintArgs As Object, ByVal fillColor As Object)
+
+        ' The band starts at 90% of the height. Seven tick lines (0 to 6) split the width into six
+        ' equal parts.
+        Dim hy As Int32 = CInt(PreviewImage.Height / 10 * 9)
+        paintArgs.Graphics.FillRectangle(New System.Drawing.SolidBrush(fillColor), 0, hy, PreviewImage.Width, hy + 10)
+
+        Dim ix As Int32
+        Dim iy As Int32
+        Dim ht As Int32
+
+        ht = 6
+
+        For iy = 0 To ht
+            ix = CInt(PreviewImage.Width / ht * iy)
+            paintArgs.Graphics.DrawLine(Pens.White, ix, hy, ix, hy + 10)
+        Next
+
+        paintArgs.graphics.drawrectangle(Pens.White, 0, hy, PreviewImage.Width, hy + 10)
+
+    End Sub
+
+    Private Sub LaunchCommand(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+        _clickCount = 0
+        _simpleSettings.Source = ""
+        _simpleSettings.Target = ""
+
+        Dim dqt, sFile, sParam As String
+        dqt = """"
+        sFile = DropLabel.Text
+        ' Any of these placeholder label texts means no file was dropped.
+        If sFile = "" Or sFile = "なし" Or sFile = "Fileなし" Or sFile = "ファイルなし" Then
+            sFile = ""
+        Else
+            _simpleSettings.Source = sFile
+            sFile = dqt & sFile & dqt
+        End If
+        sParam = _simpleSettings.Group
+        If sParam = "" Or sParam = "なし" Then
+            sParam = ""
+        Else
+            sParam = " " & sParam
+        End If
+        _simpleSettings.Target = sParam
+        ' These check boxes drop the options or the file from the launch. Source and Target are
+        ' cleared with them so a later record matches what was actually started.
+        If ReadOnlyCheckBox2.Checked = True Then
+            sParam = ""
+            _simpleSettings.Target = ""
+        End If
+        If ConfirmCheckBox.Checked = True Then
+            sFile = ""
+            _simpleSettings.Source = ""
+        End If
+        ' The result is the quoted file, then the options with their leading space. Either part
+        ' may be empty.
+        Dim sTemp As String = sFile & sParam
+        Process.Start(_playerPath, sTemp)
+        ' Recording becomes possible only after a launch. RecordCommand disables this button
+        ' again.
+        BrowseButton.Enabled = True
+        Call FlashControl(BrowseButton)
+    End Sub
+    Private Sub DrawLogo(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles SaveButton.Paint
+        Dim tw, th As Int32
+        tw = SaveButton.Width
+        th = SaveButton.Height
+        ' myheight is overwritten by myWidth below, so the image is drawn at (th/2-16, th/2-16).
+        ' For example, a 48-pixel-high button gives (8,8).
+        Dim myheight As Int32 = CInt(tw / 2 * 0 + 16 + 4 - 16)
+        Dim myWidth As Int32 = CInt(th / 2 - 16)
+
+        myheight = myWidth
+        e.Graphics.DrawImage(CloseImage.Image, myheight, myWidth)
+    End Sub
+
+    Private Sub OnDurationHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DelayInput.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(DelayInput.Value)
+        ' The wrap works only if the control's range admits -1 and 24. Assigning Value raises
+        ' ValueChanged once more with the wrapped number.
+        If i = -1 Then i = 23
+        If i = 24 Then i = 0
+        DelayInput.Value = i
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnDurationMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RetryCountInput.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(RetryCountInput.Value)
+        If i = -1 Then i = 59
+        If i = 60 Then i = 0
+        RetryCountInput.Value = i
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnDurationSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThresholdInput.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(ThresholdInput.Value)
+        ' Stepping down from 0 lands on 55 here, while the minute handler lands on 59.
+        If i = -1 Then i = 55
+        If i = 60 Then i = 0
+        ThresholdInput.Value = i
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnClockHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MinEntriesInput.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(MinEntriesInput.Value)
+        If i = -1 Then i = 23
+        If i = 24 Then i = 0
+        MinEntriesInput.Value = i
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnClockMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxEntriesInput.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(MaxEntriesInput.Value)
+        If i = -1 Then i = 59
+        If i = 60 Then i = 0
+        MaxEntriesInput.Value = i
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnClockSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpirySecondsInput.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(ExpirySecondsInput.Value)
+        If i = -1 Then i = 55
+        If i = 60 Then i = 0
+        ExpirySecondsInput.Value = i
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnDurationModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerboseCheckBox.CheckedChanged
+        ' The two modes exclude each other. Unchecking the other box runs its handler, which
+        ' refreshes the displays as well.
+        If VerboseCheckBox.Checked Then ExpireEntriesCheckBox.Checked = False
+        Call UpdateTimerDisplays()
+        Call UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnClockModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpireEntriesCheckBox.CheckedChanged
+        If ExpireEntriesCheckBox.Checked Then VerboseCheckBox.Checked = False
+        Call UpdateTimerDisplays()
+        Call UpdateSimpleTimerCommand()
+    End Sub
+
+    Private Sub UpdateTimerDisplays()
+        Dim sTemp As String = ""
+        'タイマー
+        _simpleSettings.IsRequired = VerboseCheckBox.Checked
+        If VerboseCheckBox.Checked = True Then
+            Dim ih, im, id As Int32
+            Dim sth, stm, std As String
+            ih = Convert.ToInt32(DelayInput.Value)
+            im = Convert.ToInt32(RetryCountInput.Value)
+            id = Convert.ToInt32(ThresholdInput.Value)
+            Dim disp1 As Int32
+            ' Total length in seconds. For example, 1:02:05 gives 3725, which is stored as Order.
+            disp1 = (ih * 3600) + (im * 60) + id
+            sth = VB.Right("00" & CStr(ih), 2)
+            stm = VB.Right("00" & CStr(im), 2)
+            std = VB.Right("00" & CStr(id), 2)
+            Dim disp2 As String
+            disp2 = sth & ":" & stm & ":" & std
+            _simpleSettings.Hint = disp2
+            _simpleSettings.Order = disp1
+            If disp1 = 0 Then
+                sTemp = ""
+                sTemp = "－　－　－　－　－　－"
+            Else
+                ' Hours appear only when non-zero. Minutes are zero-padded once an hour is present
+                ' and left out when zero below an hour. For example, 0:00:30 reads "30秒間ｶｳﾝﾄ" and
+                ' 1:00:05 reads "1時間00分05秒間ｶｳﾝﾄ".
+                If ih > 0 Then sTemp = ih.ToString & "時間"
+                If disp1 >= 3600 Then
+                    sTemp = sTemp & VB.Right("00" & im.ToString, 2) & "分"
+                Else
+                    If im > 0 And disp1 >= 60 Then
+                        sTemp = sTemp & im.ToString & "分"
+                    End If
+                End If
+                sTemp = sTemp & VB.Right("00" & id.ToString, 2) & "秒間ｶｳﾝﾄ"
+            End If
+            ErrorLabel.Text = sTemp
+        Else
+            ErrorLabel.Text = "－　－　－　－　－　－"
+        End If
+
+        sTemp = ""
+        '指定時刻
+        _simpleSettings.IsHidden = ExpireEntriesCheckBox.Checked
+        If ExpireEntriesCheckBox.Checked = True Then
+            Dim disp2 As String
+            disp2 = VB.Right("00" & MinEntriesInput.Value.ToString, 2) & ":" & VB.Right("00" & MaxEntriesInput.Value.ToString, 2) & ":" & VB.Right("00" & ExpirySecondsInput.Value.ToString, 2)
+            _simpleSettings.Tooltip = disp2
+            sTemp = "時刻"
+            sTemp = sTemp & VB.Right("00" & MinEntriesInput.Value.ToString, 2) & ":"
+            sTemp = sTemp & VB.Right("00" & MaxEntriesInput.Value.ToString, 2) & ":"
+            sTemp = sTemp & VB.Right("00" & ExpirySecondsInput.Value.ToString, 2) & "までｶｳﾝﾄ"
+            TimeoutLabel.Text = sTemp
+        Else
+            TimeoutLabel.Text = "－　－　－　－　－　－"
+        End If
+        UpdateCommandPreview()
+    End Sub
+
+    Private Sub OnTimerOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox2.CheckedChanged
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub OnTimerOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles ConfirmCheckBox.CheckedChanged
+        UpdateTimerDisplays()
+        UpdateSimpleTimerCommand()
+    End Sub
+    Private Sub StripRecordTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox2.MouseLeave
+        If _isLoading = True Then
+            Dim inp As String
+            Dim outp As String
+
+            inp = PathTextBox2.Text
+            outp = ""
+            Dim i As Int32
+            Dim ch As String
+            For i = 1 To Len(inp)
+                ch = Mid(inp, i, 1)
+                If ch = vbCr Or ch = vbLf Then Continue For
+                outp = outp & ch
+            Next
+            PathTextBox2.Text = outp
+        End If
+
+        _isLoading = False
+    End Sub
+    Private Sub OnRecordTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox2.TextChanged
+        If _simpleSettings.Group <> PathTextBox2.Text Then
+            _simpleSettings.Group = PathTextBox2.Text
+            UpdateSimpleTimerCommand("Text書換から")
+            _isLoading = True
+        End If
+    End Sub
+    Private Sub OnClockLabelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropLabel.Click
+    End Sub
+
+    Private Sub OnFileDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DropLabel.DragDrop, DropTargetLabel.DragDrop
+        Dim TextFile As Boolean
+
+        Dim sSetStr() As String
+        Dim nRnDt As String
+        Dim sNamB As String
+
+        ' Only the first dropped file is used. After the CR/LF is appended and cut off again,
+        ' stLen equals that path.
+        sSetStr = e.Data.GetData(System.Windows.Forms.DataFormats.FileDrop)
+        nRnDt = ""
+        Dim nForm As String
+        sNamB = sSetStr(0) & vbCrLf
+        Dim stLen As String
+        stLen = Mid(sNamB, 1, Len(sNamB) - 2)
+        Dim lnk As Boolean
+        Dim rvA As String
+        Dim rvPram As String
+        rvA = stLen
+        nForm = System.IO.Path.GetExtension(stLen)
+        ' Shortcuts are resolved to their target, and the target is what must exist. If it
+        ' doesn't, the label keeps its previous file.
+        If nForm.ToLower = ".lnk" Then
+            ReadShortcutTarget(stLen, rvA, rvPram, lnk)
+            nForm = System.IO.Path.GetExtension(rvA)
+        End If
+
+        TextFile = False
+        If Not File.Exists(rvA) Then Exit Sub
+        DropLabel.Text = rvA
+
+    End Sub
+    Private Sub OnFileDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DropLabel.DragEnter, DropTargetLabel.DragEnter
+        e.Effect = DragDropEffects.Copy
+    End Sub
+
+    Private Sub SelectOptionsTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionsTabIcon.Click
+        MainTabControl.SelectedTab = AboutTab
+    End Sub
+
+    Private Sub SelectShortTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortTimerTabIcon.Click
+        MainTabControl.SelectedTab = GeneralTab2
+    End Sub
+    Private Sub SelectShortMusicTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortMusicTabIcon.Click
+        MainTabControl.SelectedTab = AdvancedTab2
+    End Sub
+    Private Sub SelectShortVideoTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortVideoTabIcon.Click
+        MainTabControl.SelectedTab = NetworkTab
+    End Sub
+    Private Sub SelectSimpleTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseImage.Click
+        MainTabControl.SelectedTab = LogTab
+    End Sub
+    Private Sub OnRecordListMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SortComboBox.MouseDown
+    End Sub
+    Private Sub OnRecordListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SortComboBox.MouseMove
+        ' This only acts with no button held. Hovering over the left quarter sets right-to-left
+        ' and the right quarter resets it; the middle keeps the current setting.
+        If e.Button <> Windows.Forms.MouseButtons.None Then
+        ElseIf e.X < SortComboBox.Width / 4 Then
+            SortComboBox.RightToLeft = Windows.Forms.RightToLeft.Yes
+        ElseIf e.X > SortComboBox.Width / 4 * 3 Then
+            SortComboBox.RightToLeft = Windows.Forms.RightToLeft.No
+        End If
+    End Sub
+    Private Sub FlashWarning(ByVal sender As Object, ByVal e As System.EventArgs) Handles SortComboBox.SelectedIndexChanged
+
+        Call ApplySelectedFileName()
+        Dim NowC As Int32
+        Dim i As Int32
+        NowC = 30
+        ' Three orange flashes of 30 ms each, about 180 ms in all, block the UI thread.
+        For i = 1 To 3
+
+            DetailTextBox.BackColor = Color.Orange
+            LogTextBox.BackColor = Color.Orange
+            DetailTextBox.Refresh()
+            LogTextBox.Refresh()
+
+
+            System.Threading.Thread.Sleep(NowC)
+
+
+            DetailTextBox.BackColor = Windows.Forms.TextBox.DefaultBackColor
+            LogTextBox.BackColor = Windows.Forms.TextBox.DefaultBackColor
+
+            DetailTextBox.Refresh()
+            LogTextBox.Refresh()
+
+
+            System.Threading.Thread.Sleep(NowC)
+
+        Next
+
+    End Sub
+
+    Private Sub ApplySelectedFileName()
+
+        Dim sTemp As String
+        sTemp = SortComboBox.SelectedItem
+
+        If sTemp = "" Then Exit Sub
+
+        ' The list item is stored without its dot and becomes an extension such as ".xxx".
+        sTemp = "." & sTemp
+
+        ' The order is kept so the flags are set while Text and the check box change. _forceSearch
+        ' is True only for the refresh call, and all three flags are cleared afterwards.
+        If sTemp <> PathTextBox.Text Or _isMuted = True Then
+            _forceSearch = False
+            _isSaving = True
+            PathTextBox.Text = sTemp
+            EnableCheckBox.Checked = True
+            _forceSearch = True
+            RefreshResultsIfNeeded()
+            _isMuted = False
+            _isSaving = False
+            _forceSearch = False
+        End If
+
+        DropLabel.Focus()
+
+    End Sub
+    Private Sub OnRecordButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
+        RecordCommand(sender, e)
+        MainTabControl.SelectedTab = GeneralTab
+    End Sub
+
+    ''' <summary>
+    ''' This is shared by four record buttons. It records the current tab's file and option pair and
+    ''' disables that tab's button until its next launch.
+    ''' </summary>
+    Private Sub RecordCommand(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click, ResetButton.Click, ClearButton.Click, ExportButton.Click
+        Dim st1, st2, st3 As String
+        Dim uStr As String
+        st1 = ""
+        st2 = ""
+        st3 = ""
+
+        ' These tabs have nothing to record.
+        If MainTabControl.SelectedTab.Name = GeneralTab.Name Then Exit Sub
+        If MainTabControl.SelectedTab.Name = AboutTab.Name Then Exit Sub
+        If MainTabControl.SelectedTab.Name = LogTab.Name Then
+            st1 = "簡易タイマー"
+            st2 = _simpleSettings.Source
+            st3 = _simpleSettings.Target
+            BrowseButton.Enabled = False
+        ElseIf MainTabControl.SelectedTab.Name = AdvancedTab2.Name Then
+            st1 = "短時音楽"
+            st2 = _musicSettings.Comment
+            st3 = _musicSettings.Path
+            ResetButton.Enabled = False
+        ElseIf MainTabControl.SelectedTab.Name = NetworkTab.Name Then
+            st1 = "短時動画"
+            st2 = _conversionSettings.Suffix
+            st3 = _conversionSettings.Separator
+            ClearButton.Enabled = False
+        ElseIf MainTabControl.SelectedTab.Name = GeneralTab2.Name Then
+            st1 = "短時間タイマー"
+            st2 = _shortTimerOptions.Description
+            st3 = _shortTimerOptions.Extension
+            ExportButton.Enabled = False
+        End If
+
+
+        ' A pair with neither file nor option is never recorded.
+        If st2 = "" And st3 = "" Then Exit Sub
+        Dim i As Int32
+        Dim arCnt As Int32
+        Dim ar1 As String
+        Dim ar2 As String
+        Dim ar3 As String
+        Dim found As Boolean
+        found = False
+        ' Duplicates must match on all three fields. Setting i past the bound ends the loop at the
+        ' first match.
+        For i = 0 To _playbackItems.Length - 1 Step 1
+            With _playbackItems(i)
+                ar1 = .Label
+                ar2 = .OptionValue
+                ar3 = .Tip
+            End With
+            If st1 = ar1 And st2 = ar2 And st3 = ar3 Then
+                found = True
+                i = 10000
+            End If
+        Next
+        If found Then
+            MsgBox("ファイル/オプションの組み合わせがすでに記録されています")
+            Exit Sub
+        End If
+
+        ' This grows the array by one. After ClearRecords, index 0 is a blank element, so it stays
+        ' ahead of the new entries.
+        arCnt = _playbackItems.Length - 1 + 1
+        ReDim Preserve _playbackItems(arCnt)
+
+
+        With _playbackItems(arCnt)
+            .Label = st1
+            .OptionValue = st2
+            .Tip = st3
+            .IsDefault = True
+        End With
+
+        ' The placeholders go only into the displayed text. The stored record keeps the empty
+        ' strings.
+        If st2 = "" Then st2 = "ファイル指定なし"
+        If st3 = "" Then st3 = "オプションなし"
+
+        ' Each entry takes exactly four lines: mark and label, file, option, and a blank line.
+        ' ToggleRecordCheckMark depends on this layout.
+        uStr = "✔　" & st1
+        uStr = uStr & vbCrLf & st2
+        uStr = uStr & vbCrLf & st3
+        uStr = uStr & vbCrLf
+        NameTextBox.Text = NameTextBox.Text & uStr & vbCrLf
+
+        Dim Ex1 As String
+        Ex1 = "記録しました"
+        MsgBox(uStr & vbCrLf & vbCrLf & Ex1)
+
+        If MainTabControl.SelectedTab.Name = GeneralTab.Name Then Exit Sub
+        If MainTabControl.SelectedTab.Name = AboutTab.Name Then Exit Sub
+        If MainTabControl.SelectedTab.Name = LogTab.Name Then
+            st1 = "簡易タイマー"
+            _simpleSettings.Source = ""
+            _simpleSettings.Target = ""
+        ElseIf MainTabControl.SelectedTab.Name = AdvancedTab2.Name Then
+            st1 = "短時音楽"
+            _musicSettings.Comment = ""
+            _musicSettings.Path = ""
+        ElseIf MainTabControl.SelectedTab.Name = NetworkTab.Name Then
+            st1 = "短時動画"
+            _conversionSettings.Suffix = ""
+            _conversionSettings.Separator = ""
+        ElseIf MainTabControl.SelectedTab.Name = GeneralTab2.Name Then
+            st1 = "短時間タイマー"
+            _shortTimerOptions.Description = ""
+            _shortTimerOptions.Extension = ""
+        End If
+        ' The source and option for the recorded tab are cleared, so pressing the button again
+        ' without a new launch records nothing.
+        MainTabControl.SelectedTab = GeneralTab
+        Call FlashControl(DeleteButton)
+
+    End Sub
+
+    Private Sub DrawRecordButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ApplyButton.Paint
+
+
+        e.Graphics.FillRectangle(System.Drawing.Brushes.White, 0, 0, 32, 32)
+        e.Graphics.DrawString("記録", System.Windows.Forms.Control.DefaultFont, System.Drawing.Brushes.Black, 2, 10)
+
+        e.Graphics.DrawRectangle(Pens.Black, 0, 0, 31, 31)
+
+    End Sub
+
+    Private Sub ToggleRecordCheckMark(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NameTextBox.MouseUp
+
+
+        ' Text of five characters or fewer holds no complete entry.
+        If NameTextBox.TextLength <= 5 Then Exit Sub
+
+        Dim ptX As Int32
+        Dim ptY As Int32
+        ptX = e.X
+        ptY = e.Y
+
+        With NameTextBox
+            Dim itemInd As Int32 = .GetCharIndexFromPosition(New System.Drawing.Point(ptX, ptY))
+            Dim nowIndB As Int32 = .GetFirstCharIndexOfCurrentLine
+
+            Dim nowRow As Int32 = .GetLineFromCharIndex(itemInd)
+            nowIndB = .GetFirstCharIndexFromLine(nowRow)
+
+            Dim nowTxt As String = .Lines(nowRow)
+
+            Dim nowSect As Int32 = Int(nowRow / 4) * 4
+
+            Dim nowSectMax As Int32 = nowSect + 3
+
+            ' A trailing entry with fewer than four lines is ignored.
+            If nowSectMax >= NameTextBox.Lines.Length Then Exit Sub
+            If nowSect >= NameTextBox.Lines.Length Then Exit Sub
+
+            Dim nowER As Int32 = nowRow + 3
+
+            Dim selStart As Int32 = .GetFirstCharIndexFromLine(nowSect)
+            Dim selStop As Int32 = .GetFirstCharIndexFromLine(nowSectMax)
+            .SelectionStart = selStart
+            .SelectionLength = selStop - selStart
+
+            ' Only a click on the first or second character of the entry swaps ✔ and ×. Other
+            ' clicks just select the entry.
+            If itemInd = selStart Or itemInd = selStart + 1 Then
+
+                .SelectionStart = selStart
+                .SelectionLength = 1
+
+                Dim moji As String
+                moji = .SelectedText
+                If moji = "✔" Then
+                    moji = "×"
+                ElseIf moji = "×" Then
+                    moji = "✔"
+                End If
+
+                .SelectedText = moji
+                .SelectionLength = 1
+
+                .SelectionStart = selStart
+            End If
+        End With
+
+    End Sub
+
+    Private Sub OnRecordListClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles NameTextBox.TextChanged
+    End Sub
+
+    Private Sub ClearRecords(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditButton.Click
+        NameTextBox.Text = ""
+        ' The array is reset to one blank element, not to an empty array.
+        ReDim _playbackItems(0)
+        DeleteButton.Enabled = False
+    End Sub
+    Private Sub SaveRecordsAndExit(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
+        Dim df As String
+        df = DataFolder & "\CommandData.dat"
+        ' The list is saved as UTF-16 text. End then stops the program at once, without the usual
+        ' form closing events.
+        File.WriteAllText(df, NameTextBox.Text, Encoding.Unicode)
+        End
+    End Sub
+
+    Private Sub ClearRecordsAndExit(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
+        Dim df As String
+        df = DataFolder & "\CommandData.dat"
+        ' The file is left holding a single space rather than nothing.
+        File.WriteAllText(df, " ", Encoding.Unicode)
+        End
+    End Sub
+
+End Class

@@ -1,0 +1,3 @@
+Module SharedState3
+    Public _scratchText As String = ""
+End Module

@@ -1,0 +1,3 @@
+Module StartupFlags
+    Public _startupDone As Boolean = False
+End Module

@@ -1,0 +1,619 @@
+Option Explicit On
+Imports System.IO
+
+Partial Public Class MainForm
+    Inherits Form
+
+    Private Sub CreateShortcut(ByVal baka As String, ByVal binn As String)   'アイコン作り
+
+        Dim sarchis As Boolean = False
+        Dim kotonoha_dame As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\半透明ViewerIcons"
+        Dim foder_short As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\短切色々"
+        If Directory.Exists(kotonoha_dame) Then
+            foder_short = kotonoha_dame & "\短切色々"
+            sarchis = True
+        End If
+
+        If Not Directory.Exists(foder_short) Then Directory.CreateDirectory(foder_short)
+
+        Dim file_name_shortcut As String = _launcherPath   '短切の場所
+        Dim file_name_short2 As String = foder_short & "\半オプション" & baka & "の短切.lnk" '短切の名前
+
+        ' Must run before _commandArguments is read, so the shortcut matches the current
+        ' checkboxes.
+        Call BuildCommandOptions()
+        Dim zuzus As String
+        Dim hikisuu As String
+        If binn = "" Then  '画像が指定されていない時
+            ' The two drawing modes drop the built options and pass only "/" plus the mode name.
+            ' When the icons folder exists, the shortcut goes directly into it.
+            If baka = "落書き作成" Then
+                _commandArguments = "/" & baka
+                If sarchis Then
+                    file_name_short2 = kotonoha_dame & "\" & baka & "の短切.lnk"
+                    CreateShortcutFile(kotonoha_dame, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                Else
+                    file_name_short2 = foder_short & "\" & baka & "の短切.lnk"
+                    CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                End If
+
+                ReportShortcutResult(file_name_shortcut, _commandArguments)
+            ElseIf baka = "落書き表示" Then
+                _commandArguments = "/" & baka
+                If sarchis Then
+                    file_name_short2 = kotonoha_dame & "\" & baka & "の短切.lnk"
+                    CreateShortcutFile(kotonoha_dame, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                Else
+                    file_name_short2 = foder_short & "\" & baka & "の短切.lnk"
+                    CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                End If
+
+                ReportShortcutResult(file_name_shortcut, _commandArguments)
+            Else
+                CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                ReportShortcutResult(file_name_shortcut, _commandArguments)
+            End If
+        Else
+            If File.Exists(binn) Then
+                Dim aru As Bitmap
+                Try
+                    aru = Image.FromFile(binn)
+                Catch ex As Exception
+                    ' If the image will not load, a 96x96 blue square stands in, so _outputBitmap
+                    ' is still set.
+                    aru = New Bitmap(96, 96)
+                    Dim g As Graphics = Graphics.FromImage(aru)
+                    g.FillRectangle(Brushes.Blue, 0, 0, 96, 96)
+                End Try
+                _outputBitmap = New Bitmap(aru.Width, aru.Height)
+                Dim g2 As Graphics = Graphics.FromImage(_outputBitmap)
+                g2.DrawImage(aru, 0, 0, aru.Width, aru.Height)
+                zuzus = """"
+                file_name_short2 = foder_short & "\" & baka & ".lnk"
+                ' The image path is quoted so a path with spaces stays one argument. Example:
+                ' "C:\a b.png" /x.
+                hikisuu = zuzus & binn & zuzus & " " & _commandArguments
+                CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, hikisuu, binn)
+                ReportShortcutResult(file_name_shortcut, hikisuu)
+            Else
+                CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                ReportShortcutResult(file_name_shortcut, _commandArguments)
+            End If
+
+        End If
+
+        Dim file_name_short3 As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存"
+        file_name_short2 = foder_short & "\Viewer保存 の短切.lnk" '短切の名前
+        ' This shortcut points to a folder and is made on every call, whichever branch ran above.
+        CreateShortcutFile(foder_short, file_name_short3, file_name_short2, "", file_name_short3)  '短切作る
+
+
+    End Sub
+
+    Private Sub SelectLargestImages()
+        Dim pictures_folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+        Dim bilder() As String = Directory.GetFiles(pictures_folder) 'ファイル名一覧
+
+        ' Index codes match the Select below. tif and tiff share code 2, and anything else is -1.
+        Dim imgexcel() As Integer '0=jpg 1=png 2=tiff 3=gif 4=bmp
+        Dim imgdate() As Integer
+        ReDim imgexcel(bilder.Length - 1)
+        ReDim imgdate(bilder.Length - 1)
+        Dim setumei_nariyome(5) As Integer
+        Dim nariyomi_canT As Integer = 0
+        Dim file_na As String
+        Dim ext_na As String
+
+        For hyaaaaa = 0 To bilder.Length - 1
+            file_na = bilder(hyaaaaa)
+            ext_na = Path.GetExtension(file_na)
+            Dim ext_rui As String = ""
+            Dim ext_no As Integer = -1
+            ' Matching is by exact text, so only the listed casings count.
+            Select Case ext_na
+                Case ".JPG", ".jpg", ".Jpg", ".JPEG", ".jpeg", ".Jpeg"
+                    ext_rui = "JPG"
+                    setumei_nariyome(0) += 1
+                    ext_no = 0
+                Case ".PNG", ".png", ".Png"
+                    ext_rui = "PNG"
+                    setumei_nariyome(1) += 1
+                    ext_no = 1
+                Case ".TIFF", ".tiff", ".Tiff"
+                    ext_rui = "TIFF"
+                    setumei_nariyome(2) += 1
+                    ext_no = 2
+                Case ".TIF", ".tif", ".Tif"
+                    ext_rui = "TIF"
+                    setumei_nariyome(2) += 1
+                    ext_no = 2
+                Case ".GIF", ".gif", ".Gif"
+                    ext_rui = "GIF"
+                    setumei_nariyome(3) += 1
+                    ext_no = 3
+                Case ".BMP", ".bmp", ".Bmp"
+                    ext_rui = "BMP"
+                    setumei_nariyome(4) += 1
+                    ext_no = 4
+                Case Else
+                    ext_rui = ""
+            End Select
+
+            If ext_rui = "" Then
+                imgexcel(hyaaaaa) = -1  '対象外
+            Else
+                nariyomi_canT += 1  '対象
+                imgexcel(hyaaaaa) = ext_no
+                imgdate(hyaaaaa) = FileLen(file_na)
+            End If
+        Next
+
+        ' Five or fewer candidate images means sample images are generated.
+        If nariyomi_canT <= 5 Then
+
+            Call GenerateSampleImages() '画像なし
+
+            Exit Sub
+
+        End If
+
+        Dim hosyu_no(5) As Integer
+        Dim hosyu_filesize(5) As Integer
+
+        For hosyu = 0 To 5
+            hosyu_no(hosyu) = -1
+        Next
+        Dim filesize_driver As Integer = 0
+
+
+        ' Formats are tried in the order jpg, png, tiff/tif, gif, bmp, and the size threshold
+        ' carries across formats. A later format is only used when the earlier ones gave fewer
+        ' than five files.
+        For subarashi = 0 To 4
+            For horo = 0 To bilder.Length - 1
+                If imgexcel(horo) = subarashi Then
+                    '上位5位まで
+                    If imgdate(horo) >= filesize_driver Then
+                        Dim kin_hin_i As Integer = -1 '挿入位置
+                        ' Slots 1 to 5 are kept in ascending size, so slot 1 is the smallest. The
+                        ' new file goes into the highest slot whose size is not larger than it,
+                        ' and everything below that slot moves down one place, dropping slot 1.
+                        ' Example: with sizes 0,0,0,10,20, a file of 15 lands in slot 4 and the
+                        ' slots become 0,0,10,15,20.
+                        For hinso = 1 To 5  '比較　サイズが下位のものに置き換える
+                            If hosyu_no(hinso) <> horo AndAlso hosyu_filesize(hinso) <= imgdate(horo) Then
+                                kin_hin_i = hinso
+                            End If
+                        Next
+                        If kin_hin_i >= 1 Then
+                            For kunoichi = 1 To kin_hin_i - 1  '下位を詰める
+                                hosyu_filesize(kunoichi) = hosyu_filesize(kunoichi + 1)
+                                hosyu_no(kunoichi) = hosyu_no(kunoichi + 1)
+                            Next
+                            hosyu_filesize(kin_hin_i) = imgdate(horo)
+                            hosyu_no(kin_hin_i) = horo
+                            ' Files smaller than the smallest kept size are skipped from now on.
+                            filesize_driver = hosyu_filesize(1)
+                            kin_hin_i = 100
+                        End If
+                    End If
+
+                End If
+            Next
+            ' Slot 1 only fills after five insertions, so this stops the format loop once five
+            ' files are held.
+            If hosyu_no(1) <> -1 Then subarashi = 100
+        Next
+
+        Dim pack As Integer = 0
+        For kimeru = 1 To 5
+            Dim nado As String = bilder(hosyu_no(kimeru))
+            Try
+                Dim utyu As Bitmap = Image.FromFile(nado) 'Bitmapの作成
+                Dim w As Integer = utyu.Width
+                Dim h As Integer = utyu.Height
+                utyu.Dispose()
+            Catch ex As Exception
+                '読めない画像
+                hosyu_no(kimeru) = -1
+                pack += 1
+                ' With four or more unreadable picks, the real images are abandoned and sample
+                ' images are drawn instead.
+                If pack >= 4 Then
+                    Call GenerateSampleImages()
+                    Exit Sub
+                End If
+            End Try
+
+        Next
+
+        ' Cycles through the surviving slots until indexes 1 to 5 of _presetImages are filled. At
+        ' least two slots survive, so the loop ends. Example: with only slots 2 and 5 left, the
+        ' result is s2,s5,s2,s5,s2.
+        Dim hikaku As Integer = 0
+        Dim binn As Integer = 1
+        Do
+            hikaku += 1
+            If hikaku > 5 Then hikaku = 1 'ループ
+            If hosyu_no(hikaku) <> -1 Then
+                _presetImages(binn) = bilder(hosyu_no(hikaku))
+                binn += 1
+                If binn > 5 Then Exit Do
+            End If
+        Loop
+
+    End Sub
+    Private Sub GenerateSampleImages()
+        Dim kaize As Bitmap
+        Dim file_sanpuru As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\Sample"
+        If Not Directory.Exists(file_sanpuru) Then
+            Directory.CreateDirectory(file_sanpuru)
+        End If
+        kaize = New Bitmap(800, 600)
+        Dim g As Graphics
+        ' The same bitmap is reused, so each sample is drawn on top of the previous one.
+        For i As Integer = 1 To 5
+            g = Graphics.FromImage(kaize)
+
+            For j As Integer = 1 To 200
+                ' Centres lie between 50 and 750 on x and 50 and 550 on y, so circles can run past
+                ' the edges. Colour channels stay between 100 and 250.
+                Dim x As Integer = Rnd() * 700 + 50
+                Dim y As Integer = Rnd() * 500 + 50
+                Dim kankaku_d As Integer = Rnd() * 150 + 30
+                ' The last 20 circles use a radius of 50 to 90 instead of 30 to 180.
+                If j > 180 Then kankaku_d = Rnd() * 40 + 50
+                Dim keredo_R As Integer = Rnd() * 150 + 100
+                Dim keredo_g As Integer = Rnd() * 150 + 100
+                Dim keredo_b As Integer = Rnd() * 150 + 100
+                Dim brush1 = New SolidBrush(Color.FromArgb(255, keredo_R, keredo_g, keredo_b))
+                g.FillEllipse(brush1, x - kankaku_d, y - kankaku_d, kankaku_d + kankaku_d, kankaku_d + kankaku_d)
+            Next j
+            PreviewPictureBox.Image = kaize.Clone
+
+            Dim file_sample As String = file_sanpuru & "\Sample" & CStr(i) & ".png"
+            kaize.Save(file_sample)
+            _presetImages(i) = file_sample
+        Next i
+    End Sub
+
+    Private Sub OnAutoStartChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PaletteCheck.CheckedChanged
+        ViewerOptions.IsDouble = PaletteCheck.Checked  '短切のチェックボタン
+        ' The mode box can be used only while this option is checked.
+        If ViewerOptions.IsDouble Then
+            ColorModeBox.Enabled = True
+        Else
+            ColorModeBox.Enabled = False
+        End If
+        Call BuildCommandOptions()
+    End Sub
+    Private Sub OnModeIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorModeBox.SelectedIndexChanged
+        ViewerOptions.Rotation = ColorModeBox.SelectedIndex
+        Call BuildCommandOptions()
+    End Sub
+
+    Private Sub OnOpenClick()
+
+        ShowOpenFileDialog()
+
+    End Sub
+    Private Sub ShowOpenFileDialog()
+
+        OpenDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        ' Cancel leaves the preview unchanged.
+        If OpenDialog.ShowDialog() = DialogResult.Cancel Then Exit Sub
+
+        Dim Filename As String = OpenDialog.FileName
+        Dim neko As Bitmap = ViewerOptions.Preferences.bitmapM(Filename)
+        PreviewPictureBox.Image = neko.Clone
+
+    End Sub
+    Private Function LoadPreviewImage(ByVal binnza As String) As Bitmap
+
+        ' Static, so Swapper runs only on the first call in this process.
+        Static _chimeSounded As Boolean = True
+        If _chimeSounded Then
+            ViewerOptions.Preferences.Swapper(Application.ExecutablePath)
+            _chimeSounded = False
+        End If
+
+        If Not File.Exists(binnza) Then
+        Else
+            Dim kumasan As Bitmap
+            Try   'とりあえずBitmapに
+                kumasan = Image.FromFile(binnza) 'Bitmapの作成
+            Catch ex As Exception
+                GoTo non_bitmap
+            End Try
+            Dim puusan As New Bitmap(kumasan.Width, kumasan.Height)
+            Dim tora_san As Graphics = Graphics.FromImage(puusan)
+            tora_san.DrawImage(kumasan, 0, 0, kumasan.Width, kumasan.Height)
+            ' Disposing the loaded image releases its file. The copy is what is returned.
+            kumasan.Dispose()
+
+            Dim lion As Integer
+            Try
+                lion = ViewerOptions.Preferences.IfD0_kaiten_jyoho_kensaku(binnza)
+                ' A rotation value of 0 means no rotation is applied. A failure while rotating
+                ' gives the placeholder.
+                If lion <> 0 Then
+                    ViewerOptions.Preferences.Imgrote(puusan, CStr(lion))
+                End If
+            Catch ex As Exception
+                GoTo non_bitmap
+            End Try
+            Return puusan
+        End If
+' Both a missing file and a load failure return a 50x50 red crossed box.
+non_bitmap:
+        Dim aka As New Bitmap(50, 50)
+        Dim g3 As Graphics = Graphics.FromImage(aka)
+        g3.DrawRectangle(New Pen(Color.Red, 8), 0, 0, aka.Width, aka.Height)
+        g3.DrawLine(New Pen(Color.Red, 4), 0, 0, aka.Width, aka.Height)
+        g3.DrawLine(New Pen(Color.Red, 4), aka.Width, 0, 0, aka.Height)
+
+        Return aka
+    End Function
+    Private Sub LoadSettings()
+        Dim strAppDir As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+        ' Search order is the startup folder, then startup\Data, then the parent's Data, then the
+        ' grandparent's Data.
+        Dim file1 As String = Application.StartupPath & "\" & SettingsFileName
+        If Not File.Exists(file1) Then
+            file1 = Application.StartupPath & "\Data\" & SettingsFileName
+            If Not File.Exists(file1) Then
+                file1 = Path.GetDirectoryName(Application.StartupPath) & "\Data\" & SettingsFileName
+                If Not File.Exists(file1) Then
+                    file1 = Path.GetDirectoryName(Application.StartupPath) '2つ上にも
+                    file1 = Path.GetDirectoryName(file1) & "\Data\" & SettingsFileName
+                    If Not File.Exists(file1) Then
+                        MsgBox(SettingsFileName & " が見つかりません")
+                        ' End stops the process, so nothing below runs when the file is missing.
+                        Call ExitApplication()
+                    End If
+                End If
+            End If
+        End If
+
+        Dim du_setting As String = file1
+        Dim FnA As Integer = FreeFile()
+
+        Try
+            FileOpen(FnA, du_setting, OpenMode.Input)
+        Catch ex As Exception
+            Exit Sub
+        End Try
+        Dim tunnne_daisuki(50) As String
+        Dim gyou_kazu As Integer = 0
+        ' Reads at most 50 lines. An exception at end of file stops the loop early.
+        For tunn = 1 To 50
+            Try
+                tunnne_daisuki(tunn) = LineInput(FnA)
+                gyou_kazu += 1
+            Catch ex As Exception
+                tunn = 10000
+            End Try
+        Next
+        FileClose(FnA)
+
+        For mrcenn = 1 To gyou_kazu
+            Dim chika As String = tunnne_daisuki(mrcenn) ' 1行ずつ読み込み
+
+
+            If chika <> "" Then
+
+                Dim kokepos As Integer = 0
+                For tera = 1 To Len(chika)
+                    Dim futen As String = Mid(chika, tera, 1)
+                    If futen = "=" Then
+                        kokepos = tera
+                        tera = 10000
+                    End If
+                Next
+
+                Dim nomo1 As String = Mid(chika, 1, kokepos - 1)
+                ' The value is everything after the first "=". Example: "a=bc" gives kokepos 2 and
+                ' a value of "bc".
+                Dim hay2 As String = Mid(chika, kokepos + 1, Len(chika) - kokepos + 1 - 1)
+
+                Select Case nomo1
+                    Case "拡大限界サイズX"
+                    Case "拡大限界サイズY"
+                    Case "保存限界サイズX"
+                    Case "保存限界サイズY"
+                    Case "表示ERROR時間"
+                    ' Only the extension key is acted on. The other keys are accepted and ignored.
+                    Case "認識拡張子"
+
+                        ParseExtensionFilter(hay2)
+
+                End Select
+
+            End If
+
+        Next
+        ' AppTitle stays empty when no extension list was parsed, so the default list is used.
+        If AppTitle = "" Then
+            ParseExtensionFilter("*.png;*.jpg;*.jpeg;*.bmp;*.tif;*.tiff;*.gif;")
+        End If
+
+    End Sub
+    Private Sub ParseExtensionFilter(ByVal hay As String)
+        ' Values of three characters or fewer are ignored, leaving the previous list.
+        If Len(hay) <= 3 Then Exit Sub
+        Dim unn As Integer = 0
+        For tyt = 1 To Len(hay)
+            Dim biiku As String = Mid(hay, tyt, 1)
+            If biiku = "*" Then
+                unn += 1
+            End If
+        Next
+        If unn = 0 Then Exit Sub
+        Dim sttr_songwriter As Integer = 0
+        ' Sized by the count of "*". Index 0 stays unused. Example: "*.png;*.jpg;" gives
+        ' ColorNames(1)=".png" and ColorNames(2)=".jpg".
+        ColorNames = New String(unn) {}
+        Dim ippai As String = ""
+        For tyt = 1 To Len(hay)
+            Dim biiku As String = Mid(hay, tyt, 1)
+            If biiku = "*" Then
+                sttr_songwriter += 1
+                ippai = ""
+            ElseIf biiku = ";" Then
+                ColorNames(sttr_songwriter) = ippai
+            Else
+                ippai = ippai & biiku
+            End If
+        Next
+
+        ' AppTitle is rebuilt in normalised "*ext;" form and also marks that a list was loaded.
+        AppTitle = ""
+        For tyt = 1 To sttr_songwriter
+            AppTitle = AppTitle & "*" & ColorNames(tyt) & ";"
+        Next
+        ippai = AppTitle & vbCrLf
+        For tyt = 1 To sttr_songwriter
+            ippai = ippai & ColorNames(tyt) & vbCrLf
+        Next
+
+    End Sub
+    Public Function IsExtensionAllowed(ByVal shuuki) As Boolean
+        ' Only a path with a drive letter, such as "C:\x\y.PNG", is reduced to its extension.
+        ' Other input is compared as given, ignoring case.
+        If Mid(shuuki, 1, 1) <> "." AndAlso Mid(shuuki, 2, 2) = ":\" Then
+            shuuki = Path.GetExtension(shuuki)
+        End If
+        For rop = 1 To ColorNames.Length - 1
+            If ColorNames(rop).ToLower = shuuki.tolower Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+
+    Public Sub ExitApplication()
+        End
+    End Sub
+    Private Sub RegisterStartup(ByVal sender As Object, ByVal e As System.EventArgs) Handles StartupButton.Click
+
+        Dim kaji As String = "この画像とオプションでスタートアップ登録しますか" & vbCrLf & vbCrLf & _
+    "登録するとWindowsを起動してこのユーザーアカウント起動時に" & vbCrLf & _
+    "自動でViewerが実行されて画像が表示されます" & vbCrLf & vbCrLf & _
+    "起動時に画像を数秒間表示したり" & vbCrLf & _
+    "時計として表示したり" & vbCrLf & _
+    "透け紙として薄く透過表示させ続けたりできます"
+        Dim skipboku = MsgBox(kaji, MsgBoxStyle.YesNo)
+        If skipboku = MsgBoxResult.No Then Exit Sub
+
+        _currentText = "あべし"
+        OnCreateImageShortcutClick(sender, e)
+
+        Dim file_name_flapture = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\半透明Viewerの短切.lnk"
+        ' File.Move throws if the destination exists, so any old startup shortcut is removed
+        ' first.
+        If File.Exists(file_name_flapture) Then File.Delete(file_name_flapture)
+        ' _currentText must hold the created shortcut's path by this point.
+        File.Move(_currentText, file_name_flapture)  'ショートカットの移動
+        _currentText = ""
+        Dim foderpass As String = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
+        Process.Start(foderpass)
+    End Sub
+
+    Private Sub OnEnableChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TypeCheck.CheckedChanged
+        ViewerOptions.IsHorizontal = TypeCheck.Checked
+        OutlineCheck.Enabled = ViewerOptions.IsHorizontal
+        TypeValueBox.Enabled = ViewerOptions.IsHorizontal
+        ClockCheck.Enabled = ViewerOptions.IsHorizontal 'ボタンも
+        TextOpacityBox.Enabled = ViewerOptions.IsHorizontal 'ボタンも
+        FullScreenCheck.Enabled = ViewerOptions.IsHorizontal
+        ' The scale bar and text opacity box need both flags set. This overrides the enabling just
+        ' above.
+        If ViewerOptions.IsHorizontal And ViewerOptions.IsReversed Then
+            OpacityLabel.ForeColor = Color.Black
+            ScaleScrollBar.Enabled = True
+            TextOpacityBox.Enabled = True
+        Else
+            OpacityLabel.ForeColor = Windows.Forms.Control.DefaultBackColor
+            ScaleScrollBar.Enabled = False
+            TextOpacityBox.Enabled = False
+        End If
+        PreviewPicture.Refresh()
+
+        Call BuildCommandOptions()
+    End Sub
+    Private Sub OnOptionToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles OutlineCheck.CheckedChanged
+        ViewerOptions.IsVertical = OutlineCheck.Checked 'on/off
+        PreviewPicture.Refresh()
+        Call BuildCommandOptions()
+    End Sub
+    Private Sub OnValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TypeValueBox.ValueChanged
+        ViewerOptions.Padding = Convert.ToInt32(TypeValueBox.Value)
+        PreviewPicture.Refresh()
+        Call BuildCommandOptions()
+    End Sub
+    Private Sub BuildThumbnailSheet()
+        Dim hanisuu As Integer = 64 '64x64で5枚ずつ並べる
+        ' The top 128 rows hold two rows of five 64x64 tiles, cg000 to cg009. A missing file
+        ' leaves its tile blank.
+        _maskBitmap = New Bitmap(320, 256) 'アイコン画像を書き込むビットマップ
+        Dim syousyou As Graphics = Graphics.FromImage(_maskBitmap)
+        Dim huruu As String = ViewerOptions.StoragePrefix
+        For ko = 0 To 9
+            Dim zuzus As String = huruu + "\cg00" + ko.ToString + ".png"
+            Dim zieg As Integer = ko Mod 5
+            Dim franki As Integer = Int(ko / 5)
+            Try
+                Dim hospital_canT As Bitmap = Bitmap.FromFile(zuzus)
+                Dim coil = zieg * hanisuu
+                Dim casted = franki * hanisuu
+                syousyou.DrawImage(hospital_canT, coil, casted, hanisuu, hanisuu)
+                hospital_canT.Dispose()
+            Catch ex As Exception
+            End Try
+        Next
+
+        For x As Integer = 0 To 319
+            For y As Integer = 0 To 127
+                Dim s_masakari As Color = _maskBitmap.GetPixel(x, y)
+                ' The bottom half repeats the top half as grey made from the inverted red channel.
+                ' Example: red 200 becomes grey 55.
+                Dim hanten As Integer = 255 - s_masakari.R '白黒反転
+                s_masakari = Color.FromArgb(255, hanten, hanten, hanten)
+                _maskBitmap.SetPixel(x, y + 128, s_masakari)
+            Next
+        Next
+
+        PreviewPicture.Image = _maskBitmap.Clone
+    End Sub
+
+    Private Sub OnThumbnailClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PreviewPicture.MouseDown
+        Dim gobo As Integer = CInt(PreviewPicture.Width / 5)
+        Dim x As Integer = e.X
+        Dim y As Integer = e.Y
+        ' Example: at a width of 320 the tile size is 64, so a click at (130,200) gives x=2 and
+        ' y=3, z=7, and the outline turns on.
+        x = Int(x / gobo)  '0-4
+        y = Int(y / gobo)  '0-2
+        Dim z As Integer
+        ' Rows 2 and 3 are the inverted half, so they select the same ten indexes with the outline
+        ' on.
+        If y >= 2 Then
+            z = x + (y - 2) * 5
+            OutlineCheck.Checked = True
+        Else
+            z = x + y * 5
+
+            OutlineCheck.Checked = False
+
+        End If
+        If z < 0 Then z = 0
+        If z > 9 Then z = 9
+        ' Setting these controls raises their own changed handlers, but only when the value
+        ' actually changes.
+        TypeValueBox.Value = z
+        PreviewPicture.Refresh()
+        Call BuildCommandOptions()
+    End Sub
+
+End Class

@@ -1,0 +1,76 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PreviewPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents RunButton As System.Windows.Forms.Button
+    Friend WithEvents ModeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents WidthNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents HeightNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents WidthLabel As System.Windows.Forms.Label
+    Friend WithEvents MarginNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents MarginLabel As System.Windows.Forms.Label
+    Friend WithEvents ShowBorderCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents FormatComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents EnableCacheCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents QualityNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents QualityLabel As System.Windows.Forms.Label
+    Friend WithEvents AutoSaveCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowHiddenCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ThreadsNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ThreadsLabel As System.Windows.Forms.Label
+    Friend WithEvents TimeoutNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents TimeoutLabel As System.Windows.Forms.Label
+    Friend WithEvents NoteLabel As System.Windows.Forms.Label
+    Friend WithEvents HintLabel As System.Windows.Forms.Label
+    Friend WithEvents ReadOnlyCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents CompressCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents LogCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents DebugCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents TrimCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents FlattenCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ExpandCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents RecursiveCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents FilterTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ConfirmCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents FilterLabel As System.Windows.Forms.Label
+    Friend WithEvents SortComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
+    Friend WithEvents PathTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents BrowseButton As System.Windows.Forms.Button
+    Friend Shadows WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents OpenDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ResetButton As System.Windows.Forms.Button
+    Friend WithEvents OpacityScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents TopMostCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ZoomScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents PanScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents BrightnessScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents ContrastScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents SaturationScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents HueScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents ZoomLabel As System.Windows.Forms.Label
+    Friend WithEvents AutoRefreshTimer As System.Windows.Forms.Timer
+    Friend WithEvents ThemeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents LanguageComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ShowGridCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents DetailLabel As System.Windows.Forms.Label
+    Friend WithEvents ItalicCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents BoldCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents UnderlineCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents FontDialog As System.Windows.Forms.FontDialog
+    Friend WithEvents ContentPanel As System.Windows.Forms.Panel
+    Friend WithEvents ShowToolbarCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowStatusCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowRulerCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents WordWrapCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ExportButton As System.Windows.Forms.Button
+    Friend WithEvents SaveDialog As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ArchiveCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents DeleteButton As System.Windows.Forms.Button
+    Friend WithEvents NotifyCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents StatusTimer As System.Windows.Forms.Timer
+    Friend WithEvents EnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents PreviewCheckBox As System.Windows.Forms.CheckBox
+    Friend Shadows WithEvents HelpButton As System.Windows.Forms.Button
+End Class
