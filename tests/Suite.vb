@@ -1,0 +1,84 @@
+Imports System.Collections.Generic
+Imports System.Diagnostics
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: the built suite's folders, a fresh HOME for each test (AppData is
+''' $HOME/.config under Mono), starting an exe of the suite as its own process, and reaching the
+''' private members that the forms' handlers are.
+''' </summary>
+Public Module Suite
+    Public ReadOnly RepoRoot As String = FindRoot()
+    Public ReadOnly MainFolder As String = Path.Combine(RepoRoot, "build", "起動時刻管理")
+    Public ReadOnly HelperFolder As String = Path.Combine(MainFolder, "EXE色々")
+
+    Private Function FindRoot() As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(dir, "Directory.Build.props"))
+            dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
+        Loop
+        Return dir
+    End Function
+
+    ''' <summary>A new empty HOME with the ALSA null device, made the HOME of this process.</summary>
+    Public Function NewHome() As String
+        Dim home As String = Path.Combine(Path.GetTempPath(), "suite-home-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(home, ".config"))
+        File.WriteAllText(Path.Combine(home, ".asoundrc"), "pcm.!default { type null }" & vbLf & "ctl.!default { type hw card 0 }" & vbLf)
+        For Each pair As KeyValuePair(Of String, String) In HomeVariables(home)
+            Environment.SetEnvironmentVariable(pair.Key, pair.Value)
+        Next
+        Return home
+    End Function
+
+    ''' <summary>
+    ''' HOME and the XDG folders that Mono reads for the special folders: Mono keeps the HOME that
+    ''' it read first, so within this process AppData, the Desktop and the media folders follow these.
+    ''' </summary>
+    Private Function HomeVariables(home As String) As Dictionary(Of String, String)
+        Return New Dictionary(Of String, String) From {
+            {"HOME", home}, {"XDG_CONFIG_HOME", Path.Combine(home, ".config")},
+            {"XDG_DESKTOP_DIR", Path.Combine(home, "Desktop")}, {"XDG_PICTURES_DIR", Path.Combine(home, "Pictures")},
+            {"XDG_MUSIC_DIR", Path.Combine(home, "Music")}, {"XDG_VIDEOS_DIR", Path.Combine(home, "Videos")}}
+    End Function
+
+    Public Function AppData() As String
+        Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+    End Function
+
+    ''' <summary>Starts an exe of the built suite under Mono, as another part would, with the given HOME.</summary>
+    Public Function StartExe(exePath As String, arguments As String, home As String) As Process
+        Dim info As New ProcessStartInfo("mono", """" & exePath & """ " & arguments)
+        info.UseShellExecute = False
+        info.WorkingDirectory = Path.GetDirectoryName(exePath)
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        For Each pair As KeyValuePair(Of String, String) In HomeVariables(home)
+            info.EnvironmentVariables(pair.Key) = pair.Value
+        Next
+        Return Process.Start(info)
+    End Function
+
+    ''' <summary>Runs xdotool against this display (moving the pointer, typing).</summary>
+    Public Sub XDo(arguments As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    Private Const Any As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    ''' <summary>Calls a private member (a handler) of a form as its event would.</summary>
+    Public Function Invoke(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, Any).Invoke(target, args)
+    End Function
+
+    Public Function GetField(target As Object, name As String) As Object
+        Return target.GetType().GetField(name, Any).GetValue(target)
+    End Function
+
+    Public Sub SetField(target As Object, name As String, value As Object)
+        target.GetType().GetField(name, Any).SetValue(target, value)
+    End Sub
+End Module
