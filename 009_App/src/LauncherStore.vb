@@ -198,7 +198,7 @@ Public Class LauncherStore
         End If
 
         If g_CleanReWrite Then
-            Call ExtensionTable.l()
+            Call My.Forms.MainForm.AssignViewerKinds()
 
         End If
 

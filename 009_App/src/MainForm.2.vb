@@ -534,7 +534,7 @@ filesFound:
 
         sourceText = ""
 
-        sourceText = sourceText & AppState.LinkRecordB.g & " " & AppState.LinkRecordB.c & " " & AppState.LinkRecordB.f
+        sourceText = sourceText & AppState.LinkRecordB.Source & " " & AppState.LinkRecordB.Target & " " & AppState.LinkRecordB.Note
 
         If (sourceText = "" Or sourceText = "　　") And isNewSetup = False Then
 
@@ -547,7 +547,7 @@ filesFound:
 
         destText = ""
 
-        destText = destText & AppState.LinkRecordC.g & " " & AppState.LinkRecordC.c & " " & AppState.LinkRecordC.f
+        destText = destText & AppState.LinkRecordC.Source & " " & AppState.LinkRecordC.Target & " " & AppState.LinkRecordC.Note
 
         If destText = "" Or destText = "　　" Or destText = "  " Or isNewSetup = True Then
             '// 未定義
@@ -556,7 +556,7 @@ filesFound:
         End If
 
         ' An empty g field alone shows the placeholder, even when c and f are set.
-        If AppState.LinkRecordC.g = "" Then
+        If AppState.LinkRecordC.Source = "" Then
 
             destText = "－　－　－　－"
 
@@ -566,7 +566,7 @@ filesFound:
 
 
         usageText = ""
-        usageText = usageText & AppState.LinkRecordA.g & " " & AppState.LinkRecordA.c & " " & AppState.LinkRecordA.f
+        usageText = usageText & AppState.LinkRecordA.Source & " " & AppState.LinkRecordA.Target & " " & AppState.LinkRecordA.Note
         UsageInfoLabel.Text = "使用コンピュータ:　　　" & usageText
 
         If AppState.ExtraCount = 0 Then
@@ -767,7 +767,7 @@ fontFitted:
         For index = 0 To AppState.FileItems.Length - 1
             Dim fileName, filePath As String
 
-            filePath = AppState.FileItems(index).u
+            filePath = AppState.FileItems(index).FileName
 
             If filePath = "" Then Continue For
 
@@ -779,9 +779,9 @@ fontFitted:
 
                 filePath = Path.GetDirectoryName(filePath) & "\" & "起動時刻管理ヘルプ.chm"
 
-                AppState.FileItems(index).u = filePath
-                AppState.FileItems(index).o = Path.GetFileNameWithoutExtension(filePath)
-                AppState.FileItems(index).r = File.Exists(filePath)
+                AppState.FileItems(index).FileName = filePath
+                AppState.FileItems(index).DisplayName = Path.GetFileNameWithoutExtension(filePath)
+                AppState.FileItems(index).IsActive = File.Exists(filePath)
 
                 changed = True
 

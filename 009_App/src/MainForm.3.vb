@@ -53,8 +53,8 @@ Partial Public Class MainForm
         ' When ExtraCount is 1 and records A and B differ in PcName or CpuCount, no path is mapped
         ' and targetPath keeps whatever the caller passed in.
         If AppState.ExtraCount = 1 Then
-            If AppState.LinkRecordA.PcName <> AppState.LinkRecordB.PcName Or _
-               AppState.LinkRecordA.CpuCount <> AppState.LinkRecordB.CpuCount Then
+            If AppState.LinkRecordA.Source <> AppState.LinkRecordB.Source Or _
+               AppState.LinkRecordA.Target <> AppState.LinkRecordB.Target Then
                 Return False
             End If
         End If
@@ -558,7 +558,7 @@ Partial Public Class MainForm
         Dim isFront As Boolean, entryKey As String
         For i = 0 To AppState.ExecutionRecords.Length - 1
             'EXEファイル
-            recordPath = AppState.ExecutionRecords(i).ExePath
+            recordPath = AppState.ExecutionRecords(i).FolderPath
             If recordPath <> "" Then
                 For j = 0 To AppState.ProgramItems.Length - 1 Step 1
                     itemPath = AppState.ProgramItems(j).FileName
@@ -570,7 +570,7 @@ Partial Public Class MainForm
                 Next
             End If
             '通常ファイル
-            recordPath = AppState.ExecutionRecords(i).NormalFilePath
+            recordPath = AppState.ExecutionRecords(i).ParentFolder
             If recordPath <> "" Then
                 For k = 0 To AppState.FileItems.Length - 1 Step 1
                     filePath = AppState.FileItems(k).FileName
@@ -583,8 +583,8 @@ Partial Public Class MainForm
             End If
 
             'Switch
-            frontKey = AppState.ExecutionRecords(i).FrontSwitch
-            backKey = AppState.ExecutionRecords(i).BackSwitch
+            frontKey = AppState.ExecutionRecords(i).TargetFile
+            backKey = AppState.ExecutionRecords(i).Parameters
             For o = 0 To AppState.LinkEntries.Length - 1 Step 1
                 isFront = AppState.LinkEntries(o).IsResolved
                 entryKey = AppState.LinkEntries(o).SourcePath
@@ -618,7 +618,7 @@ Partial Public Class MainForm
         ' otherwise A is written.
         Dim useOwnRecord As Boolean : useOwnRecord = True
         If AppState.ExtraCount = 1 Then
-            If AppState.LinkRecordC.PcName <> "" Then useOwnRecord = False
+            If AppState.LinkRecordC.Source <> "" Then useOwnRecord = False
         End If
 
         'デスクトップのパス
@@ -638,26 +638,26 @@ Partial Public Class MainForm
 
         '------------------------------------------------------
         If useOwnRecord = True Then
-            writer.WriteLine(AppState.LinkRecordA.PcName)
-            writer.WriteLine(AppState.LinkRecordA.CpuCount)
-            writer.WriteLine(AppState.LinkRecordA.RecordDate)
-            writer.WriteLine(AppState.LinkRecordA.RecordTime)
-            writer.WriteLine(AppState.LinkRecordA.Memo)
+            writer.WriteLine(AppState.LinkRecordA.Source)
+            writer.WriteLine(AppState.LinkRecordA.Target)
+            writer.WriteLine(AppState.LinkRecordA.Note)
+            writer.WriteLine(AppState.LinkRecordA.Label)
+            writer.WriteLine(AppState.LinkRecordA.Extra)
             'Desktopパス
             writer.WriteLine(desktopPath)
 
-        ElseIf AppState.ExtraCount = 1 AndAlso AppState.LinkRecordC.PcName <> "" Then
-            writer.WriteLine(AppState.LinkRecordB.PcName)
-            writer.WriteLine(AppState.LinkRecordB.CpuCount)
-            writer.WriteLine(AppState.LinkRecordB.RecordDate)
-            writer.WriteLine(AppState.LinkRecordB.RecordTime)
-            writer.WriteLine(AppState.LinkRecordB.Memo)
+        ElseIf AppState.ExtraCount = 1 AndAlso AppState.LinkRecordC.Source <> "" Then
+            writer.WriteLine(AppState.LinkRecordB.Source)
+            writer.WriteLine(AppState.LinkRecordB.Target)
+            writer.WriteLine(AppState.LinkRecordB.Note)
+            writer.WriteLine(AppState.LinkRecordB.Label)
+            writer.WriteLine(AppState.LinkRecordB.Extra)
             'Desktopパス
             writer.WriteLine(desktopPath)
 
-            writer.WriteLine(AppState.LinkRecordC.PcName)
-            writer.WriteLine(AppState.LinkRecordC.CpuCount)
-            writer.WriteLine(AppState.LinkRecordC.RecordDate)
+            writer.WriteLine(AppState.LinkRecordC.Source)
+            writer.WriteLine(AppState.LinkRecordC.Target)
+            writer.WriteLine(AppState.LinkRecordC.Note)
         End If
 
         writer.WriteLine("END")

@@ -31,63 +31,63 @@ Partial Public Class MainForm
 
             writer.WriteLine(CountS)
 
-            writer.WriteLine(AppState.ExecutionRecords(k).Name)
+            writer.WriteLine(AppState.ExecutionRecords(k).ExePath)
 
             Dim enabledFlag As Boolean
 
-            enabledFlag = AppState.ExecutionRecords(k).Enabled
+            enabledFlag = AppState.ExecutionRecords(k).IsMuted
             writer.WriteLine(enabledFlag)
 
             Dim wb As Integer
-            wb = AppState.ExecutionRecords(k).ProgramIndex
+            wb = AppState.ExecutionRecords(k).GroupId
             Dim wa As Integer = 0
             ' Any failed lookup, such as an index outside ProgramItems, writes number 0.
             Try
-                wa = AppState.ProgramItems(wb).Number
+                wa = AppState.ProgramItems(wb).Width
             Catch ex As Exception
                 wa = 0
             End Try
 
             Dim groupName As String
-            groupName = AppState.ExecutionRecords(k).GroupName
+            groupName = AppState.ExecutionRecords(k).FolderPath
 
             writer.WriteLine(groupName & "/" & wa)
 
             Dim title As String
-            title = AppState.ExecutionRecords(k).Title
+            title = AppState.ExecutionRecords(k).ParentFolder
 
             writer.WriteLine(title)
 
             Dim folderType As String
             Dim relativePath As String
 
-            folderType = AppState.ExecutionRecords(k).FolderType
+            folderType = AppState.ExecutionRecords(k).TargetFile
             writer.WriteLine(folderType)
 
-            relativePath = AppState.ExecutionRecords(k).RelativePath
+            relativePath = AppState.ExecutionRecords(k).Parameters
             writer.WriteLine(relativePath)
 
             Dim wTime As String
             Dim wDay As String
             Dim wn As Integer
             Dim wd As Integer
-            wn = AppState.ExecutionRecords(k).Day
+            wn = AppState.ExecutionRecords(k).Flags
             ' Each part keeps its last two digits: month 3 gives "03", and a four-digit year keeps
             ' only its last two.
-            wDay = Strings.Right("00" & AppState.ExecutionRecords(k).Year, 2) & "/" & Strings.Right("00" & AppState.ExecutionRecords(k).Month, 2) & "/" & Strings.Right("00" & wn, 2)
+            wDay = Strings.Right("00" & AppState.ExecutionRecords(k).Rank, 2) & "/" & Strings.Right("00" & AppState.ExecutionRecords(k).Depth, 2) & "/" & Strings.Right("00" & wn, 2)
             writer.WriteLine(wDay)
 
             Dim wq As Integer
-            wq = AppState.ExecutionRecords(k).Hour
-            wTime = Strings.Right("00" & wq, 2) & ":" & Strings.Right("00" & AppState.ExecutionRecords(k).Minute, 2) & ":" & Strings.Right("00" & AppState.ExecutionRecords(k).Second, 2)
+            wq = AppState.ExecutionRecords(k).StartDelay
+            wTime = Strings.Right("00" & wq, 2) & ":" & Strings.Right("00" & AppState.ExecutionRecords(k).EndDelay, 2) & ":" & Strings.Right("00" & AppState.ExecutionRecords(k).Repeat, 2)
             writer.WriteLine(wTime)
 
             Dim finishedFlag As Boolean
-            finishedFlag = AppState.ExecutionRecords(k).Finished
+            finishedFlag = AppState.ExecutionRecords(k).IsStopped
             writer.WriteLine(finishedFlag)
             '起動年、月の作成
 
-            If AppState.ExecutionRecords(k).Year <> 0 Or AppState.ExecutionRecords(k).Month <> 0 Then
+            If AppState.ExecutionRecords(k).Rank <> 0 Or AppState.ExecutionRecords(k).Depth <> 0 Then
                 wd = 0
             End If
 
@@ -436,8 +436,8 @@ Partial Public Class MainForm
 
                 '起動状況リストから、現在動作中のコンピュータのパスを取得。
                 Dim dm As String
-                dm = AppState.LinkRecordB.Path
-                ' Runs only when LinkRecordB.Path is longer than four characters. Example: dm
+                dm = AppState.LinkRecordB.Key
+                ' Runs only when LinkRecordB.Key is longer than four characters. Example: dm
                 ' "E:\A\B\C" gives gc "E:\A\B" and gp "E:\A". Then "E:\A\B\d.txt" starts with gp,
                 ' so ta is "\d.txt" and the result is dp2 & "\d.txt", where dp2 is the parent of
                 ' this PC's desktop. Paths not under gp are returned unchanged.

@@ -133,7 +133,7 @@ Partial Public Class MainForm
 
             writer.WriteLine(message) : writer.WriteLine(" ")
             ' LinkRecordB is shown as the original PC and LinkRecordA as this PC.
-            Dim header$ = " 元のパソコン (" + AppState.LinkRecordB.OsName + " , ユーザー名: " + AppState.LinkRecordB.UserName + ") にあって" & vbCrLf & "このパソコン (" + AppState.LinkRecordA.OsName + " , ユーザー名: " + AppState.LinkRecordA.UserName + ")にないEXEファイル　:"
+            Dim header$ = " 元のパソコン (" + AppState.LinkRecordB.Source + " , ユーザー名: " + AppState.LinkRecordB.Note + ") にあって" & vbCrLf & "このパソコン (" + AppState.LinkRecordA.Source + " , ユーザー名: " + AppState.LinkRecordA.Note + ")にないEXEファイル　:"
             writer.WriteLine(header) : writer.WriteLine(" ")
             For i = 0 To AppState.BackupProgramItems.Length - 1
                 With AppState.BackupProgramItems(i)
@@ -191,7 +191,7 @@ Partial Public Class MainForm
 
 
             writer.WriteLine(message) : writer.WriteLine(" ")
-            Dim header$ = " 元のパソコン (" + AppState.LinkRecordB.OsName + " , ユーザー名: " + AppState.LinkRecordB.UserName + ") にあって" & vbCrLf & "このパソコン (" + AppState.LinkRecordA.OsName + " , ユーザー名: " + AppState.LinkRecordA.UserName + ")にないファイル　:"
+            Dim header$ = " 元のパソコン (" + AppState.LinkRecordB.Source + " , ユーザー名: " + AppState.LinkRecordB.Note + ") にあって" & vbCrLf & "このパソコン (" + AppState.LinkRecordA.Source + " , ユーザー名: " + AppState.LinkRecordA.Note + ")にないファイル　:"
             writer.WriteLine(header) : writer.WriteLine(" ")
             For i = 0 To AppState.BackupFileItems.Length - 1
                 With AppState.BackupFileItems(i)
@@ -321,11 +321,11 @@ Partial Public Class MainForm
         End If
 
 
-        ' Side effect: the report headers read LinkRecordA.OsName and UserName, so this must run
+        ' Side effect: the report headers read LinkRecordA.Source and UserName, so this must run
         ' before the reports are saved.
-        AppState.LinkRecordA.OsName = result
-        AppState.LinkRecordA.ComputerName = My.Computer.Name
-        AppState.LinkRecordA.UserName = Environment.UserName
+        AppState.LinkRecordA.Source = result
+        AppState.LinkRecordA.Target = My.Computer.Name
+        AppState.LinkRecordA.Note = Environment.UserName
 
         Dim programFiles$ = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
         Dim programFilesX86$ = programFiles + " (x86)"
@@ -334,11 +334,11 @@ Partial Public Class MainForm
         If Directory.Exists(programFilesX86) = False Then
             programFilesX86 = programFiles : programFiles = programFiles
         End If
-        AppState.LinkRecordA.ProgramFilesX86 = programFilesX86 : AppState.LinkRecordA.ProgramFiles = programFiles
-        If AppState.LinkRecordA.ProgramFiles = AppState.LinkRecordA.ProgramFilesX86 Then
-            AppState.LinkRecordA.Is32Bit = True
+        AppState.LinkRecordA.Label = programFilesX86 : AppState.LinkRecordA.Extra = programFiles
+        If AppState.LinkRecordA.Extra = AppState.LinkRecordA.Label Then
+            AppState.LinkRecordA.IsValid = True
         Else
-            AppState.LinkRecordA.Is32Bit = False
+            AppState.LinkRecordA.IsValid = False
         End If
 
         Return result
@@ -354,7 +354,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Wired to SetupButton.Click.
     ''' </summary>
-    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles SetupButton.Click
+    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles UsbSaveButton.Click
         InitializeForm()
 
     End Sub
@@ -381,7 +381,7 @@ Partial Public Class MainForm
         _canRefresh = True
 
     End Sub
-    Private Sub OnToggleClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MergeClearButton.Click
+    Private Sub OnToggleClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetButton.Click
         ' This flag is set here and not reset by this handler.
         _isRecordMerged = True
         ' _dataKept is true during ClearMovedData only when ExtraCount is 0, and it is cleared
@@ -400,7 +400,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearButton.Click
+    Private Sub OnSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
 
         _dataKept = False
         ' Unlike the merge handler, the value set here is left in place after ClearMovedData

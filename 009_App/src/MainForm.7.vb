@@ -266,7 +266,7 @@ Partial Public Class MainForm
 
                             Else
                                 For y3 As Integer = 0 To AppState.FileItems.Length - 1
-                                    Dim t As String = AppState.FileItems(y3).u
+                                    Dim t As String = AppState.FileItems(y3).FileName
                                     If t = "" Then
                                     Else
                                         If t.ToLower = 名1.ToLower Then
@@ -277,8 +277,8 @@ Partial Public Class MainForm
                                 Next
 
                                 For y2 As Integer = 0 To AppState.BackupFileItems.Length - 1
-                                    Dim t As String = AppState.BackupFileItems(y2).u
-                                    Dim t2 As String = AppState.BackupFileItems(y2).h
+                                    Dim t As String = AppState.BackupFileItems(y2).FileName
+                                    Dim t2 As String = AppState.BackupFileItems(y2).Description
 
                                     If t = "" Then
                                     Else
@@ -366,7 +366,7 @@ next3:
     ''' <summary>
     ''' This runs when LoadInfoButton is clicked, not when the form is shown.
     ''' </summary>
-    Private Sub HandleFormShown(sender As System.Object, e As System.EventArgs) Handles LoadInfoButton.Click
+    Private Sub HandleFormShown(sender As System.Object, e As System.EventArgs) Handles RecordLoadButton.Click
         'このボタンを押す時にはすでに2番目のコピー作業のヘルプ画面にいて、このボタンのメッセージ作成については1番目のコピー作業の中に書いてある
         InitializeState()
         UsbSaveButton.Enabled = True
@@ -455,15 +455,15 @@ next3:
 
             b += "コピー元のコンピュータ　" & vbCrLf
 
-            b += "ウインドウズ名　" & AppState.LinkRecordB.g & vbCrLf
-            b += "コンピュータ名　" & AppState.LinkRecordB.c & vbCrLf
-            b += "ユーザー名　　　" & AppState.LinkRecordB.f & vbCrLf
+            b += "ウインドウズ名　" & AppState.LinkRecordB.Source & vbCrLf
+            b += "コンピュータ名　" & AppState.LinkRecordB.Target & vbCrLf
+            b += "ユーザー名　　　" & AppState.LinkRecordB.Note & vbCrLf
             b += vbCrLf
             b += "コピー先のコンピュータ　" & vbCrLf
 
-            b += "ウインドウズ名　" & AppState.LinkRecordA.g & vbCrLf
-            b += "コンピュータ名　" & AppState.LinkRecordA.c & vbCrLf
-            b += "ユーザー名　　　" & AppState.LinkRecordA.f
+            b += "ウインドウズ名　" & AppState.LinkRecordA.Source & vbCrLf
+            b += "コンピュータ名　" & AppState.LinkRecordA.Target & vbCrLf
+            b += "ユーザー名　　　" & AppState.LinkRecordA.Note
 
             b += vbCrLf & vbCrLf
             b += "上記のコンピュータ間でデータ移行しますか" & vbCrLf
@@ -506,18 +506,18 @@ next3:
     Private Function AreComputersSame() As Boolean
         DetectWindowsVersion()
         LoadComputerState()
-        ' Any difference in c, d, qi, f or g gives False. An empty LinkRecordB.c or an empty
-        ' LinkRecordC.g then forces True, whatever the comparisons found. Example: c is the same,
+        ' Any difference in c, d, qi, f or g gives False. An empty LinkRecordB.Target or an empty
+        ' LinkRecordC.Source then forces True, whatever the comparisons found. Example: c is the same,
         ' f differs, and both checked fields are non-empty; the result is False and ExtraCount
-        ' becomes 1. With LinkRecordB.c empty, the same values give True and ExtraCount 0.
+        ' becomes 1. With LinkRecordB.Target empty, the same values give True and ExtraCount 0.
         Dim g As Boolean = True
-        If AppState.LinkRecordB.c <> AppState.LinkRecordA.c Then g = False
-        If AppState.LinkRecordB.d <> AppState.LinkRecordA.d Then g = False
-        If AppState.LinkRecordB.qi <> AppState.LinkRecordA.qi Then g = False
-        If AppState.LinkRecordB.f <> AppState.LinkRecordA.f Then g = False
-        If AppState.LinkRecordB.g <> AppState.LinkRecordA.g Then g = False
-        If AppState.LinkRecordB.c = "" Then g = True
-        If AppState.LinkRecordC.g = "" Then g = True
+        If AppState.LinkRecordB.Target <> AppState.LinkRecordA.Target Then g = False
+        If AppState.LinkRecordB.Label <> AppState.LinkRecordA.Label Then g = False
+        If AppState.LinkRecordB.Extra <> AppState.LinkRecordA.Extra Then g = False
+        If AppState.LinkRecordB.Note <> AppState.LinkRecordA.Note Then g = False
+        If AppState.LinkRecordB.Source <> AppState.LinkRecordA.Source Then g = False
+        If AppState.LinkRecordB.Target = "" Then g = True
+        If AppState.LinkRecordC.Source = "" Then g = True
         If g = True Then
             AppState.ExtraCount = 0
         End If
@@ -555,12 +555,12 @@ next3:
         Dim name2 As String
         Dim name21 As String
         For i = 0 To AppState.BackupFileItems.Length - 1
-            name = AppState.BackupFileItems(i).u
+            name = AppState.BackupFileItems(i).FileName
 
             name2 = ""
             ' Only entries with c and l both False and a non-empty u are copied. A u that no
             ' longer exists on disk is skipped without any message.
-            If AppState.BackupFileItems(i).c = False And AppState.BackupFileItems(i).l = False Then
+            If AppState.BackupFileItems(i).IsSelected = False And AppState.BackupFileItems(i).IsPinned = False Then
                 If name = "" Then
                 Else
                     If System.IO.File.Exists(name) = True Then

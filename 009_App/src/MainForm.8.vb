@@ -205,7 +205,7 @@ Partial Public Class MainForm
         Return False
     End Function
 
-    Private Sub CheckDrivesChanged(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles DriveWatchTimer.Tick
+    Private Sub CheckDrivesChanged(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles RefreshTimer.Tick
         If _canRefresh = False Then Exit Sub
         Dim 作動中のドライブ情報() As System.IO.DriveInfo = System.IO.DriveInfo.GetDrives
         Dim 作動中のドライブ数 As Integer = 作動中のドライブ情報.Length
@@ -473,7 +473,7 @@ Partial Public Class MainForm
         ' The main form stays hidden while the modal options window is open, and ResolveExeList
         ' runs again after that window closes.
         Me.Hide()
-        Dim 設定ウィンドウ As New OptionsForm()
+        Dim 設定ウィンドウ As New FormExe()
         設定ウィンドウ.ShowDialog()
         ResolveExeList()
         Me.Show()

@@ -137,10 +137,10 @@ Partial Public Class MainForm
 
             ' VB's = treats Nothing as "", so a record with no exe name follows the empty-name
             ' branches below.
-            targetExe = AppState.BackupExecutionRecords(i).ExeName
-            targetFile = AppState.BackupExecutionRecords(i).FileName
-            optLabel = AppState.BackupExecutionRecords(i).OptionLabel
-            optLabelQ = AppState.BackupExecutionRecords(i).SubOptionLabel
+            targetExe = AppState.BackupExecutionRecords(i).FolderPath
+            targetFile = AppState.BackupExecutionRecords(i).ParentFolder
+            optLabel = AppState.BackupExecutionRecords(i).TargetFile
+            optLabelQ = AppState.BackupExecutionRecords(i).Parameters
 
             exePath = ""
             filePath = ""
@@ -529,10 +529,10 @@ Partial Public Class MainForm
 
 
             '設定への書き込み
-            AppState.BackupExecutionRecords(i).ExePath = exePath
-            AppState.BackupExecutionRecords(i).FilePath = filePath
-            AppState.BackupExecutionRecords(i).OptionPath = optPath
-            AppState.BackupExecutionRecords(i).SubOptionPath = optPathQ
+            AppState.BackupExecutionRecords(i).Tooltip = exePath
+            AppState.BackupExecutionRecords(i).Footer = filePath
+            AppState.BackupExecutionRecords(i).IconKey = optPath
+            AppState.BackupExecutionRecords(i).Hint = optPathQ
 
 
         Next

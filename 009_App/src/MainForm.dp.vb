@@ -240,7 +240,7 @@ L04:
 
     End Sub
 
-    Private Sub OnCheckSetup(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckSetupButton.Click
+    Private Sub OnCheckSetup(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveButton.Click
 
         ' Two or fewer records are taken to mean the data has not been loaded yet.
         If AppState.ExecutionRecords.Length <= 2 Then
@@ -378,8 +378,8 @@ L02:
                 For itemIndex = 0 To AppState.LinkEntries.Length - 1 Step 1
                     Dim linkName As String
                     Dim isExeLink As Boolean
-                    linkName = AppState.LinkEntries(itemIndex).j
-                    isExeLink = AppState.LinkEntries(itemIndex).qb
+                    linkName = AppState.LinkEntries(itemIndex).SourcePath
+                    isExeLink = AppState.LinkEntries(itemIndex).IsResolved
                     If searchName = linkName And isExeLink = True Then
                         AppState.ExecutionRecords(recordIndex).LinkIndex = itemIndex
                         itemIndex = 10000
@@ -395,8 +395,8 @@ L02:
                 For itemIndex = 0 To AppState.LinkEntries.Length - 1 Step 1
                     Dim linkName As String
                     Dim isExeLink As Boolean
-                    linkName = AppState.LinkEntries(itemIndex).j
-                    isExeLink = AppState.LinkEntries(itemIndex).qb
+                    linkName = AppState.LinkEntries(itemIndex).SourcePath
+                    isExeLink = AppState.LinkEntries(itemIndex).IsResolved
                     If searchName = linkName And isExeLink = False Then
                         AppState.ExecutionRecords(recordIndex).TargetIndex = itemIndex
                         itemIndex = 10000

@@ -196,7 +196,7 @@ Public Class MainForm2
                 e.Graphics.FillRectangle(BR1, X, Y - 1, FilePictureBox.Width, HeightX + 2)
             End If
             Dim TextF As String = AppState.BackupFileItems(NoH).FileName
-            Dim TextT As String = AppState.BackupFileItems(NoH).Tag
+            Dim TextT As String = AppState.BackupFileItems(NoH).Description
             Dim TextM As String = AppState.BackupFileItems(NoH).DisplayName
             Dim BrS As New SolidBrush(Color.Black)                        '常に黒
             Dim BrY As New SolidBrush(Color.Red)
@@ -379,8 +379,8 @@ Public Class MainForm2
         '前
         ScheduledFileNameLabel.Text = "前 " & AppState.BackupFileItems(N).FileName & vbCrLf
         '後
-        ScheduledFileNameLabel.Text = ScheduledFileNameLabel.Text & "後 " & AppState.BackupFileItems(N).Tag
-        Dim PT As String = AppState.BackupFileItems(N).Tag
+        ScheduledFileNameLabel.Text = ScheduledFileNameLabel.Text & "後 " & AppState.BackupFileItems(N).Description
+        Dim PT As String = AppState.BackupFileItems(N).Description
         Dim FileExists As Boolean = System.IO.File.Exists(PT)               'ファイルの有無
         Dim DirExists As Boolean = System.IO.Directory.Exists(PT)           'フォルダの有無
         ' Only the 予 timestamp depends on the planned path existing. The 前 timestamp is always
@@ -436,7 +436,7 @@ Public Class MainForm2
         End If
         FileNameLabel.Text = "前　" & TextFileNameG
 
-        TextFileNameG = System.IO.Path.GetFileName(AppState.BackupFileItems(N).Tag)
+        TextFileNameG = System.IO.Path.GetFileName(AppState.BackupFileItems(N).Description)
         If AppState.BackupFileItems(N).IsEnabled = True Then
             TextFileNameG = TextFileNameG & "  (フォルダ)"
         End If
@@ -444,7 +444,7 @@ Public Class MainForm2
                             "   === >   予　" & TextFileNameG
 
         Dim FolderA As String = ""           'パスのフォルダ名skip
-        Dim TextFileName As String = My.Forms.MainForm.ClassifyPath(AppState.BackupFileItems(N).Tag, FolderA)  'ファイル名取り出しTextFileName=ファイル名 FolderA=パス
+        Dim TextFileName As String = My.Forms.MainForm.ClassifyPath(AppState.BackupFileItems(N).Description, FolderA)  'ファイル名取り出しTextFileName=ファイル名 FolderA=パス
 
         ' Note is rewritten from Tag every time a row is selected.
         AppState.BackupFileItems(N).Note = TextFileName
@@ -458,8 +458,8 @@ Public Class MainForm2
             UsageLabel.Text = I & "回使用"
         End If
         TempFileNameStock = AppState.BackupFileItems(N).FileName
-        Dim DF As Boolean = System.IO.File.Exists(AppState.BackupFileItems(N).Tag)  'ファイルの有無
-        Dim DD As Boolean = System.IO.Directory.Exists(AppState.BackupFileItems(N).Tag)  'フォルダの有無
+        Dim DF As Boolean = System.IO.File.Exists(AppState.BackupFileItems(N).Description)  'ファイルの有無
+        Dim DD As Boolean = System.IO.Directory.Exists(AppState.BackupFileItems(N).Description)  'フォルダの有無
 
         ' Refreshes the flag Paint uses to show 指定位置に存在しない.
         If DD = True Or DF = True Then
@@ -513,7 +513,7 @@ Public Class MainForm2
         FilePictureBox.Enabled = True
 
         '前コピー先、後コピー元
-        Dim TextFileName_copy As String = AppState.BackupFileItems(NoH).Tag     'コピー先
+        Dim TextFileName_copy As String = AppState.BackupFileItems(NoH).Description     'コピー先
         Dim FolderU As String = IO.Path.GetDirectoryName(TextFileName_copy)
         Dim TextFileName As String = IO.Path.GetFileName(TextFileName_copy)     'コピー先
         Dim FileName2 As String         'コピー元
@@ -570,7 +570,7 @@ Public Class MainForm2
         Dim FolderA As String = ""           'パスのフォルダ名skip
         ' Tag becomes the chosen path and the row is marked resolved. Extra takes whatever
         ' GetFileVersion returns for that path.
-        AppState.BackupFileItems(NoH).Tag = FileName2
+        AppState.BackupFileItems(NoH).Description = FileName2
         AppState.BackupFileItems(NoH).IsSelected = True           '解決する
         AppState.BackupFileItems(NoH).Note = My.Forms.MainForm.ClassifyPath(FileName2, FolderA)  'ファイル名取り出しTextFileName=ファイル名 FolderA=パス
         AppState.BackupFileItems(NoH).Extra = My.Forms.MainForm.GetFileVersion(FileName2)
@@ -595,7 +595,7 @@ Public Class MainForm2
 
         '前コピー先、後コピー元
         Dim TextBig As String = AppState.BackupFileItems(NoH).FileName
-        Dim TextSmall As String = AppState.BackupFileItems(NoH).Tag
+        Dim TextSmall As String = AppState.BackupFileItems(NoH).Description
         Dim TextBigNoP As String = TextBig
         TextBigNoP = System.IO.Path.GetFileName(TextBigNoP)
 
@@ -624,7 +624,7 @@ Public Class MainForm2
         '後コピー先、前コピー元
         Dim FolderA As String = ""           'パスのフォルダ名skip
         Dim PP As String
-        PP = AppState.BackupFileItems(NoH).Tag
+        PP = AppState.BackupFileItems(NoH).Description
         AppState.BackupFileItems(NoH).Note = My.Forms.MainForm.ClassifyPath(PP, FolderA)  'ファイル名取り出しTextFileName=ファイル名 FolderA=パス
         AppState.BackupFileItems(NoH).IsSelected = True           '解決する
         AppState.BackupFileItems(NoH).Extra = My.Forms.MainForm.GetFileVersion(PP)
@@ -791,7 +791,7 @@ Public Class MainForm2
         End If
         '前コピー先、後コピー元
         Dim TextBig As String = AppState.BackupFileItems(NoH).FileName
-        Dim TextSmall As String = AppState.BackupFileItems(NoH).Tag
+        Dim TextSmall As String = AppState.BackupFileItems(NoH).Description
         Dim TextBigNoP As String = TextBig
         TextBigNoP = System.IO.Path.GetFileName(TextBigNoP)
 
@@ -803,14 +803,14 @@ Public Class MainForm2
         End If
         '後コピー先、前コピー元
         Dim TextPath As String
-        AppState.BackupFileItems(NoH).Tag = TempFileName
+        AppState.BackupFileItems(NoH).Description = TempFileName
         CancelLabel.Visible = False
         ConfirmLabel.Visible = False
         ResultTextBox.Visible = False
         FilePictureBox.Enabled = True
         SearchButton.Enabled = True
         TextPath = ""
-        AppState.BackupFileItems(NoH).Tag = TempFileName
+        AppState.BackupFileItems(NoH).Description = TempFileName
         AppState.BackupFileItems(NoH).IsSelected = True           '解決する
         AppState.BackupFileItems(NoH).Note = My.Forms.MainForm.ClassifyPath(TempFileName, TextPath)  'ファイル名取り出
 
@@ -844,8 +844,8 @@ Public Class MainForm2
         ' Recomputes IsLocked from disk for every entry. Resolved or pinned rows count as settled
         ' in the title, for example "解決数 3 / 総数 10".
         For I = 0 To UBound(AppState.BackupFileItems)
-            Dim FileExists0 As Boolean = System.IO.File.Exists(AppState.BackupFileItems(I).Tag)               'ファイルの有無
-            Dim DirExists0 As Boolean = System.IO.Directory.Exists(AppState.BackupFileItems(I).Tag)           'フォルダの有無
+            Dim FileExists0 As Boolean = System.IO.File.Exists(AppState.BackupFileItems(I).Description)               'ファイルの有無
+            Dim DirExists0 As Boolean = System.IO.Directory.Exists(AppState.BackupFileItems(I).Description)           'フォルダの有無
             If DirExists0 = True Or FileExists0 = True Then                               'フォルダの有無
                 AppState.BackupFileItems(I).IsLocked = True                                                      'フォルダ存在する
             Else
@@ -943,7 +943,7 @@ Public Class MainForm2
 
         '後コピー先、前コピー元
         Dim FolderA As String = ""           'パスのフォルダ名skip
-        AppState.BackupFileItems(NoH).Tag = TextSmall
+        AppState.BackupFileItems(NoH).Description = TextSmall
         AppState.BackupFileItems(NoH).IsSelected = True           '解決する
         AppState.BackupFileItems(NoH).Note = My.Forms.MainForm.ClassifyPath(TextSmall, FolderA)  'ファイル名取り出しTextFileName=ファイル名 FolderA=パス
         AppState.BackupFileItems(NoH).Extra = My.Forms.MainForm.GetFileVersion(TextSmall)
@@ -1011,7 +1011,7 @@ Public Class MainForm2
 
         '後コピー先、前コピー元
         Dim FolderA As String = ""           'パスのフォルダ名skip
-        AppState.BackupFileItems(NoH).Tag = FolderD         'コピー先
+        AppState.BackupFileItems(NoH).Description = FolderD         'コピー先
         AppState.BackupFileItems(NoH).Note = My.Forms.MainForm.ClassifyPath(FolderD, FolderA)  'ファイル名取り出しTextFileName=ファイル名 FolderA=パス
         AppState.BackupFileItems(NoH).IsSelected = True           '解決する
 
