@@ -34,6 +34,8 @@ Partial Public Class GridOverlayForm
             Dim BlendF As New LayeredWindowBlend With {.BlendOp = 0, .BlendFlags = 2, .SourceConstantAlpha = CByte(MaxAlpha), .AlphaFormat = BlendAlphaFormat}
             Me.Size = New Size(bmp.Width, bmp.Height)
             UpdateLayeredWindow(Me.Handle, screenDC, New Point(Me.Left, Me.Top), New Size(Me.Width, Me.Height), memDC, New Point(Me.Left, Me.Top), 0, BlendF, UpdateLayeredAlpha)
+        Catch ex As TypeLoadException
+            ' Bridge (README): no user32/gdi32 off Windows; GridPictureBox already shows the grid.
         Finally
             If screenDC = IntPtr.Zero = False Then
                 ReleaseDC(IntPtr.Zero, screenDC)    'デスクトップデバイスコンテキストの解放

@@ -757,9 +757,9 @@ Public Class MainForm
     Private Sub 座標表示チェック_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CoordinateCheckBox.CheckedChanged
         If CoordinateCheckBox.Checked Then
             ' The coordinate window's timer runs only while that window is shown.
-            AppState.CoordinateForm.Timer1.Enabled = True
+            AppState.CoordinateForm.PollTimer.Enabled = True
             AppState.CoordinateForm.Show()
-        Else : AppState.CoordinateForm.Timer1.Enabled = False : AppState.CoordinateForm.Hide()
+        Else : AppState.CoordinateForm.PollTimer.Enabled = False : AppState.CoordinateForm.Hide()
         End If
     End Sub
 
