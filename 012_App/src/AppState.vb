@@ -372,9 +372,9 @@ Module AppState
         MainFormInstance.Refresh()
         IsMessageShowing = False
         ' After load, the form is shown again in Normal state, which undoes a Hide done by
-        ' CheckTimeout. Only this info variant also shows StartupWindow.
+        ' CheckTimeout. Only this info variant also shows MainForm.
         If MainFormInstance.IsPostLoad Then
-            My.Forms.StartupWindow.Show()
+            My.Forms.MainForm.Show()
             MainFormInstance.Show()
             MainFormInstance.WindowState = FormWindowState.Normal
         End If

@@ -399,7 +399,7 @@ Finish:
             ' only for that time.
             Me.WindowState = FormWindowState.Minimized
             Me.Hide()
-            Global.App.Settings.AppHost.MainWindowHost.StartupWindow.Hide()
+            Global.App.Settings.AppHost.MainWindowHost.MainForm.Hide()
             _hideOnMinimize = True
             Thread.Sleep(500)
             dialog = New DuplicateManagerForm
@@ -412,7 +412,7 @@ Finish:
             dialog.ShowDialog()
             selectedPath = dialog.SelectedPath
             _hideOnMinimize = False
-            Global.App.Settings.AppHost.MainWindowHost.StartupWindow.Show()
+            Global.App.Settings.AppHost.MainWindowHost.MainForm.Show()
             Me.Show()
             Me.TopMost = AppState.IsTopmost
             MainTabControl.Refresh()

@@ -23,11 +23,11 @@ Partial Public Class MainForm2
                 If System.IO.File.Exists(cmdFile) = True Then
                     IsBusy = False
                     If AppState.IsSilent = True Then
-                        Settings.AppHost.MainWindowHost.StartupWindow.ShowInTaskbar = True
+                        Settings.AppHost.MainWindowHost.MainForm.ShowInTaskbar = True
                     Else
-                        Settings.AppHost.MainWindowHost.StartupWindow.ShowInTaskbar = False
+                        Settings.AppHost.MainWindowHost.MainForm.ShowInTaskbar = False
                     End If
-                    Settings.AppHost.MainWindowHost.StartupWindow.Show()
+                    Settings.AppHost.MainWindowHost.MainForm.Show()
                     MenuItem01.Enabled = True
                     HiddenForLaunch = False
                     Me.Show()
@@ -104,11 +104,11 @@ Partial Public Class MainForm2
                                 IsBusy = False
 
                                 If AppState.IsSilent = True Then
-                                    Settings.AppHost.MainWindowHost.StartupWindow.ShowInTaskbar = True
+                                    Settings.AppHost.MainWindowHost.MainForm.ShowInTaskbar = True
                                 Else
-                                    Settings.AppHost.MainWindowHost.StartupWindow.ShowInTaskbar = False
+                                    Settings.AppHost.MainWindowHost.MainForm.ShowInTaskbar = False
                                 End If
-                                Settings.AppHost.MainWindowHost.StartupWindow.Show()
+                                Settings.AppHost.MainWindowHost.MainForm.Show()
 
                                 MenuItem01.Enabled = True
                                 HiddenForLaunch = False

@@ -399,12 +399,12 @@ Partial Public Class MainForm2
         ' This is reached whether the answer was Yes or No, so the viewer starts in both cases.
         IsBusy = True
 
-        My.Forms.StartupWindow.ShowInTaskbar = False
+        My.Forms.MainForm.ShowInTaskbar = False
 
         'Ｗｉｎ、タスクバーの順　かつ、２度　全てを透明にする
         HiddenForLaunch = True
         Me.Hide()
-        My.Forms.StartupWindow.Hide()
+        My.Forms.MainForm.Hide()
 
         'ガード処理　アイコンフラッシュウィンドウを削除したバージョンだと
         'Ｗｉｎタイトル、タスクバーによっては　完全に透明にできないことがある
@@ -415,7 +415,7 @@ Partial Public Class MainForm2
         System.Threading.Thread.Sleep(500)
 
         Me.Hide()
-        My.Forms.StartupWindow.Hide()
+        My.Forms.MainForm.Hide()
         System.Threading.Thread.Sleep(500)
 
         MenuItem01.Enabled = False

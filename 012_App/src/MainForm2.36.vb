@@ -617,7 +617,7 @@ Partial Public Class MainForm2
         FourthCheckBox2.Checked = AppState.UseSystemTray
 
         If Not AppState.IsSilent Then
-            My.Forms.StartupWindow.ShowInTaskbar = False
+            My.Forms.MainForm.ShowInTaskbar = False
         End If
 
         ToolTip.Active = AppState.ShowBalloon

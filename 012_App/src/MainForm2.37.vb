@@ -632,7 +632,7 @@ positionDone:
 
                 ' The checks inside apply whenever the startup window is not minimized. Every GoTo
                 ' skipFocus also skips the rest of the per-second block.
-                If (Global.App.Settings.AppHost.MainWindowHost.StartupWindow.WindowState = System.Windows.Forms.FormWindowState.Normal) OrElse (Global.App.Settings.AppHost.MainWindowHost.StartupWindow.WindowState <> System.Windows.Forms.FormWindowState.Minimized) Then
+                If (Global.App.Settings.AppHost.MainWindowHost.MainForm.WindowState = System.Windows.Forms.FormWindowState.Normal) OrElse (Global.App.Settings.AppHost.MainWindowHost.MainForm.WindowState <> System.Windows.Forms.FormWindowState.Minimized) Then
 
                     If AppState.IsMinimized = True Or IsMouseHeld = True Then
                         GoTo skipFocus

@@ -410,7 +410,7 @@ Partial Public Class MainForm2
     End Sub
 
     ''' <summary>
-    ''' Brings the window and StartupWindow back to normal state, centres the form, and re-enables
+    ''' Brings the window and MainForm back to normal state, centres the form, and re-enables
     ''' the form if it has stayed disabled.
     ''' </summary>
     Private Sub RestoreWindow()
@@ -420,8 +420,8 @@ Partial Public Class MainForm2
         Me.WindowState = FormWindowState.Normal
         ' Blocks the UI thread for 200 ms between leaving minimised state and showing the forms.
         System.Threading.Thread.Sleep(200)
-        My.Forms.StartupWindow.Show()
-        My.Forms.StartupWindow.WindowState = FormWindowState.Normal
+        My.Forms.MainForm.Show()
+        My.Forms.MainForm.WindowState = FormWindowState.Normal
         Me.Show()
         _isLayoutSuspended = False
         ' When minimise-on-start is set or the application is exiting, the second show is skipped.

@@ -67,7 +67,7 @@ Partial Class MainForm2
         End If
         AppState.LauncherInstance.SaveAll()
         ResetState()
-        My.Forms.StartupWindow.Close()
+        My.Forms.MainForm.Close()
     End Sub
 
     Private Sub HandleFormClosing(sender As Object, e As FormClosingEventArgs)

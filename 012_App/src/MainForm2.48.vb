@@ -153,9 +153,6 @@ Partial Public Class MainForm2
         System.Diagnostics.Process.Start(Application.StartupPath)
     End Sub
 
-    Private Sub onPlaceholderClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-    End Sub
-
     ''' <summary>
     ''' Show is modeless, so this returns at once. IsLoadComplete is cleared before the window
     ''' appears.
@@ -761,9 +758,9 @@ Partial Public Class MainForm2
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this runs on ReadOnlyCheckBox changes and mirrors them into the menu item.
+    ''' This runs on ReadOnlyCheckBox changes and mirrors them into the menu item.
     ''' </summary>
-    Private Sub onTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox.CheckedChanged
+    Private Sub OnReadOnlyCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox.CheckedChanged
         Dim noa As Long
         If _updatingRadios Then
             Exit Sub

@@ -718,8 +718,8 @@ Partial Public Class MainForm2
         If AppState.ShowMessage("オプション作成画面を開きますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
         '全てのメニュー一旦閉じる
-        My.Forms.StartupWindow.ShowInTaskbar = False
-        My.Forms.StartupWindow.Hide()
+        My.Forms.MainForm.ShowInTaskbar = False
+        My.Forms.MainForm.Hide()
 
         HiddenForLaunch = True
 
@@ -757,7 +757,7 @@ Partial Public Class MainForm2
         _optionsToolStarted = True
 
 
-        My.Forms.StartupWindow.Hide()
+        My.Forms.MainForm.Hide()
 
         HiddenForLaunch = True
 

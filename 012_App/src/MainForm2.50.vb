@@ -397,7 +397,7 @@ Partial Public Class MainForm2
 
         ' The startup window and this form stay hidden while the modal dialog is open.
         ' HiddenForLaunch marks that time.
-        AppHost.MainWindowHost.StartupWindow.Hide()
+        AppHost.MainWindowHost.MainForm.Hide()
 
         HiddenForLaunch = True
 
@@ -464,10 +464,10 @@ Partial Public Class MainForm2
 
         '起動時刻登録項目作成のために再表示
         If AppState.IsSilent = True Then
-            AppHost.MainWindowHost.StartupWindow.ShowInTaskbar = True
-            AppHost.MainWindowHost.StartupWindow.Show()
+            AppHost.MainWindowHost.MainForm.ShowInTaskbar = True
+            AppHost.MainWindowHost.MainForm.Show()
         Else
-            AppHost.MainWindowHost.StartupWindow.ShowInTaskbar = False
+            AppHost.MainWindowHost.MainForm.ShowInTaskbar = False
         End If
 
         HiddenForLaunch = False
@@ -961,7 +961,7 @@ Partial Public Class MainForm2
         End If
         Me.Hide()
 
-        With AppHost.MainWindowHost.StartupWindow
+        With AppHost.MainWindowHost.MainForm
             ' In silent mode the startup window is minimised, not hidden.
             If AppState.IsSilent = True Then
                 .WindowState = FormWindowState.Minimized

@@ -82,7 +82,7 @@ Partial Public Class MainForm2
                             fj.LoadIconAndShow()
                             fj.Show()
                             Me.WindowState = FormWindowState.Minimized
-                            App.Settings.AppHost.MainWindowHost.StartupWindow.WindowState = FormWindowState.Minimized
+                            App.Settings.AppHost.MainWindowHost.MainForm.WindowState = FormWindowState.Minimized
                         End If
                     End If
                 End If

@@ -879,7 +879,7 @@ Partial Public Class MainForm2
         ' Blocks the UI thread for 2 seconds after both forms are hidden and before hibernation
         ' starts.
         System.Threading.Thread.Sleep(2000)
-        My.Forms.HibernateForm.StartHibernate()
+        My.Forms.SuspendForm.SuspendSystem()
     End Sub
     Private Sub OnOpenPropertyTrayClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PropertyTrayButton.Click
         If AppState.ShowMessage("画面を閉じてプロパティ表示トレイを開きますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub

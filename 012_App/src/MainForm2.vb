@@ -129,7 +129,6 @@ Partial Public Class MainForm2
     Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents _menuSeparator As System.Windows.Forms.ToolStripSeparator
     ''' <summary>
     ''' This timer shares the UI thread with the other timers, so a slow Tick handler here
     ''' delays their ticks as well.
