@@ -123,7 +123,7 @@ Public Class MainForm
         AppState.EnableBlink = False
 
         AppState.TransparentWindow.Show()
-        AppState.TransparentWindow.d(AppState.CurrentBitmap)
+        AppState.TransparentWindow.SetBitmap(AppState.CurrentBitmap)
 
         ' IntervalSeconds holds the fit-mode code 1 to 6 used by RenderToScreen, not a time.
         ' Checking a radio fires its handler, which re-renders.
@@ -285,6 +285,14 @@ Public Class MainForm
     Private _picturesFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
 
     ''' <summary>
+    ''' The folder that new or broken settings start from: My Pictures, the folder that the start
+    ''' requires three pictures in.
+    ''' </summary>
+    Public Function GetDefaultFolder() As String
+        Return _picturesFolder
+    End Function
+
+    ''' <summary>
     ''' Picture used when the folder is missing or empty: an 800x600 white bitmap with a red
     ''' circle of radius 180 centered at (400, 300). It counts as fully opaque and blocks
     ''' SelectNextImage until a folder is chosen.
@@ -365,7 +373,7 @@ Public Class MainForm
         If AppState.DefaultAlpha > AppState.TransparencyPercent Then
             AppState.DefaultAlpha = AppState.TransparencyPercent
         End If
-        AppState.TransparentWindow.d(AppState.CurrentBitmap)
+        AppState.TransparentWindow.SetBitmap(AppState.CurrentBitmap)
     End Sub
 
     Private _savedImageLocked As Boolean = False
@@ -501,7 +509,7 @@ Public Class MainForm
 
 
         Select Case AppState.IntervalSeconds
-            Case 2 '横幅に合わせる
+            Case 1 '横幅に合わせる
                 ' The scale is dw1/sw1, so the width fills the screen and the height follows
                 ' the aspect. 800x600 on 1920x1040 gives 1920x1440 at yb = -200, cropping 200
                 ' rows at top and bottom.
@@ -512,7 +520,7 @@ Public Class MainForm
                 g.DrawImage(AppState.SpareBitmap, xb, yb, w2, h2)
 
 
-            Case 1 '縦幅に合わせる
+            Case 2 '縦幅に合わせる
                 ' The scale is dh1/sh1. 800x600 on 1920x1040 gives w2 = 1386.67, rounded to
                 ' 1387, and xb = 266.5, which CType rounds to the even value 266.
                 w2 = CType(dh1 / sh1 * sw1, Integer)
@@ -624,7 +632,7 @@ Public Class MainForm
             AppState.TransparentWindow.Height = AppState._clickCount
             AppState.TransparentWindow.Left = AppState.PositionX
             AppState.TransparentWindow.Top = AppState.PositionY
-            AppState.TransparentWindow.d(AppState.CurrentBitmap)
+            AppState.TransparentWindow.SetBitmap(AppState.CurrentBitmap)
 
         End If
 

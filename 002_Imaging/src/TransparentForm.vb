@@ -77,6 +77,8 @@ Public Class TransparentForm
             ' Flag &H2 (the UlwAlpha value) makes Windows use the blend structure instead of
             ' color key 0. It works only because CreateParams adds the layered style.
             UpdateLayeredWindow(Me.Handle, hDC, Location, Size, mDC, b, 0, a, &H2)
+        Catch ex As TypeLoadException
+            ' Bridge (README): no user32/gdi32 off Windows; the overlay stays blank here.
 
         Finally
             If hDC <> IntPtr.Zero Then
