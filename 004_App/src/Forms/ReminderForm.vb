@@ -13,31 +13,31 @@ Public Class ReminderForm
         Dim x As Rectangle = My.Computer.Screen.WorkingArea
 
         '開始位置
-        Dim X_Point As Integer = x.Width - CStartForm.Width
-        Dim Y_Point As Integer = x.Height - CStartForm.Height
+        Dim X_Point As Integer = x.Width - KitchenTimerForm.Width
+        Dim Y_Point As Integer = x.Height - KitchenTimerForm.Height
 
         ' CInt rounds halves to even: 761/2 gives 380, 763/2 gives 382.
         X_Point = CInt(X_Point / 2)
         Y_Point = CInt(Y_Point / 2)
 
-        CStartForm.Left = X_Point
-        CStartForm.Top = Y_Point
-        CStartForm.Refresh()
+        KitchenTimerForm.Left = X_Point
+        KitchenTimerForm.Top = Y_Point
+        KitchenTimerForm.Refresh()
     End Sub
 
     Private Sub FormLimit_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown, TimeLabel.MouseDown
         Me.Close()
-        CStartForm.Close()
+        KitchenTimerForm.Close()
         End
     End Sub
 
     ''' <summary>
-    ''' Copies CheckEvent's colour every tick (default 100 ms), so the flashing follows the main
+    ''' Copies EndingLabel's colour every tick (default 100 ms), so the flashing follows the main
     ''' window.
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles ReminderTimer.Tick
         'TIMERからの点滅
-        Me.BackColor = CStartForm.CheckEvent.BackColor
+        Me.BackColor = KitchenTimerForm.EndingLabel.BackColor
     End Sub
 End Class
 End Namespace
