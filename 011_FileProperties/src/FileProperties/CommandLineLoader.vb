@@ -143,7 +143,7 @@ Public Class CommandLineLoader
         If moji = """" Then argFile = Microsoft.VisualBasic.Left(argFile, Len(argFile) - 1)
 
         If argFile = "/" Then
-            With My.Forms.TimerForm
+            With My.Forms.ClockForm
                 .AnimationTimer.Interval = 3000
                 .AnimationTimer.Enabled = True
                 Dim msg As String
@@ -160,7 +160,7 @@ Public Class CommandLineLoader
                 Dim kato As String = Path.GetExtension(argFile).ToLower
             Catch ex As Exception
                 MsgBox(argFile & vbCrLf & "ファイル名が異常です")
-                My.Forms.TimerForm.Close()
+                My.Forms.ClockForm.Close()
                 End
             End Try
             Dim extention As String = Path.GetExtension(argFile)
@@ -171,7 +171,7 @@ Public Class CommandLineLoader
             err = IsSupportedExtension(extention)
 
             If err = False Then
-                With My.Forms.TimerForm
+                With My.Forms.ClockForm
                     .AnimationTimer.Interval = 7000
                     ._shouldExit = True
                     .AnimationTimer.Enabled = True
@@ -190,15 +190,15 @@ Public Class CommandLineLoader
             ' A size of 192 applies only when options were given without a size option.
             If Me.ImageSize = 0 Then
                 Me.ImageSize = 192
-                My.Forms.TimerForm.ClockPicture.Width = Me.ImageSize
-                My.Forms.TimerForm.ClockPicture.Height = Me.ImageSize
+                My.Forms.ClockForm.ClockPicture.Width = Me.ImageSize
+                My.Forms.ClockForm.ClockPicture.Height = Me.ImageSize
             End If
         End If
 
         ' The extension is checked before existence, so an unsupported but missing file reports
         ' the extension message.
         If argFile <> "" AndAlso System.IO.File.Exists(argFile) = False Then
-            With My.Forms.TimerForm
+            With My.Forms.ClockForm
                 .AnimationTimer.Interval = 3000
                 ._shouldExit = True
                 .AnimationTimer.Enabled = True
@@ -212,7 +212,7 @@ Public Class CommandLineLoader
             End With
         End If
 
-        With My.Forms.TimerForm
+        With My.Forms.ClockForm
             ' The countdown comes from TotalSeconds, not intTime. With no time option it stays 0.
             ' For example, 125 splits into 2 minutes and 5 seconds.
             ._minutesLeft = Microsoft.VisualBasic.Int(Me.TotalSeconds / 60)
@@ -232,7 +232,7 @@ Public Class CommandLineLoader
         ' still ends the program.
         If System.IO.Directory.Exists(intsys_sec) = True Then
             'フォルダ
-            With My.Forms.TimerForm
+            With My.Forms.ClockForm
                 ._shouldExit = True
                 .AnimationTimer.Interval = 5000
                 .AnimationTimer.Enabled = True
@@ -535,8 +535,8 @@ Public Class CommandLineLoader
         Next
 
         If ImageSize > 0 Then
-            My.Forms.TimerForm.ClockPicture.Width = ImageSize
-            My.Forms.TimerForm.ClockPicture.Height = ImageSize
+            My.Forms.ClockForm.ClockPicture.Width = ImageSize
+            My.Forms.ClockForm.ClockPicture.Height = ImageSize
         End If
     End Sub
 
@@ -567,17 +567,17 @@ Public Class CommandLineLoader
             Case "小"
                 ImageSize = 128
             Case "超滑らか", "超滑"
-                My.Forms.TimerForm.SuperSmoothRadio.Checked = True
+                My.Forms.ClockForm.SuperSmoothRadio.Checked = True
             Case "滑らか", "滑"
-                My.Forms.TimerForm.SmoothRadio.Checked = True
+                My.Forms.ClockForm.SmoothRadio.Checked = True
             Case "やや粗い", "や粗"
-                My.Forms.TimerForm.NormalRadio.Checked = True
+                My.Forms.ClockForm.NormalRadio.Checked = True
             Case "粗い", "粗"
-                My.Forms.TimerForm.CoarseRadio.Checked = True
+                My.Forms.ClockForm.CoarseRadio.Checked = True
         End Select
         ' This runs for every option, so _clockSize takes the current ImageSize, which is 0 until
         ' a size option has appeared.
-        My.Forms.TimerForm._clockSize = Me.ImageSize
+        My.Forms.ClockForm._clockSize = Me.ImageSize
     End Sub
 
     'タイマー時刻の設定
@@ -637,9 +637,9 @@ Public Class CommandLineLoader
                 Case Else
                     Dim FName As String
                     FName = Path.GetFileName(Application.ExecutablePath)
-                    My.Forms.TimerForm._alarmEnabled = True
-                    My.Forms.TimerForm.TickTimer.Interval = 5000
-                    My.Forms.TimerForm.TickTimer.Enabled = True
+                    My.Forms.ClockForm._alarmEnabled = True
+                    My.Forms.ClockForm.TickTimer.Interval = 5000
+                    My.Forms.ClockForm.TickTimer.Enabled = True
                     MsgBox(strKaku & vbCrLf & "このコマンドラインオプションは" & vbCrLf & "「" & FName & "」専用でないのが明白なので使用できません")
                     End
             End Select
