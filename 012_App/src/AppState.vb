@@ -182,6 +182,8 @@ Module AppState
         Public TargetPath As String
         Public FileSize As Long
         Public IconImage As Bitmap, ThumbnailImage As Bitmap
+        Public Flag As Boolean, IsFlagged As Boolean, IsScheduled As Boolean, ExeEnabled As Boolean, FileEnabled As Boolean, IsRunning As Boolean, IsArmed As Boolean, IsDisabled As Boolean, eae As Boolean
+        Public TargetTime As Date, ExeOption As String
     End Structure
 
     Public Structure ScheduleRule
@@ -201,6 +203,9 @@ Module AppState
         Public Details As String
         Public IsResolved As Boolean
         Public Resolution As String
+        Public IsLinked As Boolean, IsProgram As Boolean, HasExe As Boolean, UsesLink As Boolean, IsFile As Boolean, IsTitle As Boolean, IsEnabled As Boolean
+        Public IsStored As Boolean, IsCurrent As Boolean, IsDeleted As Boolean, IsHighlighted As Boolean
+        Public FilePath As String, TargetPath As String, LaunchPath As String, LimitText As String, FontSize As Single, IconIndex As Integer
     End Structure
 
     Public Structure WindowBounds
@@ -221,6 +226,9 @@ Module AppState
         Public Title As String, Path As String, IsSelected As Boolean, Caption As String
         Public NormalBitmap As Bitmap, HoverBitmap As Bitmap
         Public IsEnabled As Boolean, Index As Integer, IsChecked As Boolean, IsVisible As Boolean, Scale As Single, Weight As Integer, Tooltip As String, Level As Integer, IsFocusable As Boolean, IsClickable As Boolean
+        Public IconNo As Integer, FolderName As String, dvx As Boolean, dvv As Integer, dvs As Boolean, dvt As Boolean, dvw As String, dvm As Boolean
+        Public 拡張子有 As Boolean, 実在名 As String, 文字 As String, 割当先 As String, 割当有効 As Boolean, 窓独尊中枢 As Boolean, 系フォルダ As Boolean, 劇_幅 As Single, 強調表示 As Boolean, 場所 As String
+        Public Flag As Boolean, DelaySeconds As Integer, IsFolder As Boolean, Category As String, IsMarked As Boolean, TotalCount As Integer, IsFixed As Boolean, QuotePath As Boolean, LeadSeconds As Integer, ExeOption As String, UseCount As Integer, IsTimeRegistered As Boolean, IsImportant As Boolean
 
     End Structure
     Public Enum ToolbarLayout
@@ -253,21 +261,21 @@ Module AppState
         Compact
     End Enum
     Public Enum ErrorCode
-        Error0
-        Error1
-        Error2
-        Error3
-        Error4
-        Error5
-        Error6
-        Error7
-        Error8
-        Error9
-        Error10
-        Error11
+        AfterStartup
+        HourlyBefore
+        Daily
+        Weekdays
+        Sunday
+        Monday
+        Tuesday
+        Wednesday
+        Thursday
+        Friday
+        Saturday
+        ResumeFromSleep
         Error12
-        Error13
-        Error14
+        MouseIdle
+        Unused
     End Enum
     Public Enum ResultKind
         None

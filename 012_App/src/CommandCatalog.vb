@@ -200,7 +200,7 @@ Public Class CommandCatalog
         For msort = 0 To MenuItems.Length - 1
 
             Dim chel As String
-            chel = MenuItems(msort).ExeName
+            chel = MenuItems(msort).Path
 
             If chel <> "" Then chel = chel.ToLower
             If chel = "" Then Continue For   ''空なら次の行へ
@@ -689,7 +689,7 @@ Public Class CommandCatalog
                 ' Search starts at index 1; if nothing matches, ClickCount keeps its previous
                 ' value.
                 For tser = 1 To MenuItems.Length - 1
-                    If MenuItems(tser).ExeName.ToLower = sai.ToLower Then
+                    If MenuItems(tser).Path.ToLower = sai.ToLower Then
                         ClickCount = tser '選択
                         tser = 10000
                     End If
@@ -887,7 +887,7 @@ Public Class CommandCatalog
         Dim tmin As Integer
         Dim tsec As Integer
         For tnum = 0 To MenuItems.Length - 1
-            tcal = MenuItems(tnum).ExeName
+            tcal = MenuItems(tnum).Path
             If tfile = "" Then
                 If tcal = "" Then tfile2 = tnum : tnum = 10000
 
@@ -898,7 +898,7 @@ Public Class CommandCatalog
 
         For tnum2 = 0 To AlternateMenuItems.Length - 1
             Dim tsca As String
-            tsca = AlternateMenuItems(tnum2).ExeName
+            tsca = AlternateMenuItems(tnum2).Path
             If tdir = "" Then
                 If tsca = "" Then tdir2 = tnum2 : tnum2 = 10000
             Else

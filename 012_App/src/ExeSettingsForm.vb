@@ -16,7 +16,7 @@ Public Class ExeSettingsForm
         For i As Integer = 0 To AppState.SettingsInstance.CategoryNames.Length - 1
             TypeComboBox.Items.Add(AppState.SettingsInstance.CategoryNames(i))
         Next
-        Dim EXE種類 As Integer = AppState.MenuItems(AppState.ClickCount).dvg
+        Dim EXE種類 As Integer = AppState.MenuItems(AppState.ClickCount).Weight
         ' After Items.Clear the index is -1, so this raises SelectedIndexChanged and fills the
         ' extension list. It runs before the combo is disabled, so dvg is written back unchanged.
         TypeComboBox.SelectedIndex = EXE種類
@@ -34,7 +34,7 @@ Public Class ExeSettingsForm
         Dim EXE名 As String = ""
         Dim アイコンファイル名 As String = ""
         ExtensionTextBox.ReadOnly = True
-        EXE名 = AppState.MenuItems(AppState.ClickCount).dvk
+        EXE名 = AppState.MenuItems(AppState.ClickCount).Title
         アイコンファイル名 = AppState.MenuItems(AppState.ClickCount).dvw
         TypeComboBox.Enabled = False
         ' Built-in names keep the stored icon name and a locked combo. Only other EXEs can change
@@ -81,7 +81,7 @@ Public Class ExeSettingsForm
 
         Try
             ' A missing image makes Clone throw, which shows the default icon and "不可".
-            IconPictureBox.Image = CType(AppState.MenuItems(AppState.ClickCount).dvo.Clone, Image)
+            IconPictureBox.Image = CType(AppState.MenuItems(AppState.ClickCount).NormalBitmap.Clone, Image)
             ExeFileNameLabel.Text = アイコンファイル名
         Catch ex As Exception
             IconPictureBox.Image = CType(AppState.NormalIcon.Clone, Image)
@@ -113,7 +113,7 @@ Public Class ExeSettingsForm
         ExtensionTextBox.Refresh()
         ' Locked built-in entries keep their stored type.
         If TypeComboBox.Enabled Then
-            AppState.MenuItems(AppState.ClickCount).dvg = EXE種類
+            AppState.MenuItems(AppState.ClickCount).Weight = EXE種類
         End If
         EXE設定読込中変更()
         AppState.MainFormInstance.cmh()
@@ -126,10 +126,10 @@ Public Class ExeSettingsForm
             Next
             Return
         End If
-        EXE種類 = AppState.MenuItems(AppState.ClickCount).dvg
+        EXE種類 = AppState.MenuItems(AppState.ClickCount).Weight
         AppState.AlternateMenuItems(0).dvx = True
         For i As Integer = 1 To AppState.AlternateMenuItems.Length - 1
-            Dim 拡張子名 As String = AppState.AlternateMenuItems(i).dvn
+            Dim 拡張子名 As String = AppState.AlternateMenuItems(i).Caption
             Dim GOOD As String
             If 拡張子名 <> "" Then
                 拡張子名 = 拡張子名.ToLower()
@@ -162,11 +162,11 @@ Public Class ExeSettingsForm
     Private Sub 半透明確認(ByVal EXE名 As String)
         Dim 本来の名前 As String = System.IO.Path.GetFileNameWithoutExtension(EXE名)
         If Mid(本来の名前 & "          ", 1, 9) = "半透明Viewer" Then
-            Dim 種類 As Integer = AppState.MenuItems(AppState.ClickCount).dvg
+            Dim 種類 As Integer = AppState.MenuItems(AppState.ClickCount).Weight
             ' Setting dvg before SelectedIndex makes the change handler write 3, not the old type.
             If 種類 = 0 Or 種類 = 1 Then
                 種類 = 3
-                AppState.MenuItems(AppState.ClickCount).dvg = 種類
+                AppState.MenuItems(AppState.ClickCount).Weight = 種類
                 TypeComboBox.SelectedIndex = 種類
                 ExtensionTextBox.Refresh()
                 EXE設定読込中変更()

@@ -68,10 +68,10 @@ Public Class FailureForm
     Public Sub ShowEntry(ByVal 開始終了 As Object, ByVal デスクトップ名 As Object)
         Dim STR時刻 As String
 
-        exeText = Form可視(SelectedEntries(CInt(開始終了)).dzk)             'Exe
-        fileText = Form可視(SelectedEntries(CInt(開始終了)).dzl)         'パラ
-        beforeText = Form可視(SelectedEntries(CInt(開始終了)).dzm)             '前処理
-        afterText = Form可視(SelectedEntries(CInt(開始終了)).dzn)             '後処理
+        exeText = Form可視(SelectedEntries(CInt(開始終了)).Arguments)             'Exe
+        fileText = Form可視(SelectedEntries(CInt(開始終了)).WorkingFolder)         'パラ
+        beforeText = Form可視(SelectedEntries(CInt(開始終了)).IconFilePath)             '前処理
+        afterText = Form可視(SelectedEntries(CInt(開始終了)).Category)             '後処理
 
         ' Refresh repaints at once so the Paint handlers draw the new text.
         ExePictureBox.Refresh()
@@ -88,7 +88,7 @@ Public Class FailureForm
         TimeLabel.Text = CurrentFolder
 
         Dim 足し算 As Integer
-        足し算 = SelectedEntries(SelectedRow).dzz
+        足し算 = SelectedEntries(SelectedRow).AlphaLevel
 
         ' Each part is zero-padded to two digits, so 9:05:03 becomes 09:05:03.
         STR時刻 = Strings.Right("00" & Now.Hour, 2) & ":" & Strings.Right("00" & Now.Minute, 2) & ":" & Strings.Right("00" & Now.Second, 2)

@@ -30,7 +30,7 @@ Partial Public Class MainForm2
         Dim sourceList As String = ""
         Dim targetList As String = ""
         For i As Integer = 0 To UBound(AppState.AlternateMenuItems)
-            Dim itemPath As String = AppState.AlternateMenuItems(i).FilePath
+            Dim itemPath As String = AppState.AlternateMenuItems(i).Title
             If System.IO.File.Exists(itemPath) = False Then Continue For
 
             Dim parentFolder As String = System.IO.Path.GetDirectoryName(itemPath)
@@ -90,14 +90,14 @@ Partial Public Class MainForm2
             Dim isListed As Boolean = False
 
             For j As Integer = 0 To UBound(AppState.AlternateMenuItems)
-                Dim listedPath As String = AppState.AlternateMenuItems(j).FilePath
+                Dim listedPath As String = AppState.AlternateMenuItems(j).Title
                 If listedPath = targetPath Then isListed = True
             Next
 
             ' An existing entry already points at the target, so it is left alone to avoid two
             ' entries for one file.
             If isListed = True Then Continue For
-            AppState.AlternateMenuItems(sourceIndexes(i)).FilePath = targetPath
+            AppState.AlternateMenuItems(sourceIndexes(i)).Title = targetPath
             sourceList = sourceList & targetPath & vbCrLf
 
         Next
@@ -118,7 +118,7 @@ Partial Public Class MainForm2
 
         Dim found As Boolean = False
         For i As Integer = 0 To UBound(AppState.AlternateMenuItems)
-            Dim fileName As String = System.IO.Path.GetFileName(AppState.AlternateMenuItems(i).FilePath)
+            Dim fileName As String = System.IO.Path.GetFileName(AppState.AlternateMenuItems(i).Title)
             If fileName.ToLower = "sample3.png" Then
                 found = True
             End If
@@ -128,7 +128,7 @@ Partial Public Class MainForm2
             If System.IO.File.Exists(samplePath) = True Then RegisterItem(samplePath)
 
             Dim groupIndex As Integer = 0
-            If AppState.AlternateMenuItems(AppState.DragStartX).FilePath = samplePath Then groupIndex = AppState.DragStartX '再生される
+            If AppState.AlternateMenuItems(AppState.DragStartX).Title = samplePath Then groupIndex = AppState.DragStartX '再生される
 
             Dim sample2Path As String = System.Windows.Forms.Application.StartupPath & "\使用Files\Sample2.png"
 
@@ -192,7 +192,7 @@ Partial Public Class MainForm2
         Next
 
         For i As Integer = 0 To UBound(AppState.AlternateMenuItems)
-            Dim itemPath As String = AppState.AlternateMenuItems(i).FilePath
+            Dim itemPath As String = AppState.AlternateMenuItems(i).Title
             If itemPath = unusedPath Then
                 altIndex = i
                 i = 10000
@@ -200,7 +200,7 @@ Partial Public Class MainForm2
         Next
 
         For j As Integer = 0 To UBound(AppState.MenuItems)
-            Dim itemPath As String = AppState.MenuItems(j).FilePath
+            Dim itemPath As String = AppState.MenuItems(j).Title
             If AppState.ShortMusicExeName = itemPath Then
                 menuIndex = j
                 j = 10000
@@ -225,7 +225,7 @@ Partial Public Class MainForm2
 
             For j As Integer = 0 To UBound(AppState.ScheduleRules)
 
-                Dim ruleCommand As String = AppState.ScheduleRules(j).CommandText
+                Dim ruleCommand As String = AppState.ScheduleRules(j).Name
                 Dim isDeleted As Boolean = AppState.ScheduleRules(j).IsDeleted
                 If isDeleted = False Then
                     If ruleCommand = ruleText Then
@@ -248,9 +248,9 @@ Partial Public Class MainForm2
         If altIndex >= 0 AndAlso menuIndex >= 0 AndAlso ruleIndex >= 0 AndAlso pathIndex >= 0 Then
 
             Dim pathInfo As String = pathIndex & "  " & AppState.SavedPaths(pathIndex)
-            Dim altInfo As String = altIndex & "  " & AppState.AlternateMenuItems(altIndex).FilePath
-            Dim menuInfo As String = menuIndex & "  " & AppState.MenuItems(menuIndex).FilePath
-            Dim ruleInfo As String = ruleIndex & "  " & AppState.ScheduleRules(ruleIndex).CommandText
+            Dim altInfo As String = altIndex & "  " & AppState.AlternateMenuItems(altIndex).Title
+            Dim menuInfo As String = menuIndex & "  " & AppState.MenuItems(menuIndex).Title
+            Dim ruleInfo As String = ruleIndex & "  " & AppState.ScheduleRules(ruleIndex).Name
 
             AppState.ClickCount = menuIndex
             AppState.DragStartX = altIndex
@@ -290,7 +290,7 @@ SkipSetup:
         Dim chimeName As String = "ソラシド.mid"
         found = False
         For i As Integer = 0 To UBound(AppState.AlternateMenuItems)
-            Dim fileName As String = System.IO.Path.GetFileName(AppState.AlternateMenuItems(i).FilePath)
+            Dim fileName As String = System.IO.Path.GetFileName(AppState.AlternateMenuItems(i).Title)
             If fileName.ToLower = chimeName Then
                 found = True
             End If
@@ -307,7 +307,7 @@ SkipSetup:
             Dim hasEndRule As Boolean = False
             Dim hasStartRule As Boolean = False
             For j As Integer = 0 To UBound(AppState.ScheduleRules)
-                Dim ruleCommand As String = AppState.ScheduleRules(j).CommandText
+                Dim ruleCommand As String = AppState.ScheduleRules(j).Name
                 Dim isDeleted As Boolean = AppState.ScheduleRules(j).IsDeleted
                 If isDeleted = False Then
                     If ruleCommand = endRule Then
@@ -341,7 +341,7 @@ SkipSetup:
             Dim startRuleIndex As Integer
 
             For j As Integer = 0 To UBound(AppState.ScheduleRules)
-                Dim ruleCommand As String = AppState.ScheduleRules(j).CommandText
+                Dim ruleCommand As String = AppState.ScheduleRules(j).Name
                 Dim isDeleted As Boolean = AppState.ScheduleRules(j).IsDeleted
                 If isDeleted = hasEndRule Then
                     If ruleCommand = endRule Then
@@ -385,7 +385,7 @@ SkipSetup:
 
         Dim found As Boolean = False
         For i As Integer = 0 To UBound(AppState.AlternateMenuItems)
-            Dim fileName As String = System.IO.Path.GetFileName(AppState.AlternateMenuItems(i).FilePath)
+            Dim fileName As String = System.IO.Path.GetFileName(AppState.AlternateMenuItems(i).Title)
             If fileName.ToLower = "音楽終了.wav" Then
                 found = True
             End If
@@ -625,10 +625,10 @@ SkipSetup:
             Dim value As String
             Dim lastError As Exception
             Try
-                value = AppState.MenuItems(menuIndex).FilePath
-                value = AppState.AlternateMenuItems(altIndex).FilePath
-                value = AppState.ScheduleRules(ruleIndex1).CommandText
-                value = AppState.ScheduleRules(ruleIndex2).CommandText
+                value = AppState.MenuItems(menuIndex).Title
+                value = AppState.AlternateMenuItems(altIndex).Title
+                value = AppState.ScheduleRules(ruleIndex1).Name
+                value = AppState.ScheduleRules(ruleIndex2).Name
             Catch ex As Exception
                 lastError = ex
                 AppState.IsSaved = True

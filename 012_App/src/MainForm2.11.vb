@@ -37,7 +37,7 @@ Partial Public Class MainForm2
         ReDim _lookupMatches(0)
         firstMatch = -1
         For i = 0 To UBound(AppState.SelectedEntries)
-            entryPath = AppState.SelectedEntries(i).FilePath
+            entryPath = AppState.SelectedEntries(i).WorkingFolder
             If entryPath = name Then
                 lastMatch = lastMatch + 1
                 ReDim Preserve _lookupMatches(lastMatch)
@@ -80,7 +80,7 @@ Finish:
         If AppState.ClickCount > UBound(AppState.MenuItems) Then
             searchText = FirstDetailTextBox.Text
             For i = 0 To UBound(AppState.MenuItems)
-                itemPath = AppState.MenuItems(i).FilePath
+                itemPath = AppState.MenuItems(i).Title
                 ' Blank paths and blank text are skipped, so two blanks never count as a match.
                 If itemPath <> "" And searchText <> "" Then
                     If itemPath.ToLower = searchText.ToLower Then
@@ -102,11 +102,11 @@ Finish:
         Dim snapX As Integer
         ' Exits quietly when ClickCount is outside MenuItems.
         Try
-            selectedPath = AppState.MenuItems(AppState.ClickCount).FilePath
+            selectedPath = AppState.MenuItems(AppState.ClickCount).Title
         Catch ex As Exception
             Exit Sub
         End Try
-        selectedPath = AppState.MenuItems(AppState.ClickCount).FilePath
+        selectedPath = AppState.MenuItems(AppState.ClickCount).Title
         matchIndex = -1
         _isFlashing2 = False
         ' While the list is not scrolled, a disabled item is not selected. Instead the list is
@@ -125,7 +125,7 @@ Finish:
             End If
         End If
         For index = 0 To UBound(AppState.SelectedEntries)
-            entryPath = AppState.SelectedEntries(index).FilePath
+            entryPath = AppState.SelectedEntries(index).WorkingFolder
             If entryPath = selectedPath Then
                 matchIndex = index
                 index = 10000
@@ -217,25 +217,25 @@ Finish:
         Dim menuPath As String
         Dim alternatePath As String
         Try
-            menuPath = AppState.MenuItems(AppState.ClickCount).FilePath
+            menuPath = AppState.MenuItems(AppState.ClickCount).Title
         Catch ex As Exception
             AppState.ClickCount = 0
             menuPath = ""
         End Try
         Try
-            alternatePath = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
+            alternatePath = AppState.AlternateMenuItems(AppState.DragStartX).Title
         Catch ex As Exception
             AppState.DragStartX = 0
             alternatePath = ""
         End Try
         Try
-            firstRule = AppState.ScheduleRules(AppState.ReadyCount).RuleName
+            firstRule = AppState.ScheduleRules(AppState.ReadyCount).Name
         Catch ex As Exception
             AppState.ReadyCount = 0
             firstRule = ""
         End Try
         Try
-            secondRule = AppState.ScheduleRules(AppState.ReadCount).RuleName
+            secondRule = AppState.ScheduleRules(AppState.ReadCount).Name
         Catch ex As Exception
             AppState.ReadCount = 1
             secondRule = ""
@@ -284,7 +284,7 @@ Finish:
             ReDim counts(0)
             _maxDuplicateCount = -1
             For i = 0 To UBound(AppState.MenuItems)
-                baseName = AppState.MenuItems(i).ItemName
+                baseName = AppState.MenuItems(i).Path
                 originalName = baseName
                 ' Strips one trailing "_", then one trailing digit, then one more "_". Example:
                 ' "tool_2_" becomes "tool", but "tool12" becomes "tool1" because only one digit is
@@ -305,7 +305,7 @@ Finish:
                     baseName = originalName
                 End If
                 For j = i To UBound(AppState.MenuItems)
-                    otherName = AppState.MenuItems(j).ItemName
+                    otherName = AppState.MenuItems(j).Path
                     otherOriginal = otherName
                     If i <> j Then
                         If Strings.Right(otherName, 1) = "_" Then
@@ -429,8 +429,8 @@ Finish:
                 ' Starts at 1, so item 0 is never matched. The comparison is case-insensitive, and
                 ' the first match wins.
                 For n = 1 To UBound(AppState.MenuItems)
-                    If AppState.MenuItems(n).FilePath <> "" Then
-                        If AppState.MenuItems(n).FilePath.ToLower = selectedPath.ToLower Then
+                    If AppState.MenuItems(n).Title <> "" Then
+                        If AppState.MenuItems(n).Title.ToLower = selectedPath.ToLower Then
                             matchIndex = n
                             n = 10000
                         End If
@@ -501,7 +501,7 @@ Finish:
                 UpdateFilterFlags()
                 UpdateFilterFlags()
                 UpdateTrackFlags()
-                selectedPath = AppState.MenuItems(row).FilePath
+                selectedPath = AppState.MenuItems(row).Title
                 FirstDetailTextBox.Text = selectedPath
                 PictureBox2.Refresh()
                 EntryListPicture.Refresh()
@@ -613,7 +613,7 @@ Finish:
                 UpdateFilterFlags()
                 UpdateTrackFlags()
                 UpdateTimerColors()
-                selectedPath = AppState.MenuItems(row).FilePath
+                selectedPath = AppState.MenuItems(row).Title
                 FirstDetailTextBox.Text = selectedPath
                 PictureBox2.Refresh()
                 EntryListPicture.Refresh()

@@ -283,7 +283,7 @@ SkipReset:
         ' return -1 in that case.
         ReDim matchIndexes(0)
         For i = 0 To AppState.SelectedEntries.Length - 1
-            Dim entryName As String = AppState.SelectedEntries(i).EntryName
+            Dim entryName As String = AppState.SelectedEntries(i).Title
             If entryName = searchName Then
                 lastMatch += 1
                 ReDim Preserve matchIndexes(lastMatch)
@@ -317,7 +317,7 @@ Done:
 
             Dim searchText As String = SecondDetailTextBox.Text
             For i = 0 To AppState.AlternateMenuItems.Length - 1
-                Dim itemName As String = AppState.AlternateMenuItems(i).ItemName
+                Dim itemName As String = AppState.AlternateMenuItems(i).Path
                 If Not (itemName = "") And Not (searchText = "") Then
                     If itemName.ToLower = searchText.ToLower Then
                         AppState.DragStartX = i
@@ -339,16 +339,16 @@ Done:
 
         ' An index outside the list, or a missing item, makes the open silently do nothing.
         Try
-            Dim probe As String = AppState.AlternateMenuItems(AppState.DragStartX).ItemName
+            Dim probe As String = AppState.AlternateMenuItems(AppState.DragStartX).Path
         Catch ex As Exception
             Exit Sub
         End Try
 
-        itemName = AppState.AlternateMenuItems(AppState.DragStartX).ItemName
+        itemName = AppState.AlternateMenuItems(AppState.DragStartX).Path
         _isFlashing = False
 
         If AppState.DropIndex = 0 Then
-            Dim isAvailable As Boolean = AppState.AlternateMenuItems(AppState.DragStartX).IsAvailable
+            Dim isAvailable As Boolean = AppState.AlternateMenuItems(AppState.DragStartX).IsSelected
             If isAvailable = False Then
                 _isFlashing = True
 
@@ -467,7 +467,7 @@ Done:
                 row = ComputeAltFrameIndex()
                 AppState.DragStartX = row
 
-                itemName = AppState.AlternateMenuItems(row).ItemName
+                itemName = AppState.AlternateMenuItems(row).Path
                 SecondDetailTextBox.Text = itemName
                 PictureBox1.Refresh()
                 ListPanel.Refresh()

@@ -15,7 +15,7 @@ Partial Public Class MainForm2
 
         Dim isImage As Boolean
         Dim extension As String
-        Dim filePath As String = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
+        Dim filePath As String = AppState.AlternateMenuItems(AppState.DragStartX).Title
         extension = System.IO.Path.GetExtension(filePath).ToLower
         ' isImage starts True and only Case Else clears it, so the empty cases all count as
         ' images; ToLower above lets ".PNG" match too.
@@ -51,40 +51,40 @@ Partial Public Class MainForm2
                 ' an empty annotation.
                 If caller = "recから" Then
                     Dim row As Integer = AppState.SelectedRow
-                    If AppState.SelectedEntries(row).IsChecked = True Then
+                    If AppState.SelectedEntries(row).IsDefault = True Then
                         isChecked = True
                     End If
-                    Dim modeName As String = AppState.ScheduleModeNames(AppState.SelectedEntries(row).ScheduleMode)
+                    Dim modeName As String = AppState.ScheduleModeNames(AppState.SelectedEntries(row).AlphaLevel)
                     ' Each part is zero-padded to two digits, e.g. 1, 5, 9 gives "01:05:09".
-                    Dim timeText As String = Strings.Right("00" & CStr(AppState.SelectedEntries(row).Hours), 2) & ":" & Strings.Right("00" & CStr(AppState.SelectedEntries(row).Minutes), 2) & ":" & Strings.Right("00" & CStr(AppState.SelectedEntries(row).Seconds), 2)
-                    If AppState.SelectedEntries(row).ScheduleMode = 0 Then
-                        Dim hours As Integer = AppState.SelectedEntries(row).Hours
-                        Dim minutes As Integer = AppState.SelectedEntries(row).Minutes
-                        Dim seconds As Integer = AppState.SelectedEntries(row).Seconds
+                    Dim timeText As String = Strings.Right("00" & CStr(AppState.SelectedEntries(row).UsageCount), 2) & ":" & Strings.Right("00" & CStr(AppState.SelectedEntries(row).Rank), 2) & ":" & Strings.Right("00" & CStr(AppState.SelectedEntries(row).SortIndex), 2)
+                    If AppState.SelectedEntries(row).AlphaLevel = 0 Then
+                        Dim hours As Integer = AppState.SelectedEntries(row).UsageCount
+                        Dim minutes As Integer = AppState.SelectedEntries(row).Rank
+                        Dim seconds As Integer = AppState.SelectedEntries(row).SortIndex
                         ' In mode 0 the text is relative: 0h 0m 45s gives "45秒後", 2h 0m gives
                         ' "2時間後", and 1h 30m gives "90分後". The last two drop the seconds.
                         If hours = 0 And minutes = 0 Then
                             timeText = CStr(seconds) & "秒後"
                         ElseIf minutes = 0 Then
-                            timeText = CStr(AppState.SelectedEntries(row).Hours) & "時間後"
+                            timeText = CStr(AppState.SelectedEntries(row).UsageCount) & "時間後"
                         Else
-                            timeText = CStr(AppState.SelectedEntries(row).Hours * 60 + AppState.SelectedEntries(row).Minutes) & "分後"
+                            timeText = CStr(AppState.SelectedEntries(row).UsageCount * 60 + AppState.SelectedEntries(row).Rank) & "分後"
                         End If
                     End If
 
                     ' In mode 1 seconds are shown only when minutes are zero.
-                    If AppState.SelectedEntries(row).ScheduleMode = 1 Then
-                        Dim minutes As Integer = AppState.SelectedEntries(row).Minutes
+                    If AppState.SelectedEntries(row).AlphaLevel = 1 Then
+                        Dim minutes As Integer = AppState.SelectedEntries(row).Rank
                         If minutes = 0 Then
-                            timeText = CStr(AppState.SelectedEntries(row).Seconds) & "秒前"
+                            timeText = CStr(AppState.SelectedEntries(row).SortIndex) & "秒前"
                         Else
-                            timeText = CStr(AppState.SelectedEntries(row).Minutes) & "分前"
+                            timeText = CStr(AppState.SelectedEntries(row).Rank) & "分前"
                         End If
                     End If
 
-                    If AppState.SelectedEntries(row).ScheduleMode = 11 Then
-                        Dim minutes As Integer = AppState.SelectedEntries(row).Minutes
-                        Dim seconds As Integer = AppState.SelectedEntries(row).Seconds
+                    If AppState.SelectedEntries(row).AlphaLevel = 11 Then
+                        Dim minutes As Integer = AppState.SelectedEntries(row).Rank
+                        Dim seconds As Integer = AppState.SelectedEntries(row).SortIndex
                         ' For example, 2m 5s gives "125秒後".
                         timeText = CStr(minutes * 60 + seconds) & "秒後"
                     End If
@@ -94,15 +94,15 @@ Partial Public Class MainForm2
                 Dim selectedRow As Integer = AppState.SelectedRow
                 ' SelectedRow must be a valid index even for other callers, because this read
                 ' happens before the group is replaced.
-                Dim groupIndex As Integer = AppState.SelectedEntries(selectedRow).GroupIndex
+                Dim groupIndex As Integer = AppState.SelectedEntries(selectedRow).Height
                 If caller = "recから" Then
                 Else
                     groupIndex = AppState.DragStartX
                 End If
                 ' Counts checked entries in the same group as the item being opened.
                 For i As Integer = 0 To AppState.SelectedEntries.Length - 1
-                    If AppState.SelectedEntries(i).GroupIndex = groupIndex Then
-                        If AppState.SelectedEntries(i).IsChecked = True Then
+                    If AppState.SelectedEntries(i).Height = groupIndex Then
+                        If AppState.SelectedEntries(i).IsDefault = True Then
                             checkedCount += 1
                         End If
                     End If
@@ -124,7 +124,7 @@ Partial Public Class MainForm2
                 System.Threading.Thread.Sleep(200)
 
                 If viewer.HasLoadError Then
-                    AppState.AlternateMenuItems(AppState.DragStartX).IsAvailable = False
+                    AppState.AlternateMenuItems(AppState.DragStartX).IsSelected = False
                     viewer.Close()
                 End If
             End If
@@ -194,7 +194,7 @@ Partial Public Class MainForm2
                 Dim index As Integer = CInt(Int((AppState.DragStartY + _mouseDownY) / AppState.FontSize))
                 index = CInt(ComputeAltFrameIndex())
                 AppState.DragStartX = index
-                filePath = AppState.AlternateMenuItems(index).FilePath
+                filePath = AppState.AlternateMenuItems(index).Title
                 SecondDetailTextBox.Text = filePath
                 PictureBox1.Refresh()
                 ListPictureBox.Refresh()

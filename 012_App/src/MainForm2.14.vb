@@ -273,13 +273,13 @@ RESETNUMBER0:
                 サイズ = e.Graphics.MeasureString(NO文字列, fontForSmartDevice)
                 No文字幅 = サイズ.Width
                 No文字色R = No文字色R + X位置2
-                If AppState.AlternateMenuItems(項目).写像.Width > 4 Then
+                If AppState.AlternateMenuItems(項目).NormalBitmap.Width > 4 Then
                     If AppState.AlternateMenuItems(項目).窓独尊中枢 = True Then
                         ' Icons are drawn one pixel inside the row and two pixels smaller than
                         ' the row height.
-                        e.Graphics.DrawImage(AppState.AlternateMenuItems(項目).写像, No文字色R + 1, Y位置 + 1, 行行高さ0 - 2, 行行高さ0 - 2)
+                        e.Graphics.DrawImage(AppState.AlternateMenuItems(項目).NormalBitmap, No文字色R + 1, Y位置 + 1, 行行高さ0 - 2, 行行高さ0 - 2)
                     Else
-                        e.Graphics.DrawImage(AppState.AlternateMenuItems(項目).未写像, No文字色R + 1, Y位置 + 1, 行行高さ0 - 2, 行行高さ0 - 2)
+                        e.Graphics.DrawImage(AppState.AlternateMenuItems(項目).HoverBitmap, No文字色R + 1, Y位置 + 1, 行行高さ0 - 2, 行行高さ0 - 2)
                     End If
                 End If
 

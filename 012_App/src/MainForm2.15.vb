@@ -111,15 +111,15 @@ Partial Public Class MainForm2
         End If
 
         ' When all four sources are empty, there is nothing to store.
-        If AppState.MenuItems(AppState.ClickCount).FilePath = "" AndAlso _
-           AppState.AlternateMenuItems(AppState.DragStartX).FilePath = "" AndAlso _
+        If AppState.MenuItems(AppState.ClickCount).Title = "" AndAlso _
+           AppState.AlternateMenuItems(AppState.DragStartX).Title = "" AndAlso _
            AppState.ScheduleRules(AppState.ReadyCount).Name = "" AndAlso _
            AppState.ScheduleRules(AppState.ReadCount).Name = "" Then
             UpdateButton.Enabled = False
             Exit Sub
         End If
 
-        Dim switchText As String = AppState.AlternateMenuItems(AppState.DragStartX).SwitchText
+        Dim switchText As String = AppState.AlternateMenuItems(AppState.DragStartX).Caption
         If Not ConfirmUrlRegistration("File&Switch", switchText, ThirdTextBox.Text, FourthTextBox.Text) Then
             Exit Sub
         End If
@@ -178,11 +178,11 @@ Partial Public Class MainForm2
             .RunDuration = Day
         End With
         With AppState.SelectedEntries(index)
-            .Arguments = AppState.MenuItems(AppState.ClickCount).FilePath
-            .Title = AppState.MenuItems(AppState.ClickCount).DisplayName
-            .WorkingFolder = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
-            .Path = AppState.AlternateMenuItems(AppState.DragStartX).DisplayName
-            .HotkeyText = AppState.AlternateMenuItems(AppState.DragStartX).SwitchText
+            .Arguments = AppState.MenuItems(AppState.ClickCount).Title
+            .Title = AppState.MenuItems(AppState.ClickCount).Path
+            .WorkingFolder = AppState.AlternateMenuItems(AppState.DragStartX).Title
+            .Path = AppState.AlternateMenuItems(AppState.DragStartX).Path
+            .HotkeyText = AppState.AlternateMenuItems(AppState.DragStartX).Caption
             .IsPinned = AppState.IsHookInstalled
             .PositionX = AppState.ReadyCount
             .IconFilePath = AppState.ScheduleRules(AppState.ReadyCount).Name
@@ -192,8 +192,8 @@ Partial Public Class MainForm2
             .Label = AppState.ScheduleRules(AppState.ReadCount).Comment
             ' The icon is cloned so the entry keeps its own bitmap, independent of the menu item's
             ' picture.
-            .IconImage = CType(AppState.MenuItems(AppState.ClickCount).Picture.Clone(), Bitmap)
-            .ThumbnailImage = AppState.AlternateMenuItems(AppState.DragStartX).Picture
+            .IconImage = CType(AppState.MenuItems(AppState.ClickCount).NormalBitmap.Clone(), Bitmap)
+            .ThumbnailImage = AppState.AlternateMenuItems(AppState.DragStartX).NormalBitmap
             .IsHiddenEntry = True
         End With
         ' IsHiddenEntry stays True when either path exists on disk. It becomes False only when
@@ -231,8 +231,8 @@ Partial Public Class MainForm2
             Exit Sub
         End If
 
-        If AppState.MenuItems(AppState.ClickCount).FilePath = "" AndAlso _
-           AppState.AlternateMenuItems(AppState.DragStartX).FilePath = "" AndAlso _
+        If AppState.MenuItems(AppState.ClickCount).Title = "" AndAlso _
+           AppState.AlternateMenuItems(AppState.DragStartX).Title = "" AndAlso _
            AppState.ScheduleRules(AppState.ReadyCount).Name = "" AndAlso _
            AppState.ScheduleRules(AppState.ReadCount).Name = "" Then
             Call showMessageWindow("登録Error", "全内容がないので登録できません")
@@ -271,7 +271,7 @@ Partial Public Class MainForm2
             End If
         End If
 
-        switchText = AppState.AlternateMenuItems(AppState.DragStartX).SwitchText
+        switchText = AppState.AlternateMenuItems(AppState.DragStartX).Caption
         If Not ConfirmUrlRegistration("File&Switch", switchText, ThirdTextBox.Text, FourthTextBox.Text) Then
             Exit Sub
         End If
@@ -303,11 +303,11 @@ Partial Public Class MainForm2
             .SortIndex = AppState.LastOpenedTime.Second
             AppState.SelectedEntries(newIndex).Position = ExtraFirst
             AppState.SelectedEntries(newIndex).RunDuration = Day
-            .Arguments = AppState.MenuItems(AppState.ClickCount).FilePath
-            .Title = AppState.MenuItems(AppState.ClickCount).DisplayName
-            .WorkingFolder = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
-            .Path = AppState.AlternateMenuItems(AppState.DragStartX).DisplayName
-            .HotkeyText = AppState.AlternateMenuItems(AppState.DragStartX).SwitchText
+            .Arguments = AppState.MenuItems(AppState.ClickCount).Title
+            .Title = AppState.MenuItems(AppState.ClickCount).Path
+            .WorkingFolder = AppState.AlternateMenuItems(AppState.DragStartX).Title
+            .Path = AppState.AlternateMenuItems(AppState.DragStartX).Path
+            .HotkeyText = AppState.AlternateMenuItems(AppState.DragStartX).Caption
             .IsPinned = AppState.IsHookInstalled
             .PositionX = AppState.ReadyCount
             .IconFilePath = AppState.ScheduleRules(AppState.ReadyCount).Name
@@ -315,9 +315,9 @@ Partial Public Class MainForm2
             .Category = AppState.ScheduleRules(AppState.ReadCount).Name
             .Description = AppState.ScheduleRules(AppState.ReadyCount).Comment
             .Label = AppState.ScheduleRules(AppState.ReadCount).Comment
-            .IconImage = CType(AppState.MenuItems(AppState.ClickCount).Picture.Clone(), Bitmap)
+            .IconImage = CType(AppState.MenuItems(AppState.ClickCount).NormalBitmap.Clone(), Bitmap)
             ' The thumbnail is cloned here, so the new entry owns both bitmaps.
-            AppState.SelectedEntries(newIndex).ThumbnailImage = CType(AppState.AlternateMenuItems(AppState.DragStartX).Picture.Clone(), Bitmap)
+            AppState.SelectedEntries(newIndex).ThumbnailImage = CType(AppState.AlternateMenuItems(AppState.DragStartX).NormalBitmap.Clone(), Bitmap)
             .IsDefault = True
             .IsHiddenEntry = True
         End With
@@ -384,7 +384,7 @@ Partial Public Class MainForm2
         ' by SelectedEntries.Length, so WindowBoundsList needs at least that many elements. If no
         ' slot matches, foundIndex stays 0 and the view scrolls to the top.
         For i = 0 To AppState.SelectedEntries.Length - 1
-            entryIndex = AppState.WindowBoundsList(i).EntryIndex
+            entryIndex = AppState.WindowBoundsList(i).HeightValue
             If entryIndex = index Then
                 foundIndex = i
                 ' Setting i past the bound ends the loop at the first match.
@@ -529,7 +529,7 @@ Partial Public Class MainForm2
         Dim itemPath As String
         Dim isValid As Boolean = False
         If AppState.ClickCount <= AppState.MenuItems.Length - 1 Then
-            itemPath = AppState.MenuItems(AppState.ClickCount).FilePath
+            itemPath = AppState.MenuItems(AppState.ClickCount).Title
             ' An empty path counts as valid here. Otherwise it must be an existing file.
             If itemPath = "" OrElse File.Exists(itemPath) Then
                 isValid = True
@@ -542,7 +542,7 @@ Partial Public Class MainForm2
 
         isValid = False
         If AppState.DragStartX <= AppState.AlternateMenuItems.Length - 1 Then
-            itemPath = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
+            itemPath = AppState.AlternateMenuItems(AppState.DragStartX).Title
             ' This path may also be an existing directory.
             If itemPath = "" OrElse File.Exists(itemPath) OrElse Directory.Exists(itemPath) Then
                 isValid = True

@@ -41,13 +41,13 @@ Partial Public Class MainForm2
                 .UsageCount = AppState.LastOpenedTime.Hour
                 .Rank = AppState.LastOpenedTime.Minute
                 .SortIndex = AppState.LastOpenedTime.Second
-                .Arguments = AppState.MenuItems(AppState.ClickCount).Value
-                .Title = AppState.MenuItems(AppState.ClickCount).Text
-                .WorkingFolder = AppState.AlternateMenuItems(AppState.DragStartX).Value
-                .Path = AppState.AlternateMenuItems(AppState.DragStartX).Text
-                .HotkeyText = AppState.AlternateMenuItems(AppState.DragStartX).Hotkey
-                .IconImage = AppState.MenuItems(AppState.ClickCount).Image
-                .ThumbnailImage = AppState.AlternateMenuItems(AppState.DragStartX).Image
+                .Arguments = AppState.MenuItems(AppState.ClickCount).Title
+                .Title = AppState.MenuItems(AppState.ClickCount).Path
+                .WorkingFolder = AppState.AlternateMenuItems(AppState.DragStartX).Title
+                .Path = AppState.AlternateMenuItems(AppState.DragStartX).Path
+                .HotkeyText = AppState.AlternateMenuItems(AppState.DragStartX).Caption
+                .IconImage = AppState.MenuItems(AppState.ClickCount).NormalBitmap
+                .ThumbnailImage = AppState.AlternateMenuItems(AppState.DragStartX).NormalBitmap
             End With
 
         Next
@@ -104,18 +104,18 @@ Partial Public Class MainForm2
             AppState.SelectedEntries(entryNo).Rank = AppState.LastOpenedTime.Minute
             AppState.SelectedEntries(entryNo).SortIndex = AppState.LastOpenedTime.Second
 
-            AppState.SelectedEntries(entryNo).Arguments = AppState.MenuItems(entryNo).Value
-            AppState.SelectedEntries(entryNo).Title = AppState.MenuItems(entryNo).Text
-            AppState.SelectedEntries(entryNo).WorkingFolder = AppState.AlternateMenuItems(entryNo).Value
-            AppState.SelectedEntries(entryNo).Path = AppState.AlternateMenuItems(entryNo).Text
+            AppState.SelectedEntries(entryNo).Arguments = AppState.MenuItems(entryNo).Title
+            AppState.SelectedEntries(entryNo).Title = AppState.MenuItems(entryNo).Path
+            AppState.SelectedEntries(entryNo).WorkingFolder = AppState.AlternateMenuItems(entryNo).Title
+            AppState.SelectedEntries(entryNo).Path = AppState.AlternateMenuItems(entryNo).Path
 
 
-            AppState.SelectedEntries(entryNo).HotkeyText = AppState.AlternateMenuItems(entryNo).Hotkey
+            AppState.SelectedEntries(entryNo).HotkeyText = AppState.AlternateMenuItems(entryNo).Caption
             AppState.SelectedEntries(entryNo).PositionX = 0
             AppState.SelectedEntries(entryNo).PositionY = 1
 
-            AppState.SelectedEntries(entryNo).IconImage = AppState.MenuItems(entryNo).Image
-            AppState.SelectedEntries(entryNo).ThumbnailImage = AppState.AlternateMenuItems(entryNo).Image
+            AppState.SelectedEntries(entryNo).IconImage = AppState.MenuItems(entryNo).NormalBitmap
+            AppState.SelectedEntries(entryNo).ThumbnailImage = AppState.AlternateMenuItems(entryNo).NormalBitmap
 
             With AppState.SelectedEntries(entryNo)
                 .Width = entryNo
@@ -124,15 +124,15 @@ Partial Public Class MainForm2
                 .UsageCount = AppState.LastOpenedTime.Hour
                 .Rank = AppState.LastOpenedTime.Minute
                 .SortIndex = AppState.LastOpenedTime.Second
-                .Arguments = AppState.MenuItems(entryNo).Value
-                .Title = AppState.MenuItems(entryNo).Text
-                .WorkingFolder = AppState.AlternateMenuItems(entryNo).Value
-                .Path = AppState.AlternateMenuItems(entryNo).Text
-                .HotkeyText = AppState.AlternateMenuItems(entryNo).Hotkey
+                .Arguments = AppState.MenuItems(entryNo).Title
+                .Title = AppState.MenuItems(entryNo).Path
+                .WorkingFolder = AppState.AlternateMenuItems(entryNo).Title
+                .Path = AppState.AlternateMenuItems(entryNo).Path
+                .HotkeyText = AppState.AlternateMenuItems(entryNo).Caption
                 .PositionX = 0
                 .PositionY = 1
-                .IconImage = AppState.MenuItems(entryNo).Image
-                .ThumbnailImage = AppState.AlternateMenuItems(entryNo).Image
+                .IconImage = AppState.MenuItems(entryNo).NormalBitmap
+                .ThumbnailImage = AppState.AlternateMenuItems(entryNo).NormalBitmap
             End With
 
 

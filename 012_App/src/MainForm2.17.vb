@@ -291,30 +291,30 @@ Partial Public Class MainForm2
         Dim i As Integer
         Dim i2 As Integer
         '
-        S_TIME = Strings.Right("00" & AppState.SelectedEntries(Index).Hr, 2) & ":" & _
-                                Strings.Right("00" & AppState.SelectedEntries(Index).Minutes, 2) & ":" & _
-                                Strings.Right("00" & AppState.SelectedEntries(Index).Se, 2)
+        S_TIME = Strings.Right("00" & AppState.SelectedEntries(Index).UsageCount, 2) & ":" & _
+                                Strings.Right("00" & AppState.SelectedEntries(Index).Rank, 2) & ":" & _
+                                Strings.Right("00" & AppState.SelectedEntries(Index).SortIndex, 2)
         '
-        i = AppState.SelectedEntries(Index).Sw
+        i = AppState.SelectedEntries(Index).AlphaLevel
         ' Sw codes: 0 after launch, 1 hourly, 2 daily, 3 weekdays, 4–10 Sunday through Saturday.
         Select Case i
             Case 2
                 i_strR = "毎日"
             Case 1
                 i_strR = "毎時"
-                i2 = AppState.SelectedEntries(Index).Minutes
+                i2 = AppState.SelectedEntries(Index).Rank
                 If i2 = 0 Then
-                    S_TIME = CStr(AppState.SelectedEntries(Index).Se) & "秒前"
+                    S_TIME = CStr(AppState.SelectedEntries(Index).SortIndex) & "秒前"
                 Else
-                    S_TIME = CStr(AppState.SelectedEntries(Index).Minutes) & "分前"
+                    S_TIME = CStr(AppState.SelectedEntries(Index).Rank) & "分前"
                 End If
             Case 0
                 i_strR = "起動後"
                 i2 = AppState.LastOpenedTime.Minute
                 If i2 = 0 Then
-                    S_TIME = CStr(AppState.SelectedEntries(Index).Hr) & "時間後"
+                    S_TIME = CStr(AppState.SelectedEntries(Index).UsageCount) & "時間後"
                 Else
-                    S_TIME = CStr((AppState.SelectedEntries(Index).Hr * 60) + AppState.SelectedEntries(Index).Minutes) & "分後"
+                    S_TIME = CStr((AppState.SelectedEntries(Index).UsageCount * 60) + AppState.SelectedEntries(Index).Rank) & "分後"
                 End If
             Case 3
                 i_strR = "月_金"
@@ -336,16 +336,16 @@ Partial Public Class MainForm2
         If i = 0 Then
             Select Case AppState.LastOpenedTime.Minute
                 Case 0
-                    S_TIME = CStr(AppState.SelectedEntries(Index).Hr) & "時間後"
+                    S_TIME = CStr(AppState.SelectedEntries(Index).UsageCount) & "時間後"
                 Case Else
-                    S_TIME = CStr((AppState.SelectedEntries(Index).Hr * 60) + AppState.SelectedEntries(Index).Minutes) & "分後"
+                    S_TIME = CStr((AppState.SelectedEntries(Index).UsageCount * 60) + AppState.SelectedEntries(Index).Rank) & "分後"
             End Select
         ElseIf i = 1 Then
-            i2 = AppState.SelectedEntries(Index).Minutes
+            i2 = AppState.SelectedEntries(Index).Rank
             If i2 = 0 Then
-                S_TIME = CStr(AppState.SelectedEntries(Index).Se) & "秒前"
+                S_TIME = CStr(AppState.SelectedEntries(Index).SortIndex) & "秒前"
             Else
-                S_TIME = CStr(AppState.SelectedEntries(Index).Minutes) & "分前"
+                S_TIME = CStr(AppState.SelectedEntries(Index).Rank) & "分前"
             End If
         End If
         '

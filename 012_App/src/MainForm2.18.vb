@@ -268,21 +268,21 @@ Partial Public Class MainForm2
         entryIndex = AppState.SelectedRow
         ' entryIndex is not range-checked. SelectedRow and the stored indices must be valid for
         ' their arrays, or this throws IndexOutOfRangeException.
-        AppState.PendingTitle = AppState.SelectedEntries(entryIndex).dzm
-        AppState.PendingMessage = AppState.SelectedEntries(entryIndex).dzn
-        AppState.ClickCount = AppState.SelectedEntries(entryIndex).dzu
-        AppState.DragStartX = AppState.SelectedEntries(entryIndex).dzv
-        AppState.ReadyCount = AppState.SelectedEntries(entryIndex).dzw
-        AppState.ReadCount = AppState.SelectedEntries(entryIndex).dzx
+        AppState.PendingTitle = AppState.SelectedEntries(entryIndex).IconFilePath
+        AppState.PendingMessage = AppState.SelectedEntries(entryIndex).Category
+        AppState.ClickCount = AppState.SelectedEntries(entryIndex).Width
+        AppState.DragStartX = AppState.SelectedEntries(entryIndex).Height
+        AppState.ReadyCount = AppState.SelectedEntries(entryIndex).PositionX
+        AppState.ReadCount = AppState.SelectedEntries(entryIndex).PositionY
 
-        AppState.OpenCount = AppState.SelectedEntries(entryIndex).dzz
+        AppState.OpenCount = AppState.SelectedEntries(entryIndex).AlphaLevel
         Dim aString As String = AppState.ScheduleModeNames(AppState.OpenCount)
         ' Assigning a different SelectedIndex raises SelectedIndexChanged before the rest of this
         ' sub runs.
         ComboBox4.SelectedIndex = AppState.OpenCount
 
         '時刻表示
-        AppState.IsHookInstalled = AppState.SelectedEntries(entryIndex).eaa
+        AppState.IsHookInstalled = AppState.SelectedEntries(entryIndex).IsPinned
         If AppState.IsHookInstalled = False Then
             CheckBox6.Checked = False
         Else
@@ -294,9 +294,9 @@ Partial Public Class MainForm2
         Dim Minute As Integer
         Dim Second As Integer
 
-        Hour = AppState.SelectedEntries(entryIndex).eab
-        Minute = AppState.SelectedEntries(entryIndex).eac
-        Second = AppState.SelectedEntries(entryIndex).ead
+        Hour = AppState.SelectedEntries(entryIndex).UsageCount
+        Minute = AppState.SelectedEntries(entryIndex).Rank
+        Second = AppState.SelectedEntries(entryIndex).SortIndex
 
         Dim aString1 As String = CStr(Now.Year) & "/" & CStr(Now.Month) & "/" & CStr(Now.Day)
         Dim bString1 As String = aString1 & " " & Hour & ":" & Minute & ":" & Second
@@ -318,32 +318,32 @@ Partial Public Class MainForm2
         _isSettingAltText = False
 
 
-        Dim aString2 As String = AppState.ScheduleRules(AppState.ReadyCount).RuleName
-        Dim aString3 As String = AppState.ScheduleRules(AppState.ReadCount).RuleName
+        Dim aString2 As String = AppState.ScheduleRules(AppState.ReadyCount).Name
+        Dim aString3 As String = AppState.ScheduleRules(AppState.ReadCount).Name
 
         SecondTextBox.Text = aString2
         FirstTextBox.Text = aString3
 
-        Dim aString4 As String = AppState.MenuItems(AppState.ClickCount).dvk
+        Dim aString4 As String = AppState.MenuItems(AppState.ClickCount).Title
         FirstDetailTextBox.Text = aString4
         ewp.Refresh()
 
         ' Clone gives the PictureBox its own Image, separate from the one stored in MenuItems.
-        PictureBox2.Image = CType(AppState.MenuItems(AppState.ClickCount).dvo.Clone, Image)
+        PictureBox2.Image = CType(AppState.MenuItems(AppState.ClickCount).NormalBitmap.Clone, Image)
 
         Dim aString5 As String
-        aString5 = AppState.AlternateMenuItems(AppState.DragStartX).dvk
+        aString5 = AppState.AlternateMenuItems(AppState.DragStartX).Title
         SecondDetailTextBox.Text = aString5
         ewr.Refresh()
-        PictureBox1.Image = CType(AppState.AlternateMenuItems(AppState.DragStartX).dvo.Clone, Image)
+        PictureBox1.Image = CType(AppState.AlternateMenuItems(AppState.DragStartX).NormalBitmap.Clone, Image)
 
         '呼び出しウィンドウのタイトル表示
         Dim aString6 As String
-        aString6 = AppState.ScheduleRules(AppState.ReadyCount).dyt
+        aString6 = AppState.ScheduleRules(AppState.ReadyCount).Name
         ThirdDetailTextBox.Text = aString6
 
         Dim aString7 As String
-        aString7 = AppState.ScheduleRules(AppState.ReadCount).dyt
+        aString7 = AppState.ScheduleRules(AppState.ReadCount).Name
         FourthDetailTextBox.Text = aString7
 
         DisplayItem(entryIndex)
@@ -370,15 +370,15 @@ Partial Public Class MainForm2
         ' This probes the current row's four indices. Any exception, such as an index out of
         ' range, ends the handler before any state is changed.
         Try
-            menuIndex = AppState.SelectedEntries(AppState.SelectedRow).dzu
-            altMenuIndex = AppState.SelectedEntries(AppState.SelectedRow).dzv
-            readyIndex = AppState.SelectedEntries(AppState.SelectedRow).dzw
-            readIndex = AppState.SelectedEntries(AppState.SelectedRow).dzx
+            menuIndex = AppState.SelectedEntries(AppState.SelectedRow).Width
+            altMenuIndex = AppState.SelectedEntries(AppState.SelectedRow).Height
+            readyIndex = AppState.SelectedEntries(AppState.SelectedRow).PositionX
+            readIndex = AppState.SelectedEntries(AppState.SelectedRow).PositionY
 
-            checkValue = AppState.MenuItems(menuIndex).dvl
-            checkValue = AppState.AlternateMenuItems(altMenuIndex).dvl
-            checkValue = AppState.ScheduleRules(readyIndex).dyt
-            checkValue = AppState.ScheduleRules(readIndex).dyt
+            checkValue = AppState.MenuItems(menuIndex).Path
+            checkValue = AppState.AlternateMenuItems(altMenuIndex).Path
+            checkValue = AppState.ScheduleRules(readyIndex).Name
+            checkValue = AppState.ScheduleRules(readIndex).Name
         Catch aException As Exception
             Exit Sub
         End Try
@@ -412,29 +412,29 @@ Partial Public Class MainForm2
 
         ' rowIndex must be valid for WindowBoundsList. The mapped entry is clamped only from
         ' above.
-        entryIndex = AppState.WindowBoundsList(rowIndex).ebf
+        entryIndex = AppState.WindowBoundsList(rowIndex).HeightValue
         If entryIndex > AppState.SelectedEntries.Length - 1 Then entryIndex = AppState.SelectedEntries.Length - 1
         AppState.SelectedRow = entryIndex
 
         Dim aString As String
 
         ' ''呼び出しファイルのインデックス表示
-        AppState.PendingTitle = AppState.SelectedEntries(entryIndex).dzm
-        AppState.PendingMessage = AppState.SelectedEntries(entryIndex).dzn
+        AppState.PendingTitle = AppState.SelectedEntries(entryIndex).IconFilePath
+        AppState.PendingMessage = AppState.SelectedEntries(entryIndex).Category
 
         ' ''インデックスのファイル名等表示
-        AppState.ClickCount = AppState.SelectedEntries(entryIndex).dzu
-        AppState.DragStartX = AppState.SelectedEntries(entryIndex).dzv
+        AppState.ClickCount = AppState.SelectedEntries(entryIndex).Width
+        AppState.DragStartX = AppState.SelectedEntries(entryIndex).Height
         '呼び出し先と呼び出し元のウィンドウ表示
-        AppState.ReadyCount = AppState.SelectedEntries(entryIndex).dzw
-        AppState.ReadCount = AppState.SelectedEntries(entryIndex).dzx
+        AppState.ReadyCount = AppState.SelectedEntries(entryIndex).PositionX
+        AppState.ReadCount = AppState.SelectedEntries(entryIndex).PositionY
 
         '表示方法・方式
-        AppState.OpenCount = AppState.SelectedEntries(entryIndex).dzz
+        AppState.OpenCount = AppState.SelectedEntries(entryIndex).AlphaLevel
         ' Only mode 12 loads ExtraFirst and Day. Every other mode resets both to 0.
         If AppState.OpenCount = 12 Then
-            ExtraFirst = AppState.SelectedEntries(entryIndex).eao
-            Day = AppState.SelectedEntries(entryIndex).eap
+            ExtraFirst = AppState.SelectedEntries(entryIndex).Position
+            Day = AppState.SelectedEntries(entryIndex).RunDuration
         Else
             ExtraFirst = 0
             Day = 0
@@ -445,7 +445,7 @@ Partial Public Class MainForm2
         ComboBox4.SelectedIndex = AppState.OpenCount
         Call UpdateControlStates()
         'アイテム
-        AppState.IsHookInstalled = AppState.SelectedEntries(entryIndex).eaa
+        AppState.IsHookInstalled = AppState.SelectedEntries(entryIndex).IsPinned
         If AppState.IsHookInstalled = False Then
             CheckBox6.Checked = False
         Else
@@ -457,9 +457,9 @@ Partial Public Class MainForm2
         Dim Minute As Integer
         Dim Second As Integer
 
-        Hour = AppState.SelectedEntries(entryIndex).eab
-        Minute = AppState.SelectedEntries(entryIndex).eac
-        Second = AppState.SelectedEntries(entryIndex).ead
+        Hour = AppState.SelectedEntries(entryIndex).UsageCount
+        Minute = AppState.SelectedEntries(entryIndex).Rank
+        Second = AppState.SelectedEntries(entryIndex).SortIndex
 
         Dim aString1 As String = CStr(Now.Year) & "/" & CStr(Now.Month) & "/" & CStr(Now.Day)
         Dim bstring1 As String = aString1 & " " & Hour & ":" & Minute & ":" & Second
@@ -479,8 +479,8 @@ Partial Public Class MainForm2
         _isSettingAltText = False
 
 
-        Dim aString2 As String = AppState.ScheduleRules(AppState.ReadyCount).RuleName
-        Dim aString3 As String = AppState.ScheduleRules(AppState.ReadCount).RuleName
+        Dim aString2 As String = AppState.ScheduleRules(AppState.ReadyCount).Name
+        Dim aString3 As String = AppState.ScheduleRules(AppState.ReadCount).Name
 
         SecondTextBox.Text = aString2
         FirstTextBox.Text = aString3
@@ -509,31 +509,31 @@ Partial Public Class MainForm2
 
         Dim aBln As Boolean = False
         Dim titleText As String
-        titleText = AppState.SelectedEntries(entryIndex).dzm
+        titleText = AppState.SelectedEntries(entryIndex).IconFilePath
         Dim messageText As String
-        messageText = AppState.SelectedEntries(entryIndex).dzn
+        messageText = AppState.SelectedEntries(entryIndex).Category
 
         If _modeCode = 5 Then '上方向
             Dim scrollText1 As String
-            scrollText1 = AppState.SelectedEntries(entryIndex).dzm
+            scrollText1 = AppState.SelectedEntries(entryIndex).IconFilePath
             ScrollToOption(scrollText1, True)
         ElseIf _modeCode = 5 Then
             Dim scrollText2 As String
-            scrollText2 = AppState.SelectedEntries(entryIndex).dzn
+            scrollText2 = AppState.SelectedEntries(entryIndex).Category
             ScrollToOption(scrollText2, False)
 
         ElseIf messageText <> "" And messageText <> "なし" Then
             Dim scrollText4 As String
-            scrollText4 = AppState.SelectedEntries(entryIndex).dzn
+            scrollText4 = AppState.SelectedEntries(entryIndex).Category
             ScrollToOption(scrollText4, False)
         ElseIf titleText <> "" And titleText <> "なし" Then
             Dim scrollText3 As String
-            scrollText3 = AppState.SelectedEntries(entryIndex).dzm
+            scrollText3 = AppState.SelectedEntries(entryIndex).IconFilePath
             ScrollToOption(scrollText3, True)
         Else
 
             Dim scrollText5 As String
-            scrollText5 = AppState.SelectedEntries(entryIndex).dzn
+            scrollText5 = AppState.SelectedEntries(entryIndex).Category
             ScrollToOption(scrollText5, False)
 
         End If
@@ -586,8 +586,8 @@ Partial Public Class MainForm2
         Dim Bln As Boolean = False
         Dim Ads1 As String
         Dim Ads2 As String
-        Ads1 = AppState.MenuItems(AppState.ClickCount).dvk
-        Ads2 = AppState.AlternateMenuItems(AppState.DragStartX).dvk
+        Ads1 = AppState.MenuItems(AppState.ClickCount).Title
+        Ads2 = AppState.AlternateMenuItems(AppState.DragStartX).Title
         ' The first path must be an existing file, while the second may be a file or a folder.
         ' Empty paths are not checked, but all four values empty also disables ewv.
         If Ads1 <> "" Then

@@ -110,7 +110,7 @@ Partial Public Class MainForm2
             _lastIndex = index
 
             previousRow = AppState.SelectedRow
-            entryRow = AppState.WindowBoundsList(index).EntryIndex
+            entryRow = AppState.WindowBoundsList(index).HeightValue
             If entryRow > AppState.SelectedEntries.Length - 1 Then entryRow = AppState.SelectedEntries.Length - 1
             AppState.SelectedRow = entryRow
             AppState.HoverIndex = 0

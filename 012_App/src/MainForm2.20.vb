@@ -79,7 +79,7 @@ Partial Public Class MainForm2
                 previousSelected = AppState.SelectedRow
                 ' Rows on screen map to entries through WindowBoundsList. i is the entry index
                 ' used for every entry access below.
-                i = AppState.WindowBoundsList(startindex_mod).EntryIndex
+                i = AppState.WindowBoundsList(startindex_mod).HeightValue
                 AppState.SelectedRow = i
                 If AppState.SelectedRow > AppState.SelectedEntries.Length - 1 Then
                     AppState.SelectedRow = AppState.SelectedEntries.Length - 1
@@ -102,7 +102,7 @@ Partial Public Class MainForm2
 
                     If w - 2 * font_size <= MousePositionX And MousePositionX <= w + 17 * font_size + 2 * font_size _
                             AndAlso (Not Formオプション) Then
-                        AppState.DragStartX = AppState.SelectedEntries(i).AlternateMenuIndex
+                        AppState.DragStartX = AppState.SelectedEntries(i).Height
                         Call OpenItem("recから")
                         Exit Sub
                     End If
@@ -114,9 +114,9 @@ Partial Public Class MainForm2
 
                     If w - 2 * font_size <= MousePositionX And MousePositionX <= w + 17 * font_size + 2 * font_size _
                             AndAlso (Not Formオプション) Then
-                        AppState.ClickCount = AppState.SelectedEntries(i).MenuIndex
+                        AppState.ClickCount = AppState.SelectedEntries(i).Width
                         ' A missing file ends the click silently, without the prompt.
-                        If Not System.IO.File.Exists(AppState.SelectedEntries(i).FilePath) Then
+                        If Not System.IO.File.Exists(AppState.SelectedEntries(i).WorkingFolder) Then
                             Exit Sub
                         End If
                         Dim ss_str0 As String
@@ -156,20 +156,20 @@ Partial Public Class MainForm2
                             btnJI_ChkRec_Click(0)
 
                             Dim cchk As Boolean
-                            cchk = AppState.SelectedEntries(i).IsChecked
+                            cchk = AppState.SelectedEntries(i).IsDefault
                             cchk = Not cchk
                             ' A ModeIndex 14 entry can never end up checked by this toggle.
-                            If AppState.SelectedEntries(i).ModeIndex = 14 Then
+                            If AppState.SelectedEntries(i).AlphaLevel = 14 Then
                                 cchk = False
                             End If
-                            AppState.SelectedEntries(i).IsChecked = cchk
+                            AppState.SelectedEntries(i).IsDefault = cchk
 
                             Dim needsConfirm As Boolean
                             needsConfirm = False
                             ' With SkipStartupTasks on, a mode 0 entry goes to the re-enable
                             ' prompt instead of refreshing. ActionExec then stays False, so
                             ' the web-link check below is skipped.
-                            If SkipStartupTasks AndAlso AppState.SelectedEntries(i).ModeIndex = 0 Then
+                            If SkipStartupTasks AndAlso AppState.SelectedEntries(i).AlphaLevel = 0 Then
                                 needsConfirm = True
                             Else
                                 _pendingState = True
@@ -197,7 +197,7 @@ Partial Public Class MainForm2
                                         If AppState.ShowMessage("起動数分後の全項目が実行しない設定になっています" & vbCrLf &
                                                                 "実行可能状態に戻しますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                                             _resetDone = False
-                                            AppState.SelectedEntries(i).IsChecked = True
+                                            AppState.SelectedEntries(i).IsDefault = True
                                             SkipStartupTasks = False
                                             NeedsRefresh = True
                                             accepted = True
@@ -226,7 +226,7 @@ Partial Public Class MainForm2
                             ' An entry that is not scheduled is always left unchecked,
                             ' whatever its previous state.
                             btnJI_ChkRec_Click(1)
-                            AppState.SelectedEntries(i).IsChecked = False
+                            AppState.SelectedEntries(i).IsDefault = False
                             AppState.CounterValue = 8
                         End If
                         _modeCode = 2
@@ -253,7 +253,7 @@ Partial Public Class MainForm2
                     _timeColumnRight = timeEnd
                     If (Not inUpper And Not inLower) AndAlso (timeStart < MousePositionX And MousePositionX < timeEnd) Then
                         Dim modeIndex As Integer
-                        modeIndex = AppState.SelectedEntries(i).ModeIndex
+                        modeIndex = AppState.SelectedEntries(i).AlphaLevel
                         Dim modeName As String
                         ' ModeIndex must be a valid index into ScheduleModeNames.
                         modeName = AppState.ScheduleModeNames(modeIndex)
@@ -261,8 +261,8 @@ Partial Public Class MainForm2
                         UpdateControlStates()
                         ' Only mode 12 uses ExtraIndex and DayIndex and enables Panel12.
                         If modeIndex = 12 Then
-                            ExtraFirst = AppState.SelectedEntries(i).ExtraIndex
-                            Day = AppState.SelectedEntries(i).DayIndex
+                            ExtraFirst = AppState.SelectedEntries(i).Position
+                            Day = AppState.SelectedEntries(i).RunDuration
                             ComboBox3.SelectedIndex = ExtraFirst
                             ComboBox2.SelectedIndex = Day
                             Panel12.Enabled = True
@@ -274,9 +274,9 @@ Partial Public Class MainForm2
                         Dim BB As Integer
                         Dim CC As Integer
 
-                        AA = AppState.SelectedEntries(i).Hour
-                        BB = AppState.SelectedEntries(i).Minute
-                        CC = AppState.SelectedEntries(i).Second
+                        AA = AppState.SelectedEntries(i).UsageCount
+                        BB = AppState.SelectedEntries(i).Rank
+                        CC = AppState.SelectedEntries(i).SortIndex
 
                         Dim dateText As String
                         dateText = Now.Year & "/" & Now.Month & "/" & Now.Day & " "
@@ -304,7 +304,7 @@ Partial Public Class MainForm2
                     _exeColumnRight = colEnd
                     If (Not inUpper And Not inLower) AndAlso (colStart < MousePositionX And MousePositionX < colEnd) Then
                         _exeClicked = True
-                        AppState.ClickCount = AppState.SelectedEntries(i).MenuIndex
+                        AppState.ClickCount = AppState.SelectedEntries(i).Width
                         Dim targetValue As Integer
                         Dim currentValue As Integer
                         Dim stepValue As Integer
@@ -340,7 +340,7 @@ Partial Public Class MainForm2
                     _fileColumnRight = colEnd
                     If (Not inUpper And Not inLower) AndAlso (colStart < MousePositionX And MousePositionX < colEnd) AndAlso Not Formオプション Then
                         _fileClicked = True
-                        AppState.DragStartX = AppState.SelectedEntries(i).AlternateMenuIndex
+                        AppState.DragStartX = AppState.SelectedEntries(i).Height
                         AnimateScrollOffset()
                         _modeCode = 4
                         AltMenuPictureBox.Refresh()
@@ -376,7 +376,7 @@ Partial Public Class MainForm2
                             End If
                             If Not Formオプション Then
                                 Dim beforeCommand As String
-                                beforeCommand = AppState.SelectedEntries(i).BeforeCommand
+                                beforeCommand = AppState.SelectedEntries(i).IconFilePath
                                 ScrollToOption(beforeCommand, True)
                                 _beforeClicked = True
                                 ' A second click in a row on the same entry's command column
@@ -420,7 +420,7 @@ Partial Public Class MainForm2
                         If inAfter Then
                             If Not Formオプション Then
                                 Dim afterCommand As String
-                                afterCommand = AppState.SelectedEntries(i).AfterCommand
+                                afterCommand = AppState.SelectedEntries(i).Category
                                 _afterClicked = True
                                 ScrollToOption(afterCommand, False)
                                 If lastOptionIndex = i Then
@@ -450,9 +450,9 @@ Partial Public Class MainForm2
                                 If (Not inUpper And Not inLower) AndAlso (colStart - margin < MousePositionX And MousePositionX < colEnd + margin) Then
                                     btnJI_ChkRec_Click(0)
                                     Dim minimized As Boolean
-                                    minimized = AppState.SelectedEntries(i).Minimized
+                                    minimized = AppState.SelectedEntries(i).IsPinned
                                     minimized = Not minimized
-                                    AppState.SelectedEntries(i).Minimized = minimized
+                                    AppState.SelectedEntries(i).IsPinned = minimized
                                     _modeCode = 7
                                     RefreshSchedule()
                                 End If
@@ -482,63 +482,63 @@ Partial Public Class MainForm2
 
                             AppState.SelectedRow = scankk2
 
-                            scankk2 = AppState.SelectedEntries(i).MenuIndex
+                            scankk2 = AppState.SelectedEntries(i).Width
                             If 0 <= scankk2 And scankk2 <= AppState.MenuItems.Length - 1 Then
                                 AppState.ClickCount = scankk2
                                 Call AnimateToPosition()
                             End If
 
-                            scankk2 = AppState.SelectedEntries(i).AlternateMenuIndex
+                            scankk2 = AppState.SelectedEntries(i).Height
                             If 0 <= scankk2 And scankk2 <= AppState.AlternateMenuItems.Length - 1 Then
                                 AppState.DragStartX = scankk2
                                 Call AnimateScrollOffset()
                             End If
 
-                            scankk2 = AppState.SelectedEntries(i).BeforeRuleIndex
+                            scankk2 = AppState.SelectedEntries(i).PositionX
                             If 0 <= scankk2 And scankk2 <= AppState.ScheduleRules.Length - 1 Then
                                 AppState.ReadyCount = scankk2
-                                Dim s0 As String = AppState.SelectedEntries(i).BeforeCommand
+                                Dim s0 As String = AppState.SelectedEntries(i).IconFilePath
                                 If s0 <> ThirdTextBox.Text Then
                                     _beforeClicked = True
                                     Call ScrollToOption(s0, True)
 
-                                    AppState.ReadyCount = AppState.SelectedEntries(i).BeforeRuleIndex
-                                    AppState.PendingTitle = AppState.SelectedEntries(i).BeforeCommand
+                                    AppState.ReadyCount = AppState.SelectedEntries(i).PositionX
+                                    AppState.PendingTitle = AppState.SelectedEntries(i).IconFilePath
 
                                     _isSettingEditorText = True
                                     ThirdTextBox.Text = AppState.PendingTitle
                                     ThirdTextBox.Refresh()
 
                                     _isSettingEditorText = False
-                                    Dim s As String = AppState.ScheduleRules(AppState.ReadyCount).Text
+                                    Dim s As String = AppState.ScheduleRules(AppState.ReadyCount).Name
                                     SecondTextBox.Text = s
                                     SecondTextBox.Refresh()
                                 End If
                             End If
 
-                            scankk2 = AppState.SelectedEntries(i).AfterRuleIndex
+                            scankk2 = AppState.SelectedEntries(i).PositionY
                             If 0 <= scankk2 And scankk2 <= AppState.ScheduleRules.Length - 1 Then
                                 AppState.ReadCount = scankk2
-                                Dim s0 As String = AppState.SelectedEntries(i).AfterCommand
+                                Dim s0 As String = AppState.SelectedEntries(i).Category
                                 If s0 <> FourthTextBox.Text Then
                                     _afterClicked = True
                                     Call ScrollToOption(s0, False)
 
-                                    AppState.ReadCount = AppState.SelectedEntries(i).AfterRuleIndex
-                                    AppState.PendingMessage = AppState.SelectedEntries(i).AfterCommand
+                                    AppState.ReadCount = AppState.SelectedEntries(i).PositionY
+                                    AppState.PendingMessage = AppState.SelectedEntries(i).Category
 
                                     _isSettingAltText = True
                                     FourthTextBox.Text = AppState.PendingMessage
                                     FourthTextBox.Refresh()
 
                                     _isSettingAltText = False
-                                    Dim s As String = AppState.ScheduleRules(AppState.ReadCount).Text
+                                    Dim s As String = AppState.ScheduleRules(AppState.ReadCount).Name
                                     FirstTextBox.Text = s
                                     FirstTextBox.Refresh()
                                 End If
                             End If
 
-                            AppState.IsHookInstalled = AppState.SelectedEntries(i).Minimized
+                            AppState.IsHookInstalled = AppState.SelectedEntries(i).IsPinned
                             CheckBox6.Checked = AppState.IsHookInstalled
                             CheckBox5.Checked = Not AppState.IsHookInstalled
                             Label32.Refresh()
@@ -552,14 +552,14 @@ Partial Public Class MainForm2
                         ' Unlike case 0, the rule index is used without a range check, so
                         ' BeforeRuleIndex must be a valid ScheduleRules index or this line
                         ' throws.
-                        AppState.ReadyCount = AppState.SelectedEntries(i).BeforeRuleIndex
-                        AppState.PendingTitle = AppState.SelectedEntries(i).BeforeCommand
+                        AppState.ReadyCount = AppState.SelectedEntries(i).PositionX
+                        AppState.PendingTitle = AppState.SelectedEntries(i).IconFilePath
                         _isSettingEditorText = True
                         ThirdTextBox.Text = AppState.PendingTitle
                         ThirdTextBox.Refresh()
                         _isSettingEditorText = False
 
-                        Dim s As String = AppState.ScheduleRules(AppState.ReadyCount).Text
+                        Dim s As String = AppState.ScheduleRules(AppState.ReadyCount).Name
                         SecondTextBox.Text = s
                         SecondTextBox.Refresh()
 
@@ -568,31 +568,31 @@ Partial Public Class MainForm2
 
                         ' AfterRuleIndex is used without a range check and must be a valid
                         ' ScheduleRules index.
-                        AppState.ReadCount = AppState.SelectedEntries(i).AfterRuleIndex
-                        AppState.PendingMessage = AppState.SelectedEntries(i).AfterCommand
+                        AppState.ReadCount = AppState.SelectedEntries(i).PositionY
+                        AppState.PendingMessage = AppState.SelectedEntries(i).Category
                         _isSettingAltText = True
                         FourthTextBox.Text = AppState.PendingMessage
                         FourthTextBox.Refresh()
                         _isSettingAltText = False
 
-                        Dim s As String = AppState.ScheduleRules(AppState.ReadCount).Text
+                        Dim s As String = AppState.ScheduleRules(AppState.ReadCount).Name
                         FirstTextBox.Text = s
                         FirstTextBox.Refresh()
 
                     Case 3
                         ss_case = "EXE"
 
-                        AppState.ClickCount = AppState.SelectedEntries(i).MenuIndex
+                        AppState.ClickCount = AppState.SelectedEntries(i).Width
 
                     Case 4
                         ss_case = "File"
 
-                        AppState.DragStartX = AppState.SelectedEntries(i).AlternateMenuIndex
+                        AppState.DragStartX = AppState.SelectedEntries(i).Height
 
                     Case 7
                         ss_case = "S最小化"
 
-                        AppState.IsHookInstalled = AppState.SelectedEntries(i).Minimized
+                        AppState.IsHookInstalled = AppState.SelectedEntries(i).IsPinned
 
                         CheckBox6.Checked = AppState.IsHookInstalled
                         CheckBox5.Checked = Not AppState.IsHookInstalled
@@ -602,7 +602,7 @@ Partial Public Class MainForm2
                     Case 1
                         ss_case = "Time"
 
-                        AppState.OpenCount = AppState.SelectedEntries(i).ModeIndex
+                        AppState.OpenCount = AppState.SelectedEntries(i).AlphaLevel
 
                         ' OpenCount must be a valid index for both ScheduleModeNames and
                         ' ComboBox4's items.
@@ -613,9 +613,9 @@ Partial Public Class MainForm2
                         Dim mm As Integer
                         Dim ss As Integer
 
-                        hh = AppState.SelectedEntries(i).Hour
-                        mm = AppState.SelectedEntries(i).Minute
-                        ss = AppState.SelectedEntries(i).Second
+                        hh = AppState.SelectedEntries(i).UsageCount
+                        mm = AppState.SelectedEntries(i).Rank
+                        ss = AppState.SelectedEntries(i).SortIndex
 
                         Dim datePart As String
                         datePart = Now.Year & "/" & Now.Month & "/" & Now.Day
@@ -703,11 +703,11 @@ Partial Public Class MainForm2
                 SecondDetailTextBox.Refresh()
                 PictureBox1.Refresh()
 
-                detailText = AppState.ScheduleRules(AppState.ReadyCount).Description
+                detailText = AppState.ScheduleRules(AppState.ReadyCount).Comment
                 ThirdDetailTextBox.Text = detailText
                 ThirdDetailTextBox.Refresh()
 
-                detailText = AppState.ScheduleRules(AppState.ReadCount).Description
+                detailText = AppState.ScheduleRules(AppState.ReadCount).Comment
                 FourthDetailTextBox.Text = detailText
                 FourthDetailTextBox.Refresh()
 
@@ -730,7 +730,7 @@ Partial Public Class MainForm2
             ' Reached only when the check column was toggled without the re-enable prompt.
             If ActionExec Then
                 Dim entryChecked As Boolean
-                entryChecked = AppState.SelectedEntries(i).IsChecked
+                entryChecked = AppState.SelectedEntries(i).IsDefault
                 If entryChecked Then
                     Dim isWeb As Boolean
                     isWeb = False
@@ -761,7 +761,7 @@ Partial Public Class MainForm2
                         End If
                     End If
 
-                    ext = AppState.SelectedEntries(i).BeforeCommand
+                    ext = AppState.SelectedEntries(i).IconFilePath
                     ' A command counts as a web address when its first four characters are
                     ' "http" or a space followed by "htt".
                     ext = Mid(ext, 1, 4)
@@ -772,7 +772,7 @@ Partial Public Class MainForm2
                         isWeb = True
                     End If
 
-                    ext = AppState.SelectedEntries(i).AfterCommand
+                    ext = AppState.SelectedEntries(i).Category
                     ext = Mid(ext, 1, 4)
                     If ext.ToLower() = "http" Then
                         isWeb = True

@@ -228,7 +228,7 @@ Partial Public Class MainForm2
                 ' WindowBoundsList maps a display position to an index into SelectedEntries.
                 ' The two arrays are known to be the same length, but the mapped index itself
                 ' is used unchecked.
-                entryIndex = AppState.WindowBoundsList(entryPos).EntryIndex
+                entryIndex = AppState.WindowBoundsList(entryPos).HeightValue
                 hoverEntry = -100
                 rowY = line * rowHeight + Int(firstIndex / rowHeight) * 0 - scrollRemainder
                 colX = 0
@@ -311,10 +311,10 @@ Partial Public Class MainForm2
                     ' is the only one. An out-of-range array index raises the exception that
                     ' moves on to the next choice.
                     Try
-                        neighborIndex = AppState.WindowBoundsList(entryPos - 1).EntryIndex
+                        neighborIndex = AppState.WindowBoundsList(entryPos - 1).HeightValue
                     Catch ex As Exception
                         Try
-                            neighborIndex = AppState.WindowBoundsList(entryPos + 1).EntryIndex
+                            neighborIndex = AppState.WindowBoundsList(entryPos + 1).HeightValue
                         Catch ex2 As Exception
                             neighborIndex = entryIndex
                         End Try

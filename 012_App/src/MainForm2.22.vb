@@ -288,8 +288,8 @@ A:
         If AppState.TimerInstance.IsPlaceholderText(Me.ThirdTextBox.Text) Then Me.ThirdTextBox.Text = ""
         If AppState.TimerInstance.IsPlaceholderText(Me.FourthTextBox.Text) Then Me.FourthTextBox.Text = ""
 
-        exePath = AppState.MenuItems(AppState.ClickCount).FilePath
-        filePath = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
+        exePath = AppState.MenuItems(AppState.ClickCount).Title
+        filePath = AppState.AlternateMenuItems(AppState.DragStartX).Title
         ' Keeps the record's exe for the FileInfoExeName test even when exeArg replaces exePath.
         Dim originalExe As String = exePath
         ' A non-empty fileArg replaces both paths, even when exeArg is empty.
@@ -453,7 +453,7 @@ A:
             Dim checkText As String
             ' The web check uses the record's file path, not fileArg. The " htt" test allows one
             ' leading space. The message is shown at most once per run.
-            checkText = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
+            checkText = AppState.AlternateMenuItems(AppState.DragStartX).Title
             checkText = System.IO.Path.GetExtension(checkText)
             If checkText.ToLower = ".url" Then
                 isWebTarget = True

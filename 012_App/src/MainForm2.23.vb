@@ -44,7 +44,7 @@ Partial Public Class MainForm2
             If isClickMode = True Then
                 'クリックモード
                 For i = 0 To AppState.SelectedEntries.Length - 1
-                    entryName = AppState.SelectedEntries(i).ClickLabel
+                    entryName = AppState.SelectedEntries(i).Title
                     If entryName = searchText Then
                         lastIndex = lastIndex + 1
                         ReDim Preserve _matchIndices(lastIndex)
@@ -56,7 +56,7 @@ Partial Public Class MainForm2
             Else
                 '選択リストモード
                 For j = 0 To AppState.SelectedEntries.Length - 1
-                    entryLabel = AppState.SelectedEntries(j).ListLabel
+                    entryLabel = AppState.SelectedEntries(j).Path
                     If entryLabel = searchText Then
                         lastIndex = lastIndex + 1
                         ReDim Preserve _matchIndices(lastIndex)
@@ -125,11 +125,11 @@ Partial Public Class MainForm2
         Dim otherTitleIsProgram As Boolean
         Dim otherTitle As String
         For m = 0 To AppState.ScheduleRules.Length - 1
-            title = AppState.ScheduleRules(m).Title
+            title = AppState.ScheduleRules(m).Name
             titleIsProgram = AppState.ScheduleRules(m).IsProgram
             If title <> "" Then
                 For n = m + 1 To AppState.ScheduleRules.Length - 1
-                    otherTitle = AppState.ScheduleRules(n).Title
+                    otherTitle = AppState.ScheduleRules(n).Name
                     otherTitleIsProgram = AppState.ScheduleRules(n).IsProgram
                     If title = otherTitle And Not (otherTitle = "") And titleIsProgram = otherTitleIsProgram Then
                         duplicatedTitle = True
@@ -151,11 +151,11 @@ Partial Public Class MainForm2
         ' Any failure reading the rule at SnapX, such as an index out of range, makes the handler
         ' do nothing.
         Try
-            Dim probe As String = AppState.ScheduleRules(AppState.SnapX).Title
+            Dim probe As String = AppState.ScheduleRules(AppState.SnapX).Name
         Catch ex As Exception
             Exit Sub
         End Try
-        itemText = AppState.ScheduleRules(AppState.SnapX).Title
+        itemText = AppState.ScheduleRules(AppState.SnapX).Name
         ' The Boolean is stored as a String and turned back with CBool at each use.
         itemFlag = AppState.ScheduleRules(AppState.SnapX).IsProgram
 
@@ -182,8 +182,8 @@ Partial Public Class MainForm2
         Dim entryName As String
         Dim entryLabel As String
         For i = 0 To AppState.SelectedEntries.Length - 1
-            entryName = AppState.SelectedEntries(i).ClickLabel
-            entryLabel = AppState.SelectedEntries(i).ListLabel
+            entryName = AppState.SelectedEntries(i).Title
+            entryLabel = AppState.SelectedEntries(i).Path
             If CBool(itemFlag) And entryName = itemText Then
                 targetIndex = i
                 i = 10000                   'break
@@ -256,7 +256,7 @@ Partial Public Class MainForm2
                 If clickedIndex < 0 Then clickedIndex = 0
                 If clickedIndex > AppState.ScheduleRules.Length - 1 Then clickedIndex = AppState.ScheduleRules.Length - 1
                 AppState.SnapX = clickedIndex
-                itemTitle = AppState.ScheduleRules(clickedIndex).Title
+                itemTitle = AppState.ScheduleRules(clickedIndex).Name
                 TimelinePanel.Refresh()
 
                 isProgram = AppState.ScheduleRules(clickedIndex).IsProgram
@@ -399,7 +399,7 @@ Partial Public Class MainForm2
                 If clickedIndex < 0 Then clickedIndex = 0
                 If clickedIndex > AppState.ScheduleRules.Length - 1 Then clickedIndex = AppState.ScheduleRules.Length - 1
                 AppState.SnapX = clickedIndex
-                itemTitle = AppState.ScheduleRules(clickedIndex).Title
+                itemTitle = AppState.ScheduleRules(clickedIndex).Name
                 TimelinePanel.Refresh()
                 ' Stays set while the text boxes and button states are updated from the clicked
                 ' rule.

@@ -175,7 +175,7 @@ LoopTugi:
                         bCardTag = True
                     End If
 
-                    If (AppState.ScheduleRules(iTaisyou).TagText = "") Then BrushC = New SolidBrush(Color.Black)
+                    If (AppState.ScheduleRules(iTaisyou).Comment = "") Then BrushC = New SolidBrush(Color.Black)
 
                     Dim fMVT As Single = AppState.PenWidth * ScaleFactor
                     ItemFontHeight = CInt(fMVT + 2 + 0)
@@ -201,7 +201,7 @@ LoopTugi:
                         BrushC = New SolidBrush(Color.White)
                     End If
 
-                    sItemC = AppState.ScheduleRules(iTaisyou).DisplayName
+                    sItemC = AppState.ScheduleRules(iTaisyou).Name
                     dMarginV1 = (AppState.PenWidth - h9) / 2
 
                     Dim TK5 As Single = 15
@@ -214,7 +214,7 @@ LoopTugi:
                     ' only for after rules when RepeatLimit is 6, one TK2 step to the right.
                     If (AppState.IsChanged = True) Then
                         If (AppState.RepeatLimit = 5) Then
-                            If (AppState.ScheduleRules(iTaisyou).IsBefore = True) Then
+                            If (AppState.ScheduleRules(iTaisyou).IsActive = True) Then
 
                                 sW = 30 * ScaleFactor * _dpiScale
                                 e.Graphics.FillRectangle(Brushes.Yellow, sW, dY + MarginV * 0, CInt(ItemFontWidth), CInt(ItemFontHeight))
@@ -222,7 +222,7 @@ LoopTugi:
                         End If
 
                         If (AppState.RepeatLimit = 6) Then
-                            If (AppState.ScheduleRules(iTaisyou).IsBefore = False) Then
+                            If (AppState.ScheduleRules(iTaisyou).IsActive = False) Then
 
                                 sW = 30 * ScaleFactor * _dpiScale
                                 e.Graphics.FillRectangle(Brushes.Green, sW + TK2, dY + MarginV * 0, CInt(ItemFontWidth), CInt(ItemFontHeight))
@@ -233,7 +233,7 @@ LoopTugi:
 
                     If (bCardTag = False) Then
 
-                        If (AppState.ScheduleRules(iTaisyou).IsBefore = True) Then
+                        If (AppState.ScheduleRules(iTaisyou).IsActive = True) Then
                             sW = 時刻X
                             e.Graphics.FillRectangle( _
                             BrushTouka, sW, dY + MarginV * 0, CInt(ItemFontWidth), CInt(ItemFontHeight))
@@ -248,7 +248,7 @@ LoopTugi:
 
                     ' Before and after marks sit in two columns. After marks are offset by TK2
                     ' from 時刻X.
-                    If (AppState.ScheduleRules(iTaisyou).IsBefore = True) Then
+                    If (AppState.ScheduleRules(iTaisyou).IsActive = True) Then
                         sW = 時刻X
                         e.Graphics.DrawString( _
                         "前", BoldFont2, BrushC, sW, dY + MarginV * 0)
@@ -261,7 +261,7 @@ LoopTugi:
                     ' Suffix "*" means an item name is set. "_*" means it also has an exe, and a
                     ' trailing "." marks a stored rule.
                     sTaisyou = ""
-                    If (AppState.ScheduleRules(iTaisyou).ItemName <> "") Then
+                    If (AppState.ScheduleRules(iTaisyou).Name <> "") Then
                         sTaisyou = "*"
                         If (AppState.ScheduleRules(iTaisyou).HasExe = True) Then
                             sTaisyou = "_*"
@@ -295,7 +295,7 @@ LoopTugi:
                         setFont3 = New Font(BaseFont.Name, AppState.ScheduleRules(iTaisyou).FontSize * _fontScale * ScaleFactor * _dpiScale)
                     End If
 
-                    SizeX = e.Graphics.MeasureString(AppState.ScheduleRules(iTaisyou).DisplayName, setFont3)
+                    SizeX = e.Graphics.MeasureString(AppState.ScheduleRules(iTaisyou).Name, setFont3)
 
                     Dim h7_5 As Single = (AppState.PenWidth - SizeX.Height) / 2
 
@@ -303,12 +303,12 @@ LoopTugi:
 
                     ' With no item name, or when nothing is pending, the display name is drawn.
                     ' Otherwise the item name is drawn in its place.
-                    If (AppState.ScheduleRules(iTaisyou).ItemName = "") Then
+                    If (AppState.ScheduleRules(iTaisyou).Name = "") Then
 
                     ElseIf (_pendingSave = True) Then
 
 
-                        Dim BName_0 As String = AppState.ScheduleRules(iTaisyou).ItemName
+                        Dim BName_0 As String = AppState.ScheduleRules(iTaisyou).Name
 
                         ' Item names are cut to 15 characters before the "* " prefix is added.
                         If (Len(BName_0) > 15) Then
@@ -368,7 +368,7 @@ OKc_no:
                     End If
 
                     e.Graphics.DrawString( _
-                    AppState.ScheduleRules(iTaisyou).DisplayName, setFont3, BrushC, sW + 1, dY + h7_5)
+                    AppState.ScheduleRules(iTaisyou).Name, setFont3, BrushC, sW + 1, dY + h7_5)
 
 LC0:
 
@@ -381,7 +381,7 @@ LC0:
                     If (AppState.IsHidden = True) And (AppState.IsPenDown = True) And _
                          (AppState.TimerCount = 0) Then
 
-                        Dim bCardBangumi As Boolean = AppState.ScheduleRules(iTaisyou).IsBefore
+                        Dim bCardBangumi As Boolean = AppState.ScheduleRules(iTaisyou).IsActive
 
                         ' Marks the selected row when it is also the ReadyCount before rule or the
                         ' ReadCount after rule. Stored rows then get a white line instead of a
@@ -480,7 +480,7 @@ LC0:
 
                                         ' The four spaces keep positions 2 to 5 inside the string
                                         ' for short TagText.
-                                        Dim sC_5 = AppState.ScheduleRules(iTaisyou).TagText & "    "
+                                        Dim sC_5 = AppState.ScheduleRules(iTaisyou).Comment & "    "
 
                                         For ii = 2 To 5
 
@@ -570,7 +570,7 @@ LC0:
                                 Dim fMarginH As Single = CSng(aFormRate / 12)
 
                                 e.Graphics.DrawImage( _
-                                AppState.IconItems(MHens).Icon, CSng(aICardView.Width - aFormRate - fMarginH), dY + fMarginH, _
+                                AppState.IconItems(MHens).Image, CSng(aICardView.Width - aFormRate - fMarginH), dY + fMarginH, _
                                 CSng(aFormRate - fMarginH * 2), CSng(aFormRate - fMarginH * 2))
                             End If
 

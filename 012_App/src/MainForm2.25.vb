@@ -176,17 +176,17 @@ Partial Public Class MainForm2
         Next
         '補テキストの両端設定
         For entryIndex = 0 To AppState.SelectedEntries.Length - 1
-            primaryIndex = AppState.SelectedEntries(entryIndex).PrimaryIndex
-            secondaryIndex = AppState.SelectedEntries(entryIndex).SecondaryIndex
+            primaryIndex = AppState.SelectedEntries(entryIndex).PositionX
+            secondaryIndex = AppState.SelectedEntries(entryIndex).PositionY
             ' Out-of-range indexes are skipped, which leaves the entry's previous comment in
             ' place rather than clearing it.
             If primaryIndex >= 0 And primaryIndex <= AppState.ScheduleRules.Length - 1 Then
                 primaryComment = AppState.ScheduleRules(primaryIndex).Comment
-                AppState.SelectedEntries(entryIndex).PrimaryComment = primaryComment
+                AppState.SelectedEntries(entryIndex).Description = primaryComment
             End If
             If secondaryIndex >= 0 And secondaryIndex <= AppState.ScheduleRules.Length - 1 Then
                 secondaryComment = AppState.ScheduleRules(secondaryIndex).Comment
-                AppState.SelectedEntries(entryIndex).SecondaryComment = secondaryComment
+                AppState.SelectedEntries(entryIndex).Label = secondaryComment
             End If
         Next
         '専用簡易タイマー(数秒用)オプションの文字列取得
@@ -279,7 +279,7 @@ Partial Public Class MainForm2
                 ' Details keep their earlier values.
                 For iconIndex = 1 To AppState.IconItems.Length - 1
                     '補テキストの時該当オプション文字を設定
-                    If AppState.IconItems(iconIndex).OptionName = matchWord Then
+                    If AppState.IconItems(iconIndex).Name = matchWord Then
                         AppState.ScheduleRules(scanIndex).ErrorNumber = iconIndex
                         AppState.ScheduleRules(scanIndex).Details = matchWord
                         iconIndex = 10000
@@ -623,15 +623,15 @@ Partial Public Class MainForm2
         changed = False
         For entryIndex = 0 To AppState.SelectedEntries.Length - 1
             If isPrimary = False Then
-                linkedIndex = AppState.SelectedEntries(entryIndex).SecondaryIndex
+                linkedIndex = AppState.SelectedEntries(entryIndex).PositionY
                 If linkedIndex = ruleIndex Then
-                    AppState.SelectedEntries(entryIndex).SecondaryText = newText
+                    AppState.SelectedEntries(entryIndex).Category = newText
                     changed = True
                 End If
             Else
-                linkedIndex = AppState.SelectedEntries(entryIndex).PrimaryIndex
+                linkedIndex = AppState.SelectedEntries(entryIndex).PositionX
                 If linkedIndex = ruleIndex Then
-                    AppState.SelectedEntries(entryIndex).PrimaryText = newText
+                    AppState.SelectedEntries(entryIndex).IconFilePath = newText
                     changed = True
                 End If
             End If

@@ -16,21 +16,21 @@ Partial Public Class MainForm2
 
         Dim nk As Integer
         nk = AppState.DragStartX
-        fpop = AppState.AlternateMenuItems(nk).FullPath
+        fpop = AppState.AlternateMenuItems(nk).Title
         ' When FullPath is empty, tsp stays Nothing, and none of the install-folder comparisons
         ' below match.
         If fpop <> "" Then tsp = Path.GetDirectoryName(fpop)
         Dim owdur As Boolean = False
         ' IsItemLoading is set here and is not cleared in this handler.
         IsItemLoading = True
-        tpop = AppState.AlternateMenuItems(nk).DisplayName
+        tpop = AppState.AlternateMenuItems(nk).Path
         ' Long names are cut to 15 characters plus a marker. A 20-character name shows as 16
         ' characters.
         If Len(tpop) > 15 Then
             tpop = Mid(tpop, 1, 15) & "～"
         End If
         ' The launcher's own startup folder gets a fixed label instead of its name.
-        If AppState.AlternateMenuItems(nk).FullPath = Application.StartupPath Then
+        If AppState.AlternateMenuItems(nk).Title = Application.StartupPath Then
             tpop = "起動時刻管理フォルダ"
         End If
         MenuItem172.Text = tpop
@@ -75,7 +75,7 @@ Partial Public Class MainForm2
             OpenFolderMenuItem.Enabled = True
             OpenFolderMenuItem.Text = "フォルダを開く"
             DetailsMenuItem.Enabled = True
-            DetailsMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Extension & conms & " の詳細情報"
+            DetailsMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " の詳細情報"
             Dim dto As DateTime = File.GetLastWriteTime(fpop)
             MenuItem33.Text = "更新日時　　" & dto.Year & "/" & VB.Right("00" & dto.Month, 2) & "/" & VB.Right("00" & dto.Day, 2)
             MenuItem31.Text = Path.GetFileName(fpop)
@@ -96,7 +96,7 @@ Partial Public Class MainForm2
             End If
             OpenFolderMenuItem.Enabled = exmo
             OpenFolderMenuItem.Text = "格納フォルダ見つからず"
-            DetailsMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Extension & conms & " の詳細情報"
+            DetailsMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " の詳細情報"
             MenuItem33.Text = "更新日時　　調査不能"
             MenuItem31.Text = Path.GetFileName(fpop)
             MenuItem32.Text = "格納場所　　" & srdr
@@ -104,7 +104,7 @@ Partial Public Class MainForm2
             If MenuItem31.Text = "" Then MenuItem31.Text = "なし"
 
             Dim lcpash As String
-            lcpash = AppState.AlternateMenuItems(nk).FullPath
+            lcpash = AppState.AlternateMenuItems(nk).Title
             Dim ktyp As String
             ktyp = ""
 
@@ -162,8 +162,8 @@ Partial Public Class MainForm2
             MenuItem172.Text = dempbbo
             RemoveFromListMenuItem.Text = conms & dempbbo & conms & " を一覧から削除"
         Else
-            RemoveFromListMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Extension & conms & " を一覧から削除"
-            MenuItem172.Text = tpop & AppState.AlternateMenuItems(nk).Extension
+            RemoveFromListMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " を一覧から削除"
+            MenuItem172.Text = tpop & AppState.AlternateMenuItems(nk).Caption
         End If
         If AppState.AlternateMenuItems(nk).IsTimeRegistered = False AndAlso AppState.AlternateMenuItems(nk).IsImportant = False Then RemoveFromListMenuItem.Enabled = True
         Dim checked1, unchecked1, total1, checked2, unchecked2, total2 As Integer
@@ -194,7 +194,7 @@ Partial Public Class MainForm2
 
 
         '時刻項目に関する事
-        fpop = AppState.AlternateMenuItems(nk).DisplayName
+        fpop = AppState.AlternateMenuItems(nk).Path
         ' fpop is reused for the display name from here on. Removal is allowed only for a named
         ' entry that is neither important nor time-registered.
         If fpop = "" Then GoTo p10

@@ -358,7 +358,7 @@ Partial Public Class MainForm2
                                           ByVal context As Boolean)
         Dim i As Integer
         For i = 0 To AppState.ScheduleRules.Length - 1
-            Dim eventName As String = AppState.ScheduleRules(i).MatchText
+            Dim eventName As String = AppState.ScheduleRules(i).Name
             Dim eventContext As Boolean = AppState.ScheduleRules(i).IsTitle
 
             If eventName = msg And eventContext = context Then
@@ -602,7 +602,7 @@ Partial Public Class MainForm2
         If sender01 = "コンテキストから" Then
 
             Dim s100 As String
-            s100 = AppState.AlternateMenuItems(i02).FilePath  '名称
+            s100 = AppState.AlternateMenuItems(i02).Title  '名称
             If s100 <> "" And (Not s08 = "") Then
 
                 ' The paths are compared ignoring case.

@@ -526,11 +526,11 @@ Partial Public Class MainForm2
             Else
                 ' PositionX may only point at a rule with IsPrimary set, and PositionY only at
                 ' one without it. Names are matched within each group.
-                Dim rulePrimary As Boolean = AppState.ScheduleRules(ruleIndex).IsPrimary
+                Dim rulePrimary As Boolean = AppState.ScheduleRules(ruleIndex).IsActive
                 If rulePrimary = False Then
                     mismatch = True
                 End If
-                Dim ruleName As String = AppState.ScheduleRules(ruleIndex).RuleName
+                Dim ruleName As String = AppState.ScheduleRules(ruleIndex).Name
                 If ruleName <> iconText Then
                     mismatch = True
                 End If
@@ -539,8 +539,8 @@ Partial Public Class MainForm2
             If mismatch = True Then
                 Dim ruleIdx As Integer
                 For ruleIdx = 0 To AppState.ScheduleRules.Length - 1
-                    Dim candidateName As String = AppState.ScheduleRules(ruleIdx).RuleName
-                    Dim candidatePrimary As Boolean = AppState.ScheduleRules(ruleIdx).IsPrimary
+                    Dim candidateName As String = AppState.ScheduleRules(ruleIdx).Name
+                    Dim candidatePrimary As Boolean = AppState.ScheduleRules(ruleIdx).IsActive
                     If iconText = candidateName And candidatePrimary = True Then
                         AppState.SelectedEntries(iconIdx).PositionX = ruleIdx
                     End If
@@ -556,11 +556,11 @@ Partial Public Class MainForm2
             If ruleIndex >= AppState.ScheduleRules.Length - 1 Then
                 mismatch = True
             Else
-                Dim rulePrimary As Boolean = AppState.ScheduleRules(ruleIndex).IsPrimary
+                Dim rulePrimary As Boolean = AppState.ScheduleRules(ruleIndex).IsActive
                 If rulePrimary = True Then
                     mismatch = True
                 End If
-                Dim ruleName As String = AppState.ScheduleRules(ruleIndex).RuleName
+                Dim ruleName As String = AppState.ScheduleRules(ruleIndex).Name
                 If ruleName <> categoryText Then
                     mismatch = True
                 End If
@@ -569,8 +569,8 @@ Partial Public Class MainForm2
             If mismatch = True Then
                 Dim ruleIdx As Integer
                 For ruleIdx = 0 To AppState.ScheduleRules.Length - 1
-                    Dim candidateName As String = AppState.ScheduleRules(ruleIdx).RuleName
-                    Dim candidatePrimary As Boolean = AppState.ScheduleRules(ruleIdx).IsPrimary
+                    Dim candidateName As String = AppState.ScheduleRules(ruleIdx).Name
+                    Dim candidatePrimary As Boolean = AppState.ScheduleRules(ruleIdx).IsActive
                     If FourthTextBox.Text = candidateName Then
                         ruleIdx = ruleIdx
                     End If

@@ -190,7 +190,7 @@ Partial Public Class MainForm2
         Dim isActive As Boolean
 
         For i = 0 To AppState.SelectedEntries.Length - 1
-            enableIndex = AppState.SelectedEntries(i).EnableIndex
+            enableIndex = AppState.SelectedEntries(i).PositionX
             wasActive = AppState.ScheduleRules(enableIndex).IsActive
             ' For each selection, the EnableIndex rule is switched on and then the DisableIndex
             ' rule is switched off. If both indices are equal, off wins because it runs second.
@@ -198,7 +198,7 @@ Partial Public Class MainForm2
                 AppState.ScheduleRules(enableIndex).IsActive = True
             End If
 
-            disableIndex = AppState.SelectedEntries(i).DisableIndex
+            disableIndex = AppState.SelectedEntries(i).PositionY
             isActive = AppState.ScheduleRules(disableIndex).IsActive
             If isActive = True Then
                 AppState.ScheduleRules(disableIndex).IsActive = False
@@ -490,7 +490,7 @@ Partial Public Class MainForm2
         ' The search starts at 1, so item 0 is never matched. If no item matches, menuIndex stays
         ' 0 and the new rule points at item 0.
         For j = 1 To AppState.MenuItems.Length - 1
-            Dim menuPath As String = AppState.MenuItems(j).FilePath.ToLower
+            Dim menuPath As String = AppState.MenuItems(j).Title.ToLower
 
             If menuPath = AppState.SemiTransparentViewerExeName.ToLower Then
                 menuIndex = j
@@ -567,7 +567,7 @@ Partial Public Class MainForm2
         ' The viewer's menu index goes to ClickCount. If no item matches, ClickCount keeps its
         ' previous value.
         For i = 0 To AppState.MenuItems.Length - 1
-            itemPath = AppState.MenuItems(i).FilePath
+            itemPath = AppState.MenuItems(i).Title
             If itemPath = AppState.SemiTransparentViewerExeName Then
                 AppState.ClickCount = i
                 i = 10000
@@ -575,7 +575,7 @@ Partial Public Class MainForm2
         Next
 
         ' DragStartX must already be a valid index into AlternateMenuItems.
-        imagePath = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
+        imagePath = AppState.AlternateMenuItems(AppState.DragStartX).Title
         extension = System.IO.Path.GetExtension(imagePath).ToLower
 
         Select Case extension
@@ -586,7 +586,7 @@ Partial Public Class MainForm2
         ' The first entry with an image extension is selected. If there is none, DragStartX is
         ' left unchanged.
         For j = 0 To AppState.AlternateMenuItems.Length - 1
-            candidatePath = AppState.AlternateMenuItems(j).FilePath
+            candidatePath = AppState.AlternateMenuItems(j).Title
             extension = System.IO.Path.GetExtension(candidatePath).ToLower
 
             Select Case extension

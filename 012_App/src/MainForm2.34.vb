@@ -21,20 +21,20 @@ Partial Public Class MainForm2
             MenuItem10.Visible = False
         End If
         TimerInstance.UpdateEdgeMenuVisibility()
-        ClickCount = SelectedEntries(index).ExeMenuIndex
-        DragStartX = SelectedEntries(index).FileMenuIndex
-        ReadyCount = SelectedEntries(index).BeforeRuleIndex
-        ReadCount = SelectedEntries(index).AfterRuleIndex
-        OpenCount = SelectedEntries(index).ModeIndex
+        ClickCount = SelectedEntries(index).Width
+        DragStartX = SelectedEntries(index).Height
+        ReadyCount = SelectedEntries(index).PositionX
+        ReadCount = SelectedEntries(index).PositionY
+        OpenCount = SelectedEntries(index).AlphaLevel
         Dim quote, today As String
         Dim startHour, startMinute, startSecond As Integer
         Dim modeName As String = ScheduleModeNames(OpenCount)
         ComboBox4.SelectedIndex = OpenCount
-        startHour = SelectedEntries(index).StartHour
-        startMinute = SelectedEntries(index).StartMinute
-        startSecond = SelectedEntries(index).StartSecond
-        ExtraFirst = SelectedEntries(index).ExtraFirstValue
-        Day = SelectedEntries(index).DayValue
+        startHour = SelectedEntries(index).UsageCount
+        startMinute = SelectedEntries(index).Rank
+        startSecond = SelectedEntries(index).SortIndex
+        ExtraFirst = SelectedEntries(index).Position
+        Day = SelectedEntries(index).RunDuration
         Dim exeModified As Date
         Dim exeMenuIndex, leadSeconds As Integer
         Dim exePath, version, versionText As String
@@ -95,26 +95,26 @@ Partial Public Class MainForm2
         exeFound = False
         MenuItem61.Enabled = False
 
-        If File.Exists(SelectedEntries(SelectedRow).ExePath) Then
+        If File.Exists(SelectedEntries(SelectedRow).Arguments) Then
             ExeDetailMenuItem.Enabled = True
-            ExeDetailMenuItem.Text = quote + SelectedEntries(SelectedRow).ExeName + quote + " 詳細情報"
+            ExeDetailMenuItem.Text = quote + SelectedEntries(SelectedRow).Title + quote + " 詳細情報"
             ExeMinimizeMenuItem.Enabled = True
             exeFound = True
             ExeMinimizeMenuItem.Text = "実行時にEXE先の画面を最小化"
-            If SelectedEntries(SelectedRow).MinimizeExe Then
+            If SelectedEntries(SelectedRow).IsPinned Then
                 ExeMinimizeMenuItem.Checked = True
             End If
             ' Minimize is forced off and disabled for this EXE and for TimerCommandLine, even when
             ' MinimizeExe is set.
-            If SelectedEntries(SelectedRow).ExePath = SemiTransparentViewerExeName Then
+            If SelectedEntries(SelectedRow).Arguments = SemiTransparentViewerExeName Then
                 ExeMinimizeMenuItem.Checked = False
                 ExeMinimizeMenuItem.Enabled = False
             End If
-            If SelectedEntries(SelectedRow).ExePath = TimerCommandLine Then
+            If SelectedEntries(SelectedRow).Arguments = TimerCommandLine Then
                 ExeMinimizeMenuItem.Checked = False
                 ExeMinimizeMenuItem.Enabled = False
             End If
-            exePath = SelectedEntries(SelectedRow).ExePath
+            exePath = SelectedEntries(SelectedRow).Arguments
             ' This keeps the FileVersion text up to the first "(". For example "6.1.7601.17514
             ' (win7)" gives "6.1.7601.17514 " with its trailing space. Setting charIndex to 10000
             ' ends the loop. If anything here throws, the error is swallowed and MenuItem37 keeps
@@ -141,10 +141,10 @@ Partial Public Class MainForm2
             MenuItem35.Text = Path.GetFileName(exePath)
             MenuItem56.Text = "全ての " + MenuItem35.Text + " の"
             MenuItem36.Text = "格納場所　　" + GetFolderLocationName(exePath)
-            exeMenuIndex = SelectedEntries(SelectedRow).ExeMenuIndex
+            exeMenuIndex = SelectedEntries(SelectedRow).Width
             leadSeconds = MenuItems(exeMenuIndex).LeadSeconds
             MenuItem46.Text = "EXE実行予定時刻の " & leadSeconds & " 秒前に実行"
-            useMenuIndex = SelectedEntries(SelectedRow).ExeMenuIndex
+            useMenuIndex = SelectedEntries(SelectedRow).Width
             MenuItem61.Text = "時間項目での使用回数 " & MenuItems(useMenuIndex).UseCount
         Else
             ExeDetailMenuItem.Enabled = False
@@ -154,7 +154,7 @@ Partial Public Class MainForm2
         End If
 
         ' Visibility follows whether the EXE exists, separately from the Enabled flags set above.
-        exeVisiblePath = SelectedEntries(SelectedRow).ExePath
+        exeVisiblePath = SelectedEntries(SelectedRow).Arguments
         exeVisible = File.Exists(exeVisiblePath)
         MenuItem37.Visible = exeVisible
         MenuItem36.Visible = exeVisible
@@ -166,34 +166,34 @@ Partial Public Class MainForm2
         ExeDetailMenuItem.Visible = exeVisible
         MenuItem62.Enabled = False
 
-        filePath = SelectedEntries(SelectedRow).FilePath
+        filePath = SelectedEntries(SelectedRow).WorkingFolder
         ' A folder counts as an existing target, the same as a file.
         If File.Exists(filePath) Or Directory.Exists(filePath) Then
             FileDetailMenuItem.Enabled = True
-            FileDetailMenuItem.Text = quote + SelectedEntries(SelectedRow).FileName + quote + " 詳細情報"
-            fileDetailPath = SelectedEntries(SelectedRow).FilePath
+            FileDetailMenuItem.Text = quote + SelectedEntries(SelectedRow).Path + quote + " 詳細情報"
+            fileDetailPath = SelectedEntries(SelectedRow).WorkingFolder
             fileModified = File.GetLastWriteTime(fileDetailPath)
             MenuItem42.Text = "更新日時　　" & fileModified.Year & "/" & Strings.Right("00" & fileModified.Month, 2) & "/" & Strings.Right("00" & fileModified.Day, 2)
             MenuItem40.Text = Path.GetFileName(fileDetailPath)
             MenuItem57.Text = "全ての " + MenuItem40.Text + " の"
             MenuItem41.Text = "格納場所　　" + GetFolderLocationName(fileDetailPath)
-            fileMenuIndex = SelectedEntries(SelectedRow).FileMenuIndex
+            fileMenuIndex = SelectedEntries(SelectedRow).Height
             MenuItem62.Text = "時間項目での使用回数 " & AlternateMenuItems(fileMenuIndex).UseCount
         Else
             FileDetailMenuItem.Enabled = False
         End If
 
-        exeCheckPath = SelectedEntries(SelectedRow).ExePath
-        fileCheckPath = SelectedEntries(SelectedRow).FilePath
+        exeCheckPath = SelectedEntries(SelectedRow).Arguments
+        fileCheckPath = SelectedEntries(SelectedRow).WorkingFolder
         exeExists = File.Exists(exeCheckPath)
         fileExists = File.Exists(fileCheckPath)
         fileDirExists = Directory.Exists(fileCheckPath)
-        exeCommand = SelectedEntries(SelectedRow).ExeCommand
-        fileCommand = SelectedEntries(SelectedRow).FileCommand
+        exeCommand = SelectedEntries(SelectedRow).Arguments
+        fileCommand = SelectedEntries(SelectedRow).WorkingFolder
         exeOn = SelectedEntries(SelectedRow).ExeEnabled
         fileOn = SelectedEntries(SelectedRow).FileEnabled
-        entryActive = SelectedEntries(SelectedRow).IsActive
-        menuIndex = SelectedEntries(SelectedRow).ExeMenuIndex
+        entryActive = SelectedEntries(SelectedRow).IsDefault
+        menuIndex = SelectedEntries(SelectedRow).Width
         menuEnabled = MenuItems(menuIndex).IsEnabled
 
         If exeCheckPath = "" And fileCheckPath = "" And (exeCommand = "" And fileCommand = "") Then
@@ -210,8 +210,8 @@ Partial Public Class MainForm2
             MenuItem21.Enabled = True
         End If
 
-        exeIndex = SelectedEntries(SelectedRow).ExeMenuIndex
-        fileIndex = SelectedEntries(SelectedRow).FileMenuIndex
+        exeIndex = SelectedEntries(SelectedRow).Width
+        fileIndex = SelectedEntries(SelectedRow).Height
         TimerInstance.CountLinkedEntries(exeIndex, fileIndex, exeChecked, exeUnchecked, exeTotal, fileChecked, fileUnchecked, fileTotal)
         MenuItem61.Text = "使用回数　　☑ " & exeChecked & " / □ " & exeUnchecked & " / 全 " & exeTotal
         MenuItem62.Text = "使用回数　　☑ " & fileChecked & " / □ " & fileUnchecked & " / 全 " & fileTotal
@@ -219,11 +219,11 @@ Partial Public Class MainForm2
         ' The loop also counts the selected entry itself. So sameCount is 0 only when the selected
         ' entry is disabled and no enabled entry shares its ExeGroup.
         sameCount = 0
-        group = SelectedEntries(SelectedRow).ExeGroup
+        group = SelectedEntries(SelectedRow).Width
         For i = 0 To SelectedEntries.Length - 1
             disabled = SelectedEntries(i).IsDisabled
             If Not disabled Then
-                otherGroup = SelectedEntries(i).ExeGroup
+                otherGroup = SelectedEntries(i).Width
                 If group = otherGroup Then
                     sameCount = sameCount + 1
                 End If
@@ -238,11 +238,11 @@ Partial Public Class MainForm2
         ' This uses the same rule as the ExeGroup count: the selected entry counts toward its own
         ' FileGroup unless it is disabled.
         sameCount = 0
-        group = SelectedEntries(SelectedRow).FileGroup
+        group = SelectedEntries(SelectedRow).Height
         For j = 0 To SelectedEntries.Length - 1
             disabled2 = SelectedEntries(j).IsDisabled
             If Not disabled2 Then
-                otherGroup2 = SelectedEntries(j).FileGroup
+                otherGroup2 = SelectedEntries(j).Height
                 If group = otherGroup2 Then
                     sameCount = sameCount + 1
                 End If
@@ -254,7 +254,7 @@ Partial Public Class MainForm2
             MenuItem55.Enabled = True
         End If
 
-        fileVisiblePath = SelectedEntries(SelectedRow).FilePath
+        fileVisiblePath = SelectedEntries(SelectedRow).WorkingFolder
         fileVisible = File.Exists(fileVisiblePath)
         If Not fileVisible Then
             fileVisible = Directory.Exists(fileVisiblePath)
@@ -274,8 +274,8 @@ Partial Public Class MainForm2
         ' Rule names longer than 20 characters are cut to 20 and "～" is added, so a 25-character
         ' name becomes 21 characters. The "なし" test runs after the cut.
         maxLength = CStr(20)
-        beforeIndex = SelectedEntries(SelectedRow).BeforeRuleIndex
-        ruleName = ScheduleRules(beforeIndex).RuleName
+        beforeIndex = SelectedEntries(SelectedRow).PositionX
+        ruleName = ScheduleRules(beforeIndex).Name
         If Len(ruleName) > CDbl(maxLength) Then
             ruleName = Mid(ruleName, 1, CInt(maxLength)) + "～"
         End If
@@ -285,8 +285,8 @@ Partial Public Class MainForm2
         ' "の" is appended so the text reads as a lead-in to the usage-count item that follows.
         ruleName += "の"
         MenuItem64.Text = ruleName
-        afterIndex = SelectedEntries(SelectedRow).AfterRuleIndex
-        ruleName = ScheduleRules(afterIndex).RuleName
+        afterIndex = SelectedEntries(SelectedRow).PositionY
+        ruleName = ScheduleRules(afterIndex).Name
         If Len(ruleName) > CDbl(maxLength) Then
             ruleName = Mid(ruleName, 1, CInt(maxLength)) + "～"
         End If
@@ -300,8 +300,8 @@ Partial Public Class MainForm2
         MenuItem65.Text = "使用回数　　☑ " & beforeChecked & " / □ " & beforeUnchecked & " / 全 " & beforeTotal
         MenuItem2.Text = "使用回数　　☑ " & afterChecked & " / □ " & afterUnchecked & " / 全 " & afterTotal
 
-        exeLabel = SelectedEntries(SelectedRow).ExeLabel
-        fileLabel = SelectedEntries(SelectedRow).FileLabel
+        exeLabel = SelectedEntries(SelectedRow).Title
+        fileLabel = SelectedEntries(SelectedRow).Path
         ' An empty label is shown as "なし". Any other label gets a "*" prefix.
         If exeLabel = "" Then
             exeLabel = "ラベル名　　なし "

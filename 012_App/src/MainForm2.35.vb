@@ -119,10 +119,10 @@ Partial Public Class MainForm2
         ' The loop never exits early, so when several rows match, the last matching index wins for
         ' each kind.
         For i = 0 To AppState.SelectedEntries.Length - 1
-            Dim 起動ファイル As String = AppState.SelectedEntries(i).StartFile
-            Dim 起動対象 As String = AppState.SelectedEntries(i).StartTarget
-            Dim 対象ファイル名 As String = AppState.SelectedEntries(i).TargetName
-            Dim 音量 As String = AppState.SelectedEntries(i).Volume
+            Dim 起動ファイル As String = AppState.SelectedEntries(i).IconFilePath
+            Dim 起動対象 As String = AppState.SelectedEntries(i).Category
+            Dim 対象ファイル名 As String = AppState.SelectedEntries(i).Title
+            Dim 音量 As String = AppState.SelectedEntries(i).Path
             ' 起動ファイル "/select,"
             ' 対象ファイル名 "エクスプローラ"
             If 起動ファイル = "/select," AndAlso 対象ファイル名 = "エクスプローラ" Then
@@ -141,21 +141,21 @@ Partial Public Class MainForm2
             フォルダー作成の順 = 要素Noなし
         End If
         AppState.SelectedRow = フォルダー作成の順
-        AppState.PendingTitle = AppState.SelectedEntries(フォルダー作成の順).StartFile
-        AppState.PendingMessage = AppState.SelectedEntries(フォルダー作成の順).StartTarget
-        AppState.ClickCount = AppState.SelectedEntries(フォルダー作成の順).ClickCount
-        AppState.DragStartX = AppState.SelectedEntries(フォルダー作成の順).DragStartX
-        AppState.ReadyCount = AppState.SelectedEntries(フォルダー作成の順).ReadyCount
-        AppState.ReadCount = AppState.SelectedEntries(フォルダー作成の順).ReadCount
-        AppState.OpenCount = AppState.SelectedEntries(フォルダー作成の順).OpenCount
+        AppState.PendingTitle = AppState.SelectedEntries(フォルダー作成の順).IconFilePath
+        AppState.PendingMessage = AppState.SelectedEntries(フォルダー作成の順).Category
+        AppState.ClickCount = AppState.SelectedEntries(フォルダー作成の順).Width
+        AppState.DragStartX = AppState.SelectedEntries(フォルダー作成の順).Height
+        AppState.ReadyCount = AppState.SelectedEntries(フォルダー作成の順).PositionX
+        AppState.ReadCount = AppState.SelectedEntries(フォルダー作成の順).PositionY
+        AppState.OpenCount = AppState.SelectedEntries(フォルダー作成の順).AlphaLevel
         ' OpenCount must be a valid index into both ScheduleModeNames and ComboBox4's items, or
         ' one of these lines throws.
         Dim 起動逆順 As String = AppState.ScheduleModeNames(AppState.OpenCount)
         ComboBox4.SelectedIndex = AppState.OpenCount
-        AppState.IsHookInstalled = AppState.SelectedEntries(フォルダー作成の順).IsHookInstalled
-        Dim 時 As Integer = AppState.SelectedEntries(フォルダー作成の順).Hour
-        Dim 分 As Integer = AppState.SelectedEntries(フォルダー作成の順).Minute
-        Dim 秒 As Integer = AppState.SelectedEntries(フォルダー作成の順).Second
+        AppState.IsHookInstalled = AppState.SelectedEntries(フォルダー作成の順).IsPinned
+        Dim 時 As Integer = AppState.SelectedEntries(フォルダー作成の順).UsageCount
+        Dim 分 As Integer = AppState.SelectedEntries(フォルダー作成の順).Rank
+        Dim 秒 As Integer = AppState.SelectedEntries(フォルダー作成の順).SortIndex
 
         Dim 文字列 As String =
             Now.Year & "/" &
@@ -175,16 +175,16 @@ Partial Public Class MainForm2
         FourthTextBox.Text = AppState.PendingMessage
         _isSettingEditorText = False
         _isSettingAltText = False
-        Dim str As String = AppState.SelectedEntries(フォルダー作成の順).FilePath
+        Dim str As String = AppState.SelectedEntries(フォルダー作成の順).WorkingFolder
         FirstDetailTextBox.Text = str
         PictureBox2.Refresh()
-        Dim 場所Path As String = AppState.SelectedEntries(フォルダー作成の順).LocationPath
+        Dim 場所Path As String = AppState.SelectedEntries(フォルダー作成の順).WorkingFolder
         SecondDetailTextBox.Text = 場所Path
         PictureBox1.Refresh()
 
-        Dim 起動ファイル2 As String = AppState.SelectedEntries(フォルダー作成の順).StartFile
+        Dim 起動ファイル2 As String = AppState.SelectedEntries(フォルダー作成の順).IconFilePath
         ThirdDetailTextBox.Text = 起動ファイル2
-        Dim 起動対象2 As String = AppState.SelectedEntries(フォルダー作成の順).StartTarget
+        Dim 起動対象2 As String = AppState.SelectedEntries(フォルダー作成の順).Category
         FourthDetailTextBox.Text = 起動対象2
         DisplayItem(フォルダー作成の順)
         ScheduleListView.Refresh()
@@ -237,7 +237,7 @@ Partial Public Class MainForm2
         For 参照Metas要素No = 1 To AppState.AlternateMenuItems.Length - 1
             Dim 項目なし As Boolean = AppState.AlternateMenuItems(参照Metas要素No).IsEnabled
             ' パス　検索順序　ファイル優先、次にディレクトリ
-            Dim パス As String = AppState.AlternateMenuItems(参照Metas要素No).TargetPath
+            Dim パス As String = AppState.AlternateMenuItems(参照Metas要素No).Title
             ' Files are checked before directories. A path that is neither is left out of both the
             ' enabled and total counts.
             If File.Exists(パス) Then
@@ -291,7 +291,7 @@ Partial Public Class MainForm2
             Dim ファイル名があるとき As Boolean = True
             Dim URLがあるとき As Boolean = True
 
-            Dim ファイル名 As String = AppState.SelectedEntries(dlu要素No).FilePath
+            Dim ファイル名 As String = AppState.SelectedEntries(dlu要素No).WorkingFolder
             ' An empty path counts as present. An entry is counted only when every non-empty path
             ' exists.
             If ファイル名 <> "" Then
@@ -302,7 +302,7 @@ Partial Public Class MainForm2
 
             End If
 
-            Dim 場所名 As String = AppState.SelectedEntries(dlu要素No).LocationPath
+            Dim 場所名 As String = AppState.SelectedEntries(dlu要素No).WorkingFolder
 
             If 場所名 <> "" Then
                 ' ファイルもフォルダーも存在しないときfalse。

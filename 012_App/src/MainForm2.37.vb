@@ -352,12 +352,12 @@ Partial Public Class MainForm2
 
         ' The selected entry's rule indices and labels are read only after ResolveReferences has
         ' run over the shortened rule list.
-        AppState.ReadyCount = AppState.SelectedEntries(AppState.SelectedRow).FirstRuleIndex
-        AppState.ReadCount = AppState.SelectedEntries(AppState.SelectedRow).SecondRuleIndex
+        AppState.ReadyCount = AppState.SelectedEntries(AppState.SelectedRow).PositionX
+        AppState.ReadCount = AppState.SelectedEntries(AppState.SelectedRow).PositionY
         Dim o1 As String
         Dim o2 As String
-        o1 = AppState.SelectedEntries(AppState.SelectedRow).FirstLabel
-        o2 = AppState.SelectedEntries(AppState.SelectedRow).SecondLabel
+        o1 = AppState.SelectedEntries(AppState.SelectedRow).Description
+        o2 = AppState.SelectedEntries(AppState.SelectedRow).Label
         ThirdDetailTextBox.Text = o1
         FourthDetailTextBox.Text = o2
         ' Both flags are True only across these two assignments, marking them as made from code
@@ -760,7 +760,7 @@ skipFocus:
                 Dim l2 As Integer
                 For n As Integer = 0 To (UBound(AppState.SelectedEntries))
 
-                    l2 = AppState.SelectedEntries(n).EventKind
+                    l2 = AppState.SelectedEntries(n).AlphaLevel
                     If l2 = 13 Then
 
                         Dim d As Boolean

@@ -255,7 +255,7 @@ Partial Public Class MainForm2
         If AppState.ClickCount > AppState.MenuItems.Length - 1 Then
             Exit Sub
         End If
-        itemImage = AppState.MenuItems(AppState.ClickCount).ItemImage
+        itemImage = AppState.MenuItems(AppState.ClickCount).NormalBitmap
         ' Images 4 pixels wide or less are treated as no image and are not drawn.
         If itemImage.Width <= 4 Then
         Else
@@ -273,7 +273,7 @@ Partial Public Class MainForm2
         If AppState.DragStartX > AppState.AlternateMenuItems.Length - 1 Then
             Exit Sub
         End If
-        itemImage = AppState.AlternateMenuItems(AppState.DragStartX).ItemImage
+        itemImage = AppState.AlternateMenuItems(AppState.DragStartX).NormalBitmap
         If itemImage.Width <= 4 Then
         Else
             e.Graphics.DrawImage(CType(itemImage, Image), 0, 0, PictureBox2.Width, PictureBox2.Height)
@@ -600,7 +600,7 @@ Partial Public Class MainForm2
             Dim foundIndex As Integer
             foundIndex = -1
             For index As Integer = 0 To AppState.MenuItems.Length - 1
-                If AppState.MenuItems(index).ItemPath = exePath Then
+                If AppState.MenuItems(index).Title = exePath Then
                     foundIndex = index
                     index = 10000
                 End If
@@ -619,7 +619,7 @@ Partial Public Class MainForm2
                 Dim altIndex As Integer
                 altIndex = -1
                 For index As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-                    If AppState.AlternateMenuItems(index).ItemPath = AppSettings._lastMessage Then
+                    If AppState.AlternateMenuItems(index).Title = AppSettings._lastMessage Then
                         altIndex = index
                         index = 10000
                     End If
@@ -772,7 +772,7 @@ Partial Public Class MainForm2
 
     Private Sub LaunchSelectedItem()
         Dim itemPath As String
-        itemPath = AppState.MenuItems(AppState.ClickCount).ItemPath
+        itemPath = AppState.MenuItems(AppState.ClickCount).Title
         Dim detail, command, launchedPath, note1, note2 As String
         command = itemPath
         detail = ""
@@ -804,14 +804,14 @@ Partial Public Class MainForm2
     Private Sub OnOpenItemClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
         Dim detail, firstUrl, secondUrl As String
         Dim itemPath As String
-        itemPath = AppState.AlternateMenuItems(AppState.DragStartX).ItemPath
+        itemPath = AppState.AlternateMenuItems(AppState.DragStartX).Title
         Dim copiedPath As String = itemPath
         Dim launchPath As String = copiedPath
         Dim isUrl As Boolean = False
         Dim work As String
         ' Static keeps the URL notice to once per form instance.
         Static urlWarningShown As Boolean = False
-        work = AppState.AlternateMenuItems(AppState.DragStartX).ItemPath
+        work = AppState.AlternateMenuItems(AppState.DragStartX).Title
         work = System.IO.Path.GetExtension(work)
         If work.ToLower = ".url" Then
             isUrl = True

@@ -76,20 +76,20 @@ Partial Public Class MainForm2
         iAltIndex = AppState.SelectedRow '保存時点のALTインデックス
 
         With AppState.SelectedEntries(iAltIndex)
-            AppState.ClickCount = .FirstOrder : AppState.DragStartX = .SecondOrder : AppState.SnapX = .ThirdOrder '年月日表示順番号
-            iOld4 = .AltOrder
+            AppState.ClickCount = .Width : AppState.DragStartX = .Height : AppState.SnapX = .PositionX '年月日表示順番号
+            iOld4 = .PositionY
             ' An AltOrder of 1 keeps ThirdOrder in SnapX. Any other AltOrder replaces it.
             If iOld4 = 1 Then
             Else
                 AppState.SnapX = iOld4
             End If
         End With
-        sS0 = AppState.SelectedEntries(AppState.SelectedRow).FirstText : sS1 = AppState.SelectedEntries(AppState.SelectedRow).SecondText
+        sS0 = AppState.SelectedEntries(AppState.SelectedRow).IconFilePath : sS1 = AppState.SelectedEntries(AppState.SelectedRow).Category
 
         ' Both flags are True only while the code writes the text boxes.
         _isSettingEditorText = True : _isSettingAltText = True
         ThirdTextBox.Text = sS0 : FourthTextBox.Text = sS1 : _isSettingEditorText = False : _isSettingAltText = False
-        sCode0 = AppState.ScheduleRules(AppState.ReadyCount).Code : sCode1 = AppState.ScheduleRules(AppState.ReadCount).Code
+        sCode0 = AppState.ScheduleRules(AppState.ReadyCount).Name : sCode1 = AppState.ScheduleRules(AppState.ReadCount).Name
         SecondTextBox.Text = sCode0 : FirstTextBox.Text = sCode1
         LaunchItem("", "")
 

@@ -645,7 +645,7 @@ Partial Public Class MainForm2
         ' left unchanged and no copy is made.
         If found = True Then
             For j As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-                If AppState.AlternateMenuItems(j).FilePath = matchedPath Then
+                If AppState.AlternateMenuItems(j).Title = matchedPath Then
                     Return False
                 End If
             Next

@@ -23,7 +23,7 @@ Partial Public Class MainForm2
             Dim touroku As Boolean = False
             For j As Integer = 0 To AppState.AlternateMenuItems.Length - 1
                 Dim aa As String
-                aa = AppState.AlternateMenuItems(j).FilePath
+                aa = AppState.AlternateMenuItems(j).Title
                 ' This is a case-sensitive comparison, so the same file stored with different
                 ' letter case counts as unregistered.
                 If Pas = aa Then
@@ -138,7 +138,7 @@ Partial Public Class MainForm2
         mojihensu = SearchTextBox.Text
         ' An unchanged name returns to view 1 without setting _pendingSave or touching the
         ' entries.
-        If AppState.ScheduleRules(AppState.SnapX).RuleName = mojihensu Then
+        If AppState.ScheduleRules(AppState.SnapX).Name = mojihensu Then
             SwitchView(1)
             Exit Sub
         End If
@@ -151,22 +151,22 @@ Partial Public Class MainForm2
             mojihensu = Mid(mojihensu, 1, 10)
         End If
 
-        AppState.ScheduleRules(AppState.SnapX).RuleName = mojihensu
+        AppState.ScheduleRules(AppState.SnapX).Name = mojihensu
         _pendingSave = True
 
         ' A rule is either an exe rule or a file rule, so only the matching index, name field and
         ' text box of each selected entry are updated.
         Dim exeKanshi As Boolean
-        exeKanshi = AppState.ScheduleRules(AppState.SnapX).IsExe
+        exeKanshi = AppState.ScheduleRules(AppState.SnapX).IsActive
         For i As Integer = 0 To AppState.SelectedEntries.Length - 1
             If exeKanshi = True Then
-                If AppState.SnapX = AppState.SelectedEntries(i).ExeRuleIndex Then
-                    AppState.SelectedEntries(i).ExeRuleName = mojihensu
+                If AppState.SnapX = AppState.SelectedEntries(i).PositionX Then
+                    AppState.SelectedEntries(i).IconFilePath = mojihensu
                     SecondTextBox.Text = mojihensu
                 End If
             Else
-                If AppState.SnapX = AppState.SelectedEntries(i).FileRuleIndex Then
-                    AppState.SelectedEntries(i).FileRuleName = mojihensu
+                If AppState.SnapX = AppState.SelectedEntries(i).PositionY Then
+                    AppState.SelectedEntries(i).Category = mojihensu
                     FirstTextBox.Text = mojihensu
                 End If
             End If
@@ -235,7 +235,7 @@ Partial Public Class MainForm2
 
 
         Dim honMojiretu As String
-        honMojiretu = AppState.AlternateMenuItems(AppState.DragStartX).FilePath
+        honMojiretu = AppState.AlternateMenuItems(AppState.DragStartX).Title
         Dim honMojiretuExe As String
         honMojiretuExe = Path.GetExtension(honMojiretu)
         Dim honFile As String = ""
@@ -281,7 +281,7 @@ Ossanyari:
             Dim ossandonaiFile As Boolean = False
             For i As Integer = 0 To AppState.AlternateMenuItems.Length - 1
                 Dim aa As String
-                aa = AppState.AlternateMenuItems(i).FilePath
+                aa = AppState.AlternateMenuItems(i).Title
                 If aa <> "" Then
                     If aa.ToLower = honFile.ToLower Then
                         ossandonaiFile = True
@@ -332,7 +332,7 @@ Foldo:
             Dim ossandonaiFile As Boolean = False
             For i As Integer = 0 To AppState.AlternateMenuItems.Length - 1
                 Dim aa As String
-                aa = AppState.AlternateMenuItems(i).FilePath
+                aa = AppState.AlternateMenuItems(i).Title
                 If aa <> "" Then
                     If aa.ToLower = honFile.ToLower Then
                         ossandonaiFile = True
@@ -354,17 +354,17 @@ Foldo:
         ' again at the end.
         ContentPanel.Enabled = False
 
-        AppState.AlternateMenuItems(AppState.DragStartX).FilePath = honFile
+        AppState.AlternateMenuItems(AppState.DragStartX).Title = honFile
 
 
         For j As Integer = 0 To AppState.SelectedEntries.Length - 1
             Dim korekaetaFoldaNameOriginalPath As String
 
-            korekaetaFoldaNameOriginalPath = AppState.SelectedEntries(j).FilePath
+            korekaetaFoldaNameOriginalPath = AppState.SelectedEntries(j).WorkingFolder
             ' Entries are relinked only when their path equals the old path exactly, including
             ' letter case.
             If korekaetaFoldaNameOriginalPath = honMojiretu Then
-                AppState.SelectedEntries(j).FilePath = honFile
+                AppState.SelectedEntries(j).WorkingFolder = honFile
             End If
         Next
 
@@ -382,7 +382,7 @@ Foldo:
         Handles ChangeExeButton.Click
 
         Dim honMojiretu As String
-        honMojiretu = AppState.MenuItems(AppState.ClickCount).FilePath
+        honMojiretu = AppState.MenuItems(AppState.ClickCount).Title
         Dim honMojiretuExe As String
         honMojiretuExe = Path.GetExtension(honMojiretu)
         Dim honFile As String = ""
@@ -423,7 +423,7 @@ Ossanyari:
             ' The duplicate check here covers only MenuItems, not AlternateMenuItems.
             For i As Integer = 0 To AppState.MenuItems.Length - 1
                 Dim aa As String
-                aa = AppState.MenuItems(i).FilePath
+                aa = AppState.MenuItems(i).Title
                 If aa <> "" Then
                     If aa.ToLower = honFile.ToLower Then
                         ossandonaiFile = True
@@ -442,15 +442,15 @@ Ossanyari:
 
         ContentPanel.Enabled = False
 
-        AppState.MenuItems(AppState.ClickCount).FilePath = honFile
+        AppState.MenuItems(AppState.ClickCount).Title = honFile
 
         For j As Integer = 0 To AppState.SelectedEntries.Length - 1
             Dim korekaetaFoldaNameOriginalPath As String
 
             ' Only the ExePath of entries is relinked here; their FilePath is not touched.
-            korekaetaFoldaNameOriginalPath = AppState.SelectedEntries(j).ExePath
+            korekaetaFoldaNameOriginalPath = AppState.SelectedEntries(j).Arguments
             If korekaetaFoldaNameOriginalPath = honMojiretu Then
-                AppState.SelectedEntries(j).ExePath = honFile
+                AppState.SelectedEntries(j).Arguments = honFile
             End If
         Next
 
@@ -477,7 +477,7 @@ Ossanyari:
         ' not under the current program folder.
         For i As Integer = 0 To AppState.MenuItems.Length - 1
             Dim shwsi As String
-            shwsi = AppState.MenuItems(i).FilePath
+            shwsi = AppState.MenuItems(i).Title
             If shwsi <> "" Then
                 shwsi = Path.GetDirectoryName(shwsi)
                 Dim zihensima As String
@@ -486,14 +486,14 @@ Ossanyari:
                     If (movapa2 & "\exe色々").ToLower <> shwsi.ToLower Then
                         kaisu = kaisu + 1
                         ReDim Preserve harimoji(kaisu)
-                        harimoji(kaisu) = AppState.MenuItems(i).FilePath
+                        harimoji(kaisu) = AppState.MenuItems(i).Title
                         h = h + 1
                     End If
                 End If
             End If
         Next
         For j As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-            Dim shwsi As String = AppState.AlternateMenuItems(j).FilePath
+            Dim shwsi As String = AppState.AlternateMenuItems(j).Title
             If shwsi <> "" Then
                 shwsi = Path.GetDirectoryName(shwsi)
                 Dim zihensima As String
@@ -504,7 +504,7 @@ Ossanyari:
                     If (movapa2 & "\使用files").ToLower <> shwsi.ToLower Then
                         kaisu = kaisu + 1
                         ReDim Preserve harimoji(kaisu)
-                        harimoji(kaisu) = AppState.AlternateMenuItems(j).FilePath
+                        harimoji(kaisu) = AppState.AlternateMenuItems(j).Title
                         k = k + 1
                     End If
                 End If
@@ -604,7 +604,7 @@ Ossanyari:
         If dotutikuzure.ToLower = "normalfile" Then
             For j As Integer = 0 To AppState.AlternateMenuItems.Length - 1
                 Dim shwsi As String
-                shwsi = AppState.AlternateMenuItems(j).FilePath
+                shwsi = AppState.AlternateMenuItems(j).Title
                 Dim unnanyoKensaku As Boolean = False
                 If shwsi <> "" Then
                     Dim zikaku As String
@@ -675,7 +675,7 @@ Ossanyari:
                             Continue For
                         End If
 
-                        AppState.AlternateMenuItems(j).FilePath = noribaseizituNopasu
+                        AppState.AlternateMenuItems(j).Title = noribaseizituNopasu
                     End If
                 End If
             Next
@@ -684,7 +684,7 @@ Ossanyari:
         If dotutikuzure.ToLower = "exe" Then
             For j As Integer = 0 To AppState.MenuItems.Length - 1
                 Dim shwsi As String
-                shwsi = AppState.MenuItems(j).FilePath
+                shwsi = AppState.MenuItems(j).Title
                 Dim unnanyoKensaku As Boolean = False
                 If shwsi <> "" Then
                     Dim zikaku As String
@@ -738,7 +738,7 @@ Ossanyari:
                         ' An exe path is rewritten only when the rebuilt path exists as a file.
                         If System.IO.File.Exists(noribaseizituNopasu) Then
                             paszon = "Fileあり"
-                            AppState.MenuItems(j).FilePath = noribaseizituNopasu
+                            AppState.MenuItems(j).Title = noribaseizituNopasu
                         End If
 
                     End If

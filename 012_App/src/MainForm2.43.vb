@@ -196,7 +196,7 @@ Partial Public Class MainForm2
       Dim entryName As String = FirstTextBox.Text
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
         If AppState.ScheduleRules(index).IsCurrent = False Then
-          If AppState.ScheduleRules(index).DisplayName = entryName Then
+          If AppState.ScheduleRules(index).Name = entryName Then
             found = True
             ' Jumping past the end stops at the first match, but only while there are at most
             ' 10001 rules.
@@ -233,7 +233,7 @@ Partial Public Class MainForm2
       Dim entryName As String = SecondTextBox.Text
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
         If AppState.ScheduleRules(index).IsCurrent Then
-          If AppState.ScheduleRules(index).DisplayName = entryName Then
+          If AppState.ScheduleRules(index).Name = entryName Then
             found = True
             index = 10000
           End If
@@ -257,7 +257,7 @@ Partial Public Class MainForm2
       ' Only current rules are searched, and the id is matched as text taken from ThirdTextBox.
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
         If AppState.ScheduleRules(index).IsCurrent Then
-          If AppState.ScheduleRules(index).Id = entryId Then
+          If AppState.ScheduleRules(index).Name = entryId Then
             foundIndex = index
             index = 10000
           End If
@@ -265,7 +265,7 @@ Partial Public Class MainForm2
       Next
       ' With no match every name stays unchanged, yet the panels below still repaint.
       If foundIndex <> -1 Then
-        AppState.ScheduleRules(foundIndex).DisplayName = newName
+        AppState.ScheduleRules(foundIndex).Name = newName
         Call RefreshEntries2()
         Call ResumePlayback()
       End If
@@ -282,14 +282,14 @@ Partial Public Class MainForm2
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
         ' Only non-current rules are searched, with the id taken from FourthTextBox.
         If AppState.ScheduleRules(index).IsCurrent = False Then
-          If AppState.ScheduleRules(index).Id = entryId Then
+          If AppState.ScheduleRules(index).Name = entryId Then
             foundIndex = index
             index = 10000
           End If
         End If
       Next
       If foundIndex <> -1 Then
-        AppState.ScheduleRules(foundIndex).DisplayName = newName
+        AppState.ScheduleRules(foundIndex).Name = newName
         Call RefreshEntries2()
         Call ResumePlayback()
       End If

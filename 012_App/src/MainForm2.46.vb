@@ -291,7 +291,7 @@ Partial Public Class MainForm2
         Dim strx3 As String
         Dim total1, single1, double1, single2, double2, total2 As Integer
         For loop1 = 0 To AppState.MenuItems.Length - 1
-            filePath = AppState.MenuItems(loop1).FilePath
+            filePath = AppState.MenuItems(loop1).Title
             'ファイル名を求める
             fileName = System.IO.Path.GetFileName(filePath)
             ''バージョンを求める
@@ -300,7 +300,7 @@ Partial Public Class MainForm2
             strx2 = ""
             fileData = ""
             Try
-                exeType = AppState.SettingsInstance.ExeTypeNames(AppState.MenuItems(loop1).typeNo)
+                exeType = AppState.SettingsInstance.ExeTypeNames(AppState.MenuItems(loop1).Weight)
             Catch ex As Exception
                 exeType = AppState.SettingsInstance.ExeTypeNames(0)
             End Try
@@ -375,7 +375,7 @@ Partial Public Class MainForm2
         Dim extent1 As String
         Dim total1, single1, double1, single2, double2, total2 As Integer
         For loop1 = 0 To AppState.AlternateMenuItems.Length - 1
-            filePath = AppState.AlternateMenuItems(loop1).FilePath
+            filePath = AppState.AlternateMenuItems(loop1).Title
             'ファイル名を求める
             fileName = System.IO.Path.GetFileName(filePath)
             temp1 = "****"
@@ -432,9 +432,9 @@ Partial Public Class MainForm2
         Dim total1, single1, double1, single2, double2, total2 As Integer
         For loop1 = 0 To AppState.ScheduleRules.Length - 1
             temp2 = ""
-            mark = AppState.ScheduleRules(loop1).chk1
-            lebel = AppState.ScheduleRules(loop1).Title
-            temp1 = AppState.ScheduleRules(loop1).lbl
+            mark = AppState.ScheduleRules(loop1).IsActive
+            lebel = AppState.ScheduleRules(loop1).Name
+            temp1 = AppState.ScheduleRules(loop1).Comment
             If mark = True Then
                 title = "前"
             Else

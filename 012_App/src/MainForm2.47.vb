@@ -30,20 +30,20 @@ Partial Public Class MainForm2
 
         report = ""
         For position = firstPosition To AppState.SelectedEntries.Length - 1
-            entryIndex = AppState.WindowBoundsList(position).EntryIndex
-            exePath = AppState.SelectedEntries(entryIndex).ExePath
-            exeName = AppState.SelectedEntries(entryIndex).ExeName
-            filePath = AppState.SelectedEntries(entryIndex).FilePath
-            fileName = AppState.SelectedEntries(entryIndex).FileName
-            optionBefore = AppState.SelectedEntries(entryIndex).OptionBefore
-            optionAfter = AppState.SelectedEntries(entryIndex).OptionAfter
-            labelBefore = AppState.SelectedEntries(entryIndex).LabelBefore
-            labelAfter = AppState.SelectedEntries(entryIndex).LabelAfter
+            entryIndex = AppState.WindowBoundsList(position).HeightValue
+            exePath = AppState.SelectedEntries(entryIndex).Arguments
+            exeName = AppState.SelectedEntries(entryIndex).Title
+            filePath = AppState.SelectedEntries(entryIndex).WorkingFolder
+            fileName = AppState.SelectedEntries(entryIndex).Path
+            optionBefore = AppState.SelectedEntries(entryIndex).IconFilePath
+            optionAfter = AppState.SelectedEntries(entryIndex).Category
+            labelBefore = AppState.SelectedEntries(entryIndex).Description
+            labelAfter = AppState.SelectedEntries(entryIndex).Label
 
             exeLocation = "格納場所　　" & GetFolderLocationName(exePath)
             fileLocation = "格納場所　　" & GetFolderLocationName(filePath)
 
-            exeLinkId = AppState.SelectedEntries(entryIndex).ExeLinkId
+            exeLinkId = AppState.SelectedEntries(entryIndex).Width
             AppState.TimerInstance.CountLinkedEntries(exeLinkId, -1, exeChecked, exeUnchecked, exeTotal, fileChecked, fileUnchecked, fileTotal)
 
             exeUsage = "使用回数　　☑チェック " & exeChecked & " / □未チェック " & exeUnchecked & " / 全使用数 " & exeTotal
@@ -52,7 +52,7 @@ Partial Public Class MainForm2
                 exeUsage = "使用回数　　**** 未使用 ****"
             End If
 
-            fileLinkId = AppState.SelectedEntries(entryIndex).FileLinkId
+            fileLinkId = AppState.SelectedEntries(entryIndex).Height
             AppState.TimerInstance.CountLinkedEntries(-1, fileLinkId, exeChecked, exeUnchecked, exeTotal, fileChecked, fileUnchecked, fileTotal)
 
             fileUsage = "使用回数　　☑チェック " & fileChecked & " / □未チェック " & fileUnchecked & " / 全使用数 " & fileTotal
@@ -61,8 +61,8 @@ Partial Public Class MainForm2
                 fileUsage = "使用回数　　**** 未使用 ****"
             End If
 
-            beforeCommandId = AppState.SelectedEntries(entryIndex).BeforeCommandId
-            afterCommandId = AppState.SelectedEntries(entryIndex).AfterCommandId
+            beforeCommandId = AppState.SelectedEntries(entryIndex).PositionX
+            afterCommandId = AppState.SelectedEntries(entryIndex).PositionY
             AppState.TimerInstance.CountLinkedCommands(beforeCommandId, afterCommandId, beforeChecked, beforeUnchecked, beforeTotal, afterChecked, afterUnchecked, afterTotal)
 
             beforeUsage = "使用回数　　☑チェック " & beforeChecked & " / □未チェック " & beforeUnchecked & " / 全使用数 " & beforeTotal
@@ -100,12 +100,12 @@ Partial Public Class MainForm2
             End If
 
 
-            modeText = AppState.ScheduleModeNames(AppState.SelectedEntries(entryIndex).Mode)
+            modeText = AppState.ScheduleModeNames(AppState.SelectedEntries(entryIndex).AlphaLevel)
             If modeText = "指定日" Then
                 Dim dayValue, monthValue As Integer
 
-                monthValue = AppState.SelectedEntries(entryIndex).Month
-                dayValue = AppState.SelectedEntries(entryIndex).Day
+                monthValue = AppState.SelectedEntries(entryIndex).Position
+                dayValue = AppState.SelectedEntries(entryIndex).RunDuration
 
                 If monthValue = 0 Then
                     modeText = "毎月/"
@@ -131,9 +131,9 @@ Partial Public Class MainForm2
                     '曜日を付与する
 
                     Dim weekday As String
-                    weekday = Format(AppState.SelectedEntries(entryIndex).TargetDate, "ddd")
-                    If AppState.SelectedEntries(entryIndex).TargetDate.Year = 1 Then
-                        Dim baseDate As Date = AppState.SelectedEntries(entryIndex).TargetDate
+                    weekday = Format(AppState.SelectedEntries(entryIndex).CreatedAt, "ddd")
+                    If AppState.SelectedEntries(entryIndex).CreatedAt.Year = 1 Then
+                        Dim baseDate As Date = AppState.SelectedEntries(entryIndex).CreatedAt
                         baseDate = DateAdd(DateInterval.Year, Now.Year - 1, baseDate)
                         baseDate = DateAdd(DateInterval.Month, monthValue - 1, baseDate)
                         baseDate = DateAdd(DateInterval.Day, dayValue - 1, baseDate)
@@ -148,53 +148,53 @@ Partial Public Class MainForm2
                 End If
             End If
 
-            timeText = Strings.Right("00" & AppState.SelectedEntries(entryIndex).Hours, 2) & ":" & Strings.Right("00" & AppState.SelectedEntries(entryIndex).Minutes, 2) & ":" &
-                Strings.Right("00" & AppState.SelectedEntries(entryIndex).Seconds, 2)
+            timeText = Strings.Right("00" & AppState.SelectedEntries(entryIndex).UsageCount, 2) & ":" & Strings.Right("00" & AppState.SelectedEntries(entryIndex).Rank, 2) & ":" &
+                Strings.Right("00" & AppState.SelectedEntries(entryIndex).SortIndex, 2)
             If AppState.UseCustomLabels Then
-                If AppState.SelectedEntries(entryIndex).CustomModeText <> "" Then
-                    modeText = AppState.SelectedEntries(entryIndex).CustomModeText
+                If AppState.SelectedEntries(entryIndex).SourcePath <> "" Then
+                    modeText = AppState.SelectedEntries(entryIndex).SourcePath
                 End If
-                If AppState.SelectedEntries(entryIndex).CustomTimeText <> "" Then
-                    timeText = AppState.SelectedEntries(entryIndex).CustomTimeText
+                If AppState.SelectedEntries(entryIndex).TargetPath <> "" Then
+                    timeText = AppState.SelectedEntries(entryIndex).TargetPath
                 End If
             End If
 
-            If AppState.SelectedEntries(entryIndex).Mode = 0 Then
+            If AppState.SelectedEntries(entryIndex).AlphaLevel = 0 Then
                 Dim hoursValue, minutesValue, secondsValue As Integer
-                hoursValue = AppState.SelectedEntries(entryIndex).Hours
-                minutesValue = AppState.SelectedEntries(entryIndex).Minutes
-                secondsValue = AppState.SelectedEntries(entryIndex).Seconds
+                hoursValue = AppState.SelectedEntries(entryIndex).UsageCount
+                minutesValue = AppState.SelectedEntries(entryIndex).Rank
+                secondsValue = AppState.SelectedEntries(entryIndex).SortIndex
 
                 If hoursValue = 0 And minutesValue = 0 Then
                     timeText = secondsValue & "秒後"
                 ElseIf minutesValue = 0 Then
-                    timeText = AppState.SelectedEntries(entryIndex).Hours & "時間後"
+                    timeText = AppState.SelectedEntries(entryIndex).UsageCount & "時間後"
                 Else
-                    timeText = AppState.SelectedEntries(entryIndex).Hours * 60 + AppState.SelectedEntries(entryIndex).Minutes & "分後"
+                    timeText = AppState.SelectedEntries(entryIndex).UsageCount * 60 + AppState.SelectedEntries(entryIndex).Rank & "分後"
                 End If
             End If
 
-            If AppState.SelectedEntries(entryIndex).Mode = 1 Then
+            If AppState.SelectedEntries(entryIndex).AlphaLevel = 1 Then
                 Dim minutesValue As Integer
-                minutesValue = AppState.SelectedEntries(entryIndex).Minutes
+                minutesValue = AppState.SelectedEntries(entryIndex).Rank
                 If minutesValue = 0 Then
-                    timeText = AppState.SelectedEntries(entryIndex).Seconds & "秒前"
+                    timeText = AppState.SelectedEntries(entryIndex).SortIndex & "秒前"
                 Else
-                    timeText = AppState.SelectedEntries(entryIndex).Minutes & "分前"
+                    timeText = AppState.SelectedEntries(entryIndex).Rank & "分前"
                 End If
             End If
 
-            If AppState.SelectedEntries(entryIndex).Mode = 11 Then
+            If AppState.SelectedEntries(entryIndex).AlphaLevel = 11 Then
                 Dim minutesValue, secondsValue As Integer
-                minutesValue = AppState.SelectedEntries(entryIndex).Minutes
-                secondsValue = AppState.SelectedEntries(entryIndex).Seconds
+                minutesValue = AppState.SelectedEntries(entryIndex).Rank
+                secondsValue = AppState.SelectedEntries(entryIndex).SortIndex
                 timeText = minutesValue * 60 + secondsValue & "秒後"
             End If
 
-            If AppState.SelectedEntries(entryIndex).Mode = 13 Then
+            If AppState.SelectedEntries(entryIndex).AlphaLevel = 13 Then
                 timeText = ""
-                Dim hoursValue As Integer = AppState.SelectedEntries(entryIndex).Hours
-                Dim minutesValue As Integer = AppState.SelectedEntries(entryIndex).Minutes
+                Dim hoursValue As Integer = AppState.SelectedEntries(entryIndex).UsageCount
+                Dim minutesValue As Integer = AppState.SelectedEntries(entryIndex).Rank
                 timeText = hoursValue * 60 + minutesValue & "分後"
             End If
 
@@ -370,14 +370,14 @@ Partial Public Class MainForm2
         Dim optionText As String
 
         Try
-            optionText = AppState.ScheduleRules(AppState.ReadyCount).OptionText
+            optionText = AppState.ScheduleRules(AppState.ReadyCount).Name
         Catch ex As Exception
             Exit Sub
         End Try
 
         AppState.SnapX = AppState.ReadyCount
 
-        optionText = AppState.ScheduleRules(AppState.ReadyCount).OptionText
+        optionText = AppState.ScheduleRules(AppState.ReadyCount).Name
         ScrollToOption(optionText, True)
         IsNavigating = True
         OnItemSelected(sender, e)
@@ -389,14 +389,14 @@ Partial Public Class MainForm2
         Dim optionText As String
 
         Try
-            optionText = AppState.ScheduleRules(AppState.ReadCount).OptionText
+            optionText = AppState.ScheduleRules(AppState.ReadCount).Name
         Catch ex As Exception
             Exit Sub
         End Try
 
         AppState.SnapX = AppState.ReadCount
 
-        optionText = AppState.ScheduleRules(AppState.ReadCount).OptionText
+        optionText = AppState.ScheduleRules(AppState.ReadCount).Name
         ScrollToOption(optionText, False)
         IsNavigating = True
         OnItemSelected(sender, e)
@@ -412,7 +412,7 @@ Partial Public Class MainForm2
         Dim scanPos, scanEntry As Integer
 
         For scanPos = 0 To AppState.SelectedEntries.Length - 1
-            scanEntry = AppState.WindowBoundsList(scanPos).EntryIndex
+            scanEntry = AppState.WindowBoundsList(scanPos).HeightValue
 
             If AppState.SelectedEntries(scanPos).IsEnabled = True Then
                 anyEnabled = True
@@ -430,7 +430,7 @@ Partial Public Class MainForm2
         Dim forwardPos, forwardEntry As Integer
 
         For forwardPos = currentPos + 1 To AppState.SelectedEntries.Length - 1
-            forwardEntry = AppState.WindowBoundsList(forwardPos).EntryIndex
+            forwardEntry = AppState.WindowBoundsList(forwardPos).HeightValue
 
             If AppState.SelectedEntries(forwardEntry).IsEnabled = True Then
                 nextEntry = forwardEntry
@@ -442,7 +442,7 @@ Partial Public Class MainForm2
             Dim wrapPos, wrapEntry As Integer
 
             For wrapPos = 0 To currentPos - 1
-                wrapEntry = AppState.WindowBoundsList(wrapPos).EntryIndex
+                wrapEntry = AppState.WindowBoundsList(wrapPos).HeightValue
 
                 If AppState.SelectedEntries(wrapEntry).IsEnabled = True Then
                     nextEntry = wrapEntry
@@ -453,7 +453,7 @@ Partial Public Class MainForm2
 
         If nextEntry = -1 Then
             Dim currentEntry As Integer
-            currentEntry = AppState.WindowBoundsList(currentPos).EntryIndex
+            currentEntry = AppState.WindowBoundsList(currentPos).HeightValue
             nextEntry = currentEntry
         End If
 
@@ -494,7 +494,7 @@ Partial Public Class MainForm2
         target = -1
         position = -1
         For searchPos = 0 To AppState.SelectedEntries.Length - 1
-            searchEntry = AppState.WindowBoundsList(searchPos).EntryIndex
+            searchEntry = AppState.WindowBoundsList(searchPos).HeightValue
 
             If searchEntry = CurrentIndex2 Then
                 position = searchPos
@@ -505,10 +505,10 @@ Partial Public Class MainForm2
         dayActive = -1
         timeActive = -1
         For dayPos = 0 To AppState.SelectedEntries.Length - 1
-            dayEntry = AppState.WindowBoundsList(dayPos).EntryIndex
+            dayEntry = AppState.WindowBoundsList(dayPos).HeightValue
 
-            If AppState.SelectedEntries(dayEntry).Mode = 11 Then
-                If AppState.SelectedEntries(dayEntry).TargetDate = AppState.EndTime Then
+            If AppState.SelectedEntries(dayEntry).AlphaLevel = 11 Then
+                If AppState.SelectedEntries(dayEntry).CreatedAt = AppState.EndTime Then
                     If AppState.SelectedEntries(dayEntry).IsEnabled Then
                         dayActive = dayEntry
                         dayPos = 10000
@@ -520,10 +520,10 @@ Partial Public Class MainForm2
         dayNext = -1
         timeNext = -1
         For dayNextPos = position + 1 To AppState.SelectedEntries.Length - 1
-            dayNextEntry = AppState.WindowBoundsList(dayNextPos).EntryIndex
+            dayNextEntry = AppState.WindowBoundsList(dayNextPos).HeightValue
 
-            If AppState.SelectedEntries(dayNextEntry).Mode = 11 Then
-                If AppState.SelectedEntries(dayNextEntry).TargetDate = AppState.EndTime Then
+            If AppState.SelectedEntries(dayNextEntry).AlphaLevel = 11 Then
+                If AppState.SelectedEntries(dayNextEntry).CreatedAt = AppState.EndTime Then
                     dayNext = dayNextEntry
                     dayNextPos = 10000
                 End If
@@ -532,10 +532,10 @@ Partial Public Class MainForm2
 
         If dayNext = -1 Then
             For dayWrapPos = 0 To position
-                dayWrapEntry = AppState.WindowBoundsList(dayWrapPos).EntryIndex
+                dayWrapEntry = AppState.WindowBoundsList(dayWrapPos).HeightValue
 
-                If AppState.SelectedEntries(dayWrapEntry).Mode = 11 Then
-                    If AppState.SelectedEntries(dayWrapEntry).TargetDate = AppState.EndTime Then
+                If AppState.SelectedEntries(dayWrapEntry).AlphaLevel = 11 Then
+                    If AppState.SelectedEntries(dayWrapEntry).CreatedAt = AppState.EndTime Then
                         dayNext = dayWrapEntry
                         dayWrapPos = 10000
                     End If
@@ -544,9 +544,9 @@ Partial Public Class MainForm2
         End If
 
         For timePos = 0 To AppState.SelectedEntries.Length - 1
-            timeEntry = AppState.WindowBoundsList(timePos).EntryIndex
+            timeEntry = AppState.WindowBoundsList(timePos).HeightValue
 
-            If AppState.SelectedEntries(timeEntry).Mode <> 11 Then
+            If AppState.SelectedEntries(timeEntry).AlphaLevel <> 11 Then
                 If AppState.SelectedEntries(timeEntry).TargetTime = AppState.LastStopTime Then
                     If AppState.SelectedEntries(timeEntry).IsEnabled Then
                         timeActive = timeEntry
@@ -557,9 +557,9 @@ Partial Public Class MainForm2
         Next
 
         For timeNextPos = position + 1 To AppState.SelectedEntries.Length - 1
-            timeNextEntry = AppState.WindowBoundsList(timeNextPos).EntryIndex
+            timeNextEntry = AppState.WindowBoundsList(timeNextPos).HeightValue
 
-            If AppState.SelectedEntries(timeNextEntry).Mode <> 11 Then
+            If AppState.SelectedEntries(timeNextEntry).AlphaLevel <> 11 Then
                 If AppState.SelectedEntries(timeNextEntry).TargetTime = AppState.LastStopTime Then
                     timeNext = timeNextEntry
                     timeNextPos = 10000
@@ -569,9 +569,9 @@ Partial Public Class MainForm2
 
         If timeNext = -1 Then
             For timeWrapPos = 0 To position
-                timeWrapEntry = AppState.WindowBoundsList(timeWrapPos).EntryIndex
+                timeWrapEntry = AppState.WindowBoundsList(timeWrapPos).HeightValue
 
-                If AppState.SelectedEntries(timeWrapEntry).Mode <> 11 Then
+                If AppState.SelectedEntries(timeWrapEntry).AlphaLevel <> 11 Then
                     If AppState.SelectedEntries(timeWrapEntry).TargetTime = AppState.LastStopTime Then
                         timeNext = timeWrapEntry
                         timeWrapPos = 10000
@@ -612,7 +612,7 @@ Partial Public Class MainForm2
         usedFallback = False
         If target = -1 Then
             usedFallback = True
-            fallbackEntry = AppState.WindowBoundsList(position).EntryIndex
+            fallbackEntry = AppState.WindowBoundsList(position).HeightValue
             target = fallbackEntry
         End If
 

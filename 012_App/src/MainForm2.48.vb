@@ -11,7 +11,7 @@ Partial Public Class MainForm2
         ' Setting ich to 10000 ends the loop at the first match. When nothing matches, n stays -1
         ' and is stored in ReadyCount unchanged.
         For ich = 0 To 2
-            If AppState.ScheduleRules(ich).TargetPath = "" And AppState.ScheduleRules(ich).IsPrimary = True Then
+            If AppState.ScheduleRules(ich).TargetPath = "" And AppState.ScheduleRules(ich).IsActive = True Then
                 n = ich
                 ich = 10000
             End If
@@ -29,7 +29,7 @@ Partial Public Class MainForm2
         ThirdDetailTextBox.Text = ""
 
         Dim 有効方法 As String
-        有効方法 = AppState.ScheduleRules(AppState.ReadyCount).DisplayName
+        有効方法 = AppState.ScheduleRules(AppState.ReadyCount).Name
         SecondTextBox.Text = 有効方法
         FirstButton.Enabled = True
 
@@ -38,8 +38,8 @@ Partial Public Class MainForm2
         ' Any exception during the check counts as a failed check, including a bad index into
         ' MenuItems or ScheduleRules.
         Try
-            Dim 前アプリ As String = AppState.MenuItems(AppState.ClickCount).ExecutablePath
-            Dim 後アプリ As String = AppState.AlternateMenuItems(AppState.DragStartX).ExecutablePath
+            Dim 前アプリ As String = AppState.MenuItems(AppState.ClickCount).Title
+            Dim 後アプリ As String = AppState.AlternateMenuItems(AppState.DragStartX).Title
             Dim 前案 As String = AppState.ScheduleRules(AppState.ReadyCount).TargetPath
             Dim 後案 As String = AppState.ScheduleRules(AppState.ReadCount).TargetPath
             ' The check fails when all four paths are empty.
@@ -86,7 +86,7 @@ Partial Public Class MainForm2
         Dim n As Integer = -1
         Dim ich As Integer
         For ich = 0 To 2
-            If AppState.ScheduleRules(ich).TargetPath = "" And AppState.ScheduleRules(ich).IsPrimary = False Then
+            If AppState.ScheduleRules(ich).TargetPath = "" And AppState.ScheduleRules(ich).IsActive = False Then
                 n = ich
                 ich = 10000
             End If
@@ -102,7 +102,7 @@ Partial Public Class MainForm2
         FourthDetailTextBox.Text = ""
 
         Dim 有効方法 As String
-        有効方法 = AppState.ScheduleRules(AppState.ReadCount).DisplayName
+        有効方法 = AppState.ScheduleRules(AppState.ReadCount).Name
         FirstTextBox.Text = 有効方法
         SecondButton.Enabled = True
 
@@ -111,8 +111,8 @@ Partial Public Class MainForm2
         Dim チェックOK As Boolean = True
         Try
 
-            Dim 前アプリ As String = AppState.MenuItems(AppState.ClickCount).ExecutablePath
-            Dim 後アプリ As String = AppState.AlternateMenuItems(AppState.DragStartX).ExecutablePath
+            Dim 前アプリ As String = AppState.MenuItems(AppState.ClickCount).Title
+            Dim 後アプリ As String = AppState.AlternateMenuItems(AppState.DragStartX).Title
             Dim 前案 As String = AppState.ScheduleRules(AppState.ReadyCount).TargetPath
             Dim 後案 As String = AppState.ScheduleRules(AppState.ReadCount).TargetPath
             If 前アプリ = "" And 後アプリ = "" And 前案 = "" And 後案 = "" Then

@@ -401,7 +401,7 @@ Partial Public Class MainForm2
 
         For itemIndex = 1 To AppState.AlternateMenuItems.Length - 1
 
-            itemExt = AppState.AlternateMenuItems(itemIndex).Extension
+            itemExt = AppState.AlternateMenuItems(itemIndex).Caption
             If itemExt <> "" Then itemExt = itemExt.ToLower
 
             AppState.AlternateMenuItems(itemIndex).IsVisible = False
@@ -497,7 +497,7 @@ Partial Public Class MainForm2
 
         For itemIndex = 0 To AppState.MenuItems.Length - 1
 
-            itemName = AppState.MenuItems(itemIndex).Name
+            itemName = AppState.MenuItems(itemIndex).Path
             ' If a name appears more than once, the last match wins. A name that is not found
             ' leaves its position at -1.
             If itemName = AppState.SemiTransparentViewerExeName Then viewerIndex = itemIndex
@@ -1045,21 +1045,21 @@ Partial Public Class MainForm2
         ' ClickCount 0 selects the first item, the same value other methods treat as "no
         ' selection".
         AppState.ClickCount = 0
-        Dim itemName As String = AppState.MenuItems(AppState.ClickCount).Name
+        Dim itemName As String = AppState.MenuItems(AppState.ClickCount).Path
 
         FirstDetailTextBox.Text = itemName
 
         SourcePanel.Refresh()
 
         ' The icon is cloned, so the picture box gets its own copy of the image.
-        PictureBox2.Image = CType(AppState.MenuItems(AppState.ClickCount).IconImage.Clone, Image)
+        PictureBox2.Image = CType(AppState.MenuItems(AppState.ClickCount).NormalBitmap.Clone, Image)
 
         Try
 
             ' Next is disabled only when all four names are empty. An index out of range also
             ' disables it, through the Catch.
-            If AppState.MenuItems(AppState.ClickCount).Name = "" AndAlso _
-                AppState.AlternateMenuItems(AppState.DragStartX).Name = "" AndAlso _
+            If AppState.MenuItems(AppState.ClickCount).Path = "" AndAlso _
+                AppState.AlternateMenuItems(AppState.DragStartX).Path = "" AndAlso _
                 AppState.ScheduleRules(AppState.ReadyCount).Name = "" AndAlso _
                 AppState.ScheduleRules(AppState.ReadCount).Name = "" Then
 
@@ -1087,21 +1087,21 @@ Partial Public Class MainForm2
 
         '色々表示----
 
-        Dim itemName As String = AppState.AlternateMenuItems(AppState.DragStartX).Name
+        Dim itemName As String = AppState.AlternateMenuItems(AppState.DragStartX).Path
 
         SecondDetailTextBox.Text = itemName
 
         TargetPanel.Refresh()
 
         PictureBox1.Image = _
-        CType(AppState.AlternateMenuItems(AppState.DragStartX).IconImage.Clone, Image)
+        CType(AppState.AlternateMenuItems(AppState.DragStartX).NormalBitmap.Clone, Image)
 
         Try
 
             ' The same check as for the first source: Next is disabled only when all four names
             ' are empty, or when an index is out of range.
-            If AppState.MenuItems(AppState.ClickCount).Name = "" AndAlso _
-                AppState.AlternateMenuItems(AppState.DragStartX).Name = "" AndAlso _
+            If AppState.MenuItems(AppState.ClickCount).Path = "" AndAlso _
+                AppState.AlternateMenuItems(AppState.DragStartX).Path = "" AndAlso _
                 AppState.ScheduleRules(AppState.ReadyCount).Name = "" AndAlso _
                 AppState.ScheduleRules(AppState.ReadCount).Name = "" Then
 

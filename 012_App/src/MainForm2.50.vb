@@ -102,8 +102,8 @@ Partial Public Class MainForm2
 
             ' ReadyCount and ReadCount were set from the entry above. They must be valid
             ' ScheduleRules indices, or the Catch skips the rest of ShowEntry.
-            Dim firstRuleTitle As String = AppState.ScheduleRules(AppState.ReadyCount).Title
-            Dim secondRuleTitle As String = AppState.ScheduleRules(AppState.ReadCount).Title
+            Dim firstRuleTitle As String = AppState.ScheduleRules(AppState.ReadyCount).Name
+            Dim secondRuleTitle As String = AppState.ScheduleRules(AppState.ReadCount).Name
 
             ' The titles are crossed: the first rule's title goes to SecondTextBox and the second
             ' rule's title goes to FirstTextBox.
@@ -251,8 +251,8 @@ Partial Public Class MainForm2
             End If
 
             ' ReadyCount and ReadCount index ScheduleRules here, so they must already be in range.
-            Dim firstOption As String = AppState.ScheduleRules(AppState.ReadyCount).OptionText
-            Dim secondOption As String = AppState.ScheduleRules(AppState.ReadCount).OptionText
+            Dim firstOption As String = AppState.ScheduleRules(AppState.ReadyCount).Name
+            Dim secondOption As String = AppState.ScheduleRules(AppState.ReadCount).Name
 
             AnimateToPosition()
             AnimateScrollOffset()
@@ -280,7 +280,7 @@ Partial Public Class MainForm2
         Dim menuFilePath As String
         ' ClickCount must be a valid MenuItems index. The tool is recognised only by an exact,
         ' case-sensitive match of its file path against the known exe names.
-        menuFilePath = AppState.MenuItems(AppState.ClickCount).FilePath
+        menuFilePath = AppState.MenuItems(AppState.ClickCount).Title
 
         _readmePath = ""
         Select Case menuFilePath
@@ -424,7 +424,7 @@ Partial Public Class MainForm2
                 For itemIndex As Int32 = 0 To CType(AppState.AlternateMenuItems.Length - 1, Int32)
                     Dim itemPath As String
 
-                    itemPath = AppState.AlternateMenuItems(itemIndex).FilePath
+                    itemPath = AppState.AlternateMenuItems(itemIndex).Title
                     If System.IO.File.Exists(itemPath) = True Then
                         itemPath = itemPath.ToLower
                         If SharedState3._scratchText.ToLower = itemPath Then
@@ -603,7 +603,7 @@ Partial Public Class MainForm2
                 If pass = 1 Then '消して良いファイルと消して良く無いファイルを見分ける
                     '使用されている項目は消せない
                     For listIndex As Integer = 1 To CType(AppState.AlternateMenuItems.Length - 1, Integer)
-                        Dim itemPath As String = AppState.AlternateMenuItems(listIndex).FilePath
+                        Dim itemPath As String = AppState.AlternateMenuItems(listIndex).Title
                         If itemPath <> "" Then
                             If filePath.ToLower = itemPath.ToLower Then
                                 isRegistered = True
@@ -623,7 +623,7 @@ Partial Public Class MainForm2
                         If isExecutable = True Then
                             '実行ファイルの項目が使用されている
                             For listIndex As Integer = 0 To CType(AppState.MenuItems.Length - 1, Integer)
-                                Dim itemPath As String = AppState.MenuItems(listIndex).FilePath
+                                Dim itemPath As String = AppState.MenuItems(listIndex).Title
                                 If itemPath <> "" Then
                                     If filePath.ToLower = itemPath.ToLower Then
                                         isRegistered = True

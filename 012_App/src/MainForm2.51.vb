@@ -8,7 +8,7 @@ Partial Public Class MainForm2
         If ThirdButton2.Enabled = False Then Exit Sub
         If AppState.ClickCount > AppState.MenuItems.Length - 1 Then Exit Sub
         Dim f1 As New TrayForm
-        f1._exePath = AppState.MenuItems(AppState.ClickCount).dvk
+        f1._exePath = AppState.MenuItems(AppState.ClickCount).Title
         f1.LoadIconAndShow()
         f1.Show()
         EighthMenuItem.Enabled = False
@@ -38,7 +38,7 @@ Partial Public Class MainForm2
         SeventhButton.ForeColor = Color.Black
         Dim aw As String
         Dim af As Boolean = False
-        Dim e1 As String = AppState.MenuItems(AppState.ClickCount).dvl
+        Dim e1 As String = AppState.MenuItems(AppState.ClickCount).Path
         If e1 = "" Then
         ElseIf e1 = "なし" Then
         Else
@@ -78,7 +78,7 @@ Partial Public Class MainForm2
                             ThirdTextBox.Text = ""
                             FourthTextBox.Text = " /専V/15秒時計"
                             Dim fj As New TrayForm
-                            fj._exePath = AppState.MenuItems(AppState.ClickCount).dvk
+                            fj._exePath = AppState.MenuItems(AppState.ClickCount).Title
                             fj.LoadIconAndShow()
                             fj.Show()
                             Me.WindowState = FormWindowState.Minimized
@@ -93,7 +93,7 @@ Partial Public Class MainForm2
     End Sub
     Private Sub UpdateExtensionColor() 'コマンドによる終了ならスクリプト起動を赤字に描く
         SecondButton2.ForeColor = Color.Black
-        Dim e1 As String = AppState.AlternateMenuItems(AppState.DragStartX).dvn
+        Dim e1 As String = AppState.AlternateMenuItems(AppState.DragStartX).Caption
         If e1 = "" Then
         ElseIf e1 = "なし" Then
         Else

@@ -130,7 +130,7 @@ Partial Public Class MainForm2
         Else
             ' When neither detail box has focus, the command text of the rule at SnapX is copied
             ' instead.
-            t = AppState.ScheduleRules(AppState.SnapX).CommandText
+            t = AppState.ScheduleRules(AppState.SnapX).Name
         End If
 
         If t = "" Then Exit Sub

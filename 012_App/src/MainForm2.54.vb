@@ -33,7 +33,7 @@ Partial Class MainForm2
         Dim edgeIndex As Integer = -1
         Dim i As Integer
         For i = 0 To AppState.MenuItems.Length - 1
-            Dim exeName As String = AppState.MenuItems(i).ExeName
+            Dim exeName As String = AppState.MenuItems(i).Path
             If exeName = AppState.EdgeExeName Then
                 edgeIndex = i
                 ' Pushing i past the bound ends the loop, so the first Edge item in MenuItems
@@ -46,7 +46,7 @@ Partial Class MainForm2
         If edgeIndex < 0 Then
             Exit Sub
         End If
-        exePath = AppState.MenuItems(edgeIndex).ExePath
+        exePath = AppState.MenuItems(edgeIndex).Title
         exeOption = AppState.MenuItems(edgeIndex).ExeOption
 
         Dim pass As Integer
@@ -56,15 +56,15 @@ Partial Class MainForm2
             Dim matchCount As Integer = 0
             Dim j As Integer
             For j = 0 To AppState.SelectedEntries.Length - 1
-                Dim entryName As String = AppState.SelectedEntries(j).ExeName
+                Dim entryName As String = AppState.SelectedEntries(j).Title
                 If entryName = AppState.HelpFileName Then
                     matchCount += 1
                     If pass = 2 Then
-                        AppState.SelectedEntries(j).ExeName = AppState.EdgeExeName
+                        AppState.SelectedEntries(j).Title = AppState.EdgeExeName
                         ' Each entry takes the Edge item's index, path and option as read before
                         ' the sort call below.
-                        AppState.SelectedEntries(j).ExeIndex = edgeIndex
-                        AppState.SelectedEntries(j).ExePath = exePath
+                        AppState.SelectedEntries(j).Width = edgeIndex
+                        AppState.SelectedEntries(j).Arguments = exePath
                         AppState.SelectedEntries(j).ExeOption = exeOption
                     End If
                 End If

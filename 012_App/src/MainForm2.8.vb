@@ -106,7 +106,7 @@ Partial Public Class MainForm2
     Public Sub AssignCategories()
 
         For i = 0 To AppState.MenuItems.Length - 1
-            Dim d = AppState.MenuItems(i).FilePath
+            Dim d = AppState.MenuItems(i).Title
             Dim dir1 As String
             Dim dir2 As String
             Dim dir3 As String
@@ -221,7 +221,7 @@ Partial Public Class MainForm2
             ' The loop starts at 1, so MenuItems(0) is never pointed at a bundled copy here.
             For kangaeru_i = 1 To AppState.MenuItems.Length - 1
                 Dim tt7 As String = AppState.MenuItems(kangaeru_i).Title
-                Dim tt8 As String = AppState.MenuItems(kangaeru_i).FilePath
+                Dim tt8 As String = AppState.MenuItems(kangaeru_i).Title
                 Dim ext2 As String = System.IO.Path.GetExtension(tt8).ToLower
 
                 If ext2 = ".exe" Then
@@ -281,7 +281,7 @@ Partial Public Class MainForm2
                             Dim i2 As Integer
                             Dim tt4 As String
                             For i2 = 0 To AppState.MenuItems.Length - 1
-                                tt4 = AppState.MenuItems(i2).FilePath
+                                tt4 = AppState.MenuItems(i2).Title
                                 If tt4 <> "" Then
                                     tt4 = tt4.ToLower
                                 End If
@@ -328,7 +328,7 @@ Partial Public Class MainForm2
         ' SemiTransparentViewer folder.
         For jj = 0 To AppState.MenuItems.Length - 1
 
-            Dim sp As String = AppState.MenuItems(jj).FilePath
+            Dim sp As String = AppState.MenuItems(jj).Title
             Dim sn As String = System.IO.Path.GetFileName(sp)
             '空なら無条件
             'ファイル名がないものはない
@@ -343,7 +343,7 @@ Partial Public Class MainForm2
                         ' Skip when another entry already has an existing file of the same name.
                         ' Setting ik past the end ends the loop.
                         For ik = 0 To AppState.MenuItems.Length - 1
-                            Dim ss As String = AppState.MenuItems(ik).FilePath
+                            Dim ss As String = AppState.MenuItems(ik).Title
                             Dim ss2 As String = System.IO.Path.GetFileName(ss)
                             If System.IO.File.Exists(ss) = True AndAlso sn = ss2 Then
                                 hantei = True
@@ -369,7 +369,7 @@ Partial Public Class MainForm2
                             Dim hh3 As String = iff & "\" & sn
                             If System.IO.File.Exists(hh3) = True Then
 
-                                AppState.MenuItems(jj).FilePath = hh3
+                                AppState.MenuItems(jj).Title = hh3
 
                                 フォルダ名が変わった = True
                             End If
@@ -405,7 +405,7 @@ Partial Public Class MainForm2
 
             Dim ze3 As Integer
             For ze3 = 1 To ic
-                AppState.MenuItems(systemPath(ze3)).FilePath = outdir3(ze3)
+                AppState.MenuItems(systemPath(ze3)).Title = outdir3(ze3)
             Next
 
             フォルダ名が変わった = True
@@ -436,7 +436,7 @@ Partial Public Class MainForm2
         Dim rui_i As Integer
         For rui_i = 0 To AppState.AlternateMenuItems.Length - 1
 
-            Dim sp As String = AppState.AlternateMenuItems(rui_i).FilePath
+            Dim sp As String = AppState.AlternateMenuItems(rui_i).Title
             Dim sn As String = System.IO.Path.GetFileName(sp)
 
             '空なら無条件
@@ -456,7 +456,7 @@ Partial Public Class MainForm2
 
                         Dim ik As Integer
                         For ik = 0 To AppState.AlternateMenuItems.Length - 1
-                            Dim ss As String = AppState.AlternateMenuItems(ik).FilePath
+                            Dim ss As String = AppState.AlternateMenuItems(ik).Title
                             Dim ss2 As String = System.IO.Path.GetFileName(ss)
                             If (System.IO.File.Exists(ss) = True Or System.IO.Directory.Exists(ss) = True) AndAlso sf = ss Then
                                 hantei = True
@@ -467,7 +467,7 @@ Partial Public Class MainForm2
                         If hantei = False Then
                             If System.IO.File.Exists(sf) = True Or System.IO.Directory.Exists(sf) = True Then
 
-                                AppState.AlternateMenuItems(rui_i).FilePath = sf
+                                AppState.AlternateMenuItems(rui_i).Title = sf
 
                                 frename2 = True
                             End If

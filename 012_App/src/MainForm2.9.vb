@@ -34,7 +34,7 @@ Partial Public Class MainForm2
         ' starts at 0.
         For i As Integer = 1 To AppState.AlternateMenuItems.Length - 1
             Dim dst_dir As String = Application.StartupPath & "\使用Files"
-            Dim src_path As String = AppState.AlternateMenuItems(i).dvk
+            Dim src_path As String = AppState.AlternateMenuItems(i).Title
             Dim file_name As String = Path.GetFileName(src_path)
             Dim src_dir As String = Path.GetDirectoryName(src_path)
             Dim parent_name As String = Path.GetFileName(src_dir)
@@ -135,7 +135,7 @@ Partial Public Class MainForm2
                         Dim dup_count As Integer = 0
                         For k As Integer = 1 To AppState.AlternateMenuItems.Length - 1
                             If i <> k Then
-                                Dim other_path As String = AppState.AlternateMenuItems(k).dvk
+                                Dim other_path As String = AppState.AlternateMenuItems(k).Title
                                 Dim other_name As String = Path.GetFileName(other_path)
                                 If file_name.ToLower() = other_name.ToLower() Then
                                     dup_count += 1
@@ -145,7 +145,7 @@ Partial Public Class MainForm2
                         If dup_count = 0 Then
                             Dim cand_path As String = dst_dir & "\" & file_name
                             If File.Exists(cand_path) Or Directory.Exists(cand_path) Then
-                                AppState.AlternateMenuItems(i).dvk = cand_path
+                                AppState.AlternateMenuItems(i).Title = cand_path
                                 change_flag = True
                             End If
                         Else
@@ -154,7 +154,7 @@ Partial Public Class MainForm2
                             ' is.
                             For k As Integer = 1 To AppState.AlternateMenuItems.Length - 1
                                 If i <> k Then
-                                    Dim other_path As String = AppState.AlternateMenuItems(k).dvk
+                                    Dim other_path As String = AppState.AlternateMenuItems(k).Title
                                     Dim other_name As String = Path.GetFileName(other_path)
                                     If file_name.ToLower() = other_name.ToLower() AndAlso Not File.Exists(other_path) Then
                                         AppState.AlternateMenuItems(k).dvs = False
@@ -182,7 +182,7 @@ Partial Public Class MainForm2
             ' or its destination path, both compared case-insensitively.
             For j As Integer = 1 To AppState.AlternateMenuItems.Length - 1
                 If i <> j Then
-                    Dim other_path As String = AppState.AlternateMenuItems(j).dvk
+                    Dim other_path As String = AppState.AlternateMenuItems(j).Title
                     If src_path.ToLower() = other_path.ToLower() Then
                         registered = True
                     End If
@@ -200,7 +200,7 @@ Partial Public Class MainForm2
                     ' A folder entry is relinked only if the source still exists as a folder,
                     ' or if its path has no extension.
                     If Directory.Exists(src_path) Then
-                        AppState.AlternateMenuItems(i).dvk = new_path
+                        AppState.AlternateMenuItems(i).Title = new_path
                     Else
                         Dim new_ext As String = ""
                         Try
@@ -209,7 +209,7 @@ Partial Public Class MainForm2
                             new_ext = ""
                         End Try
                         If new_ext = "" Then
-                            AppState.AlternateMenuItems(i).dvk = new_path
+                            AppState.AlternateMenuItems(i).Title = new_path
                         End If
                     End If
                 End If
@@ -235,7 +235,7 @@ Partial Public Class MainForm2
                     ' This is a copy, not a move; the source file stays where it was.
                     FileCopy(src_path, new_path)
                 End If
-                AppState.AlternateMenuItems(i).dvk = new_path
+                AppState.AlternateMenuItems(i).Title = new_path
                 Continue For
             End If
 
@@ -243,7 +243,7 @@ Partial Public Class MainForm2
             ' whose file is gone.
             For k As Integer = 1 To AppState.AlternateMenuItems.Length - 1
                 If i <> k Then
-                    Dim other_path As String = AppState.AlternateMenuItems(k).dvk
+                    Dim other_path As String = AppState.AlternateMenuItems(k).Title
                     Dim other_name As String = Path.GetFileName(other_path)
                     If file_name.ToLower() = other_name.ToLower() AndAlso Not File.Exists(other_path) Then
                         AppState.AlternateMenuItems(k).dvs = False
@@ -288,7 +288,7 @@ Partial Public Class MainForm2
 
         For i As Integer = 1 To AppState.MenuItems.Length - 1
             Dim dst_dir As String = Application.StartupPath & "\EXE色々"
-            Dim src_path As String = AppState.MenuItems(i).dvk
+            Dim src_path As String = AppState.MenuItems(i).Title
             Dim file_name As String = Path.GetFileName(src_path)
             Dim src_dir As String = Path.GetDirectoryName(src_path)
             Dim parent_name As String = Path.GetDirectoryName(src_path)
@@ -312,7 +312,7 @@ Partial Public Class MainForm2
                         Dim dup_count As Integer = 0
                         For k As Integer = 1 To AppState.MenuItems.Length - 1
                             If i <> k Then
-                                Dim other_path As String = AppState.MenuItems(k).dvk
+                                Dim other_path As String = AppState.MenuItems(k).Title
                                 Dim other_name As String = Path.GetFileName(other_path)
                                 If file_name.ToLower() = other_name.ToLower() Then
                                     dup_count += 1
@@ -322,13 +322,13 @@ Partial Public Class MainForm2
                         If dup_count = 0 Then
                             Dim cand_path As String = dst_dir & "\" & file_name
                             If File.Exists(cand_path) Or Directory.Exists(cand_path) Then
-                                AppState.MenuItems(i).dvk = cand_path
+                                AppState.MenuItems(i).Title = cand_path
                                 change_flag = True
                             End If
                         Else
                             For k As Integer = 1 To AppState.MenuItems.Length - 1
                                 If i <> k Then
-                                    Dim other_path As String = AppState.MenuItems(k).dvk
+                                    Dim other_path As String = AppState.MenuItems(k).Title
                                     Dim other_name As String = Path.GetFileName(other_path)
                                     If file_name.ToLower() = other_name.ToLower() AndAlso Not File.Exists(other_path) Then
                                         AppState.MenuItems(k).dvs = False
@@ -346,7 +346,7 @@ Partial Public Class MainForm2
             Dim registered As Boolean = False
             For j As Integer = 1 To AppState.MenuItems.Length - 1
                 If i <> j Then
-                    Dim other_path As String = AppState.MenuItems(j).dvk
+                    Dim other_path As String = AppState.MenuItems(j).Title
                     If src_path.ToLower() = other_path.ToLower() Then
                         registered = True
                     End If
@@ -359,7 +359,7 @@ Partial Public Class MainForm2
             If Not registered Then
                 change_flag = True
                 If Directory.Exists(new_path) AndAlso Directory.Exists(src_path) Then
-                    AppState.MenuItems(i).dvk = new_path
+                    AppState.MenuItems(i).Title = new_path
                 End If
                 If Not File.Exists(new_path) Then
                     If Not File.Exists(src_path) Then
@@ -367,13 +367,13 @@ Partial Public Class MainForm2
                     End If
                     FileCopy(src_path, new_path)
                 End If
-                AppState.MenuItems(i).dvk = new_path
+                AppState.MenuItems(i).Title = new_path
                 Continue For
             End If
 
             For k As Integer = 1 To AppState.MenuItems.Length - 1
                 If i <> k Then
-                    Dim other_path As String = AppState.MenuItems(k).dvk
+                    Dim other_path As String = AppState.MenuItems(k).Title
                     Dim other_name As String = Path.GetFileName(other_path)
                     If file_name.ToLower() = other_name.ToLower() AndAlso Not File.Exists(other_path) Then
                         AppState.MenuItems(k).dvs = False
@@ -395,7 +395,7 @@ Partial Public Class MainForm2
 
     Private Sub ResolveMissingPaths()
         For i As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-            Dim old_path As String = AppState.AlternateMenuItems(i).dvk
+            Dim old_path As String = AppState.AlternateMenuItems(i).Title
             If File.Exists(old_path) Then
                 Continue For
             End If
@@ -421,20 +421,20 @@ Partial Public Class MainForm2
                     ' The remap is skipped if any entry, including this one, already holds the
                     ' new path (case-insensitive).
                     For j As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-                        Dim other_path As String = AppState.AlternateMenuItems(j).dvk
+                        Dim other_path As String = AppState.AlternateMenuItems(j).Title
                         If other_path.ToLower() = new_path.ToLower() Then
                             found = True
                         End If
                     Next
                     If Not found Then
-                        AppState.AlternateMenuItems(i).dvk = new_path
+                        AppState.AlternateMenuItems(i).Title = new_path
                         AppState.AlternateMenuItems(i).dvm = True
                         For k As Integer = 0 To AppState.SelectedEntries.Length - 1
-                            Dim sel_path As String = AppState.SelectedEntries(k).dzl
+                            Dim sel_path As String = AppState.SelectedEntries(k).WorkingFolder
                             ' Selected entries are matched on the exact old path string,
                             ' case-sensitive, and marked with eae.
                             If sel_path = old_path Then
-                                AppState.SelectedEntries(k).dzl = new_path
+                                AppState.SelectedEntries(k).WorkingFolder = new_path
                                 AppState.SelectedEntries(k).eae = True
                             End If
                         Next
@@ -459,7 +459,7 @@ Partial Public Class MainForm2
         Dim help_files() As String = Directory.GetFiles(help_dir)
 
         For i As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-            Dim item_path As String = AppState.AlternateMenuItems(i).dvk
+            Dim item_path As String = AppState.AlternateMenuItems(i).Title
             Dim item_name As String = Path.GetFileName(item_path)
             ' An entry named StartTimeChmPath is looked up under the name StartTimeHelpPath
             ' instead.
@@ -482,7 +482,7 @@ Partial Public Class MainForm2
                         End If
                         Dim registered As Boolean = False
                         For k As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-                            Dim other_path As String = AppState.AlternateMenuItems(k).dvk
+                            Dim other_path As String = AppState.AlternateMenuItems(k).Title
                             ' Only entries that exist on disk count as holders, and the match
                             ' is case-sensitive.
                             If File.Exists(other_path) Or Directory.Exists(other_path) Then
@@ -501,7 +501,7 @@ Partial Public Class MainForm2
                         ' link_changed is only ever set True here, so the caller must start it
                         ' False.
                         If Not registered AndAlso File.Exists(new_path) Then
-                            AppState.AlternateMenuItems(i).dvk = new_path
+                            AppState.AlternateMenuItems(i).Title = new_path
                             link_changed = True
                         End If
                     End If

@@ -2246,9 +2246,9 @@ Partial Public Class ScheduleEngine
                     kindName = "専用簡易タイマー"
                     icon = System.Drawing.Icon.ExtractAssociatedIcon(AppState.SimpleTimerExeName).ToBitmap
             End Select
-            AppState.IconItems(i).ein = kindName
+            AppState.IconItems(i).Name = kindName
             ' A copy is stored so that the bitmap can be disposed here.
-            AppState.IconItems(i).eio = icon.Clone
+            AppState.IconItems(i).Image = icon.Clone
             icon.Dispose()
 
         Next

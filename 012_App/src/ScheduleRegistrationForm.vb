@@ -35,8 +35,8 @@ Public Class ScheduleRegistrationForm
         AppState.IconPath = AppState.MainFormInstance.OptionAfterBox.Text
         AppState.ProfileName = AppState.MainFormInstance.LabelBeforeBox.Text
         AppState.BackupFileName = AppState.MainFormInstance.LabelAfterBox.Text
-        AppState.ShortcutPath = GetShortName(AppState.MenuItems(AppState.ClickCount).FilePath)
-        AppState.LaunchCommand = GetShortName(AppState.AlternateMenuItems(AppState.DragStartX).FilePath)
+        AppState.ShortcutPath = GetShortName(AppState.MenuItems(AppState.ClickCount).Title)
+        AppState.LaunchCommand = GetShortName(AppState.AlternateMenuItems(AppState.DragStartX).Title)
         Dim hourValue As Integer
         Dim minuteValue As Integer
         Dim monthValue As Integer
@@ -50,26 +50,26 @@ Public Class ScheduleRegistrationForm
         dayValue = AppState.MainFormInstance.SelectedDay
         AppState.ShortcutTitle = BuildTimeText(AppState.OpenCount, hourValue, minuteValue, secondValue, monthValue, dayValue)
         If IsNewRegistration = False Then '書き換え登録の場合の表示内容を設定
-            AppState.TemplateName = GetShortName(AppState.SelectedEntries(AppState.SelectedRow).ExePath)
-            AppState.FilterText = GetShortName(AppState.SelectedEntries(AppState.SelectedRow).FilePath)
-            AppState.NoteText = AppState.SelectedEntries(AppState.SelectedRow).OptionBefore
-            AppState.SearchText = AppState.SelectedEntries(AppState.SelectedRow).OptionAfter
+            AppState.TemplateName = GetShortName(AppState.SelectedEntries(AppState.SelectedRow).Arguments)
+            AppState.FilterText = GetShortName(AppState.SelectedEntries(AppState.SelectedRow).WorkingFolder)
+            AppState.NoteText = AppState.SelectedEntries(AppState.SelectedRow).IconFilePath
+            AppState.SearchText = AppState.SelectedEntries(AppState.SelectedRow).Category
             Dim labelBeforeIndex As Integer
             Dim labelAfterIndex As Integer
 
-            labelBeforeIndex = AppState.SelectedEntries(AppState.SelectedRow).LabelBeforeIndex
-            labelAfterIndex = AppState.SelectedEntries(AppState.SelectedRow).LabelAfterIndex
+            labelBeforeIndex = AppState.SelectedEntries(AppState.SelectedRow).PositionX
+            labelAfterIndex = AppState.SelectedEntries(AppState.SelectedRow).PositionY
             ' LabelBeforeIndex and LabelAfterIndex must be valid indexes into ScheduleRules.
-            AppState.DisplayText = AppState.ScheduleRules(labelBeforeIndex).Caption
-            AppState.TooltipText = AppState.ScheduleRules(labelAfterIndex).Caption
+            AppState.DisplayText = AppState.ScheduleRules(labelBeforeIndex).Comment
+            AppState.TooltipText = AppState.ScheduleRules(labelAfterIndex).Comment
             Dim oldKind, oldHour, oldMinute, oldSecond, oldMonth, oldDay As Integer
 
-            oldKind = AppState.SelectedEntries(AppState.SelectedRow).ScheduleKind
-            oldHour = AppState.SelectedEntries(AppState.SelectedRow).Hour
-            oldMinute = AppState.SelectedEntries(AppState.SelectedRow).Minute
-            oldSecond = AppState.SelectedEntries(AppState.SelectedRow).Second
-            oldMonth = AppState.SelectedEntries(AppState.SelectedRow).Month
-            oldDay = AppState.SelectedEntries(AppState.SelectedRow).Day
+            oldKind = AppState.SelectedEntries(AppState.SelectedRow).AlphaLevel
+            oldHour = AppState.SelectedEntries(AppState.SelectedRow).UsageCount
+            oldMinute = AppState.SelectedEntries(AppState.SelectedRow).Rank
+            oldSecond = AppState.SelectedEntries(AppState.SelectedRow).SortIndex
+            oldMonth = AppState.SelectedEntries(AppState.SelectedRow).Position
+            oldDay = AppState.SelectedEntries(AppState.SelectedRow).RunDuration
             AppState.LogFileName = BuildTimeText(oldKind, oldHour, oldMinute, oldSecond, oldMonth, oldDay)
 
 
@@ -189,19 +189,19 @@ Public Class ScheduleRegistrationForm
         End If
         ' Full paths are compared, not the shortened names, so files with the same name in
         ' different folders are still marked red.
-        If AppState.SelectedEntries(AppState.SelectedRow).ExePath <> AppState.MenuItems(AppState.ClickCount).FilePath Then
+        If AppState.SelectedEntries(AppState.SelectedRow).Arguments <> AppState.MenuItems(AppState.ClickCount).Title Then
             NewExeLabel.ForeColor = Color.Red
         End If
-        If AppState.SelectedEntries(AppState.SelectedRow).FilePath <> AppState.AlternateMenuItems(AppState.DragStartX).FilePath Then
+        If AppState.SelectedEntries(AppState.SelectedRow).WorkingFolder <> AppState.AlternateMenuItems(AppState.DragStartX).Title Then
             NewFileLabel.ForeColor = Color.Red
         End If
         ' A label value is never compared by itself. It turns red together with its option.
-        If AppState.SelectedEntries(AppState.SelectedRow).OptionBefore <> AppState.MainFormInstance.OptionBeforeBox.Text Then
+        If AppState.SelectedEntries(AppState.SelectedRow).IconFilePath <> AppState.MainFormInstance.OptionBeforeBox.Text Then
             NewOptionLabel.ForeColor = Color.Red
             NewLabelValueLabel.ForeColor = Color.Red
 
         End If
-        If AppState.SelectedEntries(AppState.SelectedRow).OptionAfter <> AppState.MainFormInstance.OptionAfterBox.Text Then
+        If AppState.SelectedEntries(AppState.SelectedRow).Category <> AppState.MainFormInstance.OptionAfterBox.Text Then
             NewOptionArgsLabel.ForeColor = Color.Red
             NewSubLabelValueLabel.ForeColor = Color.Red
         End If

@@ -505,7 +505,7 @@ Public Class ScriptCreatorForm
         ' handlers.
         For i As Integer = 1 To AppState.MenuItems.Length - 1
 
-            Dim kumi1 As String = AppState.MenuItems(i).dvl
+            Dim kumi1 As String = AppState.MenuItems(i).Path
 
             Me.ExeComboBox.Items.Add(kumi1)
 
@@ -514,7 +514,7 @@ Public Class ScriptCreatorForm
         ' Same offset as the EXE list: FileComboBox index dd is AlternateMenuItems(dd + 1).
         For i As Integer = 1 To AppState.AlternateMenuItems.Length - 1
 
-            Dim kumi1 As String = AppState.AlternateMenuItems(i).dvl & AppState.AlternateMenuItems(i).dvn
+            Dim kumi1 As String = AppState.AlternateMenuItems(i).Path & AppState.AlternateMenuItems(i).Caption
 
             Me.FileComboBox.Items.Add(kumi1)
 
@@ -551,8 +551,8 @@ Public Class ScriptCreatorForm
         Dim dFullname As String
 
         Dim dd As Integer = Me.ExeComboBox.SelectedIndex
-        Dim dename As String = AppState.MenuItems(dd + 1).dvl & ".exe"
-        Dim デクレクリー名 As String = AppState.MenuItems(dd + 1).dvk
+        Dim dename As String = AppState.MenuItems(dd + 1).Path & ".exe"
+        Dim デクレクリー名 As String = AppState.MenuItems(dd + 1).Title
         dFullname = System.IO.Path.GetDirectoryName(デクレクリー名)
         dFullname = System.IO.Path.GetFileName(dFullname)
 
@@ -603,8 +603,8 @@ Public Class ScriptCreatorForm
         Dim dFullname As String
 
         Dim dd As Integer = Me.FileComboBox.SelectedIndex
-        Dim dename As String = AppState.AlternateMenuItems(dd + 1).dvl & AppState.AlternateMenuItems(dd + 1).dvn
-        Dim name1 As String = AppState.AlternateMenuItems(dd + 1).dvk
+        Dim dename As String = AppState.AlternateMenuItems(dd + 1).Path & AppState.AlternateMenuItems(dd + 1).Caption
+        Dim name1 As String = AppState.AlternateMenuItems(dd + 1).Title
         dFullname = System.IO.Path.GetDirectoryName(name1)
         dFullname = System.IO.Path.GetFileName(dFullname)
 

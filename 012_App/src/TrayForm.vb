@@ -310,7 +310,7 @@ Public Class TrayForm
             Dim w_追加結果 As Boolean
             Dim w_ファイル名 As String
             For i As Integer = 0 To AppState.AlternateMenuItems.Length - 1
-                Dim w_登録ファイル名 As String = AppState.AlternateMenuItems(i).FileName
+                Dim w_登録ファイル名 As String = AppState.AlternateMenuItems(i).Path
                 If w_登録ファイル名 = _droppedPath Then
                     w_ファイルは既に存在している = True
                 End If

@@ -173,8 +173,8 @@ Public Class TrayMenu
                         With AppState.MainFormInstance
                             .ThirdTextBox.Text = AppState.ArgumentsText
                             .FourthTextBox.Text = AppState.IconPath
-                            .SecondTextBox.Text = AppState.ScheduleRules(AppState.ReadyCount).IsDefault
-                            .FirstTextBox.Text = AppState.ScheduleRules(AppState.ReadCount).IsDefault
+                            .SecondTextBox.Text = AppState.ScheduleRules(AppState.ReadyCount).Name
+                            .FirstTextBox.Text = AppState.ScheduleRules(AppState.ReadCount).Name
                         End With
                         mダミー日時 = .IconFilePath
                         ' With no IconFilePath, Category is used for scrolling and that call does
@@ -393,7 +393,7 @@ Public Class TrayMenu
 
         ' Returns the first match, or 0 when none matches.
         For i = 0 To AppState.MenuItems.Length - 1
-            If t編集中のEXE = AppState.MenuItems(i).dvk Then Return i
+            If t編集中のEXE = AppState.MenuItems(i).Title Then Return i
         Next i
         Return 0
     End Function
