@@ -21,9 +21,9 @@ Public Class DescriptionForm
     Private 時間T As Date = Now()
 
     Private Sub DescriptionForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Tells the main window this window is closed and refreshes its description.
-        My.Forms.MainForm.IsDescriptionOpen = False
-        My.Forms.MainForm.UpdateDescription(True)
+        ' Tells the main window this window is closed and enables its help buttons again.
+        My.Forms.MainForm.HelpWindowOpen = False
+        My.Forms.MainForm.SetControlsEnabled(True)
     End Sub
 
 

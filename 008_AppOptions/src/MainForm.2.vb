@@ -6,7 +6,7 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     '短時間 フォーム
-    Friend WithEvents _extensionComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents SortComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents MusicRepeatBox As System.Windows.Forms.NumericUpDown
     Friend WithEvents MusicRepeatCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents ExtensionLabel As System.Windows.Forms.Label
@@ -36,7 +36,7 @@ Partial Public Class MainForm
         Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon(System.Windows.Forms.Application.ExecutablePath)
 
         'ExeフォルダImageFileを作る
-        Dim フォーム As New StartupDialog
+        Dim フォーム As New StartupCheckForm
         フォーム.ShowDialog()    '呼び出し先を後ろに持ってゆく
 
         ' Each loader takes the icon of its program path, so these paths must name existing files
@@ -583,36 +583,36 @@ Partial Public Class MainForm
 
     End Sub
     '                短時間P3RadioButtonサイズ
-    Private Sub OnTimerSizeHuge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HugeSizeRadioButton.CheckedChanged
+    Private Sub OnTimerSizeHuge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioThree.CheckedChanged
         _shortTimerOptions.Height = 3
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnTimerSizeLarge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LargeSizeRadioButton.CheckedChanged
+    Private Sub OnTimerSizeLarge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioFour.CheckedChanged
         _shortTimerOptions.Height = 2
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnTimerSizeMedium(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MediumSizeRadioButton.CheckedChanged
+    Private Sub OnTimerSizeMedium(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioOne.CheckedChanged
         _shortTimerOptions.Height = 1
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnTimerSizeSmall(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SmallSizeRadioButton.CheckedChanged
+    Private Sub OnTimerSizeSmall(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioTwo.CheckedChanged
         _shortTimerOptions.Height = 0
         ShowShortTimerCommand()
     End Sub
     '          短時間 OR 短時間P4'時間
-    Private Sub OnUltraSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UltraSmoothRadioButton.CheckedChanged
+    Private Sub OnUltraSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioFour.CheckedChanged
         _shortTimerOptions.Index = 1
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SmoothRadioButton.CheckedChanged
+    Private Sub OnSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioThree.CheckedChanged
         _shortTimerOptions.Index = 0
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnNormalSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NormalRadioButton.CheckedChanged
+    Private Sub OnNormalSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioTwo.CheckedChanged
         _shortTimerOptions.Index = 2
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnRoughClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RoughRadioButton.CheckedChanged
+    Private Sub OnRoughClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioOne.CheckedChanged
         _shortTimerOptions.Index = 3
         ShowShortTimerCommand()
     End Sub

@@ -593,7 +593,7 @@ Partial Public Class MainForm
         ' Genre holds the option text that PlayMusic appends to the command line.
         If _musicSettings.Genre <> FilterTextBox.Text Then
             _musicSettings.Genre = FilterTextBox.Text
-            SaveMusicSettings("Text書換から")
+            ShowShortMusicCommand("Text書換から")
             _isPaused = True
         End If
     End Sub
@@ -718,7 +718,7 @@ Partial Public Class MainForm
             PositionCheckBox.Text &= _musicSettings.Bitrate & "～" & _musicSettings.Channels & "秒"
         End If
 
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     ''' <summary>
@@ -727,82 +727,82 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OnOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpacityUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnStartHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScaleUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnStartMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnStartSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThresholdUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnEndHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimitUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnEndMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles WindowUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnEndSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimeoutUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnDurationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimeoutInput.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnFadeInChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MusicRepeatCheckBox.CheckedChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnFadeOutChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PortInput.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnVolumeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PositionCheckBox.CheckedChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnTempoChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MusicRepeatBox.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnPitchChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyCheckBox.CheckedChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnLoopChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LoggingCheckBox.CheckedChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnFadeToggleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RememberCheckBox.CheckedChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnPositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BufferUpDown.ValueChanged
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnStartModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox.CheckedChanged
@@ -812,7 +812,7 @@ Partial Public Class MainForm
             ValidateCheckBox.Checked = False
         End If
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnEndModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ValidateCheckBox.CheckedChanged
@@ -820,7 +820,7 @@ Partial Public Class MainForm
             ReadOnlyCheckBox.Checked = False
         End If
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub OnDisableToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles WholeSongCheckBox.CheckedChanged
@@ -836,7 +836,7 @@ Partial Public Class MainForm
         MusicRepeatCheckBox.Enabled = 有効
         RememberCheckBox.Enabled = 有効
         UpdateLabels()
-        SaveMusicSettings()
+        ShowShortMusicCommand()
     End Sub
 
     Private Sub PlayExternal(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click

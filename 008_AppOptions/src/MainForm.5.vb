@@ -24,7 +24,7 @@ Partial Public Class MainForm
         _conversionSettings.IsVisible = ShowTitlesCheckBox.Checked
         _conversionSettings.IsActive = ShowThumbnailsCheckBox.Checked
         _conversionSettings.IsRepeat = ShowDatesCheckBox.Checked
-        _conversionSettings.Level = Convert.ToInt32(OnRoughClick.Value)
+        _conversionSettings.Level = Convert.ToInt32(ShortVideoStartSecondsUpDown.Value)
 
         Dim tempX As Int32
         Dim tempY As Int32
@@ -79,51 +79,51 @@ Partial Public Class MainForm
         ' marks the text for CR/LF removal when the mouse leaves.
         If _conversionSettings.Prefix <> SearchTextBox2.Text Then
             _conversionSettings.Prefix = SearchTextBox2.Text
-            UpdateShortVideoCommand("Text書換から")
+            ShowShortVideoCommand("Text書換から")
             _cleanupPending = True
         End If
     End Sub
 
 
-    Private Sub OnVideoOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles OnRoughClick.ValueChanged
+    Private Sub OnVideoOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortVideoStartSecondsUpDown.ValueChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles PageSizeInput.ValueChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged3(ByVal sender As Object, ByVal e As System.EventArgs) Handles RowCountInput.ValueChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged4(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColumnCountInput.ValueChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged5(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowThumbnailsCheckBox.CheckedChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged6(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowDatesCheckBox.CheckedChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged7(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowTitlesCheckBox.CheckedChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged8(ByVal sender As Object, ByVal e As System.EventArgs) Handles VideoOptionCheckBox.CheckedChanged
+    Private Sub OnVideoOptionChanged8(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnableLoggingCheckBox.CheckedChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged9(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnableCacheCheckBox.CheckedChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
     Private Sub OnVideoOptionChanged10(ByVal sender As Object, ByVal e As System.EventArgs) Handles CompressPagesCheckBox.CheckedChanged
         UpdateShortVideoSettings()
-        UpdateShortVideoCommand()
+        ShowShortVideoCommand()
     End Sub
 
     Private Sub OnPreviewMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewImage.MouseLeave
@@ -149,7 +149,7 @@ Partial Public Class MainForm
             _baseWidth = _mouseX
             _baseHeight = _mouseY
             Call UpdateShortVideoSettings()
-            Call UpdateShortVideoCommand()
+            Call ShowShortVideoCommand()
         End If
 
         PreviewImage.Refresh()
@@ -269,7 +269,7 @@ Partial Public Class MainForm
         If i = 24 Then i = 0
         DelayInput.Value = i
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub OnDurationMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RetryCountInput.ValueChanged
         Dim i As Int32 = Convert.ToInt32(RetryCountInput.Value)
@@ -277,7 +277,7 @@ Partial Public Class MainForm
         If i = 60 Then i = 0
         RetryCountInput.Value = i
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub OnDurationSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThresholdInput.ValueChanged
         Dim i As Int32 = Convert.ToInt32(ThresholdInput.Value)
@@ -286,7 +286,7 @@ Partial Public Class MainForm
         If i = 60 Then i = 0
         ThresholdInput.Value = i
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MinEntriesInput.ValueChanged
         Dim i As Int32 = Convert.ToInt32(MinEntriesInput.Value)
@@ -294,7 +294,7 @@ Partial Public Class MainForm
         If i = 24 Then i = 0
         MinEntriesInput.Value = i
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxEntriesInput.ValueChanged
         Dim i As Int32 = Convert.ToInt32(MaxEntriesInput.Value)
@@ -302,7 +302,7 @@ Partial Public Class MainForm
         If i = 60 Then i = 0
         MaxEntriesInput.Value = i
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpirySecondsInput.ValueChanged
         Dim i As Int32 = Convert.ToInt32(ExpirySecondsInput.Value)
@@ -310,19 +310,19 @@ Partial Public Class MainForm
         If i = 60 Then i = 0
         ExpirySecondsInput.Value = i
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub OnDurationModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerboseCheckBox.CheckedChanged
         ' The two modes exclude each other. Unchecking the other box runs its handler, which
         ' refreshes the displays as well.
         If VerboseCheckBox.Checked Then ExpireEntriesCheckBox.Checked = False
         Call UpdateTimerDisplays()
-        Call UpdateSimpleTimerCommand()
+        Call ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpireEntriesCheckBox.CheckedChanged
         If ExpireEntriesCheckBox.Checked Then VerboseCheckBox.Checked = False
         Call UpdateTimerDisplays()
-        Call UpdateSimpleTimerCommand()
+        Call ShowSimpleTimerCommand()
     End Sub
 
     Private Sub UpdateTimerDisplays()
@@ -382,16 +382,16 @@ Partial Public Class MainForm
         Else
             TimeoutLabel.Text = "－　－　－　－　－　－"
         End If
-        UpdateCommandPreview()
+        ShowSimpleTimerCommand()
     End Sub
 
     Private Sub OnTimerOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox2.CheckedChanged
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub OnTimerOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles ConfirmCheckBox.CheckedChanged
         UpdateTimerDisplays()
-        UpdateSimpleTimerCommand()
+        ShowSimpleTimerCommand()
     End Sub
     Private Sub StripRecordTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox2.MouseLeave
         If _isLoading = True Then
@@ -415,7 +415,7 @@ Partial Public Class MainForm
     Private Sub OnRecordTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox2.TextChanged
         If _simpleSettings.Group <> PathTextBox2.Text Then
             _simpleSettings.Group = PathTextBox2.Text
-            UpdateSimpleTimerCommand("Text書換から")
+            ShowSimpleTimerCommand("Text書換から")
             _isLoading = True
         End If
     End Sub
@@ -458,17 +458,17 @@ Partial Public Class MainForm
         e.Effect = DragDropEffects.Copy
     End Sub
 
-    Private Sub SelectOptionsTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionsTabIcon.Click
+    Private Sub SelectOptionsTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintImage.Click
         MainTabControl.SelectedTab = AboutTab
     End Sub
 
-    Private Sub SelectShortTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortTimerTabIcon.Click
+    Private Sub SelectShortTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewPictureBox.Click
         MainTabControl.SelectedTab = GeneralTab2
     End Sub
-    Private Sub SelectShortMusicTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortMusicTabIcon.Click
+    Private Sub SelectShortMusicTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles IconPictureBox.Click
         MainTabControl.SelectedTab = AdvancedTab2
     End Sub
-    Private Sub SelectShortVideoTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortVideoTabIcon.Click
+    Private Sub SelectShortVideoTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThumbnailImage.Click
         MainTabControl.SelectedTab = NetworkTab
     End Sub
     Private Sub SelectSimpleTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseImage.Click

@@ -113,7 +113,7 @@ Partial Class MainForm
         Me.PhoneLabel = New System.Windows.Forms.Label
         Me.AddressLabel = New System.Windows.Forms.Label
         Me.StartSecondLabel = New System.Windows.Forms.Label
-        Me.OnRoughClick = New System.Windows.Forms.NumericUpDown
+        Me.ShortVideoStartSecondsUpDown = New System.Windows.Forms.NumericUpDown
         Me.NameLabel = New System.Windows.Forms.Label
         Me.HeaderLabel = New System.Windows.Forms.Label
         Me.OffsetLabel = New System.Windows.Forms.Label
@@ -209,7 +209,7 @@ Partial Class MainForm
         CType(Me.TimeoutUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.NetworkTab.SuspendLayout()
         Me.SidebarPanel.SuspendLayout()
-        CType(Me.OnRoughClick, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.ShortVideoStartSecondsUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.ColumnCountInput, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.RowCountInput, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PageSizeInput, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -1323,7 +1323,7 @@ Partial Class MainForm
         Me.SidebarPanel.Controls.Add(Me.PhoneLabel)
         Me.SidebarPanel.Controls.Add(Me.AddressLabel)
         Me.SidebarPanel.Controls.Add(Me.StartSecondLabel)
-        Me.SidebarPanel.Controls.Add(Me.OnRoughClick)
+        Me.SidebarPanel.Controls.Add(Me.ShortVideoStartSecondsUpDown)
         Me.SidebarPanel.Controls.Add(Me.NameLabel)
         Me.SidebarPanel.Controls.Add(Me.HeaderLabel)
         Me.SidebarPanel.Controls.Add(Me.OffsetLabel)
@@ -1384,14 +1384,14 @@ Partial Class MainForm
         '
         'NumericUpDown短時動画_開始秒
         '
-        Me.OnRoughClick.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.OnRoughClick.Location = New System.Drawing.Point(79, 7)
-        Me.OnRoughClick.Maximum = New Decimal(New Integer() {7200, 0, 0, 0})
-        Me.OnRoughClick.Name = "NumericUpDown短時動画_開始秒"
-        Me.OnRoughClick.Size = New System.Drawing.Size(64, 27)
-        Me.OnRoughClick.TabIndex = 25
-        Me.OnRoughClick.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.OnRoughClick.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.ShortVideoStartSecondsUpDown.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.ShortVideoStartSecondsUpDown.Location = New System.Drawing.Point(79, 7)
+        Me.ShortVideoStartSecondsUpDown.Maximum = New Decimal(New Integer() {7200, 0, 0, 0})
+        Me.ShortVideoStartSecondsUpDown.Name = "NumericUpDown短時動画_開始秒"
+        Me.ShortVideoStartSecondsUpDown.Size = New System.Drawing.Size(64, 27)
+        Me.ShortVideoStartSecondsUpDown.TabIndex = 25
+        Me.ShortVideoStartSecondsUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.ShortVideoStartSecondsUpDown.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Label21
         '
@@ -2084,7 +2084,7 @@ Partial Class MainForm
         Me.NetworkTab.PerformLayout()
         Me.SidebarPanel.ResumeLayout(False)
         Me.SidebarPanel.PerformLayout()
-        CType(Me.OnRoughClick, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.ShortVideoStartSecondsUpDown, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.ColumnCountInput, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.RowCountInput, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.PageSizeInput, System.ComponentModel.ISupportInitialize).EndInit()
