@@ -65,6 +65,10 @@ Module AppState
     ''' starts.
     ''' </summary>
     Public StartedAt As Date = Now, LastStopTime As Date = Now
+    ' Settings and state that the forms read here and that no other file declares.
+    Public IntervalSeconds As Integer, IsPinned As Boolean, d深夜表示 As Boolean, ExtendedHours As Boolean, ShowBottomRight As Boolean, UseDisplayOverrides As Boolean, UseCustomLabels As Boolean, IsDragMoved As Boolean
+    Public dom As Integer, doc As Integer, WarningMinutes As Integer, PenOffset As Integer, TimerCount As Integer, ScrollStep As Integer, DragIndex As Integer, NumberDigits As Integer, DelaySeconds As Integer
+    Public DefaultIcon As Bitmap = New Bitmap(32, 32), NoneIcon As Bitmap = New Bitmap(32, 32), MissingIcon As Bitmap = New Bitmap(32, 32)
 
     Public IsDirty As Boolean = False
 
@@ -205,7 +209,7 @@ Module AppState
         Public Resolution As String
         Public IsLinked As Boolean, IsProgram As Boolean, HasExe As Boolean, UsesLink As Boolean, IsFile As Boolean, IsTitle As Boolean, IsEnabled As Boolean
         Public IsStored As Boolean, IsCurrent As Boolean, IsDeleted As Boolean, IsHighlighted As Boolean
-        Public FilePath As String, TargetPath As String, LaunchPath As String, LimitText As String, FontSize As Single, IconIndex As Integer
+        Public FilePath As String, TargetPath As String, LaunchPath As String, LimitText As String, FontSize As Single
     End Structure
 
     Public Structure WindowBounds

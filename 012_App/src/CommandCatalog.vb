@@ -703,8 +703,8 @@ Public Class CommandCatalog
 
             End If
             IsImporting = False
-            TimerInstance.UpdateEntries()
-            TimerInstance.UpdateLayout()
+            TimerInstance.ResetAndCountReferences()
+            TimerInstance.BuildDisplayLabels()
             SettingsInstance.ResolveItemLinks()
             MainFormInstance.UpdateTrackFlags()
             Exit Sub
@@ -756,8 +756,8 @@ Public Class CommandCatalog
         Next
 
         IsImporting = False
-        TimerInstance.UpdateEntries()
-        TimerInstance.UpdateLayout()
+        TimerInstance.ResetAndCountReferences()
+        TimerInstance.BuildDisplayLabels()
         SettingsInstance.ResolveItemLinks()
         MainFormInstance.UpdateTrackFlags()
         ' The last row is selected first so a row stays selected even if SelectNewEntry finds no

@@ -15,6 +15,15 @@ Public Class CpuMeterForm
         AddHandler Me.Load, AddressOf CpuMeterForm_Load
     End Sub
 
+    ''' <summary>
+    ''' The handle takes the size of the picture that the CPU display shows, as on each press.
+    ''' </summary>
+    Private Sub CpuMeterForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.ClientSize = New System.Drawing.Size(AppState.ToolbarBitmap.Width, AppState.ToolbarBitmap.Height)
+        DragHandle.Width = AppState.ToolbarBitmap.Width
+        DragHandle.Height = AppState.ToolbarBitmap.Height
+    End Sub
+
 #Region "コントロール"
     Private Sub DragHandle_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DragHandle.DoubleClick
         AppState.MainFormInstance.MoveModeCheck.Checked = False

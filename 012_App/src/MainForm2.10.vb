@@ -271,7 +271,7 @@ Partial Public Class MainForm2
 
 SkipSetup:
 
-        AppState.ScannerInstance.Rescan()
+        AppState.ScannerInstance.RefreshSchedule()
         ResetEntryStates()
         SaveSettings()
         RefreshSchedule()
@@ -369,7 +369,7 @@ SkipSetup:
                 End If
             Next
         Else
-            AppState.ScannerInstance.Rescan()
+            AppState.ScannerInstance.RefreshSchedule()
             ResetEntryStates()
             SaveSettings()
             RefreshSchedule()
@@ -576,38 +576,39 @@ SkipSetup:
     End Sub
 
     ''' <summary>
-    ''' The playback and schedule methods below only pass the command to WindowTrackerInstance.
+    ''' The methods below only pass the command to WindowTrackerInstance, which loads, saves and
+    ''' sorts the four list files.
     ''' </summary>
     Public Sub StartPlayback()
-        AppState.WindowTrackerInstance.StartPlayback()
+        AppState.WindowTrackerInstance.SortExeFiles()
     End Sub
 
     Public Sub StopPlayback()
-        AppState.WindowTrackerInstance.StopPlayback()
+        AppState.WindowTrackerInstance.SortNormalFiles()
     End Sub
 
     Public Sub PausePlayback()
-        AppState.WindowTrackerInstance.PausePlayback()
+        AppState.WindowTrackerInstance.SaveSwitchEntries()
     End Sub
 
     Public Sub ResumePlayback()
-        AppState.WindowTrackerInstance.ResumePlayback()
+        AppState.WindowTrackerInstance.LoadSwitchEntries()
     End Sub
 
     Public Sub SkipToNext()
-        AppState.WindowTrackerInstance.SkipToNext()
+        AppState.WindowTrackerInstance.SortSwitchEntries()
     End Sub
 
     Public Sub ResetSchedule()
-        AppState.WindowTrackerInstance.ResetSchedule()
+        AppState.WindowTrackerInstance.ReorderRecords()
     End Sub
 
     Public Sub RefreshSchedule()
-        AppState.WindowTrackerInstance.RefreshSchedule()
+        AppState.WindowTrackerInstance.LoadRecords()
     End Sub
 
     Public Sub ClearSchedule()
-        AppState.WindowTrackerInstance.ClearSchedule()
+        AppState.WindowTrackerInstance.SaveRecords()
     End Sub
 
     ''' <summary>

@@ -198,7 +198,7 @@ Finish:
             Return False
         End If
         isRegistered = RegisterExecutable(targetPath)
-        AppState.SettingsInstance.SaveEntries()
+        AppState.SettingsInstance.ResolveItemLinks()
         AppState.SettingsInstance.SaveOptions()
         UpdateTrackFlags()
         If isRegistered = True Then

@@ -97,10 +97,10 @@ Partial Public Class MainForm2
     Public Sub OpenEditor()
         ' Text that IsBlankText reports as blank becomes an empty string before the duplicate and
         ' empty-content checks compare it.
-        If AppState.TimerInstance.IsBlankText(ThirdTextBox.Text) Then
+        If AppState.TimerInstance.IsAllSpaces(ThirdTextBox.Text) Then
             ThirdTextBox.Text = ""
         End If
-        If AppState.TimerInstance.IsBlankText(FourthTextBox.Text) Then
+        If AppState.TimerInstance.IsAllSpaces(FourthTextBox.Text) Then
             FourthTextBox.Text = ""
         End If
 
@@ -204,7 +204,7 @@ Partial Public Class MainForm2
 
         _dataChanged = True
         ' Entries are sorted before saving, so the stored order is the sorted order.
-        AppState.TimerInstance.SortEntries()
+        AppState.TimerInstance.RebuildSortOrder()
         AppState.TimerInstance.SaveEntries()
         NeedsRefresh = True
         Call ResolveReferences()
@@ -219,10 +219,10 @@ Partial Public Class MainForm2
     End Sub
 
     Public Sub RegisterNewEntry()
-        If AppState.TimerInstance.IsBlankText(ThirdTextBox.Text) Then
+        If AppState.TimerInstance.IsAllSpaces(ThirdTextBox.Text) Then
             ThirdTextBox.Text = ""
         End If
-        If AppState.TimerInstance.IsBlankText(FourthTextBox.Text) Then
+        If AppState.TimerInstance.IsAllSpaces(FourthTextBox.Text) Then
             FourthTextBox.Text = ""
         End If
 

@@ -285,8 +285,8 @@ A:
         Dim delaySeconds As Integer
         Dim lastCommand As String = Nothing
 
-        If AppState.TimerInstance.IsPlaceholderText(Me.ThirdTextBox.Text) Then Me.ThirdTextBox.Text = ""
-        If AppState.TimerInstance.IsPlaceholderText(Me.FourthTextBox.Text) Then Me.FourthTextBox.Text = ""
+        If AppState.TimerInstance.IsAllSpaces(Me.ThirdTextBox.Text) Then Me.ThirdTextBox.Text = ""
+        If AppState.TimerInstance.IsAllSpaces(Me.FourthTextBox.Text) Then Me.FourthTextBox.Text = ""
 
         exePath = AppState.MenuItems(AppState.ClickCount).Title
         filePath = AppState.AlternateMenuItems(AppState.DragStartX).Title
@@ -313,8 +313,8 @@ A:
         secondEnabled = AppState.AlternateMenuItems(0).IsEnabled
         Dim firstIsEmpty As Boolean
         Dim secondIsEmpty As Boolean
-        firstIsEmpty = AppState.TimerInstance.IsEmptyText(firstArg)
-        secondIsEmpty = AppState.TimerInstance.IsEmptyText(secondArg)
+        firstIsEmpty = AppState.TimerInstance.IsAllSpaces(firstArg)
+        secondIsEmpty = AppState.TimerInstance.IsAllSpaces(secondArg)
         ' With all four values empty, nothing is started.
         If exePath = "" And filePath = "" And firstArg = "" And secondArg = "" Then
         Else

@@ -556,7 +556,7 @@ LC0:
                         If (_lastMoveX <= TK2 * 2) Or _
                         (aICardView.Width - TK2 * 4 <= _lastMoveX) Then
 
-                            Dim MHens = AppState.ScheduleRules(iTaisyou).IconIndex
+                            Dim MHens = AppState.ScheduleRules(iTaisyou).ErrorNumber
                             Dim aFormRate As Single
 
 

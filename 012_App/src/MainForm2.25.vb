@@ -293,7 +293,7 @@ Partial Public Class MainForm2
         Next
 
         ' Every refresh persists the recalculated display text, sizes and flags.
-        AppState.SettingsInstance.SaveSettings()
+        AppState.SettingsInstance.ResolveItemLinks()
     End Sub
     Private Sub OnPrimaryAddClick(sender As Object, e As System.EventArgs) Handles PrimaryAddButton.Click
         If TryAddPrimaryOption() = True Then
@@ -637,7 +637,7 @@ Partial Public Class MainForm2
             End If
         Next
         If changed = True Then
-            AppState.TimerInstance.UpdateEntries()
+            AppState.TimerInstance.ResetAndCountReferences()
             RefreshEntries2()
         End If
     End Sub
@@ -685,7 +685,7 @@ Partial Public Class MainForm2
         ' Settings are reloaded and saved after every attempt, registered or not. The
         ' follow-up dialog handler runs only when registration succeeded.
         AppState.SettingsInstance.ReloadSettings()
-        AppState.SettingsInstance.SaveSettings()
+        AppState.SettingsInstance.ResolveItemLinks()
         UpdateTrackFlags()
         If registered = True Then
             OnDialogClick(sender, e)

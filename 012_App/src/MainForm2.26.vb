@@ -389,7 +389,7 @@ Partial Public Class MainForm2
                 Try
                     ' Level indexes FileTypeNames. On any failure, including an out-of-range
                     ' index, the whole caption stays the dash placeholder.
-                    dfname = AppState.SettingsInstance.FileTypeNames(AppState.MenuItems(AppState.ClickCount).Level)
+                    dfname = AppState.SettingsInstance.CategoryNames(AppState.MenuItems(AppState.ClickCount).Level)
                     FourthMenuItem.Text = "拡張子属性  " & dfname
 
                 Catch ex As Exception

@@ -556,7 +556,7 @@ Partial Public Class MainForm2
         _isInitialized = True
         ' Sorting moves the new item, so its index is looked up again by title below.
         Call SortDocuments()
-        Call AppState.TimerInstance.UpdateState()
+        Call AppState.TimerInstance.LoadFileIcons()
         Call ResolveReferences()
 
         Dim iSintai As Integer

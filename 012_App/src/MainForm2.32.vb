@@ -34,7 +34,7 @@ Partial Public Class MainForm2
                     Me.WindowState = System.Windows.Forms.FormWindowState.Normal
                     MainTabControl.SelectedTab = TabPage2
                     MainTabControl.Refresh()
-                    Call AppState.SettingsInstance.Reload()
+                    Call AppState.SettingsInstance.LoadCommandData()
 
                     IsBusy = False
                     Try

@@ -490,7 +490,7 @@ Partial Public Class MainForm2
 
     Private Sub OnUpdateToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerboseCheckBox.CheckedChanged
         AppState.ConfirmOnExit = VerboseCheckBox.Checked
-        AppState.TimerInstance.RefreshAll()
+        AppState.TimerInstance.ClassifyRecords()
         NeedsRefresh = True
         ScheduleListView.Refresh()
     End Sub

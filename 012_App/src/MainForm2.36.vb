@@ -477,7 +477,7 @@ Partial Public Class MainForm2
         AppState.ScannerInstance.ResetItems()
 
 
-        AppState.ScannerInstance.LoadDefaults()
+        AppState.ScannerInstance.LoadFilesAndBuildSchedule()
 
 
         _progressStep = _progressStep + 1
@@ -519,7 +519,7 @@ Partial Public Class MainForm2
 
         AppState.IsMinimizedToTray = True
 
-        AppState.ScannerInstance.Rebuild()
+        AppState.ScannerInstance.RunScheduleLoop()
 
         _progressStep = _progressStep + 1
 
@@ -539,7 +539,7 @@ Partial Public Class MainForm2
 
         AssignCategories()
 
-        AppState.ScannerInstance.ApplyResults()
+        AppState.ScannerInstance.ApplyLocalizedLabels()
 
         _progressStep = _progressStep + 1
 
@@ -584,7 +584,7 @@ Partial Public Class MainForm2
 
         Label2.Visible = False
 
-        AppState.SettingsInstance.ReadSettings()
+        AppState.SettingsInstance.LoadCommandData()
 
         AppState.SettingsInstance.WriteSettings()
 
@@ -592,7 +592,7 @@ Partial Public Class MainForm2
 
         UpdateTrackFlags()
 
-        AppState.LauncherInstance.ResetState()
+        AppState.LauncherInstance.ResetDefaults()
 
         SyncControlsFromSettings()
 
@@ -730,7 +730,7 @@ Partial Public Class MainForm2
         ResumePlayback()
         RefreshSchedule()
 
-        AppState.LauncherInstance.UpdateState()
+        AppState.LauncherInstance.SaveSettings()
 
         If Not deleteFiles Then
 
@@ -1116,7 +1116,7 @@ Again:
 
         AppState.ShowBalloon = ThirdCheckBox.Checked
 
-        AppState.DialogInstance.HelpToolTip.Active = AppState.ShowBalloon
+        AppState.DialogInstance.PositionHint.Active = AppState.ShowBalloon
         ToolTip.Active = AppState.ShowBalloon
 
         If Not AppState.ShowBalloon Then

@@ -849,7 +849,7 @@ statusDone:
             End If
         End If
         ' Each corner triggers only when its own setting is on.
-        If AppState.BottomRightCornerEnabled = False Then chony = False
+        If AppState.ShowBottomRight = False Then chony = False
         If AppState.IsFloating = False Then chonx = False
         If AppState.AutoStart = False Then chonku = False
         If AppState.ConfirmDelete = False Then chonsa = False

@@ -37,10 +37,10 @@ Partial Public Class MainForm2
             AppState.DialogInstance.Top = AppState.TrayInstance.PositionY
             AppState.DialogInstance.Width = AppState.TrayInstance.Width
             AppState.DialogInstance.Height = AppState.TrayInstance.Height
-            AppState.DialogInstance.OverlayPanel.Width = AppState.TrayInstance.Width
-            AppState.DialogInstance.OverlayPanel.Height = AppState.TrayInstance.Height
-            AppState.DialogInstance.OverlayPanel.Left = 0
-            AppState.DialogInstance.OverlayPanel.Top = 0
+            AppState.DialogInstance.DragHandle.Width = AppState.TrayInstance.Width
+            AppState.DialogInstance.DragHandle.Height = AppState.TrayInstance.Height
+            AppState.DialogInstance.DragHandle.Left = 0
+            AppState.DialogInstance.DragHandle.Top = 0
             AppState.DialogInstance.Show()
             ' Only TileColumns values 0, 1 and 4 change the meter image; any other value keeps the
             ' current image.
@@ -535,7 +535,7 @@ Partial Public Class MainForm2
             Else
                 ApplyDroppedSources()
             End If
-            AppState.SettingsInstance.SaveItems()
+            AppState.SettingsInstance.ResolveItemLinks()
             AppState.SettingsInstance.RefreshItems()
             UpdateTrackFlags()
         End If
@@ -669,7 +669,7 @@ Partial Public Class MainForm2
 
     Private Sub OnPreviewOptionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SeventhCheckBox.CheckedChanged
         AppState.IsButtonEnabled = SeventhCheckBox.Checked
-        AppState.DialogInstance.OverlayPanel.Refresh()
+        AppState.DialogInstance.DragHandle.Refresh()
     End Sub
 
     ''' <summary>

@@ -65,7 +65,7 @@ Partial Class MainForm2
         If ExitRequested Then
             Return
         End If
-        AppState.LauncherInstance.SaveAll()
+        AppState.LauncherInstance.SaveSettings()
         ResetState()
         My.Forms.MainForm.Close()
     End Sub
@@ -206,8 +206,8 @@ Partial Class MainForm2
         VerifyFolderLayout()
         VerifyDriveLocation()
         CreateScaledFont()
-        AppState.SettingsInstance.LoadSettings()
-        AppState.LauncherInstance.Initialize()
+        AppState.SettingsInstance.LoadCommandData()
+        AppState.LauncherInstance.LoadSettings()
         RunProfileSelection()
         Dim commandFile As String
         Try

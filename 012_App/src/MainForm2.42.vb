@@ -371,7 +371,7 @@ Foldo:
         ' The entry states are reset before the timer reloads, so the schedule works from the new
         ' paths.
         ResetEntryStates()
-        AppState.TimerInstance.Reload()
+        AppState.TimerInstance.ReloadIcons()
         ListPanel.Refresh()
         ContentPanel.Enabled = True
 
@@ -455,7 +455,7 @@ Ossanyari:
         Next
 
         RefreshEntries()
-        AppState.TimerInstance.Reload()
+        AppState.TimerInstance.ReloadIcons()
         ListPanel.Refresh()
         ContentPanel.Enabled = True
 

@@ -140,7 +140,7 @@ Partial Public Class MainForm2
             ResetEntryStates()
             ResumePlayback()
             RefreshSchedule()
-            AppState.LauncherInstance.RefreshLayout()
+            AppState.LauncherInstance.RestoreSettings()
             ShowMessageForm("名前読み込み", "「" & displayName & "」" & vbCrLf & vbCrLf & "読み込みに失敗しました")
             AppState.IsConfirmed = False
             Exit Sub
@@ -161,7 +161,7 @@ Partial Public Class MainForm2
         LoadAndVerifyExeList()
         ResolveAppPaths()
         AppState.ScannerInstance.ClearResults()
-        AppState.ScannerInstance.ScanAll()
+        AppState.ScannerInstance.RefreshSchedule()
         RefreshEntries()
         ResetEntryStates()
         ResumePlayback()
@@ -173,7 +173,7 @@ Partial Public Class MainForm2
         AppState.TimerInstance.StartTimers()
         _isInitialized = True : _isReady = True
         SharedState.TileColumns = 0
-        AppState.LauncherInstance.ReloadLayout()
+        AppState.LauncherInstance.ReloadSettings()
         savedOpacity = AppState.TrayInstance.OpacityValue
         _isApplying = False
 
@@ -278,18 +278,18 @@ Partial Public Class MainForm2
             ' entries are then reset whenever no level-3 item titled with the semi-transparent
             ' viewer name exists.
             If itemIndex >= AppState.MenuItems.Length Then
-                AppState.SettingsInstance.ResetMenus()
-                AppState.SettingsInstance.ResetSchedules()
-                AppState.SettingsInstance.ResetEntries()
+                AppState.SettingsInstance.BuildExtensionTable()
+                AppState.SettingsInstance.ResetItems()
+                AppState.SettingsInstance.ResolveItemLinks()
                 AssignCategories()
             End If
 
             UpdateTrackFlags()
             UpdateFilterFlags()
         ElseIf isLegacy Then
-            AppState.SettingsInstance.ResetMenus()
-            AppState.SettingsInstance.ResetSchedules()
-            AppState.SettingsInstance.ResetEntries()
+            AppState.SettingsInstance.BuildExtensionTable()
+            AppState.SettingsInstance.ResetItems()
+            AppState.SettingsInstance.ResolveItemLinks()
             UpdateTrackFlags()
             UpdateFilterFlags()
         End If
@@ -299,7 +299,7 @@ Partial Public Class MainForm2
         ResetEntryStates()
         ResumePlayback()
         RefreshSchedule()
-        AppState.LauncherInstance.RefreshLayout()
+        AppState.LauncherInstance.RestoreSettings()
         _isRecovered = False
         DirtyFirstList = True : DirtySecondList = True : DirtyTimeList = True
         Dim firstLevel As Integer = AppState.MenuItems(0).Level

@@ -202,7 +202,7 @@ Partial Public Class MainForm2
 
         End If
 
-        AppState.TimerInstance.UpdateExeList()
+        AppState.TimerInstance.LoadProgramIcons()
 
         ' ＜itemリストから追加＞
         fn = moto_Path + "\" + AppState.NormalFileStoreName
@@ -342,7 +342,7 @@ Partial Public Class MainForm2
 
         End If
 
-        AppState.TimerInstance.UpdateItemList()
+        AppState.TimerInstance.LoadFileIcons()
         ' ＜錠の大きさリストから追加＞
         fn = moto_Path + "\" + AppState.SwitchFileStoreName
         If System.IO.File.Exists(fn) = True Then

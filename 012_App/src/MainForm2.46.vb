@@ -300,9 +300,9 @@ Partial Public Class MainForm2
             strx2 = ""
             fileData = ""
             Try
-                exeType = AppState.SettingsInstance.ExeTypeNames(AppState.MenuItems(loop1).Weight)
+                exeType = AppState.SettingsInstance.CategoryNames(AppState.MenuItems(loop1).Weight)
             Catch ex As Exception
-                exeType = AppState.SettingsInstance.ExeTypeNames(0)
+                exeType = AppState.SettingsInstance.CategoryNames(0)
             End Try
             If filePath = AppState.ViewerCommandLine Then
                 fileName = "エクスプローラ"

@@ -803,7 +803,7 @@ Partial Public Class MainForm2
             結果 &= Format(日時, "/MM/dd HH:mm:ss")
             ' Hours 0 to 5 are shown as 24 to 29 on the same calendar date, so 02:15 becomes
             ' "26:15". Year 2000 is left as is, matching the fallback value.
-            If AppState.ExtendedHourFormat Then
+            If AppState.ExtendedHours Then
                 If 日時.Hour <= 5 And Not (日時.Year = 2000) Then
                     結果 = Strings.Right("0000" & 日時.Year, 4)
                     結果 &= Format(日時, "/MM/dd ")

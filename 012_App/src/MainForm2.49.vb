@@ -44,7 +44,7 @@ Partial Public Class MainForm2
             clockWindow.Scale = ScaleFactor
             clockWindow.FontScale = _fontScale
 
-            clockWindow.MidnightToggleItem.Checked = AppState.MidnightEnabled
+            clockWindow.MidnightToggleItem.Checked = AppState.d深夜表示
             clockWindow.BringToFront()
 
             clockWindow.ShowDialog() '時刻選択画面を開く
@@ -358,7 +358,7 @@ Partial Public Class MainForm2
         pickerForm.ShowDialog()
 
         'リスト更新
-        AppState.ScannerInstance.RefreshList()
+        AppState.ScannerInstance.RefreshSchedule()
 
     End Sub
 
@@ -889,7 +889,7 @@ Partial Public Class MainForm2
                         firstIndex = outerIndex
                         secondIndex = innerIndex
 
-                        ' IsActive of the pair decides which fields of TrackAssignments are
+                        ' IsActive of the pair decides which fields of SelectedEntries are
                         ' counted and rewritten: the Normal fields or the Name fields.
                         isNormal = firstActive
 
@@ -912,16 +912,16 @@ Partial Public Class MainForm2
 
                 If isNormal = True Then '通常時刻
 
-                    For trackIndex = 0 To AppState.TrackAssignments.Length - 1
-                        assignedIndex = AppState.TrackAssignments(trackIndex).NormalRuleIndex
+                    For trackIndex = 0 To AppState.SelectedEntries.Length - 1
+                        assignedIndex = AppState.SelectedEntries(trackIndex).PositionX
                         If assignedIndex = firstIndex Then firstCount += 1
                         If assignedIndex = secondIndex Then secondCount += 1
                     Next
 
                 Else
 
-                    For trackIndex = 0 To AppState.TrackAssignments.Length - 1
-                        assignedIndex = AppState.TrackAssignments(trackIndex).NameRuleIndex
+                    For trackIndex = 0 To AppState.SelectedEntries.Length - 1
+                        assignedIndex = AppState.SelectedEntries(trackIndex).PositionY
                         If assignedIndex = firstIndex Then firstCount += 1
                         If assignedIndex = secondIndex Then secondCount += 1
                     Next
@@ -971,28 +971,28 @@ Partial Public Class MainForm2
                     If isNormal = True Then '通常時刻
 
                         Dim ruleName As String = ""
-                        For trackIndex = 0 To AppState.TrackAssignments.Length - 1
-                            ruleName = AppState.TrackAssignments(trackIndex).NormalRuleName
-                            assignedIndex = AppState.TrackAssignments(trackIndex).NormalRuleIndex
+                        For trackIndex = 0 To AppState.SelectedEntries.Length - 1
+                            ruleName = AppState.SelectedEntries(trackIndex).IconFilePath
+                            assignedIndex = AppState.SelectedEntries(trackIndex).PositionX
                             ' Only references that hold the matching rule name are repointed. Any
                             ' other track that points at this index is left alone.
                             If assignedIndex = normalFirst And _
                                ruleName = firstRuleName Then
-                                AppState.TrackAssignments(trackIndex).NormalRuleName = firstRuleName
-                                AppState.TrackAssignments(trackIndex).NormalRuleIndex = normalSecond
+                                AppState.SelectedEntries(trackIndex).IconFilePath = firstRuleName
+                                AppState.SelectedEntries(trackIndex).PositionX = normalSecond
                             End If
                         Next
 
                     Else
 
                         Dim ruleName As String = ""
-                        For trackIndex = 0 To AppState.TrackAssignments.Length - 1
-                            ruleName = AppState.TrackAssignments(trackIndex).NameRuleName
-                            assignedIndex = AppState.TrackAssignments(trackIndex).NameRuleIndex
+                        For trackIndex = 0 To AppState.SelectedEntries.Length - 1
+                            ruleName = AppState.SelectedEntries(trackIndex).Category
+                            assignedIndex = AppState.SelectedEntries(trackIndex).PositionY
                             If assignedIndex = otherFirst And _
                                ruleName = secondRuleName Then
-                                AppState.TrackAssignments(trackIndex).NameRuleName = secondRuleName
-                                AppState.TrackAssignments(trackIndex).NameRuleIndex = otherSecond
+                                AppState.SelectedEntries(trackIndex).Category = secondRuleName
+                                AppState.SelectedEntries(trackIndex).PositionY = otherSecond
                             End If
                         Next
 
@@ -1007,26 +1007,26 @@ Partial Public Class MainForm2
                     If isNormal = True Then
 
                         Dim ruleName As String = ""
-                        For trackIndex = 0 To AppState.TrackAssignments.Length - 1
-                            ruleName = AppState.TrackAssignments(trackIndex).NormalRuleName
-                            assignedIndex = AppState.TrackAssignments(trackIndex).NormalRuleIndex
+                        For trackIndex = 0 To AppState.SelectedEntries.Length - 1
+                            ruleName = AppState.SelectedEntries(trackIndex).IconFilePath
+                            assignedIndex = AppState.SelectedEntries(trackIndex).PositionX
                             If assignedIndex = normalSecond And _
                                ruleName = firstRuleName Then
-                                AppState.TrackAssignments(trackIndex).NormalRuleName = firstRuleName
-                                AppState.TrackAssignments(trackIndex).NormalRuleIndex = normalFirst
+                                AppState.SelectedEntries(trackIndex).IconFilePath = firstRuleName
+                                AppState.SelectedEntries(trackIndex).PositionX = normalFirst
                             End If
                         Next
 
                     Else
 
                         Dim ruleName As String = ""
-                        For trackIndex = 0 To AppState.TrackAssignments.Length - 1
-                            ruleName = AppState.TrackAssignments(trackIndex).NameRuleName
-                            assignedIndex = AppState.TrackAssignments(trackIndex).NameRuleIndex
+                        For trackIndex = 0 To AppState.SelectedEntries.Length - 1
+                            ruleName = AppState.SelectedEntries(trackIndex).Category
+                            assignedIndex = AppState.SelectedEntries(trackIndex).PositionY
                             If assignedIndex = otherSecond And _
                                ruleName = secondRuleName Then
-                                AppState.TrackAssignments(trackIndex).NameRuleName = secondRuleName
-                                AppState.TrackAssignments(trackIndex).NameRuleIndex = otherFirst
+                                AppState.SelectedEntries(trackIndex).Category = secondRuleName
+                                AppState.SelectedEntries(trackIndex).PositionY = otherFirst
                             End If
                         Next
 

@@ -24,12 +24,12 @@ Partial Public Class MainForm2
         End If
 
         '操作卓ウィンドウサイズ
-        AppState.SoundInstance.PrepareWindow() : AppState.RetryCount = AppState.SoundInstance.Size.Width - AppState.SoundInstance.ClientSize.Width : AppState.DelayMs = AppState.SoundInstance.Size.Height - AppState.SoundInstance.ClientSize.Height
+        AppState.SoundInstance.ResizeForm() : AppState.RetryCount = AppState.SoundInstance.Size.Width - AppState.SoundInstance.ClientSize.Width : AppState.DelayMs = AppState.SoundInstance.Size.Height - AppState.SoundInstance.ClientSize.Height
         _initialWindowState = WindowState
         Dim state As FormWindowState = WindowState
         If state = FormWindowState.Minimized Then _wasMinimized = True
         CreateScaledFont()
-        AppState.SettingsInstance.LoadSettings()
+        AppState.SettingsInstance.LoadCommandData()
         LoadAndVerifyExeList()
         DetectWindowsVersion()
         Me.Icon = Me.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
@@ -377,13 +377,13 @@ ele:    If _hasChanges = False Then
             ' The window is restored only when not silent and LaunchCount is 0.
             If LaunchCount = 0 Then WindowState = FormWindowState.Normal
         End If
-        AppState.SettingsInstance.LoadSettings() : AppState.SettingsInstance.ApplyColors()
-        AppState.SettingsInstance.ApplyLayout()
+        AppState.SettingsInstance.LoadCommandData() : AppState.SettingsInstance.BuildExtensionTable()
+        AppState.SettingsInstance.ResolveItemLinks()
         UpdateTrackFlags()
         UpdateFilterFlags()
         System.Threading.Thread.Sleep(100)
         IsPostLoad = True
-        AppState.HotKeyInstance.RegisterHotKeys()
+        AppState.HotKeyInstance.PopulateMenu()
         ' Track position is ten times the ratio of base width to RowCount, clamped to the bar's
         ' range. For 960 / 1920 this gives 5.
         Dim ima As Integer = Int((_baseWidth / AppState.RowCount) * 10)

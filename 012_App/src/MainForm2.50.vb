@@ -532,7 +532,7 @@ Partial Public Class MainForm2
     End Function
 
     Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshMenuItem.Click
-        AppState.TimerInstance.Reload()
+        AppState.TimerInstance.ReloadIcons()
     End Sub
 
     Private Sub OnCleanupClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CleanupMenuItem.Click

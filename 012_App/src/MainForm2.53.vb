@@ -67,7 +67,7 @@ Partial Public Class MainForm2
         '文字列
         Dim t As String = selItem
 
-        AppState.HotKeyInstance.SendCommand(t)
+        AppState.HotKeyInstance.ExecuteMenuItem(t)
 
         ' Focus leaves the combo box after the command is sent.
         CheckBox.Focus()
@@ -314,9 +314,9 @@ Partial Public Class MainForm2
             _dpiScale = 1
 
             RecalculateMetrics()
-            AppState.TimerInstance.RefreshFirst()
-            AppState.TimerInstance.RefreshSecond()
-            AppState.TimerInstance.RefreshThird()
+            AppState.TimerInstance.LoadProgramIcons()
+            AppState.TimerInstance.LoadFileIcons()
+            AppState.TimerInstance.BuildDisplayLabels()
             RefreshEntries2()
             Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
             Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
@@ -388,9 +388,9 @@ Partial Public Class MainForm2
 
 
         RecalculateMetrics()
-        AppState.TimerInstance.RefreshFirst()
-        AppState.TimerInstance.RefreshSecond()
-        AppState.TimerInstance.RefreshThird()
+        AppState.TimerInstance.LoadProgramIcons()
+        AppState.TimerInstance.LoadFileIcons()
+        AppState.TimerInstance.BuildDisplayLabels()
         RefreshEntries2()
         ' Reapplies the size from the last pass after the metrics refresh, then saves the
         ' resulting bounds.

@@ -78,9 +78,9 @@ Partial Class MainForm2
         Next
         arg = True
         Call SortExecutables()
-        AppState.TimerInstance.ShowExeGrid()
+        AppState.TimerInstance.ResetAndCountReferences()
         Call ResolveReferences()
-        AppState.TimerInstance.ShowScheduleGrid()
+        AppState.TimerInstance.BuildDisplayLabels()
         Call RefreshSchedule()
         Call ClearSchedule()
         DirtyFirstList = True

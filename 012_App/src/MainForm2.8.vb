@@ -91,13 +91,13 @@ Partial Public Class MainForm2
         Next
     End Sub
     Public Sub ResetEntryStates()
-        AppState.WindowTrackerInstance.ResetStates()
+        AppState.WindowTrackerInstance.LoadNormalFiles()
     End Sub
     Public Sub RefreshEntries()
-        AppState.WindowTrackerInstance.RefreshAll()
+        AppState.WindowTrackerInstance.LoadExeFiles()
     End Sub
     Public Sub ReloadEntries()
-        AppState.WindowTrackerInstance.ReloadAll()
+        AppState.WindowTrackerInstance.SaveExeFiles()
     End Sub
 
     Public Sub ResetState()

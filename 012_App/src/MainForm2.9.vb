@@ -24,7 +24,7 @@ Partial Public Class MainForm2
             main_dir = DetectMainFolder()
             _normalFilesPending = False
             If main_dir <> "" Then
-                AppState.TimerInstance.dwx()
+                AppState.TimerInstance.ResolveMovedPaths()
             End If
         End If
 
@@ -61,7 +61,7 @@ Partial Public Class MainForm2
             End If
 
             '　《保存先フォルダの判定》　－－－－―
-            Dim root_name As String = AppState.TimerInstance.GetRootFolderName(src_path)
+            Dim root_name As String = AppState.TimerInstance.ClassifyPath(src_path)
             Dim dir_match As Boolean = False
             ' Under the 起動時刻管理 root, the destination is chosen from the parent folder name.
             ' Names not listed leave dir_match False.
@@ -280,7 +280,7 @@ Partial Public Class MainForm2
             main_dir = DetectMainFolder()
             _exeFilesPending = False
             If main_dir <> "" Then
-                AppState.TimerInstance.dwx()
+                AppState.TimerInstance.ResolveMovedPaths()
             End If
         End If
 
@@ -299,7 +299,7 @@ Partial Public Class MainForm2
                 Continue For
             End If
 
-            Dim root_name As String = AppState.TimerInstance.GetRootFolderName(src_path)
+            Dim root_name As String = AppState.TimerInstance.ClassifyPath(src_path)
             ' Only entries under the 起動時刻管理 root whose parent is EXE色々 go straight to
             ' relinking. Others are handled only when their target is missing.
             If Not (root_name = "起動時刻管理" AndAlso parent_name = "EXE色々") Then
@@ -547,7 +547,7 @@ Partial Public Class MainForm2
     End Function
 
     Public Sub SaveSettings()
-        AppState.WindowTrackerInstance.dkr()
+        AppState.WindowTrackerInstance.SaveNormalFiles()
     End Sub
 
 End Class

@@ -97,6 +97,14 @@ Public Class OpenPopupForm
         Me.Label1.Refresh()
     End Sub
 
+    ''' <summary>
+    ''' The pop-up's time starts when it is first shown; the main window's tick hides it after a
+    ''' while (MainForm2.37).
+    ''' </summary>
+    Private Sub Form4隅Open_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        OpenedAt = Now
+    End Sub
+
     Public Sub New()
         InitializeComponent()
 

@@ -322,7 +322,7 @@ Public Class TrayForm
             If w_ファイルは既に存在している OrElse AppState.ShowMessage("「" & w_ファイル名 & "」をファイル一覧に登録しますか", vbYesNo) <> MsgBoxResult.No Then
                 w_追加結果 = AppState.MainFormInstance.w_ファイル追加呼出(_droppedPath)
                 AppState.MainFormInstance.w_リスト内容操作()
-                AppState.SettingsInstance.w_締めファイル追加(_exePath, _droppedPath, AppState.MainFormInstance.TextBoxオプション前.Text, AppState.MainFormInstance.TextBoxオプション後.Text)
+                AppState.SettingsInstance.AddScheduleEntry(_exePath, _droppedPath, AppState.MainFormInstance.TextBoxオプション前.Text, AppState.MainFormInstance.TextBoxオプション後.Text)
             End If
         End If
 

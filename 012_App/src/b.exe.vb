@@ -199,7 +199,7 @@ Partial Public Class ListFileStore
         End If
 
         MainFormInstance.OrganizeExeFiles()
-        TimerInstance.RefreshExeMenu()
+        TimerInstance.LoadProgramIcons()
 
         If FoldNameSec = True Then SaveExeFiles()
 
@@ -238,7 +238,7 @@ Partial Public Class ListFileStore
                 Dim FolderN As Integer
                 Dim FoldName As String
                 FolderN = MenuItems(a).Level
-                FoldName = SettingsInstance.FolderNames(FolderN)
+                FoldName = SettingsInstance.CategoryNames(FolderN)
 
                 ' The format is Title/Weight/FolderName_ and is parsed from the right by
                 ' LoadExeFiles.
@@ -438,7 +438,7 @@ Partial Public Class ListFileStore
         '**************************************************************************
 
         MainFormInstance.OrganizeNormalFiles()
-        TimerInstance.RefreshNormalMenu()
+        TimerInstance.LoadFileIcons()
 
     End Sub
 
@@ -938,7 +938,7 @@ Partial Public Class ListFileStore
         End Try
         TimerInstance.WriteLog("ない時")
         ExeFileReader.Close()
-        TimerInstance.RefreshRecordMenu()
+        TimerInstance.BuildDisplayLabels()
 
         If Subok = True Then
             '【注意】OpenTextFileReaderで、ジャスト開いてる状態で、IO.File.Deleteするのを避けるべし
@@ -1087,7 +1087,7 @@ Partial Public Class ListFileStore
         Dim NewRow As Integer = SelectedRow
         ' SampleCount is set to 4 only for the redraws during the rebuild and restored afterwards.
         SampleCount = 4
-        TimerInstance.Redraw()
+        TimerInstance.BuildDisplayLabels()
         Dim LastNo As Integer = SelectedEntries.Length - 1
         Dim NewList(LastNo) As AppState.ProgramEntry
         Dim SelectedEntry As AppState.ProgramEntry = SelectedEntries(SelectedRow)
@@ -1100,10 +1100,10 @@ Partial Public Class ListFileStore
         Next
 
         SelectedEntries = CType(NewList.Clone, AppState.ProgramEntry())
-        TimerInstance.RebuildRows()
-        TimerInstance.Redraw()
+        TimerInstance.RebuildSortOrder()
+        TimerInstance.BuildDisplayLabels()
         SampleCount = OldSampleCount
-        TimerInstance.Redraw()
+        TimerInstance.BuildDisplayLabels()
         ' The selection is moved to follow the same entry to its new position.
         SelectedRow = NewRow
 
