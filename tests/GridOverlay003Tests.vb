@@ -1,0 +1,262 @@
+Imports GridOverlay
+
+''' <summary>方眼紙表示1.exe (003_GridOverlay).</summary>
+Public Class GridOverlay003Tests
+    Private ReadOnly Exe As String = Path.Combine(HelperFolder, "方眼紙表示1.exe")
+
+    ''' <summary>The settings window as the program starts it (Load runs), on a fresh HOME.</summary>
+    Private Function StartGrid() As MainForm
+        NewHome()
+        AppState.GridLineColor = Color.LightGray : AppState.GridAccentColor = Color.Gray : AppState.AutoHide = True
+        Dim form As New MainForm()
+        form.Show()
+        Return form
+    End Function
+
+    Private Sub Finish(form As MainForm)
+        CType(form.CoordinateCheckBox, CheckBox).Checked = False
+        form.SingleInstanceMutex.ReleaseMutex()
+        form.Dispose()
+    End Sub
+
+    Private Function Pixel(x As Integer, y As Integer) As Integer
+        Return AppState.GridBitmap.GetPixel(x, y).ToArgb()
+    End Function
+
+    <Fact>
+    Public Sub StartDrawsPitch20Division5GridOverTheWorkArea()
+        Dim form As MainForm = StartGrid()
+        Try
+            Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
+            Assert.Equal(area.Width + 1, AppState.GridBitmap.Width)
+            Assert.Equal(area.Height + 1, AppState.GridBitmap.Height)
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(100, 510))       ' every 5th line is a division line
+            Assert.Equal(Color.LightGray.ToArgb(), Pixel(120, 510))  ' the others, every 20 px
+            Assert.Equal(0, AppState.GridBitmap.GetPixel(110, 510).A) ' see-through between them
+            Assert.NotNull(AppState.GridForm.GridPictureBox.Image)
+            Assert.Equal(0.5, AppState.GridForm.Opacity, 2)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShowCheckBoxShowsAndHidesTheGrid()
+        Dim form As MainForm = StartGrid()
+        Try
+            form.GridCheckBox.Checked = False
+            Assert.False(AppState.GridForm.Visible)
+            form.GridCheckBox.Checked = True
+            Assert.True(AppState.GridForm.Visible)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FullScreenModeSizesTheGridToTheScreen()
+        Dim form As MainForm = StartGrid()
+        Try
+            form.WorkAreaCheckBox.Checked = False
+            Assert.False(AppState.AutoHide)
+            Assert.Equal(Screen.PrimaryScreen.Bounds.Width + 1, AppState.GridBitmap.Width)
+            Assert.Equal(0, AppState.GridForm.Left)
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(100, 510))
+            form.WorkAreaCheckBox.Checked = True
+            Assert.True(AppState.AutoHide)
+            Assert.Equal(Screen.PrimaryScreen.WorkingArea.Width + 1, AppState.GridBitmap.Width)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LinePitchBySpinBoxAndScrollBar()
+        Dim form As MainForm = StartGrid()
+        Try
+            form.WidthUpDown.Value = 50
+            Assert.Equal(50, form.WidthScrollBar.Value)
+            Assert.Equal(25D, form.ThicknessUpDown.Maximum)         ' thickness up to half the pitch
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(250, 510))
+            Assert.Equal(Color.LightGray.ToArgb(), Pixel(50, 510))
+            form.WidthScrollBar.Value = 30
+            Invoke(form, "HScrollBar幅_Scroll", form.WidthScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 30))
+            Assert.Equal(30D, form.WidthUpDown.Value)
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(150, 510))
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DivisionBySpinBoxAndScrollBar()
+        Dim form As MainForm = StartGrid()
+        Try
+            form.DivisionWidthUpDown.Value = 2
+            Assert.Equal(2, form.DivisionScrollBar.Value)
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(40, 510))
+            form.DivisionScrollBar.Value = 3
+            Invoke(form, "HScrollBar区切り幅_Scroll", form.DivisionScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 3))
+            Assert.Equal(3D, form.DivisionWidthUpDown.Value)
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(60, 510))
+            Assert.Equal(Color.LightGray.ToArgb(), Pixel(40, 510))
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThicknessBySpinBoxAndScrollBar()
+        Dim form As MainForm = StartGrid()
+        Try
+            Assert.Equal(0, AppState.GridBitmap.GetPixel(101, 510).A)
+            form.ThicknessUpDown.Value = 3
+            Assert.Equal(3, form.ThicknessScrollBar.Value)
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(101, 510))
+            form.ThicknessScrollBar.Value = 1
+            Invoke(form, "HScrollBar太さ_Scroll", form.ThicknessScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 1))
+            Assert.Equal(1D, form.ThicknessUpDown.Value)
+            Assert.Equal(0, AppState.GridBitmap.GetPixel(101, 510).A)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpacityBySpinBoxAndScrollBar()
+        Dim form As MainForm = StartGrid()
+        Try
+            form.OpacityUpDown.Value = 80
+            Assert.Equal(80, form.OpacityScrollBar.Value)
+            Assert.Equal(0.8, AppState.GridForm.Opacity, 2)
+            form.OpacityScrollBar.Value = 30
+            Invoke(form, "HScrollBar透明度_Scroll", form.OpacityScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 30))
+            Assert.Equal(30D, form.OpacityUpDown.Value)
+            Assert.Equal(0.3, AppState.GridForm.Opacity, 2)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LineAndDivisionColoursByDialog()
+        Dim form As MainForm = StartGrid()
+        Try
+            form.LineColorDialog.Color = Color.Red
+            AcceptDialogSoon()
+            form.LineColorButton.PerformClick()
+            Assert.Equal(Color.Red.ToArgb(), Pixel(120, 510))
+            Assert.Equal(Color.Red.ToArgb(), form.LineColorButton.BackColor.ToArgb())
+            form.DivisionColorDialog.Color = Color.Blue
+            AcceptDialogSoon()
+            form.DivisionColorButton.PerformClick()
+            Assert.Equal(Color.Blue.ToArgb(), Pixel(100, 510))
+            Assert.Equal(Color.Blue.ToArgb(), form.DivisionColorButton.BackColor.ToArgb())
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    ''' <summary>Presses Return in the dialog that the UI thread is about to show.</summary>
+    Private Sub AcceptDialogSoon()
+        Dim t As New Threading.Thread(Sub()
+                                          Threading.Thread.Sleep(1500)
+                                          XDo("key Return")
+                                      End Sub)
+        t.Start()
+    End Sub
+
+    <Fact>
+    Public Sub WorkAreaChangeResizesAndRedraws()
+        Dim form As MainForm = StartGrid()
+        Try
+            AppState.GridMarginX = 640      ' the work area as it was before a change
+            AppState.GridBitmap = New Bitmap(10, 10)
+            Invoke(form, "Timer1_Tick", form, EventArgs.Empty)
+            Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
+            Assert.Equal(area.Width, AppState.GridMarginX)
+            Assert.Equal(area.Width + 1, AppState.GridBitmap.Width)
+            Assert.Equal(Color.Gray.ToArgb(), Pixel(100, 510))
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CoordinateTagFollowsThePointer()
+        Dim form As MainForm = StartGrid()
+        Try
+            form.CoordinateCheckBox.Checked = True
+            Assert.True(AppState.CoordinateForm.PollTimer.Enabled)
+            XDo("mousemove 300 400")
+            Invoke(AppState.CoordinateForm, "移動", form, EventArgs.Empty)
+            Assert.Equal("座標(300,400)", AppState.CoordinateForm.CoordinateLabel.Text)
+            Assert.Equal(302, AppState.CoordinateForm.Left)
+            Assert.True(AppState.CoordinateForm.Visible)
+            form.CoordinateCheckBox.Checked = False
+            Assert.False(AppState.CoordinateForm.PollTimer.Enabled)
+            Assert.False(AppState.CoordinateForm.Visible)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CloseMinimizesAndMenusPause()
+        Using New WindowManager()
+            Dim form As MainForm = StartGrid()
+            Try
+                form.WindowState = FormWindowState.Normal
+                Invoke(form, "最大化ボタン_Click", form, EventArgs.Empty)
+                Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Minimized))
+                Assert.True(AppState.GridForm.Visible)
+                Invoke(form, "Form1_MenuStart", form, EventArgs.Empty)
+                Assert.True(AppState.IsPaused)
+                Invoke(form, "Form1_MenuComplete", form, EventArgs.Empty)
+                Assert.False(AppState.IsPaused)
+            Finally
+                Finish(form)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelfTestAnswersWithItsExeName()
+        Dim home As String = NewHome()
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
+        Using p As Process = StartExe(Exe, "", home)
+            Assert.True(p.WaitForExit(20000))
+        End Using
+        Assert.Equal("方眼紙表示1.exe", File.ReadAllText(flag).Trim())
+    End Sub
+End Class
+
+''' <summary>
+''' A window manager (openbox) on the test display for as long as this lives: without one, X has
+''' no minimized state, and Mono reports a minimized form as Normal.
+''' </summary>
+Friend Class WindowManager
+    Implements IDisposable
+    Private ReadOnly _wm As Process = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False, .RedirectStandardError = True})
+
+    Public Sub New()
+        Threading.Thread.Sleep(1500)
+    End Sub
+
+    ''' <summary>Lets the forms take in the window manager's answers until the condition holds (5 s at most).</summary>
+    Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim until As Date = Now.AddSeconds(5)
+        Do Until condition() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Return condition()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _wm.Kill()
+        _wm.WaitForExit()
+        _wm.Dispose()
+    End Sub
+End Class
