@@ -59,7 +59,7 @@ Public Class LauncherStore
             ' start at 1.
             ReDim ProgramItems(0)
             With ProgramItems(0)
-                .FileName = "なし"
+                .DisplayName = "なし"
                 .Icon = PlaceholderBitmap
                 .Height = 1
             End With

@@ -404,11 +404,11 @@ Partial Public Class MainForm
         ' Program Files drive and that drive is Fixed.
         selectedDrive = Mid(selectedPath, 1, 2)
         Dim programDrive As String
-        programDrive = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
+        programDrive = HostBridge.WindowsFolder(Environment.SpecialFolder.ProgramFiles)
         programDrive = Mid(programDrive, 1, 2)
         If programDrive <> selectedDrive Then isValid = False
         'DriveInfo
-        driveTypeName = (My.Computer.FileSystem.GetDriveInfo(selectedDrive).DriveType).ToString
+        driveTypeName = (HostBridge.GetDriveType(selectedDrive)).ToString
         ' The DriveType enum is compared by its name text.
         If driveTypeName <> "Fixed" Then isValid = False
         If isValid Then Return True
@@ -429,7 +429,7 @@ Partial Public Class MainForm
         Dim driveD As String
         Dim driveE As String
         Dim driveType As System.IO.DriveType
-        Dim drives As System.IO.DriveInfo()
+        Dim drives As Object()
         Dim driveName As String
 
         'True ......... Removable 以外のDriveも対象にする
@@ -438,7 +438,7 @@ Partial Public Class MainForm
         DriveComboBox.Items.Clear() : DriveComboBox.Enabled = False
         ContentPanel.Enabled = False
 
-        drives = System.IO.DriveInfo.GetDrives()
+        drives = HostBridge.GetDrives()
         If drives.Length = 0 Then
             '論理Driveが無い場合
             Exit Sub
@@ -448,13 +448,13 @@ Partial Public Class MainForm
         AppState.SelectedIndex = drives.Length
 
         'EXEのある場所
-        programRoot = Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles)
+        programRoot = HostBridge.WindowsFolder(System.Environment.SpecialFolder.ProgramFiles)
         driveD = "D:\" : driveE = "E:\"
         ' Cut to three characters, as in "C:\", so it matches the DriveInfo.ToString form used
         ' below.
         programRoot = Mid(programRoot, 1, 3)
 
-        driveType = My.Computer.FileSystem.GetDriveInfo(programRoot).DriveType
+        driveType = HostBridge.GetDriveType(programRoot)
 
 
         For i = 0 To drives.Length - 1
@@ -478,7 +478,7 @@ Partial Public Class MainForm
                 ' When _hddDisabled is True, non-removable drives are listed as well.
                 Try
                     '各Driveの情報を得ています
-                    driveType = My.Computer.FileSystem.GetDriveInfo(driveName).DriveType
+                    driveType = HostBridge.GetDriveType(driveName)
                     If driveType <> System.IO.DriveType.Removable Then
                         Continue For
                     End If

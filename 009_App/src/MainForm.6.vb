@@ -327,7 +327,7 @@ Partial Public Class MainForm
         AppState.LinkRecordA.Target = My.Computer.Name
         AppState.LinkRecordA.Note = Environment.UserName
 
-        Dim programFiles$ = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
+        Dim programFiles$ = HostBridge.WindowsFolder(Environment.SpecialFolder.ProgramFiles)
         Dim programFilesX86$ = programFiles + " (x86)"
         ' If no "<ProgramFiles> (x86)" folder exists, both fields get the same path, and Is32Bit
         ' is set only from that equality.

@@ -207,7 +207,7 @@ Partial Public Class MainForm
 
     Private Sub CheckDrivesChanged(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles RefreshTimer.Tick
         If _canRefresh = False Then Exit Sub
-        Dim 作動中のドライブ情報() As System.IO.DriveInfo = System.IO.DriveInfo.GetDrives
+        Dim 作動中のドライブ情報() As Object = HostBridge.GetDrives
         Dim 作動中のドライブ数 As Integer = 作動中のドライブ情報.Length
         ' AppState.SelectedIndex is compared with the current number of drives. The list is
         ' reloaded only when the two differ, such as after a USB stick is plugged in or pulled
@@ -507,7 +507,7 @@ Partial Public Class MainForm
         If 更新済パス = 選択項目 Then Exit Sub
         ' Only entries shorter than 5 characters are applied, such as a drive root "E:\". The
         ' entry becomes the start of the record folder path.
-        If Len(選択項目) >= 5 Then Exit Sub
+        If Len(選択項目) >= 5 And 選択項目 <> HostBridge.UsbStick Then Exit Sub
 
         更新済パス = CStr(選択項目)
         AppState.DriveRecordFolder = 選択項目 & AppState.CopyFolderName & "\Record情報"

@@ -55,7 +55,7 @@ Partial Public Class MainForm
     Private _statusValue As Object = 0
     Private _canRefresh As Boolean = False
     Private AppDataPath As String = Application.StartupPath
-    Private ProgramFilesPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
+    Private ProgramFilesPath As String = HostBridge.WindowsFolder(Environment.SpecialFolder.ProgramFiles)
     ''' <summary>
     ''' This appends the suffix to the Program Files path, e.g. "C:\Program Files" becomes
     ''' "C:\Program Files (x86)".
@@ -65,13 +65,13 @@ Partial Public Class MainForm
     Private MyMusicPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
     Private MyPicturesPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
     Private DesktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-    Private SystemFolderPath As String = Environment.GetFolderPath(Environment.SpecialFolder.System)
+    Private SystemFolderPath As String = HostBridge.WindowsFolder(Environment.SpecialFolder.System)
     Private DownloadsPath As String = Path.GetDirectoryName(DesktopPath) & "\Downloads"
     ''' <summary>
     ''' This takes the parent of the system folder, e.g. "C:\Windows\system32" gives "C:\Windows".
     ''' </summary>
     Private WindowsFolderPath As String = Path.GetDirectoryName(SystemFolderPath)
-    Private FavoritesPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Favorites)
+    Private FavoritesPath As String = HostBridge.WindowsFolder(Environment.SpecialFolder.Favorites)
     Private StartupTimeFolder As String
     Public SecondaryFolder As String = Application.StartupPath & "\なんでもFile保存フォルダ"
     Private _isEnabledFlag As Boolean = True

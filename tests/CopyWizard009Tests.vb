@@ -1,0 +1,267 @@
+Imports System.Runtime.InteropServices
+Imports System.Text
+
+''' <summary>
+''' 異Windows間コピー.exe (009_App), the data-copy wizard, run as the program is: two PCs, each a
+''' HOME, a user and a program folder (the built exe beside the main exe), and one folder that
+''' stands in for the USB stick. The main program's saved data is laid out in its own file formats.
+''' The test drives the windows with xdotool (under Mono each control is an X window named by its
+''' text) and checks the files that the wizard writes.
+''' </summary>
+Public Class CopyWizard009Tests
+    Implements IDisposable
+
+    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "copy009-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Stick As String = Path.Combine(Root, "stick")
+    Private ReadOnly StickRecords As String = Path.Combine(Stick, "異Win間Copy起時管", "Record情報")
+    Private ReadOnly Started As New List(Of Process)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each p As Process In Started
+            If Not p.HasExited Then p.Kill()
+            p.WaitForExit()
+        Next
+        If Directory.Exists(Root) Then Directory.Delete(Root, True)
+    End Sub
+
+    ' ---- the two PCs and their data -------------------------------------------------------
+
+    Private Function Home(pc As String) As String
+        Return Path.Combine(Root, "Users", pc)
+    End Function
+
+    Private Function Folder(pc As String) As String
+        Return Path.Combine(Root, pc, "起動時刻管理")
+    End Function
+
+    Private Function Data(pc As String) As String
+        Return Path.Combine(Home(pc), ".config", "Galrero", "起動時刻管理2")
+    End Function
+
+    Private Function ProgramFiles(pc As String) As String
+        Return Path.Combine(Root, pc, "Program Files")
+    End Function
+
+    ''' <summary>Lays out a PC: the wizard beside the main exe and the folders it checks for.</summary>
+    Private Sub MakePc(pc As String, Optional withMain As Boolean = True)
+        For Each sub_ As String In {"使用Files", "data", "説明書", "EXE色々"}
+            Directory.CreateDirectory(Path.Combine(Folder(pc), sub_))
+        Next
+        For Each file_ As String In {"異Windows間コピー.exe", "WScriptShell.dll"}
+            File.Copy(Path.Combine(MainFolder, file_), Path.Combine(Folder(pc), file_))
+        Next
+        If withMain Then File.WriteAllText(Path.Combine(Folder(pc), "起動時刻管理02.exe"), "MZ")
+        File.WriteAllText(Path.Combine(Folder(pc), "EXE色々", "Dummy.exe"), "MZdummy")
+        File.WriteAllText(Path.Combine(Folder(pc), "使用Files", "Dummy.txt"), "dummy")
+        Directory.CreateDirectory(Data(pc))
+        Directory.CreateDirectory(Path.Combine(Home(pc), "Desktop"))
+        File.WriteAllText(Path.Combine(Home(pc), ".asoundrc"), "pcm.!default { type null }" & vbLf & "ctl.!default { type hw card 0 }" & vbLf)
+    End Sub
+
+    Private Function Put(file_ As String, text As String) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(file_))
+        File.WriteAllText(file_, text)
+        Return file_
+    End Function
+
+    ''' <summary>
+    ''' The main program's four data files (UTF-16, as 012's ListFileStore writes them): exes as
+    ''' "path/kind/catalog name_", files as paths, switches as "前 text"/"後 text" with LABEL=, and
+    ''' records of 13 lines whose numbers point into those lists (switch slots 0 and 1 are empty).
+    ''' </summary>
+    Private Sub SaveMainData(pc As String, exes As String(), files As String(), switches As String(), records As String())
+        Dim unicode As Encoding = Encoding.Unicode
+        File.WriteAllLines(Path.Combine(Data(pc), "保存ExeFile.dat"), Lines("ExeFile :0 _Version1.130_20/03/07", Array.ConvertAll(exes, Function(e) e & "/0/不定_")), unicode)
+        File.WriteAllLines(Path.Combine(Data(pc), "保存NormalFile.dat"), Lines("NormalFile :0 _Version1.100_19/02/01", files), unicode)
+        File.WriteAllLines(Path.Combine(Data(pc), "保存SwitchFile.dat"), Lines("SwitchFile :0 _Version1.120_18/09/25", switches), unicode)
+        File.WriteAllLines(Path.Combine(Data(pc), "保存RecordFile.dat"), Lines("RecordFile :0 _Version1.100_19/03/24", records), unicode)
+    End Sub
+
+    Private Function Lines(header As String, items As String()) As String()
+        Dim all As New List(Of String) From {header}
+        all.AddRange(items)
+        all.Add("END")
+        Return all.ToArray()
+    End Function
+
+    ''' <summary>One record: label, enabled, exe, file, front and back switch, time, three numbers, key, two flags.</summary>
+    Private Function Record(label As String, exe As Integer, file_ As Integer, front As Integer, back As Integer) As String
+        Return String.Join(vbCrLf, {label, "True", exe, file_, front, back, "01/02/03", "4", "5", "6", "key", "False", "False"})
+    End Function
+
+    ''' <summary>
+    ''' The source PC: a tool on the desktop, an app in Program Files, a memo and a picture, two
+    ''' switches and two records. The destination has the same tool and memo, not the rest.
+    ''' </summary>
+    Private Sub MakeBothPcs()
+        MakePc("src")
+        Dim tool As String = Put(Path.Combine(Home("src"), "Desktop", "tool.exe"), "MZtool")
+        Dim app As String = Put(Path.Combine(ProgramFiles("src"), "App", "app.exe"), "MZapp")
+        Dim memo As String = Put(Path.Combine(Home("src"), "Documents", "memo.txt"), "memo")
+        Dim picture As String = Put(Path.Combine(Home("src"), "Pictures", "pic.png"), "pic")
+        SaveMainData("src", {tool, app}, {memo, picture}, {"前 /a", "LABEL=optA", "後 /b"},
+                     {Record("0  tool", 1, 1, 2, 3), Record("1  app", 2, 2, 0, 1)})
+        MakePc("dst")
+        Put(Path.Combine(Home("dst"), "Desktop", "tool.exe"), "MZtool")
+        Put(Path.Combine(Home("dst"), "Documents", "memo.txt"), "memo")
+        Dim other As String = Put(Path.Combine(Home("dst"), "Desktop", "other.exe"), "MZother")
+        SaveMainData("dst", {other}, {}, {}, {Record("0  other", 1, 0, 0, 1)})
+        Directory.CreateDirectory(Stick)
+    End Sub
+
+    Private Function Start(pc As String) As Process
+        Dim info As New ProcessStartInfo("mono", "異Windows間コピー.exe")
+        info.UseShellExecute = False
+        info.WorkingDirectory = Folder(pc)
+        For Each pair As String() In {({"HOME", Home(pc)}), ({"XDG_CONFIG_HOME", Path.Combine(Home(pc), ".config")}),
+                ({"XDG_DESKTOP_DIR", Path.Combine(Home(pc), "Desktop")}), ({"XDG_PICTURES_DIR", Path.Combine(Home(pc), "Pictures")}),
+                ({"USER", pc}), ({"MONO_IOMAP", "all"}), ({"COPY_USB_STICK", Stick}), ({"ProgramFiles", ProgramFiles(pc)})}
+            info.EnvironmentVariables(pair(0)) = pair(1)
+        Next
+        Dim p As Process = Process.Start(info)
+        Started.Add(p)
+        Return p
+    End Function
+
+    ' ---- the windows ---------------------------------------------------------------------
+
+    ''' <summary>The visible windows by name (line breaks as spaces): every control is one.</summary>
+    Private Function Windows() As List(Of KeyValuePair(Of String, String))
+        Dim info As New ProcessStartInfo("bash", "-c ""for w in $(xdotool search --onlyvisible --name .); do printf '%s\t' $w; xdotool getwindowname $w | tr '\r\n' '  '; echo; done""")
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        info.StandardOutputEncoding = Encoding.UTF8
+        Dim found As New List(Of KeyValuePair(Of String, String))
+        Using p As Process = Process.Start(info)
+            For Each line As String In p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim cut As Integer = line.IndexOf(vbTab)
+                If cut > 0 Then found.Add(New KeyValuePair(Of String, String)(line.Substring(0, cut), line.Substring(cut + 1).Trim()))
+            Next
+        End Using
+        Return found
+    End Function
+
+    ''' <summary>Waits for a visible window whose name starts with the text and gives its id.</summary>
+    Private Function WaitFor(text As String, Optional seconds As Integer = 20) As String
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do
+            For Each w As KeyValuePair(Of String, String) In Windows()
+                If w.Value.StartsWith(text) Then Return w.Key
+            Next
+            Threading.Thread.Sleep(300)
+        Loop While Now < until
+        Throw New Xunit.Sdk.XunitException("no window " & text & " among: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
+    End Function
+
+    Private Function Shown(text As String) As Boolean
+        Return Windows().Exists(Function(w) w.Value.StartsWith(text))
+    End Function
+
+    Private Sub Click(text As String, Optional x As Integer = 5, Optional y As Integer = 5)
+        XDo("mousemove --window " & WaitFor(text) & " " & x & " " & y & " click 1")
+        Threading.Thread.Sleep(700)
+    End Sub
+
+    ''' <summary>Answers a message box (Yes, No or OK).</summary>
+    Private Sub Answer(button As String)
+        Click(button)
+    End Sub
+
+    ''' <summary>Waits until the step message (the label under the tabs) reads this text.</summary>
+    Private Sub WaitStep(message As String)
+        WaitFor(message, 30)
+    End Sub
+
+    <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(name As IntPtr) As IntPtr
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XInternAtom(display As IntPtr, name As String, onlyIfExists As Boolean) As IntPtr
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XSendEvent(display As IntPtr, window As IntPtr, propagate As Boolean, mask As IntPtr, ByRef e As ClientMessage) As Integer
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XCloseDisplay(display As IntPtr) As Integer
+    End Function
+
+    <StructLayout(LayoutKind.Sequential)>
+    Private Structure ClientMessage
+        Dim Type As Integer, Serial As IntPtr, SendEvent As Integer, Display As IntPtr, Window As IntPtr, MessageType As IntPtr, Format As Integer
+        Dim Data0 As IntPtr, Data1 As IntPtr, Data2 As IntPtr, Data3 As IntPtr, Data4 As IntPtr
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=24)> Dim Pad As IntPtr()
+    End Structure
+
+    ''' <summary>Closes a window as its close box would (WM_DELETE_WINDOW; there is no window manager).</summary>
+    Private Sub CloseWindow(text As String)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim e As New ClientMessage With {.Type = 33, .Window = New IntPtr(CLng(WaitFor(text))), .Format = 32,
+            .MessageType = XInternAtom(display, "WM_PROTOCOLS", False), .Data0 = XInternAtom(display, "WM_DELETE_WINDOW", False), .Pad = New IntPtr(23) {}}
+        XSendEvent(display, e.Window, False, IntPtr.Zero, e)
+        XCloseDisplay(display)
+        Threading.Thread.Sleep(700)
+    End Sub
+
+    Private Function Joined(ParamArray lines As String()) As String
+        Return String.Join(Environment.NewLine, lines)
+    End Function
+
+    Private Function ReadUnicode(file_ As String) As String
+        Return File.ReadAllText(file_, Encoding.Unicode)
+    End Function
+
+    ' ---- the wizard's steps as a person takes them ----------------------------------------
+
+    ''' <summary>Source PC: the first start reads the saved data and saves it to the stick; then quit.</summary>
+    Private Sub SourceSavesToStick()
+        Start("src")
+        Answer("Yes")
+        WaitStep("一番最初に")
+        Click("一旦終了")
+    End Sub
+
+    ''' <summary>Destination PC: read from the stick (Yes to the two PCs) and find what exists here.</summary>
+    Private Function DestinationReads() As Process
+        Dim p As Process = Start("dst")
+        WaitStep("コピー元のコンピュータの保存データを読み込みます")
+        Click("USBから情報読み込み")
+        Answer("Yes")
+        WaitStep("コピー元にあってコピー先のコンピュータにないEXE")
+        Return p
+    End Function
+
+    ' ---- the jobs ------------------------------------------------------------------------
+
+    <Fact>
+    Public Sub SelfTestAnswersWithItsExeName()
+        Dim home_ As String = NewHome()
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
+        Using p As Process = StartExe(Path.Combine(MainFolder, "異Windows間コピー.exe"), "", home_)
+            Assert.True(p.WaitForExit(20000))
+        End Using
+        Assert.Equal("異Windows間コピー.exe", File.ReadAllText(flag).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub StartWithoutTheMainProgramSaysSoAndEnds()
+        MakePc("src", withMain:=False)
+        Directory.CreateDirectory(Stick)
+        Dim p As Process = Start("src")
+        Answer("OK")
+        Assert.True(p.WaitForExit(10000), "no main program ends the wizard")
+    End Sub
+
+    <Fact>
+    Public Sub SourceStartReadsTheSavedDataOntoTheStick()
+        MakeBothPcs()
+        Dim p As Process = Start("src")
+        Answer("Yes")
+        WaitStep("一番最初に起動時刻管理の保存データを読み込みます")
+        Dim exes As String = ReadUnicode(Path.Combine(StickRecords, "保存Exe情報.dat"))
+        Assert.Contains(Joined(Path.Combine(Home("src"), "Desktop", "tool.exe"), "マイドキュメント内", "/Desktop/tool.exe"), exes)
+        Assert.Contains(Joined(Path.Combine(ProgramFiles("src"), "App", "app.exe"), "ProgramFiles内", "/App/app.exe"), exes)
+        Dim records As String = ReadUnicode(Path.Combine(StickRecords, "保存Record情報.dat"))
+        Assert.Contains(Joined("tool", "True", Path.Combine(Home("src"), "Desktop", "tool.exe") & "/0", Path.Combine(Home("src"), "Documents", "memo.txt"), "/a", "/b"), records)
+        Assert.Contains(Joined(Environment.MachineName, "src"), ReadUnicode(Path.Combine(StickRecords, "保存Windows情報.dat")))
+        Click("一旦終了")
+        Assert.True(p.WaitForExit(10000))
+        Assert.Empty(Directory.GetFiles(Path.Combine(Folder("src"), "Record情報")))
+    End Sub
+End Class
