@@ -43,7 +43,7 @@ Public Class ClockForm
 
         ' This Scale is used only for the menu font below. It is replaced by width/176 further
         ' down.
-        Scale = AppState.MainFormInstance.Scale
+        Scale = AppState.MainFormInstance.ScaleFactor
         FontScale = AppState.MainFormInstance.FontScale
         ClockContextMenu.Font = New Font("メイリオ", 15 * Scale * FontScale)
 

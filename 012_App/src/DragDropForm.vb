@@ -59,7 +59,7 @@ Public Class DragDropForm
         ' parse added entries.
         ReDim _commandArgs(0)
         ' Cleared so arguments from an earlier shortcut do not carry into this drop.
-        AppState.MainFormInstance.lnk_strCmdPrm = ""
+        AppState.MainFormInstance.ShortcutArguments = ""
 
         Dim extension_chk As String = System.IO.Path.GetExtension(fileChk)
         Dim filename_chk As String = System.IO.Path.GetFileName(fileChk)
@@ -69,15 +69,15 @@ Public Class DragDropForm
         ' Lower-cased so ".LNK" also matches; after this the checks use fileName, not the dropped
         ' shortcut path.
         If extension_chk.ToLower = ".lnk" Then
-            AppState.MainFormInstance.get_shcut_lnktarget(fileChk, fileName, ret_lnk_tgt_chk, get_lnk_tgt_chkTf)
-            If AppState.MainFormInstance.lnk_strCmdPrm = "" Then
+            AppState.MainFormInstance.ResolveShortcut(fileChk, fileName, ret_lnk_tgt_chk, get_lnk_tgt_chkTf)
+            If AppState.MainFormInstance.ShortcutArguments = "" Then
                 extension_chk = System.IO.Path.GetExtension(fileName)
                 filename_chk = System.IO.Path.GetFileName(fileName)
             Else
                 extension_chk = System.IO.Path.GetExtension(fileName)
                 filename_chk = System.IO.Path.GetFileName(fileName)
 
-                AppState.MainFormInstance.get_shcut_lnkcmdline(AppState.MainFormInstance.lnk_strCmdPrm, AppSettings._lastFilePath, _commandArgs, _
+                AppState.MainFormInstance.SplitCommandLine(AppState.MainFormInstance.ShortcutArguments, AppSettings._lastFilePath, _commandArgs, _
                 AppSettings._lastFolderPath, extension_chk)
 
                 If extension_chk.ToLower = ".exe" Then
@@ -120,7 +120,7 @@ Public Class DragDropForm
             ElseIf _commandArgs.Length >= 2 Then
                 AppState.SelectedFileName = _commandArgs(1)
                 Me.Close()
-            ElseIf AppState.MainFormInstance.lnk_strCmdPrm <> "" Then
+            ElseIf AppState.MainFormInstance.ShortcutArguments <> "" Then
                 AppSettings._lastMessage = ""
                 Me.Close()
             Else

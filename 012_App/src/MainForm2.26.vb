@@ -118,7 +118,7 @@ Partial Public Class MainForm2
         ' Refuses the launcher's own executable, compared by file name only and
         ' case-insensitively.
         If nName1 = nName2 Then
-            RestoreWindow(1)
+            RestoreWindow()
             Return False
         End If
 
@@ -128,7 +128,7 @@ Partial Public Class MainForm2
         For i1 As Integer = 0 To AppState.MenuItems.Length - 1
             If AppState.MenuItems(i1).Title <> "" Then
                 If AppState.MenuItems(i1).Title.ToLower = vGomi.tolower Then
-                    RestoreWindow(1)
+                    RestoreWindow()
                     AppState.ClickCount = i1
                     Return False
                 End If
@@ -251,7 +251,7 @@ Partial Public Class MainForm2
         ' left unadjusted.
         If _isCountDirty = True Then
             _isCountDirty = False
-            RestoreWindow(0)
+            RestoreWindow()
             Exit Sub
         End If
 

@@ -427,7 +427,7 @@ Partial Public Class MainForm2
                                     If gnow4 < -5 Then GoTo 300
 
                                     If AppState.IsWarningShown = True Then
-                                        Call UpdateStatus(1)
+                                        Call ShowStatus(1)
                                     Else
 
                                         Dim gProc As String
@@ -1012,7 +1012,7 @@ Partial Public Class MainForm2
                         ranFlag = False
                         pendingFlag = False
 
-                        Call UpdateStatus(1)
+                        Call ShowStatus(1)
                     End If
                 End If
             End If

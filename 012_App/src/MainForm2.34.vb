@@ -450,7 +450,7 @@ Partial Public Class MainForm2
             '
             CreateStartupShortcut()
             ' Settings are saved only when the shortcut is created, not when it is deleted.
-            SaveSettings(0)
+            SaveSettings()
             If IsChanged Then
                 If RepeatLimit = 20 Then
                     RepeatLimit = 21

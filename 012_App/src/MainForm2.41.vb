@@ -126,7 +126,7 @@ Partial Public Class MainForm2
         SelectEntry(AppState.SelectedRow)
 
         NeedsRefresh = True
-        StatusBar.Refresh()
+        EntryList.Refresh()
         RefreshSchedule()
 
         EntryList.Enabled = True
@@ -242,7 +242,7 @@ Partial Public Class MainForm2
         SelectEntry(AppState.SelectedRow)
 
         NeedsRefresh = True
-        StatusBar.Refresh()
+        EntryList.Refresh()
         RefreshSchedule()
 
         EntryList.Enabled = True
@@ -285,7 +285,7 @@ Partial Public Class MainForm2
         SelectEntry(AppState.SelectedRow)
 
         NeedsRefresh = True
-        StatusBar.Refresh()
+        EntryList.Refresh()
         RefreshSchedule()
 
         EntryList.Enabled = True
@@ -328,7 +328,7 @@ Partial Public Class MainForm2
         SelectEntry(AppState.SelectedRow)
 
         NeedsRefresh = True
-        StatusBar.Refresh()
+        EntryList.Refresh()
         RefreshSchedule()
 
         EntryList.Enabled = True

@@ -320,7 +320,7 @@ Public Class TrayForm
             ' A path already in the list skips the question. Any answer other than No registers
             ' it.
             If w_ファイルは既に存在している OrElse AppState.ShowMessage("「" & w_ファイル名 & "」をファイル一覧に登録しますか", vbYesNo) <> MsgBoxResult.No Then
-                w_追加結果 = AppState.MainFormInstance.w_ファイル追加呼出(_droppedPath)
+                w_追加結果 = AppState.MainFormInstance.RegisterItem(_droppedPath)
                 AppState.MainFormInstance.w_リスト内容操作()
                 AppState.SettingsInstance.AddScheduleEntry(_exePath, _droppedPath, AppState.MainFormInstance.TextBoxオプション前.Text, AppState.MainFormInstance.TextBoxオプション後.Text)
             End If
