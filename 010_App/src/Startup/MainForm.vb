@@ -62,6 +62,17 @@ Public Class MainForm
         _opacityPercent = 100
 
         Call ParseCommandLine(sender, e)
+        ' The player reads what was parsed through Settings2.
+        Settings.Settings2.保存括弧 = _sourcePath
+        Settings.Settings2.固定幅秒 = _durationSeconds
+        Settings.Settings2.最初秒 = _startSeconds
+        Settings.Settings2.全体の固定なら = _excludeTaskbar
+        Settings.Settings2.ratio幅percent = _sizePercent
+        Settings.Settings2.倍精度なら = _normalSize
+        Settings.Settings2.rateX_XY_percent = _positionXPercent
+        Settings.Settings2.rateY_XY_percent = _positionYPercent
+        Settings.Settings2.固定透過率 = _opacityPercent
+        Settings.Settings2.ミュート = _muted
 
         フォームサイズ = ProgramState.Controller.Size
         ' Moving the window by its own negative size places it wholly off-screen.

@@ -195,7 +195,10 @@ Partial Public Class VideoPlayerForm
         _lastEventTime = Now()
     End Sub
 
-    Private Sub 開く始め()
+    ''' <summary>
+    ''' Plays the given file, or the one picked in the file dialog when none is given.
+    ''' </summary>
+    Private Sub 開く始め(Optional ByVal 保存 As String = "")
 
         Dim initDir As String
         initDir = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
@@ -214,7 +217,8 @@ Partial Public Class VideoPlayerForm
         FileDialog.InitialDirectory = initDir
 
         ' Any result other than Cancel goes on; Cancel ends the process.
-        If FileDialog.ShowDialog() <> DialogResult.Cancel Then
+        If 保存 <> "" Then FileDialog.FileName = 保存
+        If 保存 <> "" OrElse FileDialog.ShowDialog() <> DialogResult.Cancel Then
 
             If IsPlayableFile(FileDialog.FileName) = False Then
 
@@ -384,7 +388,8 @@ Partial Public Class VideoPlayerForm
         Dim bmp As Bitmap = Nothing
         Try
             ' FromFile keeps the file open until Dispose, and every exit below disposes bmp.
-            bmp = CType(Image.FromFile(fileName), Bitmap)
+            ' GetFullPath: GDI+ under Mono reads no path written with "\" (MONO_IOMAP maps it here).
+            bmp = CType(Image.FromFile(System.IO.Path.GetFullPath(fileName)), Bitmap)
         Catch ex As Exception
             If bmp IsNot Nothing Then
                 bmp.Dispose()
@@ -405,6 +410,8 @@ Partial Public Class VideoPlayerForm
         For i As Integer = 0 To frames - 1
             Try
                 Dim index As Integer = i * 4
+                ' libgdiplus holds only the active frame's delay: that frame is selected and its delay read.
+                If items(0).Value.Length <= index Then bmp.SelectActiveFrame(dimension, i) : items = bmp.PropertyItems : index = 0
                 ' Each frame's delay is read as 4 bytes, low byte first, in hundredths of a
                 ' second. For example, bytes 10 and 0 give 100 ms.
                 Dim lowByte As Byte = items(0).Value(index)
