@@ -304,7 +304,7 @@ Partial Public Class MainForm
         If OpenDialog.ShowDialog() = DialogResult.Cancel Then Exit Sub
 
         Dim Filename As String = OpenDialog.FileName
-        Dim neko As Bitmap = ViewerOptions.Preferences.bitmapM(Filename)
+        Dim neko As Bitmap = LoadPreviewImage(Filename)
         PreviewPictureBox.Image = neko.Clone
 
     End Sub
@@ -495,7 +495,7 @@ non_bitmap:
     Public Sub ExitApplication()
         End
     End Sub
-    Private Sub RegisterStartup(ByVal sender As Object, ByVal e As System.EventArgs) Handles StartupButton.Click
+    Private Sub RegisterStartup(ByVal sender As Object, ByVal e As System.EventArgs) Handles LaunchButton.Click
 
         Dim kaji As String = "この画像とオプションでスタートアップ登録しますか" & vbCrLf & vbCrLf & _
     "登録するとWindowsを起動してこのユーザーアカウント起動時に" & vbCrLf & _

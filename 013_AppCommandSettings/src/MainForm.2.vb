@@ -341,7 +341,7 @@ AAAAA:
 
         _imagePath = Rd2
         Status = Rd2
-        _outputBitmap = ViewerOptions.Preferences.LoadBitmap(_imagePath)
+        _outputBitmap = LoadPreviewImage(_imagePath)
         PreviewPictureBox.Image = _outputBitmap.Clone
 
         HintLabel.Text = _imagePath

@@ -645,7 +645,7 @@ con1:
             Exit Sub
         End If
         s2 = OpenDialog.FileName
-        _outputBitmap = ViewerOptions.Preferences.b(s2)
+        _outputBitmap = LoadPreviewImage(s2)
         PreviewPictureBox.Image = CType(_outputBitmap.Clone, Image)
         _imagePath = Status : HintLabel.Text = _imagePath
         RunButton.Enabled = True

@@ -25,15 +25,11 @@ Partial Public Class MainForm
     ''' These are WithEvents fields, so assigning a different control to one of them moves its
     ''' Handles-clause handlers to the new instance and detaches them from the old one.
     ''' </summary>
-    Friend WithEvents _previewPictureBox As System.Windows.Forms.PictureBox
-    Friend WithEvents _runButton As System.Windows.Forms.Button
     Friend WithEvents _cornerComboBox As System.Windows.Forms.ComboBox
-    Friend WithEvents _zoomLabel As System.Windows.Forms.Label
     Friend WithEvents _zoomNumericUpDown As System.Windows.Forms.NumericUpDown
     Friend WithEvents _displayTimeNumericUpDown As System.Windows.Forms.NumericUpDown
     Friend WithEvents _displayTimeLabel As System.Windows.Forms.Label
     Friend WithEvents _opacityNumericUpDown As System.Windows.Forms.NumericUpDown
-    Friend WithEvents _opacityLabel As System.Windows.Forms.Label
     Friend WithEvents _transparentCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _shapeComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents _fullScreenCheckBox As System.Windows.Forms.CheckBox
@@ -66,7 +62,6 @@ Partial Public Class MainForm
     Friend WithEvents _secondTimer As System.Windows.Forms.Timer
     Friend WithEvents _copyTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _loadImageButton As System.Windows.Forms.Button
-    Friend WithEvents _resetButton As System.Windows.Forms.Button
     Friend WithEvents _openFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents _copyOptionsButton As System.Windows.Forms.Button
     Friend WithEvents _xHScrollBar As System.Windows.Forms.HScrollBar
@@ -83,10 +78,6 @@ Partial Public Class MainForm
     Friend WithEvents _color3ComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents _fontCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _fontLabel As System.Windows.Forms.Label
-    Friend WithEvents _boldCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents _italicCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents _underlineCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents _fontDialog As System.Windows.Forms.FontDialog
     Friend WithEvents _fontPanel As System.Windows.Forms.Panel
     Friend WithEvents _clockCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _tickMarkCheckBox As System.Windows.Forms.CheckBox

@@ -598,7 +598,7 @@ Public Class MaskTrayForm
         Next
         ' Only the negative strip is inverted, after all slots are drawn and before both strips
         ' are saved.
-        My.Forms.ImageTools.MakeNegative(maskAllNeg)
+        My.Forms.MainForm.InvertBitmap(maskAllNeg)
         maskAllPos.Save(fname_pos)
         maskAllNeg.Save(fname_neg)
     End Sub
