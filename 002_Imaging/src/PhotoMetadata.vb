@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class PhotoMetadata
     Public Function LoadThumbnail(ByVal path As String) As Bitmap
-        Using source As New Bitmap(path)
+        Using stream As New System.IO.FileStream(path, System.IO.FileMode.Open, System.IO.FileAccess.Read), source As New Bitmap(stream)
             Return New Bitmap(source)
         End Using
     End Function
