@@ -52,7 +52,7 @@ Public Class SettingsReset006Tests
     End Function
 
     ''' <summary>Clicks the window (a control) that carries this text.</summary>
-    Private Sub Click(text As String)
+    Friend Shared Sub Click(text As String)
         Using p As Process = Process.Start(New ProcessStartInfo("bash", "-c ""for w in $(xdotool search --name .); do [ \""$(xdotool getwindowname $w)\"" = \""" & text & "\"" ] && xdotool mousemove --window $w 5 5 click 1 && break; done""") With {.UseShellExecute = False})
             p.WaitForExit()
         End Using
@@ -168,6 +168,26 @@ Public Class SettingsReset006Tests
             End Using
             Assert.True(Directory.Exists(Path.Combine(Galrero, "起動時刻管理")), "the steps after the failure do not run")
             Assert.False(File.Exists(Path.Combine(Galrero, "DragDrop/KeyDown.dat")))
+        Finally
+            Process.Start("chattr", "-i """ & locked & """").WaitForExit()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FolderThatCannotBeDeletedIsNamedAndEnds()
+        Fill()
+        Dim locked As String = Path.Combine(Main, "ScreenSaver", "s.dat")
+        Process.Start("chattr", "+i """ & locked & """").WaitForExit()
+        Try
+            Using p As Process = Start()
+                Click("削除開始")
+                Click("Yes")
+                Threading.Thread.Sleep(6000)
+                Assert.False(p.HasExited, "the message 「ScreenSaver」フォルダの削除に失敗しました is open")
+                Click("OK")
+                Assert.True(p.WaitForExit(5000))
+            End Using
+            Assert.True(Directory.Exists(Path.Combine(Galrero, "起動時刻管理_new_")), "the steps after the failure do not run")
         Finally
             Process.Start("chattr", "-i """ & locked & """").WaitForExit()
         End Try

@@ -166,6 +166,16 @@ Public Class SimpleTimer004Tests
     End Sub
 
     <Fact>
+    Public Sub StopButtonQuitsOnceTimeIsUp()
+        Dim home As String = NewHome()
+        Using p As Process = StartExe(Exe, "/TIMER00:02", home)
+            Threading.Thread.Sleep(6000)
+            SettingsReset006Tests.Click("終了")
+            Assert.True(p.WaitForExit(5000), "終了 ends the program")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LastSecondsChimeAndTheProgramPlaysOn()
         Dim home As String = NewHome()
         Using p As Process = StartExe(Exe, "/TIMER00:08", home)
