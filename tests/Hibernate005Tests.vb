@@ -35,6 +35,9 @@ Public Class Hibernate005Tests
     <Fact>
     Public Sub TypingInTheFocusedBoxCancelsAndEnds()
         Dim home As String = NewHome()
+        ' With no window manager the keys go to the window under the pointer: the form is centred.
+        Dim centre As Point = Screen.PrimaryScreen.Bounds.Location + New Size(Screen.PrimaryScreen.Bounds.Width \ 2, Screen.PrimaryScreen.Bounds.Height \ 2)
+        XDo("mousemove " & centre.X & " " & centre.Y)
         Using p As Process = StartExe(Exe, "", home)
             Threading.Thread.Sleep(4000)
             Assert.False(p.HasExited)
