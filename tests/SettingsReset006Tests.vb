@@ -51,9 +51,24 @@ Public Class SettingsReset006Tests
         Return Array.ConvertAll(names, Function(name) File.Exists(name) OrElse Directory.Exists(name))
     End Function
 
-    ''' <summary>Clicks the window (a control) that carries this text.</summary>
+    ''' <summary>The windows that were open before the test's program started (another test's leftovers).</summary>
+    Private Shared OldWindows As String = ""
+
+    ''' <summary>Starts an exe of the suite, noting the windows that were already open.</summary>
+    Friend Shared Function StartNoting(exePath As String, arguments As String, home As String) As Process
+        Dim info As New ProcessStartInfo("xdotool", "search --name .") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Process.Start(info)
+            OldWindows = " " & p.StandardOutput.ReadToEnd().Replace(ChrW(10), " ")
+            p.WaitForExit()
+        End Using
+        Return StartExe(exePath, arguments, home)
+    End Function
+
+    ''' <summary>Clicks the window (a control) of the started program that carries this text.</summary>
     Friend Shared Sub Click(text As String)
-        Using p As Process = Process.Start(New ProcessStartInfo("bash", "-c ""for w in $(xdotool search --name .); do [ \""$(xdotool getwindowname $w)\"" = \""" & text & "\"" ] && xdotool mousemove --window $w 5 5 click 1 && break; done""") With {.UseShellExecute = False})
+        Dim info As New ProcessStartInfo("bash", "-c ""for w in $(xdotool search --name .); do case \""$OLD\"" in *\"" $w \""*) continue;; esac; [ \""$(xdotool getwindowname $w)\"" = \""" & text & "\"" ] && xdotool mousemove --window $w 5 5 click 1 && break; done""") With {.UseShellExecute = False}
+        info.EnvironmentVariables("OLD") = OldWindows
+        Using p As Process = Process.Start(info)
             p.WaitForExit()
         End Using
         Threading.Thread.Sleep(700)
@@ -61,7 +76,7 @@ Public Class SettingsReset006Tests
 
     ''' <summary>Starts the reset from the filled main folder, as a user would start it.</summary>
     Private Function Start() As Process
-        Dim p As Process = StartExe(Path.Combine(Main, "起動時刻管理_リセット.exe"), "", Home)
+        Dim p As Process = StartNoting(Path.Combine(Main, "起動時刻管理_リセット.exe"), "", Home)
         Threading.Thread.Sleep(4000)
         Return p
     End Function

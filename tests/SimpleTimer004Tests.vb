@@ -168,7 +168,7 @@ Public Class SimpleTimer004Tests
     <Fact>
     Public Sub StopButtonQuitsOnceTimeIsUp()
         Dim home As String = NewHome()
-        Using p As Process = StartExe(Exe, "/TIMER00:02", home)
+        Using p As Process = SettingsReset006Tests.StartNoting(Exe, "/TIMER00:02", home)
             Threading.Thread.Sleep(6000)
             SettingsReset006Tests.Click("終了")
             Assert.True(p.WaitForExit(5000), "終了 ends the program")
@@ -202,10 +202,10 @@ Public Class SimpleTimer004Tests
     <Fact>
     Public Sub OptionForAnotherProgramIsRefused()
         Dim home As String = NewHome()
-        Using p As Process = StartExe(Exe, "/専用短時間タイマー/TIMER00:10", home)
+        Using p As Process = SettingsReset006Tests.StartNoting(Exe, "/専用短時間タイマー/TIMER00:10", home)
             Threading.Thread.Sleep(4000)
             Assert.False(p.HasExited, "the refusal message is open")
-            XDo("key Return")
+            SettingsReset006Tests.Click("OK")
             Assert.True(p.WaitForExit(10000), "closing the message ends the program")
         End Using
     End Sub
