@@ -87,6 +87,20 @@ Public Class DetailView001Tests
     End Sub
 
     <Fact>
+    Public Sub AnimatedGifGetsItsFrameRows()
+        Dim home As String = NewHome()
+        Dim gif As String = Path.Combine(home, "動き.gif")   ' 2 x 2, two frames of 100 and 300 ms
+        File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhAgACAIEAAP8AAAAA/wAAAP///yH/C05FVFNDQVBFMi4wAwEAAAAh+QQACgAAACwAAAAAAgACAAACAwSAAgAh+QQAHgAAACwAAAAAAgACAAACA0ySAgA7"))
+        Using form As MainForm = OpenOn(gif)
+            Dim list As Dictionary(Of String, String) = Rows(form)
+            Assert.Equal("2 枚", list("フレーム数"))
+            Assert.Equal("5 フレーム/秒", list("フレーム率"))
+            Assert.Equal("200 ミリ秒", list("平均フレーム間隔"))
+            Assert.Equal("0.4 秒", list("再生時間"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FolderListsItsFileCountAndTotalSize()
         Dim home As String = NewHome()
         Dim folder As String = Path.Combine(home, "束")

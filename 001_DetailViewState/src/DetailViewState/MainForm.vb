@@ -1665,6 +1665,8 @@ Namespace DetailViewState
                     ' A zero delay counts as 80 ms, and a frame whose bytes cannot be read adds
                     ' nothing.
                     valueIndex = frameIndex * 4
+                    ' libgdiplus (Mono) holds only the active frame's delay: that frame is selected and read.
+                    If propertyItems(0).Value.Length < valueIndex + 4 Then sourceImage.SelectActiveFrame(dimension, frameIndex) : propertyItems = sourceImage.PropertyItems : valueIndex = 0
                     lowByte = propertyItems(0).Value(valueIndex)
                     highByte = propertyItems(0).Value(valueIndex + 1)
                     frameDelay = (highByte * 256 + lowByte) * 10
@@ -1676,6 +1678,7 @@ Namespace DetailViewState
                     errorCode = 0
                 End Try
             Next
+            sourceImage.SelectActiveFrame(dimension, 0)   ' the preview is drawn from the first frame again
             ' Index holds the frame count, Flags the total ms, Tag the average ms and Label the
             ' rate text. Example: 10 frames over 1,000 ms give 100 ms each and Int(10 / 1000 *
             ' 1000) = 10 frames per second.
