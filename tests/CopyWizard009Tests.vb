@@ -84,28 +84,32 @@ Public Class CopyWizard009Tests
         Return all.ToArray()
     End Function
 
-    ''' <summary>One record: label, enabled, exe, file, front and back switch, time, three numbers, key, two flags.</summary>
+    ''' <summary>One record (record 0 is the main program's default record, which is not copied): label, enabled, exe, file, front and back switch, time, three numbers, key, two flags.</summary>
     Private Function Record(label As String, exe As Integer, file_ As Integer, front As Integer, back As Integer) As String
         Return String.Join(vbCrLf, {label, "True", exe, file_, front, back, "01/02/03", "4", "5", "6", "key", "False", "False"})
     End Function
 
     ''' <summary>
-    ''' The source PC: a tool on the desktop, an app in Program Files, a memo and a picture, two
-    ''' switches and two records. The destination has the same tool and memo, not the rest.
+    ''' The source PC: three tools on the desktop, an app in Program Files, a memo and a picture, two
+    ''' switches and two records. The destination has the same tools and memo, not the rest.
     ''' </summary>
     Private Sub MakeBothPcs()
         MakePc("src")
         Dim tool As String = Put(Path.Combine(Home("src"), "Desktop", "tool.exe"), "MZtool")
         Dim app As String = Put(Path.Combine(ProgramFiles("src"), "App", "app.exe"), "MZapp")
+        Dim a As String = Put(Path.Combine(Home("src"), "Desktop", "a.exe"), "MZa")
+        Dim b As String = Put(Path.Combine(Home("src"), "Desktop", "b.exe"), "MZb")
         Dim memo As String = Put(Path.Combine(Home("src"), "Documents", "memo.txt"), "memo")
         Dim picture As String = Put(Path.Combine(Home("src"), "Pictures", "pic.png"), "pic")
-        SaveMainData("src", {tool, app}, {memo, picture}, {"前 /a", "LABEL=optA", "後 /b"},
-                     {Record("0  tool", 1, 1, 2, 3), Record("1  app", 2, 2, 0, 1)})
+        SaveMainData("src", {tool, a, b, app}, {memo, picture}, {"前 /a", "LABEL=optA", "後 /b"},
+                     {Record("0  ", 0, 0, 0, 1), Record("1  tool", 1, 1, 2, 3), Record("2  app", 4, 2, 0, 1)})
         MakePc("dst")
         Put(Path.Combine(Home("dst"), "Desktop", "tool.exe"), "MZtool")
         Put(Path.Combine(Home("dst"), "Documents", "memo.txt"), "memo")
+        Put(Path.Combine(Home("dst"), "Desktop", "a.exe"), "MZa")
+        Put(Path.Combine(Home("dst"), "Desktop", "b.exe"), "MZb")
         Dim other As String = Put(Path.Combine(Home("dst"), "Desktop", "other.exe"), "MZother")
-        SaveMainData("dst", {other}, {}, {}, {Record("0  other", 1, 0, 0, 1)})
+        SaveMainData("dst", {other}, {}, {}, {Record("0  ", 0, 0, 0, 1), Record("1  other", 1, 0, 0, 1)})
         Directory.CreateDirectory(Stick)
     End Sub
 
@@ -127,7 +131,7 @@ Public Class CopyWizard009Tests
 
     ''' <summary>The visible windows by name (line breaks as spaces): every control is one.</summary>
     Private Function Windows() As List(Of KeyValuePair(Of String, String))
-        Dim info As New ProcessStartInfo("bash", "-c ""for w in $(xdotool search --onlyvisible --name .); do printf '%s\t' $w; xdotool getwindowname $w | tr '\r\n' '  '; echo; done""")
+        Dim info As New ProcessStartInfo("bash", "-c ""for w in $(xdotool search --onlyvisible --name .); do printf '%s\t' $w; xdotool getwindowname $w | tr '\r\n' '\001\002'; echo; done""")
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         info.StandardOutputEncoding = Encoding.UTF8
@@ -135,7 +139,7 @@ Public Class CopyWizard009Tests
         Using p As Process = Process.Start(info)
             For Each line As String In p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
                 Dim cut As Integer = line.IndexOf(vbTab)
-                If cut > 0 Then found.Add(New KeyValuePair(Of String, String)(line.Substring(0, cut), line.Substring(cut + 1).Trim()))
+                If cut > 0 Then found.Add(New KeyValuePair(Of String, String)(line.Substring(0, cut), line.Substring(cut + 1).Replace(ChrW(1) & ChrW(2), " ").Replace(ChrW(2), " ").Trim()))
             Next
         End Using
         Return found
@@ -157,8 +161,8 @@ Public Class CopyWizard009Tests
         Return Windows().Exists(Function(w) w.Value.StartsWith(text))
     End Function
 
-    Private Sub Click(text As String, Optional x As Integer = 5, Optional y As Integer = 5)
-        XDo("mousemove --window " & WaitFor(text) & " " & x & " " & y & " click 1")
+    Private Sub Click(text As String, Optional x As Integer = 5, Optional y As Integer = 5, Optional times As Integer = 1)
+        XDo("mousemove --window " & WaitFor(text) & " " & x & " " & y & " click --repeat " & times & " 1")
         Threading.Thread.Sleep(700)
     End Sub
 
@@ -198,6 +202,29 @@ Public Class CopyWizard009Tests
         Threading.Thread.Sleep(700)
     End Sub
 
+    ''' <summary>Clicks at a point of a window, counted from its top left corner.</summary>
+    Private Sub ClickIn(text As String, x As Integer, y As Integer)
+        Click(text, x, y)
+    End Sub
+
+    ''' <summary>Clicks the window whose name is exactly this text (検索 beside 検索準備).</summary>
+    Private Sub ClickExactly(text As String)
+        Dim id As String = WaitFor(text)
+        For Each w As KeyValuePair(Of String, String) In Windows()
+            If w.Value = text Then id = w.Key
+        Next
+        XDo("mousemove --window " & id & " 5 5 click 1")
+        Threading.Thread.Sleep(700)
+    End Sub
+
+    Private Function Height(text As String) As Integer
+        Dim info As New ProcessStartInfo("xdotool", "getwindowgeometry " & WaitFor(text)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Process.Start(info)
+            Dim geometry As String = p.StandardOutput.ReadToEnd()
+            Return CInt(geometry.Substring(geometry.LastIndexOf("x") + 1).Trim())
+        End Using
+    End Function
+
     Private Function Joined(ParamArray lines As String()) As String
         Return String.Join(Environment.NewLine, lines)
     End Function
@@ -208,12 +235,43 @@ Public Class CopyWizard009Tests
 
     ' ---- the wizard's steps as a person takes them ----------------------------------------
 
+    ''' <summary>Quits the wizard (一旦終了), which backs its work folder up to the stick.</summary>
+    Private Sub Quit(p As Process)
+        ClickExactly("一旦終了")
+        Assert.True(p.WaitForExit(15000), "一旦終了 ends the wizard: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
+    End Sub
+
+    ''' <summary>The missing-EXE screen: the red arrow goes to app.exe, 仮 takes EXE色々\Dummy.exe, close.</summary>
+    Private Sub ExeTakesTheDummy()
+        Click("無いEXE一覧")
+        ClickIn("EXE　解決数", 935, 192)
+        Click("仮")
+        Answer("Yes")
+        CloseWindow("EXE　解決数")
+        Answer("OK")
+    End Sub
+
+    ''' <summary>The missing-files screen: pic.png takes 使用Files\Dummy.txt; closing it checks completion.</summary>
+    Private Sub FileTakesTheDummy()
+        Click("無いファイル一覧")
+        ClickIn("ﾌｧｲﾙ　解決数", 100, 60)
+        Click("仮")
+        Answer("Yes")
+        CloseWindow("ﾌｧｲﾙ　解決数")
+        Answer("OK")
+        Answer("OK")
+    End Sub
+
+    Private Function Unicode(ParamArray parts As String()) As String
+        Return ReadUnicode(Path.Combine(parts))
+    End Function
+
     ''' <summary>Source PC: the first start reads the saved data and saves it to the stick; then quit.</summary>
     Private Sub SourceSavesToStick()
         Start("src")
         Answer("Yes")
         WaitStep("一番最初に")
-        Click("一旦終了")
+        ClickExactly("一旦終了")
     End Sub
 
     ''' <summary>Destination PC: read from the stick (Yes to the two PCs) and find what exists here.</summary>
@@ -260,8 +318,213 @@ Public Class CopyWizard009Tests
         Dim records As String = ReadUnicode(Path.Combine(StickRecords, "保存Record情報.dat"))
         Assert.Contains(Joined("tool", "True", Path.Combine(Home("src"), "Desktop", "tool.exe") & "/0", Path.Combine(Home("src"), "Documents", "memo.txt"), "/a", "/b"), records)
         Assert.Contains(Joined(Environment.MachineName, "src"), ReadUnicode(Path.Combine(StickRecords, "保存Windows情報.dat")))
-        Click("一旦終了")
-        Assert.True(p.WaitForExit(10000))
+        Quit(p)
         Assert.Empty(Directory.GetFiles(Path.Combine(Folder("src"), "Record情報")))
+    End Sub
+
+    <Fact>
+    Public Sub PullingTheStickOutEndsTheWizard()
+        MakeBothPcs()
+        Dim p As Process = Start("src")
+        Answer("Yes")
+        WaitStep("一番最初に")
+        Directory.Delete(Stick, True)
+        Answer("OK")
+        Assert.True(p.WaitForExit(15000), "with no stick left the wizard ends")
+    End Sub
+
+    <Fact>
+    Public Sub LoadAndSaveButtonsPutTheMainFoldersFilesOnTheStick()
+        MakeBothPcs()
+        Dim p As Process = Start("src")
+        Answer("Yes")
+        WaitStep("一番最初に")
+        Put(Path.Combine(Folder("src"), "CopyFiles", "copied.ini"), "ini")
+        Click("レコード読み込み")
+        WaitStep("一旦終了して、USBメモリをコピーしたい")
+        Put(Path.Combine(Folder("src"), "ScriptFiles", "task.txt"), "task")
+        Click("USBに情報保存")
+        WaitStep("一旦終了して、USBメモリをコピーしたい")
+        Assert.True(File.Exists(Path.Combine(StickRecords, "CopyFiles", "copied.ini")))
+        Assert.True(File.Exists(Path.Combine(StickRecords, "ScriptFiles", "task.txt")))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub DestinationReadsTheStickAndListsWhatItLacks()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        WaitFor("無いEXE一覧 未解決 1  解決 3")
+        WaitFor("無いファイル一覧 未解決 1  解決 1")
+        Dim exes As String = Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat")
+        Assert.Contains(Joined(Path.Combine(Home("src"), "Desktop", "tool.exe"), Path.Combine(Home("dst"), "Desktop", "tool.exe"), "解決"), exes)
+        Assert.Contains(Joined(Path.Combine(ProgramFiles("src"), "App", "app.exe"), Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "未解決"), exes)
+        Assert.Contains(Joined(Path.Combine(Home("src"), "Pictures", "pic.png"), Path.Combine(Home("dst"), "Pictures", "pic.png"), "未解決"),
+                        Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub RecheckCountsAgainAndKeepsTheResolutionsMade()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        ExeTakesTheDummy()
+        Put(Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "MZapp")
+        Click("ファイルがあるか調査")
+        WaitStep("コピー元にあってコピー先のコンピュータにないEXE")
+        WaitFor("無いEXE一覧 全 4個 解決")
+        Assert.Contains(Joined(Folder("dst") & "\EXE色々\Dummy.exe", "解決"), Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat"))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub MissingExeScreenListsJumpsZoomsAndTakesTheDummy()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        Click("無いEXE一覧")
+        WaitFor("EXE　解決数 3 /  総数 4")
+        WaitFor("選択No. 1/4")
+        ClickIn("EXE　解決数", 935, 192)
+        WaitFor("選択No. 4/4")
+        Dim path_ As String = "前 " & Path.Combine(ProgramFiles("src"), "App", "app.exe")
+        Dim small As Integer = Height(path_)
+        Click("大")
+        Click("大")
+        Assert.True(Height(path_) > small, "大 makes the path text larger")
+        Click("仮")
+        Answer("Yes")
+        WaitFor("EXE　解決数 4 /  総数 4")
+        CloseWindow("EXE　解決数")
+        Answer("OK")
+        WaitStep("コピー元にあってコピー先のコンピュータにないファイル")
+        Assert.Contains(Joined(Path.Combine(ProgramFiles("src"), "App", "app.exe"), Folder("dst") & "\EXE色々\Dummy.exe", "解決"),
+                        Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat"))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub MissingExeScreenAcceptsThePlannedPath()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        Put(Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "MZapp")
+        Click("無いEXE一覧")
+        ClickIn("EXE　解決数", 935, 192)
+        Click("現在位置に決定")
+        Answer("Yes")
+        WaitFor("EXE　解決数 4 /  総数 4")
+        Assert.Contains(Joined(Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "解決"), Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat"))
+        CloseWindow("EXE　解決数")
+        Answer("OK")
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub MissingFilesScreenFindsTheFileInTheProfile()
+        MakeBothPcs()
+        Put(Path.Combine(Home("dst"), "old", "pic.png"), "pic")
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        Click("無いファイル一覧")
+        WaitFor("ﾌｧｲﾙ　解決数 1 /  総数 2")
+        ClickIn("ﾌｧｲﾙ　解決数", 100, 60)
+        Click("検索準備")
+        Answer("Yes")
+        Answer("OK")
+        ClickExactly("検索")
+        Answer("OK")
+        WaitFor("検索結果 1")
+        ' A double-click on a result line takes it. Mono's TextBox counts lines from 1, so the
+        ' line above the found path is the one to click.
+        Click("ﾌｧｲﾙ　解決数", 150, 73, times:=2)
+        Answer("Yes")
+        WaitFor("ﾌｧｲﾙ　解決数 2 /  総数 2")
+        Assert.Contains(Joined(Path.Combine(Home("dst"), "old", "pic.png"), "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
+        CloseWindow("ﾌｧｲﾙ　解決数")
+        Answer("OK")
+        Answer("OK")
+        WaitStep("一旦終了して、USBメモリをコピー元")
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub UsedFilesGoFromTheSourceToTheDestinationByStick()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Quit(DestinationReads())
+        Dim p As Process = Start("src")
+        WaitStep("コピー元のコンピュータからUSBに未解決のファイルを全てコピー")
+        Click("使用ファイルを読み込んで")
+        Answer("OK")
+        WaitStep("一旦終了して、USBメモリをコピー先")
+        Assert.True(File.Exists(Path.Combine(StickRecords, "Files", Path.Combine(Home("src"), "Pictures", "pic.png").Replace("/", "鯵n"))))
+        Quit(p)
+        p = Start("dst")
+        WaitStep("USBに保存した未解決ファイルをコピー先")
+        Click("USBから読み込んで")
+        Answer("OK")
+        Assert.Equal("pic", File.ReadAllText(Path.Combine(Folder("dst"), "CopyFiles", "pic.png")).Trim())
+        Assert.Contains(Joined(Folder("dst") & "\CopyFiles\pic.png", "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub CompletionCheckWaitsForEveryExeAndFile()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        ExeTakesTheDummy()
+        FileTakesTheDummy()
+        WaitStep("いままで準備した保存情報からレコード情報を作成します")
+        Assert.True(File.Exists(Path.Combine(Folder("dst"), "Record情報", "ExeAndFile準備完了.dat")))
+        Answer("OK")
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub RecordsAreBuiltMergedAndSetWithThisPcsPaths()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        ExeTakesTheDummy()
+        FileTakesTheDummy()
+        Answer("OK")
+        Click("レコード情報作成")
+        Answer("OK")
+        WaitStep("レコード情報とコピー先のコンピュータ内の保存情報を合体させます")
+        Answer("OK")
+        WaitStep("生成合体した保存情報を所定のファイルに保存します")
+        Answer("Yes")
+        Answer("Yes")
+        Answer("OK")
+        WaitStep("コピー作業が終了したので")
+        Dim exes As String() = File.ReadAllLines(Path.Combine(Data("dst"), "保存ExeFile.dat"), Encoding.Unicode)
+        Dim files As String() = File.ReadAllLines(Path.Combine(Data("dst"), "保存NormalFile.dat"), Encoding.Unicode)
+        Dim records As String = Joined(File.ReadAllLines(Path.Combine(Data("dst"), "保存RecordFile.dat"), Encoding.Unicode))
+        ' The source's record 1 (tool.exe, memo.txt, /a, /b at 01/02/03) with this PC's paths.
+        Dim tool As Integer = Array.FindIndex(exes, Function(l) l.StartsWith(Path.Combine(Home("dst"), "Desktop", "tool.exe") & "/"))
+        Dim memo As Integer = Array.IndexOf(files, Path.Combine(Home("dst"), "Documents", "memo.txt"))
+        Assert.True(tool > 0 And memo > 0, String.Join("|", exes) & String.Join("|", files))
+        Assert.Contains(Joined(CStr(tool), CStr(memo), "2", "3", "01/02/03"), records)
+        Assert.Contains(Folder("dst") & "\EXE色々\Dummy.exe/0/なし_", exes)
+        Assert.True(Directory.Exists(Path.Combine(Data("dst"), "保存設定")))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub StartingOverDeletesTheWorkData()
+        MakeBothPcs()
+        Dim p As Process = Start("src")
+        Answer("Yes")
+        WaitStep("一番最初に")
+        Click("やりなおし（消去）")
+        Answer("Yes")
+        Answer("OK")
+        Assert.True(p.WaitForExit(15000), "the wizard ends to be run again")
+        Assert.False(Directory.Exists(StickRecords))
+        Assert.False(Directory.Exists(Path.Combine(Folder("src"), "Record情報")))
     End Sub
 End Class

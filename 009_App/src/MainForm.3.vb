@@ -333,7 +333,7 @@ Partial Public Class MainForm
         Dim ch As String
         For i = 1 To Len(text)
             ch = Mid(text, i, 1)
-            If ch = "\" Then
+            If ch = "\" Or ch = Path.DirectorySeparatorChar Then
                 ' Backslash and colon become two-character escapes, and the escape characters
                 ' themselves are doubled, so the result can serve as one file name and decode
                 ' without ambiguity. For example, C:\a becomes C鯛n鯵na.
@@ -372,7 +372,7 @@ Partial Public Class MainForm
                 If nextChar = "n" Then
                     ' Advancing i inside the For loop skips the second character of the escape
                     ' pair.
-                    ch = "\" : i = i + 1
+                    ch = Path.DirectorySeparatorChar : i = i + 1
                 ElseIf nextChar = "鯵" Then
                     ch = "鯵" : i = i + 1
                 Else
