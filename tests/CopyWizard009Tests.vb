@@ -527,4 +527,45 @@ Public Class CopyWizard009Tests
         Assert.False(Directory.Exists(StickRecords))
         Assert.False(Directory.Exists(Path.Combine(Folder("src"), "Record情報")))
     End Sub
+
+    <Fact>
+    Public Sub DropBoxTakesTheTargetOfADroppedShortcut()
+        NewHome()
+        Dim target As String = Put(Path.Combine(Root, "tools", "app.exe"), "MZapp")
+        Dim link As String = Path.Combine(Root, "app.lnk")
+        Dim shortcut As Object = CreateObject("WScript.Shell").CreateShortcut(link)
+        shortcut.TargetPath = target
+        shortcut.Save()
+        Dim wizard As Reflection.Assembly = Reflection.Assembly.Load("異Windows間コピー")
+        Dim viewState As Type = wizard.GetType("App.ViewState")
+        viewState.GetField("LastName").SetValue(Nothing, ".exe")
+        Using tray As Form = CType(Activator.CreateInstance(wizard.GetType("App.TrayForm")), Form)
+            tray.Show()
+            Dim dropped As New DataObject(DataFormats.FileDrop, New String() {link})
+            Invoke(tray, "LoadDroppedFile", tray, New DragEventArgs(dropped, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            Assert.Equal(target, viewState.GetField("LastPath").GetValue(Nothing))
+            Assert.False(tray.Visible, "an .exe dropped where an .exe is wanted closes the box")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MissingExeScreenTakesAFileChosenInTheDialog()
+        MakeBothPcs()
+        Dim chosen As String = Put(Path.Combine(Root, "dst", "old", "app.exe"), "MZapp")
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        Click("無いEXE一覧")
+        ClickIn("EXE　解決数", 935, 192)
+        Click("File選択")
+        WaitFor("File name:")
+        XDo("key ctrl+a")
+        XDo("type --delay 20 " & chosen)
+        XDo("key Return")
+        Answer("Yes")
+        WaitFor("EXE　解決数 4 /  総数 4")
+        Assert.Contains(Joined(chosen, "解決"), Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat"))
+        CloseWindow("EXE　解決数")
+        Answer("OK")
+        Quit(p)
+    End Sub
 End Class
