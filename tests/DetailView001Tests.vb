@@ -66,6 +66,7 @@ Public Class DetailView001Tests
             Dim list As Dictionary(Of String, String) = Rows(form)
             Assert.Equal("写真.jpg", list("名前"))
             Assert.Equal("写真.jpg", form.FileNameLabel.Text)
+            Assert.Matches("KB  \([0-9,]+バイト\)$", list("サイズ"))   ' the exact byte count follows from 1024 bytes
             Assert.Equal("40 × 20", list("大きさ"))
             Assert.Equal("猫; 空", list("タグ"))
             Assert.StartsWith("4", list("評価"))
@@ -74,6 +75,7 @@ Public Class DetailView001Tests
             Assert.Equal(New Size(20, 40), form.IconPreview.Image.Size)
         End Using
     End Sub
+
     Private Shared Function RowOf(form As MainForm, name As String) As Integer
         Return Array.IndexOf(CType(GetField(form, "_rowNames"), String()), name)
     End Function
