@@ -17,6 +17,7 @@ Public Class GridOverlay003Tests
         CType(form.CoordinateCheckBox, CheckBox).Checked = False
         form.SingleInstanceMutex.ReleaseMutex()
         form.Dispose()
+        AppState.GridForm.Hide()        ' the overlay would lie over the windows of later tests
     End Sub
 
     Private Function Pixel(x As Integer, y As Integer) As Integer
@@ -143,27 +144,18 @@ Public Class GridOverlay003Tests
         Dim form As MainForm = StartGrid()
         Try
             form.LineColorDialog.Color = Color.Red
-            AcceptDialogSoon()
+            AnswerSoon(DialogResult.OK)
             form.LineColorButton.PerformClick()
             Assert.Equal(Color.Red.ToArgb(), Pixel(120, 510))
             Assert.Equal(Color.Red.ToArgb(), form.LineColorButton.BackColor.ToArgb())
             form.DivisionColorDialog.Color = Color.Blue
-            AcceptDialogSoon()
+            AnswerSoon(DialogResult.OK)
             form.DivisionColorButton.PerformClick()
             Assert.Equal(Color.Blue.ToArgb(), Pixel(100, 510))
             Assert.Equal(Color.Blue.ToArgb(), form.DivisionColorButton.BackColor.ToArgb())
         Finally
             Finish(form)
         End Try
-    End Sub
-
-    ''' <summary>Presses Return in the dialog that the UI thread is about to show.</summary>
-    Private Sub AcceptDialogSoon()
-        Dim t As New Threading.Thread(Sub()
-                                          Threading.Thread.Sleep(1500)
-                                          XDo("key Return")
-                                      End Sub)
-        t.Start()
     End Sub
 
     <Fact>
@@ -260,3 +252,30 @@ Friend Class WindowManager
         _wm.Dispose()
     End Sub
 End Class
+
+''' <summary>Answers dialogs and message boxes of the forms under test, as a person would, from another thread.</summary>
+Friend Module Dialogs
+    ''' <summary>
+    ''' Waits (10 s at most) for the next modal window of Windows Forms itself (a message box, a
+    ''' colour or folder dialog) to open on the UI thread, and closes it with the given answer.
+    ''' </summary>
+    Public Sub AnswerSoon(answer As DialogResult)
+        Dim t As New Threading.Thread(Sub()
+                                          Dim until As Date = Now.AddSeconds(10)
+                                          Do While Now < until
+                                              Threading.Thread.Sleep(100)
+                                              Try
+                                                  For Each f As Form In Application.OpenForms
+                                                      If f.Modal AndAlso f.Visible AndAlso f.GetType().Assembly Is GetType(Form).Assembly Then
+                                                          f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = answer))
+                                                          Return
+                                                      End If
+                                                  Next
+                                              Catch ex As InvalidOperationException
+                                              End Try
+                                          Loop
+                                      End Sub)
+        t.IsBackground = True
+        t.Start()
+    End Sub
+End Module

@@ -32,7 +32,7 @@ Public Class Imaging002Tests
         Dim form As MainForm = Global.Imaging.My.MyProject.Forms.MainForm
         ' Load reads the command line, here the test host's, which is no picture: the program says
         ' so in a message box, and ends 3 s later as it does for any such file, unless that is stopped.
-        KeysSoon("Return")
+        AnswerSoon(DialogResult.OK)
         form.Show()
         form.SlideshowTimer.Enabled = False
         Return form
@@ -41,6 +41,7 @@ Public Class Imaging002Tests
     Private Shared Sub Finish(form As MainForm)
         form._singleInstanceMutex.ReleaseMutex()
         form.Dispose()
+        AppState.TransparentWindow.Hide()   ' the overlay would lie over the windows of later tests
     End Sub
 
     Private Shared ReadOnly Property DataFolder As String
@@ -57,15 +58,6 @@ Public Class Imaging002Tests
     Private Shared Function Overlay(x As Integer, y As Integer) As Integer
         Return AppState.CurrentBitmap.GetPixel(x, y).ToArgb()
     End Function
-
-    ''' <summary>Presses keys in the dialog or message box that the UI thread is about to show.</summary>
-    Private Shared Sub KeysSoon(keys As String)
-        Dim t As New Threading.Thread(Sub()
-                                          Threading.Thread.Sleep(2000)
-                                          XDo("key " & keys)
-                                      End Sub)
-        t.Start()
-    End Sub
 
     <Fact>
     Public Sub StartShowsAPictureOfMyPicturesAndWritesSettings()
@@ -231,7 +223,7 @@ Public Class Imaging002Tests
         Dim form As MainForm = StartImaging()
         Try
             form.FolderDialog.SelectedPath = other
-            KeysSoon("Return")
+            AnswerSoon(DialogResult.OK)
             form.FolderButton.PerformClick()
             Assert.Equal(other, form.FolderLabel.Text)
             Assert.Equal(Color.Black.ToArgb(), AppState.SpareBitmap.GetPixel(0, 0).ToArgb())
@@ -328,19 +320,20 @@ Public Class Imaging002Tests
             Dim form As MainForm = StartImaging()
             form.WindowState = FormWindowState.Normal
             Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Normal))
-            KeysSoon("Tab Return")                             ' いいえ
+            AnswerSoon(DialogResult.No)
             form.Close()
             Assert.False(form.IsDisposed)
             Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Minimized))
             form.WindowState = FormWindowState.Normal
             WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Normal)
             form.AutoChangeCheck.Checked = False
-            KeysSoon("Return")                                 ' はい
+            AnswerSoon(DialogResult.Yes)
             form.Close()
             form._singleInstanceMutex.ReleaseMutex()
             Assert.True(form.IsDisposed)
             Assert.False(File.Exists(Path.Combine(AppData(), "Galrero", "DragDrop", "透け紙ChangerF.dat")))
             Assert.Equal("False", File.ReadAllLines(Path.Combine(DataFolder, "透け紙Changer.dat"))(7)) ' the settings are written
+            AppState.TransparentWindow.Hide()
         End Using
     End Sub
 
