@@ -1,0 +1,380 @@
+Imports System.Linq
+Imports System.Runtime.InteropServices
+Imports App.Options
+
+''' <summary>
+''' 各Exeのオプション作成1.exe (008_AppOptions). The form looks for its four helpers beside its own
+''' exe when it is made, so each test lays out a main folder copy whose EXE色々 holds this part's exe
+''' and, under the helpers' names, scripts that write the arguments they get, one a line, into
+''' &lt;name&gt;.args; in-process, the start path is pointed at that copy.
+''' </summary>
+Public Class Options008Tests
+    Implements IDisposable
+
+    <DllImport("__Internal")>
+    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv() As String) As Integer
+    End Function
+
+    Private ReadOnly SavedArgs() As String = Environment.GetCommandLineArgs()
+    Private ReadOnly SavedPath As String = Environment.GetEnvironmentVariable("PATH")
+    Private ReadOnly Home As String = NewHome()
+    Private ReadOnly Helpers As String = LayOut()
+    Private ReadOnly DataFolder As String = Path.Combine(AppData(), "Galrero", "起動時刻管理2")
+    Private ReadOnly Messages As New List(Of String)
+    Private _form As MainForm
+
+    Private Function LayOut() As String
+        Dim folder As String = Path.Combine(Home, "main", "起動時刻管理", "EXE色々")
+        Directory.CreateDirectory(folder)
+        For Each file As String In Directory.GetFiles(HelperFolder)
+            If Path.GetFileName(file).StartsWith("各Exeのオプション作成1") Or file.EndsWith(".dll") Then IO.File.Copy(file, Path.Combine(folder, Path.GetFileName(file)))
+        Next
+        For Each name As String In {"短時間タイマー.exe", "簡易タイマー.exe", "短時音楽再生.exe", "短時動画再生.exe", "explorer.exe", "tool.sh"}
+            Recorder(Path.Combine(folder, name))
+        Next
+        For Each sub_ As String In {"Desktop", "Music", "Videos", "Pictures", ".config/Galrero/起動時刻管理2", ".config/Galrero/DragDrop"}
+            Directory.CreateDirectory(Path.Combine(Home, sub_))
+        Next
+        Return folder
+    End Function
+
+    Private Shared Sub Recorder(exe As String)
+        File.WriteAllText(exe, "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > """ & exe & ".args""" & vbLf)
+        Process.Start("chmod", "+x """ & exe & """").WaitForExit()
+    End Sub
+
+    ''' <summary>The arguments that the recorder of this name got, once it has run.</summary>
+    Private Function ArgsOf(name As String) As String()
+        Dim file As String = Path.Combine(Helpers, name & ".args")
+        For i As Integer = 1 To 50
+            If IO.File.Exists(file) AndAlso IO.File.ReadAllText(file).EndsWith(vbLf) Then Return IO.File.ReadAllLines(file)
+            Threading.Thread.Sleep(100)
+        Next
+        Throw New Xunit.Sdk.XunitException(name & " was not started")
+    End Function
+
+    ''' <summary>The form as the program opens it: the default instance, loaded from the main folder copy.</summary>
+    Private Function Open() As MainForm
+        mono_runtime_set_main_args(1, {Path.Combine(Helpers, "各Exeのオプション作成1.exe")})
+        _form = App.Options.My.MyProject.Forms.MainForm
+        _form.Show()
+        Application.DoEvents()
+        Return _form
+    End Function
+
+    ''' <summary>Answers each message box that opens while a timer of this thread runs, keeping its text.</summary>
+    Private Function AnswerBoxes(answer As DialogResult) As Windows.Forms.Timer
+        Dim timer As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                       If box.GetType().Name <> "MessageBoxForm" Then Continue For
+                                       Messages.Add(CStr(GetField(box, "msgbox_text")))
+                                       box.DialogResult = answer
+                                   Next
+                               End Sub
+        timer.Start()
+        Return timer
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _form IsNot Nothing Then _form.Dispose()
+        App.Options.My.MyProject.Forms.MainForm = Nothing
+        mono_runtime_set_main_args(SavedArgs.Length, SavedArgs)
+        Environment.SetEnvironmentVariable("PATH", SavedPath)
+    End Sub
+
+    <Fact>
+    Public Sub ShortTimerBuildsItsOptionsAndStartsTheTimerWithThem()
+        Dim form As MainForm = Open()
+        Dim song As String = Path.Combine(Home, "Music", "a b.wav")
+        File.WriteAllText(song, "")
+        form.DropLabel.Text = song
+        form.MainTabControl.SelectedTab = form.GeneralTab2
+        form.RetryUpDown.Value = 2
+        form.DelayUpDown.Value = 30
+        form.ModeRadioThree.Checked = True
+        form.ScaleRadioTwo.Checked = True
+        Assert.Equal("/専用短時間タイマー/時間02:30/滑らか/小", form.SearchTextBox.Text)
+        Assert.Contains("""" & song & """", form.UnitLabel.Text)
+        form.CancelButton2.PerformClick()
+        Assert.Equal({song, "/専用短時間タイマー/時間02:30/滑らか/小"}, ArgsOf("短時間タイマー.exe"))
+        Assert.True(form.ExportButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SimpleTimerBuildsTimerOrClockOptionsAndStartsTheTimer()
+        Dim form As MainForm = Open()
+        form.MainTabControl.SelectedTab = form.LogTab
+        form.VerboseCheckBox.Checked = True
+        form.DelayInput.Value = 1
+        form.RetryCountInput.Value = 2
+        form.ThresholdInput.Value = 5
+        Assert.Equal("/専用簡易タイマー/TIMER01:02:05", form.PathTextBox2.Text)
+        Assert.Equal("1時間02分05秒間ｶｳﾝﾄ", form.ErrorLabel.Text)
+        form.ExpireEntriesCheckBox.Checked = True
+        Assert.False(form.VerboseCheckBox.Checked)
+        Assert.Equal("/専用簡易タイマー/CLOCK20:30:00", form.PathTextBox2.Text)
+        form.SaveButton.PerformClick()
+        Assert.Equal({"/専用簡易タイマー/CLOCK20:30:00"}, ArgsOf("簡易タイマー.exe"))
+        Assert.True(form.BrowseButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ShortMusicBuildsItsOptionsAndPlaysWithThem()
+        Dim form As MainForm = Open()
+        Dim song As String = Path.Combine(Home, "Music", "a b.wav")
+        File.WriteAllText(song, "")
+        form.DropLabel.Text = song
+        form.MainTabControl.SelectedTab = form.AdvancedTab2
+        form.WholeSongCheckBox.Checked = False
+        form.ReadOnlyCheckBox.Checked = True
+        form.ScaleUpDown.Value = 1
+        form.QualityUpDown.Value = 30
+        form.TimeoutUpDown.Value = 20
+        form.MusicRepeatCheckBox.Checked = True
+        form.MusicRepeatBox.Value = 3
+        Assert.Equal("/専用短時音楽/開始時刻xx:01:30/演奏秒20/繰り返し3", form.FilterTextBox.Text)
+        form.WholeSongCheckBox.Checked = True
+        Assert.Equal("/専用短時音楽/開始時刻xx:01:30/終了まで", form.FilterTextBox.Text)
+        form.BrowseButton2.PerformClick()
+        Assert.Equal({song, "/専用短時音楽/開始時刻xx:01:30/終了まで"}, ArgsOf("短時音楽再生.exe"))
+        Assert.True(form.ResetButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ShortVideoTakesThePickedPositionAndStartsThePlayer()
+        Dim form As MainForm = Open()
+        form.MainTabControl.SelectedTab = form.NetworkTab
+        form.ShortVideoStartSecondsUpDown.Value = 90
+        form.PageSizeInput.Value = 15
+        Dim picked As New MouseEventArgs(MouseButtons.Left, 1, form.PreviewImage.Width \ 2, form.PreviewImage.Height \ 4, 0)
+        Invoke(form, "OnPreviewMouseDown", form.PreviewImage, picked)
+        Assert.Equal("位置(50,25)", form.FooterLabel2.Text)
+        Assert.Equal("始 0:01:30 ～ 終 0:01:45", form.VideoSecondsLabel.Text)
+        Assert.Equal("/専用短時動画/開始秒90/再生秒15/透明度80/位置x50/位置y25/大きさ35", form.SearchTextBox2.Text)
+        form.RefreshButton.PerformClick()
+        Assert.Equal({"/専用短時動画/開始秒90/再生秒15/透明度80/位置x50/位置y25/大きさ35"}, ArgsOf("短時動画再生.exe"))
+        Assert.True(form.ClearButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub RecordingKeepsWhatWasStartedOnceAndOpensTheSendTab()
+        Dim form As MainForm = Open()
+        form.MainTabControl.SelectedTab = form.GeneralTab2
+        form.CancelButton2.PerformClick()
+        Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.OK)
+        form.ExportButton.PerformClick()
+        Assert.Equal("✔　短時間タイマー" & vbCrLf & "ファイル指定なし" & vbCrLf & " /専用短時間タイマー/時間05:00" & vbCrLf & vbCrLf, form.NameTextBox.Text)
+        Assert.Same(form.GeneralTab, form.MainTabControl.SelectedTab)
+        Assert.True(form.DeleteButton.Enabled)
+        form.MainTabControl.SelectedTab = form.GeneralTab2
+        form.CancelButton2.PerformClick()
+        form.ExportButton.PerformClick()
+        answering.Stop()
+        Assert.Equal("ファイル/オプションの組み合わせがすでに記録されています", Messages.Last())
+        Assert.Equal(4, form.NameTextBox.Lines.Length - 1)
+    End Sub
+
+    <Fact>
+    Public Sub StartListsTheRegisteredFiles()
+        Dim kept As String = Path.Combine(Home, "Desktop", "kept.txt")
+        File.WriteAllText(kept, "")
+        File.WriteAllText(Path.Combine(DataFolder, "保存NormalFile.dat"), String.Join(vbCrLf, {"header", kept, Path.Combine(Home, "gone.txt"), "なし", Path.Combine(Home, "Music"), kept, "", Path.Combine(Home, "Videos")}), Text.Encoding.Unicode)
+        Dim form As MainForm = Open()
+        Assert.Same(form.AboutTab, form.MainTabControl.SelectedTab)
+        Assert.Equal("該当 2 / 総数 2", form.DragHintLabel.Text)
+        Assert.Equal({"1(1) /kept.txt", "2(2) /Music"}, form.DetailTextBox.Lines.Take(2))
+    End Sub
+
+    ''' <summary>Desktop: a.txt, c.png and sub/b.txt, and a "Visual Studio…" folder that the search skips.</summary>
+    Private Function SearchDesktop(form As MainForm) As String
+        Dim desktop As String = Path.Combine(Home, "Desktop")
+        Directory.CreateDirectory(Path.Combine(desktop, "sub"))
+        Directory.CreateDirectory(Path.Combine(desktop, "Visual Studio 2019"))
+        For Each name As String In {"a.txt", "c.png", "sub/b.txt", "Visual Studio 2019/x.txt"}
+            File.WriteAllText(Path.Combine(desktop, name), "")
+        Next
+        form.ProfileComboBox.SelectedItem = "デスクトップ"
+        Assert.True(form.ApplyButton2.Enabled)
+        form.ApplyButton2.PerformClick()
+        Return desktop
+    End Function
+
+    <Fact>
+    Public Sub SearchListsAFolderAndFiltersByExtension()
+        Dim form As MainForm = Open()
+        SearchDesktop(form)
+        Assert.Equal("該当 3 / 総数 3", form.DragHintLabel.Text)
+        Assert.Equal({"PNG", "TXT"}, form.SortComboBox.Items.Cast(Of String)())
+        form.SortComboBox.SelectedItem = "TXT"
+        Assert.Equal("「.txt」該当 2 / 総数 3", form.DragHintLabel.Text)
+        Assert.True(form.EnableCheckBox.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub PickingALineInEitherListSelectsItsFile()
+        Dim form As MainForm = Open()
+        SearchDesktop(form)
+        Dim second As Point = form.DetailTextBox.GetPositionFromCharIndex(form.DetailTextBox.GetFirstCharIndexFromLine(1)) + New Size(3, 3)
+        Invoke(form, "HighlightParentheses", second.X, second.Y)
+        Dim picked As String = form.DropLabel.Text
+        Assert.Equal(form.FoundFiles(2), picked)
+        Assert.Equal("挿入ファイル名", form.DropTargetLabel.Text)
+        form.AutoSaveCheckBox.Checked = False
+        Dim first As Point = form.LogTextBox.GetPositionFromCharIndex(0) + New Size(3, 3)
+        Invoke(form, "SelectResultAtPoint", first.X, first.Y)
+        Assert.Equal(form.FoundFiles(1), form.DropLabel.Text)
+        Assert.NotEqual(picked, form.DropLabel.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DroppingAFileOrItsShortcutSelectsTheFile()
+        Dim form As MainForm = Open()
+        Dim target As String = Path.Combine(Home, "Music", "drop.wav")
+        File.WriteAllText(target, "")
+        Invoke(form, "OnFileDropped", form.DropLabel, Dropped(target))
+        Assert.Equal(target, form.DropLabel.Text)
+        form.DropLabel.Text = ""
+        Dim link As WshShortcut = New WshShell().CreateShortcut(Path.Combine(Home, "drop.lnk"))
+        link.TargetPath = target
+        link.Save()
+        Invoke(form, "OnFileDropped", form.DropTargetLabel, Dropped(Path.Combine(Home, "drop.lnk")))
+        Assert.Equal(target, form.DropLabel.Text)
+    End Sub
+
+    Private Shared Function Dropped(file As String) As DragEventArgs
+        Return New DragEventArgs(New DataObject(DataFormats.FileDrop, {file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+    End Function
+
+    <Fact>
+    Public Sub TheTwoOpenBoxesStartTheFileAndShowItInItsFolder()
+        Environment.SetEnvironmentVariable("PATH", Helpers & ":" & SavedPath)
+        Dim form As MainForm = Open()
+        form.DropLabel.Text = Path.Combine(Helpers, "tool.sh")
+        form.DebugCheckBox.Checked = True
+        Assert.Equal({""}, ArgsOf("tool.sh"))
+        Assert.False(form.DebugCheckBox.Checked)
+        form.UseSslCheckBox.Checked = True
+        Assert.Equal({"/select," & form.DropLabel.Text}, ArgsOf("explorer.exe"))
+        Assert.False(form.UseSslCheckBox.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensItsTextAndOpensAgainOnceClosed()
+        Dim help As String = Path.Combine(Home, "main", "起動時刻管理", "説明書")
+        Directory.CreateDirectory(help)
+        File.WriteAllText(Path.Combine(help, "※各EXEのオプション説明書.txt"), "使い方")
+        Dim form As MainForm = Open()
+        form.ImportButton.PerformClick()
+        Dim window As DescriptionForm = Application.OpenForms.OfType(Of DescriptionForm)().Single()
+        Assert.Equal("使い方", window.DescriptionBox.Text)
+        Assert.False(form.ImportButton.Enabled)
+        window.Close()
+        Assert.True(form.ImportButton.Enabled)
+        form.ImportButton.PerformClick()
+        Application.OpenForms.OfType(Of DescriptionForm)().Single().Close()
+    End Sub
+
+    <Fact>
+    Public Sub StartRequestForShortMusicSearchesTheMusicAndLeadsToItsTab()
+        For Each name As String In {"a.wma", "b.mp3"}
+            File.WriteAllText(Path.Combine(Home, "Music", name), "")
+        Next
+        Dim request As String = Path.Combine(AppData(), "Galrero", "DragDrop", "Option操作.dat")
+        File.WriteAllText(request, "短時音楽")
+        Dim form As MainForm = Open()
+        Assert.False(File.Exists(request))
+        Assert.Equal("「.wma」該当 1 / 総数 2", form.DragHintLabel.Text)
+        Dim first As Point = form.DetailTextBox.GetPositionFromCharIndex(0) + New Size(3, 3)
+        Invoke(form, "HighlightParentheses", first.X, first.Y)
+        Assert.Equal(Path.Combine(Home, "Music", "a.wma"), form.DropLabel.Text)
+        Assert.Same(form.AdvancedTab2, form.MainTabControl.SelectedTab)
+    End Sub
+
+    <Fact>
+    Public Sub TabIconsSwitchTabsAndMarkTheMissingFile()
+        Dim form As MainForm = Open()
+        For Each pair As KeyValuePair(Of String, TabPage) In New Dictionary(Of String, TabPage) From {
+                {"SelectShortTimerTab", form.GeneralTab2}, {"SelectShortMusicTab", form.AdvancedTab2},
+                {"SelectShortVideoTab", form.NetworkTab}, {"SelectSimpleTimerTab", form.LogTab}, {"SelectOptionsTab", form.AboutTab}}
+            Invoke(form, pair.Key, form, EventArgs.Empty)
+            Assert.Same(pair.Value, form.MainTabControl.SelectedTab)
+        Next
+        Invoke(form, "SelectShortVideoTab", form, EventArgs.Empty)
+        Assert.Equal(Color.Yellow, form.DropTargetLabel.BackColor)
+        Assert.StartsWith("""" & Helpers & "\短時動画再生.exe""", form.CacheSizeLabel.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Starts the exe from the main folder copy and waits until it has loaded. Its tab headers are
+    ''' clicked where the same form, made in-process, draws them (no window manager: the window is
+    ''' the form's client area), and closed before the exe starts.
+    ''' </summary>
+    Private Function StartOptions(ByRef tabCentres() As Point) As Process
+        Dim form As MainForm = Open()
+        tabCentres = Enumerable.Range(0, form.MainTabControl.TabCount).Select(Function(i) form.MainTabControl.Location + CType(form.MainTabControl.GetTabRect(i).Location, Size) + New Size(20, 10)).ToArray()
+        form.Dispose()
+        Application.DoEvents()
+        Dim p As Process = StartExe(Path.Combine(Helpers, "各Exeのオプション作成1.exe"), "", Home)
+        WindowOf("該当 0 / 総数 0")
+        Return p
+    End Function
+
+    ''' <summary>The X window of the visible control whose text this is (a window each under Mono), once it is there.</summary>
+    Private Shared Function WindowOf(text As String) As String
+        For i As Integer = 1 To 100
+            For Each id As String In XOut("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                If XOut("getwindowname " & id).TrimEnd(vbLf(0)) = text Then Return id
+            Next
+            Threading.Thread.Sleep(200)
+        Next
+        Throw New Xunit.Sdk.XunitException("no " & text)
+    End Function
+
+    Private Shared Function XOut(arguments As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim text As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return text
+        End Using
+    End Function
+
+    Private Shared Sub Click(window As String, Optional at As Point = Nothing)
+        XDo("mousemove --window " & window & " " & Math.Max(at.X, 8) & " " & Math.Max(at.Y, 8) & " click 1")
+    End Sub
+
+    <Fact>
+    Public Sub SendAndEndWritesTheRecordsForTheLauncher()
+        Dim tabs() As Point = Nothing
+        Using p As Process = StartOptions(tabs)
+            Click(WindowOf("各オプション作成"), tabs(4))
+            Click(WindowOf("　　　実行"))
+            Click(WindowOf("記憶"))
+            Click(WindowOf("OK"))
+            Click(WindowOf("    送って終了"))
+            Assert.True(p.WaitForExit(10000))
+        End Using
+        Assert.Equal("✔　短時間タイマー" & vbCrLf & "ファイル指定なし" & vbCrLf & " /専用短時間タイマー/時間05:00" & vbCrLf & vbCrLf, File.ReadAllText(Path.Combine(DataFolder, "CommandData.dat"), Text.Encoding.Unicode))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAndEndLeavesAnEmptyRecord()
+        Dim tabs() As Point = Nothing
+        Using p As Process = StartOptions(tabs)
+            Click(WindowOf("各オプション作成"), tabs(5))
+            Click(WindowOf("削除して終了"))
+            Assert.True(p.WaitForExit(10000))
+        End Using
+        Assert.Equal(" ", File.ReadAllText(Path.Combine(DataFolder, "CommandData.dat"), Text.Encoding.Unicode))
+    End Sub
+
+    <Fact>
+    Public Sub SelfTestAnswersWithItsExeName()
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
+        Using p As Process = StartExe(Path.Combine(Helpers, "各Exeのオプション作成1.exe"), "", Home)
+            Assert.True(p.WaitForExit(20000))
+        End Using
+        Assert.Equal("各Exeのオプション作成1.exe", File.ReadAllText(flag).Trim())
+    End Sub
+End Class
