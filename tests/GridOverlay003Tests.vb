@@ -213,6 +213,22 @@ Public Class GridOverlay003Tests
     End Sub
 
     <Fact>
+    Public Sub ExitButtonEndsTheProgram()
+        Dim home As String = NewHome()
+        Using p As Process = StartExe(Exe, "", home)
+            Try
+                Threading.Thread.Sleep(5000)
+                Assert.False(p.HasExited)
+                XDo("windowraise " & FindWindow("方眼紙表示"))      ' above the grid, which is not click-through here
+                XDo("mousemove --window " & FindWindow("終了") & " 10 10 click 1")
+                Assert.True(p.WaitForExit(10000), "終了 ends the program")
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
         Dim home As String = NewHome()
         Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
@@ -278,4 +294,18 @@ Friend Module Dialogs
         t.IsBackground = True
         t.Start()
     End Sub
+
+    ''' <summary>The X window of a control or form by its caption (xdotool's own name search misses Japanese names).</summary>
+    Public Function FindWindow(caption As String) As String
+        Dim info As New ProcessStartInfo("xdotool", "search --name .") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Process.Start(info)
+            For Each id As String In p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim nameInfo As New ProcessStartInfo("xdotool", "getwindowname " & id) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+                Using q As Process = Process.Start(nameInfo)
+                    If q.StandardOutput.ReadToEnd().TrimEnd(ChrW(10)) = caption Then Return id
+                End Using
+            Next
+        End Using
+        Return ""
+    End Function
 End Module

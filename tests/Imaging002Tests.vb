@@ -357,21 +357,55 @@ Public Class Imaging002Tests
     End Sub
 
     <Fact>
-    Public Sub ImageArgumentIsShownAndKeptForTheNextStart()
+    Public Sub ImageOrFolderArgumentIsShownAndKeptForTheNextStart()
         Dim home As String = NewHomeWithPictures()
-        Dim picture As String = Path.Combine(MakePictures(Path.Combine(home, "Arg"), Color.Black), "p0.png")
         Dim saved As String = Path.Combine(DataFolder, "SaveCG.png")
-        Using p As Process = StartExe(Exe, """" & picture & """", home)
-            Dim until As Date = Now.AddSeconds(20)
-            Do Until File.Exists(saved) OrElse Now > until
-                Threading.Thread.Sleep(200)
-            Loop
-            Threading.Thread.Sleep(500)
-            p.Kill()
+        Dim picture As String = Path.Combine(MakePictures(Path.Combine(home, "Arg"), Color.Black), "p0.png")
+        Dim folder As String = MakePictures(Path.Combine(home, "Folder"), Color.Yellow)
+        For Each argument As KeyValuePair(Of String, Color) In {New KeyValuePair(Of String, Color)(picture, Color.Black), New KeyValuePair(Of String, Color)(folder, Color.Yellow)}
+            If File.Exists(saved) Then File.Delete(saved)
+            Using p As Process = StartExe(Exe, """" & argument.Key & """", home)
+                Dim until As Date = Now.AddSeconds(20)
+                Do Until File.Exists(saved) OrElse Now > until
+                    Threading.Thread.Sleep(200)
+                Loop
+                Threading.Thread.Sleep(500)
+                p.Kill()
+            End Using
+            Using b As New Bitmap(saved)
+                Assert.Equal(argument.Value.ToArgb(), b.GetPixel(0, 0).ToArgb())
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ResetDeletesTheDataAndStartsAgain()
+        Dim home As String = NewHomeWithPictures()
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        Dim other As String = Path.Combine(DataFolder, "other.dat")
+        Using p As Process = StartExe(Exe, "", home)
+            Try
+                Threading.Thread.Sleep(5000)
+                File.WriteAllText(other, "")
+                File.WriteAllText(flag, "")                   ' the new start answers the self-test and ends
+                Dim window As String = FindWindow("透け紙チェンジャー.")
+                XDo("windowsize " & window & " 1000 1000")   ' the fallback fonts grow the controls past the window
+                Threading.Thread.Sleep(1000)
+                XDo("windowraise " & window)                   ' above the overlay, which is not click-through here
+                XDo("mousemove --window " & FindWindow("リセット") & " 10 10 click 1")
+                Threading.Thread.Sleep(1500)
+                XDo("key Return")                              ' はい
+                Assert.True(p.WaitForExit(10000), "リセット ends the program")
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
         End Using
-        Using b As New Bitmap(saved)
-            Assert.Equal(Color.Black.ToArgb(), b.GetPixel(0, 0).ToArgb())
-        End Using
+        Assert.False(File.Exists(other))
+        Dim until As Date = Now.AddSeconds(20)
+        Do Until File.ReadAllText(flag) <> "" OrElse Now > until
+            Threading.Thread.Sleep(200)
+        Loop
+        Assert.Equal("透け紙Changer.exe", File.ReadAllText(flag).Trim())
     End Sub
 
     <Fact>
