@@ -142,6 +142,22 @@ Public Class Options008Tests
     End Sub
 
     <Fact>
+    Public Sub PlayingReadsBackWhatThePlayerChanged()
+        Dim form As MainForm = Open()
+        Dim song As String = Path.Combine(Home, "Music", "c.wav")
+        File.WriteAllText(song, "")
+        Dim changes() As String = {"演奏秒,20", "開始位置,5", "終了位置,30", "繰り返し,3", "予備,0", "ファイル,""" & song & """"}
+        File.WriteAllText(Path.Combine(AppData(), "Galrero", "DragDrop", "簡易音楽変更設定.dat"), String.Join(vbCrLf, changes) & vbCrLf)
+        form.MainTabControl.SelectedTab = form.AdvancedTab2
+        Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.Yes)
+        form.BrowseButton2.PerformClick()
+        answering.Stop()
+        Assert.Equal("演奏中に修正した箇所を変更しますか", Messages.Single())
+        Assert.Equal(song, form.DropLabel.Text)
+        Assert.Equal("/専用短時音楽/演奏秒20/開始位置5/終了位置30/繰り返し3", form.FilterTextBox.Text)
+    End Sub
+
+    <Fact>
     Public Sub ShortVideoTakesThePickedPositionAndStartsThePlayer()
         Dim form As MainForm = Open()
         form.MainTabControl.SelectedTab = form.NetworkTab
@@ -209,6 +225,13 @@ Public Class Options008Tests
         form.SortComboBox.SelectedItem = "TXT"
         Assert.Equal("「.txt」該当 2 / 総数 3", form.DragHintLabel.Text)
         Assert.True(form.EnableCheckBox.Checked)
+        form.PathTextBox.Text = "png"
+        Assert.False(form.EnableCheckBox.Checked)
+        Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.Yes)
+        form.EnableCheckBox.Checked = True
+        answering.Stop()
+        Assert.Equal("再検索しますか", Messages.Single())
+        Assert.Equal("「.png」該当 1 / 総数 3", form.DragHintLabel.Text)
     End Sub
 
     <Fact>
