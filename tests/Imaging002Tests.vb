@@ -282,8 +282,8 @@ Public Class Imaging002Tests
         NewHomeWithPictures()
         Dim form As MainForm = StartImaging()
         Try
-            Dim link As String = Path.Combine(AppData(), "Microsoft", "Windows", "Start Menu", "Programs", "Startup",
-                                              Path.GetFileName(Application.ExecutablePath) & "の短切.lnk")
+            ' Mono has no Startup folder (""): the link is made at the root, where 006 and 012 look for it too.
+            Dim link As String = "/" & Path.GetFileName(Application.ExecutablePath) & "の短切.lnk"
             form.StartupCheck.Checked = True
             Assert.True(File.Exists(link))
             Assert.Equal(Application.ExecutablePath, CStr(CreateObject("WScript.Shell").CreateShortcut(link).TargetPath))

@@ -1143,7 +1143,7 @@ A0:
         Dim nameLength As Integer
 
         exePath = Application.ExecutablePath
-        startupFolder = StartupFolderPath()
+        startupFolder = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
         nameLength = Len(exePath) - Len(Application.StartupPath)
         ' With StartupPath C:\App and exePath C:\App\Tool.exe, nameLength is 9 and
         ' shortcutName is Tool.exe. The +2 and -1 skip the separating backslash.
@@ -1177,7 +1177,7 @@ A0:
     Private Sub DeleteStartupShortcut()
         Dim exePath, shortcutName, linkPath As String
         exePath = Application.ExecutablePath
-        linkPath = StartupFolderPath()
+        linkPath = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
 
         shortcutName = System.IO.Path.GetFileName(exePath)
         linkPath = linkPath & "\" & shortcutName & "の短切.lnk"
@@ -1189,24 +1189,13 @@ A0:
 
     End Sub
 
-    ''' <summary>
-    ''' The Startup folder. Bridge (README): Mono has none, so the place that Windows gives it under
-    ''' AppData stands for it.
-    ''' </summary>
-    Private Function StartupFolderPath() As String
-        Dim folder As String = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
-        If folder = "" Then folder = Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\Microsoft\Windows\Start Menu\Programs\Startup"
-        System.IO.Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     Private Function HasStartupShortcut() As Boolean
         Dim strFile As String
         Dim shortcutName, startupFolder As String
         Dim exePath As String
 
         exePath = Application.ExecutablePath
-        startupFolder = StartupFolderPath()
+        startupFolder = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
         shortcutName = System.IO.Path.GetFileName(exePath)
         strFile = startupFolder & "\" & shortcutName & "の短切.lnk"
 
