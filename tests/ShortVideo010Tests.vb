@@ -64,7 +64,7 @@ Public Class ShortVideo010Tests
         Return file.Replace("/", "\")
     End Function
 
-    Private Shared Function Capture(program As String, arguments As String) As String
+    Friend Shared Function Capture(program As String, arguments As String) As String
         Using p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim text As String = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
@@ -85,7 +85,7 @@ Public Class ShortVideo010Tests
         Return Nothing
     End Function
 
-    Private Shared Function WaitFor(test As Func(Of Boolean), seconds As Double) As Boolean
+    Friend Shared Function WaitFor(test As Func(Of Boolean), seconds As Double) As Boolean
         Dim until As DateTime = Now.AddSeconds(seconds)
         Do Until test()
             If Now > until Then Return False

@@ -57,7 +57,8 @@ Partial Public Class MainForm
             If File.Exists(binn) Then
                 Dim aru As Bitmap
                 Try
-                    aru = Image.FromFile(binn)
+                    ' GetFullPath: GDI+ under Mono reads and writes no path written with "\" (MONO_IOMAP maps it here).
+                    aru = Image.FromFile(IO.Path.GetFullPath(binn))
                 Catch ex As Exception
                     ' If the image will not load, a 96x96 blue square stands in, so _outputBitmap
                     ' is still set.
@@ -74,7 +75,8 @@ Partial Public Class MainForm
                 ' "C:\a b.png" /x.
                 hikisuu = zuzus & binn & zuzus & " " & _commandArguments
                 CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, hikisuu, binn)
-                ReportShortcutResult(file_name_shortcut, hikisuu)
+                ' As in OnCreateShortcutClick, the report is skipped when no icon file was found.
+                If Me.ExportPath <> "iconなし" Then ReportShortcutResult(file_name_shortcut, hikisuu)
             Else
                 CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
                 ReportShortcutResult(file_name_shortcut, _commandArguments)
@@ -209,7 +211,7 @@ Partial Public Class MainForm
         For kimeru = 1 To 5
             Dim nado As String = bilder(hosyu_no(kimeru))
             Try
-                Dim utyu As Bitmap = Image.FromFile(nado) 'Bitmapの作成
+                Dim utyu As Bitmap = Image.FromFile(IO.Path.GetFullPath(nado)) 'Bitmapの作成
                 Dim w As Integer = utyu.Width
                 Dim h As Integer = utyu.Height
                 utyu.Dispose()
@@ -272,7 +274,7 @@ Partial Public Class MainForm
             PreviewPictureBox.Image = kaize.Clone
 
             Dim file_sample As String = file_sanpuru & "\Sample" & CStr(i) & ".png"
-            kaize.Save(file_sample)
+            kaize.Save(IO.Path.GetFullPath(file_sample))
             _presetImages(i) = file_sample
         Next i
     End Sub
@@ -478,9 +480,9 @@ non_bitmap:
 
     End Sub
     Public Function IsExtensionAllowed(ByVal shuuki) As Boolean
-        ' Only a path with a drive letter, such as "C:\x\y.PNG", is reduced to its extension.
-        ' Other input is compared as given, ignoring case.
-        If Mid(shuuki, 1, 1) <> "." AndAlso Mid(shuuki, 2, 2) = ":\" Then
+        ' Only a path with a drive letter, such as "C:\x\y.PNG", is reduced to its extension, and
+        ' under Mono a path from the root ("/x/y.PNG"). Other input is compared as given, ignoring case.
+        If Mid(shuuki, 1, 1) <> "." AndAlso (Mid(shuuki, 2, 2) = ":\" OrElse Mid(shuuki, 1, 1) = "/") Then
             shuuki = Path.GetExtension(shuuki)
         End If
         For rop = 1 To ColorNames.Length - 1
@@ -564,7 +566,7 @@ non_bitmap:
             Dim zieg As Integer = ko Mod 5
             Dim franki As Integer = Int(ko / 5)
             Try
-                Dim hospital_canT As Bitmap = Bitmap.FromFile(zuzus)
+                Dim hospital_canT As Bitmap = Bitmap.FromFile(IO.Path.GetFullPath(zuzus))
                 Dim coil = zieg * hanisuu
                 Dim casted = franki * hanisuu
                 syousyou.DrawImage(hospital_canT, coil, casted, hanisuu, hanisuu)

@@ -317,6 +317,7 @@ Public Class ImageGenerator
 
 		Dim s As String = Right("000" & CStr(連番), 3)
 		Dim path As String = ViewerOptions.StoragePrefix & "\cg" & s & ".png"
-		a画像.Save(path)
+		' GetFullPath: GDI+ under Mono reads and writes no path written with "\" (MONO_IOMAP maps it here).
+		a画像.Save(IO.Path.GetFullPath(path))
 	End Sub
 End Class

@@ -110,7 +110,8 @@ Partial Public Class MainForm
 AAAAA:
         ' The image is drawn into a new bitmap and the source is disposed. This releases the file,
         ' which Bitmap.FromFile keeps open while the source bitmap lives.
-        Dim B As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(LoadPath)
+        ' GetFullPath: GDI+ under Mono reads and writes no path written with "\" (MONO_IOMAP maps it here).
+        Dim B As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(IO.Path.GetFullPath(LoadPath))
         _outputBitmap = New System.Drawing.Bitmap(B.Width, B.Height)
         Dim G As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(_outputBitmap)
         G.DrawImage(B, 0, 0, B.Width, B.Height)

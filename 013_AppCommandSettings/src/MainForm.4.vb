@@ -319,7 +319,8 @@ Partial Public Class MainForm
         Dim オプション = 次数 & Status & 次数
         If _commandArguments <> "" Then オプション = オプション & " " & _commandArguments
         CreateShortcutFile(デスクトップ, 短切元, 短切先File, オプション, "画像も")
-        ReportShortcutResult(短切元, オプション)
+        ' As in OnCreateShortcutClick, the report is skipped when no icon file was found.
+        If Me.ExportPath <> "iconなし" Then ReportShortcutResult(短切元, オプション)
     End Sub
     Private Sub CreateShortcutFile(ByVal folder As String, ByVal targetPath As String, ByVal linkPath As String, ByVal arguments As String, ByVal imageSource As String)
         Dim 説明 As String

@@ -383,7 +383,8 @@ Public Class MaskTrayForm
         Dim outpngfilename As String = ViewerOptions.StoragePrefix & "\cg00" & maskNumYC.ToString & ".png"
 
         Try
-            sbitmap.Save(outpngfilename)
+            ' GetFullPath: GDI+ under Mono reads and writes no path written with "\" (MONO_IOMAP maps it here).
+            sbitmap.Save(IO.Path.GetFullPath(outpngfilename))
 
         Catch ex As Exception
             Return False
@@ -493,7 +494,7 @@ Public Class MaskTrayForm
             Dim y As Integer = Int(i / 5)
             ' A missing or unreadable slot file is skipped, and its cell stays blank.
             Try
-                inboxForOnepngfilename = Image.FromFile(iinstring)
+                inboxForOnepngfilename = Image.FromFile(IO.Path.GetFullPath(iinstring))
                 Dim dx As Integer = x * pichsize
                 Dim dy As Integer = y * pichsize
                 g.DrawImage(inboxForOnepngfilename, dx, dy, pichsize, pichsize)
@@ -550,12 +551,12 @@ Public Class MaskTrayForm
             maskAllPos = New Bitmap(32 * 10, 32)
             maskAllNeg = New Bitmap(32 * 10, 32)
 
-            inboxForOnepngfilename = Image.FromFile(fname_pos)
+            inboxForOnepngfilename = Image.FromFile(IO.Path.GetFullPath(fname_pos))
             g = Graphics.FromImage(maskAllPos)
             g.DrawImage(inboxForOnepngfilename, 0, 0, inboxForOnepngfilename.Width, inboxForOnepngfilename.Height)
             inboxForOnepngfilename.Dispose()
 
-            inboxForOnepngfilename = Image.FromFile(fname_neg)
+            inboxForOnepngfilename = Image.FromFile(IO.Path.GetFullPath(fname_neg))
             g = Graphics.FromImage(maskAllNeg)
             g.DrawImage(inboxForOnepngfilename, 0, 0, inboxForOnepngfilename.Width, inboxForOnepngfilename.Height)
             inboxForOnepngfilename.Dispose()
@@ -582,7 +583,7 @@ Public Class MaskTrayForm
             iinstring = maskFolder & "\cg00" & i.ToString & ".png"
 
             Try
-                inboxForOnepngfilename = Image.FromFile(iinstring)
+                inboxForOnepngfilename = Image.FromFile(IO.Path.GetFullPath(iinstring))
                 Dim xC1 As Integer = i * 32
                 Dim YC1 As Integer = 0
                 g1.DrawImage(inboxForOnepngfilename, xC1, YC1, 32, 32)
@@ -599,7 +600,7 @@ Public Class MaskTrayForm
         ' Only the negative strip is inverted, after all slots are drawn and before both strips
         ' are saved.
         My.Forms.MainForm.InvertBitmap(maskAllNeg)
-        maskAllPos.Save(fname_pos)
-        maskAllNeg.Save(fname_neg)
+        maskAllPos.Save(IO.Path.GetFullPath(fname_pos))
+        maskAllNeg.Save(IO.Path.GetFullPath(fname_neg))
     End Sub
 End Class

@@ -1,0 +1,293 @@
+Imports Video = Tests.ShortVideo010Tests
+
+''' <summary>
+''' Viewerのコマンド.exe (013_AppCommandSettings), started as its own process beside the viewer
+''' stand-in (半透明Viewer2_.exe) under a window manager, and driven through its controls, which Mono
+''' shows as X windows titled with their text.
+''' </summary>
+Public Class ViewerCommand013Tests
+    Private Shared ReadOnly Exe As String = Path.Combine(HelperFolder, "Viewerのコマンド.exe")
+    Private Const Japanese As String = "/透明度=50/フチぼかし/大きさ=70/フェードインアウト"
+
+    ''' <summary>The program with a fresh HOME (its Pictures and Desktop made), until it is disposed.</summary>
+    Private Class Run
+        Implements IDisposable
+        Public ReadOnly Home As String
+        Public ReadOnly Program As Process
+        Private ReadOnly _wm As New WindowManager()
+
+        Public Sub New(Optional arguments As String = "", Optional home As String = Nothing)
+            Me.Home = If(home, NewHome())
+            Directory.CreateDirectory(Path.Combine(Me.Home, "Pictures"))
+            Directory.CreateDirectory(Path.Combine(Me.Home, "Desktop"))
+            Program = StartExe(Exe, arguments, Me.Home)
+            If arguments = "" Then Assert.True(Video.WaitFor(Function() Window("Viewerコマンド設定") IsNot Nothing, 20), "the main window shows")
+        End Sub
+
+        ''' <summary>What the viewer's folder under AppData holds by that name.</summary>
+        Public Function Stored(name As String) As String
+            Return Path.Combine(Home, ".config", "Galrero", "半透明Viewer_", name)
+        End Function
+
+        Public Sub Click(name As String)
+            Dim id As String = Nothing
+            Assert.True(Video.WaitFor(Function()
+                                          id = Window(name)
+                                          Return id IsNot Nothing
+                                      End Function, 15), name & " is shown")
+            Video.Capture("xdotool", "mousemove --window " & id & " 4 4 click 1")
+            Threading.Thread.Sleep(300)
+        End Sub
+
+        ''' <summary>Closes the main window as its user would (the window manager's Alt+F4) and waits for the end.</summary>
+        Public Sub Close()
+            Video.Capture("xdotool", "windowactivate --sync " & Window("Viewerコマンド設定") & " key alt+F4")
+            Assert.True(Program.WaitForExit(15000), "the program ends when its window closes")
+        End Sub
+
+        ''' <summary>Ends the program and the viewers that it started (those with its HOME).</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If Not Program.HasExited Then Program.Kill()
+            Dim viewers As String = Bash("for p in /proc/[0-9]*; do grep -qa 半透明Viewer $p/cmdline 2>/dev/null && tr '\0' '\n' < $p/environ 2>/dev/null | grep -qxF 'HOME=" & Home & "' && echo ${p#/proc/}; done")
+            For Each id As String In viewers.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Process.GetProcessById(CInt(id)).Kill()
+            Next
+            _wm.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>The visible windows by title, whitespace taken out ("画像固定" CR LF "短切作成" is 画像固定短切作成).</summary>
+    Private Shared Function Windows() As Dictionary(Of String, String)
+        Dim list As New Dictionary(Of String, String)
+        For Each line As String In Bash("for w in $(xdotool search --onlyvisible --name .); do echo ""$w $(xdotool getwindowname $w | tr -d ' \r\n')""; done").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim parts() As String = line.Split({" "c}, 2)
+            If parts.Length = 2 AndAlso Not list.ContainsKey(parts(1)) Then list(parts(1)) = parts(0)
+        Next
+        Return list
+    End Function
+
+    Private Shared Function Bash(script As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("bash", "-s") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+            p.StandardInput.Write(script & vbLf)
+            p.StandardInput.Close()
+            Dim text As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return text
+        End Using
+    End Function
+
+    Private Shared Function Window(name As String) As String
+        Dim id As String = Nothing
+        Return If(Windows().TryGetValue(name.Replace(" ", ""), id), id, Nothing)
+    End Function
+
+    ''' <summary>The option string that the window shows, and its length label.</summary>
+    Private Shared Function Shown(ParamArray names() As String) As Boolean
+        Dim list As Dictionary(Of String, String) = Windows()
+        For Each name As String In names
+            If Not list.ContainsKey(name.Replace(" ", "")) Then Return False
+        Next
+        Return True
+    End Function
+
+    Private Shared Function ShownWithin(text As String) As Boolean
+        For Each name As String In Windows().Keys
+            If name.Contains(text) Then Return True
+        Next
+        Return False
+    End Function
+
+    Private Shared Function MakePng(folder As String) As String
+        Dim file As String = Path.Combine(folder, "picture.png")
+        Using b As New Bitmap(40, 30)
+            b.Save(file, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Return file
+    End Function
+
+    ''' <summary>Loads the picture through 画像読込 and its file dialog.</summary>
+    Private Shared Sub LoadPicture(run As Run, picture As String)
+        run.Click("画像読込")
+        Assert.True(Video.WaitFor(Function() Window("Open") IsNot Nothing, 10), "the file dialog opens")
+        Threading.Thread.Sleep(500)
+        XDo("type --delay 20 '" & picture & "'")
+        XDo("key Return")
+        Assert.True(Video.WaitFor(Function() Shown(picture), 10), "the picture's path is shown")
+    End Sub
+
+    <Fact>
+    Public Sub OptionsAreBuiltInJapaneseOrShortCodesAndKeptForTheNextStart()
+        Dim home As String
+        Using run As New Run()
+            home = run.Home
+            Assert.True(Shown(Japanese, "31文字"))
+            run.Click("日本語")
+            Assert.True(Video.WaitFor(Function() Shown("/H50/HUTI/S=70/F"), 5))
+            run.Close()
+            Assert.Equal("/H50/HUTI/S=70/F", File.ReadAllText(run.Stored("Viewerコマンド今のOption.dat")).Trim())
+        End Using
+        ' The settings saved at the close are read at the next start.
+        Using run As New Run(home:=home)
+            Assert.True(Shown("/H50/HUTI/S=70/F"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsOverAHundredCharactersAreWarned()
+        Using run As New Run()
+            Assert.False(Shown("文字長し"))
+            For Each name As String In {"文字", "時計", "表示時間", "中心位置", "型", "フォント", "太", "斜", "線"}
+                run.Click(name)
+            Next
+            Assert.True(Video.WaitFor(Function() Shown("文字長し"), 10), "the long-text warning shows")
+            XDo("mousemove 5 5")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ValuesShowAsScrollBarsOrAsLabels()
+        Using run As New Run()
+            Assert.True(Shown("透明度50%"))
+            run.Click("スクロールバー")
+            Assert.True(Video.WaitFor(Function() Not Shown("透明度50%"), 5), "the label gives way to its scroll bar")
+            run.Click("スクロールバー")
+            Assert.True(Video.WaitFor(Function() Shown("透明度50%"), 5))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunStartsTheViewerWithThePictureAndTheOptions()
+        Using run As New Run()
+            Dim picture As String = MakePng(run.Home)
+            LoadPicture(run, picture)
+            run.Click("実行")
+            Assert.True(Video.WaitFor(Function() Window("半透明Viewer2_") IsNot Nothing OrElse Window("picture.png") IsNot Nothing, 15), "the viewer shows")
+            Assert.Equal(Japanese, File.ReadAllText(run.Stored("Viewerコマンド今のOption.dat")).Trim())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShortcutHoldsTheViewerAndTheOptions()
+        Using run As New Run()
+            run.Click("短切作成")
+            run.Click("Yes")
+            Assert.True(Video.WaitFor(Function() Window("Save As") IsNot Nothing OrElse Window("SaveAs") IsNot Nothing, 10), "the save dialog opens")
+            Threading.Thread.Sleep(500)
+            XDo("key Return")
+            Dim link As String = Path.Combine(run.Home, "Desktop", "半オプションの短切.lnk")
+            Assert.True(Video.WaitFor(Function() File.Exists(link), 10))
+            ' The link's strings are UTF-16 at any offset.
+            Dim bytes() As Byte = File.ReadAllBytes(link)
+            Dim text As String = System.Text.Encoding.Unicode.GetString(bytes) & System.Text.Encoding.Unicode.GetString(bytes, 1, bytes.Length - 1)
+            Assert.Contains(Japanese, text)
+            Assert.Contains("半透明Viewer2_.exe", text)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The image shortcut needs an icon made from the picture, which IconBuilder makes only past its
+    ''' key check; the check stands, so no shortcut is made and the program says so.
+    ''' </summary>
+    <Fact>
+    Public Sub ImageShortcutEndsAtTheKeyCheck()
+        Using run As New Run()
+            LoadPicture(run, MakePng(run.Home))
+            run.Click("画像固定 短切作成")
+            run.Click("Yes")
+            Assert.True(Video.WaitFor(Function() Window("Save As") IsNot Nothing OrElse Window("SaveAs") IsNot Nothing, 10))
+            Threading.Thread.Sleep(500)
+            XDo("key Return")
+            run.Click("OK")
+            Assert.Empty(Directory.GetFiles(Path.Combine(run.Home, "Desktop"), "*.lnk"))
+            Assert.Empty(Directory.GetFiles(Path.Combine(run.Home, "Pictures", "Viewer保存", "使用Icon"), "*.ico"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The presets with a picture end at the key check (see ImageShortcutEndsAtTheKeyCheck), each
+    ''' with its messages, which are answered here; the others are made.
+    ''' </summary>
+    <Fact>
+    Public Sub SampleShortcutsAreMadeByTheArgument()
+        Using run As New Run("/サンプル短切")
+            Dim until As DateTime = Now.AddSeconds(150)
+            Do Until run.Program.HasExited OrElse Now > until
+                Dim ok As String = Window("OK")
+                If ok IsNot Nothing Then Video.Capture("xdotool", "mousemove --window " & ok & " 4 4 click 1")
+                Threading.Thread.Sleep(500)
+            Loop
+            Assert.True(run.Program.HasExited)
+            ' The 12 presets without a picture and the link to the Viewer保存 folder.
+            Assert.Equal(13, Directory.GetFiles(Path.Combine(run.Home, "Desktop", "短切色々"), "*.lnk").Length)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionCopyPutsTheOptionsOnTheClipboard()
+        Using run As New Run()
+            run.Click("オプション コピー")
+            run.Click("Yes")
+            Assert.True(Video.WaitFor(Function() Clipboard.GetText().Trim() = Japanese, 5), "the options are on the clipboard")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResetMakesTheMasksAndTheDefaultOptions()
+        Using run As New Run()
+            run.Click("日本語")
+            Assert.True(Video.WaitFor(Function() Shown("/H50/HUTI/S=70/F"), 5))
+            run.Click("リセット")
+            run.Click("OK")
+            ' Every option box is set back on, in 日本語.
+            Assert.True(Video.WaitFor(Function() ShownWithin("/表示時間=5/透明度=50/フチぼかし/大きさ=70/フェードインアウト/"), 10), "the options are back to the defaults")
+            For i As Integer = 0 To 9
+                Assert.True(File.Exists(run.Stored("cg00" & i & ".png")), "mask " & i)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MaskTrayOpensInPlaceOfTheMainWindowAndGivesItBack()
+        Using run As New Run()
+            run.Click("型")
+            run.Click("型読み込み")
+            run.Click("Yes")
+            Assert.True(Video.WaitFor(Function() Window("Viewerコマンド設定") Is Nothing, 10), "the main window hides")
+            XDo("key space")   ' on the tray's × button, which has the focus
+            Assert.True(Video.WaitFor(Function() Window("Viewerコマンド設定") IsNot Nothing, 10), "the main window comes back")
+        End Using
+    End Sub
+
+    ''' <summary>The viewer writes its timing into Viewer起動時間計測.dat; the program reports it.</summary>
+    <Fact>
+    Public Sub TimingReportReadsWhatTheViewerWrote()
+        Using run As New Run()
+            LoadPicture(run, MakePng(run.Home))
+            run.Click("時間計測")
+            run.Click("実行")
+            Threading.Thread.Sleep(1000)
+            File.WriteAllText(run.Stored("Viewer起動時間計測.dat"), "計測" & vbCrLf & "120" & vbCrLf & Now.ToString("yyyy/MM/dd HH:mm:ss") & vbCrLf & "500" & vbCrLf)
+            Assert.True(Video.WaitFor(Function() Window("OK") IsNot Nothing, 20), "the timing is reported")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub APictureOnTheCommandLineGoesStraightToTheViewer()
+        Dim home As String = NewHome()
+        Using run As New Run(MakePng(home), home)
+            Assert.True(run.Program.WaitForExit(20000))
+            Assert.True(Video.WaitFor(Function() Window("picture.png") IsNot Nothing, 15), "the viewer shows the picture")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelfTestAnswersWithItsExeName()
+        Dim home As String = NewHome()
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
+        Using p As Process = StartExe(Exe, "", home)
+            Assert.True(p.WaitForExit(20000))
+        End Using
+        Assert.Equal("Viewerのコマンド.exe", File.ReadAllText(flag).Trim())
+    End Sub
+End Class
