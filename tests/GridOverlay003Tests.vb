@@ -272,24 +272,30 @@ End Class
 ''' <summary>Answers dialogs and message boxes of the forms under test, as a person would, from another thread.</summary>
 Friend Module Dialogs
     ''' <summary>
-    ''' Waits (10 s at most) for the next modal window of Windows Forms itself (a message box, a
-    ''' colour or folder dialog) to open on the UI thread, and closes it with the given answer.
+    ''' Waits (10 s at most each) for the next modal windows of Windows Forms itself (message boxes,
+    ''' colour or folder dialogs) to open on the UI thread, one after another, and closes each with
+    ''' its answer.
     ''' </summary>
-    Public Sub AnswerSoon(answer As DialogResult)
+    Public Sub AnswerSoon(ParamArray answers() As DialogResult)
         Dim t As New Threading.Thread(Sub()
-                                          Dim until As Date = Now.AddSeconds(10)
-                                          Do While Now < until
-                                              Threading.Thread.Sleep(100)
-                                              Try
-                                                  For Each f As Form In Application.OpenForms
-                                                      If f.Modal AndAlso f.Visible AndAlso f.GetType().Assembly Is GetType(Form).Assembly Then
-                                                          f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = answer))
-                                                          Return
-                                                      End If
-                                                  Next
-                                              Catch ex As InvalidOperationException
-                                              End Try
-                                          Loop
+                                          Dim answered As Form = Nothing
+                                          For Each answer As DialogResult In answers
+                                              Dim until As Date = Now.AddSeconds(10)
+                                              Do While Now < until
+                                                  Threading.Thread.Sleep(100)
+                                                  Try
+                                                      For Each f As Form In Application.OpenForms
+                                                          If f.Modal AndAlso f.Visible AndAlso f IsNot answered AndAlso f.GetType().Assembly Is GetType(Form).Assembly Then
+                                                              f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = answer))
+                                                              answered = f
+                                                              until = Now
+                                                              Exit For
+                                                          End If
+                                                      Next
+                                                  Catch ex As InvalidOperationException
+                                                  End Try
+                                              Loop
+                                          Next
                                       End Sub)
         t.IsBackground = True
         t.Start()

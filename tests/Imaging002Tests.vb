@@ -218,8 +218,12 @@ Public Class Imaging002Tests
     End Sub
 
     <Fact>
-    Public Sub FolderChangesByDialog()
-        Dim other As String = MakePictures(Path.Combine(NewHomeWithPictures(), "Other"), Color.Black)
+    Public Sub FolderChangesByDialogAndOnlyToAFolderWithPictures()
+        Dim home As String = NewHomeWithPictures()
+        Dim other As String = MakePictures(Path.Combine(home, "Other"), Color.Black)
+        Dim empty As String = Path.Combine(home, "Empty")
+        Directory.CreateDirectory(empty)
+        File.WriteAllText(Path.Combine(empty, "note.txt"), "")
         Dim form As MainForm = StartImaging()
         Try
             form.FolderDialog.SelectedPath = other
@@ -227,6 +231,10 @@ Public Class Imaging002Tests
             form.FolderButton.PerformClick()
             Assert.Equal(other, form.FolderLabel.Text)
             Assert.Equal(Color.Black.ToArgb(), AppState.SpareBitmap.GetPixel(0, 0).ToArgb())
+            form.FolderDialog.SelectedPath = empty            ' no pictures: the program says so and asks again
+            AnswerSoon(DialogResult.OK, DialogResult.OK, DialogResult.Cancel)
+            form.FolderButton.PerformClick()
+            Assert.Equal(other, form.FolderLabel.Text)
         Finally
             Finish(form)
         End Try
@@ -338,7 +346,7 @@ Public Class Imaging002Tests
     End Sub
 
     <Fact>
-    Public Sub SettingsWindowMinimizesAfter15Seconds()
+    Public Sub SettingsWindowMinimizesAfter15SecondsThenAfterAnIdleMinute()
         NewHomeWithPictures()
         Using New WindowManager()
             Dim form As MainForm = StartImaging()
@@ -348,6 +356,15 @@ Public Class Imaging002Tests
                 Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
                 Assert.Equal(FormWindowState.Normal, form.WindowState)
                 AppState.StartTime = Now.AddSeconds(-16)
+                Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
+                Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Minimized))
+                form.WindowState = FormWindowState.Normal         ' after that, a minute without the mouse
+                WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Normal)
+                Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
+                AppState.StartTime = Now.AddSeconds(-30)
+                Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
+                Assert.Equal(FormWindowState.Normal, form.WindowState)
+                AppState.StartTime = Now.AddSeconds(-61)
                 Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
                 Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Minimized))
             Finally
