@@ -174,7 +174,7 @@ Public Class Options008Tests
     End Sub
 
     <Fact>
-    Public Sub RecordingKeepsWhatWasStartedOnceAndOpensTheSendTab()
+    Public Sub RecordingKeepsWhatWasStartedOnceToCrossOutOrClear()
         Dim form As MainForm = Open()
         form.MainTabControl.SelectedTab = form.GeneralTab2
         form.CancelButton2.PerformClick()
@@ -189,6 +189,13 @@ Public Class Options008Tests
         answering.Stop()
         Assert.Equal("ファイル/オプションの組み合わせがすでに記録されています", Messages.Last())
         Assert.Equal(4, form.NameTextBox.Lines.Length - 1)
+        Dim mark As Point = form.NameTextBox.GetPositionFromCharIndex(0) + New Size(2, 2)
+        Invoke(form, "ToggleRecordCheckMark", form.NameTextBox, New MouseEventArgs(MouseButtons.Left, 1, mark.X, mark.Y, 0))
+        Assert.StartsWith("×　短時間タイマー", form.NameTextBox.Text)
+        form.MainTabControl.SelectedTab = form.GeneralTab
+        form.EditButton.PerformClick()
+        Assert.Equal("", form.NameTextBox.Text)
+        Assert.False(form.DeleteButton.Enabled)
     End Sub
 
     <Fact>
@@ -378,6 +385,17 @@ Public Class Options008Tests
             Assert.True(p.WaitForExit(10000))
         End Using
         Assert.Equal("✔　短時間タイマー" & vbCrLf & "ファイル指定なし" & vbCrLf & " /専用短時間タイマー/時間05:00" & vbCrLf & vbCrLf, File.ReadAllText(Path.Combine(DataFolder, "CommandData.dat"), Text.Encoding.Unicode))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowLeavesAnEmptyRecordButKeepsOneThatIsThere()
+        Dim record As String = Path.Combine(DataFolder, "CommandData.dat")
+        Open().Close()
+        Assert.Equal(" ", File.ReadAllText(record, Text.Encoding.Unicode))
+        File.WriteAllText(record, "kept")
+        App.Options.My.MyProject.Forms.MainForm = Nothing
+        Open().Close()
+        Assert.Equal("kept", File.ReadAllText(record))
     End Sub
 
     <Fact>
