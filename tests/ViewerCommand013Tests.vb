@@ -16,12 +16,18 @@ Public Class ViewerCommand013Tests
         Public ReadOnly Program As Process
         Private ReadOnly _wm As New WindowManager()
 
-        Public Sub New(Optional arguments As String = "", Optional home As String = Nothing)
+        ''' <param name="serveClipboard">Runs this process's message loop meanwhile, so that the program can read what it put on the clipboard.</param>
+        Public Sub New(Optional arguments As String = "", Optional home As String = Nothing, Optional serveClipboard As Boolean = False)
             Me.Home = If(home, NewHome())
             Directory.CreateDirectory(Path.Combine(Me.Home, "Pictures"))
             Directory.CreateDirectory(Path.Combine(Me.Home, "Desktop"))
             Program = StartExe(Exe, arguments, Me.Home)
-            If arguments = "" Then Assert.True(Video.WaitFor(Function() Window("Viewerコマンド設定") IsNot Nothing, 20), "the main window shows")
+            If arguments = "" Then
+                Assert.True(Video.WaitFor(Function()
+                                              If serveClipboard Then Application.DoEvents()
+                                              Return Window("Viewerコマンド設定") IsNot Nothing
+                                          End Function, 20), "the main window shows")
+            End If
         End Sub
 
         ''' <summary>What the viewer's folder under AppData holds by that name.</summary>
@@ -207,6 +213,20 @@ Public Class ViewerCommand013Tests
     ''' The presets with a picture end at the key check (see ImageShortcutEndsAtTheKeyCheck), each
     ''' with its messages, which are answered here; the others are made.
     ''' </summary>
+    ''' <summary>スタートアップ登録 makes the image shortcut first, so it ends at the same key check.</summary>
+    <Fact>
+    Public Sub StartupRegistrationEndsAtTheKeyCheck()
+        Using run As New Run()
+            LoadPicture(run, MakePng(run.Home))
+            run.Click("表示時間")
+            run.Click("ｽﾀｰﾄｱｯﾌﾟに登録 して自動起動")
+            run.Click("Yes")
+            run.Click("OK")
+            Assert.Empty(Directory.GetFiles(Path.Combine(run.Home, "Desktop"), "*.lnk"))
+            Assert.Empty(Directory.GetFiles(Path.Combine(run.Home, "Pictures", "Viewer保存", "使用Icon"), "*.ico"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SampleShortcutsAreMadeByTheArgument()
         Using run As New Run("/サンプル短切")
@@ -219,6 +239,19 @@ Public Class ViewerCommand013Tests
             Assert.True(run.Program.HasExited)
             ' The 12 presets without a picture and the link to the Viewer保存 folder.
             Assert.Equal(13, Directory.GetFiles(Path.Combine(run.Home, "Desktop", "短切色々"), "*.lnk").Length)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 012 starts the program with WinComStart on the clipboard: it then opens with its initial picture, so that
+    ''' 実行 runs the viewer at once. (Its WinComEnd answer at the close leaves with it: see the README.)
+    ''' </summary>
+    <Fact>
+    Public Sub StartedBy012ItOpensWithTheInitialPicture()
+        Clipboard.SetText("WinComStart")
+        Using run As New Run(serveClipboard:=True)
+            run.Click("実行")
+            Assert.True(Video.WaitFor(Function() Window("半透明Viewer2_") IsNot Nothing, 15), "the viewer shows")
         End Using
     End Sub
 
