@@ -11,6 +11,10 @@ Imports App.Options
 Public Class Options008Tests
     Implements IDisposable
 
+    ''' <summary>
+    ''' Mono's own setter of the program's arguments: Application.StartupPath is the folder of the first,
+    ''' so a form made in-process looks for its helpers in the main folder copy (put back after each test).
+    ''' </summary>
     <DllImport("__Internal")>
     Private Shared Function mono_runtime_set_main_args(argc As Integer, argv() As String) As Integer
     End Function
@@ -32,8 +36,8 @@ Public Class Options008Tests
         For Each name As String In {"短時間タイマー.exe", "簡易タイマー.exe", "短時音楽再生.exe", "短時動画再生.exe", "explorer.exe", "tool.sh"}
             Recorder(Path.Combine(folder, name))
         Next
-        For Each sub_ As String In {"Desktop", "Music", "Videos", "Pictures", ".config/Galrero/起動時刻管理2", ".config/Galrero/DragDrop"}
-            Directory.CreateDirectory(Path.Combine(Home, sub_))
+        For Each folderName As String In {"Desktop", "Music", "Videos", "Pictures", ".config/Galrero/起動時刻管理2", ".config/Galrero/DragDrop"}
+            Directory.CreateDirectory(Path.Combine(Home, folderName))
         Next
         Return folder
     End Function
