@@ -1528,7 +1528,7 @@ Partial Public Class ScheduleEngine
 
         Dim exe As String = "taskmgr.exe"
         Dim filePath As String 'タスク管理ファイルパス
-        Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.System) 'タスク管理格納フォルダパス
+        Dim folder As String = HostBridge.WindowsFolder(Environment.SpecialFolder.System) 'タスク管理格納フォルダパス
         filePath = folder & "\" & exe
         If System.IO.File.Exists(filePath) = True Then
             Return filePath
