@@ -15,4 +15,16 @@ Module HostBridge
         Return value
     End Function
 
+    ''' <summary>
+    ''' The drive of a path's first two characters; a Windows drive letter, which Mono does not
+    ''' know, is taken as the host's root drive.
+    ''' </summary>
+    Public Function GetDriveInfo(ByVal name As String) As System.IO.DriveInfo
+        Try
+            Return My.Computer.FileSystem.GetDriveInfo(name)
+        Catch ex As ArgumentException
+            Return New System.IO.DriveInfo("/")
+        End Try
+    End Function
+
 End Module

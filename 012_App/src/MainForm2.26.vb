@@ -102,7 +102,7 @@ Partial Public Class MainForm2
         Dim TargetDV As String = Mid(vGomi, 1, 2).ToLower
         Dim MyDV As String = Mid(AppState.LastStatusText, 1, 2).ToLower
 
-        Dim ttt As IO.DriveType = My.Computer.FileSystem.GetDriveInfo(TargetDV).DriveType
+        Dim ttt As IO.DriveType = HostBridge.GetDriveInfo(TargetDV).DriveType
         ' The drive type is compared by its enum name.
         If ttt.ToString = "Removable" Then
             If TargetDV <> MyDV Then

@@ -471,7 +471,7 @@ Partial Public Class MainForm2
         s80 = Mid(as_Drag, 1, 2).ToLower
         s01 = Mid(AppState.LastStatusText, 1, 2).ToLower
 
-        Dim d As IO.DriveInfo = My.Computer.FileSystem.GetDriveInfo(s80)
+        Dim d As IO.DriveInfo = HostBridge.GetDriveInfo(s80)
         Dim s90 As IO.DriveType = d.DriveType
 
         If s90.ToString = "Removable" Then
