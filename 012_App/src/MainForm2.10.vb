@@ -588,11 +588,11 @@ SkipSetup:
     End Sub
 
     Public Sub PausePlayback()
-        AppState.WindowTrackerInstance.SaveSwitchEntries()
+        AppState.WindowTrackerInstance.LoadSwitchEntries()
     End Sub
 
     Public Sub ResumePlayback()
-        AppState.WindowTrackerInstance.LoadSwitchEntries()
+        AppState.WindowTrackerInstance.SaveSwitchEntries()
     End Sub
 
     Public Sub SkipToNext()
@@ -604,11 +604,11 @@ SkipSetup:
     End Sub
 
     Public Sub RefreshSchedule()
-        AppState.WindowTrackerInstance.LoadRecords()
+        AppState.WindowTrackerInstance.SaveRecords()
     End Sub
 
     Public Sub ClearSchedule()
-        AppState.WindowTrackerInstance.SaveRecords()
+        AppState.WindowTrackerInstance.LoadRecords()
     End Sub
 
     ''' <summary>

@@ -91,13 +91,13 @@ Partial Public Class MainForm2
         Next
     End Sub
     Public Sub ResetEntryStates()
-        AppState.WindowTrackerInstance.LoadNormalFiles()
+        AppState.WindowTrackerInstance.SaveNormalFiles()
     End Sub
     Public Sub RefreshEntries()
-        AppState.WindowTrackerInstance.LoadExeFiles()
+        AppState.WindowTrackerInstance.SaveExeFiles()
     End Sub
     Public Sub ReloadEntries()
-        AppState.WindowTrackerInstance.SaveExeFiles()
+        AppState.WindowTrackerInstance.LoadExeFiles()
     End Sub
 
     Public Sub ResetState()

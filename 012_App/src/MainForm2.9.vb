@@ -547,7 +547,7 @@ Partial Public Class MainForm2
     End Function
 
     Public Sub SaveSettings()
-        AppState.WindowTrackerInstance.SaveNormalFiles()
+        AppState.WindowTrackerInstance.LoadNormalFiles()
     End Sub
 
 End Class
