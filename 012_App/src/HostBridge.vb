@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Host bridge, not part of the program: the Windows folders that Mono on Linux gives as "".
-''' A run names them with the Windows variable SystemRoot (else C:\Windows), as 009 does.
+''' A run names them with the Windows variable SystemRoot (else C:\Windows), as 009 does;
+''' Favorites is the HOME's Favorites folder, as on Windows.
 ''' </summary>
 Module HostBridge
 
@@ -11,6 +12,11 @@ Module HostBridge
         If kind = Environment.SpecialFolder.System Then
             value = Environment.GetEnvironmentVariable("SystemRoot")
             Return If(value = "", "C:\Windows", value) & "\system32"
+        End If
+        If kind = Environment.SpecialFolder.Favorites Then
+            ' Windows always has the user's Favorites folder; here it is made under the HOME.
+            value = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "\Favorites"
+            System.IO.Directory.CreateDirectory(value)
         End If
         Return value
     End Function

@@ -327,6 +327,7 @@ Partial Public Class MainForm2
     Friend WithEvents 起動時に選択再IEも開く As System.Windows.Forms.Button
 
 
+
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.ComponentsContainer = New System.ComponentModel.Container()
@@ -1628,6 +1629,7 @@ Partial Public Class MainForm2
         Me._baseWidth = 964
         Me._designHeight = 569
         Me.ScaleFactor = 1
+        Me._dpiScale = 1
         Me.Text = "EXE起動時刻管理"
         Me.ResumeLayout(False)
     End Sub

@@ -1499,7 +1499,7 @@ Partial Public Class ScheduleEngine
     ''' not exist.
     ''' </summary>
     Public Sub CollectShortcutPaths(ByVal items As Object())
-        Dim favorites As String = Environment.GetFolderPath(Environment.SpecialFolder.Favorites) 'お気に入り
+        Dim favorites As String = HostBridge.WindowsFolder(Environment.SpecialFolder.Favorites) 'お気に入り
 
         Dim fileNames As String() = System.IO.Directory.GetFiles(favorites)
         Dim lastIndex As Integer = fileNames.Length - 1
