@@ -328,6 +328,7 @@ Partial Public Class MainForm2
 
 
 
+
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.ComponentsContainer = New System.ComponentModel.Container()
@@ -1613,6 +1614,15 @@ Partial Public Class MainForm2
         Me.Controls.Add(Me.TopMenuStrip)
         Me.Controls.Add(Me.MainTabControl)
         Me.MainTabControl.Dock = System.Windows.Forms.DockStyle.Fill
+        ' The lists whose items the code selects by index or compares by text.
+        Me.ComboBox4.Items.AddRange(AppState.ScheduleModeNames)
+        Me.FirstComboBox.Items.AddRange(New Object() {"CPUグラフ", "CPUバー", "使用率グラフ", "使用率グラフ大", "使用率グラフ長", "使用率グラフ詳"})
+        Me.SecondComboBox.Items.AddRange(New Object() {"全部均等", "拡大EXE", "拡大ﾌｧｲﾙ", "拡大ｵﾌﾟｼｮﾝ", "拡大時刻"})
+        Me.ComboBox1.Items.AddRange(New Object() {"＊", "１日後", "２日後", "３日後", "４日後", "５日後", "６日後", "７日後", "１０日後", "２週間後", "３週間後", "４週間後", "１ヶ月後"})
+        Me.ComboBox3.Items.Add("毎月")
+        For month As Integer = 1 To 12 : Me.ComboBox3.Items.Add(CStr(month)) : Next
+        Me.ComboBox2.Items.Add("毎日")
+        For day As Integer = 1 To 31 : Me.ComboBox2.Items.Add(CStr(day)) : Next
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"
