@@ -378,7 +378,7 @@ Public Class CommandCatalog
                     End If
                     If tmatch Then
                         ScheduleRules(msel3).RetryLimit = tsel
-                        ScheduleRules(msel3).Message = MenuItems(tsel).FolderName
+                        ScheduleRules(msel3).Message = MenuItems(tsel).Path
                         Continue For
                     End If
                 End If
@@ -396,7 +396,7 @@ Public Class CommandCatalog
                 If (checklen = "/演奏開始" Or checklen = " /演奏開") And od = "秒後終了" Then
                     If op = 0 Or op = -1 Then
                         ScheduleRules(msel3).RetryLimit = fileex
-                        ScheduleRules(msel3).Message = MenuItems(fileex).FolderName
+                        ScheduleRules(msel3).Message = MenuItems(fileex).Path
                     ElseIf op <> fileex Then
                         ScheduleRules(msel3).RetryLimit = -1
                         ScheduleRules(msel3).Message = "不定"
@@ -405,7 +405,7 @@ Public Class CommandCatalog
                         ScheduleRules(msel3).Resolution = "@1@1@1@1@"
                     Else
                         ScheduleRules(msel3).RetryLimit = fileex
-                        ScheduleRules(msel3).Message = MenuItems(fileex).FolderName
+                        ScheduleRules(msel3).Message = MenuItems(fileex).Path
                     End If
                 Else
                     '' URLか？
@@ -413,7 +413,7 @@ Public Class CommandCatalog
                     checklen = Mid(tedi, 1, 4).ToLower
                     If checklen = "http" Or checklen = " htt" Then
                         ScheduleRules(msel3).RetryLimit = thttp
-                        ScheduleRules(msel3).Message = MenuItems(thttp).FolderName
+                        ScheduleRules(msel3).Message = MenuItems(thttp).Path
                     Else
                         If ScheduleRules(msel3).Message = "不定" Then
                             '不定である
@@ -432,7 +432,7 @@ Public Class CommandCatalog
                             ' spelling.
                             For msel4 = 1 To MenuItems.Length - 1
                                 Dim ftar As String
-                                ftar = MenuItems(msel4).FolderName.ToLower
+                                ftar = MenuItems(msel4).Path.ToLower
                                 If ftar = filename Then
                                     folder = msel4
                                     flag = True
@@ -442,7 +442,7 @@ Public Class CommandCatalog
                             If flag = True Then
                                 'OK
                                 ScheduleRules(msel3).RetryLimit = folder
-                                ScheduleRules(msel3).Message = MenuItems(folder).FolderName
+                                ScheduleRules(msel3).Message = MenuItems(folder).Path
 
                             Else
                                 ScheduleRules(msel3).RetryLimit = -1
