@@ -161,6 +161,23 @@ Public Class ViewerCommand013Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A picture dropped on the preview (X offers no drag source to a test, so the drop handler is called
+    ''' in this process, on the form with the extension list that its start reads from Viewer固定設定.dat).
+    ''' </summary>
+    <Fact>
+    Public Sub APictureDroppedOnThePreviewIsLoaded()
+        Dim picture As String = MakePng(NewHome())
+        Using form As New App.CommandSettings.MainForm()
+            Invoke(form, "ParseExtensionFilter", "*.png;*.jpg;")
+            Dim data As New DataObject(DataFormats.FileDrop, New String() {picture})
+            Invoke(form, "HandleDroppedFile", form.PreviewPictureBox, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            Assert.Equal(picture, form.HintLabel.Text)
+            Assert.True(form.RunButton.Enabled)
+            Assert.Equal(New Size(40, 30), form.PreviewPictureBox.Image.Size)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RunStartsTheViewerWithThePictureAndTheOptions()
         Using run As New Run()
