@@ -18,6 +18,7 @@ Public Class GridOverlay003Tests
         form.SingleInstanceMutex.ReleaseMutex()
         form.Dispose()
         AppState.GridForm.Hide()        ' the overlay would lie over the windows of later tests
+        Application.DoEvents()          ' their windows go now, not under a later test's clicks
     End Sub
 
     Private Function Pixel(x As Integer, y As Integer) As Integer

@@ -42,6 +42,7 @@ Public Class Imaging002Tests
         form._singleInstanceMutex.ReleaseMutex()
         form.Dispose()
         AppState.TransparentWindow.Hide()   ' the overlay would lie over the windows of later tests
+        Application.DoEvents()          ' their windows go now, not under a later test's clicks
     End Sub
 
     Private Shared ReadOnly Property DataFolder As String
