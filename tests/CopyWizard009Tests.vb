@@ -90,8 +90,8 @@ Public Class CopyWizard009Tests
     End Function
 
     ''' <summary>
-    ''' The source PC: three tools on the desktop, an app in Program Files, a memo and a picture, two
-    ''' switches and two records. The destination has the same tools and memo, not the rest.
+    ''' The source PC: three tools on the desktop, an app in Program Files, three texts and a picture, two
+    ''' switches and two records. The destination has the same tools and texts, not the rest.
     ''' </summary>
     Private Sub MakeBothPcs()
         MakePc("src")
@@ -101,12 +101,16 @@ Public Class CopyWizard009Tests
         Dim b As String = Put(Path.Combine(Home("src"), "Desktop", "b.exe"), "MZb")
         Dim memo As String = Put(Path.Combine(Home("src"), "Documents", "memo.txt"), "memo")
         Dim picture As String = Put(Path.Combine(Home("src"), "Pictures", "pic.png"), "pic")
-        SaveMainData("src", {tool, a, b, app}, {memo, picture}, {"前 /a", "LABEL=optA", "後 /b"},
-                     {Record("0  ", 0, 0, 0, 1), Record("1  tool", 1, 1, 2, 3), Record("2  app", 4, 2, 0, 1)})
+        Dim aText As String = Put(Path.Combine(Home("src"), "Documents", "a.txt"), "a")
+        Dim bText As String = Put(Path.Combine(Home("src"), "Documents", "b.txt"), "b")
+        SaveMainData("src", {tool, a, b, app}, {memo, aText, bText, picture}, {"前 /a", "LABEL=optA", "後 /b"},
+                     {Record("0  ", 0, 0, 0, 1), Record("1  tool", 1, 1, 2, 3), Record("2  app", 4, 4, 0, 1)})
         MakePc("dst")
         Put(Path.Combine(Home("dst"), "Desktop", "tool.exe"), "MZtool")
         Put(Path.Combine(Home("dst"), "Documents", "memo.txt"), "memo")
         Put(Path.Combine(Home("dst"), "Desktop", "a.exe"), "MZa")
+        Put(Path.Combine(Home("dst"), "Documents", "a.txt"), "a")
+        Put(Path.Combine(Home("dst"), "Documents", "b.txt"), "b")
         Put(Path.Combine(Home("dst"), "Desktop", "b.exe"), "MZb")
         Dim other As String = Put(Path.Combine(Home("dst"), "Desktop", "other.exe"), "MZother")
         SaveMainData("dst", {other}, {}, {}, {Record("0  ", 0, 0, 0, 1), Record("1  other", 1, 0, 0, 1)})
@@ -254,7 +258,7 @@ Public Class CopyWizard009Tests
     ''' <summary>The missing-files screen: pic.png takes 使用Files\Dummy.txt; closing it checks completion.</summary>
     Private Sub FileTakesTheDummy()
         Click("無いファイル一覧")
-        ClickIn("ﾌｧｲﾙ　解決数", 100, 60)
+        ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
         Click("仮")
         Answer("Yes")
         CloseWindow("ﾌｧｲﾙ　解決数")
@@ -356,7 +360,7 @@ Public Class CopyWizard009Tests
         SourceSavesToStick()
         Dim p As Process = DestinationReads()
         WaitFor("無いEXE一覧 未解決 1  解決 3")
-        WaitFor("無いファイル一覧 未解決 1  解決 1")
+        WaitFor("無いファイル一覧 未解決 1  解決 3")
         Dim exes As String = Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat")
         Assert.Contains(Joined(Path.Combine(Home("src"), "Desktop", "tool.exe"), Path.Combine(Home("dst"), "Desktop", "tool.exe"), "解決"), exes)
         Assert.Contains(Joined(Path.Combine(ProgramFiles("src"), "App", "app.exe"), Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "未解決"), exes)
@@ -429,8 +433,8 @@ Public Class CopyWizard009Tests
         SourceSavesToStick()
         Dim p As Process = DestinationReads()
         Click("無いファイル一覧")
-        WaitFor("ﾌｧｲﾙ　解決数 1 /  総数 2")
-        ClickIn("ﾌｧｲﾙ　解決数", 100, 60)
+        WaitFor("ﾌｧｲﾙ　解決数 3 /  総数 4")
+        ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
         Click("検索準備")
         Answer("Yes")
         Answer("OK")
@@ -441,7 +445,7 @@ Public Class CopyWizard009Tests
         ' line above the found path is the one to click.
         Click("ﾌｧｲﾙ　解決数", 150, 73, times:=2)
         Answer("Yes")
-        WaitFor("ﾌｧｲﾙ　解決数 2 /  総数 2")
+        WaitFor("ﾌｧｲﾙ　解決数 4 /  総数 4")
         Assert.Contains(Joined(Path.Combine(Home("dst"), "old", "pic.png"), "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
         CloseWindow("ﾌｧｲﾙ　解決数")
         Answer("OK")
@@ -566,6 +570,59 @@ Public Class CopyWizard009Tests
         Assert.Contains(Joined(chosen, "解決"), Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat"))
         CloseWindow("EXE　解決数")
         Answer("OK")
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub MissingFilesScreenJumpsZoomsAndAcceptsThePlannedPath()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        Dim planned As String = Put(Path.Combine(Home("dst"), "Pictures", "pic.png"), "pic")
+        Click("無いファイル一覧")
+        WaitFor("選択No. 1/4")
+        ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
+        WaitFor("選択No. 4/4")
+        Dim label As String = "前 " & Path.Combine(Home("src"), "Pictures", "pic.png")
+        Dim small As Integer = Height(label)
+        Click("大")
+        Click("大")
+        Assert.True(Height(label) > small, "大 makes the path text larger")
+        Click("現在位置に決定")
+        Answer("Yes")
+        WaitFor("ﾌｧｲﾙ　解決数 4 /  総数 4")
+        Assert.Contains(Joined(planned, "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
+        CloseWindow("ﾌｧｲﾙ　解決数")
+        Answer("OK")
+        Answer("OK")
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub StartWithoutTheMainProgramsDataSaysSoAndEnds()
+        MakePc("src")
+        Directory.CreateDirectory(Stick)
+        Dim p As Process = Start("src")
+        Answer("OK")
+        Assert.True(p.WaitForExit(10000), "the main program has to have saved its data first")
+    End Sub
+
+    <Fact>
+    Public Sub MissingExeScreenRefusesAFileOfAnotherAccount()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        Click("無いEXE一覧")
+        ClickIn("EXE　解決数", 935, 192)
+        Click("File選択")
+        WaitFor("File name:")
+        XDo("key ctrl+a")
+        XDo("type --delay 20 " & Path.Combine(Home("src"), "Desktop", "tool.exe"))
+        XDo("key Return")
+        Answer("OK")
+        WaitFor("EXE　解決数 3 /  総数 4")
+        CloseWindow("EXE　解決数")
+        CloseWindow("警告")
         Quit(p)
     End Sub
 End Class

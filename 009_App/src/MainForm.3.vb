@@ -100,7 +100,7 @@ Partial Public Class MainForm
         ' otherProfile is C:\Users\B and restPath is \Documents\a.txt.
         For i = Len(usersFolder) + 2 To Len(sourcePath)
             m1 = Mid(sourcePath, i, 1)
-            If m1 = "\" AndAlso otherProfile = "" Then
+            If (m1 = "\" Or m1 = Path.DirectorySeparatorChar) AndAlso otherProfile = "" Then
                 otherProfile = Mid(sourcePath, 1, i - 1)
                 restPath = Mid(sourcePath, i, Len(sourcePath) - i + 1)
                 ' Setting i past Len(sourcePath) ends the For loop after the first backslash is

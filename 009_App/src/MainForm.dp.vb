@@ -684,7 +684,7 @@ L02:
         For position = 1 To Len(value)
             character = Mid(value, position, 1)
 
-            If character = "\" Then
+            If character = "\" Or character = Path.DirectorySeparatorChar Then
                 CountBackslashes = CountBackslashes + 1
             End If
         Next
