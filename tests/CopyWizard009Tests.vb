@@ -625,4 +625,26 @@ Public Class CopyWizard009Tests
         CloseWindow("警告")
         Quit(p)
     End Sub
+
+    <Fact>
+    Public Sub MissingFilesScreenTakesAFileChosenInTheDialog()
+        MakeBothPcs()
+        Dim chosen As String = Put(Path.Combine(Root, "dst", "old", "pic.png"), "pic")
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        Click("無いファイル一覧")
+        ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
+        Click("ﾌｧｲﾙ選択")
+        WaitFor("File name:")
+        XDo("key ctrl+a")
+        XDo("type --delay 20 " & chosen)
+        XDo("key Return")
+        Answer("Yes")
+        WaitFor("ﾌｧｲﾙ　解決数 4 /  総数 4")
+        Assert.Contains(Joined(chosen, "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
+        CloseWindow("ﾌｧｲﾙ　解決数")
+        Answer("OK")
+        Answer("OK")
+        Quit(p)
+    End Sub
 End Class

@@ -533,7 +533,7 @@ Public Class FormExe
 
     Private Sub Buttonトレイ読込_Click(sender As Object, e As EventArgs) Handles Buttonトレイ読込.Click
         Dim c As String
-        Dim A As String = AppState.BackupFileItems(選択No).FileName
+        Dim A As String = AppState.BackupProgramItems(選択No).FileName
         ViewState.LastName = ".exe"
         Dim L As New TrayForm
         L.Location = Me.Location
