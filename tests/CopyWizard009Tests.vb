@@ -647,4 +647,18 @@ Public Class CopyWizard009Tests
         Answer("OK")
         Quit(p)
     End Sub
+
+    <Fact>
+    Public Sub AThirdPcIsTurnedAwayAndTheStickKept()
+        MakeBothPcs()
+        SourceSavesToStick()
+        Quit(DestinationReads())
+        MakePc("third")
+        SaveMainData("third", {Put(Path.Combine(Home("third"), "Desktop", "x.exe"), "MZx")}, {}, {}, {Record("0  ", 0, 0, 0, 1)})
+        Dim p As Process = Start("third")
+        Answer("OK")
+        Answer("No")
+        Assert.True(p.WaitForExit(15000), "neither the source nor the destination: the wizard ends")
+        Assert.True(File.Exists(Path.Combine(StickRecords, "保存Windows情報.dat")))
+    End Sub
 End Class
