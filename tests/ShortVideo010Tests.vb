@@ -110,8 +110,10 @@ Public Class ShortVideo010Tests
             Threading.Thread.Sleep(10)
         Loop
         player.PositionTimer.Enabled = False
-        main.Hide()
-        player.Hide()
+        ' Restoring the main window ends the program (End): it is marked as starting and disposed, so that
+        ' no later message loop of this process (another test's) reaches that.
+        SetField(main, "最初がスタートアップである", True)
+        main.Dispose()
         Return player
     End Function
 
@@ -119,24 +121,26 @@ Public Class ShortVideo010Tests
     Public Sub CommandLineSegmentIsSizedPlacedAndCounted()
         Dim home As String = NewHome()
         Dim clip As String = MakeAvi(home, 10)
-        Dim player As Video.VideoPlayerForm = StartInProcess("""" & Win(clip) & """ /専用短時動画/開始秒2/再生秒3/透明度50/位置x0/位置y100/大きさ50/範囲全体/ミュート")
-        ' 50 % of the 1280x1024 screen by its width: 640x480, at the left edge and the bottom.
-        Assert.Equal(New Size(640, 480), player.ClientSize)
-        Assert.Equal(New Point(0, 1024 - 480), player.Location)
-        Assert.Equal(0.5, player.Opacity, 2)
-        Assert.True(player.MediaPlayer.settings.mute)
-        Assert.Equal(2, player.MediaPlayer.Ctlcontrols.currentPosition, 0)
-        Assert.Equal(" 00:02 ( 00:02 ～ 00:05 )", player.TimeLabel.Text)
-        Invoke(player, "PositionTimer_Tick", player, EventArgs.Empty)
-        Assert.Equal("0/3  1", player.Text)
+        Using player As Video.VideoPlayerForm = StartInProcess("""" & Win(clip) & """ /専用短時動画/開始秒2/再生秒3/透明度50/位置x0/位置y100/大きさ50/範囲全体/ミュート")
+            ' 50 % of the 1280x1024 screen by its width: 640x480, at the left edge and the bottom.
+            Assert.Equal(New Size(640, 480), player.ClientSize)
+            Assert.Equal(New Point(0, 1024 - 480), player.Location)
+            Assert.Equal(0.5, player.Opacity, 2)
+            Assert.True(player.MediaPlayer.settings.mute)
+            Assert.Equal(2, player.MediaPlayer.Ctlcontrols.currentPosition, 0)
+            Assert.Equal(" 00:02 ( 00:02 ～ 00:05 )", player.TimeLabel.Text)
+            Invoke(player, "PositionTimer_Tick", player, EventArgs.Empty)
+            Assert.Equal("0/3  1", player.Text)
+        End Using
     End Sub
 
     <Fact>
     Public Sub AnimatedGifPlaysForTheSumOfItsFrameDelays()
         Dim home As String = NewHome()
-        Dim player As Video.VideoPlayerForm = StartInProcess(Win(MakeGif(home)) & " /専短動")
-        ' 1 s + 1.5 s + 0.08 s is 3 s rounded, and the player adds one second.
-        Assert.Equal(" 00:00 ( 00:00 ～ 00:04 )", player.TimeLabel.Text)
+        Using player As Video.VideoPlayerForm = StartInProcess(Win(MakeGif(home)) & " /専短動")
+            ' 1 s + 1.5 s + 0.08 s is 3 s rounded, and the player adds one second.
+            Assert.Equal(" 00:00 ( 00:00 ～ 00:04 )", player.TimeLabel.Text)
+        End Using
     End Sub
 
     <Fact>
