@@ -24,6 +24,7 @@ Public Module Suite
 
     ''' <summary>A new empty HOME with the ALSA null device, made the HOME of this process.</summary>
     Public Function NewHome() As String
+        EndLeftovers()
         Dim home As String = Path.Combine(Path.GetTempPath(), "suite-home-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(home, ".config"))
         File.WriteAllText(Path.Combine(home, ".asoundrc"), "pcm.!default { type null }" & vbLf & "ctl.!default { type hw card 0 }" & vbLf)
@@ -57,8 +58,23 @@ Public Module Suite
         For Each pair As KeyValuePair(Of String, String) In HomeVariables(home)
             info.EnvironmentVariables(pair.Key) = pair.Value
         Next
-        Return Process.Start(info)
+        Dim started As Process = Process.Start(info)
+        Leftovers.Add(started.Id)
+        Return started
     End Function
+
+    Private ReadOnly Leftovers As New List(Of Integer)
+
+    ''' <summary>Ends what an earlier test started and left running (a failed test leaves its program open).</summary>
+    Private Sub EndLeftovers()
+        For Each id As Integer In Leftovers
+            Try
+                Process.GetProcessById(id).Kill()
+            Catch ex As Exception
+            End Try
+        Next
+        Leftovers.Clear()
+    End Sub
 
     ''' <summary>Runs xdotool against this display (moving the pointer, typing).</summary>
     Public Sub XDo(arguments As String)
