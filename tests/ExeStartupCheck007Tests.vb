@@ -36,7 +36,7 @@ Public Class ExeStartupCheck007Tests
         For Each folder As String In {"Desktop", "Pictures", "Music"}
             Directory.CreateDirectory(Path.Combine(home, folder))
         Next
-        Environment.SetEnvironmentVariable("MONO_PATH", Path.Combine(main, "EXE色々"))
+        Environment.SetEnvironmentVariable("MONO_PATH", Path.Combine(main, "EXE色々") & ":" & main)
         Try
             Return StartExe(Path.Combine(main, "EXE色々", "各EXE起動試験.exe"), "", home)
         Finally
@@ -70,6 +70,19 @@ Public Class ExeStartupCheck007Tests
         Assert.StartsWith("起動確認  ", File.ReadAllText(Path.Combine(main, "起動OK.Flag")))
         Assert.False(File.Exists(Path.Combine(AppData(), "TestFile.Flag")))
         Assert.False(File.Exists(Path.Combine(main, "調査中断.Flag")))
+    End Sub
+
+    <Fact>
+    Public Sub ShippedListTestsEveryExeOfTheBuiltSuite()
+        Dim main As String = Path.Combine(Path.GetTempPath(), "main-" & Guid.NewGuid().ToString("N"), "起動時刻管理")
+        Directory.CreateDirectory(Path.GetDirectoryName(main))
+        Process.Start("cp", "-r """ & MainFolder & """ """ & main & """").WaitForExit()
+        Dim home As String = Nothing
+        Using p As Process = StartTester(main, home)
+            p.WaitForExit(150000)
+        End Using
+        Dim report As String = Path.Combine(home, "Desktop", "修正・復元の必要なファイル.txt")
+        Assert.True(File.Exists(Path.Combine(main, "起動OK.Flag")), If(File.Exists(report), File.ReadAllText(report), "no result"))
     End Sub
 
     <Fact>
