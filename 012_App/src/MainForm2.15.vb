@@ -205,7 +205,7 @@ Partial Public Class MainForm2
         _dataChanged = True
         ' Entries are sorted before saving, so the stored order is the sorted order.
         AppState.TimerInstance.RebuildSortOrder()
-        AppState.TimerInstance.SaveEntries()
+        AppState.TimerInstance.ApplySortMode()
         NeedsRefresh = True
         Call ResolveReferences()
         Call ResumePlayback()
@@ -356,8 +356,8 @@ Partial Public Class MainForm2
         Call RefreshDisplay()
         AppState.SelectedEntries(CInt(index)).SourcePath = AuxText
         AppState.SelectedEntries(CInt(index)).TargetPath = AuxTitle
-        AppState.TimerInstance.ClearHighlights()
-        AppState.TimerInstance.UpdateHighlights()
+        AppState.TimerInstance.RebuildSortOrder()
+        AppState.TimerInstance.ApplySortMode()
 
         ' After a data change the schedule is rebuilt, and the index is redirected to SelectedRow,
         ' because the entry may sit at a different position after sorting.

@@ -1022,6 +1022,8 @@ Partial Public Class MainForm2
         If NeedsRefresh = True Then
             RefreshSchedule3()
         End If
+        ' The launches of this tick go from the queue into 保存実行結果.txt.
+        If _logDirty Then flushLogToFile()
 
         If sw1 = True Then
             ' Each new second after EndTime, the label is held and the next triggers are

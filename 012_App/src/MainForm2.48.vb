@@ -471,9 +471,9 @@ Partial Public Class MainForm2
 
 
             ' The count is raised before storing, so queued entries sit at indexes 1 to
-            ' _pendingLogCount and index 0 is unused. The array must already have room for the new
-            ' index.
+            ' _pendingLogCount and index 0 is unused.
             _pendingLogCount += 1
+            ReDim Preserve _pendingLogEntries(_pendingLogCount)
             _pendingLogEntries(_pendingLogCount) = 最終時刻 & vbCrLf & 全部メッセージ & "---------------------------" & vbCrLf & vbCrLf
             _logDirty = True
             _lastLogWrite = Now

@@ -1627,12 +1627,11 @@ Partial Public Class MainForm2
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"
         ' The once-a-second ticks: MainTimer checks the start times, ClockTimer runs the launcher
-        ' tick (OnScheduleTick) and RefreshTimer the second tick of the list (HandleSecondTick).
+        ' tick (OnScheduleTick).
         Me.MainTimer.Interval = 1000
         Me.ClockTimer.Interval = 1000
         Me.RefreshTimer.Interval = 1000
         AddHandler Me.ClockTimer.Tick, AddressOf OnScheduleTick
-        AddHandler Me.RefreshTimer.Tick, AddressOf HandleSecondTick
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(964, 569)
         ' The design size and scale that the scaling code divides by (ApplyScaledLayout: 964 x 569).

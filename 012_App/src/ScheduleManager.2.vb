@@ -50,19 +50,10 @@ Partial Public Class ScheduleManager
     Public Sub Restart()
     End Sub
 
-    Public Sub SaveEntries()
-    End Sub
-
     Public Sub ClearEntries()
     End Sub
 
     Public Sub ClearQueue()
-    End Sub
-
-    Public Sub ClearHighlights()
-    End Sub
-
-    Public Sub UpdateHighlights()
     End Sub
 
     Public Sub NotifyRecordsSaved()

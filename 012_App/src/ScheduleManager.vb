@@ -296,7 +296,7 @@ Public Class ScheduleManager
         End If
 
         ReDim SrNo3(Last)
-        ReDim FDSj(Last)
+        ReDim FDSj(Last + 1)
         ReDim FDAt(Last)
         ReDim Sujm(Last)
         ReDim Sujm_Row(Last)
@@ -366,7 +366,7 @@ Public Class ScheduleManager
         Next
 
         ReDim SrNo3(Last)
-        ReDim FDSj(Last)
+        ReDim FDSj(Last + 1)
         ReDim FDAt(Last)
         ReDim Sujm(Last)
         ReDim Sujm_Row(Last)
@@ -424,7 +424,7 @@ Public Class ScheduleManager
         Next
 
         ReDim SrNo3(Last)
-        ReDim FDSj(Last)
+        ReDim FDSj(Last + 1)
         ReDim FDAt(Last)
         ReDim Sujm(Last)
         ReDim Sujm_Row(Last)
