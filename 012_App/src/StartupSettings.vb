@@ -87,7 +87,7 @@ Public Class StartupSettings
         AppState.NegativeOffset = 256
         AppState.IsResizable = True
         AppState.IsTopmost = False
-        AppState.IsPinned = False
+        AppState.ShowBottomRight = False
         AppState.IsFloating = False
         AppState.AutoStart = True
         AppState.ConfirmDelete = True
@@ -258,7 +258,7 @@ Public Class StartupSettings
         lineCount += 1 : settingLines(lineCount) = CType(AppState.NegativeOffset, String) : savedNegativeOffset = AppState.NegativeOffset
         lineCount += 1 : settingLines(lineCount) = CType(AppState.IsResizable, String) : savedIsResizable = AppState.IsResizable
         lineCount += 1 : settingLines(lineCount) = CType(AppState.IsTopmost, String) : savedIsTopmost = AppState.IsTopmost
-        lineCount += 1 : settingLines(lineCount) = CType(AppState.IsPinned, String) : savedIsPinned = AppState.IsPinned
+        lineCount += 1 : settingLines(lineCount) = CType(AppState.ShowBottomRight, String) : savedIsPinned = AppState.ShowBottomRight
         lineCount += 1 : settingLines(lineCount) = CType(AppState.IsFloating, String) : savedIsFloating = AppState.IsFloating
         lineCount += 1 : settingLines(lineCount) = CType(AppState.AutoStart, String) : savedAutoStart = AppState.AutoStart
         lineCount += 1 : settingLines(lineCount) = CType(AppState.ConfirmDelete, String) : savedConfirmDelete = AppState.ConfirmDelete
@@ -297,7 +297,7 @@ Public Class StartupSettings
         rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.NegativeOffset = CType(ParseNumber(line), Integer)
         rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.IsResizable = ParseBool(line)
         rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.IsTopmost = ParseBool(line)
-        rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.IsPinned = ParseBool(line)
+        rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.ShowBottomRight = ParseBool(line)
         rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.IsFloating = ParseBool(line)
         rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.AutoStart = ParseBool(line)
         rt += 1 : If rt <= lineCount Then line = settingLines(rt) : AppState.ConfirmDelete = ParseBool(line)
@@ -355,7 +355,7 @@ Public Class StartupSettings
         ReDim settingLines(100)
         Dim line As String = ""
         Dim fileNum As Integer = FreeFile()
-        FileOpen(fileNum, SettingsFileName, OpenMode.Input)
+        FileOpen(fileNum, twa, OpenMode.Input)
         Input(fileNum, line)
         If line <> headerLine Then
             If line <> copyHeaderLine Then
