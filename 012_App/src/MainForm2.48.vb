@@ -493,10 +493,6 @@ Partial Public Class MainForm2
         Next
     End Sub
 
-    Private Sub クリックして記録書き込み_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles クリックして記録書き込み.Click
-        flushLogToFile()
-    End Sub
-
     Private Sub flushLogToFile()
 
         If AppState.ConfirmClose = False Then
