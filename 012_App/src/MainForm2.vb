@@ -888,8 +888,8 @@ Partial Public Class MainForm2
     Private _isSyncing As Boolean
     Private _isRefreshing3 As Boolean
     Private _stringList2 As String()
-    Private BasePath As String
-    Private LegacyBasePath As String
+    Private BasePath As String = AppState.StartTimeLogFolder & "\保存設定"
+    Private LegacyBasePath As String = AppState.StartTimeLogPrefix & "\保存設定"
     Private _isRecovered As Boolean
     Private _isFullyOpaque As Boolean
     Private HasFlashed As Boolean
