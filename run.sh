@@ -13,6 +13,11 @@ mkdir -p "$HOME/.config" "$HOME/Desktop" "$HOME/Pictures" "$HOME/Music" "$HOME/V
 if ! grep -q '[0-9]' /proc/asound/cards 2>/dev/null && [ ! -e "$HOME/.asoundrc" ]; then
   printf 'pcm.!default { type null }\nctl.!default { type hw card 0 }\n' > "$HOME/.asoundrc"
 fi
+# libgdiplus takes a "\" path literally: 011's dial picture is saved and read through this link (README).
+mkdir -p "$HOME/.config/Galrero/DragDrop"
+[ -L "$HOME/.config\\Galrero\\DragDrop\\Timer画像.png" ] || ln -s ".config/Galrero/DragDrop/Timer画像.png" "$HOME/.config\\Galrero\\DragDrop\\Timer画像.png"
 export MONO_IOMAP=all
+# A program started by a "\" path (012 and 007 start the helpers so) finds its DLLs through MONO_PATH.
+export MONO_PATH="$here/build/起動時刻管理/EXE色々:$here/build/起動時刻管理"
 cd "$(dirname "$exe")"
 exec mono "$exe" "$@"

@@ -55,6 +55,7 @@ Public Module Suite
         info.UseShellExecute = False
         info.WorkingDirectory = Path.GetDirectoryName(exePath)
         info.EnvironmentVariables("MONO_IOMAP") = "all"
+        info.EnvironmentVariables("MONO_PATH") = HelperFolder & ":" & MainFolder
         For Each pair As KeyValuePair(Of String, String) In HomeVariables(home)
             info.EnvironmentVariables(pair.Key) = pair.Value
         Next
