@@ -59,6 +59,7 @@ Public Class Main012ScheduleTests
         SetState("AutoSaveEnabled", False)
         SetState("IsEnabled", False)
         SetState("StartTime", Now)
+        SetState("IsWarningSent", False)
         SetField(form, "IsExiting", True)
         SetField(form, "Launched", True)
         Invoke(form, "CreateScaledFont")
@@ -104,6 +105,9 @@ Public Class Main012ScheduleTests
         SetItem(files, 1, "Title", file, "Path", Path.GetFileName(file), "Caption", file, "NormalBitmap", New Bitmap(32, 32))
         NewList("ScheduleRules", 1)
         NewList("SelectedEntries", 1)
+        For Each selection As String In {"ClickCount", "DragStartX", "ReadyCount", "ReadCount", "SelectedRow"}
+            SetState(selection, 0)
+        Next
     End Sub
 
     ''' <summary>
@@ -121,6 +125,26 @@ Public Class Main012ScheduleTests
             End Try
         Next
     End Sub
+
+    ''' <summary>Record i of the list (as loaded from 保存RecordFile.dat): a kind, a time, ticked.</summary>
+    Private Shared Sub Record(i As Integer, kind As Integer, at As Date, ParamArray more() As Object)
+        Dim records As Array = DirectCast(GetState("SelectedEntries"), Array)
+        SetItem(records, i, "AlphaLevel", CByte(kind), "UsageCount", at.Hour, "Rank", at.Minute, "SortIndex", at.Second, "IsDefault", True)
+        SetItem(records, i, more)
+    End Sub
+
+    ''' <summary>Runs the schedule tick as ClockTimer does for some seconds; the runs of an exe seen.</summary>
+    Private Shared Function Ticks(form As Form, seconds As Integer, exeName As String, home As String) As Dictionary(Of String, String)
+        Dim runs As New Dictionary(Of String, String)
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do While Now < until
+            Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
+            Application.DoEvents()
+            SeeProcesses(exeName, home, runs)
+            Threading.Thread.Sleep(100)
+        Loop
+        Return runs
+    End Function
 
     <Fact>
     Public Sub RegisteredRecordStartsItsExeWithFileAndOptionsOnceAtItsTimeAndIsLogged()
@@ -169,5 +193,107 @@ Public Class Main012ScheduleTests
         Assert.Equal("休止.exe", File.ReadAllText(flag))
         Assert.Contains(helper, File.ReadAllText(log))
         File.Delete(log)
+    End Sub
+
+    <Fact>
+    Public Sub NextRunOfEachStartMode()
+        NewHome()
+        Dim form As Form = Started()
+        Dim base As New Date(2026, 12, 19, 10, 20, 0)   ' a Saturday
+        SetState("StartTime", base)
+        SetState("LastActivityTime", base)
+        SetState("IsWarningSent", True)
+        SetState("WarningStartTime", base)
+        Dim dated As Date = Now.AddDays(10)
+        NewList("SelectedEntries", 8)
+        Record(0, 0, #1:30:15 AM#)                        ' 起動後 1:30:15
+        Record(1, 1, #12:15:00 AM#)                       ' 毎時, 15 minutes before the hour
+        Record(2, 2, #7:05:00 AM#)                        ' 毎日
+        Record(3, 3, #9:00:00 AM#)                        ' 月～金
+        Record(4, 4, #8:00:00 AM#)                        ' 日曜日
+        Record(5, 11, #12:02:15 AM#)                      ' 休止後 2:15
+        Record(6, 12, #6:00:00 AM#, "Position", dated.Month, "RunDuration", dated.Day)   ' 指定日
+        Record(7, 13, #12:30:00 AM#)                      ' 未操作 30 minutes
+        Dim expected() As Date = {base.AddSeconds(5415), base.Date.AddHours(10).AddMinutes(45), base.Date.AddHours(7).AddMinutes(5),
+            New Date(2026, 12, 21, 9, 0, 0), New Date(2026, 12, 20, 8, 0, 0), base.AddSeconds(135), dated.Date.AddHours(6), base.AddMinutes(30)}
+        For i As Integer = 0 To 7
+            Dim args() As Object = {i, False, "", Nothing, base}
+            Invoke(form, "ComputeNextRun", args)
+            Assert.True(CBool(args(1)), "kind of record " & i & " found")
+            Assert.Equal(expected(i), CDate(args(3)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CountdownShowsTheNextStartAndTheSecondsLeft()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(home, "memo.txt"))
+        NewList("SelectedEntries", 2)
+        Dim due As Date = Now.AddSeconds(20)
+        Record(1, 2, due, "Width", 1, "Arguments", Path.Combine(HelperFolder, "休止.exe"))
+        Invoke(form, "RefreshSchedule3")
+        Threading.Thread.Sleep(1000)   ' the label is redrawn once a clock second
+        Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
+        Dim label As String = Ctl(form, "Label14").Text
+        Assert.StartsWith(due.ToString("yyyy/MM/dd HH:mm:ss") & "  (", label)
+        Assert.Matches("  \((19|18|17)秒前\)$", label)
+    End Sub
+
+    <Fact>
+    Public Sub TestRunStartsTheSelectedRecordNow()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        File.WriteAllText(Path.Combine(AppData(), "TestFile.Flag"), "")
+        Lists(helper, Path.Combine(home, "memo.txt"))
+        NewList("SelectedEntries", 2)
+        Record(1, 2, Now.AddHours(3), "Width", 1, "Arguments", helper)
+        SetState("SelectedRow", 1)
+        Threading.Thread.Sleep(2100)   ' a click in a later second than any before
+        Invoke(form, "RefreshDisplayedCodes")
+        Dim runs As New Dictionary(Of String, String)
+        For i As Integer = 1 To 20
+            SeeProcesses("休止.exe", home, runs)
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Single(runs)
+    End Sub
+
+    <Fact>
+    Public Sub DueAudioFileWithoutExeGoesThroughRunOnly()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim sound As String = Path.Combine(home, "chime.wav")
+        File.WriteAllBytes(sound, New Byte() {})
+        SetState("RunOnlyExeName", Path.Combine(HelperFolder, "実行のみ.exe"))
+        Lists(Path.Combine(HelperFolder, "休止.exe"), sound)
+        NewList("SelectedEntries", 2)
+        Record(1, 2, Now.AddSeconds(2), "Height", 1, "WorkingFolder", sound)
+        Invoke(form, "RefreshSchedule3")
+        Dim run() As String = Assert.Single(Ticks(form, 5, "実行のみ.exe", home).Values).Split("|"c)
+        Assert.Equal({sound}, run.Skip(1).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub DueRecordThatCannotStartShowsTheFailureWindow()
+        NewHome()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        ' The Japanese code page of the host it was written for (FailureForm reads a Shift-JIS Chr).
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+        Try
+            Dim form As Form = Started()
+            Dim missing As String = "/nowhere/ない.exe"
+            Lists(missing, "")
+            NewList("SelectedEntries", 2)
+            Record(1, 2, Now.AddSeconds(2), "Width", 1, "Arguments", missing)
+            Invoke(form, "RefreshSchedule3")
+            Ticks(form, 4, "ない.exe", "")
+            Dim failure As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "FailureForm")
+            Assert.Contains("ない.exe", CStr(GetField(failure, "exeText")))
+            failure.Close()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class
