@@ -1,0 +1,315 @@
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' 起動時刻管理02.exe (012): the EXE, file and option lists, driven in this process through
+''' AppState.MainFormInstance (the MainForm2 that the program creates) and ListFileStore, on files
+''' that each test makes and a fresh data folder. Types are reached in the built exe, since other parts
+''' also use the namespace App.
+''' </summary>
+Public Class Main012ListTests
+    Implements IDisposable
+    Private Shared ReadOnly Main As Assembly = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
+    Private Shared ReadOnly State As Type = Main.GetType("App.AppState")
+    Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "main012-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Data As String = Path.Combine(Work, "data")
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(Work) Then Directory.Delete(Work, True)
+    End Sub
+
+    Private Shared Function S(name As String) As Object
+        Return State.GetField(name).GetValue(Nothing)
+    End Function
+
+    Private Shared Sub SetS(name As String, value As Object)
+        State.GetField(name).SetValue(Nothing, value)
+    End Sub
+
+    ''' <summary>
+    ''' The main window as the start leaves it: its scaled font (MainForm.Load), the names that its Windows lookups set, the
+    ''' extension table, and the EXE, file and option list files (one EXE, one file) read as the
+    ''' next start reads them; one record that is not run (使わず), and the window's timers stopped.
+    ''' </summary>
+    Private Function MainWindow() As Object
+        NewHome()
+        SetS("AutoSaveEnabled", True)
+        Directory.CreateDirectory(Data)
+        SetS("StartTimeLogFolder", Data)
+        Dim f As Object = S("MainFormInstance")
+        For Each timer As String In {"MainTimer", "ClockTimer", "RefreshTimer"}
+            Ctl(f, timer).Enabled = False
+        Next
+        SetS("TimerCommandLine", "taskmgr") : SetS("ViewerCommandLine", "explorer")
+        SetS("ShortcutFileName", "wmplayer") : SetS("HelpFileName", "iexplore")
+        S("SettingsInstance").BuildExtensionTable()
+        f.CreateScaledFont()
+        WriteList("保存ExeFile.dat", "ExeFile", MakeFile("base/base.exe") & "/0/_")
+        WriteList("保存NormalFile.dat", "NormalFile", MakeFile("base/base.txt"))
+        WriteList("保存SwitchFile.dat", "SwitchFile")
+        Dim store As Object = S("WindowTrackerInstance")
+        store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
+        SetS("SelectedEntries", Array.CreateInstance(CType(S("SelectedEntries"), Array).GetType().GetElementType(), 1))
+        SetRecord(0, "AlphaLevel", CByte(14))
+        SetS("ClickCount", 0) : SetS("DragStartX", 0) : SetS("SelectedRow", 0)
+        Return f
+    End Function
+
+    ''' <summary>Sets a field of record i (a structure, changed in its box and stored back).</summary>
+    Private Shared Sub SetRecord(i As Integer, field As String, value As Object)
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim box As ValueType = CType(records.GetValue(i), ValueType)
+        box.GetType().GetField(field).SetValue(box, value)
+        records.SetValue(box, i)
+    End Sub
+
+    Private Sub WriteList(name As String, header As String, ParamArray lines() As String)
+        File.WriteAllLines(Path.Combine(Data, name), {header & " :" & (lines.Length + 1) & " _Version"}.Concat(lines).Concat({"END"}), Text.Encoding.Unicode)
+    End Sub
+
+    Private Function Saved(name As String) As String
+        Return File.ReadAllText(Path.Combine(Data, name), Text.Encoding.Unicode)
+    End Function
+
+    ''' <summary>A control of the main window (a Friend WithEvents property).</summary>
+    Private Shared Function Ctl(f As Object, name As String) As Object
+        Return f.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(f)
+    End Function
+
+    Private Function Base(extension As String) As String
+        Return Path.Combine(Work, "base", "base." & extension)
+    End Function
+
+    Private Function MakeFile(relative As String) As String
+        Dim p As String = Path.Combine(Work, relative)
+        Directory.CreateDirectory(Path.GetDirectoryName(p))
+        File.WriteAllText(p, "x")
+        Return p
+    End Function
+
+    Private Shared Function Titles(list As String) As String()
+        Return CType(S(list), Array).Cast(Of Object)().Skip(1).Select(Function(item) CStr(item.Title)).ToArray()
+    End Function
+
+    Private Shared Function Drop(p As String) As DragEventArgs
+        Return New DragEventArgs(New DataObject(DataFormats.FileDrop, {p}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+    End Function
+
+    ''' <summary>
+    ''' Runs the action while a timer of this (the UI) thread answers the dialogs that it opens, in
+    ''' turn: a form's type name closes that form, another text clicks the button with that text (a
+    ''' message box's Yes, No or OK). Returns the answers given.
+    ''' </summary>
+    Private Shared Function Answering(action As Action, ParamArray answers() As String) As String()
+        Dim given As New List(Of String)
+        Using timer As New Windows.Forms.Timer With {.Interval = 150}
+            AddHandler timer.Tick,
+                Sub()
+                    If given.Count >= answers.Length Then Return
+                    Dim answer As String = answers(given.Count)
+                    For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        If Not form.Visible Then Continue For
+                        If form.GetType().Name = answer Then
+                            given.Add(answer) : form.Close() : Return
+                        End If
+                        Dim button As Button = FindButton(form, answer)
+                        If button IsNot Nothing Then
+                            given.Add(answer) : button.PerformClick() : Return
+                        End If
+                    Next
+                End Sub
+            timer.Start()
+            action()
+        End Using
+        Return given.ToArray()
+    End Function
+
+    Private Shared Function FindButton(parent As Control, text As String) As Button
+        For Each c As Control In parent.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then Return CType(c, Button)
+            Dim inner As Button = FindButton(c, text)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    ' ---- EXE list ----------------------------------------------------------------------------
+
+    <Fact>
+    Public Sub ExeRegisteredSortedSelectedAndSaved()
+        Dim f As Object = MainWindow()
+        Dim b As String = MakeFile("tools/b.exe")
+        Dim a As String = MakeFile("tools/a.exe")
+        Assert.True(f.RegisterExecutable(b))
+        Assert.True(f.RegisterExecutable(a))
+        Assert.Equal({a, b, Base("exe")}, Titles("MenuItems"))
+        Assert.Equal(1, S("ClickCount"))
+        Assert.Equal(a, Ctl(f, "FirstDetailTextBox").Text)
+        Assert.Contains(a & "/", Saved("保存ExeFile.dat"))
+        Assert.Contains(b & "/", Saved("保存ExeFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub ExeRefusedWhenListedMissingOrTheProgramItself()
+        Dim f As Object = MainWindow()
+        Dim a As String = MakeFile("tools/a.exe")
+        Assert.True(f.RegisterExecutable(a))
+        Assert.False(f.RegisterExecutable(a.Replace("a.exe", "A.EXE")))
+        Assert.False(f.RegisterExecutable(Path.Combine(Work, "none.exe")))
+        Assert.False(f.RegisterExecutable(MakeFile("other/" & Path.GetFileName(Application.ExecutablePath))))
+        Assert.Equal({a, Base("exe")}, Titles("MenuItems"))
+    End Sub
+
+    <Fact>
+    Public Sub ExeDroppedOnTheListIsRegisteredAndItsTypeDialogShown()
+        Dim f As Object = MainWindow()
+        Invoke(f, "OnFilesDropped", f, Drop(MakeFile("tools/a.txt")))
+        Assert.Equal({Base("exe")}, Titles("MenuItems"))
+        Dim a As String = MakeFile("tools/a.exe")
+        Assert.Equal({"ExeSettingsForm"}, Answering(Sub() Invoke(f, "OnFilesDropped", f, Drop(a)), "ExeSettingsForm"))
+        Assert.Equal({a, Base("exe")}, Titles("MenuItems"))
+    End Sub
+
+    <Fact>
+    Public Sub ExeRemovedAfterYes()
+        Dim f As Object = MainWindow()
+        Dim a As String = MakeFile("tools/a.exe")
+        f.RegisterExecutable(MakeFile("tools/b.exe"))
+        f.RegisterExecutable(a)
+        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "RemoveSelectedEntry", f, EventArgs.Empty), "Yes"))
+        Assert.Equal({Path.Combine(Work, "tools", "b.exe"), Base("exe")}, Titles("MenuItems"))
+        Assert.DoesNotContain(a, Saved("保存ExeFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub ExeDuplicatesFoundAndTheManagerOpened()
+        Dim f As Object = MainWindow()
+        StartedTaskbarForm()
+        ' Two copies of a real exe (the manager reads their version) in two folders.
+        For Each folder As String In {"x", "y"}
+            Directory.CreateDirectory(Path.Combine(Work, folder))
+            File.Copy(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(Work, folder, "dup.exe"))
+            Assert.True(f.RegisterExecutable(Path.Combine(Work, folder, "dup.exe")))
+        Next
+        Assert.Equal({"Yes", "DuplicateManagerForm"}, Answering(Sub() Invoke(f, "OnScanDuplicatesClick", f, EventArgs.Empty), "Yes", "DuplicateManagerForm"))
+    End Sub
+
+    ''' <summary>
+    ''' The taskbar form (My.Forms.MainForm), which the scan hides and shows again, as the start left
+    ''' it: already loaded, so that showing it does not run the start again in this process.
+    ''' </summary>
+    Private Shared Sub StartedTaskbarForm()
+        Dim forms As Object = Main.GetType("App.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Dim taskbar As Form = CType(forms.GetType().GetProperty("MainForm").GetValue(forms), Form)
+        Dim load As MethodInfo = taskbar.GetType().GetMethod("Formタスクバー_Load", BindingFlags.Instance Or BindingFlags.NonPublic)
+        GetType(Form).GetEvent("Load").RemoveEventHandler(taskbar, [Delegate].CreateDelegate(GetType(EventHandler), taskbar, load))
+    End Sub
+
+    ' ---- File list ---------------------------------------------------------------------------
+
+    <Fact>
+    Public Sub FileAndFolderRegisteredExeRefused()
+        Dim f As Object = MainWindow()
+        Dim doc As String = MakeFile("docs/note.txt")
+        Dim folder As String = Path.Combine(Work, "docs")
+        Assert.True(f.RegisterItem(doc))
+        Assert.True(f.RegisterItem(folder))
+        Assert.Equal({"OK"}, Answering(Sub() Assert.False(f.RegisterItem(MakeFile("tools/a.exe"))), "OK"))
+        Assert.Equal(3, Titles("AlternateMenuItems").Length)
+        Assert.Contains(doc, Saved("保存NormalFile.dat"))
+        Assert.Contains(folder, Saved("保存NormalFile.dat"))
+    End Sub
+
+    ' ---- Option lists ------------------------------------------------------------------------
+
+    <Fact>
+    Public Sub BeforeOptionSaved()
+        Dim f As Object = MainWindow()
+        Ctl(f, "ThirdTextBox").Text = " /first"
+        Ctl(f, "SecondTextBox").Text = "comment"
+        Assert.True(Invoke(f, "TryAddPrimaryOption"))
+        Assert.Contains("前  /first", Saved("保存SwitchFile.dat"))
+    End Sub
+    <Fact>
+    Public Sub FileDroppedOnTheListIsRegistered()
+        Dim f As Object = MainWindow()
+        Dim doc As String = MakeFile("docs/note.txt")
+        Invoke(f, "OnDragDropped", f, Drop(doc))
+        Assert.Equal({Base("txt"), doc}, Titles("AlternateMenuItems"))
+        Assert.Equal(doc, Ctl(f, "SecondDetailTextBox").Text)
+    End Sub
+
+    <Fact>
+    Public Sub FileRemovedAfterYes()
+        Dim f As Object = MainWindow()
+        Dim doc As String = MakeFile("docs/note.txt")
+        f.RegisterItem(doc)
+        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveItemClick", f, EventArgs.Empty), "Yes"))
+        Assert.Equal({Base("txt")}, Titles("AlternateMenuItems"))
+        Assert.DoesNotContain(doc, Saved("保存NormalFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub FileStoreFolderRegisteredAfterYes()
+        Dim f As Object = MainWindow()
+        Dim one As String = MakeFile("store/one.txt")
+        Dim two As String = MakeFile("store/two.txt")
+        SetS("AnyFileSaveFolder", Path.Combine(Work, "store"))
+        f.RegisterItem(one)
+        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "RegisterNewFiles", f, EventArgs.Empty), "Yes"))
+        Dim notice As Form = Application.OpenForms.Cast(Of Form)().Last(Function(form) form.GetType().Name = "RunNoticeForm")
+        Assert.Equal("登録完了", notice.Text)
+        notice.Close()
+        Assert.Contains(two, Titles("AlternateMenuItems"))
+        Assert.Equal(3, Titles("AlternateMenuItems").Length)
+    End Sub
+
+    ' ---- Option lists ------------------------------------------------------------------------
+
+    <Fact>
+    Public Sub SimilarOptionOverwrittenInTheRecordsThatUseIt()
+        Dim f As Object = MainWindow()
+        Ctl(f, "ThirdTextBox").Text = " /option1"
+        Invoke(f, "TryAddPrimaryOption")
+        Dim rules As Array = CType(S("ScheduleRules"), Array)
+        Dim index As Integer = rules.Cast(Of Object)().ToList().FindIndex(Function(r) r.Name = " /option1")
+        SetS("ReadyCount", index)
+        SetRecord(0, "PositionX", index)
+        SetRecord(0, "IconFilePath", " /option1")
+        Ctl(f, "ThirdTextBox").Text = " /option2"
+        Assert.Equal({"上書き"}, Answering(Sub() Invoke(f, "TryAddPrimaryOption"), "上書き"))
+        Assert.Equal(rules.Length, CType(S("ScheduleRules"), Array).Length)
+        Assert.Equal(" /option2", CType(S("ScheduleRules"), Array).GetValue(index).Name)
+        Assert.Equal(" /option2", CType(S("SelectedEntries"), Array).GetValue(0).IconFilePath)
+        Assert.DoesNotContain(" /option1", Saved("保存SwitchFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub OptionInputsCleared()
+        Dim f As Object = MainWindow()
+        Ctl(f, "ThirdTextBox").Text = " /option"
+        Ctl(f, "SecondTextBox").Text = "comment"
+        Invoke(f, "OnClearPrimaryClick", f, EventArgs.Empty)
+        Assert.Equal("", Ctl(f, "ThirdTextBox").Text)
+        Assert.Equal("", Ctl(f, "SecondTextBox").Text)
+    End Sub
+
+    ' ---- The list files ----------------------------------------------------------------------
+
+    <Fact>
+    Public Sub ListsReadBackAsTheNextStartReadsThem()
+        Dim f As Object = MainWindow()
+        f.RegisterExecutable(MakeFile("tools/a.exe"))
+        f.RegisterItem(Path.Combine(Work, "tools"))
+        Ctl(f, "ThirdTextBox").Text = " /option"
+        Ctl(f, "SecondTextBox").Text = "comment"
+        Invoke(f, "TryAddPrimaryOption")
+        Dim exes() As String = Titles("MenuItems"), files() As String = Titles("AlternateMenuItems")
+        Dim rules() As String = CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name & "|" & r.Comment)).ToArray()
+        Dim store As Object = S("WindowTrackerInstance")
+        store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
+        Assert.Equal(exes, Titles("MenuItems"))
+        Assert.Equal(files, Titles("AlternateMenuItems"))
+        Assert.Equal(rules, CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name & "|" & r.Comment)).ToArray())
+    End Sub
+End Class
