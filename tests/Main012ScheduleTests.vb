@@ -146,6 +146,22 @@ Public Class Main012ScheduleTests
         Return runs
     End Function
 
+    ''' <summary>Answers the program's next message boxes (MsgBox) in turn, as a user would.</summary>
+    Private Shared Function AnswerBoxes(ParamArray results() As DialogResult) As Timer
+        Dim queue As New Queue(Of DialogResult)(results)
+        Dim answer As New Timer With {.Interval = 300}
+        AddHandler answer.Tick, Sub()
+                                    For Each open As Form In Application.OpenForms
+                                        If open.GetType().Name = "MessageBoxForm" AndAlso queue.Count > 0 Then
+                                            open.DialogResult = queue.Dequeue()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        answer.Start()
+        Return answer
+    End Function
+
     <Fact>
     Public Sub RegisteredRecordStartsItsExeWithFileAndOptionsOnceAtItsTimeAndIsLogged()
         Dim home As String = NewHome()
@@ -295,5 +311,87 @@ Public Class Main012ScheduleTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub OverwritingTheSelectedRecordTakesTheEditorsValues()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, Path.Combine(home, "memo.txt"))
+        NewList("SelectedEntries", 2)
+        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        SetState("SelectedRow", 1)
+        SetState("ClickCount", 1)
+        SetState("DragStartX", 1)
+        SetState("OpenCount", 3)
+        Invoke(form, "SetTime", #8:30:00 AM#)
+        Using answer As Timer = AnswerYes()
+            Invoke(form, "OpenEditor")
+        End Using
+        Assert.Equal(2, DirectCast(GetState("SelectedEntries"), Array).Length)
+        Dim row As Integer = CInt(GetState("SelectedRow"))
+        Assert.Equal("3 8:30 1", ItemField("SelectedEntries", row, "AlphaLevel") & " " & ItemField("SelectedEntries", row, "UsageCount") & ":" & ItemField("SelectedEntries", row, "Rank") & " " & ItemField("SelectedEntries", row, "Height"))
+        Assert.Equal(Path.Combine(home, "memo.txt"), ItemField("SelectedEntries", row, "WorkingFolder"))
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateRecordsAreRemovedAtStart()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, Path.Combine(home, "memo.txt"))
+        NewList("SelectedEntries", 4)
+        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper)
+        Record(3, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        Invoke(form, "RemoveDuplicateEntries")
+        Dim hours As New List(Of Integer)
+        For i As Integer = 0 To DirectCast(GetState("SelectedEntries"), Array).Length - 1
+            hours.Add(CInt(ItemField("SelectedEntries", i, "UsageCount")))
+        Next
+        hours.Sort()
+        Assert.Equal({0, 7, 8}, hours.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTheSelectedRecordAsksFirst()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, Path.Combine(home, "memo.txt"))
+        NewList("SelectedEntries", 3)
+        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper)
+        SetState("SelectedRow", 2)
+        Using boxes As Timer = AnswerBoxes(DialogResult.No)
+            Invoke(form, "RunEntry", "コンテキストから")
+        End Using
+        Assert.Equal(3, DirectCast(GetState("SelectedEntries"), Array).Length)
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "RunEntry", "コンテキストから")
+        End Using
+        Assert.Equal(2, DirectCast(GetState("SelectedEntries"), Array).Length)
+        Assert.Equal(7, ItemField("SelectedEntries", 1, "UsageCount"))
+    End Sub
+
+    <Fact>
+    Public Sub UncheckAllThenRemoveTheUncheckedButStartupRecords()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, Path.Combine(home, "memo.txt"))
+        NewList("SelectedEntries", 3)
+        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper, "IsStartup", True)
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "UncheckAllItems", form, EventArgs.Empty)
+        End Using
+        Assert.Equal(False, ItemField("SelectedEntries", 1, "IsDefault"))
+        Assert.Equal(False, ItemField("SelectedEntries", 2, "IsDefault"))
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "OnRemoveUncheckedClick", form, EventArgs.Empty)
+        End Using
+        Assert.Equal(8, ItemField("SelectedEntries", Assert.Single(Enumerable.Range(0, DirectCast(GetState("SelectedEntries"), Array).Length)), "UsageCount"))
     End Sub
 End Class

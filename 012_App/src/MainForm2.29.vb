@@ -659,7 +659,6 @@ Partial Public Class MainForm2
                 i = i - 1
                 ' Every removal at or before the selection moves it back one, so the same entry
                 ' stays selected. For example, row 3 with entries 1 and 3 removed becomes row 1.
-                ' Removing the selected first entry leaves -1.
                 If i105 <= i104 Then
                     i104 = i104 - 1
                 End If
@@ -670,6 +669,8 @@ Partial Public Class MainForm2
         If i104 > AppState.SelectedEntries.Length - 1 Then
             i104 = AppState.SelectedEntries.Length - 1
         End If
+        ' Removing the selected first entry selects the new first one.
+        If i104 < 0 Then i104 = 0
         AppState.SelectedRow = i104
         DirtyFirstList = True
 
