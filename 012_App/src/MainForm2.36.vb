@@ -557,8 +557,8 @@ Partial Public Class MainForm2
         RefreshSchedule()
         ClearSchedule()
 
-        AppState.TimerInstance.ClearEntries()
-        AppState.TimerInstance.ClearQueue()
+        AppState.TimerInstance.RebuildSortOrder()
+        AppState.TimerInstance.ApplySortMode()
 
         RefreshEntries2()
 

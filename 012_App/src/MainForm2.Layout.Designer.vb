@@ -329,6 +329,7 @@ Partial Public Class MainForm2
 
 
 
+
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.ComponentsContainer = New System.ComponentModel.Container()
@@ -1623,6 +1624,12 @@ Partial Public Class MainForm2
         For month As Integer = 1 To 12 : Me.ComboBox3.Items.Add(CStr(month)) : Next
         Me.ComboBox2.Items.Add("毎日")
         For day As Integer = 1 To 31 : Me.ComboBox2.Items.Add(CStr(day)) : Next
+        ' The ranges that the code's values need: the hour wraps at 24 and -1, minute and second at
+        ' 60 and -1; the opacity bar holds BorderAlpha (0 to 255).
+        Me.NumericUpDown2.Minimum = -1 : Me.NumericUpDown2.Maximum = 24
+        Me.NumericUpDown1.Minimum = -1 : Me.NumericUpDown1.Maximum = 60
+        Me.NumericUpDown3.Minimum = -1 : Me.NumericUpDown3.Maximum = 60
+        Me.HorizontalScrollBar.Maximum = 255 : Me.HorizontalScrollBar.LargeChange = 1
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"

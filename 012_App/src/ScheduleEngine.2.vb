@@ -1022,8 +1022,8 @@ Partial Public Class ScheduleEngine
 
         AppState.IsFiltered = False
         AppState.MainFormInstance.ResetState()
-        AppState.TimerInstance.dwj()
-        AppState.TimerInstance.dwk()
+        AppState.TimerInstance.RebuildSortOrder()
+        AppState.TimerInstance.ApplySortMode()
         AppState.MainFormInstance.RefreshActiveIndex()
     End Sub
 
@@ -1487,7 +1487,7 @@ Partial Public Class ScheduleEngine
         AppState.MainFormInstance.ewt.Refresh()
         AppState.MainFormInstance.RefreshEntries()
         AppState.MainFormInstance.RefreshSchedule()
-        AppState.TimerInstance.dwl()
+        AppState.TimerInstance.RebuildSortOrder()
         AppState.MainFormInstance.ResetState()
 
     End Sub

@@ -50,11 +50,10 @@ Partial Public Class ScheduleManager
     Public Sub Restart()
     End Sub
 
-    Public Sub ClearEntries()
-    End Sub
 
-    Public Sub ClearQueue()
-    End Sub
+
+
+
 
     Public Sub NotifyRecordsSaved()
     End Sub
@@ -66,14 +65,8 @@ Partial Public Class ScheduleManager
         Return False
     End Function
 
-    Public Sub dwj()
-    End Sub
 
-    Public Sub dwk()
-    End Sub
 
-    Public Sub dwl()
-    End Sub
 
     Public Sub dwr()
     End Sub
