@@ -328,7 +328,7 @@ Partial Public Class MainForm2
                             AppState.SelectedEntries(entryIndex).CreatedAt = activityTrigger
                             AppState.SelectedEntries(entryIndex).IsLocked = False
                             AppState.SelectedEntries(entryIndex).IsNormal = False
-                            _lastCheckTime = _lastCheckTime
+                            _lastCheckTime = nowTime
                             If activityTrigger < _lastCheckTime Then
                                 AppState.SelectedEntries(entryIndex).IsLocked = True
                                 AppState.SelectedEntries(entryIndex).IsNormal = True

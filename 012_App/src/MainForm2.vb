@@ -522,7 +522,7 @@ Partial Public Class MainForm2
     ''' time gives a span far larger than any interval threshold. A "has enough time passed"
     ''' test against it therefore succeeds on its first use.
     ''' </summary>
-    Private _lastCheckTime As System.DateTime
+    Private _lastCheckTime As System.DateTime = Now
     Private _flag3 As Boolean
     Private _wasMinimized As Boolean
     Public Launched As Boolean
