@@ -205,6 +205,64 @@ Public Class Main012ListTests
         GetType(Form).GetEvent("Load").RemoveEventHandler(taskbar, [Delegate].CreateDelegate(GetType(EventHandler), taskbar, load))
     End Sub
 
+    <Fact>
+    Public Sub ExeMenuCaptionsFromTheFileAndItsUse()
+        Dim f As Object = MainWindow()
+        Dim exe As String = Path.Combine(Work, "x", "dup.exe")
+        Directory.CreateDirectory(Path.GetDirectoryName(exe))
+        File.Copy(Path.Combine(HelperFolder, "休止.exe"), exe)
+        File.SetLastWriteTime(exe, New Date(2020, 3, 7))
+        f.RegisterExecutable(exe)
+        Invoke(f, "PrepareMenuDetails", f, New ComponentModel.CancelEventArgs())
+        Assert.Equal("dup.exe", Ctl(f, "MenuItem27").Text)
+        Assert.StartsWith("バージョン　1.0.0", Ctl(f, "MenuItem28").Text)
+        Assert.Equal("更新日時　　2020/03/07", Ctl(f, "MenuItem29").Text)
+        Assert.Equal("－　<<　0秒前に実行　>>　＋", Ctl(f, "MenuItem24").Text)
+        Assert.True(Ctl(f, "RemoveEntryMenuItem").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ExeDetailsShownByTheDetailsProgram()
+        Dim f As Object = MainWindow()
+        Dim exe As String = MakeFile("tools/a.exe")
+        f.RegisterExecutable(exe)
+        SetS("FileInfoExeName", Path.Combine(HelperFolder, "ファイル詳細情報表示.exe"))   ' the path that the start finds
+        Invoke(f, "RunSelectedExecutable", f, EventArgs.Empty)
+        Dim started As Process = Nothing
+        For i As Integer = 1 To 50
+            started = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).Contains("ファイル詳細情報表示.exe") AndAlso CommandLine(p).Contains(exe))
+            If started IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.NotNull(started)
+        started.Kill()
+    End Sub
+
+    Private Shared Function CommandLine(p As Process) As String
+        Try
+            Return File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(vbNullChar, " ")
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub UnusedExesPurgedAfterYes()
+        Dim f As Object = MainWindow()
+        Dim unused As String = MakeFile("tools/a.exe")
+        f.RegisterExecutable(unused)
+        ' Two records: one runs base.exe (now second in the list), one runs no EXE (slot 0).
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
+        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
+        SetS("SelectedEntries", two)
+        SetRecord(0, "Width", 2)
+        S("TimerInstance").RebuildSortOrder()
+        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedExeClick", f, EventArgs.Empty), "Yes"))
+        Assert.Equal({Base("exe")}, Titles("MenuItems"))
+        Assert.DoesNotContain(unused, Saved("保存ExeFile.dat"))
+    End Sub
+
     ' ---- File list ---------------------------------------------------------------------------
 
     <Fact>

@@ -50,7 +50,7 @@ Partial Public Class MainForm2
         FolderMusic = Environment.GetFolderPath(Environment.SpecialFolder.MyMusic).ToLower
         FolderMypicture = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures).ToLower
         FolderDesktop = Environment.GetFolderPath(Environment.SpecialFolder.Desktop).ToLower
-        FolderSystem = Environment.GetFolderPath(Environment.SpecialFolder.System).ToLower
+        FolderSystem = HostBridge.WindowsFolder(Environment.SpecialFolder.System).ToLower
 
         FolderDownloads = Path.GetDirectoryName(FolderMusic) + "\Downloads"
         FolderDownloads = FolderDownloads.ToLower
@@ -59,7 +59,7 @@ Partial Public Class MainForm2
         S1 = Path.GetDirectoryName(FolderSystem)
         FolderWindows = S1.ToLower
 
-        FolderYourFavorites = Environment.GetFolderPath(Environment.SpecialFolder.Favorites).ToLower
+        FolderYourFavorites = HostBridge.WindowsFolder(Environment.SpecialFolder.Favorites).ToLower
         FolderYourVideo = Path.GetDirectoryName(FolderMusic) + "\Videos"
         FolderYourVideo = FolderYourVideo.ToLower
 
