@@ -27,7 +27,7 @@ Public Class Main012ListTests
     End Sub
 
     ''' <summary>
-    ''' The main window as the start leaves it: its scaled font (MainForm.Load), the names that its Windows lookups set, the
+    ''' The main window as the start leaves it: its scaled font (MainForm.Load) and layout, the names that its Windows lookups set, the
     ''' extension table, and the EXE, file and option list files (one EXE, one file) read as the
     ''' next start reads them; one record that is not run (使わず), and the window's timers stopped.
     ''' </summary>
@@ -44,6 +44,7 @@ Public Class Main012ListTests
         SetS("ShortcutFileName", "wmplayer") : SetS("HelpFileName", "iexplore")
         S("SettingsInstance").BuildExtensionTable()
         f.CreateScaledFont()
+        Invoke(f, "ApplyScaledLayout")
         WriteList("保存ExeFile.dat", "ExeFile", MakeFile("base/base.exe") & "/0/_")
         WriteList("保存NormalFile.dat", "NormalFile", MakeFile("base/base.txt"))
         WriteList("保存SwitchFile.dat", "SwitchFile")
@@ -97,8 +98,8 @@ Public Class Main012ListTests
 
     ''' <summary>
     ''' Runs the action while a timer of this (the UI) thread answers the dialogs that it opens, in
-    ''' turn: a form's type name closes that form, another text clicks the button with that text (a
-    ''' message box's Yes, No or OK). Returns the answers given.
+    ''' turn: a form's type name closes that form, "type name|path" drops the path on it, another
+    ''' text clicks the button with that text (a message box's Yes, No or OK). Returns the answers given.
     ''' </summary>
     Private Shared Function Answering(action As Action, ParamArray answers() As String) As String()
         Dim given As New List(Of String)
@@ -111,6 +112,9 @@ Public Class Main012ListTests
                         If Not form.Visible Then Continue For
                         If form.GetType().Name = answer Then
                             given.Add(answer) : form.Close() : Return
+                        End If
+                        If answer.StartsWith(form.GetType().Name & "|") Then
+                            given.Add(answer) : Invoke(form, "OnDragDrop", Drop(answer.Split("|"c)(1))) : Return
                         End If
                         Dim button As Button = FindButton(form, answer)
                         If button IsNot Nothing Then
@@ -263,6 +267,16 @@ Public Class Main012ListTests
         Assert.DoesNotContain(unused, Saved("保存ExeFile.dat"))
     End Sub
 
+    <Fact>
+    Public Sub ExeRegisteredThroughTheDropDialog()
+        Dim f As Object = MainWindow()
+        Dim a As String = MakeFile("tools/a.exe")
+        Dim txt As String = MakeFile("tools/a.txt")
+        ' A .txt is refused in the EXE dialog, which stays open until an .exe is dropped.
+        Assert.Equal({"DragDropForm|" & txt, "DragDropForm|" & a, "ExeSettingsForm"}, Answering(Sub() f.OpenExeDropDialog(), "DragDropForm|" & txt, "DragDropForm|" & a, "ExeSettingsForm"))
+        Assert.Equal({a, Base("exe")}, Titles("MenuItems"))
+    End Sub
+
     ' ---- File list ---------------------------------------------------------------------------
 
     <Fact>
@@ -276,6 +290,14 @@ Public Class Main012ListTests
         Assert.Equal(3, Titles("AlternateMenuItems").Length)
         Assert.Contains(doc, Saved("保存NormalFile.dat"))
         Assert.Contains(folder, Saved("保存NormalFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub FileRegisteredThroughTheDropDialog()
+        Dim f As Object = MainWindow()
+        Dim doc As String = MakeFile("docs/note.txt")
+        Assert.Equal({"DragDropForm|" & doc}, Answering(Sub() f.OpenFileDropDialog(), "DragDropForm|" & doc))
+        Assert.Equal({Base("txt"), doc}, Titles("AlternateMenuItems"))
     End Sub
 
     ' ---- Option lists ------------------------------------------------------------------------
