@@ -5,6 +5,7 @@ Imports System.Reflection
 ''' classes are reached in the built exe (its App namespace is shared with other parts).
 ''' </summary>
 Public Class Main012ScheduleTests
+    Implements IDisposable
     Private Shared ReadOnly Exe As String = Path.Combine(MainFolder, "起動時刻管理02.exe")
     Private Shared ReadOnly Program As Assembly = Assembly.LoadFrom(Exe)
     Private Shared ReadOnly State As Type = Program.GetType("App.AppState")
@@ -52,6 +53,8 @@ Public Class Main012ScheduleTests
     ''' the schedule switched on (RunStartup, MainForm2.5.vb).
     ''' </summary>
     Private Shared Function Started() As Form
+        ' The Japanese code page of the host it was written for (Chr of Shift-JIS codes).
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
         Dim form As Form = DirectCast(GetState("MainFormInstance"), Form)
         ' The data folder of this HOME, which the start creates.
         SetState("StartTimeLogFolder", Path.Combine(AppData(), "Galrero", "起動時刻管理2"))
@@ -72,18 +75,24 @@ Public Class Main012ScheduleTests
         Return form
     End Function
 
+    Private ReadOnly Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = Culture
+    End Sub
+
     Private Shared Function Ctl(form As Form, name As String) As Control
         Return DirectCast(GetField(form, "_" & name), Control)
     End Function
 
-    ''' <summary>Answers the next ScheduleRegistrationForm with its Yes button, as a user would.</summary>
-    Private Shared Function AnswerYes() As Timer
+    ''' <summary>Answers the next form of a kind with one of its buttons, as a user would.</summary>
+    Private Shared Function AnswerForm(kind As String, button As String) As Timer
         Dim answer As New Timer With {.Interval = 300}
         AddHandler answer.Tick, Sub()
                                     For Each open As Form In Application.OpenForms
-                                        If open.GetType().Name = "ScheduleRegistrationForm" Then
+                                        If open.GetType().Name = kind Then
                                             answer.Stop()
-                                            Invoke(open, "YesButton_Click")
+                                            DirectCast(GetField(open, "_" & button), Button).PerformClick()
                                             Exit For
                                         End If
                                     Next
@@ -137,12 +146,22 @@ Public Class Main012ScheduleTests
     Private Shared Function Ticks(form As Form, seconds As Integer, exeName As String, home As String) As Dictionary(Of String, String)
         Dim runs As New Dictionary(Of String, String)
         Dim until As Date = Now.AddSeconds(seconds)
+        ' Short-lived programs are looked for on a thread of their own, every 20 ms.
+        Dim watcher As New Threading.Thread(Sub()
+                                                Do While Now < until
+                                                    SyncLock runs
+                                                        SeeProcesses(exeName, home, runs)
+                                                    End SyncLock
+                                                    Threading.Thread.Sleep(20)
+                                                Loop
+                                            End Sub)
+        watcher.Start()
         Do While Now < until
             Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
             Application.DoEvents()
-            SeeProcesses(exeName, home, runs)
             Threading.Thread.Sleep(100)
         Loop
+        watcher.Join()
         Return runs
     End Function
 
@@ -180,7 +199,7 @@ Public Class Main012ScheduleTests
         Ctl(form, "FourthTextBox").Text = " /後"
         Dim due As Date = Now.AddSeconds(6)
         Invoke(form, "SetTime", due)
-        Using answer As Timer = AnswerYes()
+        Using answer As Timer = AnswerForm("ScheduleRegistrationForm", "YesButton")
             Invoke(form, "RegisterNewEntry")
         End Using
         Assert.Equal(2, DirectCast(GetState("SelectedEntries"), Array).Length)
@@ -194,13 +213,7 @@ Public Class Main012ScheduleTests
 
         Dim log As String = Path.Combine(Application.StartupPath, "保存実行結果.txt")
         File.Delete(log)
-        Dim runs As New Dictionary(Of String, String)
-        Do While Now < due.AddSeconds(5)
-            Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
-            Application.DoEvents()
-            SeeProcesses("休止.exe", home, runs)
-            Threading.Thread.Sleep(100)
-        Loop
+        Dim runs As Dictionary(Of String, String) = Ticks(form, CInt((due - Now).TotalSeconds) + 5, "休止.exe", home)
         ' One run at its time, the file between the options as the code joins them (Shell reads
         ' the quoted file into the argument before it).
         Dim run() As String = Assert.Single(runs.Values).Split("|"c)
@@ -294,23 +307,16 @@ Public Class Main012ScheduleTests
     <Fact>
     Public Sub DueRecordThatCannotStartShowsTheFailureWindow()
         NewHome()
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        ' The Japanese code page of the host it was written for (FailureForm reads a Shift-JIS Chr).
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
-        Try
-            Dim form As Form = Started()
-            Dim missing As String = "/nowhere/ない.exe"
-            Lists(missing, "")
-            NewList("SelectedEntries", 2)
-            Record(1, 2, Now.AddSeconds(2), "Width", 1, "Arguments", missing)
-            Invoke(form, "RefreshSchedule3")
-            Ticks(form, 4, "ない.exe", "")
-            Dim failure As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "FailureForm")
-            Assert.Contains("ない.exe", CStr(GetField(failure, "exeText")))
-            failure.Close()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
+        Dim form As Form = Started()
+        Dim missing As String = "/nowhere/ない.exe"
+        Lists(missing, "")
+        NewList("SelectedEntries", 2)
+        Record(1, 2, Now.AddSeconds(2), "Width", 1, "Arguments", missing)
+        Invoke(form, "RefreshSchedule3")
+        Ticks(form, 4, "ない.exe", "")
+        Dim failure As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "FailureForm")
+        Assert.Contains("ない.exe", CStr(GetField(failure, "exeText")))
+        failure.Close()
     End Sub
 
     <Fact>
@@ -326,7 +332,7 @@ Public Class Main012ScheduleTests
         SetState("DragStartX", 1)
         SetState("OpenCount", 3)
         Invoke(form, "SetTime", #8:30:00 AM#)
-        Using answer As Timer = AnswerYes()
+        Using answer As Timer = AnswerForm("ScheduleRegistrationForm", "YesButton")
             Invoke(form, "OpenEditor")
         End Using
         Assert.Equal(2, DirectCast(GetState("SelectedEntries"), Array).Length)
@@ -393,5 +399,46 @@ Public Class Main012ScheduleTests
             Invoke(form, "OnRemoveUncheckedClick", form, EventArgs.Empty)
         End Using
         Assert.Equal(8, ItemField("SelectedEntries", Assert.Single(Enumerable.Range(0, DirectCast(GetState("SelectedEntries"), Array).Length)), "UsageCount"))
+    End Sub
+
+    ''' <summary>The option list's entries as "name|comment", after-options (IsActive False) only.</summary>
+    Private Shared Function AfterOptions() As List(Of String)
+        Dim names As New List(Of String)
+        For i As Integer = 0 To DirectCast(GetState("ScheduleRules"), Array).Length - 1
+            If Not CBool(ItemField("ScheduleRules", i, "IsActive")) Then names.Add(ItemField("ScheduleRules", i, "Name") & "|" & ItemField("ScheduleRules", i, "Comment"))
+        Next
+        Return names
+    End Function
+
+    <Fact>
+    Public Sub CommandDataFromTheOptionCreatorRegistersItsOptions()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(home, "memo.txt"))
+        Dim commands As String = Path.Combine(CStr(GetState("StartTimeLogFolder")), "CommandData.dat")
+        File.WriteAllText(commands, "✔ 短時音楽" & vbCrLf & "ファイル指定なし" & vbCrLf & " /専用短時音楽/演奏秒20" & vbCrLf & "-" & vbCrLf & "end" & vbCrLf, Text.Encoding.Unicode)
+        SetField(form, "IsBusy", True)   ' as LaunchOptionCreator leaves it while 各Exeのオプション作成1.exe runs
+        Threading.Thread.Sleep(1000)
+        Using choice As Timer = AnswerForm("ChoiceMessageBox", "ButtonNo")   ' オプションのみ
+            Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
+        End Using
+        Assert.Contains(" /専用短時音楽/演奏秒20|専 短時音楽", AfterOptions())
+        Assert.False(File.Exists(commands))
+        Assert.False(CBool(GetField(form, "IsBusy")))
+    End Sub
+
+    <Fact>
+    Public Sub ViewerCommandAnswerOnTheClipboardRegistersTheViewerOption()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(home, "memo.txt"))
+        SetField(form, "_isLaunched", True)   ' as the Viewerのコマンド button leaves it
+        Clipboard.SetText("WinComEnd /透明度=50/大きさ=70")
+        Threading.Thread.Sleep(1000)
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
+        End Using
+        Assert.Contains(" /専V/透明度=50/大きさ=70|専半透明Viewer", AfterOptions())
+        Assert.Equal(" /専V/透明度=50/大きさ=70", Ctl(form, "FourthTextBox").Text)
     End Sub
 End Class
