@@ -116,9 +116,6 @@ Partial Public Class MainForm2
     Public Sub w_リスト内容操作()
     End Sub
 
-    Public Sub ファイル追加呼出(ByVal exePath As String, ByVal filePath As String)
-    End Sub
-
     Public Sub ログ記録iniを作る為の項目割り当て()
     End Sub
 

@@ -308,8 +308,6 @@ Partial Public Class MainForm2
     Friend WithEvents SourcePanel As System.Windows.Forms.Panel
     Friend WithEvents SubTimer As System.Windows.Forms.Timer
     Friend WithEvents TargetPanel As System.Windows.Forms.Panel
-    Friend WithEvents TextBoxオプション前 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBoxオプション後 As System.Windows.Forms.TextBox
     Friend WithEvents TimelinePanel As System.Windows.Forms.Panel
     Friend WithEvents TimePictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents Timer2 As System.Windows.Forms.Timer
@@ -952,8 +950,6 @@ Partial Public Class MainForm2
         Me.TenthLabel = New System.Windows.Forms.Label()
         Me.TenthRadioButton = New System.Windows.Forms.RadioButton()
         Me.TenthStatusLabel = New System.Windows.Forms.Label()
-        Me.TextBoxオプション前 = New System.Windows.Forms.TextBox()
-        Me.TextBoxオプション後 = New System.Windows.Forms.TextBox()
         Me.ThirdActionButton = New System.Windows.Forms.Button()
         Me.ThirdButton = New System.Windows.Forms.Button()
         Me.ThirdButton2 = New System.Windows.Forms.Button()
@@ -1564,8 +1560,6 @@ Partial Public Class MainForm2
         Me.ThirdTabPage.Controls.Add(Me.TenthLabel)
         Me.MainTabPage.Controls.Add(Me.TenthRadioButton)
         Me.SecondTabPage2.Controls.Add(Me.TenthStatusLabel)
-        Me.MainTabPage.Controls.Add(Me.TextBoxオプション前)
-        Me.MainTabPage.Controls.Add(Me.TextBoxオプション後)
         Me.MainTabPage.Controls.Add(Me.ThirdActionButton)
         Me.MainTabPage.Controls.Add(Me.ThirdButton)
         Me.MainTabPage.Controls.Add(Me.ThirdButton2)

@@ -292,9 +292,9 @@ Public Class TrayForm
         ' Needs all three: the resolved target has an extension, the dropped file was a shortcut,
         ' and the EXE is the file-info one.
         If w_画像か <> "" AndAlso w_拡張子.ToLower = ".lnk" AndAlso _exePath = AppState.FileInfoExeName Then
-            AppState.MainFormInstance.ファイル追加呼出(_exePath, w_動かし先ファイル_従来定数)
+            AppState.MainFormInstance.LaunchItem(_exePath, w_動かし先ファイル_従来定数)
         Else
-            AppState.MainFormInstance.ファイル追加呼出(_exePath, _droppedPath)
+            AppState.MainFormInstance.LaunchItem(_exePath, _droppedPath)
         End If
 
     End Sub
@@ -322,7 +322,7 @@ Public Class TrayForm
             If w_ファイルは既に存在している OrElse AppState.ShowMessage("「" & w_ファイル名 & "」をファイル一覧に登録しますか", vbYesNo) <> MsgBoxResult.No Then
                 w_追加結果 = AppState.MainFormInstance.RegisterItem(_droppedPath)
                 AppState.MainFormInstance.w_リスト内容操作()
-                AppState.SettingsInstance.AddScheduleEntry(_exePath, _droppedPath, AppState.MainFormInstance.TextBoxオプション前.Text, AppState.MainFormInstance.TextBoxオプション後.Text)
+                AppState.SettingsInstance.AddScheduleEntry(_exePath, _droppedPath, AppState.MainFormInstance.ThirdTextBox.Text, AppState.MainFormInstance.FourthTextBox.Text)
             End If
         End If
 
@@ -403,7 +403,7 @@ Public Class TrayForm
         End If
         ExeNameTextItem.Text = w_実行
 
-        Dim strオプション前 As String = AppState.MainFormInstance.TextBoxオプション前.Text
+        Dim strオプション前 As String = AppState.MainFormInstance.ThirdTextBox.Text
         If strオプション前 = "" Then
             strオプション前 = "なし"
         End If
@@ -414,7 +414,7 @@ Public Class TrayForm
 
         Me.OptionBeforeTextItem.Text = strオプション前
 
-        Dim str_オプション後 As String = AppState.MainFormInstance.TextBoxオプション後.Text
+        Dim str_オプション後 As String = AppState.MainFormInstance.FourthTextBox.Text
         If str_オプション後 = "" Then
             str_オプション後 = "なし"
         End If
