@@ -441,4 +441,99 @@ Public Class Main012ScheduleTests
         Assert.Contains(" /専V/透明度=50/大きさ=70|専半透明Viewer", AfterOptions())
         Assert.Equal(" /専V/透明度=50/大きさ=70", Ctl(form, "FourthTextBox").Text)
     End Sub
+
+    ''' <summary>The summary line of the editor for a start mode and a time.</summary>
+    Private Shared Function Summary(form As Form, mode As String, kind As Integer, at As Date) As String
+        SetState("OpenCount", kind)
+        DirectCast(Ctl(form, "ComboBox4"), ComboBox).Text = mode
+        Invoke(form, "SetTime", at)
+        Invoke(form, "RefreshDisplay")
+        Return Ctl(form, "Label13").Text
+    End Function
+
+    <Fact>
+    Public Sub SummaryLineOfTheStartModesWithLateNightHours()
+        NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Assert.StartsWith("本ｿﾌﾄ起動後 90分後", Summary(form, "起動後", 0, #1:30:00 AM#))
+        Assert.StartsWith("毎時 5分前  (= ", Summary(form, "毎時", 1, #12:05:00 AM#))
+        Assert.Equal("毎日 19:05:00  ", Summary(form, "毎日", 2, #7:05:00 PM#))
+        ' 0:00 to 5:59 is also shown as 24:00 to 29:59, the evening before.
+        Assert.Equal("毎日 03:15:00   (  27:15:00 )", Summary(form, "毎日", 2, #3:15:00 AM#))
+        Assert.Equal("火曜日 03:15:00   ( 月曜日 27:15:00 )", Summary(form, "火曜日", 6, #3:15:00 AM#))
+    End Sub
+
+    <Fact>
+    Public Sub RecordsThatShareTheSelectedExeAreUncheckedThenDeleted()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, Path.Combine(home, "memo.txt"))
+        NewList("SelectedEntries", 4)
+        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper, "Title", "休止")
+        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper, "Title", "休止")
+        Record(3, 2, #9:00:00 AM#, "Title", "なし")
+        SetState("SelectedRow", 1)
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "UncheckAllMatchingItems", form, EventArgs.Empty)
+        End Using
+        Assert.Equal("False False True", ItemField("SelectedEntries", 1, "IsDefault") & " " & ItemField("SelectedEntries", 2, "IsDefault") & " " & ItemField("SelectedEntries", 3, "IsDefault"))
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "ConfirmDeleteItems", form, EventArgs.Empty)
+        End Using
+        Dim titles As New List(Of String)
+        For i As Integer = 0 To DirectCast(GetState("SelectedEntries"), Array).Length - 1
+            titles.Add(CStr(ItemField("SelectedEntries", i, "Title")))
+        Next
+        Assert.DoesNotContain("休止", titles)
+        Assert.Contains("なし", titles)
+    End Sub
+
+    <Fact>
+    Public Sub PinFlagOfTheSelectedRecord()
+        NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        NewList("SelectedEntries", 2)
+        Record(1, 2, #7:00:00 AM#, "Width", 1)
+        SetState("SelectedRow", 1)
+        DirectCast(Ctl(form, "eyo"), CheckBox).Checked = True
+        Invoke(form, "SetCurrentItemChecked", form, EventArgs.Empty)
+        Assert.Equal(True, ItemField("SelectedEntries", 1, "IsPinned"))
+    End Sub
+
+    <Fact>
+    Public Sub DisplayModeTurnsFromTimeToNameOrder()
+        NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(HelperFolder, "休止.exe"))
+        NewList("SelectedEntries", 2)
+        Record(0, 2, #9:00:00 AM#, "Title", "b")
+        Record(1, 2, #10:00:00 AM#, "Title", "a")
+        SetState("SampleCount", 0)
+        Dim state As Object = GetState("TimerInstance")
+        Invoke(state, "RebuildSortOrder")
+        Invoke(state, "ApplySortMode")
+        Dim first = Function() CInt(DirectCast(GetState("WindowBoundsList"), Array).GetValue(0).GetType().GetField("HeightValue").GetValue(DirectCast(GetState("WindowBoundsList"), Array).GetValue(0)))
+        Assert.Equal(0, first())   ' 9:00 first
+        Invoke(form, "RotateDisplayMode", form, EventArgs.Empty)
+        Assert.Equal(1, GetState("SampleCount"))
+        Assert.Equal(1, first())   ' "a" first
+    End Sub
+
+    <Fact>
+    Public Sub FailurePreviewOfTheSelectedRecord()
+        NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, "")
+        NewList("SelectedEntries", 2)
+        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        SetState("SelectedRow", 1)
+        Invoke(form, "OnTestClick", form, EventArgs.Empty)
+        Dim failure As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "FailureForm")
+        Assert.Contains("休止.exe", CStr(GetField(failure, "exeText")))
+        failure.Close()
+    End Sub
 End Class
