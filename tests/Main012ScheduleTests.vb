@@ -536,4 +536,21 @@ Public Class Main012ScheduleTests
         Assert.Contains("休止.exe", CStr(GetField(failure, "exeText")))
         failure.Close()
     End Sub
+
+    <Fact>
+    Public Sub LeadSecondsOfTheExeSetOnItsMenuItemStartItsRecordsEarlier()
+        NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, helper)
+        SetItem(DirectCast(GetState("MenuItems"), Array), 1, "dvv", 2)
+        SetState("ClickCount", 1)
+        Invoke(form, "OnDelayAdjustClick", form, New MouseEventArgs(MouseButtons.Left, 1, 10000, 5, 0))   ' the right third: one more
+        Assert.Equal("－　<<　3秒前に実行　>>　＋", DirectCast(GetField(form, "_MenuItem24"), ToolStripMenuItem).Text)
+        NewList("SelectedEntries", 2)
+        Dim due As Date = Now.Date.AddHours(Now.Hour + 1)
+        Record(1, 2, due, "Width", 1, "Arguments", helper)
+        Invoke(form, "RefreshSchedule3")
+        Assert.Equal(due.AddSeconds(-3), ItemField("SelectedEntries", 1, "UpdatedAt"))
+    End Sub
 End Class

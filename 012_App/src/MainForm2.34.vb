@@ -142,7 +142,7 @@ Partial Public Class MainForm2
             MenuItem56.Text = "全ての " + MenuItem35.Text + " の"
             MenuItem36.Text = "格納場所　　" + GetFolderLocationName(exePath)
             exeMenuIndex = SelectedEntries(SelectedRow).Width
-            leadSeconds = MenuItems(exeMenuIndex).LeadSeconds
+            leadSeconds = MenuItems(exeMenuIndex).dvv
             MenuItem46.Text = "EXE実行予定時刻の " & leadSeconds & " 秒前に実行"
             useMenuIndex = SelectedEntries(SelectedRow).Width
             MenuItem61.Text = "時間項目での使用回数 " & MenuItems(useMenuIndex).UseCount

@@ -120,8 +120,9 @@ Partial Public Class MainForm2
     End Sub
 
     ''' <summary>
-    ''' Pressing on the left third of the item lowers Weight by one and the right third raises it,
-    ''' while the middle leaves it unchanged. With Width 300, X up to 100 lowers and X from 200
+    ''' Pressing on the left third of the item lowers the EXE's lead seconds (dvv, which the schedule
+    ''' reads) by one and the right third raises them,
+    ''' while the middle leaves them unchanged. With Width 300, X up to 100 lowers and X from 200
     ''' raises.
     ''' </summary>
     Private Sub OnDelayAdjustClick(ByVal eu As Object, ByVal ev As MouseEventArgs) _
@@ -130,7 +131,7 @@ Partial Public Class MainForm2
         Dim dpj As Integer
         Dim ro As Integer
 
-        ro = AppState.MenuItems(AppState.ClickCount).Weight
+        ro = AppState.MenuItems(AppState.ClickCount).dvv
         dpj = ev.X
         Dim dpk As Integer
         dpk = MenuItem24.Width
@@ -139,17 +140,17 @@ Partial Public Class MainForm2
         ElseIf dpk / 3 * 2 <= dpj Then
             ro = ro + 1
         End If
-        ' Weight stays within 0 to AppState.MinimumWidth.
+        ' The lead stays within 0 to AppState.MinimumWidth.
         If ro < 0 Then ro = 0
         If ro > AppState.MinimumWidth Then ro = AppState.MinimumWidth
-        AppState.MenuItems(AppState.ClickCount).Weight = ro
+        AppState.MenuItems(AppState.ClickCount).dvv = ro
         MenuItem24.Text = "－　<<　" & ro & "秒前に実行　>>　＋"
         _isCountDirty = True
 
     End Sub
 
     ''' <summary>
-    ''' Runs on MouseUp, after the MouseDown handler has already changed Weight.
+    ''' Runs on MouseUp, after the MouseDown handler has already changed the lead.
     ''' </summary>
     Private Sub OnShowPanelClick(ByVal eu As Object, ByVal ev As MouseEventArgs) _
                Handles MenuItem24.MouseUp
