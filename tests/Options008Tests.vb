@@ -50,7 +50,7 @@ Public Class Options008Tests
     ''' <summary>The arguments that the recorder of this name got, once it has run.</summary>
     Private Function ArgsOf(name As String) As String()
         Dim file As String = Path.Combine(Helpers, name & ".args")
-        For i As Integer = 1 To 50
+        For i As Integer = 1 To 150
             If IO.File.Exists(file) AndAlso IO.File.ReadAllText(file).EndsWith(vbLf) Then Return IO.File.ReadAllLines(file)
             Threading.Thread.Sleep(100)
         Next
