@@ -553,4 +553,40 @@ Public Class Main012ScheduleTests
         Invoke(form, "RefreshSchedule3")
         Assert.Equal(due.AddSeconds(-3), ItemField("SelectedEntries", 1, "UpdatedAt"))
     End Sub
+
+    <Fact>
+    Public Sub AllButTheImportantRecordsAreRemoved()
+        NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, helper)
+        NewList("SelectedEntries", 3)
+        Record(0, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        Record(1, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper, "IsStartup", True)
+        Record(2, 2, #9:00:00 AM#, "Width", 1, "Arguments", helper)
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "RemoveMinorEntries")
+        End Using
+        Assert.Equal(1, DirectCast(GetState("SelectedEntries"), Array).Length)
+        Assert.Equal(8, ItemField("SelectedEntries", 0, "UsageCount"))
+    End Sub
+
+    <Fact>
+    Public Sub NotRunningShowsTheUnrunTimesAndStartsNothing()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, helper)
+        NewList("SelectedEntries", 2)
+        Record(1, 2, Now.AddSeconds(2), "Width", 1, "Arguments", helper)
+        DirectCast(Ctl(form, "FirstCheckBox"), CheckBox).Checked = True
+        Try
+            Assert.Equal("未実行予定時刻", Ctl(form, "Label52").Text)
+            Invoke(form, "RefreshSchedule3")
+            Assert.Empty(Ticks(form, 4, "休止.exe", home))
+        Finally
+            DirectCast(Ctl(form, "FirstCheckBox"), CheckBox).Checked = False
+        End Try
+        Assert.Equal("直近開始時刻", Ctl(form, "Label52").Text)
+    End Sub
 End Class

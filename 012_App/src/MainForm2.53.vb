@@ -766,8 +766,10 @@ Partial Public Class MainForm2
         Next
         '予約ワークの修正
         ReDim Preserve AppState.SelectedEntries(j)
-        ' Keeps the selection inside the shortened array. This gives -1 when no entries remain.
+        ' Keeps the selection inside the shortened array; removing the selected first entry selects
+        ' the new first one.
         If n > AppState.SelectedEntries.Length - 1 Then n = AppState.SelectedEntries.Length - 1
+        If n < 0 Then n = 0
         AppState.SelectedRow = n
         DirtyFirstList = True
         SelectEntry(AppState.SelectedRow)
