@@ -295,13 +295,18 @@ Public Class Main012ScheduleTests
         Dim form As Form = Started()
         Dim sound As String = Path.Combine(home, "chime.wav")
         File.WriteAllBytes(sound, New Byte() {})
-        SetState("RunOnlyExeName", Path.Combine(HelperFolder, "実行のみ.exe"))
+        ' 実行のみ.exe as the start finds it, here one that notes what it is given (the suite's
+        ' stand-in ends too soon to be seen running).
+        Dim runOnly As String = Path.Combine(home, "実行のみ.exe"), given As String = Path.Combine(home, "given.txt")
+        File.WriteAllText(runOnly, "#!/bin/sh" & vbLf & "echo ""$@"" > '" & given & "'" & vbLf)
+        Process.Start("chmod", "+x '" & runOnly & "'").WaitForExit()
+        SetState("RunOnlyExeName", runOnly)
         Lists(Path.Combine(HelperFolder, "休止.exe"), sound)
         NewList("SelectedEntries", 2)
         Record(1, 2, Now.AddSeconds(2), "Height", 1, "WorkingFolder", sound)
         Invoke(form, "RefreshSchedule3")
-        Dim run() As String = Assert.Single(Ticks(form, 5, "実行のみ.exe", home).Values).Split("|"c)
-        Assert.Equal({sound}, run.Skip(1).ToArray())
+        Ticks(form, 5, "実行のみ.exe", home)
+        Assert.Equal(sound, File.ReadAllText(given).Trim())
     End Sub
 
     <Fact>
