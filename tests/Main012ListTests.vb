@@ -300,6 +300,35 @@ Public Class Main012ListTests
         Assert.Equal({Base("txt"), doc}, Titles("AlternateMenuItems"))
     End Sub
 
+    <Fact>
+    Public Sub ImageItemOpenedInTheViewerAndABrokenOneMarkedUnavailable()
+        Dim f As Object = MainWindow()
+        Dim picture As String = Path.Combine(Work, "pictures", "good.png")
+        Directory.CreateDirectory(Path.GetDirectoryName(picture))
+        Using bmp As New Bitmap(20, 20)
+            bmp.Save(picture, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        f.RegisterItem(picture)
+        Invoke(f, "OpenItem", "")
+        Dim viewer As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(form) form.GetType().Name = "GifViewerForm")
+        Assert.NotNull(viewer)
+        Assert.Equal(picture, CType(viewer, Object).FilePath)
+        viewer.Close()
+        f.RegisterItem(MakeFile("pictures/broken.png"))
+        Assert.Equal({"OK"}, Answering(Sub() Invoke(f, "OpenItem", ""), "OK"))   ' 画像が読み込めません
+        Dim items As Array = CType(S("AlternateMenuItems"), Array)
+        Assert.False(items.GetValue(CInt(S("DragStartX"))).IsSelected)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(form) form.GetType().Name = "GifViewerForm" AndAlso form.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub WebPageWarnedBeforeItIsStored()
+        Dim f As Object = MainWindow()
+        Assert.Equal({"No"}, Answering(Sub() Assert.False(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "page.url", "", "")), "No"))
+        Assert.Equal({"Yes"}, Answering(Sub() Assert.True(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "", " http://example", "")), "Yes"))
+        Assert.True(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "note.txt", "", ""))
+    End Sub
+
     ' ---- Option lists ------------------------------------------------------------------------
 
     <Fact>
@@ -372,6 +401,25 @@ Public Class Main012ListTests
         Invoke(f, "OnClearPrimaryClick", f, EventArgs.Empty)
         Assert.Equal("", Ctl(f, "ThirdTextBox").Text)
         Assert.Equal("", Ctl(f, "SecondTextBox").Text)
+    End Sub
+
+    <Fact>
+    Public Sub ListsImportedFromASnapshot()
+        Dim f As Object = MainWindow()
+        Dim snapshot As String = Path.Combine(Data, "保存設定", "snap")
+        Directory.CreateDirectory(snapshot)
+        SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
+        Dim exe As String = MakeFile("other/c.exe"), doc As String = MakeFile("other/c.txt")
+        File.WriteAllLines(Path.Combine(snapshot, "保存ExeFile.dat"), {"ExeFile :2 _Version1.130_20/03/07", exe & "/0/なし_", "END"}, Text.Encoding.Unicode)
+        File.WriteAllLines(Path.Combine(snapshot, "保存NormalFile.dat"), {"NormalFile :2 _Version1.100_19/02/01", doc, "END"}, Text.Encoding.Unicode)
+        File.WriteAllLines(Path.Combine(snapshot, "保存SwitchFile.dat"), {"SwitchFile :3 _Version1.120_18/09/25", "前  /imported", "END"}, Text.Encoding.Unicode)
+        Dim choice As ComboBox = CType(Ctl(f, "SelectionComboBox"), ComboBox)
+        choice.Items.Add("snap") : choice.SelectedItem = "snap"
+        Assert.Equal({"Yes", "OK"}, Answering(Sub() Invoke(f, "ImportFromSettings", f, EventArgs.Empty), "Yes", "OK"))
+        Assert.Contains(exe, Titles("MenuItems"))
+        Assert.Contains(doc, Titles("AlternateMenuItems"))
+        Assert.Contains(" /imported", CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name)))
+        Assert.Contains(exe, Saved("保存ExeFile.dat"))
     End Sub
 
     ' ---- The list files ----------------------------------------------------------------------

@@ -83,6 +83,8 @@ Partial Public Class MainForm2
                 ' Entries after a blank line are not read.
                 If tmp_str = "" Then Exit Do
                 If tmp_str.ToLower = "end" Then Exit Do
+                ' The current file ends each line in "/<folder name>_" (see SaveExeFiles); that part goes first.
+                If Strings.Right(tmp_str, 1) = "_" Then tmp_str = Mid(tmp_str, 1, InStrRev(tmp_str, "/") - 1)
 
                 ' 数字を取得する
                 old_line_no = 0
