@@ -65,7 +65,7 @@ Public Class ShortVideo010Tests
     End Function
 
     Friend Shared Function Capture(program As String, arguments As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Using p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = System.Text.Encoding.UTF8})
             Dim text As String = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
             Return text

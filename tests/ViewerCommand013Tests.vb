@@ -53,27 +53,38 @@ Public Class ViewerCommand013Tests
 
         ''' <summary>Ends the program and the viewers that it started (those with its HOME).</summary>
         Public Sub Dispose() Implements IDisposable.Dispose
-            If Not Program.HasExited Then Program.Kill()
-            Dim viewers As String = Bash("for p in /proc/[0-9]*; do grep -qa 半透明Viewer $p/cmdline 2>/dev/null && tr '\0' '\n' < $p/environ 2>/dev/null | grep -qxF 'HOME=" & Home & "' && echo ${p#/proc/}; done")
+            Try
+                Program.Kill()
+            Catch ex As InvalidOperationException   ' it has ended
+            End Try
+            Dim viewers As String = Bash("for p in /proc/[0-9]*; do grep -qa Viewer2_ $p/cmdline 2>/dev/null && tr '\0' '\n' < $p/environ 2>/dev/null | grep -qxF 'HOME=" & Home & "' && echo ${p#/proc/}; done")
             For Each id As String In viewers.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Process.GetProcessById(CInt(id)).Kill()
+                Try
+                    Process.GetProcessById(CInt(id)).Kill()
+                Catch ex As Exception   ' it has ended
+                End Try
             Next
             _wm.Dispose()
         End Sub
     End Class
 
-    ''' <summary>The visible windows by title, whitespace taken out ("画像固定" CR LF "短切作成" is 画像固定短切作成).</summary>
+    ''' <summary>
+    ''' The visible windows by title, whitespace taken out ("画像固定" CR LF "短切作成" is 画像固定短切作成), read
+    ''' from the X tree at once; of two of one title the newer (higher id) is kept.
+    ''' </summary>
     Private Shared Function Windows() As Dictionary(Of String, String)
+        Dim visible As New HashSet(Of String)(Video.Capture("xdotool", "search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
         Dim list As New Dictionary(Of String, String)
-        For Each line As String In Bash("for w in $(xdotool search --onlyvisible --name .); do echo ""$w $(xdotool getwindowname $w | tr -d ' \r\n')""; done").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            Dim parts() As String = line.Split({" "c}, 2)
-            If parts.Length = 2 AndAlso Not list.ContainsKey(parts(1)) Then list(parts(1)) = parts(0)
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Video.Capture("xwininfo", "-root -tree"), "(0x[0-9a-f]+) ""(.*?)"": \(", Text.RegularExpressions.RegexOptions.Singleline)
+            Dim id As String = Convert.ToInt64(m.Groups(1).Value, 16).ToString()
+            Dim name As String = Text.RegularExpressions.Regex.Replace(m.Groups(2).Value, "\s", "")
+            If visible.Contains(id) AndAlso (Not list.ContainsKey(name) OrElse CLng(list(name)) < CLng(id)) Then list(name) = id
         Next
         Return list
     End Function
 
     Private Shared Function Bash(script As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("bash", "-s") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        Using p As Process = Process.Start(New ProcessStartInfo("bash", "-s") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .StandardOutputEncoding = System.Text.Encoding.UTF8})
             p.StandardInput.Write(script & vbLf)
             p.StandardInput.Close()
             Dim text As String = p.StandardOutput.ReadToEnd()
