@@ -319,6 +319,33 @@ Public Class ViewerCommand013Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A picture dropped on a cell of the mask tray becomes that cell's mask: 256 pixels square, grey, and
+    ''' marked in its corner when the picture had colour (the drop handler called in this process, as above).
+    ''' </summary>
+    <Fact>
+    Public Sub APictureDroppedOnTheMaskTrayBecomesThatCellsMask()
+        NewHome()
+        Dim folder As String = App.CommandSettings.ViewerOptions.StoragePrefix
+        Directory.CreateDirectory(folder)
+        Dim picture As String = Path.Combine(AppData(), "red.png")
+        Using b As New Bitmap(8, 8)
+            Graphics.FromImage(b).Clear(Color.Red)
+            b.Save(picture, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Using tray As New App.CommandSettings.MaskTrayForm()
+            Dim data As New DataObject(DataFormats.FileDrop, New String() {picture})
+            ' The third cell of the second row, slot 7.
+            Invoke(tray, "DragDropProc", tray.MaskPictureBox, New DragEventArgs(data, 0, tray.Left + 2 * 64 + 10, tray.Top + 64 + 10, DragDropEffects.Copy, DragDropEffects.Copy))
+        End Using
+        Using mask As New Bitmap(Path.GetFullPath(folder & "\cg007.png"))
+            Assert.Equal(New Size(256, 256), mask.Size)
+            Assert.Equal(254, mask.GetPixel(0, 0).A)   ' the marker pixel (254, 253, 252, 251), its colour as the PNG keeps it
+            Dim grey As Color = mask.GetPixel(100, 100)
+            Assert.True(grey.R = grey.G AndAlso grey.G = grey.B AndAlso grey.R > 0, grey.ToString())
+        End Using
+    End Sub
+
     ''' <summary>The viewer writes its timing into Viewer起動時間計測.dat; the program reports it.</summary>
     <Fact>
     Public Sub TimingReportReadsWhatTheViewerWrote()
