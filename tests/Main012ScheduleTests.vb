@@ -594,4 +594,32 @@ Public Class Main012ScheduleTests
         End Try
         Assert.Equal("直近開始時刻", Ctl(form, "Label52").Text)
     End Sub
+
+    <Fact>
+    Public Sub HousekeepingTickTakesAMouseMoveAsActivity()
+        NewHome()
+        Dim form As Form = Started()
+        XDo("mousemove 300 300")
+        Threading.Thread.Sleep(1100)
+        Invoke(form, "OnTimerTick", form, EventArgs.Empty)   ' the pointer as it is
+        Dim idleSince As Date = Now.AddMinutes(-10)
+        SetState("LastActivityTime", idleSince)
+        Threading.Thread.Sleep(1100)
+        Invoke(form, "OnTimerTick", form, EventArgs.Empty)
+        Assert.Equal(idleSince, GetState("LastActivityTime"))   ' no move, still idle
+        XDo("mousemove 340 320")
+        Threading.Thread.Sleep(1100)
+        Invoke(form, "OnTimerTick", form, EventArgs.Empty)
+        Assert.InRange(CDate(GetState("LastActivityTime")), Now.AddSeconds(-2), Now)
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundTakesTheColourOfTheHour()
+        NewHome()
+        Dim form As Form = Started()
+        SetField(form, "ForceColorRefresh", True)
+        Invoke(form, "UpdateHourlyBackground")
+        Dim colours() As Color = {Color.FromArgb(222, 235, 255), Color.FromArgb(222, 255, 202), Color.FromArgb(255, 255, 212), Color.FromArgb(255, 232, 192)}
+        Assert.Equal(colours(((Now.Hour + 2) Mod 24) \ 6).ToArgb(), Ctl(form, "Panel").BackColor.ToArgb())
+    End Sub
 End Class
