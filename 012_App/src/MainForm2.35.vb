@@ -645,8 +645,8 @@ Partial Public Class MainForm2
             Dim y As Integer = Top + MainTabControl.Top + FifthCheckBox.Top
             ダイアログ初期値.Location = New System.Drawing.Point(x, y)
             ダイアログ初期値.ShowDialog()
-            ' ShowDialog is modal, so settings are applied only after the dialog closes.
-            AppState.LauncherInstance.ApplySettings()
+            ' ShowDialog is modal, so the corners chosen are saved only after the dialog closes.
+            AppState.LauncherInstance.SaveSettings()
         End If
     End Sub
 

@@ -274,7 +274,7 @@ Public Class StartupSettings
     ''' leaves later settings at their current values. Index 0 holds the header, so items start at
     ''' 1, as in CollectSettings.
     ''' </summary>
-    Public Sub ApplySettings()
+    Private Sub ApplySettings()
         '設定行を項目に設定　※必ず変数定義エリアと同じ順番にする
         Dim rt As Integer = 0
         Dim line As String = ""
