@@ -277,6 +277,26 @@ Public Class Main012ListTests
         Assert.Equal({a, Base("exe")}, Titles("MenuItems"))
     End Sub
 
+    <Fact>
+    Public Sub ShortcutsReceivedFromTheDropLauncher()
+        Dim f As Object = MainWindow()
+        Dim launcher As String = Path.Combine(AppData(), "Galrero", "DDランチャ")
+        SetS("ErrorText", launcher)   ' as the start sets it
+        Directory.CreateDirectory(Path.Combine(launcher, "短切Menu1"))
+        Dim exe As String = MakeFile("tools/a.exe"), folder As String = Path.Combine(Work, "tools")
+        Dim shell As Object = Activator.CreateInstance(Assembly.LoadFrom(Path.Combine(MainFolder, "WScriptShell.dll")).GetType("WshShell"))
+        For Each target As String In {exe, folder}
+            Dim link As Object = shell.CreateShortcut(Path.Combine(launcher, "短切Menu1", Path.GetFileName(target) & ".lnk"))
+            link.TargetPath = target
+            link.Save()
+        Next
+        Invoke(f, "ReloadItems", f, EventArgs.Empty)
+        Assert.Equal({exe, Base("exe")}, Titles("MenuItems"))
+        Assert.Contains(folder, Titles("AlternateMenuItems"))
+        Assert.Contains(exe, Saved("保存ExeFile.dat"))
+        Assert.Contains(folder, Saved("保存NormalFile.dat"))
+    End Sub
+
     ' ---- File list ---------------------------------------------------------------------------
 
     <Fact>
