@@ -85,14 +85,17 @@ Public Class Main012ScheduleTests
         Return DirectCast(GetField(form, "_" & name), Control)
     End Function
 
-    ''' <summary>Answers the next form of a kind with one of its buttons, as a user would.</summary>
-    Private Shared Function AnswerForm(kind As String, button As String) As Timer
+    ''' <summary>Answers the next form of a kind with its buttons or menu items in turn, as a user would.</summary>
+    Private Shared Function AnswerForm(kind As String, ParamArray clicks() As String) As Timer
         Dim answer As New Timer With {.Interval = 300}
         AddHandler answer.Tick, Sub()
                                     For Each open As Form In Application.OpenForms
                                         If open.GetType().Name = kind Then
                                             answer.Stop()
-                                            DirectCast(GetField(open, "_" & button), Button).PerformClick()
+                                            For Each name As String In clicks
+                                                Dim item As Object = GetField(open, "_" & name)
+                                                If TypeOf item Is Button Then DirectCast(item, Button).PerformClick() Else DirectCast(item, ToolStripItem).PerformClick()
+                                            Next
                                             Exit For
                                         End If
                                     Next
@@ -220,8 +223,9 @@ Public Class Main012ScheduleTests
         Assert.InRange(Date.Parse(run(0)), due.AddSeconds(-1), due.AddSeconds(2))
         Assert.Equal({"/前" & memo, "/後"}, run.Skip(1).ToArray())
         Assert.Equal("休止.exe", File.ReadAllText(flag))
-        Assert.Contains(helper, File.ReadAllText(log))
-        File.Delete(log)
+        ' The log as written into 保存実行結果.txt (other test hosts on this machine write the same file).
+        Assert.True(File.Exists(log))
+        Assert.Contains(helper, DirectCast(GetField(form, "_logLines"), String())(1))
     End Sub
 
     <Fact>
@@ -621,5 +625,21 @@ Public Class Main012ScheduleTests
         Invoke(form, "UpdateHourlyBackground")
         Dim colours() As Color = {Color.FromArgb(222, 235, 255), Color.FromArgb(222, 255, 202), Color.FromArgb(255, 255, 212), Color.FromArgb(255, 232, 192)}
         Assert.Equal(colours(((Now.Hour + 2) Mod 24) \ 6).ToArgb(), Ctl(form, "Panel").BackColor.ToArgb())
+    End Sub
+
+    <Fact>
+    Public Sub ClockDialSetsTheStartTime()
+        NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Dim checkBox As CheckBox = DirectCast(Ctl(form, "ConfirmCheckBox"), CheckBox)
+        checkBox.Checked = False
+        Dim expected As Date = Now.AddMinutes(5)
+        Using clock As Timer = AnswerForm("ClockForm", "SetPlusFiveItem", "CloseItem")   ' 現在時刻5分後に設定, 閉じる
+            checkBox.Checked = True
+        End Using
+        Dim hour As Decimal = DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value
+        Dim minute As Decimal = DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value
+        Assert.Equal(expected.ToString("H:m"), hour & ":" & minute)
     End Sub
 End Class
