@@ -170,6 +170,17 @@ Public Class ShortVideo010Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CancellingTheFileDialogEnds()
+        Dim home As String = NewHome()
+        Using p As Process = StartExe(Exe, "", home)
+            Assert.True(WaitFor(Function() Windows("^Open$").Length > 0, 10), "the file dialog opens")
+            Threading.Thread.Sleep(500)
+            XDo("key Escape")
+            Assert.True(p.WaitForExit(5000))
+        End Using
+    End Sub
+
     ''' <summary>A file that is missing, or that is music, is refused with a message; the program ends by its timer.</summary>
     <Fact>
     Public Sub FilesThatCannotBePlayedAreRefusedWithAMessage()
