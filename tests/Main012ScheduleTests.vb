@@ -642,4 +642,21 @@ Public Class Main012ScheduleTests
         Dim minute As Decimal = DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value
         Assert.Equal(expected.ToString("H:m"), hour & ":" & minute)
     End Sub
+
+    <Fact>
+    Public Sub SpecificDateEditor()
+        NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Dim wide = Function(n As Integer) StrConv(CStr(n), VbStrConv.Wide)
+        Dim dated As Date = Now.Date.AddDays(3)
+        DirectCast(Ctl(form, "DateTimePicker1"), DateTimePicker).Value = dated
+        Assert.Equal(wide(dated.Month) & "月 " & wide(dated.Day) & "日", Ctl(form, "Label18").Text)
+        Assert.Equal(3, DirectCast(Ctl(form, "ComboBox1"), ComboBox).SelectedIndex)   ' ３日後
+        DirectCast(Ctl(form, "ComboBox3"), ComboBox).SelectedIndex = 4
+        DirectCast(Ctl(form, "ComboBox2"), ComboBox).SelectedIndex = 31
+        Assert.Equal("５月 １日", Ctl(form, "Label18").Text)   ' April has no 31st
+        DirectCast(Ctl(form, "ComboBox3"), ComboBox).SelectedIndex = 0
+        Assert.Equal("毎月 １日", Ctl(form, "Label18").Text)
+    End Sub
 End Class
