@@ -8,6 +8,7 @@ Public Class GridOverlay003Tests
     Private Function StartGrid() As MainForm
         NewHome()
         AppState.GridLineColor = Color.LightGray : AppState.GridAccentColor = Color.Gray : AppState.AutoHide = True
+        AppState.GridForm = New GridOverlayForm() : AppState.CoordinateForm = New CursorCoordinateForm()
         Dim form As New MainForm()
         form.Show()
         Return form
@@ -17,8 +18,8 @@ Public Class GridOverlay003Tests
         CType(form.CoordinateCheckBox, CheckBox).Checked = False
         form.SingleInstanceMutex.ReleaseMutex()
         form.Dispose()
-        AppState.GridForm.Hide()        ' the overlay would lie over the windows of later tests
-        Application.DoEvents()          ' their windows go now, not under a later test's clicks
+        AppState.GridForm.Dispose() : AppState.CoordinateForm.Dispose()
+        Application.DoEvents()          ' their windows go now, not under a later test's clicks or keys
     End Sub
 
     Private Function Pixel(x As Integer, y As Integer) As Integer
@@ -191,6 +192,7 @@ Public Class GridOverlay003Tests
             Assert.False(AppState.CoordinateForm.Visible)
         Finally
             Finish(form)
+            XDo("mousemove 640 512")        ' back where the display starts it, for later tests
         End Try
     End Sub
 
@@ -225,6 +227,7 @@ Public Class GridOverlay003Tests
                 Assert.True(p.WaitForExit(10000), "終了 ends the program")
             Finally
                 If Not p.HasExited Then p.Kill()
+                XDo("mousemove 640 512")    ' back where the display starts it, for later tests
             End Try
         End Using
     End Sub

@@ -416,6 +416,7 @@ Public Class Imaging002Tests
                 Assert.True(p.WaitForExit(10000), "リセット ends the program")
             Finally
                 If Not p.HasExited Then p.Kill()
+                XDo("mousemove 640 512")    ' back where the display starts it, for later tests
             End Try
         End Using
         Assert.False(File.Exists(other))
