@@ -297,6 +297,23 @@ Public Class Main012ListTests
         Assert.Contains(folder, Saved("保存NormalFile.dat"))
     End Sub
 
+    <Fact>
+    Public Sub ExeJumpsToTheRecordsThatUseIt()
+        Dim f As Object = MainWindow()
+        Dim a As String = MakeFile("tools/a.exe")
+        f.RegisterExecutable(a)
+        ' Record 1 runs a.exe (first in the list), as a registered record holds it (Width, Arguments).
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
+        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
+        SetS("SelectedEntries", two)
+        SetRecord(1, "Width", 1) : SetRecord(1, "Arguments", a)
+        S("TimerInstance").RebuildSortOrder()
+        SetS("ClickCount", 1) : SetS("SelectedRow", 0)
+        Invoke(f, "OnSearchBoxChanged", f, EventArgs.Empty)
+        Assert.Equal(1, S("SelectedRow"))
+    End Sub
+
     ' ---- File list ---------------------------------------------------------------------------
 
     <Fact>
@@ -347,6 +364,23 @@ Public Class Main012ListTests
         Assert.Equal({"No"}, Answering(Sub() Assert.False(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "page.url", "", "")), "No"))
         Assert.Equal({"Yes"}, Answering(Sub() Assert.True(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "", " http://example", "")), "Yes"))
         Assert.True(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "note.txt", "", ""))
+    End Sub
+
+    <Fact>
+    Public Sub FileJumpsToTheRecordsThatUseIt()
+        Dim f As Object = MainWindow()
+        Dim doc As String = MakeFile("docs/note.txt")
+        f.RegisterItem(doc)
+        ' Record 1 opens note.txt (second in the list), as a registered record holds it (Height, Path).
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
+        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
+        SetS("SelectedEntries", two)
+        SetRecord(1, "Height", 2) : SetRecord(1, "Path", "note") : SetRecord(1, "WorkingFolder", doc)
+        S("TimerInstance").RebuildSortOrder()
+        SetS("DragStartX", 2) : SetS("SelectedRow", 0)
+        Invoke(f, "OnSearchEntered", f, EventArgs.Empty)
+        Assert.Equal(1, S("SelectedRow"))
     End Sub
 
     ' ---- Option lists ------------------------------------------------------------------------
@@ -440,6 +474,28 @@ Public Class Main012ListTests
         Assert.Contains(doc, Titles("AlternateMenuItems"))
         Assert.Contains(" /imported", CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name)))
         Assert.Contains(exe, Saved("保存ExeFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub UnusedFilesAndOptionsPurgedAfterYes()
+        Dim f As Object = MainWindow()
+        Dim unused As String = MakeFile("docs/unused.txt")
+        f.RegisterItem(unused)
+        Ctl(f, "ThirdTextBox").Text = " /unused"
+        Invoke(f, "TryAddPrimaryOption")
+        ' Two records: one opens base.txt (now first in the list) with option 1, one runs nothing.
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
+        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
+        SetS("SelectedEntries", two)
+        SetRecord(0, "Height", 1) : SetRecord(0, "PositionY", 1)
+        S("TimerInstance").RebuildSortOrder()
+        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedFilesClick", f, EventArgs.Empty), "Yes"))
+        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedOptionsClick", f, EventArgs.Empty), "Yes"))
+        Assert.Equal({Base("txt")}, Titles("AlternateMenuItems"))
+        Assert.DoesNotContain(unused, Saved("保存NormalFile.dat"))
+        Assert.DoesNotContain(" /unused", CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name)))
+        Assert.DoesNotContain(" /unused", Saved("保存SwitchFile.dat"))
     End Sub
 
     ' ---- The list files ----------------------------------------------------------------------

@@ -37,7 +37,7 @@ Partial Public Class MainForm2
         ReDim _lookupMatches(0)
         firstMatch = -1
         For i = 0 To UBound(AppState.SelectedEntries)
-            entryPath = AppState.SelectedEntries(i).WorkingFolder
+            entryPath = AppState.SelectedEntries(i).Arguments
             If entryPath = name Then
                 lastMatch = lastMatch + 1
                 ReDim Preserve _lookupMatches(lastMatch)
@@ -125,7 +125,7 @@ Finish:
             End If
         End If
         For index = 0 To UBound(AppState.SelectedEntries)
-            entryPath = AppState.SelectedEntries(index).WorkingFolder
+            entryPath = AppState.SelectedEntries(index).Arguments
             If entryPath = selectedPath Then
                 matchIndex = index
                 index = 10000

@@ -283,7 +283,7 @@ SkipReset:
         ' return -1 in that case.
         ReDim matchIndexes(0)
         For i = 0 To AppState.SelectedEntries.Length - 1
-            Dim entryName As String = AppState.SelectedEntries(i).Title
+            Dim entryName As String = AppState.SelectedEntries(i).Path
             If entryName = searchName Then
                 lastMatch += 1
                 ReDim Preserve matchIndexes(lastMatch)
