@@ -659,4 +659,22 @@ Public Class Main012ScheduleTests
         DirectCast(Ctl(form, "ComboBox3"), ComboBox).SelectedIndex = 0
         Assert.Equal("毎月 １日", Ctl(form, "Label18").Text)
     End Sub
+
+    <Fact>
+    Public Sub OptionAddedFromTheOptionBoxThenRemovedAfterItsPrompt()
+        NewHome()
+        Dim form As Form = Started()
+        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Ctl(form, "OptionTextBox").Text = " /表示時間=15"
+        Invoke(form, "AddBeforeOption", form, EventArgs.Empty)
+        Dim rules As Array = DirectCast(GetState("ScheduleRules"), Array)
+        Assert.Equal(2, rules.Length)
+        Assert.Equal(" /表示時間=15", ItemField("ScheduleRules", 1, "Name"))
+        Assert.Equal(True, ItemField("ScheduleRules", 1, "IsActive"))
+        SetState("SnapX", 1)
+        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
+            Invoke(form, "OnRemoveOptionClick", form, EventArgs.Empty)
+        End Using
+        Assert.Equal(1, DirectCast(GetState("ScheduleRules"), Array).Length)
+    End Sub
 End Class
