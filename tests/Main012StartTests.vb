@@ -1,0 +1,99 @@
+Imports System.Collections.Generic
+Imports System.Diagnostics
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' The start of 起動時刻管理02.exe (012) as its own process on a fresh HOME: the start test, the
+''' first-run defaults, the main window, and the data that the next start reads.
+''' </summary>
+Public Class Main012StartTests
+
+    Private Shared ReadOnly MainExe As String = Path.Combine(MainFolder, "起動時刻管理02.exe")
+
+    ''' <summary>The visible windows of this display, id and name.</summary>
+    Private Shared Function Windows() As List(Of KeyValuePair(Of String, String))
+        Dim found As New List(Of KeyValuePair(Of String, String))
+        For Each id As String In XOut("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            found.Add(New KeyValuePair(Of String, String)(id, XOut("getwindowname " & id).Trim()))
+        Next
+        Return found
+    End Function
+
+    Private Shared Function XOut(arguments As String) As String
+        Dim info As New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using p As Process = Process.Start(info)
+            Dim text As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return text
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Starts the program on the given HOME and answers its notices with OK or Yes (the media
+    ''' picker, the start test's explanation, the first-run offers) until done() holds.
+    ''' </summary>
+    Private Shared Function RunUntil(home As String, done As Func(Of Boolean), Optional seconds As Integer = 300) As Process
+        Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
+            bridge.WaitForExit()
+        End Using
+        Dim p As Process = StartExe(MainExe, "", home)
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until done()
+            If Now > until OrElse p.HasExited Then
+                Throw New Xunit.Sdk.XunitException("the start did not finish; windows: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
+            End If
+            For Each w As KeyValuePair(Of String, String) In Windows()
+                If w.Value = "OK" OrElse w.Value = "Yes" Then XDo("mousemove --window " & w.Key & " 3 3 click 1")
+            Next
+            Threading.Thread.Sleep(2000)
+        Loop
+        Return p
+    End Function
+
+    Private Shared Function ListFile(name As String) As String
+        Return Path.Combine(AppData(), "Galrero", "起動時刻管理2", name)
+    End Function
+
+    ''' <summary>The main window (MainForm2, 964 wide at scale 1) is up and the wait window gone.</summary>
+    Private Shared Function MainWindowShown() As Boolean
+        Dim shown As List(Of KeyValuePair(Of String, String)) = Windows()
+        Return shown.Exists(Function(w) w.Value = "EXE起動時刻管理" AndAlso XOut("getwindowgeometry " & w.Key).Contains("Geometry: 9")) AndAlso
+            Not shown.Exists(Function(w) w.Value = "初期設定中")
+    End Function
+
+    <Fact>
+    Public Sub FirstStartMakesTheDefaultListsAndTheNextStartReadsThem()
+        Dim home As String = NewHome()
+        Dim lists() As String = {"保存ExeFile.dat", "保存NormalFile.dat", "保存SwitchFile.dat", "保存RecordFile.dat"}
+        Dim first As Process = RunUntil(home, Function() Array.TrueForAll(lists, Function(n) File.Exists(ListFile(n))) AndAlso MainWindowShown())
+        Try
+            ' The defaults register the Windows tools that the start found and the bundled helpers.
+            Dim exeList As String = File.ReadAllText(ListFile("保存ExeFile.dat"), System.Text.Encoding.Unicode)
+            Assert.StartsWith("ExeFile :", exeList)
+            Assert.Contains("explorer.exe", exeList)
+            Assert.Contains("簡易タイマー.exe", exeList)
+            Assert.Contains("RecordFile :", File.ReadAllText(ListFile("保存RecordFile.dat"), System.Text.Encoding.Unicode))
+            Assert.True(File.Exists(ListFile("起動時刻管理設定.dat")))
+        Finally
+            first.Kill()
+            first.WaitForExit()
+        End Try
+
+        ' The next start finds the lists: no "not found" notice, and the records stay as they were.
+        Dim records As String = File.ReadAllText(ListFile("保存RecordFile.dat"), System.Text.Encoding.Unicode)
+        Dim missing As Boolean = False
+        Dim second As Process = RunUntil(home, Function()
+                                                   missing = missing OrElse Windows().Exists(Function(w) w.Value.Contains("が見つかりません"))
+                                                   Return MainWindowShown()
+                                               End Function)
+        Try
+            Assert.False(missing)
+            Assert.Contains(records.Split({vbCrLf}, StringSplitOptions.None)(0), File.ReadAllText(ListFile("保存RecordFile.dat"), System.Text.Encoding.Unicode))
+        Finally
+            second.Kill()
+            second.WaitForExit()
+        End Try
+    End Sub
+
+End Class
