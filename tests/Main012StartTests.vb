@@ -41,6 +41,7 @@ Public Class Main012StartTests
         Dim until As Date = Now.AddSeconds(seconds)
         Do Until done()
             If Now > until OrElse p.HasExited Then
+                If Not p.HasExited Then p.Kill()
                 Throw New Xunit.Sdk.XunitException("the start did not finish; windows: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
             End If
             For Each w As KeyValuePair(Of String, String) In Windows()
@@ -51,14 +52,21 @@ Public Class Main012StartTests
         Return p
     End Function
 
+    Private Shared Function WindowWidth(id As String) As Integer
+        Dim geometry As String = XOut("getwindowgeometry " & id)
+        Dim at As Integer = geometry.IndexOf("Geometry: ")
+        If at < 0 Then Return 0
+        Return CInt(Val(geometry.Substring(at + 10).Split("x"c)(0)))
+    End Function
+
     Private Shared Function ListFile(name As String) As String
         Return Path.Combine(AppData(), "Galrero", "起動時刻管理2", name)
     End Function
 
-    ''' <summary>The main window (MainForm2, 964 wide at scale 1) is up and the wait window gone.</summary>
+    ''' <summary>The main window (MainForm2, scaled from 964 x 569) is up and the wait window gone.</summary>
     Private Shared Function MainWindowShown() As Boolean
         Dim shown As List(Of KeyValuePair(Of String, String)) = Windows()
-        Return shown.Exists(Function(w) w.Value = "EXE起動時刻管理" AndAlso XOut("getwindowgeometry " & w.Key).Contains("Geometry: 9")) AndAlso
+        Return shown.Exists(Function(w) w.Value = "EXE起動時刻管理" AndAlso WindowWidth(w.Key) > 600) AndAlso
             Not shown.Exists(Function(w) w.Value = "初期設定中")
     End Function
 
