@@ -498,6 +498,35 @@ Public Class Main012ListTests
         Assert.DoesNotContain(" /unused", Saved("保存SwitchFile.dat"))
     End Sub
 
+    <Fact>
+    Public Sub OptionPickedIntoItsBoxesAndItsRecordsJumpedTo()
+        Dim f As Object = MainWindow()
+        Ctl(f, "ThirdTextBox").Text = " /before" : Ctl(f, "SecondTextBox").Text = "first"
+        Invoke(f, "TryAddPrimaryOption")
+        Ctl(f, "FourthTextBox").Text = " /after" : Ctl(f, "FirstTextBox").Text = "second"
+        Invoke(f, "TryAddSecondaryOption")
+        Dim names As List(Of String) = CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name)).ToList()
+        SetS("SnapY", 0) : SetS("ScrollOffset", 0)
+        For Each box As String In {"ThirdTextBox", "SecondTextBox", "FourthTextBox", "FirstTextBox"}
+            Ctl(f, box).Text = ""
+        Next
+        For Each name As String In {" /before", " /after"}
+            Dim y As Integer = names.IndexOf(name) * CInt(S("PenWidth")) + 2
+            Invoke(f, "OnListMouseDown2", f, New MouseEventArgs(MouseButtons.Right, 1, 5, y, 0))
+        Next
+        ' A before option goes into the before boxes (text and comment), an after option into the after boxes.
+        Assert.Equal({" /before", "first", " /after", "second"}, {Ctl(f, "ThirdTextBox").Text, Ctl(f, "SecondTextBox").Text, Ctl(f, "FourthTextBox").Text, Ctl(f, "FirstTextBox").Text})
+        ' Record 1 starts its EXE with the before option; the option's jump selects it.
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
+        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
+        SetS("SelectedEntries", two)
+        SetRecord(1, "PositionX", names.IndexOf(" /before")) : SetRecord(1, "IconFilePath", " /before")
+        SetS("SnapX", names.IndexOf(" /before")) : SetS("SelectedRow", 0)
+        Invoke(f, "OnItemSelected", f, EventArgs.Empty)
+        Assert.Equal(1, S("SelectedRow"))
+    End Sub
+
     ' ---- The list files ----------------------------------------------------------------------
 
     <Fact>

@@ -44,7 +44,7 @@ Partial Public Class MainForm2
             If isClickMode = True Then
                 'クリックモード
                 For i = 0 To AppState.SelectedEntries.Length - 1
-                    entryName = AppState.SelectedEntries(i).Title
+                    entryName = AppState.SelectedEntries(i).IconFilePath
                     If entryName = searchText Then
                         lastIndex = lastIndex + 1
                         ReDim Preserve _matchIndices(lastIndex)
@@ -56,7 +56,7 @@ Partial Public Class MainForm2
             Else
                 '選択リストモード
                 For j = 0 To AppState.SelectedEntries.Length - 1
-                    entryLabel = AppState.SelectedEntries(j).Path
+                    entryLabel = AppState.SelectedEntries(j).Category
                     If entryLabel = searchText Then
                         lastIndex = lastIndex + 1
                         ReDim Preserve _matchIndices(lastIndex)
@@ -96,12 +96,12 @@ Partial Public Class MainForm2
         Dim otherIsProgram As Boolean
         Dim otherFilePath As String
         For i = 0 To AppState.ScheduleRules.Length - 1
-            filePath = AppState.ScheduleRules(i).FilePath
-            isProgram = AppState.ScheduleRules(i).IsProgram
+            filePath = AppState.ScheduleRules(i).Comment
+            isProgram = AppState.ScheduleRules(i).IsActive
             If filePath <> "" Then
                 For k = i + 1 To AppState.ScheduleRules.Length - 1
-                    otherFilePath = AppState.ScheduleRules(k).FilePath
-                    otherIsProgram = AppState.ScheduleRules(k).IsProgram
+                    otherFilePath = AppState.ScheduleRules(k).Comment
+                    otherIsProgram = AppState.ScheduleRules(k).IsActive
                     ' File paths count as duplicates whatever their IsProgram kind, while titles
                     ' below clash only within the same kind. Empty values never match.
                     If filePath = otherFilePath And Not (otherFilePath = "") Then
@@ -126,11 +126,11 @@ Partial Public Class MainForm2
         Dim otherTitle As String
         For m = 0 To AppState.ScheduleRules.Length - 1
             title = AppState.ScheduleRules(m).Name
-            titleIsProgram = AppState.ScheduleRules(m).IsProgram
+            titleIsProgram = AppState.ScheduleRules(m).IsActive
             If title <> "" Then
                 For n = m + 1 To AppState.ScheduleRules.Length - 1
                     otherTitle = AppState.ScheduleRules(n).Name
-                    otherTitleIsProgram = AppState.ScheduleRules(n).IsProgram
+                    otherTitleIsProgram = AppState.ScheduleRules(n).IsActive
                     If title = otherTitle And Not (otherTitle = "") And titleIsProgram = otherTitleIsProgram Then
                         duplicatedTitle = True
                         m = 10000
@@ -157,7 +157,7 @@ Partial Public Class MainForm2
         End Try
         itemText = AppState.ScheduleRules(AppState.SnapX).Name
         ' The Boolean is stored as a String and turned back with CBool at each use.
-        itemFlag = AppState.ScheduleRules(AppState.SnapX).IsProgram
+        itemFlag = AppState.ScheduleRules(AppState.SnapX).IsActive
 
         _isRefreshing = False
         If AppState.ScrollOffset = 0 Then
@@ -182,8 +182,8 @@ Partial Public Class MainForm2
         Dim entryName As String
         Dim entryLabel As String
         For i = 0 To AppState.SelectedEntries.Length - 1
-            entryName = AppState.SelectedEntries(i).Title
-            entryLabel = AppState.SelectedEntries(i).Path
+            entryName = AppState.SelectedEntries(i).IconFilePath
+            entryLabel = AppState.SelectedEntries(i).Category
             If CBool(itemFlag) And entryName = itemText Then
                 targetIndex = i
                 i = 10000                   'break
@@ -259,7 +259,7 @@ Partial Public Class MainForm2
                 itemTitle = AppState.ScheduleRules(clickedIndex).Name
                 TimelinePanel.Refresh()
 
-                isProgram = AppState.ScheduleRules(clickedIndex).IsProgram
+                isProgram = AppState.ScheduleRules(clickedIndex).IsActive
                 If isProgram Then
                     AppState.ReadyCount = clickedIndex
                     AppState.PendingTitle = itemTitle
@@ -270,7 +270,7 @@ Partial Public Class MainForm2
                     _isSettingEditorText = False
                     ThirdDetailTextBox.Text = itemTitle
                     Dim programFile As String
-                    programFile = AppState.ScheduleRules(AppState.ReadyCount).FilePath
+                    programFile = AppState.ScheduleRules(AppState.ReadyCount).Comment
                     SecondTextBox.Text = programFile
                 Else
                     AppState.ReadCount = clickedIndex
@@ -280,7 +280,7 @@ Partial Public Class MainForm2
                     FourthDetailTextBox.Text = itemTitle
                     _isSettingAltText = False
                     Dim itemFile As String
-                    itemFile = AppState.ScheduleRules(AppState.ReadCount).FilePath
+                    itemFile = AppState.ScheduleRules(AppState.ReadCount).Comment
                     FirstTextBox.Text = itemFile
                 End If
             End If
@@ -404,7 +404,7 @@ Partial Public Class MainForm2
                 ' Stays set while the text boxes and button states are updated from the clicked
                 ' rule.
                 _isUpdatingSelection = True
-                isProgram = AppState.ScheduleRules(clickedIndex).IsProgram
+                isProgram = AppState.ScheduleRules(clickedIndex).IsActive
                 If isProgram Then
                     AppState.ReadyCount = clickedIndex
                     AppState.PendingTitle = itemTitle
@@ -413,7 +413,7 @@ Partial Public Class MainForm2
                     _isSettingEditorText = False
                     ThirdDetailTextBox.Text = itemTitle
                     Dim programFile As String
-                    programFile = AppState.ScheduleRules(AppState.ReadyCount).FilePath
+                    programFile = AppState.ScheduleRules(AppState.ReadyCount).Comment
                     SecondTextBox.Text = programFile
                     FirstButton.Enabled = True
                 Else
@@ -424,7 +424,7 @@ Partial Public Class MainForm2
                     _isSettingAltText = False
                     FourthDetailTextBox.Text = itemTitle
                     Dim itemFile As String
-                    itemFile = AppState.ScheduleRules(AppState.ReadCount).FilePath
+                    itemFile = AppState.ScheduleRules(AppState.ReadCount).Comment
                     FirstTextBox.Text = itemFile
                     SecondButton.Enabled = True
                 End If
