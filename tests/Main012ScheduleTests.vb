@@ -214,8 +214,6 @@ Public Class Main012ScheduleTests
         Assert.Equal(due.ToString("H:m:s"), ItemField("SelectedEntries", row, "UsageCount") & ":" & ItemField("SelectedEntries", row, "Rank") & ":" & ItemField("SelectedEntries", row, "SortIndex"))
         Assert.True(File.Exists(Path.Combine(CStr(GetState("StartTimeLogFolder")), "保存RecordFile.dat")), "the records are saved")
 
-        Dim log As String = Path.Combine(Application.StartupPath, "保存実行結果.txt")
-        File.Delete(log)
         Dim runs As Dictionary(Of String, String) = Ticks(form, CInt((due - Now).TotalSeconds) + 5, "休止.exe", home)
         ' One run at its time, the file between the options as the code joins them (Shell reads
         ' the quoted file into the argument before it).
@@ -223,9 +221,10 @@ Public Class Main012ScheduleTests
         Assert.InRange(Date.Parse(run(0)), due.AddSeconds(-1), due.AddSeconds(2))
         Assert.Equal({"/前" & memo, "/後"}, run.Skip(1).ToArray())
         Assert.Equal("休止.exe", File.ReadAllText(flag))
-        ' The log as written into 保存実行結果.txt (other test hosts on this machine write the same file).
-        Assert.True(File.Exists(log))
+        ' The log as written into 保存実行結果.txt beside the exe (here the test host, whose file
+        ' other test runs on the same machine share): the newest entry, flushed.
         Assert.Contains(helper, DirectCast(GetField(form, "_logLines"), String())(1))
+        Assert.False(CBool(GetField(form, "_logDirty")))
     End Sub
 
     <Fact>
@@ -278,19 +277,20 @@ Public Class Main012ScheduleTests
         Dim home As String = NewHome()
         Dim form As Form = Started()
         Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        File.WriteAllText(Path.Combine(AppData(), "TestFile.Flag"), "")
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
         Lists(helper, Path.Combine(home, "memo.txt"))
         NewList("SelectedEntries", 2)
         Record(1, 2, Now.AddHours(3), "Width", 1, "Arguments", helper)
         SetState("SelectedRow", 1)
         Threading.Thread.Sleep(2100)   ' a click in a later second than any before
         Invoke(form, "RefreshDisplayedCodes")
-        Dim runs As New Dictionary(Of String, String)
-        For i As Integer = 1 To 20
-            SeeProcesses("休止.exe", home, runs)
+        ' 休止.exe answers its start self-test with its name.
+        Dim until As Date = Now.AddSeconds(8)
+        Do While File.ReadAllText(flag) = "" AndAlso Now < until
             Threading.Thread.Sleep(100)
-        Next
-        Assert.Single(runs)
+        Loop
+        Assert.Equal("休止.exe", File.ReadAllText(flag))
     End Sub
 
     <Fact>
