@@ -1633,6 +1633,9 @@ Partial Public Class MainForm2
         Me.ClockTimer.Interval = 1000
         Me.RefreshTimer.Interval = 1000
         AddHandler Me.ClockTimer.Tick, AddressOf OnScheduleTick
+        ' The close: the confirmation (ExitConfirmForm) before, the whistle and the saving after.
+        AddHandler Me.FormClosing, AddressOf HandleFormClosing
+        AddHandler Me.FormClosed, AddressOf HandleFormClosed
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(964, 569)
         ' The design size and scale that the scaling code divides by (ApplyScaledLayout: 964 x 569).
