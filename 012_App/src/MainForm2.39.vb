@@ -101,7 +101,7 @@ Partial Public Class MainForm2
         _isSettingEditorText = False : _isSettingAltText = False
     End Sub
 
-    Private Sub MonitorLoop(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles MonitorWorker.DoWork
+    Private Sub MonitorLoop(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Worker.DoWork
         Static _elapsedSeconds As Long = 0
         Dim dt As Date, lSa1 As Long
         Dim i5funcExternalSeconds As Integer

@@ -51,7 +51,6 @@ Partial Public Class MainForm2
     Friend WithEvents MainTimer As System.Windows.Forms.Timer
     Friend WithEvents MenuButton As System.Windows.Forms.Button
     Friend WithEvents MigrateToEdgeButton As System.Windows.Forms.Button
-    Friend WithEvents MonitorWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents OpenFolderButton As System.Windows.Forms.Button
     Friend WithEvents OpenFolderMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OpenLibraryFolderMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -711,7 +710,6 @@ Partial Public Class MainForm2
         Me.ModeThreeMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ModeTwoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ModeZeroMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MonitorWorker = New System.ComponentModel.BackgroundWorker()
         Me.MoveModeCheck = New System.Windows.Forms.CheckBox()
         Me.NameTextBox = New System.Windows.Forms.TextBox()
         Me.NextButton = New System.Windows.Forms.Button()
