@@ -267,7 +267,7 @@ Friend Class WindowManager
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        _wm.Kill()
+        If Not _wm.HasExited Then _wm.Kill()    ' it ends at once where another one runs
         _wm.WaitForExit()
         _wm.Dispose()
     End Sub
