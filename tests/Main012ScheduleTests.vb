@@ -677,4 +677,16 @@ Public Class Main012ScheduleTests
         End Using
         Assert.Equal(1, DirectCast(GetState("ScheduleRules"), Array).Length)
     End Sub
+
+    <Fact>
+    Public Sub UnusedModeRecordIsUntickedAtEachScan()
+        NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, helper)
+        NewList("SelectedEntries", 2)
+        Record(1, 14, Now.AddSeconds(30), "Width", 1, "Arguments", helper)   ' 使わず
+        Invoke(form, "RefreshSchedule3")
+        Assert.Equal(False, ItemField("SelectedEntries", 1, "IsDefault"))
+    End Sub
 End Class
