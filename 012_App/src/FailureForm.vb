@@ -139,7 +139,7 @@ Public Class FailureForm
 
         str_改行5 = Mid(変数ぱす文字, 文字数その１, 文字数その２ + 1) + vbNewLine     '大元
 
-        Dim 空白 As String = Chr(-32408)
+        Dim 空白 As String = ChrW(&H201D)
 
         変数ぱす文字 = 空白 & 変数ぱす文字 & 空白
 

@@ -579,7 +579,7 @@ Partial Public Class MainForm2
                     red_flag = True
                 End If
                 ' 厳密文字として使用不可なものを処理中断
-                If tmp_str1 = "￥" Or tmp_str1 = "／" Or tmp_str1 = "：" Or tmp_str1 = "＊" Or tmp_str1 = "？" Or tmp_str1 = Chr(-32408) Or tmp_str1 = "＜" Or tmp_str1 = "＞" Or tmp_str1 = "｜" Then
+                If tmp_str1 = "￥" Or tmp_str1 = "／" Or tmp_str1 = "：" Or tmp_str1 = "＊" Or tmp_str1 = "？" Or tmp_str1 = ChrW(&H201D) Or tmp_str1 = "＜" Or tmp_str1 = "＞" Or tmp_str1 = "｜" Then
                     red_flag = True
                 End If
                 ' 使ってはいけない記号
