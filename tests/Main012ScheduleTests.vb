@@ -689,4 +689,21 @@ Public Class Main012ScheduleTests
         Invoke(form, "RefreshSchedule3")
         Assert.Equal(False, ItemField("SelectedEntries", 1, "IsDefault"))
     End Sub
+
+    <Fact>
+    Public Sub RecordMenuLoadsTheRecordAndShowsItsMinimizeFlag()
+        NewHome()
+        Dim form As Form = Started()
+        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+        Lists(helper, helper)
+        NewList("SelectedEntries", 2)
+        Record(1, 3, #7:45:00 AM#, "Width", 1, "Arguments", helper, "Title", "休止", "IsPinned", True)
+        SetState("SelectedRow", 1)
+        ' The menu's Opening (the name has an overload of another signature).
+        form.GetType().GetMethod("OnSelectedItemChanged", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(Object), GetType(ComponentModel.CancelEventArgs)}, Nothing).Invoke(form, {form, New ComponentModel.CancelEventArgs()})
+        Dim minimize As ToolStripMenuItem = DirectCast(GetField(form, "_ExeMinimizeMenuItem"), ToolStripMenuItem)
+        Assert.Equal("実行時にEXE先の画面を最小化", minimize.Text)
+        Assert.True(minimize.Checked)
+        Assert.Equal("1 3 7:45", GetState("ClickCount") & " " & GetState("OpenCount") & " " & DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value & ":" & DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value)
+    End Sub
 End Class
