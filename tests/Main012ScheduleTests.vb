@@ -5,7 +5,6 @@ Imports System.Reflection
 ''' classes are reached in the built exe (its App namespace is shared with other parts).
 ''' </summary>
 Public Class Main012ScheduleTests
-    Implements IDisposable
     Private Shared ReadOnly Exe As String = Path.Combine(MainFolder, "起動時刻管理02.exe")
     Private Shared ReadOnly Program As Assembly = Assembly.LoadFrom(Exe)
     Private Shared ReadOnly State As Type = Program.GetType("App.AppState")
@@ -53,8 +52,6 @@ Public Class Main012ScheduleTests
     ''' the schedule switched on (RunStartup, MainForm2.5.vb).
     ''' </summary>
     Private Shared Function Started() As Form
-        ' The Japanese code page of the host it was written for (Chr of Shift-JIS codes).
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
         Dim form As Form = DirectCast(GetState("MainFormInstance"), Form)
         ' The data folder of this HOME, which the start creates.
         SetState("StartTimeLogFolder", Path.Combine(AppData(), "Galrero", "起動時刻管理2"))
@@ -74,12 +71,6 @@ Public Class Main012ScheduleTests
         SetState("HelpFileName", "")
         Return form
     End Function
-
-    Private ReadOnly Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Threading.Thread.CurrentThread.CurrentCulture = Culture
-    End Sub
 
     Private Shared Function Ctl(form As Form, name As String) As Control
         Return DirectCast(GetField(form, "_" & name), Control)
