@@ -23,10 +23,12 @@ Public Class ViewerCommand013Tests
             Directory.CreateDirectory(Path.Combine(Me.Home, "Desktop"))
             Program = StartExe(Exe, arguments, Me.Home)
             If arguments = "" Then
-                Assert.True(Video.WaitFor(Function()
-                                              If serveClipboard Then Application.DoEvents()
-                                              Return Window("Viewerコマンド設定") IsNot Nothing
-                                          End Function, 20), "the main window shows")
+                Dim shown As Boolean = Video.WaitFor(Function()
+                                                         If serveClipboard Then Application.DoEvents()
+                                                         Return Window("Viewerコマンド設定") IsNot Nothing
+                                                     End Function, 20)
+                If Not shown Then Dispose()   ' the Using that would end them gets no object
+                Assert.True(shown, "the main window shows")
             End If
         End Sub
 
@@ -64,24 +66,40 @@ Public Class ViewerCommand013Tests
                 Catch ex As Exception   ' it has ended
                 End Try
             Next
-            _wm.Dispose()
+            Try
+                _wm.Dispose()
+            Catch ex As InvalidOperationException   ' openbox ended at once: a window manager runs already
+            End Try
         End Sub
     End Class
 
     ''' <summary>
     ''' The visible windows by title, whitespace taken out ("画像固定" CR LF "短切作成" is 画像固定短切作成), read
-    ''' from the X tree at once; of two of one title the newer (higher id) is kept.
+    ''' from the X tree at once; of two of one title the newer (higher id) is kept. xwininfo ends on an X error
+    ''' when a window goes while it reads, so it is tried again, and at last each window's title is read.
     ''' </summary>
     Private Shared Function Windows() As Dictionary(Of String, String)
         Dim visible As New HashSet(Of String)(Video.Capture("xdotool", "search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
         Dim list As New Dictionary(Of String, String)
-        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Video.Capture("xwininfo", "-root -tree"), "(0x[0-9a-f]+) ""(.*?)"": \(", Text.RegularExpressions.RegexOptions.Singleline)
-            Dim id As String = Convert.ToInt64(m.Groups(1).Value, 16).ToString()
-            Dim name As String = Text.RegularExpressions.Regex.Replace(m.Groups(2).Value, "\s", "")
-            If visible.Contains(id) AndAlso (Not list.ContainsKey(name) OrElse CLng(list(name)) < CLng(id)) Then list(name) = id
+        For attempt As Integer = 1 To 5
+            Dim tree As String = Bash("xwininfo -root -tree 2>/dev/null || echo FAILED")
+            If tree.Contains("FAILED") Then Continue For
+            For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(tree, "(0x[0-9a-f]+) ""(.*?)"": \(", Text.RegularExpressions.RegexOptions.Singleline)
+                Add(list, Convert.ToInt64(m.Groups(1).Value, 16).ToString(), m.Groups(2).Value, visible)
+            Next
+            Return list
+        Next
+        For Each line As String In Bash("for w in " & String.Join(" ", visible) & "; do echo ""$w $(xdotool getwindowname $w | tr -d ' \r\n')""; done").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim parts() As String = line.Split({" "c}, 2)
+            If parts.Length = 2 Then Add(list, parts(0), parts(1), visible)
         Next
         Return list
     End Function
+
+    Private Shared Sub Add(list As Dictionary(Of String, String), id As String, title As String, visible As HashSet(Of String))
+        Dim name As String = Text.RegularExpressions.Regex.Replace(title, "\s", "")
+        If visible.Contains(id) AndAlso (Not list.ContainsKey(name) OrElse CLng(list(name)) < CLng(id)) Then list(name) = id
+    End Sub
 
     Private Shared Function Bash(script As String) As String
         Using p As Process = Process.Start(New ProcessStartInfo("bash", "-s") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .StandardOutputEncoding = System.Text.Encoding.UTF8})
@@ -196,6 +214,7 @@ Public Class ViewerCommand013Tests
             LoadPicture(run, picture)
             run.Click("実行")
             Assert.True(Video.WaitFor(Function() Window("半透明Viewer2_") IsNot Nothing OrElse Window("picture.png") IsNot Nothing, 15), "the viewer shows")
+            Assert.True(Video.WaitFor(Function() File.Exists(run.Stored("Viewerコマンド今のOption.dat")), 5))
             Assert.Equal(Japanese, File.ReadAllText(run.Stored("Viewerコマンド今のOption.dat")).Trim())
         End Using
     End Sub
