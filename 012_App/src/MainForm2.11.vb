@@ -149,7 +149,7 @@ Finish:
         SelectEntry(AppState.SelectedRow)
         DetailPicture.Refresh()
     End Sub
-    Private Sub OnFilesDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnFilesDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles EntryListPicture.DragDrop
         TryAddDroppedExe(sender, e)
         If AppState.IsChanged = True Then
             ' RepeatLimit acts as a step counter: only a change made while it is 8 advances it to
@@ -160,7 +160,7 @@ Finish:
             End If
         End If
     End Sub
-    Private Sub OnFileDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnFileDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles EntryListPicture.DragEnter
         ' Every drag is accepted here; unsuitable files are rejected on drop.
         e.Effect = DragDropEffects.Copy
     End Sub
@@ -460,7 +460,7 @@ Finish:
         ListFooterPicture.Refresh()
         DetailPicture.Refresh()
     End Sub
-    Private Sub OnListMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnListMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles EntryListPicture.MouseDown
         Dim selectedPath As String
         Dim row As Integer
         If _isReadOnly = True Then
@@ -512,7 +512,7 @@ Finish:
         AppState.ColumnSpacing = 0
         AppState.IsTopmostPending = True
     End Sub
-    Private Sub OnDragStart(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDragStart(ByVal sender As Object, ByVal e As System.EventArgs) Handles EntryListPicture.MouseEnter
         If IsDialogShown = True Or IsItemLoading = True Or IsMenuShown = True Then Exit Sub
         If _isReadOnly = True Then Exit Sub
         If IsOptionTabActive() = False Then Exit Sub
@@ -524,7 +524,7 @@ Finish:
         EntryListPicture.Focus()
         _hoverArmed = True
     End Sub
-    Private Sub OnListMouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnListMouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EntryListPicture.MouseLeave
         If IsDialogShown = True Or IsItemLoading = True Or IsMenuShown = True Then Exit Sub
         AppState.IsHidden = False
         AppState.IsTopmostPending = False
@@ -535,7 +535,7 @@ Finish:
             DetailPicture.Refresh()
         End If
     End Sub
-    Private Sub OnListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles EntryListPicture.MouseMove
         Dim x As Integer
         Dim y As Integer
         x = e.X
@@ -594,7 +594,7 @@ Finish:
         ' Screen coordinates, so a change here means the cursor really moved.
         _lastCursorPosition = Cursor.Position
     End Sub
-    Private Sub OnListMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnListMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles EntryListPicture.MouseUp
         ' Initialised from ClickCount only on the first call.
         Static _lastSelectedIndex2 As Integer = AppState.ClickCount
         _dragStartTime = Now()

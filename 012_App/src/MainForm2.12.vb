@@ -388,7 +388,7 @@ Done:
     End Sub
 
 
-    Private Sub OnDragDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnDragDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListPanel.DragDrop
         HandleFileDrop(sender, e)
 
         If AppState.IsChanged Then
@@ -400,7 +400,7 @@ Done:
         End If
     End Sub
 
-    Private Sub OnDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListPanel.DragEnter
         e.Effect = DragDropEffects.Copy
     End Sub
 
@@ -430,7 +430,7 @@ Done:
         Return True
     End Function
 
-    Private Sub OnMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListPanel.MouseDown
         If _isReadOnly Then
             AppState.IsBold = True
         End If
@@ -481,7 +481,7 @@ Done:
         AppState.IsBold = True
     End Sub
 
-    Private Sub OnFocusEntered(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnFocusEntered(ByVal sender As Object, ByVal e As EventArgs) Handles ListPanel.MouseEnter
         If IsDialogShown Or IsPopupShown Or IsMenuShown Then Exit Sub
         If _isReadOnly Then Exit Sub
 
@@ -496,7 +496,7 @@ Done:
         _hoverArmed = True
     End Sub
 
-    Private Sub OnMouseLeave(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnMouseLeave(ByVal sender As Object, ByVal e As EventArgs) Handles ListPanel.MouseLeave
         If IsDialogShown Or IsPopupShown Or IsMenuShown Then Exit Sub
 
         AppState.IsHidden = False
@@ -504,7 +504,7 @@ Done:
         ListPanel.Refresh()
     End Sub
 
-    Private Sub OnMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListPanel.MouseMove
         Dim mouseY As Integer = e.Y
         If e.Button = Windows.Forms.MouseButtons.Left Then
             If _mouseDownY - mouseY <> 0 Then

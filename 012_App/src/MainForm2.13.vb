@@ -185,7 +185,7 @@ Partial Public Class MainForm2
     End Sub
 
 
-    Private Sub HandleThumbnailClick(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub HandleThumbnailClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles ListPanel.MouseUp
         _dragStartTime = Now
         ' A click counts only when the mouse comes up where it went down.
         If _mouseDownX = e.X And _mouseDownY = e.Y Then
@@ -197,7 +197,7 @@ Partial Public Class MainForm2
                 filePath = AppState.AlternateMenuItems(index).Title
                 SecondDetailTextBox.Text = filePath
                 PictureBox1.Refresh()
-                ListPictureBox.Refresh()
+                EntryListPicture.Refresh()
                 UpdateButtonStates(1)
                 UpdateExtensionColor()
                 UpdateButtonsState()
@@ -225,7 +225,7 @@ Partial Public Class MainForm2
                     _isBusy2 = False
                 End If
                 ' This is positive when the click falls within FontSize of the right edge.
-                overflow = e.X - ListPictureBox.Width + AppState.FontSize
+                overflow = e.X - EntryListPicture.Width + AppState.FontSize
                 If overflow > 0 Then
                     ItemContextMenu.Show(System.Windows.Forms.Cursor.Position)
                 End If

@@ -3,7 +3,7 @@ Imports Microsoft.VisualBasic.Devices
 Partial Public Class MainForm2
     Inherits System.Windows.Forms.Form
 
-    Private Sub DrawList(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DrawList(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ListPanel.Paint
         If AppState.AutoSaveEnabled Then
             Exit Sub
         End If

@@ -216,7 +216,7 @@ Partial Public Class MainForm2
         Exit Sub
     End Sub
 
-    Private Sub OnListMouseDown2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnListMouseDown2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TimelinePanel.MouseDown
         If _isReadOnly Then
             AppState.IsPenDown = True
         End If
@@ -291,7 +291,7 @@ Partial Public Class MainForm2
         AppState.IsPenDown = True
     End Sub
 
-    Private Sub OnListMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnListMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimelinePanel.MouseEnter
         If IsRendering Or IsPopupShown Or IsItemLoading Then Exit Sub
         If _isReadOnly = True Then Exit Sub
         If IsOptionTabActive() = False Then Exit Sub
@@ -303,13 +303,13 @@ Partial Public Class MainForm2
         _hoverArmed = True
     End Sub
 
-    Private Sub OnListMouseLeave2(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnListMouseLeave2(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimelinePanel.MouseLeave
         If IsRendering Or IsPopupShown Or IsItemLoading Then Exit Sub
         AppState.IsPenDown = False
         TimelinePanel.Refresh()
     End Sub
 
-    Private Sub OnListMouseMove2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnListMouseMove2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TimelinePanel.MouseMove
         Dim moveX, moveY As Integer
         moveX = e.X
         moveY = e.Y
@@ -373,7 +373,7 @@ Partial Public Class MainForm2
         _lastCursorPosition = Cursor.Position
     End Sub
 
-    Private Sub OnListMouseUp2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnListMouseUp2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TimelinePanel.MouseUp
         _dragStartTime = Now
         Dim upX As Integer
         upX = e.X
@@ -437,7 +437,7 @@ Partial Public Class MainForm2
                 ' 300, PenWidth 20, X 285 gives 5, which opens the context menu.
                 overflow = e.X - TimelinePanel.Width + AppState.PenWidth
                 If overflow > 0 Then
-                    ItemContextMenu.Show(Cursor.Position)
+                    OptionContextMenu.Show(Cursor.Position)
                 End If
 
                 ' With unsaved changes, RepeatLimit advances 5 to 6 only on a program item, 6 to 7

@@ -7,7 +7,7 @@ Partial Public Class MainForm2
 
 #Region "ディスプレイ情報 - 概観　描画"
 
-    Private Sub DrawItemList(sender As System.Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DrawItemList(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles TimelinePanel.Paint
 
         If (AppState.AutoSaveEnabled = True) Then Exit Sub
         If (Hidden = True) Then Exit Sub

@@ -5,7 +5,7 @@ Partial Public Class MainForm2
     Dim _newEntryAdded As Boolean
 
 
-    Private Sub RemoveSelectedEntry(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RemoveSelectedEntry(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveEntryMenuItem.Click
         Dim i As Integer = AppState.ClickCount
 
         Dim nE As String = AppState.MenuItems(i).Path
@@ -47,7 +47,7 @@ Partial Public Class MainForm2
 
         FirstDetailTextBox.Text = AppState.MenuItems(AppState.ClickCount).Title
         PictureBox2.Refresh()
-        ListPictureBox.Refresh()
+        EntryListPicture.Refresh()
 
         RefreshEntries()
         RefreshSchedule()
@@ -174,7 +174,7 @@ Partial Public Class MainForm2
             ' jumps there directly instead of animating.
             Dim nnn As Integer = AppState.ClickCount * AppState.Duration
             AppState.ScaleFactor = nnn
-            ListPictureBox.Refresh()
+            EntryListPicture.Refresh()
         Else
             Dim nnnA As Integer = AppState.ClickCount * AppState.Duration
             Dim nnnB As Integer = AppState.ScaleFactor
@@ -203,13 +203,13 @@ Partial Public Class MainForm2
             For i2 As Integer = nnnB To nnnA Step kazanA1
                 AppState.ScaleFactor = i2
                 If i2 Mod kazanV = 0 Then
-                    ListPictureBox.Refresh()
+                    EntryListPicture.Refresh()
                 End If
             Next i2
-            ListPictureBox.Refresh()
+            EntryListPicture.Refresh()
         End If
 
-        ListPictureBox.Refresh()
+        EntryListPicture.Refresh()
 
         RefreshEntries()
         RefreshSchedule()
@@ -237,7 +237,7 @@ Partial Public Class MainForm2
     Private Sub OnPlaceholderClick(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub OnMenuDropDownClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs)
+    Private Sub OnMenuDropDownClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles EntryContextMenu.Closing
         IsPopupShown = False
     End Sub
 
@@ -245,7 +245,7 @@ Partial Public Class MainForm2
     End Sub
 
 
-    Private Sub OnContextMenuOpening(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnContextMenuOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles EntryContextMenu.Opened
 
         ' A pending _isCountDirty flag is used up here: the window is restored and the menu is
         ' left unadjusted.
@@ -279,7 +279,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub PrepareMenuDetails(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub PrepareMenuDetails(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles EntryContextMenu.Opening
         Dim i As Integer = AppState.ClickCount
         Dim nPath As String = AppState.MenuItems(i).Title
         ' A single double-quote character, used to wrap names in menu captions.

@@ -321,7 +321,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnRemoveItemClick(sender As Object, e As EventArgs)
+    Private Sub OnRemoveItemClick(sender As Object, e As EventArgs) Handles RemoveFromListMenuItem.Click
 
         Dim n_hen As Integer
         Dim ss As String
@@ -635,12 +635,12 @@ Partial Public Class MainForm2
         Return True
     End Function
 
-    Private Sub OnContextMenuClosing(sender As Object, e As ToolStripDropDownClosingEventArgs)
+    Private Sub OnContextMenuClosing(sender As Object, e As ToolStripDropDownClosingEventArgs) Handles ItemContextMenu.Closing
 
         Me.IsItemLoading = False
     End Sub
 
-    Private Sub OnContextMenuOpening2(sender As Object, e As EventArgs)
+    Private Sub OnContextMenuOpening2(sender As Object, e As EventArgs) Handles ItemContextMenu.Opened
         Dim point01 As Point
         Dim point03 As Point
         Dim nbarx As Integer

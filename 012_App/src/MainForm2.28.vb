@@ -8,7 +8,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Public Class MainForm2
     Inherits System.Windows.Forms.Form
 
-    Private Sub OnContextMenuOpening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub OnContextMenuOpening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ItemContextMenu.Opening
         Dim tsp As String
         Dim fpop As String
         Dim tpop As String
@@ -226,14 +226,14 @@ p10:
             MenuItem06.Visible = False
         End If
     End Sub
-    Private Sub OnOptionMenuClosing(sender As System.Object, e As System.Windows.Forms.ToolStripDropDownClosingEventArgs)
+    Private Sub OnOptionMenuClosing(sender As System.Object, e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles OptionContextMenu.Closing
         IsMenuShown = False
     End Sub
     ''' <summary>
     ''' The menu moves 5 px right and down. A cursor right of and below its top-left corner is moved
     ''' to 10 px above the menu top. With the top at 200, the cursor goes to Y 190.
     ''' </summary>
-    Private Sub NudgeCursorToMenu(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NudgeCursorToMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptionContextMenu.Opened
         Dim exmou As Point
         Dim hm_yoko As Integer
         Dim hm_tate As Integer
@@ -253,7 +253,7 @@ p10:
         End If
     End Sub
 
-    Private Sub RefreshOptionDetails(sender As System.Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub RefreshOptionDetails(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles OptionContextMenu.Opening
         Dim th As String
         Dim fh As Boolean
         Dim nk As Integer
@@ -330,7 +330,7 @@ p10:
             SearchTextBox.Text = lab1
         End If
     End Sub
-    Private Sub OnRemoveOptionClick(sender As System.Object, e As System.EventArgs)
+    Private Sub OnRemoveOptionClick(sender As System.Object, e As System.EventArgs) Handles RemoveOptionMenuItem.Click
         'オプション削除
         Dim th2q As String
         Dim nk As Integer

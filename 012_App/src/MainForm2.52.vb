@@ -81,7 +81,7 @@ Partial Public Class MainForm2
         ' three narrower than an item: 245, 244 and 241 here. Items are 22 high and separators 6.
         ' Submenu entries share their own width per group, such as 206 below. Keep these relations
         ' when changing a menu width.
-        ApplyControlSettings(PopupMenu1, "-", "-", "245", "396", "メイリオ", 14, "R")
+        ApplyControlSettings(EntryContextMenu, "-", "-", "245", "396", "メイリオ", 14, "R")
         ApplyControlSettings(MenuItem162, "-", "-", "244", "22", "-", "-", "-")
         ApplyControlSettings(MenuItem18, "-", "-", "244", "22", "-", "-", "-")
         ApplyControlSettings(MenuItem242, "-", "-", "244", "22", "-", "-", "-")
@@ -113,7 +113,7 @@ Partial Public Class MainForm2
         ApplyControlSettings(MenuItem04, "-", "-", "244", "22", "-", "-", "-")
         ApplyControlSettings(CenterGroupPanel, "288", "240", "312", "120", "-", "-", "-")
 
-        ApplyControlSettings(PopupMenu2, "-", "-", "379", "440", "メイリオ", 13, "-")
+        ApplyControlSettings(ItemContextMenu, "-", "-", "379", "440", "メイリオ", 13, "-")
 
         ApplyControlSettings(MenuItem172, "-", "-", "378", "22", "-", "-", "-")
         ApplyControlSettings(MenuItem19, "-", "-", "378", "22", "-", "-", "-")
@@ -233,7 +233,7 @@ Partial Public Class MainForm2
         ApplyControlSettings(SideButton2, "16", "16", "112", "56", "MS UI Gothic", 15, "-")
         ApplyControlSettings(RightGroupPanel, "616", "240", "336", "120", "-", "-", "-")
 
-        ApplyControlSettings(PopupMenu4, "-", "-", "257", "308", "メイリオ", 14, "-")
+        ApplyControlSettings(OptionContextMenu, "-", "-", "257", "308", "メイリオ", 14, "-")
 
         ApplyControlSettings(MenuItem182, "-", "-", "256", "22", "-", "-", "-")
         ApplyControlSettings(MenuItem132, "-", "-", "256", "22", "-", "-", "-")
