@@ -17,6 +17,8 @@ fi
 mkdir -p "$HOME/.config/Galrero/DragDrop"
 [ -L "$HOME/.config\\Galrero\\DragDrop\\Timer画像.png" ] || ln -s ".config/Galrero/DragDrop/Timer画像.png" "$HOME/.config\\Galrero\\DragDrop\\Timer画像.png"
 export MONO_IOMAP=all
+# explorer.exe, which 008 and 012 run to show a folder, is a shim that hands it to xdg-open (README).
+export PATH="$here/stubs/HostBin:$PATH"
 # A program started by a "\" path (012 and 007 start the helpers so) finds its DLLs through MONO_PATH.
 export MONO_PATH="$here/build/起動時刻管理/EXE色々:$here/build/起動時刻管理"
 cd "$(dirname "$exe")"

@@ -572,7 +572,7 @@ HF10:
             If System.IO.File.Exists(targetPath) = False And System.IO.Directory.Exists(targetPath) = False Then Exit Sub
 
             LogTextBox.Enabled = False
-            System.Diagnostics.Process.Start(targetPath)
+            HostOpen.Start(targetPath)
             ' The text box stays disabled for 2 seconds, so mouse presses in that time do not
             ' start the file again.
             System.Threading.Thread.Sleep(2000)

@@ -126,7 +126,7 @@ Partial Public Class MainForm
             ' then. Paths that are neither a file nor a folder, such as the placeholder texts,
             ' launch nothing.
             DetailTextBox.Enabled = False
-            Process.Start(path_)
+            HostOpen.Start(path_)
             Thread.Sleep(2000)
             DetailTextBox.Enabled = True
             DetailTextBox.Focus()

@@ -142,7 +142,7 @@ Partial Public Class MainForm
         If DebugCheckBox.Checked = True Then
             Dim target As String = DropLabel.Text
             If File.Exists(target) = True Then
-                System.Diagnostics.Process.Start(target)
+                HostOpen.Start(target)
             End If
             Thread.Sleep(1000)
             ' Unticking re-enters this handler, and the Checked check makes that pass do nothing.

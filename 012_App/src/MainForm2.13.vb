@@ -138,7 +138,7 @@ Partial Public Class MainForm2
                 ' .chm and .txt files open through their associated program; other files are only
                 ' shown in Explorer, and only when IncludeChecked is set.
                 If extension = ".chm" Or extension = ".txt" Then
-                    System.Diagnostics.Process.Start(filePath)
+                    HostOpen.Start(filePath)
                 Else
 
                     'エクスプローラーフォルダでは次を確認する

@@ -537,7 +537,7 @@ A:
                     ' failure report.
                     If secondArg <> "" Then
                         lastCommand = launchText
-                        System.Diagnostics.Process.Start(filePath)
+                        HostOpen.Start(filePath)
                     ElseIf firstArg <> "" Then
                         ' "/select," opens Explorer with the file selected instead of starting it.
                         If firstArg.ToLower = "/select," Then
@@ -548,7 +548,7 @@ A:
                         System.Diagnostics.Process.Start(filePath, firstArg)
                     Else
                         lastCommand = launchText
-                        System.Diagnostics.Process.Start(launchText)
+                        HostOpen.Start(launchText)
                     End If
                 Else
                     Dim argText As String

@@ -681,7 +681,7 @@ Partial Public Class MainForm2
                                                 AppState.SelectedEntries(zn).IsLocked = True
 
                                                 Try
-                                                    System.Diagnostics.Process.Start(gArg2 & gArg3)
+                                                    HostOpen.Start(gArg2 & gArg3)
                                                     Call appendEntryLog(zn)
 
                                                 Catch ex As Exception
@@ -701,7 +701,7 @@ Partial Public Class MainForm2
                                                 AppState.SelectedEntries(zn).IsLocked = True
 
                                                 Try
-                                                    System.Diagnostics.Process.Start(gaaa)
+                                                    HostOpen.Start(gaaa)
                                                     Call appendEntryLog(zn)
 
                                                 Catch ex As Exception
@@ -775,7 +775,7 @@ Partial Public Class MainForm2
                                                 AppState.SelectedEntries(zn).IsLocked = True
 
                                                 Try
-                                                    System.Diagnostics.Process.Start(gaaa)
+                                                    HostOpen.Start(gaaa)
                                                     Call appendEntryLog(zn)
 
                                                 Catch ex As Exception

@@ -977,7 +977,7 @@ Again:
             ShowDetailsCheckBox.Checked = False
             Me.Refresh()
             ' Opened through the shell, so the program associated with the file type shows it.
-            System.Diagnostics.Process.Start(AppState.StartTimeHelpFileName)
+            HostOpen.Start(AppState.StartTimeHelpFileName)
 
             HelpHintLabel.Enabled = False
 

@@ -128,7 +128,7 @@ Partial Class MainForm2
         My.Computer.Keyboard.SendKeys(CStr(65), False)
         My.Computer.Keyboard.SendKeys(CStr(16), False)
         Dim sendToPath As String = Environment.GetFolderPath(Environment.SpecialFolder.SendTo)
-        Process.Start(sendToPath)
+        HostOpen.Start(sendToPath)
     End Sub
 
     ''' <summary>

@@ -714,6 +714,6 @@ Partial Public Class MainForm2
     ''' Opens the folder with the shell's default handler.
     ''' </summary>
     Private Sub OpenLibraryFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenLibraryFolderMenuItem.Click
-        System.Diagnostics.Process.Start(AppState.AnyFileSaveFolder)
+        HostOpen.Start(AppState.AnyFileSaveFolder)
     End Sub
 End Class

@@ -150,7 +150,7 @@ Partial Public Class MainForm2
     End Sub
 
     Private Sub openStartupFolder(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenFolderMenuItem.Click, OpenFolderButton.Click
-        System.Diagnostics.Process.Start(Application.StartupPath)
+        HostOpen.Start(Application.StartupPath)
     End Sub
 
     ''' <summary>

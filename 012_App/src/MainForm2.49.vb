@@ -195,7 +195,7 @@ Partial Public Class MainForm2
 
             ' A failure to open the folder is ignored. The list file below is still opened, and
             ' the program still ends.
-            System.Diagnostics.Process.Start(Application.StartupPath & _
+            HostOpen.Start(Application.StartupPath & _
                                              "\" & _
                                              "exe色々")
 
@@ -205,7 +205,7 @@ Partial Public Class MainForm2
         System.Threading.Thread.Sleep(1000)
 
         '一覧を開く
-        System.Diagnostics.Process.Start(listPath)
+        HostOpen.Start(listPath)
 
         'アプリを終了する
         TrayIcon.Dispose()
@@ -334,13 +334,13 @@ Partial Public Class MainForm2
         FileClose(outputNumber)
 
         'まず対象のフォルダを開く
-        System.Diagnostics.Process.Start(Application.StartupPath)
+        HostOpen.Start(Application.StartupPath)
 
         ' The one-second pause lets the folder window open before the report file is opened.
         System.Threading.Thread.Sleep(1000)
 
         '一覧を開く
-        System.Diagnostics.Process.Start(listPath)
+        HostOpen.Start(listPath)
 
         'アプリを終了する
         TrayIcon.Dispose()

@@ -22,7 +22,7 @@ Partial Public Class MainForm2
     '可変フォーム大きさ
 
     Private Sub OpenAppFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenFolderButton.Click
-        System.Diagnostics.Process.Start(Application.StartupPath)
+        HostOpen.Start(Application.StartupPath)
     End Sub
     '__________________________________________________
 

@@ -253,7 +253,7 @@ Public Class TrayMenu
 
                 Case MenuAction.MusicIntroTray
                     Dim dDir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
-                    System.Diagnostics.Process.Start(dDir)
+                    HostOpen.Start(dDir)
                     AppState.ClickCount = F_編集中時刻項目のインデックス取得(AppState.ShortMusicExeName)
                     With AppState.MainFormInstance
                         .ThirdTextBox.Text = ""
@@ -265,7 +265,7 @@ Public Class TrayMenu
                     F_すぐ画面設定()
                 Case MenuAction.MusicFullTray
                     Dim dDir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
-                    System.Diagnostics.Process.Start(dDir)
+                    HostOpen.Start(dDir)
                     AppState.ClickCount = F_編集中時刻項目のインデックス取得(AppState.ShortMusicExeName)
                     With AppState.MainFormInstance
                         .ThirdTextBox.Text = ""
@@ -282,12 +282,12 @@ Public Class TrayMenu
                     Dim ダウンロードDir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyMusic).ToLower
                     Dim dDir As String = System.IO.Path.GetDirectoryName(ダウンロードDir) & "\Videos"
                     If System.IO.Directory.Exists(dDir) Then
-                        System.Diagnostics.Process.Start(dDir)
+                        HostOpen.Start(dDir)
                     Else
                         ダウンロードDir = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop).ToLower
                         dDir = System.IO.Path.GetDirectoryName(ダウンロードDir) & "\Videos"
                         If System.IO.Directory.Exists(dDir) Then
-                            System.Diagnostics.Process.Start(dDir)
+                            HostOpen.Start(dDir)
 
                         End If
                     End If
@@ -432,7 +432,7 @@ Public Class TrayMenu
             fF一覧 = System.IO.Directory.GetFiles(dDir) '一覧を取得
             ' An empty folder is opened as is.
             If fF一覧.Length = 0 Then
-                System.Diagnostics.Process.Start(dDir)
+                HostOpen.Start(dDir)
                 Exit Sub
             End If
             mダブルクォーテション = Chr(34) '"一つ
@@ -460,7 +460,7 @@ Public Class TrayMenu
                 Next
             Next n回目
         Catch ex As Exception
-            System.Diagnostics.Process.Start(dDir)
+            HostOpen.Start(dDir)
         End Try
     End Sub
 End Class

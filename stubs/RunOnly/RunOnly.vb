@@ -4,6 +4,6 @@
 Module RunOnly
     Sub Main(args() As String)
         Dim file As String = GivenFile(args)
-        If file <> "" Then Diagnostics.Process.Start(file)
+        If file <> "" Then HostOpen.Start(file)
     End Sub
 End Module

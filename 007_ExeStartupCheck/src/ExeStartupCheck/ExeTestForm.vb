@@ -419,7 +419,7 @@ SkipDelete:
             Dim Msg As String = Noofa異常 & "個のファイルに問題が見つかりました" & vbCrLf & "削除されたファイルを復元するなどして実行できるようにして下さい" & vbCrLf & vbCrLf
             Result = MsgBox(Msg)
             ' Opens the report with the program associated with .txt files.
-            Process.Start(ReportFile)
+            HostOpen.Start(ReportFile)
             If Result = MsgBoxResult.No Then
                 End
             End If
