@@ -97,7 +97,7 @@ Public Class ExeStartupCheck007Tests
             Assert.Equal("", lines(2))
             Threading.Thread.Sleep(2500)
             Assert.False(p.HasExited, "the message waits")
-            XDo("key Return")
+            XDo("search --sync --onlyvisible --name ^OK$ mousemove --window %1 5 5 click 1")   ' the message's OK (keys go where the pointer is)
             Assert.True(p.WaitForExit(10000))     ' then it opens the report, which Mono refuses, and ends there
         End Using
         Assert.False(File.Exists(Path.Combine(main, "起動OK.Flag")))
@@ -179,7 +179,7 @@ Public Class ExeStartupCheck007Tests
             Threading.Thread.Sleep(3000)
             Assert.False(p.HasExited, "the message waits")
             Assert.False(File.Exists(Path.Combine(AppData(), "TestFile.Flag")))
-            XDo("key Return")
+            XDo("search --sync --onlyvisible --name ^OK$ mousemove --window %1 5 5 click 1")   ' the message's OK (keys go where the pointer is)
             Assert.True(p.WaitForExit(10000))
         End Using
     End Sub
