@@ -162,7 +162,7 @@ Public Class ShortVideo010Tests
         Using p As Process = StartExe(Exe, "", home)
             Assert.True(WaitFor(Function() Windows("^Open$").Length > 0, 10), "the file dialog opens")
             Threading.Thread.Sleep(500)
-            XDo("type --delay 20 '" & clip & "'")
+            XDo("search --sync --onlyvisible --name ^Open$ mousemove --window %1 40 40 type --delay 20 '" & clip & "'")
             XDo("key Return")
             ' The whole clip: its 3 s, not the 20 s that the player starts with.
             Assert.True(WaitFor(Function() Windows("^[0-9]/3  [0-9]+$").Length > 0, 10), "the player plays the picked file")
@@ -176,7 +176,7 @@ Public Class ShortVideo010Tests
         Using p As Process = StartExe(Exe, "", home)
             Assert.True(WaitFor(Function() Windows("^Open$").Length > 0, 10), "the file dialog opens")
             Threading.Thread.Sleep(500)
-            XDo("key Escape")
+            XDo("search --sync --onlyvisible --name ^Open$ mousemove --window %1 40 40 key Escape")
             Assert.True(p.WaitForExit(5000))
         End Using
     End Sub

@@ -145,7 +145,7 @@ Public Class ViewerCommand013Tests
         run.Click("画像読込")
         Assert.True(Video.WaitFor(Function() Window("Open") IsNot Nothing, 10), "the file dialog opens")
         Threading.Thread.Sleep(500)
-        XDo("type --delay 20 '" & picture & "'")
+        XDo("search --sync --onlyvisible --name ^Open$ mousemove --window %1 40 40 type --delay 20 '" & picture & "'")
         XDo("key Return")
         Assert.True(Video.WaitFor(Function() Shown(picture), 10), "the picture's path is shown")
     End Sub
