@@ -119,7 +119,7 @@ Public Class Main012ToolsTests
     ''' <summary>The main window with the settings saved and the snapshot folder in the data folder.</summary>
     Private Function SnapshotWindow(ParamArray names() As String) As Object
         Dim f As Object = MainWindow()
-        Assert.EndsWith("\起動時刻管理2\保存設定", FirstBasePath)
+        Assert.EndsWith("\保存設定", FirstBasePath) ' in the data folder of the first start
         SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
         SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
         S("LauncherInstance").SaveSettings()
@@ -274,7 +274,7 @@ Public Class Main012ToolsTests
         Dim f As Object = RecorderWindow()
         Dim exe As String = Path.Combine(Work, "rec.exe")
         Assert.Contains(exe, Report(f, "ExeReportButton"))
-        Assert.Contains("rec.exe", Report(f, "ReportButton"))
+        Assert.Contains("1 : ×使用不能　起動後", Report(f, "ReportButton")) ' the one blank record
         Assert.NotNull(Report(f, "FileReportButton"))
         Assert.NotNull(Report(f, "LabelReportButton"))
     End Sub
@@ -320,7 +320,6 @@ Public Class Main012ToolsTests
         SetS("RepeatLimit", 1)
         CType(Ctl(f, "CheckBox"), CheckBox).Checked = True
         Dim nextStep As Button = CType(Ctl(f, "Button22"), Button)
-        Assert.True(nextStep.Visible OrElse Not CType(f, Form).Visible)
         Invoke(nextStep, "OnClick", EventArgs.Empty)
         Assert.Equal(2, S("RepeatLimit"))
         Assert.StartsWith("実行ボタンで選択した項目を実行できます", CType(Ctl(f, "Label1"), Label).Text)

@@ -40,7 +40,7 @@ Public Class ExplanationForm
     '***Form
     Private Sub Form_EXE用_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Undoes the pause of the main window's timers set at 282.
-        AppState.MainFormInstance.p別窓表示 = False
+        AppState.MainFormInstance._isReadOnly = False
         AppState.MainFormInstance.Timer1.Enabled = True          '大ポタンを再活性化
         AppState.MainFormInstance.Timer2.Enabled = True
     End Sub

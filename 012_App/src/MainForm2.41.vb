@@ -505,8 +505,8 @@ Partial Public Class MainForm2
         Dim explanation As New ExplanationForm
         Dim marginWidth, formHeight As Integer
         With explanation
-            ' Set before the viewer is shown. This method never clears it, so later calls return
-            ' at the top.
+            ' Set before the viewer is shown; closing the viewer clears it, so until then later
+            ' calls return at the top.
             _isReadOnly = True
 
             .DescriptionBox.Text = InputTextBox.Text

@@ -624,8 +624,8 @@ Partial Public Class MainForm2
     End Sub
 
     ''' <summary>
-    ''' This method sets _isReadOnly and never clears it, so later calls return without opening
-    ''' another viewer.
+    ''' This method sets _isReadOnly and closing the viewer clears it, so until then later calls
+    ''' return without opening another viewer.
     ''' </summary>
     Private Sub openLogWindow()
         Dim xxs As String = System.Windows.Forms.Application.StartupPath & "\" & AppState.ExecutionResultFileName

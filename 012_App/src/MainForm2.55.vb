@@ -19,7 +19,7 @@ Partial Public Class MainForm2
     Private _scanStartedAt, _scanEndedAt, _viewerAlarmAt As Date
 
     ' Fields that the other forms read and write through AppState.MainFormInstance.
-    Public bbi, bbq, bdg, FormDialH, Formオプション, Frm画像起動1つ目更新中, list選択中, RemoveArray, pコンボボックス表示中, p別窓表示, 起動待ち As Boolean
+    Public bbi, bbq, bdg, FormDialH, Formオプション, Frm画像起動1つ目更新中, list選択中, RemoveArray, pコンボボックス表示中, 起動待ち As Boolean
     Public SelectedDay, SelectedMonth As Integer
     Public azl As Single = 1, azt As Single = 1, fk_ritu As Single = 1, FontRate As Single = 1, FontScale As Single = 1, MGlR As Single = 1, SxR As Single = 1
     Public p幅 As Single = 1, p高 As Single = 1, 右クリックボタン_文字大きさ As Single = 1, 文字倍率 As Single = 1, 表示倍率 As Single = 1
