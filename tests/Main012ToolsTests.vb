@@ -121,6 +121,9 @@ Public Class Main012ToolsTests
         Dim f As Object = MainWindow()
         Assert.EndsWith("\保存設定", FirstBasePath) ' in the data folder of the first start
         SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
+        ' As during the start: the list's selection changes do not yet read the selected snapshot (after the
+        ' start, one whose selection goes back to a name never loaded throws in ShowUsageSummary).
+        SetS("AutoSaveEnabled", True)
         SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
         S("LauncherInstance").SaveSettings()
         For Each name As String In names
