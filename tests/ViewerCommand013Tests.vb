@@ -16,15 +16,18 @@ Public Class ViewerCommand013Tests
         Public ReadOnly Program As Process
         Private ReadOnly _wm As New WindowManager()
 
-        ''' <param name="serveClipboard">Runs this process's message loop meanwhile, so that the program can read what it put on the clipboard.</param>
-        Public Sub New(Optional arguments As String = "", Optional home As String = Nothing, Optional serveClipboard As Boolean = False)
+        ''' <summary>
+        ''' Starts it and waits for its window, running this process's message loop meanwhile: the program reads
+        ''' the clipboard as it starts, which waits on its owner, this process where a test put something there.
+        ''' </summary>
+        Public Sub New(Optional arguments As String = "", Optional home As String = Nothing)
             Me.Home = If(home, NewHome())
             Directory.CreateDirectory(Path.Combine(Me.Home, "Pictures"))
             Directory.CreateDirectory(Path.Combine(Me.Home, "Desktop"))
             Program = StartExe(Exe, arguments, Me.Home)
             If arguments = "" Then
                 Dim shown As Boolean = Video.WaitFor(Function()
-                                                         If serveClipboard Then Application.DoEvents()
+                                                         Application.DoEvents()
                                                          Return Window("Viewerコマンド設定") IsNot Nothing
                                                      End Function, 20)
                 If Not shown Then Dispose()   ' the Using that would end them gets no object
@@ -296,7 +299,7 @@ Public Class ViewerCommand013Tests
     <Fact>
     Public Sub StartedBy012ItOpensWithTheInitialPicture()
         Clipboard.SetText("WinComStart")
-        Using run As New Run(serveClipboard:=True)
+        Using run As New Run()
             run.Click("実行")
             Assert.True(Video.WaitFor(Function() Window("半透明Viewer2_") IsNot Nothing, 15), "the viewer shows")
         End Using
