@@ -52,7 +52,7 @@ Public Class Main012ListTests
         store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
         SetS("SelectedEntries", Array.CreateInstance(CType(S("SelectedEntries"), Array).GetType().GetElementType(), 1))
         SetRecord(0, "AlphaLevel", CByte(14))
-        SetS("ClickCount", 0) : SetS("DragStartX", 0) : SetS("SelectedRow", 0)
+        SetS("ClickCount", 0) : SetS("DragStartX", 0) : SetS("DragStartY", 0) : SetS("SnapX", 0) : SetS("SnapY", 0) : SetS("SelectedRow", 0)
         Return f
     End Function
 
