@@ -187,7 +187,7 @@ Module AppState
         Public FileSize As Long
         Public IconImage As Bitmap, ThumbnailImage As Bitmap
         Public Flag As Boolean, IsFlagged As Boolean, IsScheduled As Boolean, ExeEnabled As Boolean, FileEnabled As Boolean, IsRunning As Boolean, IsArmed As Boolean, IsDisabled As Boolean, eae As Boolean
-        Public TargetTime As Date, ExeOption As String
+        Public ExeOption As String
     End Structure
 
     Public Structure ScheduleRule

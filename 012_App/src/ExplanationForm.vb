@@ -420,7 +420,7 @@ Public Class ExplanationForm
     Public Sub RegisterControlLayout(ByVal 名称 As Object, ByVal X位置 As String, ByVal Y位置 As String, ByVal 幅 As String, ByVal 高さ As String, _
                               ByVal タイトル As String, ByVal 文字サイズ As String, ByVal 倍率種類 As String)
 
-        AppState.MainFormInstance.ds新部品を追加(名称, X位置, Y位置, 幅, 高さ, タイトル, 文字サイズ, 倍率種類)
+        AppState.MainFormInstance.ApplyControlSettings(名称, X位置, Y位置, 幅, 高さ, タイトル, 文字サイズ, 倍率種類)
     End Sub
 
     '*** 大窓の下の作業領域いっぱいに配置する

@@ -547,7 +547,7 @@ Partial Public Class MainForm2
             timeEntry = AppState.WindowBoundsList(timePos).HeightValue
 
             If AppState.SelectedEntries(timeEntry).AlphaLevel <> 11 Then
-                If AppState.SelectedEntries(timeEntry).TargetTime = AppState.LastStopTime Then
+                If AppState.SelectedEntries(timeEntry).CreatedAt = AppState.LastStopTime Then
                     If AppState.SelectedEntries(timeEntry).IsEnabled Then
                         timeActive = timeEntry
                         timePos = 10000
@@ -560,7 +560,7 @@ Partial Public Class MainForm2
             timeNextEntry = AppState.WindowBoundsList(timeNextPos).HeightValue
 
             If AppState.SelectedEntries(timeNextEntry).AlphaLevel <> 11 Then
-                If AppState.SelectedEntries(timeNextEntry).TargetTime = AppState.LastStopTime Then
+                If AppState.SelectedEntries(timeNextEntry).CreatedAt = AppState.LastStopTime Then
                     timeNext = timeNextEntry
                     timeNextPos = 10000
                 End If
@@ -572,7 +572,7 @@ Partial Public Class MainForm2
                 timeWrapEntry = AppState.WindowBoundsList(timeWrapPos).HeightValue
 
                 If AppState.SelectedEntries(timeWrapEntry).AlphaLevel <> 11 Then
-                    If AppState.SelectedEntries(timeWrapEntry).TargetTime = AppState.LastStopTime Then
+                    If AppState.SelectedEntries(timeWrapEntry).CreatedAt = AppState.LastStopTime Then
                         timeNext = timeWrapEntry
                         timeWrapPos = 10000
                     End If

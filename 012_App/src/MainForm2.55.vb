@@ -110,16 +110,17 @@ Partial Public Class MainForm2
     Public Sub Dialog追時間c()
     End Sub
 
-    Public Sub ds新部品を追加(ByVal control As Object, ByVal leftText As String, ByVal topText As String, ByVal widthText As String, ByVal heightText As String, ByVal title As String, ByVal sizeText As String, ByVal scaleKind As String)
-    End Sub
-
     Public Sub w_リスト内容操作()
     End Sub
 
-    Public Sub ログ記録iniを作る為の項目割り当て()
-    End Sub
-
+    ''' <summary>
+    ''' Lists the saved settings, the names that RefreshPresetList has put in SelectionComboBox, in
+    ''' ログ_起動記録, from which NameSelectionForm offers them for SelectionComboBox and LoadPreset.
+    ''' </summary>
     Public Sub ログ記録iniを読む()
+        For Each item As Object In SelectionComboBox.Items
+            ログ_起動記録.Items.Add(item)
+        Next
     End Sub
 
     Public Function 代用非表示Sel(ByVal exeName As String) As Boolean

@@ -10,7 +10,7 @@ Public Class NameSelectionForm
     Private Sub Form設定破壊強制終了焦点為_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.FolderComboBox.Items.Clear()
         AppState.MainFormInstance.ログ_起動記録.Items.Clear()
-        AppState.MainFormInstance.ログ記録iniを作る為の項目割り当て()
+        AppState.MainFormInstance.RefreshPresetList()
         AppState.MainFormInstance.ログ記録iniを読む()
         For I = 0 To (AppState.MainFormInstance.ログ_起動記録.Items.Count - 1)
             Dim aaa As String = CStr(AppState.MainFormInstance.ログ_起動記録.Items(I))
