@@ -272,10 +272,40 @@ Public Class CopyWizard009Tests
 
     ''' <summary>Source PC: the first start reads the saved data and saves it to the stick; then quit.</summary>
     Private Sub SourceSavesToStick()
-        Start("src")
+        SourceFirstStep()
+        ClickExactly("一旦終了")
+    End Sub
+
+    ''' <summary>Source PC: its first start, up to its first step (Yes to the first question).</summary>
+    Private Function SourceFirstStep() As Process
+        Dim p As Process = Start("src")
         Answer("Yes")
         WaitStep("一番最初に")
-        ClickExactly("一旦終了")
+        Return p
+    End Function
+
+    ''' <summary>Both PCs made, the source's data saved to the stick and read on the destination.</summary>
+    Private Function BothPcsRead() As Process
+        MakeBothPcs()
+        SourceSavesToStick()
+        Return DestinationReads()
+    End Function
+
+    ''' <summary>Clicks the button of a file dialog and chooses this file in it.</summary>
+    Private Sub ChooseInDialog(button As String, file_ As String)
+        Click(button)
+        WaitFor("File name:")
+        XDo("key ctrl+a")
+        XDo("type --delay 20 " & file_)
+        XDo("key Return")
+    End Sub
+
+    ''' <summary>Two clicks on 大 make the text of this path larger.</summary>
+    Private Sub AssertZoomEnlarges(text As String)
+        Dim small As Integer = Height(text)
+        Click("大")
+        Click("大")
+        Assert.True(Height(text) > small, "大 makes the path text larger")
     End Sub
 
     ''' <summary>Destination PC: read from the stick (Yes to the two PCs) and find what exists here.</summary>
@@ -292,13 +322,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim home_ As String = NewHome()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = StartExe(Path.Combine(MainFolder, "異Windows間コピー.exe"), "", home_)
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("異Windows間コピー.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("異Windows間コピー.exe", SelfTestAnswer(Path.Combine(MainFolder, "異Windows間コピー.exe"), NewHome()).Trim())
     End Sub
 
     <Fact>
@@ -329,9 +353,7 @@ Public Class CopyWizard009Tests
     <Fact>
     Public Sub PullingTheStickOutEndsTheWizard()
         MakeBothPcs()
-        Dim p As Process = Start("src")
-        Answer("Yes")
-        WaitStep("一番最初に")
+        Dim p As Process = SourceFirstStep()
         Directory.Delete(Stick, True)
         Answer("OK")
         Assert.True(p.WaitForExit(15000), "with no stick left the wizard ends")
@@ -340,9 +362,7 @@ Public Class CopyWizard009Tests
     <Fact>
     Public Sub LoadAndSaveButtonsPutTheMainFoldersFilesOnTheStick()
         MakeBothPcs()
-        Dim p As Process = Start("src")
-        Answer("Yes")
-        WaitStep("一番最初に")
+        Dim p As Process = SourceFirstStep()
         Put(Path.Combine(Folder("src"), "CopyFiles", "copied.ini"), "ini")
         Click("レコード読み込み")
         WaitStep("一旦終了して、USBメモリをコピーしたい")
@@ -356,9 +376,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub DestinationReadsTheStickAndListsWhatItLacks()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         WaitFor("無いEXE一覧 未解決 1  解決 3")
         WaitFor("無いファイル一覧 未解決 1  解決 3")
         Dim exes As String = Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat")
@@ -371,9 +389,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub RecheckCountsAgainAndKeepsTheResolutionsMade()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         ExeTakesTheDummy()
         Put(Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "MZapp")
         Click("ファイルがあるか調査")
@@ -385,19 +401,14 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub MissingExeScreenListsJumpsZoomsAndTakesTheDummy()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         Click("無いEXE一覧")
         WaitFor("EXE　解決数 3 /  総数 4")
         WaitFor("選択No. 1/4")
         ClickIn("EXE　解決数", 935, 192)
         WaitFor("選択No. 4/4")
         Dim path_ As String = "前 " & Path.Combine(ProgramFiles("src"), "App", "app.exe")
-        Dim small As Integer = Height(path_)
-        Click("大")
-        Click("大")
-        Assert.True(Height(path_) > small, "大 makes the path text larger")
+        AssertZoomEnlarges(path_)
         Click("仮")
         Answer("Yes")
         WaitFor("EXE　解決数 4 /  総数 4")
@@ -411,9 +422,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub MissingExeScreenAcceptsThePlannedPath()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         Put(Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "MZapp")
         Click("無いEXE一覧")
         ClickIn("EXE　解決数", 935, 192)
@@ -456,9 +465,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub UsedFilesGoFromTheSourceToTheDestinationByStick()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Quit(DestinationReads())
+        Quit(BothPcsRead())
         Dim p As Process = Start("src")
         WaitStep("コピー元のコンピュータからUSBに未解決のファイルを全てコピー")
         Click("使用ファイルを読み込んで")
@@ -477,9 +484,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub CompletionCheckWaitsForEveryExeAndFile()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         ExeTakesTheDummy()
         FileTakesTheDummy()
         WaitStep("いままで準備した保存情報からレコード情報を作成します")
@@ -490,9 +495,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub RecordsAreBuiltMergedAndSetWithThisPcsPaths()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         ExeTakesTheDummy()
         FileTakesTheDummy()
         Answer("OK")
@@ -521,9 +524,7 @@ Public Class CopyWizard009Tests
     <Fact>
     Public Sub StartingOverDeletesTheWorkData()
         MakeBothPcs()
-        Dim p As Process = Start("src")
-        Answer("Yes")
-        WaitStep("一番最初に")
+        Dim p As Process = SourceFirstStep()
         Click("やりなおし（消去）")
         Answer("Yes")
         Answer("OK")
@@ -560,11 +561,7 @@ Public Class CopyWizard009Tests
         Dim p As Process = DestinationReads()
         Click("無いEXE一覧")
         ClickIn("EXE　解決数", 935, 192)
-        Click("File選択")
-        WaitFor("File name:")
-        XDo("key ctrl+a")
-        XDo("type --delay 20 " & chosen)
-        XDo("key Return")
+        ChooseInDialog("File選択", chosen)
         Answer("Yes")
         WaitFor("EXE　解決数 4 /  総数 4")
         Assert.Contains(Joined(chosen, "解決"), Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat"))
@@ -575,19 +572,14 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub MissingFilesScreenJumpsZoomsAndAcceptsThePlannedPath()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         Dim planned As String = Put(Path.Combine(Home("dst"), "Pictures", "pic.png"), "pic")
         Click("無いファイル一覧")
         WaitFor("選択No. 1/4")
         ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
         WaitFor("選択No. 4/4")
         Dim label As String = "前 " & Path.Combine(Home("src"), "Pictures", "pic.png")
-        Dim small As Integer = Height(label)
-        Click("大")
-        Click("大")
-        Assert.True(Height(label) > small, "大 makes the path text larger")
+        AssertZoomEnlarges(label)
         Click("現在位置に決定")
         Answer("Yes")
         WaitFor("ﾌｧｲﾙ　解決数 4 /  総数 4")
@@ -609,16 +601,10 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub MissingExeScreenRefusesAFileOfAnotherAccount()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Dim p As Process = DestinationReads()
+        Dim p As Process = BothPcsRead()
         Click("無いEXE一覧")
         ClickIn("EXE　解決数", 935, 192)
-        Click("File選択")
-        WaitFor("File name:")
-        XDo("key ctrl+a")
-        XDo("type --delay 20 " & Path.Combine(Home("src"), "Desktop", "tool.exe"))
-        XDo("key Return")
+        ChooseInDialog("File選択", Path.Combine(Home("src"), "Desktop", "tool.exe"))
         Answer("OK")
         WaitFor("EXE　解決数 3 /  総数 4")
         CloseWindow("EXE　解決数")
@@ -634,11 +620,7 @@ Public Class CopyWizard009Tests
         Dim p As Process = DestinationReads()
         Click("無いファイル一覧")
         ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
-        Click("ﾌｧｲﾙ選択")
-        WaitFor("File name:")
-        XDo("key ctrl+a")
-        XDo("type --delay 20 " & chosen)
-        XDo("key Return")
+        ChooseInDialog("ﾌｧｲﾙ選択", chosen)
         Answer("Yes")
         WaitFor("ﾌｧｲﾙ　解決数 4 /  総数 4")
         Assert.Contains(Joined(chosen, "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
@@ -650,9 +632,7 @@ Public Class CopyWizard009Tests
 
     <Fact>
     Public Sub AThirdPcIsTurnedAwayAndTheStickKept()
-        MakeBothPcs()
-        SourceSavesToStick()
-        Quit(DestinationReads())
+        Quit(BothPcsRead())
         MakePc("third")
         SaveMainData("third", {Put(Path.Combine(Home("third"), "Desktop", "x.exe"), "MZx")}, {}, {}, {Record("0  ", 0, 0, 0, 1)})
         Dim p As Process = Start("third")

@@ -31,6 +31,13 @@ Public Class DetailView001Tests
         Return form
     End Function
 
+    ''' <summary>The rows that the list shows for this target.</summary>
+    Private Shared Function RowsOn(target As String) As Dictionary(Of String, String)
+        Using form As MainForm = OpenOn(target)
+            Return Rows(form)
+        End Using
+    End Function
+
     Private Shared Function Rows(form As MainForm) As Dictionary(Of String, String)
         Dim names As String() = CType(GetField(form, "_rowNames"), String())
         Dim values As String() = CType(GetField(form, "_rowValues"), String())
@@ -58,11 +65,14 @@ Public Class DetailView001Tests
         Return photo
     End Function
 
+    ''' <summary>OpenOn the photo of MakePhoto, in a new HOME.</summary>
+    Private Shared Function OpenOnPhoto() As MainForm
+        Return OpenOn(MakePhoto(NewHome()))
+    End Function
+
     <Fact>
     Public Sub ImageFileListsItsDetailsRatingAndTurnedThumbnail()
-        Dim home As String = NewHome()
-        Dim photo As String = MakePhoto(home)
-        Using form As MainForm = OpenOn(photo)
+        Using form As MainForm = OpenOnPhoto()
             Dim list As Dictionary(Of String, String) = Rows(form)
             Assert.Equal("写真.jpg", list("名前"))
             Assert.Equal("写真.jpg", form.FileNameLabel.Text)
@@ -93,13 +103,11 @@ Public Class DetailView001Tests
         Dim home As String = NewHome()
         Dim gif As String = Path.Combine(home, "動き.gif")   ' 2 x 2, two frames of 100 and 300 ms
         File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhAgACAIEAAP8AAAAA/wAAAP///yH/C05FVFNDQVBFMi4wAwEAAAAh+QQACgAAACwAAAAAAgACAAACAwSAAgAh+QQAHgAAACwAAAAAAgACAAACA0ySAgA7"))
-        Using form As MainForm = OpenOn(gif)
-            Dim list As Dictionary(Of String, String) = Rows(form)
-            Assert.Equal("2 枚", list("フレーム数"))
-            Assert.Equal("5 フレーム/秒", list("フレーム率"))
-            Assert.Equal("200 ミリ秒", list("平均フレーム間隔"))
-            Assert.Equal("0.4 秒", list("再生時間"))
-        End Using
+        Dim list As Dictionary(Of String, String) = RowsOn(gif)
+        Assert.Equal("2 枚", list("フレーム数"))
+        Assert.Equal("5 フレーム/秒", list("フレーム率"))
+        Assert.Equal("200 ミリ秒", list("平均フレーム間隔"))
+        Assert.Equal("0.4 秒", list("再生時間"))
     End Sub
 
     <Fact>
@@ -109,12 +117,10 @@ Public Class DetailView001Tests
         Directory.CreateDirectory(Path.Combine(folder, "下"))
         File.WriteAllBytes(Path.Combine(folder, "a.bin"), New Byte(999) {})
         File.WriteAllBytes(Path.Combine(folder, "b.bin"), New Byte(1999) {})
-        Using form As MainForm = OpenOn(folder)
-            Dim list As Dictionary(Of String, String) = Rows(form)
-            Assert.Equal("束", list("名前"))
-            Assert.Equal("2  ※サブフォルダ含まず", list("ファイル数"))
-            Assert.Equal("2.92 KB ( 3,000 バイト )  ※サブフォルダ含まず", list("ファイル合計サイズ"))
-        End Using
+        Dim list As Dictionary(Of String, String) = RowsOn(folder)
+        Assert.Equal("束", list("名前"))
+        Assert.Equal("2  ※サブフォルダ含まず", list("ファイル数"))
+        Assert.Equal("2.92 KB ( 3,000 バイト )  ※サブフォルダ含まず", list("ファイル合計サイズ"))
     End Sub
 
     <Fact>
@@ -207,8 +213,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub DragWheelAndBarScrollTheList()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             Dim rowHeight As Integer = CInt(GetField(form, "_lineHeight"))
             Invoke(form, "ImagePreview_MouseDown", form.ImagePreview, New MouseEventArgs(MouseButtons.Left, 1, 200, 100, 0))
             Invoke(form, "ImagePreview_MouseMove", form.ImagePreview, New MouseEventArgs(MouseButtons.Left, 0, 200, 100 - 2 * rowHeight, 0))
@@ -226,8 +231,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub LeftClickMarksARowThatAnotherCopyPicksUpFromTheSavedFile()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             Array.Clear(SharedState.BitFlags, 0, SharedState.BitFlags.Length)
             ClickRow(form, 0, MouseButtons.Left)
             Assert.True(SharedState.BitFlags(0), "the 名前 row (column 0) is marked")
@@ -245,8 +249,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub RightClickMenuCopiesTheValueTheLineTheMarkedRowsAndAllRows()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             Array.Clear(SharedState.BitFlags, 0, SharedState.BitFlags.Length)
             ClickRow(form, 0, MouseButtons.Left)
             ClickRow(form, RowOf(form, "評価"), MouseButtons.Right)
@@ -266,8 +269,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub TopMostBoxAndMenuItemGoTogetherAndTheMenuCloses()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             Assert.True(form.TopMost, "Load turns it on")
             form.TopMostCheck.Checked = False
             Assert.False(form.TopMost)
@@ -282,8 +284,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub ZoomButtonLeftHalfEnlargesAndRightHalfShrinksToOne()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             SetField(form, "_uiScale", 1.5F)
             Invoke(form, "ZoomButton_MouseDown", form.ZoomButton, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
             Assert.Equal(1.7, CDbl(GetField(form, "_uiScale")), 3)
@@ -296,8 +297,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub ClickOnTheThumbnailOpensOneImageWindow()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             Invoke(form, "IconPreview_Click", form.IconPreview, EventArgs.Empty)
             Invoke(form, "IconPreview_Click", form.IconPreview, EventArgs.Empty)
             Dim windows As New List(Of MainForm2)
@@ -314,8 +314,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub EachStartTakesTheNextCascadePosition()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             Dim positions As String = Path.Combine(AppData(), "Galrero", "DragDrop", "詳細情報位置.txt")
             Assert.Equal("0,16", File.ReadAllText(positions).Trim())
             Assert.Equal(New Point(SharedState.WindowLeft, SharedState.WindowTop), form.Location)
@@ -329,8 +328,7 @@ Public Class DetailView001Tests
 
     <Fact>
     Public Sub WaitWindowTurnsToLoadingAndIsHiddenWhenTheListIsShown()
-        Dim home As String = NewHome()
-        Using form As MainForm = OpenOn(MakePhoto(home))
+        Using form As MainForm = OpenOnPhoto()
             Dim wait As WaitForm = CType(GetField(form, "_waitForm"), WaitForm)
             Assert.Equal("読込中", wait.Label1.Text)
             Assert.False(wait.Visible)

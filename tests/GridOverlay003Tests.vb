@@ -22,14 +22,29 @@ Public Class GridOverlay003Tests
         Application.DoEvents()          ' their windows go now, not under a later test's clicks or keys
     End Sub
 
+    ''' <summary>A test's steps on the settings window that StartGrid opens, then Finish.</summary>
+    Private Sub OnGrid(steps As Action(Of MainForm))
+        Dim form As MainForm = StartGrid()
+        Try
+            steps(form)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    ''' <summary>Moves a scroll bar as its user does: its value, then its Scroll handler.</summary>
+    Private Shared Sub Scroll(form As MainForm, handler As String, bar As HScrollBar, value As Integer)
+        bar.Value = value
+        Invoke(form, handler, bar, New ScrollEventArgs(ScrollEventType.ThumbPosition, value))
+    End Sub
+
     Private Function Pixel(x As Integer, y As Integer) As Integer
         Return AppState.GridBitmap.GetPixel(x, y).ToArgb()
     End Function
 
     <Fact>
     Public Sub StartDrawsPitch20Division5GridOverTheWorkArea()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
             Assert.Equal(area.Width + 1, AppState.GridBitmap.Width)
             Assert.Equal(area.Height + 1, AppState.GridBitmap.Height)
@@ -38,28 +53,22 @@ Public Class GridOverlay003Tests
             Assert.Equal(0, AppState.GridBitmap.GetPixel(110, 510).A) ' see-through between them
             Assert.NotNull(AppState.GridForm.GridPictureBox.Image)
             Assert.Equal(0.5, AppState.GridForm.Opacity, 2)
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ShowCheckBoxShowsAndHidesTheGrid()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             form.GridCheckBox.Checked = False
             Assert.False(AppState.GridForm.Visible)
             form.GridCheckBox.Checked = True
             Assert.True(AppState.GridForm.Visible)
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub FullScreenModeSizesTheGridToTheScreen()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             form.WorkAreaCheckBox.Checked = False
             Assert.False(AppState.AutoHide)
             Assert.Equal(Screen.PrimaryScreen.Bounds.Width + 1, AppState.GridBitmap.Width)
@@ -68,83 +77,64 @@ Public Class GridOverlay003Tests
             form.WorkAreaCheckBox.Checked = True
             Assert.True(AppState.AutoHide)
             Assert.Equal(Screen.PrimaryScreen.WorkingArea.Width + 1, AppState.GridBitmap.Width)
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub LinePitchBySpinBoxAndScrollBar()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             form.WidthUpDown.Value = 50
             Assert.Equal(50, form.WidthScrollBar.Value)
             Assert.Equal(25D, form.ThicknessUpDown.Maximum)         ' thickness up to half the pitch
             Assert.Equal(Color.Gray.ToArgb(), Pixel(250, 510))
             Assert.Equal(Color.LightGray.ToArgb(), Pixel(50, 510))
-            form.WidthScrollBar.Value = 30
-            Invoke(form, "HScrollBar幅_Scroll", form.WidthScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 30))
+            Scroll(form, "HScrollBar幅_Scroll", form.WidthScrollBar, 30)
             Assert.Equal(30D, form.WidthUpDown.Value)
             Assert.Equal(Color.Gray.ToArgb(), Pixel(150, 510))
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub DivisionBySpinBoxAndScrollBar()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             form.DivisionWidthUpDown.Value = 2
             Assert.Equal(2, form.DivisionScrollBar.Value)
             Assert.Equal(Color.Gray.ToArgb(), Pixel(40, 510))
-            form.DivisionScrollBar.Value = 3
-            Invoke(form, "HScrollBar区切り幅_Scroll", form.DivisionScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 3))
+            Scroll(form, "HScrollBar区切り幅_Scroll", form.DivisionScrollBar, 3)
             Assert.Equal(3D, form.DivisionWidthUpDown.Value)
             Assert.Equal(Color.Gray.ToArgb(), Pixel(60, 510))
             Assert.Equal(Color.LightGray.ToArgb(), Pixel(40, 510))
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ThicknessBySpinBoxAndScrollBar()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             Assert.Equal(0, AppState.GridBitmap.GetPixel(101, 510).A)
             form.ThicknessUpDown.Value = 3
             Assert.Equal(3, form.ThicknessScrollBar.Value)
             Assert.Equal(Color.Gray.ToArgb(), Pixel(101, 510))
-            form.ThicknessScrollBar.Value = 1
-            Invoke(form, "HScrollBar太さ_Scroll", form.ThicknessScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 1))
+            Scroll(form, "HScrollBar太さ_Scroll", form.ThicknessScrollBar, 1)
             Assert.Equal(1D, form.ThicknessUpDown.Value)
             Assert.Equal(0, AppState.GridBitmap.GetPixel(101, 510).A)
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub OpacityBySpinBoxAndScrollBar()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             form.OpacityUpDown.Value = 80
             Assert.Equal(80, form.OpacityScrollBar.Value)
             Assert.Equal(0.8, AppState.GridForm.Opacity, 2)
-            form.OpacityScrollBar.Value = 30
-            Invoke(form, "HScrollBar透明度_Scroll", form.OpacityScrollBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 30))
+            Scroll(form, "HScrollBar透明度_Scroll", form.OpacityScrollBar, 30)
             Assert.Equal(30D, form.OpacityUpDown.Value)
             Assert.Equal(0.3, AppState.GridForm.Opacity, 2)
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub LineAndDivisionColoursByDialog()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             form.LineColorDialog.Color = Color.Red
             AnswerSoon(DialogResult.OK)
             form.LineColorButton.PerformClick()
@@ -155,15 +145,12 @@ Public Class GridOverlay003Tests
             form.DivisionColorButton.PerformClick()
             Assert.Equal(Color.Blue.ToArgb(), Pixel(100, 510))
             Assert.Equal(Color.Blue.ToArgb(), form.DivisionColorButton.BackColor.ToArgb())
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub WorkAreaChangeResizesAndRedraws()
-        Dim form As MainForm = StartGrid()
-        Try
+        OnGrid(Sub(form)
             AppState.GridMarginX = 640      ' the work area as it was before a change
             AppState.GridBitmap = New Bitmap(10, 10)
             Invoke(form, "Timer1_Tick", form, EventArgs.Empty)
@@ -171,9 +158,7 @@ Public Class GridOverlay003Tests
             Assert.Equal(area.Width, AppState.GridMarginX)
             Assert.Equal(area.Width + 1, AppState.GridBitmap.Width)
             Assert.Equal(Color.Gray.ToArgb(), Pixel(100, 510))
-        Finally
-            Finish(form)
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
@@ -234,13 +219,7 @@ Public Class GridOverlay003Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim home As String = NewHome()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = StartExe(Exe, "", home)
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("方眼紙表示1.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("方眼紙表示1.exe", SelfTestAnswer(Exe, NewHome()).Trim())
     End Sub
 End Class
 

@@ -48,12 +48,6 @@ Public Class Hibernate005Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim home As String = NewHome()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = StartExe(Exe, "", home)
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("休止.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("休止.exe", SelfTestAnswer(Exe, NewHome()).Trim())
     End Sub
 End Class

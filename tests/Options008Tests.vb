@@ -90,8 +90,7 @@ Public Class Options008Tests
     <Fact>
     Public Sub ShortTimerBuildsItsOptionsAndStartsTheTimerWithThem()
         Dim form As MainForm = Open()
-        Dim song As String = Path.Combine(Home, "Music", "a b.wav")
-        File.WriteAllText(song, "")
+        Dim song As String = MusicFile("a b.wav")
         form.DropLabel.Text = song
         form.MainTabControl.SelectedTab = form.GeneralTab2
         form.RetryUpDown.Value = 2
@@ -126,8 +125,7 @@ Public Class Options008Tests
     <Fact>
     Public Sub ShortMusicBuildsItsOptionsAndPlaysWithThem()
         Dim form As MainForm = Open()
-        Dim song As String = Path.Combine(Home, "Music", "a b.wav")
-        File.WriteAllText(song, "")
+        Dim song As String = MusicFile("a b.wav")
         form.DropLabel.Text = song
         form.MainTabControl.SelectedTab = form.AdvancedTab2
         form.WholeSongCheckBox.Checked = False
@@ -148,8 +146,7 @@ Public Class Options008Tests
     <Fact>
     Public Sub PlayingReadsBackWhatThePlayerChanged()
         Dim form As MainForm = Open()
-        Dim song As String = Path.Combine(Home, "Music", "c.wav")
-        File.WriteAllText(song, "")
+        Dim song As String = MusicFile("c.wav")
         Dim changes() As String = {"演奏秒,20", "開始位置,5", "終了位置,30", "繰り返し,3", "予備,0", "ファイル,""" & song & """"}
         File.WriteAllText(Path.Combine(AppData(), "Galrero", "DragDrop", "簡易音楽変更設定.dat"), String.Join(vbCrLf, changes) & vbCrLf)
         form.MainTabControl.SelectedTab = form.AdvancedTab2
@@ -249,14 +246,12 @@ Public Class Options008Tests
     Public Sub PickingALineInEitherListSelectsItsFile()
         Dim form As MainForm = Open()
         SearchDesktop(form)
-        Dim second As Point = form.DetailTextBox.GetPositionFromCharIndex(form.DetailTextBox.GetFirstCharIndexFromLine(1)) + New Size(3, 3)
-        Invoke(form, "HighlightParentheses", second.X, second.Y)
+        PickLine(form, "HighlightParentheses", form.DetailTextBox, form.DetailTextBox.GetFirstCharIndexFromLine(1))
         Dim picked As String = form.DropLabel.Text
         Assert.Equal(form.FoundFiles(2), picked)
         Assert.Equal("挿入ファイル名", form.DropTargetLabel.Text)
         form.AutoSaveCheckBox.Checked = False
-        Dim first As Point = form.LogTextBox.GetPositionFromCharIndex(0) + New Size(3, 3)
-        Invoke(form, "SelectResultAtPoint", first.X, first.Y)
+        PickLine(form, "SelectResultAtPoint", form.LogTextBox, 0)
         Assert.Equal(form.FoundFiles(1), form.DropLabel.Text)
         Assert.NotEqual(picked, form.DropLabel.Text)
     End Sub
@@ -264,8 +259,7 @@ Public Class Options008Tests
     <Fact>
     Public Sub DroppingAFileOrItsShortcutSelectsTheFile()
         Dim form As MainForm = Open()
-        Dim target As String = Path.Combine(Home, "Music", "drop.wav")
-        File.WriteAllText(target, "")
+        Dim target As String = MusicFile("drop.wav")
         Invoke(form, "OnFileDropped", form.DropLabel, Dropped(target))
         Assert.Equal(target, form.DropLabel.Text)
         form.DropLabel.Text = ""
@@ -274,6 +268,19 @@ Public Class Options008Tests
         link.Save()
         Invoke(form, "OnFileDropped", form.DropTargetLabel, Dropped(Path.Combine(Home, "drop.lnk")))
         Assert.Equal(target, form.DropLabel.Text)
+    End Sub
+
+    ''' <summary>An empty file of this name in Music.</summary>
+    Private Function MusicFile(name As String) As String
+        Dim file As String = Path.Combine(Home, "Music", name)
+        IO.File.WriteAllText(file, "")
+        Return file
+    End Function
+
+    ''' <summary>Picks the line of a list box that starts at this character, through the form's handler of a click there.</summary>
+    Private Shared Sub PickLine(form As MainForm, handler As String, box As TextBoxBase, charIndex As Integer)
+        Dim at As Point = box.GetPositionFromCharIndex(charIndex) + New Size(3, 3)
+        Invoke(form, handler, at.X, at.Y)
     End Sub
 
     Private Shared Function Dropped(file As String) As DragEventArgs
@@ -311,16 +318,13 @@ Public Class Options008Tests
 
     <Fact>
     Public Sub StartRequestForShortMusicSearchesTheMusicAndLeadsToItsTab()
-        For Each name As String In {"a.wma", "b.mp3"}
-            File.WriteAllText(Path.Combine(Home, "Music", name), "")
-        Next
+        MusicFile("a.wma") : MusicFile("b.mp3")
         Dim request As String = Path.Combine(AppData(), "Galrero", "DragDrop", "Option操作.dat")
         File.WriteAllText(request, "短時音楽")
         Dim form As MainForm = Open()
         Assert.False(File.Exists(request))
         Assert.Equal("「.wma」該当 1 / 総数 2", form.DragHintLabel.Text)
-        Dim first As Point = form.DetailTextBox.GetPositionFromCharIndex(0) + New Size(3, 3)
-        Invoke(form, "HighlightParentheses", first.X, first.Y)
+        PickLine(form, "HighlightParentheses", form.DetailTextBox, 0)
         Assert.Equal(Path.Combine(Home, "Music", "a.wma"), form.DropLabel.Text)
         Assert.Same(form.AdvancedTab2, form.MainTabControl.SelectedTab)
     End Sub
@@ -415,11 +419,6 @@ Public Class Options008Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = StartExe(Path.Combine(Helpers, "各Exeのオプション作成1.exe"), "", Home)
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("各Exeのオプション作成1.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("各Exeのオプション作成1.exe", SelfTestAnswer(Path.Combine(Helpers, "各Exeのオプション作成1.exe"), Home).Trim())
     End Sub
 End Class

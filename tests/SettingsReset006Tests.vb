@@ -84,12 +84,7 @@ Public Class SettingsReset006Tests
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
         Fill()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = Start()
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("起動時刻管理_リセット.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("起動時刻管理_リセット.exe", SelfTestAnswer(Path.Combine(Main, "起動時刻管理_リセット.exe"), Home).Trim())
         Assert.True(File.Exists(Path.Combine(Main, "起動OK.Flag")), "the self-test deletes nothing")
     End Sub
 

@@ -313,12 +313,6 @@ Public Class ShortTimer011Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim home As String = TimerHome()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "試験")
-        Using p As Process = StartExe(Exe, "", home)
-            Assert.True(p.WaitForExit(30000))
-        End Using
-        Assert.Equal("短時間タイマー.exe", File.ReadAllText(flag))
+        Assert.Equal("短時間タイマー.exe", SelfTestAnswer(Exe, TimerHome(), "試験", 30))
     End Sub
 End Class

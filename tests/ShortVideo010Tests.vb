@@ -117,6 +117,18 @@ Public Class ShortVideo010Tests
         Return player
     End Function
 
+    ''' <summary>Starts the program on this file (written as a Windows caller writes it, quoted) and these options.</summary>
+    Private Function StartOn(file As String, options As String, home As String) As Process
+        Return StartExe(Exe, """" & Win(file) & """ " & options, home)
+    End Function
+
+    ''' <summary>Waits for the file dialog, then puts the pointer on it and sends it these xdotool keys or text.</summary>
+    Private Shared Sub InFileDialog(keys As String)
+        Assert.True(WaitFor(Function() Windows("^Open$").Length > 0, 10), "the file dialog opens")
+        Threading.Thread.Sleep(500)
+        XDo("search --sync --onlyvisible --name ^Open$ mousemove --window %1 40 40 " & keys)
+    End Sub
+
     <Fact>
     Public Sub CommandLineSegmentIsSizedPlacedAndCounted()
         Dim home As String = NewHome()
@@ -148,7 +160,7 @@ Public Class ShortVideo010Tests
         Dim home As String = NewHome()
         Dim clip As String = MakeAvi(home, 10)
         Dim watch As Stopwatch = Stopwatch.StartNew()
-        Using p As Process = StartExe(Exe, """" & Win(clip) & """ /専用短時動画/開始秒1/再生秒2", home)
+        Using p As Process = StartOn(clip, "/専用短時動画/開始秒1/再生秒2", home)
             Assert.True(WaitFor(Function() Windows("^[0-9]/2  [0-9]+$").Length > 0, 10), "the player counts the seconds in its title")
             Assert.True(p.WaitForExit(10000))
             Assert.InRange(watch.Elapsed.TotalSeconds, 2, 8)
@@ -160,9 +172,7 @@ Public Class ShortVideo010Tests
         Dim home As String = NewHome()
         Dim clip As String = MakeAvi(home, 3)
         Using p As Process = StartExe(Exe, "", home)
-            Assert.True(WaitFor(Function() Windows("^Open$").Length > 0, 10), "the file dialog opens")
-            Threading.Thread.Sleep(500)
-            XDo("search --sync --onlyvisible --name ^Open$ mousemove --window %1 40 40 type --delay 20 '" & clip & "'")
+            InFileDialog("type --delay 20 '" & clip & "'")
             XDo("key Return")
             ' The whole clip: its 3 s, not the 20 s that the player starts with.
             Assert.True(WaitFor(Function() Windows("^[0-9]/3  [0-9]+$").Length > 0, 10), "the player plays the picked file")
@@ -174,9 +184,7 @@ Public Class ShortVideo010Tests
     Public Sub CancellingTheFileDialogEnds()
         Dim home As String = NewHome()
         Using p As Process = StartExe(Exe, "", home)
-            Assert.True(WaitFor(Function() Windows("^Open$").Length > 0, 10), "the file dialog opens")
-            Threading.Thread.Sleep(500)
-            XDo("search --sync --onlyvisible --name ^Open$ mousemove --window %1 40 40 key Escape")
+            InFileDialog("key Escape")
             Assert.True(p.WaitForExit(5000))
         End Using
     End Sub
@@ -190,7 +198,7 @@ Public Class ShortVideo010Tests
         ' The missing file is caught by the parser (its 5 s timer), the music by the player's check (3 s).
         For Each item As KeyValuePair(Of String, Double) In {New KeyValuePair(Of String, Double)(Path.Combine(home, "none.avi"), 5), New KeyValuePair(Of String, Double)(music, 3)}
             Dim watch As Stopwatch = Stopwatch.StartNew()
-            Using p As Process = StartExe(Exe, """" & Win(item.Key) & """ /秒3", home)
+            Using p As Process = StartOn(item.Key, "/秒3", home)
                 Assert.True(WaitFor(Function() Windows("^OK$").Length > 0, 10), "a message is shown")
                 Assert.True(p.WaitForExit(10000))
                 Assert.InRange(watch.Elapsed.TotalSeconds, item.Value, item.Value + 2.5)
@@ -204,7 +212,7 @@ Public Class ShortVideo010Tests
         Dim home As String = NewHome()
         Dim bad As String = Path.Combine(home, "broken.avi")
         File.WriteAllBytes(bad, New Byte(299) {})
-        Using p As Process = StartExe(Exe, """" & Win(bad) & """ /秒3", home)
+        Using p As Process = StartOn(bad, "/秒3", home)
             Assert.True(WaitFor(Function() Windows("^OK$").Length > 0, 10), "the error is shown")
             Assert.True(p.WaitForExit(10000))
         End Using
@@ -219,7 +227,7 @@ Public Class ShortVideo010Tests
         Dim home As String = NewHome()
         Dim clip As String = MakeAvi(home, 60)
         For Each change As String In {"-remove _NET_WM_STATE -id MAIN", "-f _NET_WM_STATE 32a -set _NET_WM_STATE _NET_WM_STATE_HIDDEN -id PLAYER"}
-            Using p As Process = StartExe(Exe, """" & Win(clip) & """ /再生秒30", home)
+            Using p As Process = StartOn(clip, "/再生秒30", home)
                 Assert.True(WaitFor(Function() Windows("^[0-9]+/30  [0-9]+$").Length > 0, 10))
                 Threading.Thread.Sleep(500)
                 Assert.False(p.HasExited)
@@ -231,12 +239,6 @@ Public Class ShortVideo010Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim home As String = NewHome()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = StartExe(Exe, "", home)
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("短時動画再生.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("短時動画再生.exe", SelfTestAnswer(Exe, NewHome()).Trim())
     End Sub
 End Class

@@ -212,12 +212,6 @@ Public Class SimpleTimer004Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim home As String = NewHome()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = StartExe(Exe, "", home)
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("簡易タイマー.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("簡易タイマー.exe", SelfTestAnswer(Exe, NewHome()).Trim())
     End Sub
 End Class

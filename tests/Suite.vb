@@ -77,6 +77,19 @@ Public Module Suite
         Leftovers.Clear()
     End Sub
 
+    ''' <summary>
+    ''' The start self-test of a part: with %AppData%\TestFile.Flag (holding flagText) there, the exe started with
+    ''' this HOME shows its start check, writes its file name into the flag and ends. Gives what the flag then holds.
+    ''' </summary>
+    Public Function SelfTestAnswer(exePath As String, home As String, Optional flagText As String = "", Optional seconds As Integer = 20) As String
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, flagText)
+        Using p As Process = StartExe(exePath, "", home)
+            Assert.True(p.WaitForExit(seconds * 1000), "the self-test ends the program")
+        End Using
+        Return File.ReadAllText(flag)
+    End Function
+
     ''' <summary>Runs xdotool against this display (moving the pointer, typing).</summary>
     Public Sub XDo(arguments As String)
         Using p As Process = Process.Start(New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False})

@@ -216,7 +216,7 @@ Public Class ViewerCommand013Tests
             Dim picture As String = MakePng(run.Home)
             LoadPicture(run, picture)
             run.Click("実行")
-            Assert.True(Video.WaitFor(Function() Window("半透明Viewer2_") IsNot Nothing OrElse Window("picture.png") IsNot Nothing, 15), "the viewer shows")
+            Assert.True(Video.WaitFor(Function() Window("picture.png") IsNot Nothing, 15), "the viewer shows the picture")
             Assert.True(Video.WaitFor(Function() File.Exists(run.Stored("Viewerコマンド今のOption.dat")), 5))
             Assert.Equal(Japanese, File.ReadAllText(run.Stored("Viewerコマンド今のOption.dat")).Trim())
         End Using
@@ -294,15 +294,34 @@ Public Class ViewerCommand013Tests
 
     ''' <summary>
     ''' 012 starts the program with WinComStart on the clipboard: it then opens with its initial picture, so that
-    ''' 実行 runs the viewer at once. (Its WinComEnd answer at the close leaves with it: see the README.)
+    ''' 実行 runs the viewer on it at once. (Its WinComEnd answer at the close leaves with it: see the README.)
     ''' </summary>
     <Fact>
     Public Sub StartedBy012ItOpensWithTheInitialPicture()
         Clipboard.SetText("WinComStart")
         Using run As New Run()
             run.Click("実行")
-            Assert.True(Video.WaitFor(Function() Window("半透明Viewer2_") IsNot Nothing, 15), "the viewer shows")
+            Assert.True(Video.WaitFor(Function() ShownWithin("初期画像.png"), 15), "the viewer shows the initial picture")
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Started by 012, it answers at its close with WinComEnd and the options on the clipboard, which 012 polls for
+    ''' (the close's handler called in this process, which then owns the clipboard: X keeps none once its owner
+    ''' ends, so another process never reads it; see the README).
+    ''' </summary>
+    <Fact>
+    Public Sub StartedBy012ItAnswersWithTheOptionsAtTheClose()
+        NewHome()
+        Using form As New App.CommandSettings.MainForm()
+            Invoke(GetField(form, "_layerBuilder"), "Initialize")
+            form.IsStarted = True
+            SetField(form, "_commandArguments", Japanese)
+            Invoke(form, "MainFormClosed", form, New FormClosedEventArgs(CloseReason.UserClosing))
+        End Using
+        Dim answer As String = Clipboard.GetText()
+        Clipboard.Clear()   ' no answer left for the 012 tests
+        Assert.Equal("WinComEnd" & Japanese, answer)
     End Sub
 
     <Fact>
@@ -392,12 +411,6 @@ Public Class ViewerCommand013Tests
 
     <Fact>
     Public Sub SelfTestAnswersWithItsExeName()
-        Dim home As String = NewHome()
-        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
-        File.WriteAllText(flag, "")
-        Using p As Process = StartExe(Exe, "", home)
-            Assert.True(p.WaitForExit(20000))
-        End Using
-        Assert.Equal("Viewerのコマンド.exe", File.ReadAllText(flag).Trim())
+        Assert.Equal("Viewerのコマンド.exe", SelfTestAnswer(Exe, NewHome()).Trim())
     End Sub
 End Class

@@ -4,7 +4,7 @@
 Module TranslucentViewer
     Sub Main(args() As String)
         Dim form As New Form With {.Text = "半透明Viewer2_", .ClientSize = New Size(640, 480)}
-        Dim file As String = GivenFile(args)
+        Dim file As String = GivenPicture(String.Join(" ", args))
         If file <> "" Then
             form.Text = Path.GetFileName(file)
             ' Read through System.IO, which follows the "\" paths that GDI+ does not.
@@ -12,4 +12,17 @@ Module TranslucentViewer
         End If
         Application.Run(form)
     End Sub
+
+    ''' <summary>
+    ''' The picture in the command line, read as one text as the suite's programs with "/" options read theirs
+    ''' (010's ParseCommandLine): its quotes are taken off and the path ends where the options' "/" begins,
+    ''' so 013's 実行 passes "picture/options" in one pair of quotes. A path here holds "/" itself, so it is
+    ''' the longest head, ended before a "/", a space or the end, that names a file; "" when none does.
+    ''' </summary>
+    Function GivenPicture(line As String) As String
+        For n As Integer = line.Length To 1 Step -1
+            If (n = line.Length OrElse line(n) = "/"c OrElse line(n) = " "c) AndAlso IO.File.Exists(line.Substring(0, n)) Then Return line.Substring(0, n)
+        Next
+        Return ""
+    End Function
 End Module
