@@ -33,9 +33,29 @@ Partial Public Class MainForm2
         Return System.Windows.Forms.Application.StartupPath & "\" & fileName
     End Function
 
-    ''' <summary>Brings the main window to the front after a drop has been handled.</summary>
+    ''' <summary>
+    ''' Brings the drop window (DragDropForm, open while this window is hidden) to the front when it
+    ''' refuses a drop, so that its message is seen.
+    ''' </summary>
     Public Sub set_focus_hwnd(ByVal mode As Integer)
-        Me.Activate()
+        For Each openForm As Form In System.Windows.Forms.Application.OpenForms
+            If TypeOf openForm Is DragDropForm Then openForm.Activate()
+        Next
+    End Sub
+
+    ''' <summary>Redraws the registered records (PictureBoxRec), as its caller's comment says.</summary>
+    Private Sub RefreshRegisteredItems(ByVal mode As Integer)
+        PictureBoxRec.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the saved settings, the names that RefreshPresetList has put in SelectionComboBox, in
+    ''' ログ_起動記録, from which NameSelectionForm offers them for SelectionComboBox and LoadPreset.
+    ''' </summary>
+    Public Sub ログ記録iniを読む()
+        For Each item As Object In SelectionComboBox.Items
+            ログ_起動記録.Items.Add(item)
+        Next
     End Sub
 
     ' The steps below are called under names that no file holds and that match none of
@@ -57,9 +77,6 @@ Partial Public Class MainForm2
     End Sub
 
     Private Sub PlayFeedback(ByVal mode As Integer)
-    End Sub
-
-    Private Sub RefreshRegisteredItems(ByVal mode As Integer)
     End Sub
 
     Private Sub SelectViewPage(ByVal mode As Integer)
@@ -111,16 +128,6 @@ Partial Public Class MainForm2
     End Sub
 
     Public Sub w_リスト内容操作()
-    End Sub
-
-    ''' <summary>
-    ''' Lists the saved settings, the names that RefreshPresetList has put in SelectionComboBox, in
-    ''' ログ_起動記録, from which NameSelectionForm offers them for SelectionComboBox and LoadPreset.
-    ''' </summary>
-    Public Sub ログ記録iniを読む()
-        For Each item As Object In SelectionComboBox.Items
-            ログ_起動記録.Items.Add(item)
-        Next
     End Sub
 
     Public Function 代用非表示Sel(ByVal exeName As String) As Boolean
