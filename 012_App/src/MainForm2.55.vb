@@ -58,6 +58,14 @@ Partial Public Class MainForm2
         Next
     End Sub
 
+    ''' <summary>
+    ''' 1 is the warning sound of a refused add (so its callers' comment), the Beep that the
+    ''' program's other warnings give; 0, after an add, names no sound and stays silent.
+    ''' </summary>
+    Private Sub PlayFeedback(ByVal mode As Integer)
+        If mode = 1 Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Beep)
+    End Sub
+
     ' The steps below are called under names that no file holds and that match none of
     ' MainForm2's methods. Nothing in the program says what they did beyond their callers'
     ' names, so they change nothing yet.
@@ -74,9 +82,6 @@ Partial Public Class MainForm2
     End Sub
 
     Private Sub NotifyError(ByVal mode As Integer)
-    End Sub
-
-    Private Sub PlayFeedback(ByVal mode As Integer)
     End Sub
 
     Private Sub SelectViewPage(ByVal mode As Integer)
