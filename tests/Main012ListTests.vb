@@ -64,6 +64,21 @@ Public Class Main012ListTests
         records.SetValue(box, i)
     End Sub
 
+    ''' <summary>
+    ''' Two records, both copies of the set-up's record (使わず), record i with the given fields (name,
+    ''' value, ...), and the order that the window shows them in rebuilt.
+    ''' </summary>
+    Private Shared Sub TwoRecords(i As Integer, ParamArray fields() As Object)
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
+        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
+        SetS("SelectedEntries", two)
+        For k As Integer = 0 To fields.Length - 1 Step 2
+            SetRecord(i, CStr(fields(k)), fields(k + 1))
+        Next
+        S("TimerInstance").RebuildSortOrder()
+    End Sub
+
     Private Sub WriteList(name As String, header As String, ParamArray lines() As String)
         File.WriteAllLines(Path.Combine(Data, name), {header & " :" & (lines.Length + 1) & " _Version"}.Concat(lines).Concat({"END"}), Text.Encoding.Unicode)
     End Sub
@@ -98,8 +113,10 @@ Public Class Main012ListTests
 
     ''' <summary>
     ''' Runs the action while a timer of this (the UI) thread answers the dialogs that it opens, in
-    ''' turn: a form's type name closes that form, "type name|path" drops the path on it, another
-    ''' text clicks the button with that text (a message box's Yes, No or OK). Returns the answers given.
+    ''' turn: a form's type name closes that form, "type name|path" drops the path on it (chooses it in
+    ''' a file dialog, "DialogForm|path"), "type name.control=value" sets a combo's index or a number
+    ''' box's value, another text clicks the button with that text (a message box's Yes, No or OK).
+    ''' Returns the answers given.
     ''' </summary>
     Private Shared Function Answering(action As Action, ParamArray answers() As String) As String()
         Dim given As New List(Of String)
@@ -114,7 +131,14 @@ Public Class Main012ListTests
                             given.Add(answer) : form.Close() : Return
                         End If
                         If answer.StartsWith(form.GetType().Name & "|") Then
-                            given.Add(answer) : Invoke(form, "OnDragDrop", Drop(answer.Split("|"c)(1))) : Return
+                            given.Add(answer)
+                            If form.GetType().Name = "DialogForm" Then Chosen(form, answer.Split("|"c)(1)) Else Invoke(form, "OnDragDrop", Drop(answer.Split("|"c)(1)))
+                            Return
+                        End If
+                        If answer.StartsWith(form.GetType().Name & ".") Then
+                            Dim control As Object = Ctl(form, answer.Split("."c, "="c)(1))
+                            CallByName(control, If(TypeOf control Is ComboBox, "SelectedIndex", "Value"), CallType.Set, answer.Split("="c)(1))
+                            given.Add(answer) : Return
                         End If
                         Dim button As Button = FindButton(form, answer)
                         If button IsNot Nothing Then
@@ -127,6 +151,13 @@ Public Class Main012ListTests
         End Using
         Return given.ToArray()
     End Function
+
+    ''' <summary>Chooses a path in a file dialog (Mono's DialogForm): types it into its name box and opens it.</summary>
+    Private Shared Sub Chosen(dialog As Form, p As String)
+        Dim names As Control = dialog.Controls.Cast(Of Control)().First(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)
+        names.Text = p
+        dialog.Controls.Cast(Of Control)().OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+    End Sub
 
     Private Shared Function FindButton(parent As Control, text As String) As Button
         For Each c As Control In parent.Controls
@@ -256,15 +287,25 @@ Public Class Main012ListTests
         Dim unused As String = MakeFile("tools/a.exe")
         f.RegisterExecutable(unused)
         ' Two records: one runs base.exe (now second in the list), one runs no EXE (slot 0).
-        Dim records As Array = CType(S("SelectedEntries"), Array)
-        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
-        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
-        SetS("SelectedEntries", two)
-        SetRecord(0, "Width", 2)
-        S("TimerInstance").RebuildSortOrder()
+        TwoRecords(0, "Width", 2)
         Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedExeClick", f, EventArgs.Empty), "Yes"))
         Assert.Equal({Base("exe")}, Titles("MenuItems"))
         Assert.DoesNotContain(unused, Saved("保存ExeFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub ExeTypeAndLeadSecondsFromItsSettingsDialogSavedAndReadBack()
+        Dim f As Object = MainWindow()
+        f.RegisterExecutable(MakeFile("tools/a.exe"))
+        Dim answers() As String = {"ExeSettingsForm.TypeComboBox=4", "ExeSettingsForm.SecondsNumeric=7", "ExeSettingsForm"}
+        Assert.Equal(answers, Answering(Sub() Invoke(f, "OnDialogClick", f, EventArgs.Empty), answers))
+        f.RefreshEntries()   ' the EXE list's next save
+        Dim store As Object = S("WindowTrackerInstance")
+        store.LoadExeFiles()
+        SetS("ClickCount", 1)
+        Invoke(f, "PrepareMenuDetails", f, New ComponentModel.CancelEventArgs())
+        Assert.Equal("拡張子属性  " & S("SettingsInstance").CategoryNames(4), Ctl(f, "FourthMenuItem").Text)
+        Assert.Equal("－　<<　7秒前に実行　>>　＋", Ctl(f, "MenuItem24").Text)
     End Sub
 
     <Fact>
@@ -303,15 +344,27 @@ Public Class Main012ListTests
         Dim a As String = MakeFile("tools/a.exe")
         f.RegisterExecutable(a)
         ' Record 1 runs a.exe (first in the list), as a registered record holds it (Width, Arguments).
-        Dim records As Array = CType(S("SelectedEntries"), Array)
-        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
-        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
-        SetS("SelectedEntries", two)
-        SetRecord(1, "Width", 1) : SetRecord(1, "Arguments", a)
-        S("TimerInstance").RebuildSortOrder()
+        TwoRecords(1, "Width", 1, "Arguments", a)
         SetS("ClickCount", 1) : SetS("SelectedRow", 0)
         Invoke(f, "OnSearchBoxChanged", f, EventArgs.Empty)
         Assert.Equal(1, S("SelectedRow"))
+    End Sub
+
+    <Fact>
+    Public Sub InternetExplorerRecordsMovedToEdge()
+        Dim f As Object = MainWindow()
+        Dim ie As String = MakeFile("ie/iexplore.exe"), edge As String = MakeFile("edge/msedge.exe")
+        Dim before As Object = S("EdgeExeName")
+        SetS("EdgeExeName", edge) : SetS("HelpFileName", ie)   ' the paths that the start finds
+        Try
+            f.RegisterExecutable(ie) : f.RegisterExecutable(edge)
+            TwoRecords(1, "Title", "iexplore", "Arguments", ie)
+            Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "MigrateMatchingItems", f, EventArgs.Empty), "Yes"))
+        Finally
+            SetS("EdgeExeName", before)
+        End Try
+        Dim record As Object = CType(S("SelectedEntries"), Array).GetValue(1)
+        Assert.Equal({"msedge", edge, edge}, {CStr(record.Title), CStr(record.Arguments), Titles("MenuItems")(CInt(record.Width) - 1)})
     End Sub
 
     ' ---- File list ---------------------------------------------------------------------------
@@ -372,12 +425,7 @@ Public Class Main012ListTests
         Dim doc As String = MakeFile("docs/note.txt")
         f.RegisterItem(doc)
         ' Record 1 opens note.txt (second in the list), as a registered record holds it (Height, Path).
-        Dim records As Array = CType(S("SelectedEntries"), Array)
-        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
-        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
-        SetS("SelectedEntries", two)
-        SetRecord(1, "Height", 2) : SetRecord(1, "Path", "note") : SetRecord(1, "WorkingFolder", doc)
-        S("TimerInstance").RebuildSortOrder()
+        TwoRecords(1, "Height", 2, "Path", "note", "WorkingFolder", doc)
         SetS("DragStartX", 2) : SetS("SelectedRow", 0)
         Invoke(f, "OnSearchEntered", f, EventArgs.Empty)
         Assert.Equal(1, S("SelectedRow"))
@@ -410,6 +458,29 @@ Public Class Main012ListTests
         Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveItemClick", f, EventArgs.Empty), "Yes"))
         Assert.Equal({Base("txt")}, Titles("AlternateMenuItems"))
         Assert.DoesNotContain(doc, Saved("保存NormalFile.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub ScreensaverRegisteredWithAnIdleRecord()
+        Dim f As Object = MainWindow()
+        ' The System folder (SystemRoot's system32, through HostBridge) holds one screensaver.
+        Directory.CreateDirectory(Path.Combine(Work, "Windows", "system32"))
+        MakeFile("Windows/system32/Suite.scr")
+        Environment.SetEnvironmentVariable("SystemRoot", Path.Combine(Work, "Windows"))
+        Dim saver As String = MakeFile("savers/own.scr")
+        SetS("AutoSaveEnabled", False) : TwoRecords(0)   ' as after the start: the time boxes take changes
+        Try
+            Assert.Equal({"OK", "DialogForm|" & saver, "はい"}, Answering(Sub() f.AddScreenSaver(), "OK", "DialogForm|" & saver, "はい"))
+        Finally
+            Environment.SetEnvironmentVariable("SystemRoot", Nothing)
+        End Try
+        Dim link As String = Path.Combine(Application.StartupPath, "ScreenSaver", "Suite.lnk")
+        Assert.True(File.Exists(link))
+        File.Delete(link)
+        Dim index As Integer = Array.IndexOf(Titles("AlternateMenuItems"), saver) + 1
+        Dim record As Object = CType(S("SelectedEntries"), Array).Cast(Of Object)().Last(Function(r) r.Height = index)
+        Assert.Equal({index, 13, 0, 30, 0}, {CInt(record.Height), CInt(record.AlphaLevel), CInt(record.UsageCount), CInt(record.Rank), CInt(record.SortIndex)})
+        Assert.Contains(saver, Saved("保存NormalFile.dat"))
     End Sub
 
     <Fact>
@@ -484,12 +555,7 @@ Public Class Main012ListTests
         Ctl(f, "ThirdTextBox").Text = " /unused"
         Invoke(f, "TryAddPrimaryOption")
         ' Two records: one opens base.txt (now first in the list) with option 1, one runs nothing.
-        Dim records As Array = CType(S("SelectedEntries"), Array)
-        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
-        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
-        SetS("SelectedEntries", two)
-        SetRecord(0, "Height", 1) : SetRecord(0, "PositionY", 1)
-        S("TimerInstance").RebuildSortOrder()
+        TwoRecords(0, "Height", 1, "PositionY", 1)
         Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedFilesClick", f, EventArgs.Empty), "Yes"))
         Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedOptionsClick", f, EventArgs.Empty), "Yes"))
         Assert.Equal({Base("txt")}, Titles("AlternateMenuItems"))
@@ -517,17 +583,30 @@ Public Class Main012ListTests
         ' A before option goes into the before boxes (text and comment), an after option into the after boxes.
         Assert.Equal({" /before", "first", " /after", "second"}, {Ctl(f, "ThirdTextBox").Text, Ctl(f, "SecondTextBox").Text, Ctl(f, "FourthTextBox").Text, Ctl(f, "FirstTextBox").Text})
         ' Record 1 starts its EXE with the before option; the option's jump selects it.
-        Dim records As Array = CType(S("SelectedEntries"), Array)
-        Dim two As Array = Array.CreateInstance(records.GetType().GetElementType(), 2)
-        two.SetValue(records.GetValue(0), 0) : two.SetValue(records.GetValue(0), 1)
-        SetS("SelectedEntries", two)
-        SetRecord(1, "PositionX", names.IndexOf(" /before")) : SetRecord(1, "IconFilePath", " /before")
+        TwoRecords(1, "PositionX", names.IndexOf(" /before"), "IconFilePath", " /before")
         SetS("SnapX", names.IndexOf(" /before")) : SetS("SelectedRow", 0)
         Invoke(f, "OnItemSelected", f, EventArgs.Empty)
         Assert.Equal(1, S("SelectedRow"))
     End Sub
 
     ' ---- The list files ----------------------------------------------------------------------
+
+    <Fact>
+    Public Sub MovedExeAndFileRepointedInTheListsAndTheirRecords()
+        Dim f As Object = MainWindow()
+        Dim oldExe As String = MakeFile("old/a.exe"), newExe As String = MakeFile("new/a.exe")
+        Dim oldDoc As String = MakeFile("old/note.txt"), newDoc As String = MakeFile("new/note.txt")
+        f.RegisterItem(oldDoc) : f.RegisterExecutable(oldExe)
+        TwoRecords(1, "Arguments", oldExe, "WorkingFolder", oldDoc)
+        ' A file of another name is refused and the dialog opens again.
+        Assert.Equal({"DialogForm|" & MakeFile("new/b.exe"), "OK", "DialogForm|" & newExe}, Answering(Sub() Invoke(f, "ChangeExePath", f, EventArgs.Empty), "DialogForm|" & MakeFile("new/b.exe"), "OK", "DialogForm|" & newExe))
+        Assert.Equal({"DialogForm|" & newDoc}, Answering(Sub() Invoke(f, "ChangeFilePath", f, EventArgs.Empty), "DialogForm|" & newDoc))
+        Assert.Equal({newExe, Base("exe")}, Titles("MenuItems"))
+        Assert.Contains(newDoc, Titles("AlternateMenuItems"))
+        Assert.Equal({newExe, newDoc}, {CType(S("SelectedEntries"), Array).GetValue(1).Arguments, CType(S("SelectedEntries"), Array).GetValue(1).WorkingFolder})
+        Assert.Contains(newExe, Saved("保存ExeFile.dat"))
+        Assert.Contains(newDoc, Saved("保存NormalFile.dat"))
+    End Sub
 
     <Fact>
     Public Sub ListsReadBackAsTheNextStartReadsThem()

@@ -543,7 +543,7 @@ Public Class Main012ScheduleTests
         Dim form As Form = Started()
         Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
         Lists(helper, helper)
-        SetItem(DirectCast(GetState("MenuItems"), Array), 1, "dvv", 2)
+        SetItem(DirectCast(GetState("MenuItems"), Array), 1, "Weight", 2)
         SetState("ClickCount", 1)
         Invoke(form, "OnDelayAdjustClick", form, New MouseEventArgs(MouseButtons.Left, 1, 10000, 5, 0))   ' the right third: one more
         Assert.Equal("－　<<　3秒前に実行　>>　＋", DirectCast(GetField(form, "_MenuItem24"), ToolStripMenuItem).Text)

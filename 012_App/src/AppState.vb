@@ -230,9 +230,9 @@ Module AppState
         Public Title As String, Path As String, IsSelected As Boolean, Caption As String
         Public NormalBitmap As Bitmap, HoverBitmap As Bitmap
         Public IsEnabled As Boolean, Index As Integer, IsChecked As Boolean, IsVisible As Boolean, Scale As Single, Weight As Integer, Tooltip As String, Level As Integer, IsFocusable As Boolean, IsClickable As Boolean
-        Public IconNo As Integer, dvx As Boolean, dvv As Integer, dvs As Boolean, dvt As Boolean, dvw As String, dvm As Boolean
+        Public dvx As Boolean, dvs As Boolean, dvt As Boolean, dvw As String, dvm As Boolean
         Public 拡張子有 As Boolean, 実在名 As String, 文字 As String, 割当先 As String, 割当有効 As Boolean, 窓独尊中枢 As Boolean, 系フォルダ As Boolean, 劇_幅 As Single, 強調表示 As Boolean, 場所 As String
-        Public Flag As Boolean, DelaySeconds As Integer, IsFolder As Boolean, Category As String, IsMarked As Boolean, TotalCount As Integer, IsFixed As Boolean, QuotePath As Boolean, ExeOption As String, UseCount As Integer, IsTimeRegistered As Boolean, IsImportant As Boolean
+        Public Flag As Boolean, DelaySeconds As Integer, IsFolder As Boolean, IsMarked As Boolean, TotalCount As Integer, IsFixed As Boolean, QuotePath As Boolean, ExeOption As String, UseCount As Integer, IsTimeRegistered As Boolean, IsImportant As Boolean
 
     End Structure
     Public Enum ToolbarLayout

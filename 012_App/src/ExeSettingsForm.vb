@@ -11,14 +11,14 @@ Public Class ExeSettingsForm
     Private Sub Form_File_Exe設定_Load(sender As Object, e As EventArgs) Handles Me.Load
         AppState.MainFormInstance.bdg = True
         ExtensionTextBox.Font = New Font("ＭＳ 明朝", 14, FontStyle.Bold)
-        ' Combo order must match the first index of Extensions and the dvg values.
+        ' Combo order must match the first index of Extensions and the Level values.
         TypeComboBox.Items.Clear()
         For i As Integer = 0 To AppState.SettingsInstance.CategoryNames.Length - 1
             TypeComboBox.Items.Add(AppState.SettingsInstance.CategoryNames(i))
         Next
-        Dim EXE種類 As Integer = AppState.MenuItems(AppState.ClickCount).Weight
+        Dim EXE種類 As Integer = AppState.MenuItems(AppState.ClickCount).Level
         ' After Items.Clear the index is -1, so this raises SelectedIndexChanged and fills the
-        ' extension list. It runs before the combo is disabled, so dvg is written back unchanged.
+        ' extension list. It runs before the combo is disabled, so Level is written back unchanged.
         TypeComboBox.SelectedIndex = EXE種類
         ExtensionTextBox.Refresh()
         EXE設定読込中変更()
@@ -67,7 +67,7 @@ Public Class ExeSettingsForm
 
         ' NumericUpDown throws if the stored value is outside its Minimum and Maximum (0 to 100 by
         ' default).
-        SecondsNumeric.Value = CDec(AppState.MenuItems(AppState.ClickCount).dvv)
+        SecondsNumeric.Value = CDec(AppState.MenuItems(AppState.ClickCount).Weight)
         If SecondsNumeric.Value = 0D Then
             Dim 本来の名前 As String = System.IO.Path.GetFileNameWithoutExtension(EXE名)
             ' Compares only the first 9 characters, so "半透明Viewer_v2" also matches. Because the
@@ -75,7 +75,7 @@ Public Class ExeSettingsForm
             ' here.
             If Mid(本来の名前 & "############", 1, 9) = Mid("半透明Viewer", 1, 9) Then
                 SecondsNumeric.Value = 4D
-                AppState.MenuItems(AppState.ClickCount).dvv = 4
+                AppState.MenuItems(AppState.ClickCount).Weight = 4
             End If
         End If
 
@@ -113,7 +113,7 @@ Public Class ExeSettingsForm
         ExtensionTextBox.Refresh()
         ' Locked built-in entries keep their stored type.
         If TypeComboBox.Enabled Then
-            AppState.MenuItems(AppState.ClickCount).Weight = EXE種類
+            AppState.MenuItems(AppState.ClickCount).Level = EXE種類
         End If
         EXE設定読込中変更()
         AppState.MainFormInstance.cmh()
@@ -126,7 +126,7 @@ Public Class ExeSettingsForm
             Next
             Return
         End If
-        EXE種類 = AppState.MenuItems(AppState.ClickCount).Weight
+        EXE種類 = AppState.MenuItems(AppState.ClickCount).Level
         AppState.AlternateMenuItems(0).dvx = True
         For i As Integer = 1 To AppState.AlternateMenuItems.Length - 1
             Dim 拡張子名 As String = AppState.AlternateMenuItems(i).Caption
@@ -162,11 +162,11 @@ Public Class ExeSettingsForm
     Private Sub 半透明確認(ByVal EXE名 As String)
         Dim 本来の名前 As String = System.IO.Path.GetFileNameWithoutExtension(EXE名)
         If Mid(本来の名前 & "          ", 1, 9) = "半透明Viewer" Then
-            Dim 種類 As Integer = AppState.MenuItems(AppState.ClickCount).Weight
-            ' Setting dvg before SelectedIndex makes the change handler write 3, not the old type.
+            Dim 種類 As Integer = AppState.MenuItems(AppState.ClickCount).Level
+            ' Setting Level before SelectedIndex makes the change handler write 3, not the old type.
             If 種類 = 0 Or 種類 = 1 Then
                 種類 = 3
-                AppState.MenuItems(AppState.ClickCount).Weight = 種類
+                AppState.MenuItems(AppState.ClickCount).Level = 種類
                 TypeComboBox.SelectedIndex = 種類
                 ExtensionTextBox.Refresh()
                 EXE設定読込中変更()
@@ -175,6 +175,6 @@ Public Class ExeSettingsForm
     End Sub
     Private Sub NumericUpDown数秒前_ValueChanged(sender As Object, e As EventArgs) Handles SecondsNumeric.ValueChanged
         If EXE設定読込中 Then Return
-        AppState.MenuItems(AppState.ClickCount).dvv = CInt(SecondsNumeric.Value)
+        AppState.MenuItems(AppState.ClickCount).Weight = CInt(SecondsNumeric.Value)
     End Sub
 End Class

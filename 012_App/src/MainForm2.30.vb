@@ -169,7 +169,7 @@ Partial Public Class MainForm2
             AppState.SelectedEntries(j).LastRunAt = 次Ou
             Dim 鳴動時間 As Integer
             Dim 鳴動番号 As Integer = AppState.SelectedEntries(j).Width
-            鳴動時間 = AppState.MenuItems(鳴動番号).dvv
+            鳴動時間 = AppState.MenuItems(鳴動番号).Weight
             Select Case AppState.SelectedEntries(j).AlphaLevel
                 Case 0, 11, 13
                     鳴動時間 = 0
@@ -275,14 +275,14 @@ Partial Public Class MainForm2
                         Dim 鳴動時刻間隔フィルター時間 As Integer
                         Dim 再鳴動時間 As Integer
                         Dim 再鳴動番号 As Integer = AppState.SelectedEntries(j).Width
-                        再鳴動時間 = AppState.MenuItems(再鳴動番号).dvv
+                        再鳴動時間 = AppState.MenuItems(再鳴動番号).Weight
                         Select Case AppState.SelectedEntries(j).AlphaLevel
                             Case 0, 11, 13
                                 再鳴動時間 = 0
                         End Select
                         鳴動時刻間隔フィルター時間 = 再鳴動時間
-                        ' The lead of dvv seconds is dropped when it would fall before StartTime,
-                        ' e.g. 08:00:00 with dvv 60 gives UpdatedAt 07:59:00.
+                        ' The lead of Weight seconds is dropped when it would fall before StartTime,
+                        ' e.g. 08:00:00 with Weight 60 gives UpdatedAt 07:59:00.
                         Dim 零秒前予備 As DateTime = DateAdd(DateInterval.Second, 0 - 鳴動時刻間隔フィルター時間, 次Ou)
                         If DateTime.Compare(零秒前予備, AppState.StartTime) < 0 Then
                             鳴動時刻間隔フィルター時間 = 0

@@ -142,7 +142,7 @@ Partial Public Class MainForm2
             MenuItem56.Text = "全ての " + MenuItem35.Text + " の"
             MenuItem36.Text = "格納場所　　" + GetFolderLocationName(exePath)
             exeMenuIndex = SelectedEntries(SelectedRow).Width
-            leadSeconds = MenuItems(exeMenuIndex).dvv
+            leadSeconds = MenuItems(exeMenuIndex).Weight
             MenuItem46.Text = "EXE実行予定時刻の " & leadSeconds & " 秒前に実行"
             useMenuIndex = SelectedEntries(SelectedRow).Width
             MenuItem61.Text = "時間項目での使用回数 " & MenuItems(useMenuIndex).UseCount
@@ -604,7 +604,7 @@ Partial Public Class MainForm2
             Directory.CreateDirectory(FOLDER)
         End If
 
-        sHOMEDir = Environment.GetFolderPath(Environment.SpecialFolder.System)
+        sHOMEDir = HostBridge.WindowsFolder(Environment.SpecialFolder.System)
         na = IO.Directory.GetFiles(sHOMEDir)
         Dim i As Integer
         Dim szf As String

@@ -120,7 +120,7 @@ Partial Public Class MainForm2
     End Sub
 
     ''' <summary>
-    ''' Pressing on the left third of the item lowers the EXE's lead seconds (dvv, which the schedule
+    ''' Pressing on the left third of the item lowers the EXE's lead seconds (Weight, which the schedule
     ''' reads) by one and the right third raises them,
     ''' while the middle leaves them unchanged. With Width 300, X up to 100 lowers and X from 200
     ''' raises.
@@ -131,7 +131,7 @@ Partial Public Class MainForm2
         Dim dpj As Integer
         Dim ro As Integer
 
-        ro = AppState.MenuItems(AppState.ClickCount).dvv
+        ro = AppState.MenuItems(AppState.ClickCount).Weight
         dpj = ev.X
         Dim dpk As Integer
         dpk = MenuItem24.Width
@@ -143,7 +143,7 @@ Partial Public Class MainForm2
         ' The lead stays within 0 to AppState.MinimumWidth.
         If ro < 0 Then ro = 0
         If ro > AppState.MinimumWidth Then ro = AppState.MinimumWidth
-        AppState.MenuItems(AppState.ClickCount).dvv = ro
+        AppState.MenuItems(AppState.ClickCount).Weight = ro
         MenuItem24.Text = "－　<<　" & ro & "秒前に実行　>>　＋"
         _isCountDirty = True
 

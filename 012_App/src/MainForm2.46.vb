@@ -300,7 +300,7 @@ Partial Public Class MainForm2
             strx2 = ""
             fileData = ""
             Try
-                exeType = AppState.SettingsInstance.CategoryNames(AppState.MenuItems(loop1).Weight)
+                exeType = AppState.SettingsInstance.CategoryNames(AppState.MenuItems(loop1).Level)
             Catch ex As Exception
                 exeType = AppState.SettingsInstance.CategoryNames(0)
             End Try

@@ -392,7 +392,7 @@ Partial Public Class MainForm2
         End If
 
         'タイプ
-        category = AppState.MenuItems(AppState.ClickCount).Category
+        category = AppState.MenuItems(AppState.ClickCount).Level
 
         '----------------------------------------設定をチェック
 
@@ -510,7 +510,7 @@ Partial Public Class MainForm2
 
         Next
 
-        category = AppState.MenuItems(AppState.ClickCount).Category
+        category = AppState.MenuItems(AppState.ClickCount).Level
 
         ' Each category maps to one item's position and a rule number. Categories 11 and 8 set
         ' only the position, and any other category keeps position 0 and number 0.

@@ -33,7 +33,7 @@ Partial Class MainForm2
         Dim edgeIndex As Integer = -1
         Dim i As Integer
         For i = 0 To AppState.MenuItems.Length - 1
-            Dim exeName As String = AppState.MenuItems(i).Path
+            Dim exeName As String = AppState.MenuItems(i).Title
             If exeName = AppState.EdgeExeName Then
                 edgeIndex = i
                 ' Pushing i past the bound ends the loop, so the first Edge item in MenuItems
@@ -56,11 +56,11 @@ Partial Class MainForm2
             Dim matchCount As Integer = 0
             Dim j As Integer
             For j = 0 To AppState.SelectedEntries.Length - 1
-                Dim entryName As String = AppState.SelectedEntries(j).Title
+                Dim entryName As String = AppState.SelectedEntries(j).Arguments
                 If entryName = AppState.HelpFileName Then
                     matchCount += 1
                     If pass = 2 Then
-                        AppState.SelectedEntries(j).Title = AppState.EdgeExeName
+                        AppState.SelectedEntries(j).Title = AppState.MenuItems(edgeIndex).Path
                         ' Each entry takes the Edge item's index, path and option as read before
                         ' the sort call below.
                         AppState.SelectedEntries(j).Width = edgeIndex

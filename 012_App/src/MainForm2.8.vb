@@ -131,42 +131,42 @@ Partial Public Class MainForm2
                 d = dir2 & "\" & System.IO.Path.GetFileName(d)
             End If
 
-            ' The first Case whose path equals d wins, and anything unmatched gets icon 1.
+            ' The first Case whose path equals d wins, and anything unmatched gets type 1 (Level, the folder name that SaveExeFiles writes).
             Select Case d
                 Case AppState.SemiTransparentViewerExeName
-                    AppState.MenuItems(i).IconNo = 3
+                    AppState.MenuItems(i).Level = 3
                 Case AppState.FileInfoExeName
-                    AppState.MenuItems(i).IconNo = 1
+                    AppState.MenuItems(i).Level = 1
                 Case AppState.ViewerCommandExeName
-                    AppState.MenuItems(i).IconNo = 3
+                    AppState.MenuItems(i).Level = 3
                 Case AppState.SimpleTimerExeName
-                    AppState.MenuItems(i).IconNo = 12
+                    AppState.MenuItems(i).Level = 12
                 Case AppState.TracingPaperExeName
-                    AppState.MenuItems(i).IconNo = 7
+                    AppState.MenuItems(i).Level = 7
                 Case AppState.GridPaperExeName
-                    AppState.MenuItems(i).IconNo = 0
+                    AppState.MenuItems(i).Level = 0
                 Case AppState.RunOnlyExeName
-                    AppState.MenuItems(i).IconNo = 0
+                    AppState.MenuItems(i).Level = 0
                 Case AppState.ShortMusicExeName
-                    AppState.MenuItems(i).IconNo = 4
+                    AppState.MenuItems(i).Level = 4
                 Case AppState.ShortVideoExeName
-                    AppState.MenuItems(i).IconNo = 5
+                    AppState.MenuItems(i).Level = 5
                 Case AppState.ShortTimerExeName
-                    AppState.MenuItems(i).IconNo = 6
+                    AppState.MenuItems(i).Level = 6
                 Case AppState.ViewerCommandLine
-                    AppState.MenuItems(i).IconNo = 1
+                    AppState.MenuItems(i).Level = 1
                 Case AppState.TimerCommandLine
-                    AppState.MenuItems(i).IconNo = 0
+                    AppState.MenuItems(i).Level = 0
                 Case AppState.ShortcutFileName
-                    AppState.MenuItems(i).IconNo = 8
+                    AppState.MenuItems(i).Level = 8
                 Case AppState.HelpFileName
-                    AppState.MenuItems(i).IconNo = 11
+                    AppState.MenuItems(i).Level = 11
                 Case AppState.EdgeExeName
-                    AppState.MenuItems(i).IconNo = 11
+                    AppState.MenuItems(i).Level = 11
                 Case AppState.HibernateExeName
-                    AppState.MenuItems(i).IconNo = 0
+                    AppState.MenuItems(i).Level = 0
                 Case Else
-                    AppState.MenuItems(i).IconNo = 1
+                    AppState.MenuItems(i).Level = 1
             End Select
         Next
     End Sub
