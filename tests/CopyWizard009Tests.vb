@@ -245,10 +245,15 @@ Public Class CopyWizard009Tests
         Assert.True(p.WaitForExit(15000), "一旦終了 ends the wizard: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
     End Sub
 
+    ''' <summary>Opens the screen of a missing list and jumps to its last entry with the red arrow.</summary>
+    Private Sub OpenOnLast(listButton As String, screen As String)
+        Click(listButton)
+        ClickIn(screen, 935, 192)
+    End Sub
+
     ''' <summary>The missing-EXE screen: the red arrow goes to app.exe, 仮 takes EXE色々\Dummy.exe, close.</summary>
     Private Sub ExeTakesTheDummy()
-        Click("無いEXE一覧")
-        ClickIn("EXE　解決数", 935, 192)
+        OpenOnLast("無いEXE一覧", "EXE　解決数")
         Click("仮")
         Answer("Yes")
         CloseWindow("EXE　解決数")
@@ -257,8 +262,7 @@ Public Class CopyWizard009Tests
 
     ''' <summary>The missing-files screen: pic.png takes 使用Files\Dummy.txt; closing it checks completion.</summary>
     Private Sub FileTakesTheDummy()
-        Click("無いファイル一覧")
-        ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
+        OpenOnLast("無いファイル一覧", "ﾌｧｲﾙ　解決数")
         Click("仮")
         Answer("Yes")
         CloseWindow("ﾌｧｲﾙ　解決数")
@@ -424,8 +428,7 @@ Public Class CopyWizard009Tests
     Public Sub MissingExeScreenAcceptsThePlannedPath()
         Dim p As Process = BothPcsRead()
         Put(Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "MZapp")
-        Click("無いEXE一覧")
-        ClickIn("EXE　解決数", 935, 192)
+        OpenOnLast("無いEXE一覧", "EXE　解決数")
         Click("現在位置に決定")
         Answer("Yes")
         WaitFor("EXE　解決数 4 /  総数 4")
@@ -559,8 +562,7 @@ Public Class CopyWizard009Tests
         Dim chosen As String = Put(Path.Combine(Root, "dst", "old", "app.exe"), "MZapp")
         SourceSavesToStick()
         Dim p As Process = DestinationReads()
-        Click("無いEXE一覧")
-        ClickIn("EXE　解決数", 935, 192)
+        OpenOnLast("無いEXE一覧", "EXE　解決数")
         ChooseInDialog("File選択", chosen)
         Answer("Yes")
         WaitFor("EXE　解決数 4 /  総数 4")
@@ -602,8 +604,7 @@ Public Class CopyWizard009Tests
     <Fact>
     Public Sub MissingExeScreenRefusesAFileOfAnotherAccount()
         Dim p As Process = BothPcsRead()
-        Click("無いEXE一覧")
-        ClickIn("EXE　解決数", 935, 192)
+        OpenOnLast("無いEXE一覧", "EXE　解決数")
         ChooseInDialog("File選択", Path.Combine(Home("src"), "Desktop", "tool.exe"))
         Answer("OK")
         WaitFor("EXE　解決数 3 /  総数 4")
@@ -618,8 +619,7 @@ Public Class CopyWizard009Tests
         Dim chosen As String = Put(Path.Combine(Root, "dst", "old", "pic.png"), "pic")
         SourceSavesToStick()
         Dim p As Process = DestinationReads()
-        Click("無いファイル一覧")
-        ClickIn("ﾌｧｲﾙ　解決数", 935, 192)
+        OpenOnLast("無いファイル一覧", "ﾌｧｲﾙ　解決数")
         ChooseInDialog("ﾌｧｲﾙ選択", chosen)
         Answer("Yes")
         WaitFor("ﾌｧｲﾙ　解決数 4 /  総数 4")
