@@ -76,23 +76,30 @@ Public Class Main012ScheduleTests
         Return DirectCast(GetField(form, "_" & name), Control)
     End Function
 
+    ''' <summary>Every 300 ms while it lives, offers each open form to the reply until one takes it.</summary>
+    Private Shared Function Answer(reply As Func(Of Form, Boolean)) As Timer
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms
+                                       If reply(open) Then Exit For
+                                   Next
+                               End Sub
+        timer.Start()
+        Return timer
+    End Function
+
     ''' <summary>Answers the next form of a kind with its buttons or menu items in turn, as a user would.</summary>
     Private Shared Function AnswerForm(kind As String, ParamArray clicks() As String) As Timer
-        Dim answer As New Timer With {.Interval = 300}
-        AddHandler answer.Tick, Sub()
-                                    For Each open As Form In Application.OpenForms
-                                        If open.GetType().Name = kind Then
-                                            answer.Stop()
-                                            For Each name As String In clicks
-                                                Dim item As Object = GetField(open, "_" & name)
-                                                If TypeOf item Is Button Then DirectCast(item, Button).PerformClick() Else DirectCast(item, ToolStripItem).PerformClick()
-                                            Next
-                                            Exit For
-                                        End If
-                                    Next
-                                End Sub
-        answer.Start()
-        Return answer
+        Dim done As Boolean = False
+        Return Answer(Function(open)
+                          If done OrElse open.GetType().Name <> kind Then Return False
+                          done = True
+                          For Each name As String In clicks
+                              Dim item As Object = GetField(open, "_" & name)
+                              If TypeOf item Is Button Then DirectCast(item, Button).PerformClick() Else DirectCast(item, ToolStripItem).PerformClick()
+                          Next
+                          Return True
+                      End Function)
     End Function
 
     ''' <summary>
@@ -162,18 +169,79 @@ Public Class Main012ScheduleTests
     ''' <summary>Answers the program's next message boxes (MsgBox) in turn, as a user would.</summary>
     Private Shared Function AnswerBoxes(ParamArray results() As DialogResult) As Timer
         Dim queue As New Queue(Of DialogResult)(results)
-        Dim answer As New Timer With {.Interval = 300}
-        AddHandler answer.Tick, Sub()
-                                    For Each open As Form In Application.OpenForms
-                                        If open.GetType().Name = "MessageBoxForm" AndAlso queue.Count > 0 Then
-                                            open.DialogResult = queue.Dequeue()
-                                            Exit For
-                                        End If
-                                    Next
-                                End Sub
-        answer.Start()
-        Return answer
+        Return Answer(Function(open)
+                          If open.GetType().Name <> "MessageBoxForm" OrElse queue.Count = 0 Then Return False
+                          open.DialogResult = queue.Dequeue()
+                          Return True
+                      End Function)
     End Function
+
+    Private Shared ReadOnly Helper As String = Path.Combine(HelperFolder, "休止.exe")
+
+    ''' <summary>
+    ''' A new HOME and the main window as started, the helper exe and a file (a bare name is taken
+    ''' in the HOME) in the lists, and the given number of blank records.
+    ''' </summary>
+    Private Shared Function WithRecords(count As Integer, Optional file As String = "") As Form
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Lists(Helper, If(file = "" OrElse Path.IsPathRooted(file), file, Path.Combine(home, file)))
+        NewList("SelectedEntries", count)
+        Return form
+    End Function
+
+    ''' <summary>Record i that starts the helper exe (the EXE list's row 1).</summary>
+    Private Shared Sub HelperRecord(i As Integer, kind As Integer, at As Date, ParamArray more() As Object)
+        Record(i, kind, at, "Width", 1, "Arguments", Helper)
+        SetItem(DirectCast(GetState("SelectedEntries"), Array), i, more)
+    End Sub
+
+    Private Shared Function RecordCount() As Integer
+        Return DirectCast(GetState("SelectedEntries"), Array).Length
+    End Function
+
+    ''' <summary>Does something while the program's message boxes are answered in turn.</summary>
+    Private Shared Sub Answering(action As Action, ParamArray results() As DialogResult)
+        Using boxes As Timer = AnswerBoxes(results)
+            action()
+        End Using
+    End Sub
+
+    ''' <summary>Clicks an item of the record list's menu (RecContextMenu), as the user does.</summary>
+    Private Shared Sub ClickItem(form As Form, item As String)
+        DirectCast(GetField(form, "_" & item), ToolStripItem).PerformClick()
+    End Sub
+
+    ''' <summary>The failure window (FailureForm) is open with the EXE; it is closed.</summary>
+    Private Shared Sub FailureWindowShows(exeName As String)
+        Dim failure As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "FailureForm")
+        Assert.Contains(exeName, CStr(GetField(failure, "exeText")))
+        failure.Close()
+    End Sub
+
+    ''' <summary>Raises a control's event as Windows Forms does, through its protected On... method.</summary>
+    Private Shared Sub Raise(control As Object, name As String, e As EventArgs)
+        control.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(control, {e})
+    End Sub
+
+    ''' <summary>
+    ''' A press and release of the left button on the record list at x in the list's row 1, with
+    ''' the columns as RecalculateMetrics lays them out at scale 1 (✔ from 30 to 50, the time after).
+    ''' </summary>
+    Private Shared Sub ClickRecordList(form As Form, x As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        Invoke(form, "RecalculateMetrics")
+        ' As the start loads the option list: its blank before and after options.
+        If DirectCast(GetState("ScheduleRules"), Array).Length < 2 Then NewList("ScheduleRules", 2)
+        SetState("SelectedColumn", 0)
+        SetState("HoverIndex", 0)
+        Dim state As Object = GetState("TimerInstance")
+        Invoke(state, "RebuildSortOrder")
+        Invoke(state, "ApplySortMode")
+        Dim list As Control = Ctl(form, "PictureBoxRec")
+        Dim e As New MouseEventArgs(button, 1, x, CInt(GetState("GridSize")) + 5, 0)
+        Raise(list, "OnMouseDown", e)
+        Raise(list, "OnMouseUp", e)
+    End Sub
 
     <Fact>
     Public Sub RegisteredRecordStartsItsExeWithFileAndOptionsOnceAtItsTimeAndIsLogged()
@@ -249,12 +317,9 @@ Public Class Main012ScheduleTests
 
     <Fact>
     Public Sub CountdownShowsTheNextStartAndTheSecondsLeft()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(home, "memo.txt"))
-        NewList("SelectedEntries", 2)
+        Dim form As Form = WithRecords(2, "memo.txt")
         Dim due As Date = Now.AddSeconds(20)
-        Record(1, 2, due, "Width", 1, "Arguments", Path.Combine(HelperFolder, "休止.exe"))
+        HelperRecord(1, 2, due)
         Invoke(form, "RefreshSchedule3")
         Threading.Thread.Sleep(1000)   ' the label is redrawn once a clock second
         Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
@@ -264,18 +329,16 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
-    Public Sub TestRunStartsTheSelectedRecordNow()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
+    Public Sub TestRunFromTheRecordMenuStartsTheSelectedRecordNow()
+        Dim form As Form = WithRecords(2, "memo.txt")
         Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
         File.WriteAllText(flag, "")
-        Lists(helper, Path.Combine(home, "memo.txt"))
-        NewList("SelectedEntries", 2)
-        Record(1, 2, Now.AddHours(3), "Width", 1, "Arguments", helper)
+        HelperRecord(1, 2, Now.AddHours(3))
+        SetItem(DirectCast(GetState("MenuItems"), Array), 1, "IsEnabled", True)   ' found at the start
         SetState("SelectedRow", 1)
+        Raise(Ctl(form, "RecContextMenu"), "OnOpening", New ComponentModel.CancelEventArgs())
         Threading.Thread.Sleep(2100)   ' a click in a later second than any before
-        Invoke(form, "RefreshDisplayedCodes")
+        ClickItem(form, "MenuItem21")   ' 今すぐ実行
         ' 休止.exe answers its start self-test with its name.
         Dim until As Date = Now.AddSeconds(8)
         Do While File.ReadAllText(flag) = "" AndAlso Now < until
@@ -296,7 +359,7 @@ Public Class Main012ScheduleTests
         File.WriteAllText(runOnly, "#!/bin/sh" & vbLf & "echo ""$@"" > '" & given & "'" & vbLf)
         Process.Start("chmod", "+x '" & runOnly & "'").WaitForExit()
         SetState("RunOnlyExeName", runOnly)
-        Lists(Path.Combine(HelperFolder, "休止.exe"), sound)
+        Lists(Helper, sound)
         NewList("SelectedEntries", 2)
         Record(1, 2, Now.AddSeconds(2), "Height", 1, "WorkingFolder", sound)
         Invoke(form, "RefreshSchedule3")
@@ -314,19 +377,13 @@ Public Class Main012ScheduleTests
         Record(1, 2, Now.AddSeconds(2), "Width", 1, "Arguments", missing)
         Invoke(form, "RefreshSchedule3")
         Ticks(form, 4, "ない.exe", "")
-        Dim failure As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "FailureForm")
-        Assert.Contains("ない.exe", CStr(GetField(failure, "exeText")))
-        failure.Close()
+        FailureWindowShows("ない.exe")
     End Sub
 
     <Fact>
     Public Sub OverwritingTheSelectedRecordTakesTheEditorsValues()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, Path.Combine(home, "memo.txt"))
-        NewList("SelectedEntries", 2)
-        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        Dim form As Form = WithRecords(2, "memo.txt")
+        HelperRecord(1, 2, #7:00:00 AM#)
         SetState("SelectedRow", 1)
         SetState("ClickCount", 1)
         SetState("DragStartX", 1)
@@ -335,25 +392,21 @@ Public Class Main012ScheduleTests
         Using answer As Timer = AnswerForm("ScheduleRegistrationForm", "YesButton")
             Invoke(form, "OpenEditor")
         End Using
-        Assert.Equal(2, DirectCast(GetState("SelectedEntries"), Array).Length)
+        Assert.Equal(2, RecordCount())
         Dim row As Integer = CInt(GetState("SelectedRow"))
         Assert.Equal("3 8:30 1", ItemField("SelectedEntries", row, "AlphaLevel") & " " & ItemField("SelectedEntries", row, "UsageCount") & ":" & ItemField("SelectedEntries", row, "Rank") & " " & ItemField("SelectedEntries", row, "Height"))
-        Assert.Equal(Path.Combine(home, "memo.txt"), ItemField("SelectedEntries", row, "WorkingFolder"))
+        Assert.Equal(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "memo.txt"), ItemField("SelectedEntries", row, "WorkingFolder"))
     End Sub
 
     <Fact>
     Public Sub DuplicateRecordsAreRemovedAtStart()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, Path.Combine(home, "memo.txt"))
-        NewList("SelectedEntries", 4)
-        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
-        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper)
-        Record(3, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+        Dim form As Form = WithRecords(4, "memo.txt")
+        HelperRecord(1, 2, #7:00:00 AM#)
+        HelperRecord(2, 2, #8:00:00 AM#)
+        HelperRecord(3, 2, #7:00:00 AM#)
         Invoke(form, "RemoveDuplicateEntries")
         Dim hours As New List(Of Integer)
-        For i As Integer = 0 To DirectCast(GetState("SelectedEntries"), Array).Length - 1
+        For i As Integer = 0 To RecordCount() - 1
             hours.Add(CInt(ItemField("SelectedEntries", i, "UsageCount")))
         Next
         hours.Sort()
@@ -361,44 +414,41 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
-    Public Sub DeletingTheSelectedRecordAsksFirst()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, Path.Combine(home, "memo.txt"))
-        NewList("SelectedEntries", 3)
-        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
-        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper)
+    Public Sub RecordMenuDeletesTheSelectedRecordAfterAsking()
+        Dim form As Form = WithRecords(3, "memo.txt")
+        HelperRecord(1, 2, #7:00:00 AM#)
+        HelperRecord(2, 2, #8:00:00 AM#)
         SetState("SelectedRow", 2)
-        Using boxes As Timer = AnswerBoxes(DialogResult.No)
-            Invoke(form, "RunEntry", "コンテキストから")
-        End Using
-        Assert.Equal(3, DirectCast(GetState("SelectedEntries"), Array).Length)
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "RunEntry", "コンテキストから")
-        End Using
-        Assert.Equal(2, DirectCast(GetState("SelectedEntries"), Array).Length)
+        Answering(Sub() ClickItem(form, "PopupItem20"), DialogResult.No)   ' この項目を実行一覧から削除
+        Assert.Equal(3, RecordCount())
+        Answering(Sub() ClickItem(form, "PopupItem20"), DialogResult.Yes)
+        Assert.Equal(2, RecordCount())
         Assert.Equal(7, ItemField("SelectedEntries", 1, "UsageCount"))
     End Sub
 
     <Fact>
-    Public Sub UncheckAllThenRemoveTheUncheckedButStartupRecords()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, Path.Combine(home, "memo.txt"))
-        NewList("SelectedEntries", 3)
-        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
-        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper, "IsStartup", True)
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "UncheckAllItems", form, EventArgs.Empty)
-        End Using
+    Public Sub RecordMenuChecksAllUnchecksAllThenRemovesTheUncheckedButStartupRecords()
+        Dim form As Form = WithRecords(3, "memo.txt")
+        HelperRecord(1, 2, #7:00:00 AM#, "IsDefault", False)
+        HelperRecord(2, 2, #8:00:00 AM#, "IsStartup", True)
+        Answering(Sub() ClickItem(form, "fag"), DialogResult.Yes)   ' 全項目のチェックをいれる
+        Assert.Equal("False True True", ItemField("SelectedEntries", 0, "IsDefault") & " " & ItemField("SelectedEntries", 1, "IsDefault") & " " & ItemField("SelectedEntries", 2, "IsDefault"))
+        Answering(Sub() ClickItem(form, "PopupItem17"), DialogResult.Yes)   ' 全項目のチェックを外す
         Assert.Equal(False, ItemField("SelectedEntries", 1, "IsDefault"))
         Assert.Equal(False, ItemField("SelectedEntries", 2, "IsDefault"))
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "OnRemoveUncheckedClick", form, EventArgs.Empty)
-        End Using
-        Assert.Equal(8, ItemField("SelectedEntries", Assert.Single(Enumerable.Range(0, DirectCast(GetState("SelectedEntries"), Array).Length)), "UsageCount"))
+        Answering(Sub() ClickItem(form, "FirstMenuItem"), DialogResult.Yes)   ' チェックのない項目全部を消去
+        Assert.Equal(8, ItemField("SelectedEntries", Assert.Single(Enumerable.Range(0, RecordCount())), "UsageCount"))
+    End Sub
+
+    <Fact>
+    Public Sub RecordMenuRemovesTheRecordsWhoseExeIsGone()
+        Dim form As Form = WithRecords(3, Helper)
+        HelperRecord(1, 2, #7:00:00 AM#)
+        Record(2, 2, #8:00:00 AM#, "Arguments", "/nowhere/ない.exe")
+        ' The selected blank record 0 (no EXE, file or option) goes too.
+        Answering(Sub() ClickItem(form, "RemoveUnusableMenuItem"), DialogResult.Yes)
+        Assert.Equal(Helper, ItemField("SelectedEntries", Assert.Single(Enumerable.Range(0, RecordCount())), "Arguments"))
+        Assert.Equal(0, GetState("SelectedRow"))
     End Sub
 
     ''' <summary>The option list's entries as "name|comment", after-options (IsActive False) only.</summary>
@@ -412,9 +462,7 @@ Public Class Main012ScheduleTests
 
     <Fact>
     Public Sub CommandDataFromTheOptionCreatorRegistersItsOptions()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(home, "memo.txt"))
+        Dim form As Form = WithRecords(1, "memo.txt")
         Dim commands As String = Path.Combine(CStr(GetState("StartTimeLogFolder")), "CommandData.dat")
         File.WriteAllText(commands, "✔ 短時音楽" & vbCrLf & "ファイル指定なし" & vbCrLf & " /専用短時音楽/演奏秒20" & vbCrLf & "-" & vbCrLf & "end" & vbCrLf, Text.Encoding.Unicode)
         SetField(form, "IsBusy", True)   ' as LaunchOptionCreator leaves it while 各Exeのオプション作成1.exe runs
@@ -429,15 +477,11 @@ Public Class Main012ScheduleTests
 
     <Fact>
     Public Sub ViewerCommandAnswerOnTheClipboardRegistersTheViewerOption()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(home, "memo.txt"))
+        Dim form As Form = WithRecords(1, "memo.txt")
         SetField(form, "_isLaunched", True)   ' as the Viewerのコマンド button leaves it
         Clipboard.SetText("WinComEnd /透明度=50/大きさ=70")
         Threading.Thread.Sleep(1000)
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
-        End Using
+        Answering(Sub() Invoke(form, "OnScheduleTick", form, EventArgs.Empty), DialogResult.Yes)
         Assert.Contains(" /専V/透明度=50/大きさ=70|専半透明Viewer", AfterOptions())
         Assert.Equal(" /専V/透明度=50/大きさ=70", Ctl(form, "FourthTextBox").Text)
     End Sub
@@ -453,9 +497,7 @@ Public Class Main012ScheduleTests
 
     <Fact>
     Public Sub SummaryLineOfTheStartModesWithLateNightHours()
-        NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Dim form As Form = WithRecords(1)
         Assert.StartsWith("本ｿﾌﾄ起動後 90分後", Summary(form, "起動後", 0, #1:30:00 AM#))
         Assert.StartsWith("毎時 5分前  (= ", Summary(form, "毎時", 1, #12:05:00 AM#))
         Assert.Equal("毎日 19:05:00  ", Summary(form, "毎日", 2, #7:05:00 PM#))
@@ -465,25 +507,17 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
-    Public Sub RecordsThatShareTheSelectedExeAreUncheckedThenDeleted()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, Path.Combine(home, "memo.txt"))
-        NewList("SelectedEntries", 4)
-        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper, "Title", "休止")
-        Record(2, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper, "Title", "休止")
+    Public Sub RecordsThatShareTheSelectedExeAreUncheckedThenDeletedFromItsMenu()
+        Dim form As Form = WithRecords(4, "memo.txt")
+        HelperRecord(1, 2, #7:00:00 AM#, "Title", "休止")
+        HelperRecord(2, 2, #8:00:00 AM#, "Title", "休止")
         Record(3, 2, #9:00:00 AM#, "Title", "なし")
         SetState("SelectedRow", 1)
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "UncheckAllMatchingItems", form, EventArgs.Empty)
-        End Using
+        Answering(Sub() ClickItem(form, "UncheckAllByTitleMenuItem"), DialogResult.Yes)
         Assert.Equal("False False True", ItemField("SelectedEntries", 1, "IsDefault") & " " & ItemField("SelectedEntries", 2, "IsDefault") & " " & ItemField("SelectedEntries", 3, "IsDefault"))
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "ConfirmDeleteItems", form, EventArgs.Empty)
-        End Using
+        Answering(Sub() ClickItem(form, "DeleteByTitleMenuItem"), DialogResult.Yes)
         Dim titles As New List(Of String)
-        For i As Integer = 0 To DirectCast(GetState("SelectedEntries"), Array).Length - 1
+        For i As Integer = 0 To RecordCount() - 1
             titles.Add(CStr(ItemField("SelectedEntries", i, "Title")))
         Next
         Assert.DoesNotContain("休止", titles)
@@ -491,24 +525,20 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
-    Public Sub PinFlagOfTheSelectedRecord()
-        NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
-        NewList("SelectedEntries", 2)
-        Record(1, 2, #7:00:00 AM#, "Width", 1)
+    Public Sub MinimizeItemOfTheRecordMenuSetsTheRecordsMinimizeOnRun()
+        Dim form As Form = WithRecords(2)
+        HelperRecord(1, 2, #7:00:00 AM#)
         SetState("SelectedRow", 1)
-        DirectCast(Ctl(form, "eyo"), CheckBox).Checked = True
-        Invoke(form, "SetCurrentItemChecked", form, EventArgs.Empty)
+        Raise(Ctl(form, "RecContextMenu"), "OnOpening", New ComponentModel.CancelEventArgs())
+        ClickItem(form, "ExeMinimizeMenuItem")
         Assert.Equal(True, ItemField("SelectedEntries", 1, "IsPinned"))
+        ClickItem(form, "ExeMinimizeMenuItem")
+        Assert.Equal(False, ItemField("SelectedEntries", 1, "IsPinned"))
     End Sub
 
     <Fact>
     Public Sub DisplayModeTurnsFromTimeToNameOrder()
-        NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(HelperFolder, "休止.exe"))
-        NewList("SelectedEntries", 2)
+        Dim form As Form = WithRecords(2, Helper)
         Record(0, 2, #9:00:00 AM#, "Title", "b")
         Record(1, 2, #10:00:00 AM#, "Title", "a")
         SetState("SampleCount", 0)
@@ -517,77 +547,125 @@ Public Class Main012ScheduleTests
         Invoke(state, "ApplySortMode")
         Dim first = Function() CInt(DirectCast(GetState("WindowBoundsList"), Array).GetValue(0).GetType().GetField("HeightValue").GetValue(DirectCast(GetState("WindowBoundsList"), Array).GetValue(0)))
         Assert.Equal(0, first())   ' 9:00 first
-        Invoke(form, "RotateDisplayMode", form, EventArgs.Empty)
+        ClickItem(form, "PopupItem14")   ' 表示順の切り替え
         Assert.Equal(1, GetState("SampleCount"))
         Assert.Equal(1, first())   ' "a" first
     End Sub
 
     <Fact>
-    Public Sub FailurePreviewOfTheSelectedRecord()
-        NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, "")
-        NewList("SelectedEntries", 2)
-        Record(1, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
+    Public Sub NextItemOfTheRecordMenuSelectsTheNextUsableRecord()
+        Dim form As Form = WithRecords(4, Helper)
+        HelperRecord(1, 2, #7:00:00 AM#)
+        Record(2, 2, #8:00:00 AM#, "WorkingFolder", "/nowhere/ない.txt")
+        HelperRecord(3, 2, #9:00:00 AM#)
+        SetState("SampleCount", 0)
         SetState("SelectedRow", 1)
-        Invoke(form, "OnTestClick", form, EventArgs.Empty)
-        Dim failure As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "FailureForm")
-        Assert.Contains("休止.exe", CStr(GetField(failure, "exeText")))
-        failure.Close()
+        Dim state As Object = GetState("TimerInstance")
+        Invoke(state, "BuildDisplayLabels")
+        Invoke(state, "RebuildSortOrder")
+        Invoke(state, "ApplySortMode")
+        ClickItem(form, "PopupItem15")   ' 次に実行する項目を選択
+        Assert.Equal(3, GetState("SelectedRow"))
+    End Sub
+
+    <Fact>
+    Public Sub FailurePreviewOfTheSelectedRecord()
+        Dim form As Form = WithRecords(2)
+        HelperRecord(1, 2, #7:00:00 AM#)
+        SetState("SelectedRow", 1)
+        ClickItem(form, "PopupItem16")   ' 失敗表示のテスト
+        FailureWindowShows("休止.exe")
     End Sub
 
     <Fact>
     Public Sub LeadSecondsOfTheExeSetOnItsMenuItemStartItsRecordsEarlier()
-        NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, helper)
+        Dim form As Form = WithRecords(2, Helper)
         SetItem(DirectCast(GetState("MenuItems"), Array), 1, "Weight", 2)
         SetState("ClickCount", 1)
         Invoke(form, "OnDelayAdjustClick", form, New MouseEventArgs(MouseButtons.Left, 1, 10000, 5, 0))   ' the right third: one more
         Assert.Equal("－　<<　3秒前に実行　>>　＋", DirectCast(GetField(form, "_MenuItem24"), ToolStripMenuItem).Text)
-        NewList("SelectedEntries", 2)
         Dim due As Date = Now.Date.AddHours(Now.Hour + 1)
-        Record(1, 2, due, "Width", 1, "Arguments", helper)
+        HelperRecord(1, 2, due)
         Invoke(form, "RefreshSchedule3")
         Assert.Equal(due.AddSeconds(-3), ItemField("SelectedEntries", 1, "UpdatedAt"))
     End Sub
 
     <Fact>
+    Public Sub EarlyStartSecondsMoveTickedRecordsEarlier()
+        Dim form As Form = WithRecords(2, Helper)
+        Dim due As Date = Now.Date.AddHours(Now.Hour + 1)
+        HelperRecord(1, 2, due)
+        Dim early As CheckBox = DirectCast(Ctl(form, "SecondCheckBox"), CheckBox)
+        Try
+            early.Checked = True
+            DirectCast(Ctl(form, "FirstNumericUpDown"), NumericUpDown).Value = 10
+            Invoke(form, "RefreshSchedule3")
+            Assert.Equal(due.AddSeconds(-10), ItemField("SelectedEntries", 1, "UpdatedAt"))
+        Finally
+            early.Checked = False
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AllButTheImportantRecordsAreRemoved()
-        NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, helper)
-        NewList("SelectedEntries", 3)
-        Record(0, 2, #7:00:00 AM#, "Width", 1, "Arguments", helper)
-        Record(1, 2, #8:00:00 AM#, "Width", 1, "Arguments", helper, "IsStartup", True)
-        Record(2, 2, #9:00:00 AM#, "Width", 1, "Arguments", helper)
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "RemoveMinorEntries")
-        End Using
-        Assert.Equal(1, DirectCast(GetState("SelectedEntries"), Array).Length)
+        Dim form As Form = WithRecords(3, Helper)
+        HelperRecord(0, 2, #7:00:00 AM#)
+        HelperRecord(1, 2, #8:00:00 AM#, "IsStartup", True)
+        HelperRecord(2, 2, #9:00:00 AM#)
+        Answering(Sub() Invoke(form, "RemoveMinorEntries"), DialogResult.Yes)
+        Assert.Equal(1, RecordCount())
         Assert.Equal(8, ItemField("SelectedEntries", 0, "UsageCount"))
     End Sub
 
     <Fact>
     Public Sub NotRunningShowsTheUnrunTimesAndStartsNothing()
-        Dim home As String = NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, helper)
-        NewList("SelectedEntries", 2)
-        Record(1, 2, Now.AddSeconds(2), "Width", 1, "Arguments", helper)
+        Dim form As Form = WithRecords(2, Helper)
+        HelperRecord(1, 2, Now.AddSeconds(2))
         DirectCast(Ctl(form, "FirstCheckBox"), CheckBox).Checked = True
         Try
             Assert.Equal("未実行予定時刻", Ctl(form, "Label52").Text)
             Invoke(form, "RefreshSchedule3")
-            Assert.Empty(Ticks(form, 4, "休止.exe", home))
+            Assert.Empty(Ticks(form, 4, "休止.exe", Environment.GetEnvironmentVariable("HOME")))
         Finally
             DirectCast(Ctl(form, "FirstCheckBox"), CheckBox).Checked = False
         End Try
         Assert.Equal("直近開始時刻", Ctl(form, "Label52").Text)
+    End Sub
+
+    <Fact>
+    Public Sub CheckColumnOfTheRecordListTicksARecordAndOffersToLiftNotRunning()
+        Dim form As Form = WithRecords(2, Helper)
+        HelperRecord(1, 2, #7:00:00 AM#, "IsDefault", False, "IsHiddenEntry", True)
+        SetState("SelectedRow", 1)
+        DirectCast(Ctl(form, "FirstCheckBox"), CheckBox).Checked = True   ' 実行しない
+        SetField(form, "_resetDone", True)
+        Answering(Sub() ClickRecordList(form, 40), DialogResult.Yes)
+        Assert.Equal(True, ItemField("SelectedEntries", 1, "IsDefault"))
+        Assert.False(DirectCast(Ctl(form, "FirstCheckBox"), CheckBox).Checked)
+        ClickRecordList(form, 40)
+        Assert.Equal(False, ItemField("SelectedEntries", 1, "IsDefault"))
+        HelperRecord(1, 2, #7:00:00 AM#, "IsHiddenEntry", False)   ' × (its exe or file not found): never ticked
+        ClickRecordList(form, 40)
+        Assert.Equal(False, ItemField("SelectedEntries", 1, "IsDefault"))
+    End Sub
+
+    <Fact>
+    Public Sub TimeColumnOfTheRecordListLoadsTheRecordsTimeAndTheMarginOpensItsMenu()
+        Dim form As Form = WithRecords(2, Helper)
+        HelperRecord(1, 4, #6:45:00 AM#)   ' 日曜日
+        SetState("SelectedRow", 1)
+        ClickRecordList(form, 80)
+        Assert.Equal("日曜日 6:45", DirectCast(Ctl(form, "ComboBox4"), ComboBox).Text & " " & DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value & ":" & DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value)
+        Dim menu As ContextMenuStrip = DirectCast(Ctl(form, "RecContextMenu"), ContextMenuStrip)
+        Try
+            Ctl(form, "PictureBoxRec").Width = 944   ' as ApplyScaledLayout lays it out
+            ClickRecordList(form, 940, MouseButtons.Right)
+            Assert.True(menu.Visible)
+            ' Its Opening loaded the record and its minimize flag.
+            Assert.Equal("実行時にEXE先の画面を最小化", DirectCast(GetField(form, "_ExeMinimizeMenuItem"), ToolStripMenuItem).Text)
+        Finally
+            menu.Close()
+        End Try
     End Sub
 
     <Fact>
@@ -620,9 +698,7 @@ Public Class Main012ScheduleTests
 
     <Fact>
     Public Sub ClockDialSetsTheStartTime()
-        NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Dim form As Form = WithRecords(1)
         Dim checkBox As CheckBox = DirectCast(Ctl(form, "ConfirmCheckBox"), CheckBox)
         checkBox.Checked = False
         Dim expected As Date = Now.AddMinutes(5)
@@ -636,9 +712,7 @@ Public Class Main012ScheduleTests
 
     <Fact>
     Public Sub SpecificDateEditor()
-        NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Dim form As Form = WithRecords(1)
         Dim wide = Function(n As Integer) StrConv(CStr(n), VbStrConv.Wide)
         Dim dated As Date = Now.Date.AddDays(3)
         DirectCast(Ctl(form, "DateTimePicker1"), DateTimePicker).Value = dated
@@ -653,48 +727,35 @@ Public Class Main012ScheduleTests
 
     <Fact>
     Public Sub OptionAddedFromTheOptionBoxThenRemovedAfterItsPrompt()
-        NewHome()
-        Dim form As Form = Started()
-        Lists(Path.Combine(HelperFolder, "休止.exe"), "")
+        Dim form As Form = WithRecords(1)
         Ctl(form, "OptionTextBox").Text = " /表示時間=15"
         Invoke(form, "AddBeforeOption", form, EventArgs.Empty)
-        Dim rules As Array = DirectCast(GetState("ScheduleRules"), Array)
-        Assert.Equal(2, rules.Length)
+        Assert.Equal(2, DirectCast(GetState("ScheduleRules"), Array).Length)
         Assert.Equal(" /表示時間=15", ItemField("ScheduleRules", 1, "Name"))
         Assert.Equal(True, ItemField("ScheduleRules", 1, "IsActive"))
         SetState("SnapX", 1)
-        Using boxes As Timer = AnswerBoxes(DialogResult.Yes)
-            Invoke(form, "OnRemoveOptionClick", form, EventArgs.Empty)
-        End Using
+        Answering(Sub() Invoke(form, "OnRemoveOptionClick", form, EventArgs.Empty), DialogResult.Yes)
         Assert.Equal(1, DirectCast(GetState("ScheduleRules"), Array).Length)
     End Sub
 
     <Fact>
     Public Sub UnusedModeRecordIsUntickedAtEachScan()
-        NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, helper)
-        NewList("SelectedEntries", 2)
-        Record(1, 14, Now.AddSeconds(30), "Width", 1, "Arguments", helper)   ' 使わず
+        Dim form As Form = WithRecords(2, Helper)
+        HelperRecord(1, 14, Now.AddSeconds(30))   ' 使わず
         Invoke(form, "RefreshSchedule3")
         Assert.Equal(False, ItemField("SelectedEntries", 1, "IsDefault"))
     End Sub
 
     <Fact>
     Public Sub RecordMenuLoadsTheRecordAndShowsItsMinimizeFlag()
-        NewHome()
-        Dim form As Form = Started()
-        Dim helper As String = Path.Combine(HelperFolder, "休止.exe")
-        Lists(helper, helper)
-        NewList("SelectedEntries", 2)
-        Record(1, 3, #7:45:00 AM#, "Width", 1, "Arguments", helper, "Title", "休止", "IsPinned", True)
+        Dim form As Form = WithRecords(2, Helper)
+        HelperRecord(1, 3, #7:45:00 AM#, "Title", "休止", "IsPinned", True)
         SetState("SelectedRow", 1)
-        ' The menu's Opening (the name has an overload of another signature).
-        form.GetType().GetMethod("OnSelectedItemChanged", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(Object), GetType(ComponentModel.CancelEventArgs)}, Nothing).Invoke(form, {form, New ComponentModel.CancelEventArgs()})
+        Raise(Ctl(form, "RecContextMenu"), "OnOpening", New ComponentModel.CancelEventArgs())
         Dim minimize As ToolStripMenuItem = DirectCast(GetField(form, "_ExeMinimizeMenuItem"), ToolStripMenuItem)
         Assert.Equal("実行時にEXE先の画面を最小化", minimize.Text)
         Assert.True(minimize.Checked)
+        Assert.Equal(True, ItemField("SelectedEntries", 1, "IsPinned"))   ' the menu's own setting of its check changes nothing
         Assert.Equal("1 3 7:45", GetState("ClickCount") & " " & GetState("OpenCount") & " " & DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value & ":" & DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value)
     End Sub
 End Class

@@ -53,7 +53,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnPanelMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnPanelMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBoxRec.MouseDown
 
         If _isReadOnly Then AppState.IsGridVisible = True
 

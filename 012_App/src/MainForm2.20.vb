@@ -7,7 +7,7 @@ Partial Public Class MainForm2
     ''' Formオプション. That blocks opening items, the menu animations and most tab switches, but the
     ''' selection and editors still update.
     ''' </summary>
-    Private Sub HandleTimelineMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleTimelineMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBoxRec.MouseUp
         Dim i As Integer
         _dragStartTime = Now
 
@@ -152,7 +152,7 @@ Partial Public Class MainForm2
                     End If
 
                     If colStart < MousePositionX And MousePositionX < colEnd Then
-                        If AppState.SelectedEntries(i).IsScheduled Then
+                        If AppState.SelectedEntries(i).IsHiddenEntry Then
                             btnJI_ChkRec_Click(0)
 
                             Dim cchk As Boolean

@@ -798,6 +798,8 @@ Partial Public Class MainForm2
         If i202 > AppState.SelectedEntries.Length - 1 Then
             i202 = AppState.SelectedEntries.Length - 1
         End If
+        ' Removing the selected first entry selects the new first one, as in the unchecked removal.
+        If i202 < 0 Then i202 = 0
         AppState.SelectedRow = i202
         DirtyFirstList = True
 

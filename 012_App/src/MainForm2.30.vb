@@ -34,7 +34,7 @@ Partial Public Class MainForm2
         ' Does nothing while AppState.IsSuspended is set.
         If AppState.IsSuspended Then Exit Sub
 
-        If eyo.Checked Then
+        If ExeMinimizeMenuItem.Checked Then
             AppState.SelectedEntries(AppState.SelectedRow).IsPinned = True
         Else
             AppState.SelectedEntries(AppState.SelectedRow).IsPinned = False
@@ -194,7 +194,7 @@ Partial Public Class MainForm2
                     ' When locked, the time moves earlier by dom seconds, plus 2 more for levels 0
                     ' and 11, e.g. 12:00:00 with dom 30 at level 0 gives 11:59:28. A result at or
                     ' before StartTime keeps the original time.
-                    Dim 零秒前予備 As DateTime = DateAdd(DateInterval.Second, 0 - AppState.dom - 2, 次Ou)
+                    Dim 零秒前予備 As DateTime = DateAdd(DateInterval.Second, 0 - AppState.IntervalSeconds - 2, 次Ou)
                     If DateTime.Compare(零秒前予備, AppState.StartTime) = 0 Then
                         強制鳴動時刻 = 次Ou
                     ElseIf DateTime.Compare(零秒前予備, AppState.StartTime) <= 0 Then
@@ -202,9 +202,9 @@ Partial Public Class MainForm2
                     Else
                         Select Case AppState.SelectedEntries(j).AlphaLevel
                             Case 0, 11
-                                強制鳴動時刻 = DateAdd(DateInterval.Second, 0 - AppState.dom - 2, 次Ou)
+                                強制鳴動時刻 = DateAdd(DateInterval.Second, 0 - AppState.IntervalSeconds - 2, 次Ou)
                             Case Else
-                                強制鳴動時刻 = DateAdd(DateInterval.Second, 0 - AppState.dom - 0, 次Ou)
+                                強制鳴動時刻 = DateAdd(DateInterval.Second, 0 - AppState.IntervalSeconds - 0, 次Ou)
                         End Select
                     End If
                     ' The earlier time is taken only if it is still more than 5 s ahead of now.

@@ -160,8 +160,8 @@ Partial Public Class MainForm2
         MenuItem36.Visible = exeVisible
         MenuItem35.Visible = exeVisible
         MenuItem38.Visible = exeVisible
-        MenuItem39.Visible = exeVisible
-        MenuItem44.Visible = exeVisible
+        LaunchFileMenuItem.Visible = exeVisible
+        ShowFileMenuItem.Visible = exeVisible
         MenuItem61.Visible = exeVisible
         ExeDetailMenuItem.Visible = exeVisible
         MenuItem62.Enabled = False
@@ -230,9 +230,9 @@ Partial Public Class MainForm2
             End If
         Next
         If sameCount = 0 Then
-            MenuItem51.Enabled = False
+            DeleteByTitleMenuItem.Enabled = False
         Else
-            MenuItem51.Enabled = True
+            DeleteByTitleMenuItem.Enabled = True
         End If
 
         ' This uses the same rule as the ExeGroup count: the selected entry counts toward its own
@@ -249,9 +249,9 @@ Partial Public Class MainForm2
             End If
         Next
         If sameCount = 0 Then
-            MenuItem55.Enabled = False
+            DeleteByPathMenuItem.Enabled = False
         Else
-            MenuItem55.Enabled = True
+            DeleteByPathMenuItem.Enabled = True
         End If
 
         fileVisiblePath = SelectedEntries(SelectedRow).WorkingFolder
@@ -262,14 +262,14 @@ Partial Public Class MainForm2
         MenuItem41.Visible = fileVisible
         MenuItem40.Visible = fileVisible
         MenuItem42.Visible = fileVisible
-        MenuItem43.Visible = fileVisible
-        MenuItem45.Visible = fileVisible
+        LaunchPathMenuItem.Visible = fileVisible
+        OpenLocationMenuItem.Visible = fileVisible
         MenuItem62.Visible = fileVisible
         FileDetailMenuItem.Visible = fileVisible
         ' The file-info items are enabled only when FileInfoExeName exists, whatever the entry
         ' holds.
-        MenuItem43.Enabled = File.Exists(FileInfoExeName)
-        MenuItem39.Enabled = File.Exists(FileInfoExeName)
+        LaunchPathMenuItem.Enabled = File.Exists(FileInfoExeName)
+        LaunchFileMenuItem.Enabled = File.Exists(FileInfoExeName)
 
         ' Rule names longer than 20 characters are cut to 20 and "～" is added, so a 25-character
         ' name becomes 21 characters. The "なし" test runs after the cut.

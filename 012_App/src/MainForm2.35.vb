@@ -207,8 +207,9 @@ Partial Public Class MainForm2
 
     Private Sub OnSecondarySpinChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FirstNumericUpDown.ValueChanged
         '見出行の１列目　項目Noの数字桁数を変更する。
-        AppState.NumberDigits = Convert.ToInt32(FirstNumericUpDown.Value)
-        ' A change in digit count alters the number column, so the list view is redrawn as well.
+        AppState.IntervalSeconds = Convert.ToInt32(FirstNumericUpDown.Value)
+        ' The seconds by which ticked records start earlier while SecondCheckBox (IsLocked) is set
+        ' (EvaluateAlarms), saved with the settings; the list is redrawn.
         NeedsRefresh = True
     End Sub
 

@@ -602,7 +602,7 @@ Partial Public Class MainForm2
 
         ' NumericUpDown.Value throws ArgumentOutOfRangeException when the stored value is outside
         ' the control's Minimum..Maximum.
-        FirstNumericUpDown.Value = AppState.DelaySeconds
+        FirstNumericUpDown.Value = AppState.IntervalSeconds
 
         SecondNumericUpDown.Value = AppState.WarningSeconds
 

@@ -201,7 +201,7 @@ Partial Public Class MainForm2
                     FourthRadioButton.Checked = True
             End Select
             AppState.TimerInstance.UpdateIntervals() : AppState.TimerInstance.UpdateModes()
-            FirstNumericUpDown.Value = CDec(AppState.WarningMinutes)
+            FirstNumericUpDown.Value = CDec(AppState.IntervalSeconds)
             SecondNumericUpDown.Value = CDec(AppState.WarningSeconds)
             FirstCheckBox.Checked = AppState.IsWarningShown
             If AppState.IsLocked Then SecondCheckBox.Checked = True

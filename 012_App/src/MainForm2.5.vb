@@ -204,7 +204,7 @@ ele:    If _hasChanges = False Then
             AppState.IsCanceled = False
         End If
         SixthCheckBox.Checked = AppState.IsCanceled
-        FirstNumericUpDown.Value = AppState.WarningMinutes : SecondNumericUpDown.Value = AppState.WarningSeconds
+        FirstNumericUpDown.Value = AppState.IntervalSeconds : SecondNumericUpDown.Value = AppState.WarningSeconds
         FirstCheckBox.Checked = AppState.IsWarningShown
         ' Setting True then False makes the check handlers run for the unchecked state even if the
         ' box already starts unchecked. IsLocked then decides the final value.

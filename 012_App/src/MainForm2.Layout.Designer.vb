@@ -1028,10 +1028,8 @@ Partial Public Class MainForm2
         Me.ListPanel.AllowDrop = True
         Me.EntryContextMenu.Items.Add(Me.EighthMenuItem)
         Me.PopupMenu3.Items.Add(Me.ExitMenuItem)
-        Me.PopupMenu3.Items.Add(Me.ExportMenuItem)
         Me.EntryContextMenu.Items.Add(Me.FifthMenuItem)
         Me.EntryContextMenu.Items.Add(Me.FileMenuItem)
-        Me.PopupMenu3.Items.Add(Me.FirstMenuItem)
         Me.EntryContextMenu.Items.Add(Me.FourthMenuItem)
         Me.PopupMenu3.Items.Add(Me.FullScreenMenuItem)
         Me.TrayMenu.Items.Add(Me.MenuItem01)
@@ -1043,7 +1041,6 @@ Partial Public Class MainForm2
         Me.OptionContextMenu.Items.Add(Me.MenuItem07)
         Me.OptionContextMenu.Items.Add(Me.MenuItem08)
         Me.PopupMenu3.Items.Add(Me.MenuItem09)
-        Me.PopupMenu3.Items.Add(Me.MenuItem1)
         Me.PopupMenu3.Items.Add(Me.MenuItem10)
         Me.ItemContextMenu.Items.Add(Me.MenuItem102)
         Me.EntryContextMenu.Items.Add(Me.MenuItem11)
@@ -1063,15 +1060,7 @@ Partial Public Class MainForm2
         Me.EntryContextMenu.Items.Add(Me.MenuItem18)
         Me.OptionContextMenu.Items.Add(Me.MenuItem182)
         Me.ItemContextMenu.Items.Add(Me.MenuItem19)
-        Me.PopupMenu3.Items.Add(Me.MenuItem192)
-        Me.PopupMenu3.Items.Add(Me.MenuItem2)
         Me.OptionContextMenu.Items.Add(Me.MenuItem20)
-        Me.PopupMenu3.Items.Add(Me.MenuItem202)
-        Me.PopupMenu3.Items.Add(Me.MenuItem21)
-        Me.PopupMenu3.Items.Add(Me.MenuItem212)
-        Me.PopupMenu3.Items.Add(Me.MenuItem22)
-        Me.PopupMenu3.Items.Add(Me.MenuItem222)
-        Me.PopupMenu3.Items.Add(Me.MenuItem23)
         Me.ItemContextMenu.Items.Add(Me.MenuItem232)
         Me.EntryContextMenu.Items.Add(Me.MenuItem24)
         Me.EntryContextMenu.Items.Add(Me.MenuItem242)
@@ -1082,48 +1071,15 @@ Partial Public Class MainForm2
         Me.EntryContextMenu.Items.Add(Me.MenuItem27)
         Me.EntryContextMenu.Items.Add(Me.MenuItem28)
         Me.EntryContextMenu.Items.Add(Me.MenuItem29)
-        Me.PopupMenu3.Items.Add(Me.MenuItem3)
         Me.EntryContextMenu.Items.Add(Me.MenuItem30)
         Me.ItemContextMenu.Items.Add(Me.MenuItem31)
         Me.ItemContextMenu.Items.Add(Me.MenuItem32)
         Me.ItemContextMenu.Items.Add(Me.MenuItem33)
         Me.ItemContextMenu.Items.Add(Me.MenuItem34)
-        Me.PopupMenu3.Items.Add(Me.MenuItem35)
-        Me.PopupMenu3.Items.Add(Me.MenuItem36)
-        Me.PopupMenu3.Items.Add(Me.MenuItem37)
-        Me.PopupMenu3.Items.Add(Me.MenuItem38)
-        Me.PopupMenu3.Items.Add(Me.MenuItem39)
-        Me.PopupMenu3.Items.Add(Me.MenuItem4)
-        Me.PopupMenu3.Items.Add(Me.MenuItem40)
-        Me.PopupMenu3.Items.Add(Me.MenuItem41)
-        Me.PopupMenu3.Items.Add(Me.MenuItem42)
-        Me.PopupMenu3.Items.Add(Me.MenuItem43)
-        Me.PopupMenu3.Items.Add(Me.MenuItem44)
-        Me.PopupMenu3.Items.Add(Me.MenuItem45)
-        Me.PopupMenu3.Items.Add(Me.MenuItem46)
         Me.EntryContextMenu.Items.Add(Me.MenuItem47)
-        Me.PopupMenu3.Items.Add(Me.MenuItem48)
-        Me.PopupMenu3.Items.Add(Me.MenuItem49)
-        Me.PopupMenu3.Items.Add(Me.MenuItem5)
-        Me.PopupMenu3.Items.Add(Me.MenuItem50)
-        Me.PopupMenu3.Items.Add(Me.MenuItem51)
-        Me.PopupMenu3.Items.Add(Me.MenuItem52)
-        Me.PopupMenu3.Items.Add(Me.MenuItem53)
-        Me.PopupMenu3.Items.Add(Me.MenuItem54)
-        Me.PopupMenu3.Items.Add(Me.MenuItem55)
-        Me.PopupMenu3.Items.Add(Me.MenuItem56)
-        Me.PopupMenu3.Items.Add(Me.MenuItem57)
         Me.EntryContextMenu.Items.Add(Me.MenuItem58)
         Me.ItemContextMenu.Items.Add(Me.MenuItem59)
-        Me.PopupMenu3.Items.Add(Me.MenuItem6)
         Me.OptionContextMenu.Items.Add(Me.MenuItem60)
-        Me.PopupMenu3.Items.Add(Me.MenuItem61)
-        Me.PopupMenu3.Items.Add(Me.MenuItem62)
-        Me.PopupMenu3.Items.Add(Me.MenuItem63)
-        Me.PopupMenu3.Items.Add(Me.MenuItem64)
-        Me.PopupMenu3.Items.Add(Me.MenuItem65)
-        Me.PopupMenu3.Items.Add(Me.MenuItem7)
-        Me.PopupMenu3.Items.Add(Me.MenuItem8)
         Me.ItemContextMenu.Items.Add(Me.MenuItem9)
         Me.PopupMenu3.Items.Add(Me.MenuSeparator)
         Me.ItemContextMenu.Items.Add(Me.OpenMenuItem)
@@ -1136,17 +1092,6 @@ Partial Public Class MainForm2
         Me.ItemContextMenu.Items.Add(Me.PopupItem07)
         Me.ItemContextMenu.Items.Add(Me.PopupItem08)
         Me.ItemContextMenu.Items.Add(Me.PopupItem09)
-        Me.PopupMenu3.Items.Add(Me.PopupItem10)
-        Me.PopupMenu3.Items.Add(Me.PopupItem11)
-        Me.PopupMenu3.Items.Add(Me.PopupItem12)
-        Me.PopupMenu3.Items.Add(Me.PopupItem13)
-        Me.PopupMenu3.Items.Add(Me.PopupItem14)
-        Me.PopupMenu3.Items.Add(Me.PopupItem15)
-        Me.PopupMenu3.Items.Add(Me.PopupItem16)
-        Me.PopupMenu3.Items.Add(Me.PopupItem17)
-        Me.PopupMenu3.Items.Add(Me.PopupItem18)
-        Me.PopupMenu3.Items.Add(Me.PopupItem19)
-        Me.PopupMenu3.Items.Add(Me.PopupItem20)
         Me.OptionContextMenu.Items.Add(Me.PopupItem21)
         Me.OptionContextMenu.Items.Add(Me.PopupItem22)
         Me.OptionContextMenu.Items.Add(Me.PopupItem23)
@@ -1155,8 +1100,6 @@ Partial Public Class MainForm2
         Me.OptionContextMenu.Items.Add(Me.PopupItem26)
         Me.OptionContextMenu.Items.Add(Me.PopupItem27)
         Me.OptionContextMenu.Items.Add(Me.PopupItem28)
-        Me.PopupMenu3.Items.Add(Me.PopupSeparator1)
-        Me.PopupMenu3.Items.Add(Me.PopupSeparator2)
         Me.OptionContextMenu.Items.Add(Me.PopupTextBox)
         Me.ItemContextMenu.Items.Add(Me.PrintMenuItem)
         Me.PopupMenu3.Items.Add(Me.RecentMenuItem)
@@ -1166,18 +1109,14 @@ Partial Public Class MainForm2
         Me.OptionContextMenu.Items.Add(Me.SearchTextBox)
         Me.PopupMenu3.Items.Add(Me.SecondMenuItem)
         Me.PopupMenu3.Items.Add(Me.Separator1)
-        Me.PopupMenu3.Items.Add(Me.Separator12)
         Me.EntryContextMenu.Items.Add(Me.Separator2)
-        Me.PopupMenu3.Items.Add(Me.Separator22)
         Me.ItemContextMenu.Items.Add(Me.Separator3)
-        Me.PopupMenu3.Items.Add(Me.Separator32)
         Me.OptionContextMenu.Items.Add(Me.Separator4)
         Me.OptionContextMenu.Items.Add(Me.Separator42)
         Me.EntryContextMenu.Items.Add(Me.Separator5)
         Me.EntryContextMenu.Items.Add(Me.Separator52)
         Me.ItemContextMenu.Items.Add(Me.Separator6)
         Me.ItemContextMenu.Items.Add(Me.Separator62)
-        Me.PopupMenu3.Items.Add(Me.Separator7)
         Me.OptionContextMenu.Items.Add(Me.Separator8)
         Me.TrayMenu.Items.Add(Me.Separator9)
         Me.ItemContextMenu.Items.Add(Me.SettingsMenuItem)
@@ -1186,7 +1125,6 @@ Partial Public Class MainForm2
         Me.EntryContextMenu.Items.Add(Me.ThirdMenuItem)
         Me.PopupMenu3.Items.Add(Me.ToggleStatusBarMenuItem)
         Me.PopupMenu3.Items.Add(Me.ToggleToolbarMenuItem)
-        Me.PopupMenu3.Items.Add(Me.ToolsMenuItem)
         Me.TrayMenu.Items.Add(Me.UndoMenuItem)
         Me.OptionContextMenu.Items.Add(Me.ViewMenuItem)
         Me.PopupMenu3.Items.Add(Me.WindowMenuItem)
@@ -1628,6 +1566,46 @@ Partial Public Class MainForm2
         Me.NumericUpDown1.Minimum = -1 : Me.NumericUpDown1.Maximum = 60
         Me.NumericUpDown3.Minimum = -1 : Me.NumericUpDown3.Maximum = 60
         Me.HorizontalScrollBar.Maximum = 255 : Me.HorizontalScrollBar.LargeChange = 1
+        ' The time-record list's menu (RecContextMenu, opened from the list's right margin): its
+        ' Opening loads the record and fills the EXE, file and option details; the items in the
+        ' order and levels that ApplyScaledLayout sizes them, under the names the code uses.
+        AddHandler Me.RecContextMenu.Opening, AddressOf OnSelectedItemChanged
+        Me.RecContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem21, Me.Separator7, Me.ModeZeroMenuItem, Me.ModeOneMenuItem, Me.ModeTwoMenuItem, Me.ModeThreeMenuItem, Me.MenuItem23, Me.PopupSeparator1, Me.PopupItem14, Me.PopupItem15, Me.ExeMinimizeMenuItem, Me.PopupItem16, Me.fag, Me.PopupItem17, Me.PopupSeparator2, Me.ExeDetailMenuItem, Me.FileDetailMenuItem, Me.MenuItem63, Me.PopupItem20, Me.FirstMenuItem, Me.RemoveUnusableMenuItem})
+        Me.ExeDetailMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem35, Me.MenuItem36, Me.MenuItem37, Me.MenuItem46, Me.MenuItem38, Me.MenuItem61, Me.Separator22, Me.ShowFileMenuItem, Me.LaunchFileMenuItem, Me.MenuItem48})
+        Me.MenuItem48.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem56, Me.CheckAllByTitleMenuItem, Me.UncheckAllByTitleMenuItem, Me.DeleteByTitleMenuItem})
+        Me.FileDetailMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem40, Me.MenuItem41, Me.MenuItem42, Me.MenuItem62, Me.Separator32, Me.OpenLocationMenuItem, Me.LaunchPathMenuItem, Me.MenuItem52})
+        Me.MenuItem52.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem57, Me.CheckAllByPathMenuItem, Me.UncheckAllByPathMenuItem, Me.DeleteByPathMenuItem})
+        Me.MenuItem63.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem64, Me.MenuItem192, Me.MenuItem65, Me.CheckAllByIconMenuItem, Me.UncheckAllByIconMenuItem, Me.DeleteByIconMenuItem, Me.Separator12, Me.MenuItem1, Me.MenuItem202, Me.MenuItem2, Me.CheckAllByCategoryMenuItem, Me.UncheckAllByCategoryMenuItem, Me.DeleteByCategoryMenuItem})
+        Me.MenuItem21.Text = "今すぐ実行"
+        AddHandler Me.MenuItem21.Click, AddressOf HandleTimerTick
+        Me.ModeZeroMenuItem.Text = "時刻順" : Me.ModeOneMenuItem.Text = "名前順" : Me.ModeTwoMenuItem.Text = "パス順" : Me.ModeThreeMenuItem.Text = "拡張子順" : Me.MenuItem23.Text = "日付順"
+        AddHandler Me.ModeZeroMenuItem.Click, AddressOf SelectModeZero
+        AddHandler Me.ModeOneMenuItem.Click, AddressOf SelectModeOne
+        AddHandler Me.ModeTwoMenuItem.Click, AddressOf SelectModeTwo
+        AddHandler Me.ModeThreeMenuItem.Click, AddressOf SelectModeThree
+        Me.PopupItem14.Text = "表示順の切り替え"
+        AddHandler Me.PopupItem14.Click, AddressOf RotateDisplayMode
+        Me.PopupItem15.Text = "次に実行する項目を選択"
+        AddHandler Me.PopupItem15.Click, AddressOf SelectActiveEntry
+        Me.ExeMinimizeMenuItem.CheckOnClick = True
+        AddHandler Me.ExeMinimizeMenuItem.CheckedChanged, AddressOf SetCurrentItemChecked
+        Me.PopupItem16.Text = "失敗表示のテスト"
+        AddHandler Me.PopupItem16.Click, AddressOf OnTestClick
+        Me.fag.Text = "全項目のチェックをいれる"
+        Me.PopupItem17.Text = "全項目のチェックを外す"
+        AddHandler Me.PopupItem17.Click, AddressOf UncheckAllItems
+        Me.MenuItem63.Text = "オプション詳細情報"
+        Me.PopupItem20.Text = "この項目を実行一覧から削除"
+        AddHandler Me.PopupItem20.Click, AddressOf OnRunFromContextClick
+        Me.FirstMenuItem.Text = "チェックのない項目全部を消去"
+        AddHandler Me.FirstMenuItem.Click, AddressOf OnRemoveUncheckedClick
+        Me.RemoveUnusableMenuItem.Text = "実行不能項目を削除"
+        Me.ShowFileMenuItem.Text = "格納フォルダを開く" : Me.LaunchFileMenuItem.Text = "詳細情報表示" : Me.MenuItem48.Text = "同じEXEの全項目"
+        Me.OpenLocationMenuItem.Text = "格納フォルダを開く" : Me.LaunchPathMenuItem.Text = "詳細情報表示" : Me.MenuItem52.Text = "同じFILEの全項目"
+        Me.CheckAllByTitleMenuItem.Text = "チェックを入れる" : Me.UncheckAllByTitleMenuItem.Text = "チェックを外す" : Me.DeleteByTitleMenuItem.Text = "削除"
+        Me.CheckAllByPathMenuItem.Text = "チェックを入れる" : Me.UncheckAllByPathMenuItem.Text = "チェックを外す" : Me.DeleteByPathMenuItem.Text = "削除"
+        Me.CheckAllByIconMenuItem.Text = "全てのチェックを入れる" : Me.UncheckAllByIconMenuItem.Text = "全てのチェックを外す" : Me.DeleteByIconMenuItem.Text = "全て削除"
+        Me.CheckAllByCategoryMenuItem.Text = "全てのチェックを入れる" : Me.UncheckAllByCategoryMenuItem.Text = "全てのチェックを外す" : Me.DeleteByCategoryMenuItem.Text = "全て削除"
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"
