@@ -346,9 +346,10 @@ Public Class Main012ToolsTests
         Dim kept As String = Path.Combine(Data, "保存設定", Now.ToString("yyyy_MM_dd") & "※前Ver退避", "起動時刻管理設定.dat")
         Assert.Contains("0.9997", File.ReadAllText(kept, Text.Encoding.Default))
     End Sub
-    <Fact(Skip:="Open: in a full run the dial set 02:27 where now+5 min was 05:27 (3 h off); passes alone, so it depends on state another 012 test class leaves")>
+    <Fact>
     Public Sub ClockDialogSetsTheStartTime()
         Dim f As Object = RecorderWindow()
+        SetS("OpenCount", 2) ' the editor's mode 毎日 (other 012 test classes leave 起動後, which holds the time under 3 h)
         CType(Ctl(f, "ConfirmCheckBox"), CheckBox).Checked = False
         WhenShown("ClockForm", Sub(clock)
                                    CType(Ctl(clock, "SetPlusFiveItem"), ToolStripMenuItem).PerformClick() ' 現在時刻＋５分後

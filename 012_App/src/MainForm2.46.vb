@@ -12,6 +12,9 @@ Partial Public Class MainForm2
         Dim dirName As String
         Dim path As String
         ''保存ファイルを取得
+        ' Saving, renaming or deleting puts the selection back to the last loaded name (none before
+        ' a load) or clears it: with nothing selected there is nothing to count.
+        If SelectionComboBox.SelectedItem Is Nothing Then Exit Sub
         dirName = SelectionComboBox.SelectedItem.ToString()
         path = BasePath & "\" & dirName
         ''古いフォルダ名の場合、旧フォルダを保存して参照

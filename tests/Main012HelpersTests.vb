@@ -1,0 +1,73 @@
+Imports System.Reflection
+Imports System.Threading
+Imports System.Linq
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' 起動時刻管理02.exe (012): snapshot load, the resets, the helper manuals, moving unused files and the
+''' hand-offs to the helper programs, through the main window as Main012ToolsTests drives it.
+''' </summary>
+Partial Public Class Main012ToolsTests
+    <DllImport("__Internal")>
+    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv() As String) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Runs the action with Application.StartupPath at a main folder in the work folder (Mono's setter of
+    ''' the program's arguments, as Options008Tests uses it), which holds a copy of the built 使用Files and
+    ''' EXE色々's names.
+    ''' </summary>
+    Private Function InMainFolder(action As Action) As String
+        Dim folder As String = Path.Combine(Work, "起動時刻管理")
+        Directory.CreateDirectory(Path.Combine(folder, "使用Files"))
+        For Each used As String In Directory.GetFiles(Path.Combine(MainFolder, "使用Files"))
+            File.Copy(used, Path.Combine(folder, "使用Files", Path.GetFileName(used)), True)
+        Next
+        Directory.CreateDirectory(Path.Combine(folder, "EXE色々")) ' the helpers, by name (the start checks that each is there)
+        For Each helper As String In Directory.GetFiles(HelperFolder, "*.exe")
+            File.WriteAllText(Path.Combine(folder, "EXE色々", Path.GetFileName(helper)), "")
+        Next
+        Process.Start("ln", "-sfn EXE色々 """ & Path.Combine(folder, "exe色々") & """").WaitForExit() ' the name some of the code reads it by (Windows ignores case)
+        ' The Windows tools' paths, which the start sets (the in-process window skips it), at files of their names.
+        For Each tool As String In {"TimerCommandLine/taskmgr.exe", "ViewerCommandLine/explorer.exe", "ShortcutFileName/wmplayer.exe", "HelpFileName/iexplore.exe"}
+            File.WriteAllText(Path.Combine(Work, tool.Split("/"c)(1)), "")
+            SetS(tool.Split("/"c)(0), Path.Combine(Work, tool.Split("/"c)(1)))
+        Next
+        Dim saved() As String = Environment.GetCommandLineArgs()
+        mono_runtime_set_main_args(1, {Path.Combine(folder, "起動時刻管理02.exe")})
+        Try
+            action()
+        Finally
+            mono_runtime_set_main_args(saved.Length, saved)
+        End Try
+        Return folder
+    End Function
+
+    <Fact>
+    Public Sub SnapshotLoadedBackAfterASaveBeforeAnyLoad()
+        Dim f As Object = RecorderWindow()
+        SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
+        SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
+        S("WindowTrackerInstance").SaveRecords() : S("LauncherInstance").SaveSettings() ' all five files of a whole snapshot
+        SetS("AutoSaveEnabled", False) ' as after the start: the list's selection shows the snapshot's counts
+        f.RefreshPresetList() ' none yet: the current settings are saved as the first
+        Ctl(f, "NameTextBox").Text = "withRec"
+        Answering(Sub() Invoke(f, "OnSaveAsNewClick", f, EventArgs.Empty), "Yes") ' no snapshot was loaded yet
+        Assert.Contains("rec.exe", File.ReadAllText(Path.Combine(Data, "保存設定", "withRec", "保存ExeFile.dat"), Text.Encoding.Unicode))
+        File.WriteAllText(Path.Combine(Data, "保存ExeFile.dat"), "ExeFile :2 _Version" & vbCrLf & Path.Combine(Work, "other.exe") & "/0/_" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
+        S("WindowTrackerInstance").LoadExeFiles()
+        CType(Ctl(f, "SelectionComboBox"), ComboBox).SelectedItem = "withRec"
+        InMainFolder(Sub() Answering(Sub() Invoke(f, "OnLoadButtonClick", f, EventArgs.Empty), "Yes", "OK")) ' OK: the settings check (正常保存確認)
+        Assert.Contains("rec.exe", File.ReadAllText(Path.Combine(Data, "保存ExeFile.dat"), Text.Encoding.Unicode))
+        Assert.Contains(CType(S("MenuItems"), Array).Cast(Of Object), Function(m) CStr(GetField(m, "Title")) = Path.Combine(Work, "rec.exe"))
+    End Sub
+
+    ''' <summary>The recorder window with its snapshot folder in the data folder, holding one snapshot "old".</summary>
+    Private Function ResetWindow() As Object
+        Dim f As Object = RecorderWindow()
+        SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
+        SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
+        Directory.CreateDirectory(Path.Combine(Data, "保存設定", "old"))
+        Return f
+    End Function
+End Class
