@@ -36,6 +36,7 @@ Public Class Main012ListTests
         SetS("AutoSaveEnabled", True)
         Directory.CreateDirectory(Data)
         SetS("StartTimeLogFolder", Data)
+        SetField(S("LauncherInstance"), "SettingsFileName", Path.Combine(Data, "起動時刻管理設定.dat")) ' as the start's LoadSettings
         Dim f As Object = S("MainFormInstance")
         For Each timer As String In {"MainTimer", "ClockTimer", "RefreshTimer"}
             Ctl(f, timer).Enabled = False

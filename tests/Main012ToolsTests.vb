@@ -204,6 +204,7 @@ Public Class Main012ToolsTests
     <Fact>
     Public Sub TrayRunsTheExeOnADroppedFile()
         Dim f As Object = RecorderWindow()
+        Ctl(f, "ThirdTextBox").Text = "" ' no before option (Main012ScheduleTests leaves one)
         Ctl(f, "FourthTextBox").Text = " /after"
         Ctl(f, "ThirdButton2").Enabled = True
         f.AnimateWindowCircle()

@@ -5,14 +5,6 @@
 ''' </summary>
 Partial Public Class CommandCatalog
 
-    Public AlwaysAddNew As Boolean = False
-
-    Public Sub WriteSettings()
-    End Sub
-
-    Public Sub WriteExtras()
-    End Sub
-
     Public Sub SaveOptions()
     End Sub
 
@@ -22,13 +14,7 @@ Partial Public Class CommandCatalog
     Public Sub RefreshItems()
     End Sub
 
-    Public Sub UpdateRecordIndex()
-    End Sub
-
     Public Sub UpdateTodayData1()
-    End Sub
-
-    Public Sub UpdateTodayData2()
     End Sub
 
 End Class

@@ -35,7 +35,7 @@ Partial Public Class MainForm2
         Dim dd As Boolean
         Dim ss As Date = DateAdd(DateInterval.Second, -5, Now)
         If Me._lastShownAt > ss Then Exit Sub
-        If Me._lastPromptAt > ss Then Exit Sub
+        If Me._lastTick > ss Then Exit Sub
 
         'じじじじ時刻小窓同時制御中なら
         Static _isPositioning As Boolean = False

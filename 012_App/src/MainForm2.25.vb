@@ -289,7 +289,7 @@ Partial Public Class MainForm2
                 AppState.ScheduleRules(scanIndex).ErrorNumber = 0
                 AppState.ScheduleRules(scanIndex).Details = ""
             End If
-            AppState.ScheduleRules(scanIndex).IsResolved = AppState.TimerInstance.CheckResolved(AppState.ScheduleRules(scanIndex).Name)
+            AppState.ScheduleRules(scanIndex).IsResolved = AppState.TimerInstance.ContainsSpace(AppState.ScheduleRules(scanIndex).Name)
         Next
 
         ' Every refresh persists the recalculated display text, sizes and flags.
@@ -357,9 +357,9 @@ Partial Public Class MainForm2
                         isSimilar = True
                     End If
                 End If
-                ' AlwaysAddNew skips the marker check and the prompt, so the text is always
-                ' appended.
-                If AppState.SettingsInstance.AlwaysAddNew = True Then GoTo 77
+                ' While options are imported (IsImporting) the marker check and the prompt are
+                ' skipped, so the text is always appended.
+                If AppState.SettingsInstance.IsImporting = True Then GoTo 77
                 Dim prefix3 As String
                 Dim prefix2 As String
                 Dim markStart As Integer
@@ -521,7 +521,7 @@ Partial Public Class MainForm2
                         isSimilar = True
                     End If
                 End If
-                If AppState.SettingsInstance.AlwaysAddNew = True Then GoTo 77
+                If AppState.SettingsInstance.IsImporting = True Then GoTo 77
                 Dim prefix3 As String
                 Dim prefix2 As String
                 Dim markStart As Integer

@@ -54,7 +54,7 @@ Partial Public Class MainForm2
         ThirdTabPage.Refresh()
 
         AppState.SettingsInstance.UpdateTodayData1()
-        AppState.SettingsInstance.UpdateTodayData2()
+        AppState.SettingsInstance.ResolveItemLinks()
 
         UpdateTrackFlags()
 

@@ -474,7 +474,7 @@ Partial Public Class MainForm2
 
         ValidateRequiredFiles()
 
-        AppState.ScannerInstance.ResetItems()
+        AppState.SettingsInstance.ResetItems()
 
 
         AppState.ScannerInstance.LoadFilesAndBuildSchedule()
@@ -484,7 +484,7 @@ Partial Public Class MainForm2
 
         waitForm.SetStatusText(_progressStep & "/" & _progressTotal)
 
-        AppState.SettingsInstance.WriteSettings()
+        AppState.SettingsInstance.BuildExtensionTable()
 
         _progressStep = _progressStep + 1
 
@@ -567,9 +567,9 @@ Partial Public Class MainForm2
         _isInitialized = True
         _isPrepared = True
 
-        AppState.SettingsInstance.WriteSettings()
+        AppState.SettingsInstance.BuildExtensionTable()
 
-        AppState.SettingsInstance.WriteExtras()
+        AppState.SettingsInstance.ResolveItemLinks()
 
         UpdateTrackFlags()
 
@@ -586,9 +586,9 @@ Partial Public Class MainForm2
 
         AppState.SettingsInstance.LoadCommandData()
 
-        AppState.SettingsInstance.WriteSettings()
+        AppState.SettingsInstance.BuildExtensionTable()
 
-        AppState.SettingsInstance.WriteExtras()
+        AppState.SettingsInstance.ResolveItemLinks()
 
         UpdateTrackFlags()
 

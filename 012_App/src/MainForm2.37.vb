@@ -595,9 +595,9 @@ positionDone:
             '経過時間(年単位)を求める
             AppState.CachedIndex = CInt(DateDiff(DateInterval.Year, zz, t1, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
 
-            ' LastActivityTime is never left earlier than _lastInputFloor.
-            If AppState.LastActivityTime <= Me._lastInputFloor Then
-                AppState.LastActivityTime = Me._lastInputFloor
+            ' LastActivityTime is never left earlier than NextCheckTime, ten seconds after the start.
+            If AppState.LastActivityTime <= Me.NextCheckTime Then
+                AppState.LastActivityTime = Me.NextCheckTime
             End If
 
             Static _lastCursorX As Integer = -1
@@ -664,8 +664,8 @@ positionDone:
 
                 If Me.IsPopupShown = False And Me.IsItemLoading = False And Me.IsDialogShown = False And Me.IsMenuShown = False And Me._fontApplied = False Then
                     Dim t2 As DateTime
-                    ' Focus moves only once ten seconds have passed since _lastSwitchTime.
-                    t2 = DateAdd(DateInterval.Second, 10, Me._lastSwitchTime)
+                    ' Focus moves only once ten seconds have passed since a list last took the pointer (_dragStartTime).
+                    t2 = DateAdd(DateInterval.Second, 10, Me._dragStartTime)
 
                     If t2 < Now Then
                         If AppState.IsAccentVisible = True Then

@@ -459,7 +459,7 @@ ele:    If _hasChanges = False Then
         AppState.StepCount = AppState.TrayInstance.StepCount
         ' Timers stay off while entries are rebuilt, so no tick runs against half-updated entries.
         ' They are switched back on afterwards.
-        AppState.LauncherInstance.PauseLauncher() : MainTimer.Enabled = False : RefreshTimer.Enabled = False : ClockTimer.Enabled = False
+        AppState.LauncherInstance.SaveSettings() : MainTimer.Enabled = False : RefreshTimer.Enabled = False : ClockTimer.Enabled = False
         RefreshEntries() : ResetEntryStates() : ResumePlayback() : RefreshSchedule()
         MainTimer.Enabled = True : RefreshTimer.Enabled = True : ClockTimer.Enabled = True
     End Sub

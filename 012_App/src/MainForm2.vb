@@ -807,7 +807,7 @@ Partial Public Class MainForm2
     Private _hasRecords As Boolean
     Private _resetDone As Boolean
     Private _progressStep As Integer
-    Private _progressTotal As Integer
+    Private _progressTotal As Integer = 10
     Private _lastTick As System.DateTime
     Private _opacityMode As Integer
     Private _statusText As String

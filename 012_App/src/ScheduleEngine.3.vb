@@ -5,9 +5,6 @@
 ''' </summary>
 Partial Public Class ScheduleEngine
 
-    Public Sub ResetItems()
-    End Sub
-
     Public Sub ClearResults()
     End Sub
 

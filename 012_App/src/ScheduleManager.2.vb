@@ -50,24 +50,6 @@ Partial Public Class ScheduleManager
     Public Sub Restart()
     End Sub
 
-
-
-
-
-
-    Public Sub NotifyRecordsSaved()
-    End Sub
-
-    Public Sub WriteLog(ByVal message As String)
-    End Sub
-
-    Public Function CheckResolved(ByVal name As String) As Boolean
-        Return False
-    End Function
-
-
-
-
     Public Sub dwr()
     End Sub
 

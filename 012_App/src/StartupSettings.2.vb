@@ -11,9 +11,6 @@ Partial Public Class StartupSettings
     Public Sub ArrangeLauncher()
     End Sub
 
-    Public Sub PauseLauncher()
-    End Sub
-
     Public Sub RefreshView()
     End Sub
 

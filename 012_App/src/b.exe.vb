@@ -936,7 +936,7 @@ Partial Public Class ListFileStore
             IsSaved = True
 
         End Try
-        TimerInstance.WriteLog("ない時")
+        TimerInstance.EnsureBrowserEntry("ない時")
         ExeFileReader.Close()
         TimerInstance.BuildDisplayLabels()
 
@@ -992,7 +992,7 @@ Partial Public Class ListFileStore
             End If
         Next
 
-        SettingsInstance.UpdateRecordIndex()
+        SettingsInstance.ResolveItemLinks()
         MainFormInstance.UpdateTrackFlags()
 
         DefaultFlag = SelectedEntries(0).IsDefault
@@ -1074,7 +1074,7 @@ Partial Public Class ListFileStore
         IO.File.Delete(Kensa0)
 
         '2016.08.13更新されてる時に更新する
-        TimerInstance.NotifyRecordsSaved()
+        TimerInstance.RefreshItemState()
     End Sub
 
     ''' <summary>
