@@ -340,12 +340,59 @@ Public Class Main012ScheduleTests
         Raise(Ctl(form, "RecContextMenu"), "OnOpening", New ComponentModel.CancelEventArgs())
         Threading.Thread.Sleep(2100)   ' a click in a later second than any before
         ClickItem(form, "MenuItem21")   ' 今すぐ実行
-        ' 休止.exe answers its start self-test with its name.
+        Assert.Equal("休止.exe", SelfTestAnswer(flag))
+    End Sub
+
+    ''' <summary>The start self-test flag's text once a started exe answers it (with its name), or after 8 s.</summary>
+    Private Shared Function SelfTestAnswer(flag As String) As String
         Dim until As Date = Now.AddSeconds(8)
         Do While File.ReadAllText(flag) = "" AndAlso Now < until
             Threading.Thread.Sleep(100)
         Loop
-        Assert.Equal("休止.exe", File.ReadAllText(flag))
+        Return File.ReadAllText(flag)
+    End Function
+
+    <Fact>
+    Public Sub ExeLinkOfTheSelectedRecordRunsTheExeAloneAfterAsking()
+        Dim form As Form = WithRecords(2, Helper)
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
+        HelperRecord(1, 2, #7:00:00 AM#, "Title", "休止", "WorkingFolder", Helper)
+        SetState("SelectedRow", 1)
+        SetField(form, "_linkLabelExeLeft", 300)   ' where the list's paint draws the EXE's name
+        Try
+            Answering(Sub() ClickRecordList(form, 305), DialogResult.Yes)   ' 「休止」 を単体で開きますか？
+        Finally
+            SetField(form, "_linkLabelExeLeft", 0)
+        End Try
+        Assert.Equal("休止.exe", SelfTestAnswer(flag))
+    End Sub
+
+    ''' <summary>The texts of the open notices (RunNoticeForm), which are closed.</summary>
+    Private Shared Function Notices() As List(Of String)
+        Dim texts As New List(Of String)
+        For Each notice As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "RunNoticeForm").ToList()
+            texts.Add(DirectCast(GetField(notice, "_MessageLabel"), Label).Text)
+            notice.Close()
+        Next
+        Return texts
+    End Function
+
+    <Fact>
+    Public Sub RegisteringADuplicateOrAnEmptyRecordIsRefused()
+        Dim form As Form = WithRecords(2, Helper)
+        HelperRecord(1, 2, #7:00:00 AM#)
+        Notices()
+        SetState("PendingTitle", "") : SetState("PendingMessage", "")
+        SetState("ClickCount", 1)
+        SetState("OpenCount", 2)
+        Invoke(form, "SetTime", #7:00:00 AM#)
+        Invoke(form, "RegisterNewEntry")
+        Assert.Equal({"同じ内容の項目がすでに存在するので登録できません"}, Notices())
+        SetState("ClickCount", 0)
+        Invoke(form, "RegisterNewEntry")
+        Assert.Equal({"全内容がないので登録できません"}, Notices())
+        Assert.Equal(2, RecordCount())
     End Sub
 
     <Fact>
@@ -651,12 +698,15 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
-    Public Sub TimeColumnOfTheRecordListLoadsTheRecordsTimeAndTheMarginOpensItsMenu()
+    Public Sub RecordListColumnsLoadTheTimeAndSelectTheExeAndItsMarginOpensTheMenu()
         Dim form As Form = WithRecords(2, Helper)
         HelperRecord(1, 4, #6:45:00 AM#)   ' 日曜日
         SetState("SelectedRow", 1)
         ClickRecordList(form, 80)
         Assert.Equal("日曜日 6:45", DirectCast(Ctl(form, "ComboBox4"), ComboBox).Text & " " & DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value & ":" & DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value)
+        SetState("ClickCount", 0)
+        ClickRecordList(form, 250)   ' the EXE column selects the record's EXE in its list
+        Assert.Equal(1, GetState("ClickCount"))
         Dim menu As ContextMenuStrip = DirectCast(Ctl(form, "RecContextMenu"), ContextMenuStrip)
         Try
             Ctl(form, "PictureBoxRec").Width = 944   ' as ApplyScaledLayout lays it out
