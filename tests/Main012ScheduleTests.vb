@@ -555,6 +555,22 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
+    Public Sub StartModeChosenSetsItsCodeAndTheTimeUnits()
+        Dim form As Form = WithRecords(1)
+        Dim modes As ComboBox = DirectCast(Ctl(form, "ComboBox4"), ComboBox)
+        Dim units = Function(mode As Integer)
+                        modes.SelectedIndex = -1
+                        SetField(form, "PendingRefresh", True)   ' as a click on the box leaves it
+                        modes.SelectedIndex = mode
+                        Return GetState("OpenCount") & " " & Ctl(form, "Label21").Text & "/" & Ctl(form, "Label20").Text & "/" & Ctl(form, "Label16").Text
+                    End Function
+        Assert.Equal("0 時間/分後/", units(0))      ' 起動後
+        Assert.Equal("1 /分/秒前", units(1))        ' 毎時
+        Assert.Equal("11 /分/秒後", units(11))      ' 休止後
+        Assert.Equal("3 時/分/秒", units(3))        ' 月～金
+    End Sub
+
+    <Fact>
     Public Sub RecordsThatShareTheSelectedExeAreUncheckedThenDeletedFromItsMenu()
         Dim form As Form = WithRecords(4, "memo.txt")
         HelperRecord(1, 2, #7:00:00 AM#, "Title", "休止")
