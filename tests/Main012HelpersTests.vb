@@ -70,4 +70,24 @@ Partial Public Class Main012ToolsTests
         Directory.CreateDirectory(Path.Combine(Data, "保存設定", "old"))
         Return f
     End Function
+
+    <Fact>
+    Public Sub UnusedFilesOfTheMainFolderCleanedAway()
+        Dim f As Object = ResetWindow()
+        Dim main As String = Path.Combine(Work, "起動時刻管理")
+        Dim kept As String = Path.Combine(main, "なんでもFile保存フォルダ", "kept.txt")
+        Dim unused As String = Path.Combine(main, "CopyFiles", "unused.txt")
+        For Each file_ As String In {kept, unused}
+            Directory.CreateDirectory(Path.GetDirectoryName(file_))
+            File.WriteAllText(file_, "x")
+        Next
+        Directory.CreateDirectory(Path.Combine(main, "ScriptFiles"))
+        File.WriteAllText(Path.Combine(Data, "保存NormalFile.dat"), "NormalFile :3 _Version" & vbCrLf & Path.Combine(Work, "first.txt") & vbCrLf & kept & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
+        InMainFolder(Sub()
+                         S("WindowTrackerInstance").LoadNormalFiles()
+                         Answering(Sub() Invoke(f, "OnCleanupClick", f, EventArgs.Empty), "Yes", "OK")
+                     End Sub)
+        Assert.False(File.Exists(unused))
+        Assert.True(File.Exists(kept))
+    End Sub
 End Class

@@ -602,10 +602,12 @@ Partial Public Class MainForm2
 
                 If pass = 1 Then '消して良いファイルと消して良く無いファイルを見分ける
                     '使用されている項目は消せない
+                    ' Either separator matches (under Mono GetFiles keeps the "\" of the folder it was given, and a
+                    ' list's path may be written with "/").
                     For listIndex As Integer = 1 To CType(AppState.AlternateMenuItems.Length - 1, Integer)
                         Dim itemPath As String = AppState.AlternateMenuItems(listIndex).Title
                         If itemPath <> "" Then
-                            If filePath.ToLower = itemPath.ToLower Then
+                            If filePath.ToLower.Replace("\", "/") = itemPath.ToLower.Replace("\", "/") Then
                                 isRegistered = True
                                 listIndex = 100000
                             End If
@@ -625,7 +627,7 @@ Partial Public Class MainForm2
                             For listIndex As Integer = 0 To CType(AppState.MenuItems.Length - 1, Integer)
                                 Dim itemPath As String = AppState.MenuItems(listIndex).Title
                                 If itemPath <> "" Then
-                                    If filePath.ToLower = itemPath.ToLower Then
+                                    If filePath.ToLower.Replace("\", "/") = itemPath.ToLower.Replace("\", "/") Then
                                         isRegistered = True
                                         listIndex = 100000
                                     End If
@@ -679,7 +681,7 @@ Partial Public Class MainForm2
                     Dim retryCount As Integer = 0
                     Do
                         Try
-                            AppHost.DisplayHelper.FileSystem.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                            FileIO.FileSystem.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin) ' FileIO.FileSystem, to which My.Computer.FileSystem hands this on: Mono's My.Computer.FileSystem.DeleteFile of three arguments deletes a folder of that name
                             _deletedCount += 1
                             Exit Do
                         Catch ex As Exception
