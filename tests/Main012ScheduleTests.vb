@@ -368,6 +368,27 @@ Public Class Main012ScheduleTests
         Assert.Equal("休止.exe", SelfTestAnswer(flag))
     End Sub
 
+    <Fact>
+    Public Sub FileLinkOfTheSelectedRecordShowsItsPictureWithTheRecordsTime()
+        Dim form As Form = WithRecords(2, "pic.png")
+        Dim picture As String = CStr(ItemField("AlternateMenuItems", 1, "Title"))
+        Using image As New Bitmap(30, 20)
+            image.Save(picture, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        HelperRecord(1, 2, #7:00:00 AM#, "Height", 1, "WorkingFolder", picture)
+        SetState("SelectedRow", 1)
+        SetField(form, "_linkLabelRecLeft", 400)   ' where the list's paint draws the file's name
+        Try
+            ClickRecordList(form, 405)
+        Finally
+            SetField(form, "_linkLabelRecLeft", 0)
+        End Try
+        Dim viewer As Object = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = "GifViewerForm")
+        Dim shown As String = viewer.FilePath & " " & viewer.Annotation & viewer.Caption
+        viewer.Close()
+        Assert.Equal(picture & " 毎日 07:00:00  ☑ ", shown)
+    End Sub
+
     ''' <summary>The texts of the open notices (RunNoticeForm), which are closed.</summary>
     Private Shared Function Notices() As List(Of String)
         Dim texts As New List(Of String)
