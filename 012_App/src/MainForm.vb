@@ -137,6 +137,10 @@ Public Class MainForm
     End Sub
 
     Private Sub Formタスクバー_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono raises Load again when ShowInTaskbar below recreates the handle; .NET raises it once.
+        Static loaded As Boolean
+        If loaded Then Exit Sub
+        loaded = True
 
         MainFormInstance.CreateScaledFont()
 
