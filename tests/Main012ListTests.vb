@@ -49,13 +49,18 @@ Public Class Main012ListTests
         WriteList("保存ExeFile.dat", "ExeFile", MakeFile("base/base.exe") & "/0/_")
         WriteList("保存NormalFile.dat", "NormalFile", MakeFile("base/base.txt"))
         WriteList("保存SwitchFile.dat", "SwitchFile")
-        Dim store As Object = S("WindowTrackerInstance")
-        store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
+        ReadLists()
         SetS("SelectedEntries", Array.CreateInstance(CType(S("SelectedEntries"), Array).GetType().GetElementType(), 1))
         SetRecord(0, "AlphaLevel", CByte(14))
         SetS("ClickCount", 0) : SetS("DragStartX", 0) : SetS("DragStartY", 0) : SetS("SnapX", 0) : SetS("SnapY", 0) : SetS("SelectedRow", 0)
         Return f
     End Function
+
+    ''' <summary>The EXE, file and option list files read as the next start reads them (ListFileStore).</summary>
+    Private Shared Sub ReadLists()
+        Dim store As Object = S("WindowTrackerInstance")
+        store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
+    End Sub
 
     ''' <summary>Sets a field of record i (a structure, changed in its box and stored back).</summary>
     Private Shared Sub SetRecord(i As Integer, field As String, value As Object)
@@ -104,8 +109,20 @@ Public Class Main012ListTests
         Return p
     End Function
 
+    ''' <summary>A copy of a real exe of the suite (休止.exe, which has a version) at the path under Work.</summary>
+    Private Function RealExe(relative As String) As String
+        Dim p As String = MakeFile(relative)
+        File.Copy(Path.Combine(HelperFolder, "休止.exe"), p, True)
+        Return p
+    End Function
+
     Private Shared Function Titles(list As String) As String()
         Return CType(S(list), Array).Cast(Of Object)().Skip(1).Select(Function(item) CStr(item.Title)).ToArray()
+    End Function
+
+    ''' <summary>The option list's texts, each followed by "|" and its comment where asked.</summary>
+    Private Shared Function Options(Optional comments As Boolean = False) As String()
+        Return CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name & If(comments, "|" & r.Comment, ""))).ToArray()
     End Function
 
     Private Shared Function Drop(p As String) As DragEventArgs
@@ -151,6 +168,33 @@ Public Class Main012ListTests
             action()
         End Using
         Return given.ToArray()
+    End Function
+
+    ''' <summary>Runs the action while its dialogs are answered (Answering) and checks that each answer was given.</summary>
+    Private Shared Sub Answered(action As Action, ParamArray answers() As String)
+        Assert.Equal(answers, Answering(action, answers))
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a remove handler of the main window and answers Yes: the list (MenuItems or
+    ''' AlternateMenuItems) then holds only the kept paths, and its file no longer names the removed one.
+    ''' </summary>
+    Private Sub RemovedAfterYes(f As Object, handler As String, list As String, removed As String, ParamArray kept() As String)
+        Answered(Sub() Invoke(f, handler, f, EventArgs.Empty), "Yes")
+        Assert.Equal(kept, Titles(list))
+        Assert.DoesNotContain(removed, Saved(ListFile(list)))
+    End Sub
+
+    ''' <summary>Checks that each path is in the list and in the list file that the next start reads.</summary>
+    Private Sub Listed(list As String, ParamArray paths() As String)
+        For Each p As String In paths
+            Assert.Contains(p, Titles(list))
+            Assert.Contains(p, Saved(ListFile(list)))
+        Next
+    End Sub
+
+    Private Shared Function ListFile(list As String) As String
+        Return If(list = "MenuItems", "保存ExeFile.dat", "保存NormalFile.dat")
     End Function
 
     ''' <summary>Chooses a path in a file dialog (Mono's DialogForm): types it into its name box and opens it.</summary>
@@ -202,7 +246,7 @@ Public Class Main012ListTests
         Invoke(f, "OnFilesDropped", f, Drop(MakeFile("tools/a.txt")))
         Assert.Equal({Base("exe")}, Titles("MenuItems"))
         Dim a As String = MakeFile("tools/a.exe")
-        Assert.Equal({"ExeSettingsForm"}, Answering(Sub() Invoke(f, "OnFilesDropped", f, Drop(a)), "ExeSettingsForm"))
+        Answered(Sub() Invoke(f, "OnFilesDropped", f, Drop(a)), "ExeSettingsForm")
         Assert.Equal({a, Base("exe")}, Titles("MenuItems"))
     End Sub
 
@@ -212,9 +256,7 @@ Public Class Main012ListTests
         Dim a As String = MakeFile("tools/a.exe")
         f.RegisterExecutable(MakeFile("tools/b.exe"))
         f.RegisterExecutable(a)
-        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "RemoveSelectedEntry", f, EventArgs.Empty), "Yes"))
-        Assert.Equal({Path.Combine(Work, "tools", "b.exe"), Base("exe")}, Titles("MenuItems"))
-        Assert.DoesNotContain(a, Saved("保存ExeFile.dat"))
+        RemovedAfterYes(f, "RemoveSelectedEntry", "MenuItems", a, Path.Combine(Work, "tools", "b.exe"), Base("exe"))
     End Sub
 
     <Fact>
@@ -223,11 +265,9 @@ Public Class Main012ListTests
         StartedTaskbarForm()
         ' Two copies of a real exe (the manager reads their version) in two folders.
         For Each folder As String In {"x", "y"}
-            Directory.CreateDirectory(Path.Combine(Work, folder))
-            File.Copy(Path.Combine(HelperFolder, "休止.exe"), Path.Combine(Work, folder, "dup.exe"))
-            Assert.True(f.RegisterExecutable(Path.Combine(Work, folder, "dup.exe")))
+            Assert.True(f.RegisterExecutable(RealExe(folder & "/dup.exe")))
         Next
-        Assert.Equal({"Yes", "DuplicateManagerForm"}, Answering(Sub() Invoke(f, "OnScanDuplicatesClick", f, EventArgs.Empty), "Yes", "DuplicateManagerForm"))
+        Answered(Sub() Invoke(f, "OnScanDuplicatesClick", f, EventArgs.Empty), "Yes", "DuplicateManagerForm")
     End Sub
 
     ''' <summary>
@@ -244,9 +284,7 @@ Public Class Main012ListTests
     <Fact>
     Public Sub ExeMenuCaptionsFromTheFileAndItsUse()
         Dim f As Object = MainWindow()
-        Dim exe As String = Path.Combine(Work, "x", "dup.exe")
-        Directory.CreateDirectory(Path.GetDirectoryName(exe))
-        File.Copy(Path.Combine(HelperFolder, "休止.exe"), exe)
+        Dim exe As String = RealExe("x/dup.exe")
         File.SetLastWriteTime(exe, New Date(2020, 3, 7))
         f.RegisterExecutable(exe)
         Invoke(f, "PrepareMenuDetails", f, New ComponentModel.CancelEventArgs())
@@ -289,9 +327,7 @@ Public Class Main012ListTests
         f.RegisterExecutable(unused)
         ' Two records: one runs base.exe (now second in the list), one runs no EXE (slot 0).
         TwoRecords(0, "Width", 2)
-        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedExeClick", f, EventArgs.Empty), "Yes"))
-        Assert.Equal({Base("exe")}, Titles("MenuItems"))
-        Assert.DoesNotContain(unused, Saved("保存ExeFile.dat"))
+        RemovedAfterYes(f, "OnRemoveUnusedExeClick", "MenuItems", unused, Base("exe"))
     End Sub
 
     <Fact>
@@ -299,10 +335,9 @@ Public Class Main012ListTests
         Dim f As Object = MainWindow()
         f.RegisterExecutable(MakeFile("tools/a.exe"))
         Dim answers() As String = {"ExeSettingsForm.TypeComboBox=4", "ExeSettingsForm.SecondsNumeric=7", "ExeSettingsForm"}
-        Assert.Equal(answers, Answering(Sub() Invoke(f, "OnDialogClick", f, EventArgs.Empty), answers))
+        Answered(Sub() Invoke(f, "OnDialogClick", f, EventArgs.Empty), answers)
         f.RefreshEntries()   ' the EXE list's next save
-        Dim store As Object = S("WindowTrackerInstance")
-        store.LoadExeFiles()
+        ReadLists()
         SetS("ClickCount", 1)
         Invoke(f, "PrepareMenuDetails", f, New ComponentModel.CancelEventArgs())
         Assert.Equal("拡張子属性  " & S("SettingsInstance").CategoryNames(4), Ctl(f, "FourthMenuItem").Text)
@@ -315,7 +350,7 @@ Public Class Main012ListTests
         Dim a As String = MakeFile("tools/a.exe")
         Dim txt As String = MakeFile("tools/a.txt")
         ' A .txt is refused in the EXE dialog, which stays open until an .exe is dropped.
-        Assert.Equal({"DragDropForm|" & txt, "DragDropForm|" & a, "ExeSettingsForm"}, Answering(Sub() f.OpenExeDropDialog(), "DragDropForm|" & txt, "DragDropForm|" & a, "ExeSettingsForm"))
+        Answered(Sub() f.OpenExeDropDialog(), "DragDropForm|" & txt, "DragDropForm|" & a, "ExeSettingsForm")
         Assert.Equal({a, Base("exe")}, Titles("MenuItems"))
     End Sub
 
@@ -334,9 +369,8 @@ Public Class Main012ListTests
         Next
         Invoke(f, "ReloadItems", f, EventArgs.Empty)
         Assert.Equal({exe, Base("exe")}, Titles("MenuItems"))
-        Assert.Contains(folder, Titles("AlternateMenuItems"))
-        Assert.Contains(exe, Saved("保存ExeFile.dat"))
-        Assert.Contains(folder, Saved("保存NormalFile.dat"))
+        Listed("MenuItems", exe)
+        Listed("AlternateMenuItems", folder)
     End Sub
 
     <Fact>
@@ -360,7 +394,7 @@ Public Class Main012ListTests
         Try
             f.RegisterExecutable(ie) : f.RegisterExecutable(edge)
             TwoRecords(1, "Title", "iexplore", "Arguments", ie)
-            Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "MigrateMatchingItems", f, EventArgs.Empty), "Yes"))
+            Answered(Sub() Invoke(f, "MigrateMatchingItems", f, EventArgs.Empty), "Yes")
         Finally
             SetS("EdgeExeName", before)
         End Try
@@ -377,17 +411,16 @@ Public Class Main012ListTests
         Dim folder As String = Path.Combine(Work, "docs")
         Assert.True(f.RegisterItem(doc))
         Assert.True(f.RegisterItem(folder))
-        Assert.Equal({"OK"}, Answering(Sub() Assert.False(f.RegisterItem(MakeFile("tools/a.exe"))), "OK"))
+        Answered(Sub() Assert.False(f.RegisterItem(MakeFile("tools/a.exe"))), "OK")
         Assert.Equal(3, Titles("AlternateMenuItems").Length)
-        Assert.Contains(doc, Saved("保存NormalFile.dat"))
-        Assert.Contains(folder, Saved("保存NormalFile.dat"))
+        Listed("AlternateMenuItems", doc, folder)
     End Sub
 
     <Fact>
     Public Sub FileRegisteredThroughTheDropDialog()
         Dim f As Object = MainWindow()
         Dim doc As String = MakeFile("docs/note.txt")
-        Assert.Equal({"DragDropForm|" & doc}, Answering(Sub() f.OpenFileDropDialog(), "DragDropForm|" & doc))
+        Answered(Sub() f.OpenFileDropDialog(), "DragDropForm|" & doc)
         Assert.Equal({Base("txt"), doc}, Titles("AlternateMenuItems"))
     End Sub
 
@@ -406,7 +439,7 @@ Public Class Main012ListTests
         Assert.Equal(picture, CType(viewer, Object).FilePath)
         viewer.Close()
         f.RegisterItem(MakeFile("pictures/broken.png"))
-        Assert.Equal({"OK"}, Answering(Sub() Invoke(f, "OpenItem", ""), "OK"))   ' 画像が読み込めません
+        Answered(Sub() Invoke(f, "OpenItem", ""), "OK")   ' 画像が読み込めません
         Dim items As Array = CType(S("AlternateMenuItems"), Array)
         Assert.False(items.GetValue(CInt(S("DragStartX"))).IsSelected)
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(form) form.GetType().Name = "GifViewerForm" AndAlso form.Visible)
@@ -415,8 +448,8 @@ Public Class Main012ListTests
     <Fact>
     Public Sub WebPageWarnedBeforeItIsStored()
         Dim f As Object = MainWindow()
-        Assert.Equal({"No"}, Answering(Sub() Assert.False(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "page.url", "", "")), "No"))
-        Assert.Equal({"Yes"}, Answering(Sub() Assert.True(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "", " http://example", "")), "Yes"))
+        Answered(Sub() Assert.False(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "page.url", "", "")), "No")
+        Answered(Sub() Assert.True(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "", " http://example", "")), "Yes")
         Assert.True(Invoke(f, "ConfirmUrlRegistration", "File&Switch", "note.txt", "", ""))
     End Sub
 
@@ -456,9 +489,7 @@ Public Class Main012ListTests
         Dim f As Object = MainWindow()
         Dim doc As String = MakeFile("docs/note.txt")
         f.RegisterItem(doc)
-        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveItemClick", f, EventArgs.Empty), "Yes"))
-        Assert.Equal({Base("txt")}, Titles("AlternateMenuItems"))
-        Assert.DoesNotContain(doc, Saved("保存NormalFile.dat"))
+        RemovedAfterYes(f, "OnRemoveItemClick", "AlternateMenuItems", doc, Base("txt"))
     End Sub
 
     <Fact>
@@ -471,7 +502,7 @@ Public Class Main012ListTests
         Dim saver As String = MakeFile("savers/own.scr")
         SetS("AutoSaveEnabled", False) : TwoRecords(0)   ' as after the start: the time boxes take changes
         Try
-            Assert.Equal({"OK", "DialogForm|" & saver, "はい"}, Answering(Sub() f.AddScreenSaver(), "OK", "DialogForm|" & saver, "はい"))
+            Answered(Sub() f.AddScreenSaver(), "OK", "DialogForm|" & saver, "はい")
         Finally
             Environment.SetEnvironmentVariable("SystemRoot", Nothing)
         End Try
@@ -481,7 +512,7 @@ Public Class Main012ListTests
         Dim index As Integer = Array.IndexOf(Titles("AlternateMenuItems"), saver) + 1
         Dim record As Object = CType(S("SelectedEntries"), Array).Cast(Of Object)().Last(Function(r) r.Height = index)
         Assert.Equal({index, 13, 0, 30, 0}, {CInt(record.Height), CInt(record.AlphaLevel), CInt(record.UsageCount), CInt(record.Rank), CInt(record.SortIndex)})
-        Assert.Contains(saver, Saved("保存NormalFile.dat"))
+        Listed("AlternateMenuItems", saver)
     End Sub
 
     <Fact>
@@ -491,7 +522,7 @@ Public Class Main012ListTests
         Dim two As String = MakeFile("store/two.txt")
         SetS("AnyFileSaveFolder", Path.Combine(Work, "store"))
         f.RegisterItem(one)
-        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "RegisterNewFiles", f, EventArgs.Empty), "Yes"))
+        Answered(Sub() Invoke(f, "RegisterNewFiles", f, EventArgs.Empty), "Yes")
         Dim notice As Form = Application.OpenForms.Cast(Of Form)().Last(Function(form) form.GetType().Name = "RunNoticeForm")
         Assert.Equal("登録完了", notice.Text)
         notice.Close()
@@ -512,7 +543,7 @@ Public Class Main012ListTests
         SetRecord(0, "PositionX", index)
         SetRecord(0, "IconFilePath", " /option1")
         Ctl(f, "ThirdTextBox").Text = " /option2"
-        Assert.Equal({"上書き"}, Answering(Sub() Invoke(f, "TryAddPrimaryOption"), "上書き"))
+        Answered(Sub() Invoke(f, "TryAddPrimaryOption"), "上書き")
         Assert.Equal(rules.Length, CType(S("ScheduleRules"), Array).Length)
         Assert.Equal(" /option2", CType(S("ScheduleRules"), Array).GetValue(index).Name)
         Assert.Equal(" /option2", CType(S("SelectedEntries"), Array).GetValue(0).IconFilePath)
@@ -541,11 +572,10 @@ Public Class Main012ListTests
         File.WriteAllLines(Path.Combine(snapshot, "保存SwitchFile.dat"), {"SwitchFile :3 _Version1.120_18/09/25", "前  /imported", "END"}, Text.Encoding.Unicode)
         Dim choice As ComboBox = CType(Ctl(f, "SelectionComboBox"), ComboBox)
         choice.Items.Add("snap") : choice.SelectedItem = "snap"
-        Assert.Equal({"Yes", "OK"}, Answering(Sub() Invoke(f, "ImportFromSettings", f, EventArgs.Empty), "Yes", "OK"))
-        Assert.Contains(exe, Titles("MenuItems"))
+        Answered(Sub() Invoke(f, "ImportFromSettings", f, EventArgs.Empty), "Yes", "OK")
+        Listed("MenuItems", exe)
         Assert.Contains(doc, Titles("AlternateMenuItems"))
-        Assert.Contains(" /imported", CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name)))
-        Assert.Contains(exe, Saved("保存ExeFile.dat"))
+        Assert.Contains(" /imported", Options())
     End Sub
 
     <Fact>
@@ -557,11 +587,9 @@ Public Class Main012ListTests
         Invoke(f, "TryAddPrimaryOption")
         ' Two records: one opens base.txt (now first in the list) with option 1, one runs nothing.
         TwoRecords(0, "Height", 1, "PositionY", 1)
-        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedFilesClick", f, EventArgs.Empty), "Yes"))
-        Assert.Equal({"Yes"}, Answering(Sub() Invoke(f, "OnRemoveUnusedOptionsClick", f, EventArgs.Empty), "Yes"))
-        Assert.Equal({Base("txt")}, Titles("AlternateMenuItems"))
-        Assert.DoesNotContain(unused, Saved("保存NormalFile.dat"))
-        Assert.DoesNotContain(" /unused", CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name)))
+        RemovedAfterYes(f, "OnRemoveUnusedFilesClick", "AlternateMenuItems", unused, Base("txt"))
+        Answered(Sub() Invoke(f, "OnRemoveUnusedOptionsClick", f, EventArgs.Empty), "Yes")
+        Assert.DoesNotContain(" /unused", Options())
         Assert.DoesNotContain(" /unused", Saved("保存SwitchFile.dat"))
     End Sub
 
@@ -572,7 +600,7 @@ Public Class Main012ListTests
         Invoke(f, "TryAddPrimaryOption")
         Ctl(f, "FourthTextBox").Text = " /after" : Ctl(f, "FirstTextBox").Text = "second"
         Invoke(f, "TryAddSecondaryOption")
-        Dim names As List(Of String) = CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name)).ToList()
+        Dim names As List(Of String) = Options().ToList()
         SetS("SnapY", 0) : SetS("ScrollOffset", 0)
         For Each box As String In {"ThirdTextBox", "SecondTextBox", "FourthTextBox", "FirstTextBox"}
             Ctl(f, box).Text = ""
@@ -600,13 +628,12 @@ Public Class Main012ListTests
         f.RegisterItem(oldDoc) : f.RegisterExecutable(oldExe)
         TwoRecords(1, "Arguments", oldExe, "WorkingFolder", oldDoc)
         ' A file of another name is refused and the dialog opens again.
-        Assert.Equal({"DialogForm|" & MakeFile("new/b.exe"), "OK", "DialogForm|" & newExe}, Answering(Sub() Invoke(f, "ChangeExePath", f, EventArgs.Empty), "DialogForm|" & MakeFile("new/b.exe"), "OK", "DialogForm|" & newExe))
-        Assert.Equal({"DialogForm|" & newDoc}, Answering(Sub() Invoke(f, "ChangeFilePath", f, EventArgs.Empty), "DialogForm|" & newDoc))
+        Answered(Sub() Invoke(f, "ChangeExePath", f, EventArgs.Empty), "DialogForm|" & MakeFile("new/b.exe"), "OK", "DialogForm|" & newExe)
+        Answered(Sub() Invoke(f, "ChangeFilePath", f, EventArgs.Empty), "DialogForm|" & newDoc)
         Assert.Equal({newExe, Base("exe")}, Titles("MenuItems"))
-        Assert.Contains(newDoc, Titles("AlternateMenuItems"))
         Assert.Equal({newExe, newDoc}, {CType(S("SelectedEntries"), Array).GetValue(1).Arguments, CType(S("SelectedEntries"), Array).GetValue(1).WorkingFolder})
-        Assert.Contains(newExe, Saved("保存ExeFile.dat"))
-        Assert.Contains(newDoc, Saved("保存NormalFile.dat"))
+        Listed("MenuItems", newExe)
+        Listed("AlternateMenuItems", newDoc)
     End Sub
 
     <Fact>
@@ -618,11 +645,10 @@ Public Class Main012ListTests
         Ctl(f, "SecondTextBox").Text = "comment"
         Invoke(f, "TryAddPrimaryOption")
         Dim exes() As String = Titles("MenuItems"), files() As String = Titles("AlternateMenuItems")
-        Dim rules() As String = CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name & "|" & r.Comment)).ToArray()
-        Dim store As Object = S("WindowTrackerInstance")
-        store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
+        Dim rules() As String = Options(True)
+        ReadLists()
         Assert.Equal(exes, Titles("MenuItems"))
         Assert.Equal(files, Titles("AlternateMenuItems"))
-        Assert.Equal(rules, CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name & "|" & r.Comment)).ToArray())
+        Assert.Equal(rules, Options(True))
     End Sub
 End Class
