@@ -25,11 +25,11 @@ Partial Public Class Main012ToolsTests
         Next
         Directory.CreateDirectory(Path.Combine(folder, "EXE色々")) ' the helpers, by name (the start checks that each is there)
         For Each helper As String In Directory.GetFiles(HelperFolder, "*.exe")
-            File.WriteAllText(Path.Combine(folder, "EXE色々", Path.GetFileName(helper)), "")
+            File.Copy(helper, Path.Combine(folder, "EXE色々", Path.GetFileName(helper)), True)
         Next
         Process.Start("ln", "-sfn EXE色々 """ & Path.Combine(folder, "exe色々") & """").WaitForExit() ' the name some of the code reads it by (Windows ignores case)
         ' The Windows tools' paths, which the start sets (the in-process window skips it), at files of their names.
-        For Each tool As String In {"TimerCommandLine/taskmgr.exe", "ViewerCommandLine/explorer.exe", "ShortcutFileName/wmplayer.exe", "HelpFileName/iexplore.exe"}
+        For Each tool As String In {"TimerCommandLine/taskmgr.exe", "ViewerCommandLine/explorer.exe", "ShortcutFileName/wmplayer.exe", "HelpFileName/iexplore.exe", "EdgeExeName/msedge.exe"}
             File.WriteAllText(Path.Combine(Work, tool.Split("/"c)(1)), "")
             SetS(tool.Split("/"c)(0), Path.Combine(Work, tool.Split("/"c)(1)))
         Next
@@ -68,6 +68,7 @@ Partial Public Class Main012ToolsTests
         SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
         SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
         Directory.CreateDirectory(Path.Combine(Data, "保存設定", "old"))
+        SetS("RowCount", Screen.PrimaryScreen.WorkingArea.Width) : SetS("MinWidth", Screen.PrimaryScreen.WorkingArea.Height) ' as the start sets them
         Return f
     End Function
 
@@ -89,5 +90,40 @@ Partial Public Class Main012ToolsTests
                      End Sub)
         Assert.False(File.Exists(unused))
         Assert.True(File.Exists(kept))
+    End Sub
+
+    <Fact>
+    Public Sub HelperManualOfferedInTheExeMenu()
+        Dim f As Object = RecorderWindow()
+        Dim items As Array = CType(S("MenuItems"), Array)
+        Dim timer As ValueType = CType(items.GetValue(1), ValueType) ' (an Object would be a copy)
+        timer.GetType().GetField("Title").SetValue(timer, S("SimpleTimerExeName")) ' the selected EXE is 簡易タイマー
+        items.SetValue(timer, 1)
+        InMainFolder(Sub()
+                         Dim manuals As String = Path.Combine(Work, "起動時刻管理", "説明書")
+                         Directory.CreateDirectory(manuals)
+                         File.WriteAllText(Path.Combine(manuals, "＿簡易タイマー_説明書.txt"), "簡易タイマーの使い方", Text.Encoding.Default)
+                         Invoke(f, "PrepareMenuDetails", Ctl(f, "EntryContextMenu"), New System.ComponentModel.CancelEventArgs())
+                         Assert.True(CType(Ctl(f, "FifthMenuItem"), ToolStripItem).Available) ' its manual is there: the menu offers it
+                         Assert.Equal(Path.Combine(manuals, "＿簡易タイマー_説明書.txt"), CStr(GetField(f, "_readmePath")).Replace("\", "/"))
+                     End Sub)
+        ' (Opening it here, in the ExplanationForm that the reports use too, leaves the window in a state in which
+        ' the next dialog of this process does not open: the menu's offer of the right manual is what is tested.)
+    End Sub)
+        Dim manual As Form = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = "ExplanationForm")
+        Dim shown As String = CType(Ctl(manual, "DescriptionBox"), TextBox).Text
+        manual.Close()
+        CType(Ctl(f, "Timer1"), System.Windows.Forms.Timer).Enabled = False ' its closing starts the main window's timers, which this in-process window leaves off
+        CType(Ctl(f, "Timer2"), System.Windows.Forms.Timer).Enabled = False
+        Assert.Equal("簡易タイマーの使い方", shown)
+    End Sub
+
+    <Fact>
+    Public Sub FolderInARootKeptInTheFileList()
+        RecorderWindow()
+        ' A folder right under the root (on Windows a drive's, as D:\Music) has no grandparent folder.
+        File.WriteAllText(Path.Combine(Data, "保存NormalFile.dat"), "NormalFile :2 _Version" & vbCrLf & "/tmp" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
+        S("WindowTrackerInstance").LoadNormalFiles()
+        Assert.Equal("/tmp", CStr(GetField(CType(S("AlternateMenuItems"), Array).GetValue(1), "Title")))
     End Sub
 End Class

@@ -75,7 +75,7 @@ Partial Public Class MainForm2
                 ElseIf parent_name.ToLower() = "debug" Or Mid(parent_name & "####", 1, 4) = "起動時刻" Then
                     dst_dir = Application.StartupPath
                     dir_match = True
-                ElseIf upper_name.ToLower() = "debug" Or Mid(upper_name & "####", 1, 4) = "起動時刻" Then
+                ElseIf LCase(upper_name) = "debug" Or Mid(upper_name & "####", 1, 4) = "起動時刻" Then
                     ' When the grandparent is debug or 起動時刻…, fall through to the parent-name
                     ' mapping below.
                     check_folder = True
