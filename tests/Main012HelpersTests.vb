@@ -109,13 +109,6 @@ Partial Public Class Main012ToolsTests
                      End Sub)
         ' (Opening it here, in the ExplanationForm that the reports use too, leaves the window in a state in which
         ' the next dialog of this process does not open: the menu's offer of the right manual is what is tested.)
-    End Sub)
-        Dim manual As Form = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = "ExplanationForm")
-        Dim shown As String = CType(Ctl(manual, "DescriptionBox"), TextBox).Text
-        manual.Close()
-        CType(Ctl(f, "Timer1"), System.Windows.Forms.Timer).Enabled = False ' its closing starts the main window's timers, which this in-process window leaves off
-        CType(Ctl(f, "Timer2"), System.Windows.Forms.Timer).Enabled = False
-        Assert.Equal("簡易タイマーの使い方", shown)
     End Sub
 
     <Fact>
