@@ -377,4 +377,66 @@ Public Class Main012ToolsTests
         viewer.Close()
         Assert.Contains("( 30 , 20 )", label)
     End Sub
+    <Fact>
+    Public Sub SuspendHidesTheWindowAndStopsTheTimersThenResumeShowsIt()
+        Dim f As Object = RecorderWindow()
+        CType(f, Form).Show()
+        Application.DoEvents()
+        CType(Ctl(f, "ShutdownMenuItem"), ToolStripMenuItem).PerformClick() ' 機能停止
+        Assert.False(CType(f, Form).Visible)
+        Assert.False(CType(Ctl(f, "ClockTimer"), Windows.Forms.Timer).Enabled)
+        Assert.True(S("MinimizeOnStart"))
+        CType(Ctl(f, "ResumeMenuItem"), ToolStripMenuItem).PerformClick()
+        Application.DoEvents()
+        Assert.True(CType(f, Form).Visible)
+        Assert.True(CType(Ctl(f, "ClockTimer"), Windows.Forms.Timer).Enabled)
+        Assert.False(S("MinimizeOnStart"))
+    End Sub
+    <Fact>
+    Public Sub NonRunWarningTurnsRunningBackOn()
+        Dim f As Object = RecorderWindow()
+        Dim noRun As CheckBox = CType(Ctl(f, "FirstCheckBox"), CheckBox) ' 実行しない
+        noRun.Checked = True
+        Assert.True(S("IsWarningShown"))
+        WhenShown("NonRunWarningForm", Sub(warning) CType(Ctl(warning, "RunButton"), Button).PerformClick()) ' "実行する"に変更
+        CType(Activator.CreateInstance(Main.GetType("App.NonRunWarningForm")), Form).ShowDialog() ' as the start opens it
+        Assert.False(noRun.Checked)
+        Assert.False(S("IsWarningShown"))
+    End Sub
+    <Fact>
+    Public Sub StartupWaitWindowClosesWhenLoadingEnds()
+        RecorderWindow()
+        Dim wait As Form = CType(Activator.CreateInstance(Main.GetType("App.StartupWaitForm")), Form)
+        wait.Show()
+        wait.GetType().GetMethod("SetStatusText").Invoke(wait, {"3/10"})
+        Assert.Equal("起動時刻管理　3/10", wait.Text)
+        Assert.True(S("IsWaiting"))
+        SetS("IsWaiting", False) ' the start has read everything
+        Dim until As Date = Now.AddSeconds(5)
+        Do While wait.Visible AndAlso Now < until
+            Application.DoEvents()
+            Thread.Sleep(50)
+        Loop
+        Assert.False(wait.Visible)
+    End Sub
+    ''' <summary>The main window shown, with the screen's sizes that the start (HandleFormLoad) keeps in AppState.</summary>
+    Private Function ShownWindow() As Form
+        Dim f As Form = CType(RecorderWindow(), Form)
+        Dim screen As Rectangle = Windows.Forms.Screen.PrimaryScreen.Bounds, area As Rectangle = Windows.Forms.Screen.PrimaryScreen.WorkingArea
+        SetS("ItemCount", screen.Width) : SetS("ColumnCount", screen.Height) : SetS("RowCount", area.Width) : SetS("MinWidth", area.Height)
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+    <Fact>
+    Public Sub SmallSizePresetScalesTheWindowDown()
+        Dim f As Form = ShownWindow()
+        Dim before As Integer = f.Width
+        CType(Ctl(f, "CheckBox2"), CheckBox).Checked = True ' 小
+        Application.DoEvents()
+        Assert.InRange(CSng(CObj(f).ScaleFactor), 0.5F, 0.99F)
+        Assert.True(f.Width < before)
+        Assert.Equal(CInt(79 * CSng(CObj(f).ScaleFactor)), CType(Ctl(f, "HeaderLabel"), Label).Width) ' the layout follows
+        Assert.False(CType(Ctl(f, "CheckBox2"), CheckBox).Checked) ' a momentary button
+    End Sub
 End Class

@@ -17,9 +17,9 @@ Public Class NonRunWarningForm
     End Sub
 
     Private Sub Button実行する_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunButton.Click
-        ' Unchecking the main form's NoRunCheckBox turns running back on; otherwise AutoCloseTimer
+        ' Unchecking the main form's FirstCheckBox (実行しない) turns running back on; otherwise AutoCloseTimer
         ' closes this after 10 s with nothing changed.
-        AppState.MainFormInstance.NoRunCheckBox.Checked = False
+        AppState.MainFormInstance.FirstCheckBox.Checked = False
         Me.Close()
     End Sub
 
