@@ -621,6 +621,16 @@ Public Class Main012ListTests
     ' ---- The list files ----------------------------------------------------------------------
 
     <Fact>
+    Public Sub CountPanelShowsTheListsAndTheTickedRecords()
+        Dim f As Object = MainWindow()
+        TwoRecords(1, "IsDefault", True)   ' record 1 ticked (☑); record 0 is not counted
+        Invoke(f, "OnPaintCounts", f, Nothing)
+        Assert.EndsWith("/1", CStr(Ctl(f, "HeaderLabel").Text))   ' one EXE
+        Assert.EndsWith("/1", CStr(Ctl(f, "NineteenthLabel").Text))   ' one file
+        Assert.Equal("1/1", Ctl(f, "SixteenthLabel").Text)
+    End Sub
+
+    <Fact>
     Public Sub MovedExeAndFileRepointedInTheListsAndTheirRecords()
         Dim f As Object = MainWindow()
         Dim oldExe As String = MakeFile("old/a.exe"), newExe As String = MakeFile("new/a.exe")

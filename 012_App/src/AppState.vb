@@ -186,7 +186,7 @@ Module AppState
         Public TargetPath As String
         Public FileSize As Long
         Public IconImage As Bitmap, ThumbnailImage As Bitmap
-        Public Flag As Boolean, IsFlagged As Boolean, IsScheduled As Boolean, ExeEnabled As Boolean, FileEnabled As Boolean, IsRunning As Boolean, IsArmed As Boolean, IsDisabled As Boolean, eae As Boolean
+        Public Flag As Boolean, IsFlagged As Boolean, IsScheduled As Boolean, ExeEnabled As Boolean, FileEnabled As Boolean, IsArmed As Boolean, IsDisabled As Boolean, eae As Boolean
         Public ExeOption As String
     End Structure
 

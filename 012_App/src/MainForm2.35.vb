@@ -287,7 +287,7 @@ Partial Public Class MainForm2
 
         ' 起動ファイル及び場所を表示する項目は、要素No1以上で要素数未満
         For dlu要素No = 1 To AppState.SelectedEntries.Length - 1
-            Dim 動作中 As Boolean = AppState.SelectedEntries(dlu要素No).IsRunning
+            Dim 動作中 As Boolean = AppState.SelectedEntries(dlu要素No).IsDefault
 
             Dim ファイル名があるとき As Boolean = True
             Dim URLがあるとき As Boolean = True
