@@ -374,6 +374,28 @@ Public Class Main012ListTests
     End Sub
 
     <Fact>
+    Public Sub ExeSelectedByAClickAndRunByASecondClick()
+        Dim f As Object = MainWindow()
+        Dim exe As String = MakeFile("tools/rec.exe")   ' a script that notes that it ran
+        File.WriteAllText(exe, "#!/bin/sh" & vbLf & "touch """ & exe & ".ran""" & vbLf)
+        Process.Start("chmod", "+x """ & exe & """").WaitForExit()
+        f.RegisterExecutable(exe)
+        SetS("ClickCount", 0) : SetS("ScaleFactor", 0.0F) : SetS("Offset", 0)
+        ' Row 2 (base.exe, rec.exe), at the left edge, where the second click runs the EXE.
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, 0, 2 * CInt(S("Duration")) + CInt(S("Duration")) \ 2, 0)
+        For i As Integer = 1 To 2
+            Invoke(f, "OnListMouseDown", f, click)
+            Invoke(f, "OnListMouseUp", f, click)
+            Assert.Equal(exe, Ctl(f, "FirstDetailTextBox").Text)
+        Next
+        Dim until As Date = Now.AddSeconds(5)
+        Do Until File.Exists(exe & ".ran") OrElse Now > until
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.True(File.Exists(exe & ".ran"))
+    End Sub
+
+    <Fact>
     Public Sub ExeJumpsToTheRecordsThatUseIt()
         Dim f As Object = MainWindow()
         Dim a As String = MakeFile("tools/a.exe")
