@@ -119,4 +119,34 @@ Partial Public Class Main012ToolsTests
         S("WindowTrackerInstance").LoadNormalFiles()
         Assert.Equal("/tmp", CStr(GetField(CType(S("AlternateMenuItems"), Array).GetValue(1), "Title")))
     End Sub
+
+    <Fact>
+    Public Sub ViewerOptionTakenBackFromTheViewerCommandProgram()
+        Dim f As Object = RecorderWindow()
+        CType(f, Form).Show()
+        SetS("ViewerCommandExeName", Path.Combine(Work, "rec.exe")) ' Viewerのコマンド.exe, a recorder of its start
+        Answering(Sub() f.OpenHelpOrLaunchViewer(), "No") ' no manual first
+        RecordedArguments()
+        Assert.False(CType(f, Form).Visible) ' hidden while the helper runs
+        Assert.Equal("WinComStart", Clipboard.GetText())
+        ' The helper answers on the clipboard; the main window's clock tick takes it.
+        Clipboard.SetText("WinComEnd /透明度50")
+        Dim started As Object = GetField(f, "IsExiting")
+        SetS("AutoSaveEnabled", False) : SetField(f, "IsExiting", True) ' as after the start (MainForm2.IsExiting: the start is done)
+        SetS("IsEnabled", False) : SetS("StartTime", Now) : SetS("IsWarningSent", False) ' as Main012ScheduleTests sets them for the tick
+        ' The status window (MainForm), which the tick shows again, as already loaded: its Load is the program's start.
+        Dim forms As Object = Main.GetType("App.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing)
+        Dim status As Object = forms.GetType().GetProperty("MainForm").GetValue(forms)
+        For Each loaded As FieldInfo In status.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(x) x.Name.Contains("Load") AndAlso x.Name.EndsWith("loaded"))
+            loaded.SetValue(status, True)
+        Next
+        Try
+            InMainFolder(Sub() Answering(Sub() Invoke(f, "OnScheduleTick", f, EventArgs.Empty), "Yes")) ' このViewerオプションを登録しますか
+        Finally
+            SetS("AutoSaveEnabled", True) : SetField(f, "IsExiting", started)
+        End Try
+        Assert.True(CType(f, Form).Visible)
+        Assert.Equal(" /専V/透明度50", CType(Ctl(f, "FourthTextBox"), TextBox).Text)
+        Assert.Contains(CType(S("ScheduleRules"), Array).Cast(Of Object), Function(r) CStr(GetField(r, "Name")) = " /専V/透明度50")
+    End Sub
 End Class
