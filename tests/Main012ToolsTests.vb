@@ -439,4 +439,57 @@ Public Class Main012ToolsTests
         Assert.Equal(CInt(79 * CSng(CObj(f).ScaleFactor)), CType(Ctl(f, "HeaderLabel"), Label).Width) ' the layout follows
         Assert.False(CType(Ctl(f, "CheckBox2"), CheckBox).Checked) ' a momentary button
     End Sub
+    <Fact>
+    Public Sub CornerPopupOfTheMinimizedWindowReopensIt()
+        Dim f As Form = ShownWindow()
+        Using wm As New WindowManager()
+            SetS("ConfirmDelete", True) ' the top-left corner switched on
+            f.WindowState = FormWindowState.Minimized
+            Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Minimized))
+            Dim popup As Form = CType(S("IconCacheInstance"), Form)
+            popup.GetType().GetField("LastHoverAt").SetValue(popup, Now.AddSeconds(-10))
+            XDo("mousemove 2 2")
+            SetS("AutoSaveEnabled", False) : SetField(f, "IsExiting", True) ' as the start leaves them
+            Try
+                For tick As Integer = 1 To 2 ' the main timer's ticks; its first second only starts its clock
+                    Thread.Sleep(1100)
+                    Invoke(f, "OnTimerTick", Nothing, EventArgs.Empty)
+                Next
+            Finally
+                SetS("AutoSaveEnabled", True)
+            End Try
+            Assert.True(popup.Visible)
+            Invoke(popup, "Label1_Click", popup, EventArgs.Empty)
+            Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Normal AndAlso f.Visible))
+            Assert.False(popup.Visible)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub TrayIconDoubleClickRestoresTheMinimizedWindow()
+        Dim f As Form = ShownWindow()
+        Using wm As New WindowManager()
+            f.WindowState = FormWindowState.Minimized
+            Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Minimized))
+            SetField(f, "_skipContextMenu", False)
+            f.GetType().GetMethod("ShowContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(Object), GetType(MouseEventArgs)}, Nothing).
+                Invoke(f, {Ctl(f, "TrayIcon"), New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)}) ' TrayIcon.MouseDoubleClick
+            Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Normal))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub CpuGadgetShownAtTheChosenOpacityAndHidden()
+        Dim f As Form = ShownWindow()
+        Dim gadget As Form = CType(S("TrayInstance"), Form)
+        Dim shown As CheckBox = CType(Ctl(f, "NinthCheckBox"), CheckBox)
+        shown.Checked = False
+        shown.Checked = True
+        Assert.True(gadget.Visible)
+        Dim bar As HScrollBar = CType(Ctl(f, "HorizontalScrollBar"), HScrollBar)
+        bar.Maximum = 255 : bar.Value = 128
+        Invoke(f, "OnOpacityScroll", bar, New ScrollEventArgs(ScrollEventType.ThumbTrack, 128))
+        Assert.Equal("透明度 50%", CType(Ctl(f, "EighthLabel"), Label).Text)
+        Assert.Equal(128 / 255, gadget.Opacity, 2)
+        shown.Checked = False
+        Assert.False(gadget.Visible)
+    End Sub
 End Class
