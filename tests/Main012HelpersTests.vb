@@ -120,6 +120,15 @@ Partial Public Class Main012ToolsTests
         Assert.Equal("/tmp", CStr(GetField(CType(S("AlternateMenuItems"), Array).GetValue(1), "Title")))
     End Sub
 
+    ''' <summary>The status window (MainForm), which the clock tick shows again, as already loaded: its Load is the program's start.</summary>
+    Private Shared Sub StatusWindowLoaded()
+        Dim forms As Object = Main.GetType("App.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing)
+        Dim status As Object = forms.GetType().GetProperty("MainForm").GetValue(forms)
+        For Each loaded As FieldInfo In status.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(x) x.Name.Contains("Load") AndAlso x.Name.EndsWith("loaded"))
+            loaded.SetValue(status, True)
+        Next
+    End Sub
+
     <Fact>
     Public Sub ViewerOptionTakenBackFromTheViewerCommandProgram()
         Dim f As Object = RecorderWindow()
@@ -134,12 +143,7 @@ Partial Public Class Main012ToolsTests
         Dim started As Object = GetField(f, "IsExiting")
         SetS("AutoSaveEnabled", False) : SetField(f, "IsExiting", True) ' as after the start (MainForm2.IsExiting: the start is done)
         SetS("IsEnabled", False) : SetS("StartTime", Now) : SetS("IsWarningSent", False) ' as Main012ScheduleTests sets them for the tick
-        ' The status window (MainForm), which the tick shows again, as already loaded: its Load is the program's start.
-        Dim forms As Object = Main.GetType("App.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing)
-        Dim status As Object = forms.GetType().GetProperty("MainForm").GetValue(forms)
-        For Each loaded As FieldInfo In status.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(x) x.Name.Contains("Load") AndAlso x.Name.EndsWith("loaded"))
-            loaded.SetValue(status, True)
-        Next
+        StatusWindowLoaded()
         Try
             InMainFolder(Sub() Answering(Sub() Invoke(f, "OnScheduleTick", f, EventArgs.Empty), "Yes")) ' このViewerオプションを登録しますか
         Finally
@@ -148,5 +152,34 @@ Partial Public Class Main012ToolsTests
         Assert.True(CType(f, Form).Visible)
         Assert.Equal(" /専V/透明度50", CType(Ctl(f, "FourthTextBox"), TextBox).Text)
         Assert.Contains(CType(S("ScheduleRules"), Array).Cast(Of Object), Function(r) CStr(GetField(r, "Name")) = " /専V/透明度50")
+    End Sub
+
+    <Fact>
+    Public Sub OptionCreatorStartedAndItsOptionsTakenIn()
+        Dim f As Object = RecorderWindow()
+        CType(f, Form).Show()
+        Dim creator As String = Path.Combine(Work, "起動時刻管理", "EXE色々", "各Exeのオプション作成1.exe")
+        InMainFolder(Sub()
+                         File.Delete(creator) ' a recorder of its start under its name
+                         File.WriteAllText(creator, "#!/bin/sh" & vbLf & "echo started > """ & Path.Combine(Work, "rec.exe.args") & """" & vbLf)
+                         Process.Start("chmod", "+x """ & creator & """").WaitForExit()
+                         Answering(Sub() f.LaunchOptionCreator(), "Yes") ' オプション作成画面を開きますか
+                     End Sub)
+        Assert.Equal("started" & vbLf, RecordedArguments())
+        Assert.Equal("WinComStart", Clipboard.GetText())
+        ' The option creator (008) writes its result into CommandData.dat; the clock tick reads it.
+        File.WriteAllText(Path.Combine(Data, "CommandData.dat"), "✔ 簡易タイマー" & vbCrLf & "ファイル指定なし" & vbCrLf & "/専用簡易タイマー/分7" & vbCrLf & "" & vbCrLf & "end" & vbCrLf, Text.Encoding.Unicode)
+        Dim started As Object = GetField(f, "IsExiting")
+        SetS("AutoSaveEnabled", False) : SetField(f, "IsExiting", True) ' as after the start
+        SetS("IsEnabled", False) : SetS("StartTime", Now) : SetS("IsWarningSent", False)
+        StatusWindowLoaded()
+        WhenShown("ChoiceMessageBox", Sub(box) CType(Ctl(box, "ButtonNo"), Button).PerformClick()) ' オプションのみ
+        Try
+            InMainFolder(Sub() Invoke(f, "OnScheduleTick", f, EventArgs.Empty))
+        Finally
+            SetS("AutoSaveEnabled", True) : SetField(f, "IsExiting", started)
+        End Try
+        Assert.Contains(CType(S("ScheduleRules"), Array).Cast(Of Object), Function(r) CStr(GetField(r, "Name")).Contains("/専用簡易タイマー/分7"))
+        Assert.False(File.Exists(Path.Combine(Data, "CommandData.dat")))
     End Sub
 End Class
