@@ -182,4 +182,19 @@ Partial Public Class Main012ToolsTests
         Assert.Contains(CType(S("ScheduleRules"), Array).Cast(Of Object), Function(r) CStr(GetField(r, "Name")).Contains("/専用簡易タイマー/分7"))
         Assert.False(File.Exists(Path.Combine(Data, "CommandData.dat")))
     End Sub
+
+    <Fact>
+    Public Sub ScriptSavedInTheScriptCreatorJoinsTheFileList()
+        Dim f As Object = RecorderWindow()
+        WhenShown("ScriptCreatorForm", Sub(creator)
+                                           CType(Ctl(creator, "NewBatButton"), Button).PerformClick()
+                                           Ctl(creator, "TextEditor").Text = "echo hello"
+                                           CType(Ctl(creator, "SaveButton"), Button).PerformClick() ' its save dialog: Save
+                                           creator.Close()
+                                       End Sub)
+        Dim script As String = Path.Combine(Work, "起動時刻管理", "ScriptFiles", "バッチFile.bat")
+        InMainFolder(Sub() Answering(Sub() f.ShowRegistrationDialog(), "Save", "Yes", "OK")) ' 登録しますか, then 登録しました
+        Assert.Equal("echo hello", File.ReadAllText(script).Trim())
+        Assert.Contains(CType(S("AlternateMenuItems"), Array).Cast(Of Object), Function(m) CStr(GetField(m, "Title")).Replace("\", "/") = script)
+    End Sub
 End Class

@@ -417,7 +417,8 @@ Partial Public Class MainForm2
 
             ' The new script is handled only if it exists and its folder is exactly
             ' StartupPath\ScriptFiles. The folder name is compared with case.
-            If System.IO.File.Exists(SharedState3._scratchText) AndAlso scriptFolder = Application.StartupPath & "\ScriptFiles" Then
+            ' Either separator matches (Mono's GetDirectoryName gives "/" where the saved path has "\").
+            If System.IO.File.Exists(SharedState3._scratchText) AndAlso scriptFolder.Replace("\", "/") = (Application.StartupPath & "\ScriptFiles").Replace("\", "/") Then
                 isListed = False
                 ' The loop does not stop at a match, so the last matching item sets matchIndex.
                 ' Item paths that no longer exist are ignored.
