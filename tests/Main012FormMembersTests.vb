@@ -48,9 +48,9 @@ Public Class Main012FormMembersTests
     Public Sub TheSettingsPickerOffersTheSavedSettings()
         Dim f As Object = Invoke(Lists, "MainWindow")
         For Each name As String In {"2026_01_01", "2026_02_02"}
-            Directory.CreateDirectory(Path.Combine(Work, "saved", name))
+            Directory.CreateDirectory(Path.Combine(Work, "保存設定", name))
         Next
-        SetField(f, "BasePath", Path.Combine(Work, "saved"))
+        SetField(f, "BasePath", Path.Combine(Work, "保存設定"))
         SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
         Dim picker As Form = CType(Activator.CreateInstance(Main.GetType("App.NameSelectionForm")), Form)
         Try

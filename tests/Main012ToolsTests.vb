@@ -187,6 +187,7 @@ Public Class Main012ToolsTests
         Dim store As Object = S("WindowTrackerInstance")
         store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
         SetS("SelectedEntries", Array.CreateInstance(CType(S("SelectedEntries"), Array).GetType().GetElementType(), 1))
+        SetS("WindowBoundsList", Array.CreateInstance(CType(S("WindowBoundsList"), Array).GetType().GetElementType(), 1)) ' the shown order of the one record
         SetS("ClickCount", 1) : SetS("DragStartX", 0) : SetS("SelectedRow", 0)
         Return f
     End Function
