@@ -197,4 +197,46 @@ Partial Public Class Main012ToolsTests
         Assert.Equal("echo hello", File.ReadAllText(script).Trim())
         Assert.Contains(CType(S("AlternateMenuItems"), Array).Cast(Of Object), Function(m) CStr(GetField(m, "Title")).Replace("\", "/") = script)
     End Sub
+
+    <Fact>
+    Public Sub MediaPickerPictureJoinsTheFileListOfTheDefaults()
+        Dim f As Object = RecorderWindow()
+        Dim picture As String = Path.Combine(Work, "pic.png")
+        File.WriteAllText(picture, "")
+        Dim answered As Boolean = False
+        Dim ticker As New System.Windows.Forms.Timer With {.Interval = 200} ' names the picture in the media picker (時刻イベントの設定)
+        AddHandler ticker.Tick, Sub()
+                                    For Each open As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                        If open.GetType().Name = "MediaPickerForm" AndAlso open.Visible Then
+                                            CType(GetField(open, "_boxes"), TextBox())(1).Text = picture
+                                            open.DialogResult = DialogResult.OK
+                                            answered = True
+                                        End If
+                                    Next
+                                End Sub
+        ticker.Start()
+        Dim done As Boolean = False
+        Dim clicker As New Thread(Sub() ' then the notices of defaults whose sample files are not shipped
+                                      Do Until done
+                                          Dim found As String = If(answered, Search("^OK$"), "")
+                                          If found <> "" Then XDo("mousemove --window " & found & " 4 4 click 1")
+                                          Thread.Sleep(300)
+                                      Loop
+                                  End Sub)
+        clicker.IsBackground = True
+        clicker.Start()
+        Try
+            InMainFolder(Sub()
+                             Invoke(f, "ResolveAppPaths") ' as the start does
+                             SetField(f, "_hasRecords", True) ' as the reset sets it: the helpers are registered too
+                             Invoke(f, "ValidateRequiredFiles") ' the default EXEs, as the reset registers them
+                             SetField(f, "_hasRecords", False)
+                             Dim scanner As Object = S("ScannerInstance")
+                             scanner.GetType().GetMethod("LoadFilesAndBuildSchedule").Invoke(scanner, Nothing)
+                         End Sub)
+        Finally
+            done = True : ticker.Stop()
+        End Try
+        Assert.Contains(CType(S("AlternateMenuItems"), Array).Cast(Of Object), Function(m) CStr(GetField(m, "Title")) = picture)
+    End Sub
 End Class
