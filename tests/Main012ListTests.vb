@@ -221,7 +221,7 @@ Public Class Main012ListTests
         Dim b As String = MakeFile("tools/b.exe")
         Dim a As String = MakeFile("tools/a.exe")
         Assert.True(f.RegisterExecutable(b))
-        Assert.True(f.RegisterExecutable(a))
+        Answered(Sub() Invoke(f, "OnBrowseExeClick", f, EventArgs.Empty), "DialogForm|" & a)   ' the EXE button's file dialog
         Assert.Equal({a, b, Base("exe")}, Titles("MenuItems"))
         Assert.Equal(1, S("ClickCount"))
         Assert.Equal(a, Ctl(f, "FirstDetailTextBox").Text)
@@ -296,20 +296,22 @@ Public Class Main012ListTests
     End Sub
 
     <Fact>
-    Public Sub ExeDetailsShownByTheDetailsProgram()
+    Public Sub ExeAndFileDetailsShownByTheDetailsProgram()
         Dim f As Object = MainWindow()
-        Dim exe As String = MakeFile("tools/a.exe")
-        f.RegisterExecutable(exe)
+        Dim exe As String = MakeFile("tools/a.exe"), doc As String = MakeFile("docs/note.txt")
+        f.RegisterExecutable(exe) : f.RegisterItem(doc)
         SetS("FileInfoExeName", Path.Combine(HelperFolder, "ファイル詳細情報表示.exe"))   ' the path that the start finds
-        Invoke(f, "RunSelectedExecutable", f, EventArgs.Empty)
-        Dim started As Process = Nothing
-        For i As Integer = 1 To 50
-            started = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).Contains("ファイル詳細情報表示.exe") AndAlso CommandLine(p).Contains(exe))
-            If started IsNot Nothing Then Exit For
-            Threading.Thread.Sleep(100)
+        For Each pair As String() In {New String() {"RunSelectedExecutable", exe}, New String() {"OnRunItemClick", doc}}
+            Invoke(f, pair(0), f, EventArgs.Empty)
+            Dim started As Process = Nothing
+            For i As Integer = 1 To 50
+                started = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).Contains("ファイル詳細情報表示.exe") AndAlso CommandLine(p).Contains(pair(1)))
+                If started IsNot Nothing Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.NotNull(started)
+            started.Kill()
         Next
-        Assert.NotNull(started)
-        started.Kill()
     End Sub
 
     Private Shared Function CommandLine(p As Process) As String
@@ -431,7 +433,7 @@ Public Class Main012ListTests
         Dim f As Object = MainWindow()
         Dim doc As String = MakeFile("docs/note.txt")
         Dim folder As String = Path.Combine(Work, "docs")
-        Assert.True(f.RegisterItem(doc))
+        Answered(Sub() Invoke(f, "OnBrowseFileClick2", f, EventArgs.Empty), "DialogForm|" & doc)   ' the file button's file dialog
         Assert.True(f.RegisterItem(folder))
         Answered(Sub() Assert.False(f.RegisterItem(MakeFile("tools/a.exe"))), "OK")
         Assert.Equal(3, Titles("AlternateMenuItems").Length)
@@ -465,6 +467,30 @@ Public Class Main012ListTests
         Dim items As Array = CType(S("AlternateMenuItems"), Array)
         Assert.False(items.GetValue(CInt(S("DragStartX"))).IsSelected)
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(form) form.GetType().Name = "GifViewerForm" AndAlso form.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub FileSelectedByAClickAndOpenedByASecondClickOnItsCheck()
+        Dim f As Object = MainWindow()
+        Dim picture As String = MakeFile("pictures/good.png")
+        Using bmp As New Bitmap(20, 20)
+            bmp.Save(picture, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        f.RegisterItem(picture)
+        SetS("DragStartX", 0) : SetS("DragStartY", 0.0F) : SetS("DropIndex", 0)
+        ' The picture's row, in the check column.
+        Dim size As Integer = CInt(S("FontSize")), row As Integer = Array.IndexOf(Titles("AlternateMenuItems"), picture) + 1
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, CInt(30 * CSng(f.ScaleFactor) * CSng(f._dpiScale)) + 1, row * size + size \ 2, 0)
+        For i As Integer = 1 To 2   ' pressed and released on the list itself (its MouseDown and MouseUp)
+            For Each raise As String In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(raise, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Ctl(f, "ListPanel"), {click})
+            Next
+            Assert.Equal(picture, Ctl(f, "SecondDetailTextBox").Text)
+        Next
+        Dim viewer As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(form) form.GetType().Name = "GifViewerForm" AndAlso form.Visible)
+        Assert.NotNull(viewer)
+        Assert.Equal(picture, CType(viewer, Object).FilePath)
+        viewer.Close()
     End Sub
 
     <Fact>
