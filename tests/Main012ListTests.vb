@@ -116,6 +116,23 @@ Public Class Main012ListTests
         Return p
     End Function
 
+    ''' <summary>An executable shell script at the path under Work that runs the given line.</summary>
+    Private Function Script(relative As String, line As String) As String
+        Dim p As String = MakeFile(relative)
+        File.WriteAllText(p, "#!/bin/sh" & vbLf & line & vbLf)
+        Process.Start("chmod", "+x """ & p & """").WaitForExit()
+        Return p
+    End Function
+
+    ''' <summary>Waits up to five seconds for a file that another program writes.</summary>
+    Private Shared Sub WaitFor(p As String)
+        Dim until As Date = Now.AddSeconds(5)
+        Do Until File.Exists(p) OrElse Now > until
+            Threading.Thread.Sleep(100)
+        Loop
+        Threading.Thread.Sleep(100)
+    End Sub
+
     Private Shared Function Titles(list As String) As String()
         Return CType(S(list), Array).Cast(Of Object)().Skip(1).Select(Function(item) CStr(item.Title)).ToArray()
     End Function
@@ -378,9 +395,7 @@ Public Class Main012ListTests
     <Fact>
     Public Sub ExeSelectedByAClickAndRunByASecondClick()
         Dim f As Object = MainWindow()
-        Dim exe As String = MakeFile("tools/rec.exe")   ' a script that notes that it ran
-        File.WriteAllText(exe, "#!/bin/sh" & vbLf & "touch """ & exe & ".ran""" & vbLf)
-        Process.Start("chmod", "+x """ & exe & """").WaitForExit()
+        Dim exe As String = Script("tools/rec.exe", "touch """ & Path.Combine(Work, "ran") & """")   ' notes that it ran
         f.RegisterExecutable(exe)
         SetS("ClickCount", 0) : SetS("ScaleFactor", 0.0F) : SetS("Offset", 0)
         ' Row 2 (base.exe, rec.exe), at the left edge, where the second click runs the EXE.
@@ -390,11 +405,8 @@ Public Class Main012ListTests
             Invoke(f, "OnListMouseUp", f, click)
             Assert.Equal(exe, Ctl(f, "FirstDetailTextBox").Text)
         Next
-        Dim until As Date = Now.AddSeconds(5)
-        Do Until File.Exists(exe & ".ran") OrElse Now > until
-            Threading.Thread.Sleep(100)
-        Loop
-        Assert.True(File.Exists(exe & ".ran"))
+        WaitFor(Path.Combine(Work, "ran"))
+        Assert.True(File.Exists(Path.Combine(Work, "ran")))
     End Sub
 
     <Fact>
@@ -491,6 +503,26 @@ Public Class Main012ListTests
         Assert.NotNull(viewer)
         Assert.Equal(picture, CType(viewer, Object).FilePath)
         viewer.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FileOpenedFromItsMenuByTheSystemsOpener()
+        Dim f As Object = MainWindow()
+        Dim doc As String = MakeFile("docs/note.txt")
+        f.RegisterItem(doc)
+        Dim opener As String = Script("bin/xdg-open", "echo ""$@"" > """ & Path.Combine(Work, "opened") & """")   ' notes what it opens
+        Dim before As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", Path.GetDirectoryName(opener) & ":" & before)
+        Try
+            ' The file menu opens as the user opens it, with its 単体で開く item.
+            GetType(ToolStripDropDown).GetMethod("OnOpening", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Ctl(f, "ItemContextMenu"), {New ComponentModel.CancelEventArgs()})
+            Assert.Equal("ファイル単体で開く", Ctl(f, "MenuItem19").Text)
+            CType(Ctl(f, "MenuItem19"), ToolStripMenuItem).PerformClick()
+            WaitFor(Path.Combine(Work, "opened"))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", before)
+        End Try
+        Assert.Equal(doc, File.ReadAllText(Path.Combine(Work, "opened")).Trim())
     End Sub
 
     <Fact>

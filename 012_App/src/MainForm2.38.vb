@@ -831,7 +831,7 @@ Partial Public Class MainForm2
             End If
         End If
         Try
-            System.Diagnostics.Process.Start(launchPath)
+            HostOpen.Start(launchPath)
         Catch ex As Exception
             Me.TopMost = False
             ShowFailureDetails(detail, itemPath, firstUrl, secondUrl, launchPath)
