@@ -420,11 +420,13 @@ Public Class Main012ToolsTests
         Loop
         Assert.False(wait.Visible)
     End Sub
-    ''' <summary>The main window shown, with the screen's sizes that the start (HandleFormLoad) keeps in AppState.</summary>
+    ''' <summary>The main window shown, with the screen's sizes and tool names that the start keeps in AppState.</summary>
     Private Function ShownWindow() As Form
         Dim f As Form = CType(RecorderWindow(), Form)
         Dim screen As Rectangle = Windows.Forms.Screen.PrimaryScreen.Bounds, area As Rectangle = Windows.Forms.Screen.PrimaryScreen.WorkingArea
         SetS("ItemCount", screen.Width) : SetS("ColumnCount", screen.Height) : SetS("RowCount", area.Width) : SetS("MinWidth", area.Height)
+        SetS("ShortcutFileName", "wmplayer") : SetS("HelpFileName", "iexplore") ' the names of its Windows tools
+        S("SoundInstance").ResizeForm() ' the measuring form at its design size
         f.Show()
         Application.DoEvents()
         Return f
@@ -492,5 +494,57 @@ Public Class Main012ToolsTests
         Assert.Equal(128 / 255, gadget.Opacity, 2)
         shown.Checked = False
         Assert.False(gadget.Visible)
+    End Sub
+    <Fact>
+    Public Sub TaskSilencesTheSoundsNoticesAndTooltips()
+        Dim f As Object = RecorderWindow()
+        For Each box As String In {"EnableOptionCheckBox", "FourthCheckBox2", "ThirdCheckBox"}
+            CType(Ctl(f, box), CheckBox).Checked = True
+        Next
+        PickTask(f, "何かする度に鳴る確認音と直前通知とツールチップを消したい")
+        For Each box As String In {"EnableOptionCheckBox", "FourthCheckBox2", "ThirdCheckBox"}
+            Assert.False(CType(Ctl(f, box), CheckBox).Checked, box)
+        Next
+        Assert.False(S("UseSystemTray"))
+        Assert.False(S("ShowBalloon"))
+    End Sub
+    <Fact>
+    Public Sub TaskClockTrayRunsTheViewerWithItsClockOnADroppedFile()
+        Dim f As Object = RecorderWindow()
+        Dim pictures As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "Pictures")
+        Directory.CreateDirectory(pictures)
+        ' The empty Pictures folder is shown through the system's opener: a recording xdg-open.
+        Dim savedPath As String = Environment.GetEnvironmentVariable("PATH")
+        File.WriteAllText(Path.Combine(Work, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > """ & Work & "/opened""" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(Work, "xdg-open") & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", Work & ":" & savedPath)
+        Dim viewer As Object = S("SemiTransparentViewerExeName")
+        SetS("SemiTransparentViewerExeName", Path.Combine(Work, "rec.exe")) ' the viewer: the recorder
+        SetS("ClickCount", 0)
+        Ctl(f, "ThirdButton2").Enabled = True
+        Try
+            PickTask(f, "トレイにファイルドラッグドロップで時計を表示したい")
+        Finally
+            Environment.SetEnvironmentVariable("PATH", savedPath)
+            SetS("SemiTransparentViewerExeName", viewer)
+        End Try
+        Assert.Equal(1, S("ClickCount"))
+        Assert.False(CType(f, Form).Visible)
+        Dim tray As Form = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = "TrayForm")
+        Dim picture As String = Path.Combine(Work, "a.png")
+        File.WriteAllText(picture, "x")
+        Invoke(Ctl(tray, "PreviewPictureBox"), "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {picture}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.StartsWith(picture & "/表示時間=15/", RecordedArguments()) ' /専V/15秒時計 as the viewer's clock settings
+        tray.Close()
+    End Sub
+    <Fact>
+    Public Sub TaskBringsTheWindowBackToItsStandardSize()
+        Dim f As Form = ShownWindow()
+        CType(Ctl(f, "CheckBox2"), CheckBox).Checked = True ' 小
+        Application.DoEvents()
+        Assert.True(CSng(CObj(f).ScaleFactor) < 0.99F)
+        PickTask(f, "すぐ画面の大きさを標準サイズに戻したい")
+        Assert.Equal(1.0F, CSng(CObj(f).ScaleFactor))
+        Assert.Equal(79, CType(Ctl(f, "HeaderLabel"), Label).Width)
     End Sub
 End Class
