@@ -547,4 +547,31 @@ Public Class Main012ToolsTests
         Assert.Equal(1.0F, CSng(CObj(f).ScaleFactor))
         Assert.Equal(79, CType(Ctl(f, "HeaderLabel"), Label).Width)
     End Sub
+    <Fact>
+    Public Sub DuplicateManagerKeepsTheTickedCopyAndDropsTheOther()
+        Dim lists As New Main012ListTests()
+        Try
+            Dim f As Object = Invoke(lists, "MainWindow")
+            Invoke(lists, "StartedTaskbarForm")
+            Dim copies() As String = {CStr(Invoke(lists, "RealExe", "x/dup.exe")), CStr(Invoke(lists, "RealExe", "y/dup.exe"))}
+            For Each copy As String In copies
+                Assert.True(f.RegisterExecutable(copy))
+            Next
+            WhenShown("DuplicateManagerForm", Sub(manager)
+                                                  Dim scale As Single = CSng(f.SxR)
+                                                  ' The first row's box unticked (keep the other copy), then 削除決定, then closed.
+                                                  Invoke(manager, "PictureBoxダブり情報_MouseDown", manager, New MouseEventArgs(MouseButtons.Left, 1, CInt(12 * scale), CInt(16 * scale), 0))
+                                                  CType(Ctl(manager, "ConfirmButton"), Button).PerformClick()
+                                                  manager.Close()
+                                              End Sub)
+            SetS("AutoSaveEnabled", False) ' as after the start: the manager's list follows its choice
+            Answering(Sub() Invoke(f, "OnScanDuplicatesClick", f, EventArgs.Empty), "Yes")
+            Dim titles() As String = CType(S("MenuItems"), Array).Cast(Of Object)().Select(Function(item) CStr(item.Title)).ToArray()
+            Assert.Equal(1, copies.Count(Function(c) titles.Contains(c)))
+            Assert.True(copies.All(Function(c) File.Exists(c))) ' the list only: no file deleted
+        Finally
+            SetS("AutoSaveEnabled", True)
+            lists.Dispose()
+        End Try
+    End Sub
 End Class
