@@ -574,4 +574,32 @@ Public Class Main012ToolsTests
             lists.Dispose()
         End Try
     End Sub
+    <Fact>
+    Public Sub PanelZoomEnlargesTheChosenListAndAllEqualRestoresIt()
+        Dim f As Form = ShownWindow()
+        Dim zoom As ComboBox = CType(Ctl(f, "SecondComboBox"), ComboBox)
+        Dim exes As Control = CType(Ctl(f, "ExePictureBox"), Control)
+        Dim scale As Single = CSng(CObj(f).ScaleFactor)
+        zoom.SelectedItem = "拡大EXE"
+        Assert.Equal(New Size(CInt(264 * scale * 2.4), CInt(120 * scale * 2.4)), exes.Size)
+        Assert.False(CType(Ctl(f, "FilePictureBox"), Control).Enabled)
+        zoom.SelectedItem = "全部均等"
+        Assert.Equal(New Size(CInt(264 * scale), CInt(120 * scale)), exes.Size)
+        Assert.True(CType(Ctl(f, "FilePictureBox"), Control).Enabled)
+    End Sub
+    <Fact>
+    Public Sub TaskLoadsTheSelectedRecordsTimeIntoTheEditor()
+        Dim f As Object = RecorderWindow()
+        Dim records As Array = CType(S("SelectedEntries"), Array)
+        Dim record As ValueType = CType(records.GetValue(0), ValueType)
+        For Each field As Object() In {New Object() {"Width", 1}, New Object() {"AlphaLevel", CByte(2)}, New Object() {"UsageCount", 7}, New Object() {"Rank", 5}, New Object() {"SortIndex", 0}}
+            record.GetType().GetField(CStr(field(0))).SetValue(record, Convert.ChangeType(field(1), record.GetType().GetField(CStr(field(0))).FieldType))
+        Next
+        records.SetValue(record, 0) ' 毎日 07:05:00 with the recorder
+        SetS("ClickCount", 0)
+        PickTask(f, "時刻項目レコードの起動時間を変更したい")
+        Assert.Equal(1, S("ClickCount"))
+        Assert.Same(Ctl(f, "TabPage1"), CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab)
+        Assert.Equal({7, 5}, {CInt(CType(Ctl(f, "NumericUpDown2"), NumericUpDown).Value), CInt(CType(Ctl(f, "NumericUpDown1"), NumericUpDown).Value)})
+    End Sub
 End Class
