@@ -22,10 +22,11 @@ Public Class Main012ScheduleTests
     Private Shared Function NewList(name As String, length As Integer) As Array
         Dim kind As Type = State.GetField(name, Any).FieldType.GetElementType()
         Dim list As Array = Array.CreateInstance(kind, length)
-        ' Texts read from the list files are never Nothing.
+        ' Texts read from the list files are never Nothing, nor the images that the program makes for each item (the lists paint them).
         For i As Integer = 0 To length - 1
             For Each text As FieldInfo In kind.GetFields()
                 If text.FieldType Is GetType(String) Then SetItem(list, i, text.Name, "")
+                If text.FieldType Is GetType(Bitmap) Then SetItem(list, i, text.Name, New Bitmap(1, 1))
             Next
         Next
         SetState(name, list)
@@ -116,6 +117,8 @@ Public Class Main012ScheduleTests
         SetItem(files, 1, "Title", file, "Path", Path.GetFileName(file), "Caption", file, "NormalBitmap", New Bitmap(32, 32))
         NewList("ScheduleRules", 1)
         NewList("SelectedEntries", 1)
+        ' As the program's own list changes leave it: the file list fits its names anew when painted.
+        SetField(GetState("MainFormInstance"), "_isInitialized", True)
         For Each selection As String In {"ClickCount", "DragStartX", "ReadyCount", "ReadCount", "SelectedRow"}
             SetState(selection, 0)
         Next

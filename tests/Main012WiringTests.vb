@@ -60,16 +60,35 @@ Public Class Main012WiringTests
     End Sub
 
     <Fact>
-    Public Sub FileAndOptionListsArePainted()
+    Public Sub FileOptionAndRecordListsArePaintedToTheirSize()
         Dim f As Object = Invoke(Lists, "MainWindow")
         SetS("AutoSaveEnabled", False)
-        f.Hidden = False
-        For Each list As String In {"ListPanel", "TimelinePanel"}
+        f.Hidden = False : f.IsActive = True : f.ScaleFactor = 1
+        SetS("WindowBoundsList", Array.CreateInstance(CType(S("WindowBoundsList"), Array).GetType().GetElementType(), 1))
+        Invoke(Lists, "SetRecord", 0, "IconImage", New Bitmap(1, 1)) : Invoke(Lists, "SetRecord", 0, "ThumbnailImage", New Bitmap(1, 1))
+        For Each list As String In {"ListPanel", "TimelinePanel", "PictureBoxRec"}
+            Ctl(f, list).Size = New Size(400, 300)
             Using image As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(image)
                 g.Clear(Color.Magenta)
                 Raise(Ctl(f, list), "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 400, 300)))
                 Assert.NotEqual(Color.Magenta.ToArgb(), image.GetPixel(1, 1).ToArgb())
+                Assert.True(Color.Magenta.ToArgb() <> image.GetPixel(397, 290).ToArgb(), list)
             End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheFourListsTakeTheirPlacesInTheWindow()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        f.ScaleFactor = 1
+        SetS("AutoSaveEnabled", True)
+        Dim zoom As Object = S("ZoomLevel")
+        f.GetType().GetMethod("ApplyLayout", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(Integer)}, Nothing).Invoke(f, {1})
+        SetS("ZoomLevel", zoom)
+        Dim places As New Dictionary(Of String, Rectangle) From {{"EntryListPicture", New Rectangle(8, 240, 264, 120)}, {"ListPanel", New Rectangle(288, 240, 312, 120)}, {"TimelinePanel", New Rectangle(616, 240, 336, 120)}, {"PictureBoxRec", New Rectangle(8, 376, 944, 152)}}
+        For Each place In places
+            Assert.Equal(place.Value, CType(Ctl(f, place.Key).Bounds, Rectangle))
+            Assert.Same(f, Ctl(f, place.Key).Parent)
         Next
     End Sub
 
@@ -87,5 +106,54 @@ Public Class Main012WiringTests
         Ctl(f, "OptionTextBox").Text = "x"
         Raise(Ctl(f, "OptionContextMenu"), "OnOpening", New CancelEventArgs())
         Assert.NotEqual("x", CStr(Ctl(f, "OptionTextBox").Text))
+    End Sub
+
+    <Fact>
+    Public Sub ExitDialogFramesItsButtonsAndCountsAMoveOverIt()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        f.ScaleFactor = 1
+        Dim dialog As Form = Activator.CreateInstance(State.Assembly.GetType("App.ExitConfirmForm"))
+        dialog.GetType().GetProperty("IdleTimer", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(dialog).Enabled = False
+        Dim saved As Object = S("IsPlaying")
+        Using image As New Bitmap(304, 107), g As Graphics = Graphics.FromImage(image)
+            Raise(dialog, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 304, 107)))
+            Assert.Equal(Color.Green.ToArgb(), image.GetPixel(14, 60).ToArgb())
+        End Using
+        Raise(dialog, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0))
+        Assert.True(S("IsPlaying"))
+        SetS("IsPlaying", saved)
+        dialog.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ExeAndFileMenusOpenTheItemsFolder()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        Dim bin As String = Path.Combine(Path.GetTempPath(), "main012-bin-" & Guid.NewGuid().ToString("N"))
+        Dim opened As String = Path.Combine(bin, "opened")
+        Directory.CreateDirectory(bin)
+        File.WriteAllText(Path.Combine(bin, "Explorer.exe"), "#!/bin/sh" & vbLf & "echo ""$*"" >> '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x '" & Path.Combine(bin, "Explorer.exe") & "'").WaitForExit()
+        Dim savedPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & savedPath)
+        Try
+            SetS("ClickCount", 1) : SetS("DragStartX", 1)
+            Dim exe As String = CType(S("MenuItems"), Array).GetValue(1).Title
+            Dim doc As String = CType(S("AlternateMenuItems"), Array).GetValue(1).Title
+            For Each pair As String() In {New String() {"EntryContextMenu", "PopupItem03", "PopupItem04", exe}, New String() {"ItemContextMenu", "PopupItem08", "PopupItem09", doc}}
+                Raise(Ctl(f, pair(0)), "OnOpening", New CancelEventArgs())
+                Assert.Same(Ctl(f, pair(0)), Ctl(f, pair(1)).Owner)
+                Assert.EndsWith("フォルダを開く", CStr(Ctl(f, pair(1)).Text))
+                Assert.EndsWith("の詳細情報", CStr(Ctl(f, pair(2)).Text))
+                Ctl(f, pair(1)).PerformClick()
+                Dim deadline As Date = Now.AddSeconds(5)
+                Do Until File.Exists(opened) AndAlso File.ReadAllText(opened).Contains(pair(3)) OrElse Now > deadline
+                    Threading.Thread.Sleep(50)
+                Loop
+                Assert.Contains("/Select," & pair(3), File.ReadAllText(opened))
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("PATH", savedPath)
+            Directory.Delete(bin, True)
+        End Try
     End Sub
 End Class

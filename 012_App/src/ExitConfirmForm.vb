@@ -13,7 +13,7 @@ Public Class ExitConfirmForm
     ''' <summary>
     ''' フォームが閉じられた時
     ''' </summary>
-    Private Sub ExitConfirmForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub ExitConfirmForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         '閉じられた時にフラグをオン
         _exitRequested = True
@@ -509,7 +509,7 @@ Public Class ExitConfirmForm
         AppState.TrayInstance.Hide()
 
     End Sub
-    Private Sub ExitConfirmForm_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ExitConfirmForm_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
 
         Call CheckMouseMovement()
         ' Set after the check, so any move over the form counts as activity even near the left
@@ -539,7 +539,7 @@ Public Class ExitConfirmForm
     ''' <summary>
     ''' 各ボタンの周りに枠線を描く
     ''' </summary>
-    Private Sub ExitConfirmForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub ExitConfirmForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
         Dim penWidth As Single = AppState.MainFormInstance.ScaleFactor * 5 * 1.5
         Dim margin As Single = AppState.MainFormInstance.ScaleFactor * 2 * 1.5

@@ -15,7 +15,7 @@ Partial Public Class MainForm2
         Dim X位置 As Integer
         Dim X位置2 As Integer
         ' Number of whole rows that fit. For example, height 400 at FontSize 20 gives 20.
-        Dim 空き行列 As Integer = Int(PictureBox1.Height / AppState.FontSize)
+        Dim 空き行列 As Integer = Int(ListPanel.Height / AppState.FontSize)
         Dim 全体空き余白 As Single
         Dim 全体行計算 As Integer
         Dim 行高さRK0 As Single
@@ -103,13 +103,13 @@ Partial Public Class MainForm2
         ' change, or when a refresh flag is set. The 0.01 and 1 starting values make the first
         ' paint refit. _isInitialized is cleared here, but IsConfirmed and _forceRefresh are
         ' not, so while either stays set the fit runs on every paint.
-        If _fontScale <> _cachedFontScale Or ScaleFactor <> _cachedZoom Or AppState.AlternateMenuItems.Length <> _cachedItemCount Or PictureBox1.Width <> _cachedWidth Or _isInitialized Or AppState.IsConfirmed Or _forceRefresh Then
+        If _fontScale <> _cachedFontScale Or ScaleFactor <> _cachedZoom Or AppState.AlternateMenuItems.Length <> _cachedItemCount Or ListPanel.Width <> _cachedWidth Or _isInitialized Or AppState.IsConfirmed Or _forceRefresh Then
             _isInitialized = False
 
             _cachedZoom = ScaleFactor
             _cachedFontScale = _fontScale
             _cachedItemCount = AppState.AlternateMenuItems.Length
-            _cachedWidth = PictureBox1.Width
+            _cachedWidth = ListPanel.Width
 
             For 行 = 0 To AppState.AlternateMenuItems.Length - 1
                 If 行 = 10 Then
@@ -133,7 +133,7 @@ RETR1:
 
                 ' The width test stops shrinking below 8 points, so a long name can still run
                 ' past the box. The height test has no such floor.
-                If 文字寸法0.Width + X位置2 + X位置 + X位置3 >= PictureBox1.Width And 文字幅0 > 8 Then
+                If 文字寸法0.Width + X位置2 + X位置 + X位置3 >= ListPanel.Width And 文字幅0 > 8 Then
                     GoTo RETR1
                 End If
                 If 文字寸法0.Height > AppState.FontSize + 1 Then
@@ -198,7 +198,7 @@ RETR1:
                     If 行描画色R = 2 Then
                         選択色 = Color.DarkSlateBlue
                     End If
-                    e.Graphics.FillRectangle(New SolidBrush(選択色), No文字色R, Y位置, PictureBox1.Width, 行高 + 2)
+                    e.Graphics.FillRectangle(New SolidBrush(選択色), No文字色R, Y位置, ListPanel.Width, 行高 + 2)
                     NO文字ブラシ = New SolidBrush(Color.White)
                 End If
 
@@ -306,34 +306,34 @@ RESETNUMBER0:
                             If 行 = 4 Then
                                 色位置 = 2 * ScaleFactor + 2
                             End If
-                            y4 = Me.PictureBox1.Height / 5 - 色位置
+                            y4 = Me.ListPanel.Height / 5 - 色位置
 
 
                             ' Draws a green dot when the mouse is within one row height of the
                             ' right edge.
-                            If _lastMouseX2 > (Me.PictureBox1.Width - AppState.FontSize) Then
+                            If _lastMouseX2 > (Me.ListPanel.Width - AppState.FontSize) Then
                                 y5 = -5 * ScaleFactor
                                 skyBrush = New SolidBrush(Color.FromArgb(200, 0, 255, 0))
-                                e.Graphics.FillEllipse(skyBrush, Me.PictureBox1.Width - AppState.FontSize + y5, Y位置, AppState.FontSize, AppState.FontSize)
+                                e.Graphics.FillEllipse(skyBrush, Me.ListPanel.Width - AppState.FontSize + y5, Y位置, AppState.FontSize, AppState.FontSize)
                             End If
 
                             If AppState.AlternateMenuItems(項目).拡張子有 Then
                                 If 項目 = AppState.DragStartX Then
-                                    e.Graphics.DrawLine(Pens.White, 0, Y位置 + y4, Me.PictureBox1.Width, Y位置 + y4)
+                                    e.Graphics.DrawLine(Pens.White, 0, Y位置 + y4, Me.ListPanel.Width, Y位置 + y4)
                                 Else
                                     y9 = 5 * ScaleFactor
                                     If アニメ = 1 Then
-                                        e.Graphics.FillRectangle(Brushes.White, 0, Y位置 + y4 - 色位置, Me.PictureBox1.Width, y9)
+                                        e.Graphics.FillRectangle(Brushes.White, 0, Y位置 + y4 - 色位置, Me.ListPanel.Width, y9)
                                     End If
-                                    e.Graphics.DrawLine(Pens.Blue, 0, Y位置 + y4, Me.PictureBox1.Width, Y位置 + y4)
+                                    e.Graphics.DrawLine(Pens.Blue, 0, Y位置 + y4, Me.ListPanel.Width, Y位置 + y4)
                                 End If
                             Else
                                 skyBrush = New SolidBrush(Color.FromArgb(180, 255, 255, 255))
                                 If アニメ = 1 Then
-                                    e.Graphics.FillRectangle(skyBrush, 0, Y位置, Me.PictureBox1.Width, y4)
-                                    e.Graphics.FillRectangle(Brushes.White, 0, Y位置 + y4, Me.PictureBox1.Width, 色位置 + 色位置)
+                                    e.Graphics.FillRectangle(skyBrush, 0, Y位置, Me.ListPanel.Width, y4)
+                                    e.Graphics.FillRectangle(Brushes.White, 0, Y位置 + y4, Me.ListPanel.Width, 色位置 + 色位置)
                                 End If
-                                e.Graphics.DrawLine(Pens.Red, 0, Y位置 + y4, Me.PictureBox1.Width, Y位置 + y4)
+                                e.Graphics.DrawLine(Pens.Red, 0, Y位置 + y4, Me.ListPanel.Width, Y位置 + y4)
 
                                 If _lastMouseX2 < X位置2 Then
                                     サイズ0 = fontForSmartDevice.Size
@@ -394,17 +394,17 @@ RESETNUMBER0:
         ' The scroll thumb spans the first visible row plus three, as a share of the item
         ' count. Example: DragStartY 200, FontSize 20, 100 items and height 400 give 40 to 52
         ' px.
-        Dim PosY使用開始行 As Integer = AppState.DragStartY / 行行高さ0 / AppState.AlternateMenuItems.Length * PictureBox1.Height
-        Dim PosY使用終端行 As Integer = (AppState.DragStartY / 行行高さ0 + 3) / AppState.AlternateMenuItems.Length * PictureBox1.Height
+        Dim PosY使用開始行 As Integer = AppState.DragStartY / 行行高さ0 / AppState.AlternateMenuItems.Length * ListPanel.Height
+        Dim PosY使用終端行 As Integer = (AppState.DragStartY / 行行高さ0 + 3) / AppState.AlternateMenuItems.Length * ListPanel.Height
         ' The bar is 10 px wide but starts 5*ScaleFactor px from the right edge, so at scale 1
         ' only 5 px of it fall inside the box.
-        Dim PosX使用率線 As Integer = PictureBox1.Width + -5 * ScaleFactor
+        Dim PosX使用率線 As Integer = ListPanel.Width + -5 * ScaleFactor
         Dim 背景色0 As Color
         背景色0 = Color.FromArgb(50, 0, 0, 0) '使用率線背景色0
-        e.Graphics.FillRectangle(New SolidBrush(背景色0), PosX使用率線, 0, 10, PictureBox1.Height)
+        e.Graphics.FillRectangle(New SolidBrush(背景色0), PosX使用率線, 0, 10, ListPanel.Height)
         e.Graphics.FillRectangle(New SolidBrush(strBackColor), PosX使用率線, PosY使用開始行, 10, PosY使用終端行 - PosY使用開始行)
 
-        With PictureBox1
+        With ListPanel
             e.Graphics.DrawRectangle(New Pen(Color.FromArgb(50, 0, 0, 0)), 0, 0, .Width, .Height - 1)
         End With
 
@@ -419,8 +419,8 @@ RESETNUMBER0:
             Dim Cエラー文1 As String = "時刻項目で未使用"
 
             Dim Cエラー窓寸法1 As System.Drawing.SizeF = e.Graphics.MeasureString(Cエラー文1, Cエラーフォント1)
-            Dim Cエラー窓左X1 As Integer = (PictureBox1.Width - Cエラー窓寸法1.Width) / 2
-            Dim Cエラー窓上Y1 As Integer = (PictureBox1.Height - Cエラー窓寸法1.Height) / 2
+            Dim Cエラー窓左X1 As Integer = (ListPanel.Width - Cエラー窓寸法1.Width) / 2
+            Dim Cエラー窓上Y1 As Integer = (ListPanel.Height - Cエラー窓寸法1.Height) / 2
 
 
             Dim Cエラー文字色 As Color
@@ -456,8 +456,8 @@ RESETNUMBER0:
 
                 Dim 画像幅 As Integer = AppState.BlankBitmapA.Width * ScaleFactor * _fontScale
                 Dim 画像高 As Integer = AppState.BlankBitmapA.Height * ScaleFactor * _fontScale
-                Dim 画像位置X As Integer = (PictureBox1.Width - 画像幅) / 2
-                Dim 画像位置Y As Integer = (PictureBox1.Height - 画像高) / 2
+                Dim 画像位置X As Integer = (ListPanel.Width - 画像幅) / 2
+                Dim 画像位置Y As Integer = (ListPanel.Height - 画像高) / 2
 
                 Static _animationFrame As Integer = 0
                 ' The frame advances by 2 each paint, so it cycles 2, 4, 6, 0. That draws

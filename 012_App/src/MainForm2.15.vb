@@ -147,7 +147,7 @@ Partial Public Class MainForm2
         Call SyncTrackAssignments()
         Call ResumePlayback()
         Call RefreshSchedule()
-        SchedulePanel.Refresh()
+        PictureBoxRec.Refresh()
         Call ResetState()
         _pendingState = True
         NeedsRefresh = True
@@ -210,7 +210,7 @@ Partial Public Class MainForm2
         Call ResolveReferences()
         Call ResumePlayback()
         Call RefreshSchedule()
-        SchedulePanel.Refresh()
+        PictureBoxRec.Refresh()
         Call ResetState()
     End Sub
 
@@ -335,7 +335,7 @@ Partial Public Class MainForm2
         Call SyncTrackAssignments()
         Call ResumePlayback()
         Call RefreshSchedule()
-        SchedulePanel.Refresh()
+        PictureBoxRec.Refresh()
         Call ResetState()
         _pendingState = True
         NeedsRefresh = True
@@ -441,7 +441,7 @@ Partial Public Class MainForm2
         For pos = startPos To targetPos Step direction
             AppState.SelectedColumn = CInt(pos)
             If pos Mod stepSize = 0 Then
-                SchedulePanel.Refresh()
+                PictureBoxRec.Refresh()
             End If
         Next
 
@@ -450,7 +450,7 @@ Partial Public Class MainForm2
         End If
         ' This last repaint shows the final position even when the target is not a multiple of
         ' stepSize.
-        SchedulePanel.Refresh()
+        PictureBoxRec.Refresh()
     End Sub
 
     ''' <summary>

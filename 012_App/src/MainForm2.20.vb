@@ -325,11 +325,11 @@ Partial Public Class MainForm2
                             For value As Integer = currentValue To targetValue Step stepValue
                                 AppState.ScaleFactor = value
                                 If value Mod 3 = 0 Then
-                                    MenuPictureBox.Refresh()
+                                    EntryListPicture.Refresh()
                                 End If
                             Next
                             _modeCode = 3
-                            MenuPictureBox.Refresh()
+                            EntryListPicture.Refresh()
                             RedrawTimer.Enabled = True
                         End If
                     End If
@@ -343,7 +343,7 @@ Partial Public Class MainForm2
                         AppState.DragStartX = AppState.SelectedEntries(i).Height
                         AnimateScrollOffset()
                         _modeCode = 4
-                        AltMenuPictureBox.Refresh()
+                        ListPanel.Refresh()
                         RedrawTimer.Enabled = True
                         If Not AppState.IsChanged AndAlso AppState.VolumeLevel <= 0 Then
                             MainTabControl.SelectedTab = MainTabPage
@@ -371,7 +371,7 @@ Partial Public Class MainForm2
                                     _pendingSave = Not _pendingSave
                                     HoverCheckBox.Checked = _pendingSave
                                     PictureBoxRec.Refresh()
-                                    OptionPictureBox.Refresh()
+                                    TimelinePanel.Refresh()
                                 End If
                             End If
                             If Not Formオプション Then
@@ -411,7 +411,7 @@ Partial Public Class MainForm2
                                     _pendingSave = Not _pendingSave
                                     HoverCheckBox.Checked = _pendingSave
                                     PictureBoxRec.Refresh()
-                                    OptionPictureBox.Refresh()
+                                    TimelinePanel.Refresh()
                                 End If
                                 inAfter = True
                             End If
@@ -712,9 +712,9 @@ Partial Public Class MainForm2
                 FourthDetailTextBox.Refresh()
 
                 PictureBoxRec.Refresh()
-                MenuPictureBox.Refresh()
-                AltMenuPictureBox.Refresh()
-                OptionPictureBox.Refresh()
+                EntryListPicture.Refresh()
+                ListPanel.Refresh()
+                TimelinePanel.Refresh()
 
                 If Not AppState.IsChanged AndAlso AppState.VolumeLevel <= 0 Then
                     ' Tab pages are compared by ToString, which includes the page text, so two

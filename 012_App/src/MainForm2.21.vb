@@ -5,13 +5,13 @@ Partial Public Class MainForm2
 
 #Region "Window Event"
     ''' <summary>
-    ''' Paint handler for SchedulePictureBox. It draws nothing while AutoSaveEnabled or Hidden
+    ''' Paint handler for PictureBoxRec. It draws nothing while AutoSaveEnabled or Hidden
     ''' is set, when SelectedEntries and WindowBoundsList differ in length, or when IsActive is
     ''' False. Besides painting, it updates _anchorIndex, _isSelectedRowVisible, _loadStep, the
     ''' column x fields and several AppState text fields, so those values reflect the last
     ''' paint.
     ''' </summary>
-    Private Sub DrawSchedule(eventSender As Object, eventArgs As PaintEventArgs)
+    Private Sub DrawSchedule(eventSender As Object, eventArgs As PaintEventArgs) Handles PictureBoxRec.Paint
         Dim rowBackBrush As Brush
         Dim skipCheckFlag As Boolean = False
 
@@ -104,7 +104,7 @@ Partial Public Class MainForm2
         thumbX = CInt(iconX + noteWidth + 40 * ScaleFactor * _dpiScale)
         isMarked = False
         quoteMark = """"
-        visibleRows = CInt(Int(SchedulePictureBox.Height / AppState.GridSize))
+        visibleRows = CInt(Int(PictureBoxRec.Height / AppState.GridSize))
         selectedLine = -100
         hintIndex = 0
         dragFlag = False
@@ -282,7 +282,7 @@ Partial Public Class MainForm2
                     End If
                     If AppState.SelectedEntries(entryIndex).IsHiddenEntry Then
                         rowBackBrush = Brushes.Blue
-                        eventArgs.Graphics.FillRectangle(rowBackBrush, colX, rowY, SchedulePictureBox.Width, selectHeight)
+                        eventArgs.Graphics.FillRectangle(rowBackBrush, colX, rowY, PictureBoxRec.Width, selectHeight)
                         textBrush = New SolidBrush(Color.White)
                         If _isRedrawing Then
                             ' markHeight feeds the red number block below; outside this case
@@ -293,7 +293,7 @@ Partial Public Class MainForm2
                         End If
                     Else
                         rowBackBrush = Brushes.Gray
-                        eventArgs.Graphics.FillRectangle(rowBackBrush, colX, rowY, SchedulePictureBox.Width, selectHeight)
+                        eventArgs.Graphics.FillRectangle(rowBackBrush, colX, rowY, PictureBoxRec.Width, selectHeight)
                         textBrush = New SolidBrush(Color.White)
                     End If
                     noteBrush = textBrush
@@ -669,7 +669,7 @@ Partial Public Class MainForm2
                         End If
                     Else
                         If isDoubleRow And entryIndex = AppState.SelectedRow Then
-                            extendedY = 0 + selectedEntry + SchedulePictureBox.Height
+                            extendedY = 0 + selectedEntry + PictureBoxRec.Height
                         End If
                         rowYInt = rowYInt
                         If isDoubleRow And entryIndex = AppState.SelectedRow Then
@@ -1054,11 +1054,11 @@ Partial Public Class MainForm2
                         ' The hover line assumes six rows fill the picture box and ignores
                         ' GridSize and scrolling. With a height of 300, each band is 50
                         ' pixels, and the line sits 4 * ScaleFactor above the band's bottom.
-                        rowY = SchedulePictureBox.Height / 6 * line
+                        rowY = PictureBoxRec.Height / 6 * line
                         lineGap = 4 * ScaleFactor
-                        lineOffset = SchedulePictureBox.Height / 6 - lineGap
+                        lineOffset = PictureBoxRec.Height / 6 - lineGap
                         If entryIndex = AppState.SelectedRow Then
-                            circleX = SchedulePictureBox.Width - AppState.GridSize
+                            circleX = PictureBoxRec.Width - AppState.GridSize
                             ' The green circle shows only when the last mouse x is within
                             ' GridSize of the right edge.
                             If _lastMouseX3 > circleX Then
@@ -1068,11 +1068,11 @@ Partial Public Class MainForm2
                             End If
                         End If
                         If entryIndex = AppState.SelectedRow Then
-                            eventArgs.Graphics.DrawLine(Pens.White, 0, rowY + lineOffset, SchedulePictureBox.Width, rowY + lineOffset)
+                            eventArgs.Graphics.DrawLine(Pens.White, 0, rowY + lineOffset, PictureBoxRec.Width, rowY + lineOffset)
                         Else
                             blueShift = 5 * ScaleFactor
                             linePen = New Pen(Color.Blue)
-                            eventArgs.Graphics.DrawLine(linePen, 0, rowY + lineOffset, SchedulePictureBox.Width, rowY + lineOffset)
+                            eventArgs.Graphics.DrawLine(linePen, 0, rowY + lineOffset, PictureBoxRec.Width, rowY + lineOffset)
                         End If
                     Next
                 End If
@@ -1125,7 +1125,7 @@ Partial Public Class MainForm2
                 ' 240.
                 pointerTargetX = CInt(_dragStartX + AppState.ColorRed / 2)
                 pointerTargetY = _dragStartY + 20
-                If pointerTargetY > SchedulePictureBox.Height - 30 - 10 Then
+                If pointerTargetY > PictureBoxRec.Height - 30 - 10 Then
                     pointerTargetY = _dragStartY - 20 - 10
                 End If
                 eventArgs.Graphics.DrawLine(New Pen(Color.White, 6), pointerX, pointerY, pointerTargetX, pointerTargetY)
@@ -1142,18 +1142,18 @@ Partial Public Class MainForm2
         ' The thumb always spans three rows' worth, whatever visibleRows is: 40 entries, 10
         ' rows scrolled and a height of 400 give 100 to 130. With no entries the division has
         ' no finite result and CInt throws OverflowException.
-        thumbTop = CInt(AppState.SelectedColumn / rowHeight / AppState.SelectedEntries.Length * SchedulePictureBox.Height)
-        thumbBottom = CInt((AppState.SelectedColumn / rowHeight + 3) / AppState.SelectedEntries.Length * SchedulePictureBox.Height)
+        thumbTop = CInt(AppState.SelectedColumn / rowHeight / AppState.SelectedEntries.Length * PictureBoxRec.Height)
+        thumbBottom = CInt((AppState.SelectedColumn / rowHeight + 3) / AppState.SelectedEntries.Length * PictureBoxRec.Height)
         barWidth = CInt(5 * ScaleFactor)
-        barX = SchedulePictureBox.Width - barWidth
+        barX = PictureBoxRec.Width - barWidth
         ' Above a DPI scale of 1.0, the bar moves to the left edge.
         If _dpiScale > 1 Then
             barX = 0
         End If
         trackColor = Color.FromArgb(50, 0, 0, 0)
-        eventArgs.Graphics.FillRectangle(New SolidBrush(trackColor), barX, 0, barWidth, SchedulePictureBox.Height)
+        eventArgs.Graphics.FillRectangle(New SolidBrush(trackColor), barX, 0, barWidth, PictureBoxRec.Height)
         eventArgs.Graphics.FillRectangle(New SolidBrush(thumbColor), barX, thumbTop, barWidth, thumbBottom - thumbTop)
-        With SchedulePictureBox
+        With PictureBoxRec
             borderColor = Color.FromArgb(50, 0, 0, 0)
             borderWidth = .Width
             borderHeight = .Height
@@ -1167,8 +1167,8 @@ Partial Public Class MainForm2
             If AppState.MaxDuration = 4 Then
                 imageWidth = CInt(AppState.BlankBitmapA.Width * ScaleFactor * _fontScale)
                 imageHeight = CInt(AppState.BlankBitmapA.Height * ScaleFactor * _fontScale)
-                areaWidth = SchedulePictureBox.Width
-                areaHeight = SchedulePictureBox.Height
+                areaWidth = PictureBoxRec.Width
+                areaHeight = PictureBoxRec.Height
                 ' The image is centred in the picture box area, clipped to the form size.
                 If areaWidth > Me.Width Then
                     areaWidth = Me.Width

@@ -55,7 +55,7 @@ Partial Public Class MainForm2
 
 
 
-            iMax3 = CInt(Int(aICardView.Height / AppState.PenWidth))
+            iMax3 = CInt(Int(TimelinePanel.Height / AppState.PenWidth))
 
 
             FontSize3 = New Font(BaseFont.Name, AppState.PenAlpha * _fontScale * ScaleFactor * _dpiScale + 1)
@@ -77,7 +77,7 @@ Partial Public Class MainForm2
                 ' 始点X and the right edge, or the size reaches 3 or less. The last font tried is
                 ' kept even if it still overflows. Example: from 14 pt, a fit at 12.5 pt takes six
                 ' steps.
-                If (iMoziW + 始点X) > aICardView.Width Then
+                If (iMoziW + 始点X) > TimelinePanel.Width Then
                     Temp3 = CSng(Temp3 - 0.25)
                     If (Temp3 > 3) Then
                         GoTo LoopTugi
@@ -196,7 +196,7 @@ LoopTugi:
                         End If
 
                         e.Graphics.FillRectangle( _
-                            New SolidBrush(BrushH), sW, dY, CInt(aICardView.Width), AppState.PenWidth + 2 + 0)
+                            New SolidBrush(BrushH), sW, dY, CInt(TimelinePanel.Width), AppState.PenWidth + 2 + 0)
 
                         BrushC = New SolidBrush(Color.White)
                     End If
@@ -340,7 +340,7 @@ OKc_no:
 
                             ' Shrinks by 1 pt until name plus number fit to the right of sW, or
                             ' the size reaches 3 or less.
-                            If iM1 + iM2 + sW > aICardView.Width Then
+                            If iM1 + iM2 + sW > TimelinePanel.Width Then
                                 FontSizeX = FontSizeX - 1
                                 If FontSizeX > 3 Then
                                     GoTo OKc_no
@@ -408,23 +408,23 @@ LC0:
                                 If (i = 4) Then TH9 = TH9 + 2
                                 ' The overlay line sits one fifth of the panel height down the
                                 ' row, raised by TH9. Screen row 4 is raised 2 px more.
-                                Dim dRY As Single = CSng(aICardView.Height / 5 - TH9)
+                                Dim dRY As Single = CSng(TimelinePanel.Height / 5 - TH9)
                                 If (AppState.ScheduleRules(iTaisyou).IsStored = True) Then
 
                                     If (TesutoHensu = True) Then
                                         e.Graphics.DrawLine(Pens.White, _
-                                        CSng(0), dY + CSng(dRY), CSng(aICardView.Width), dY + CSng(dRY))
+                                        CSng(0), dY + CSng(dRY), CSng(TimelinePanel.Width), dY + CSng(dRY))
 
                                     Else
                                         Dim Tx5 As Single = 5 * ScaleFactor
 
                                         If iOK = 1 Then
                                             e.Graphics.FillRectangle(Brushes.White, _
-                                            CSng(0), dY + CSng(dRY) - TH9, CSng(aICardView.Width), Tx5)
+                                            CSng(0), dY + CSng(dRY) - TH9, CSng(TimelinePanel.Width), Tx5)
                                         End If
 
                                         e.Graphics.DrawLine(Pens.Blue, _
-                                        CSng(0), dY + CSng(dRY), CSng(aICardView.Width), dY + CSng(dRY))
+                                        CSng(0), dY + CSng(dRY), CSng(TimelinePanel.Width), dY + CSng(dRY))
                                     End If
 
                                 Else
@@ -435,16 +435,16 @@ LC0:
                                     If iOK = 1 Then
 
                                         e.Graphics.FillRectangle(BrushH, _
-                                        CSng(0), dY, CSng(aICardView.Width), CSng(dRY))
+                                        CSng(0), dY, CSng(TimelinePanel.Width), CSng(dRY))
 
 
                                         e.Graphics.FillRectangle(Brushes.White, _
-                                        CSng(0), dY + CSng(dRY), CSng(aICardView.Width), TH9 + TH9)
+                                        CSng(0), dY + CSng(dRY), CSng(TimelinePanel.Width), TH9 + TH9)
                                     End If
 
 
                                     e.Graphics.DrawLine(Pens.Red, _
-                                    CSng(0), dY + CSng(dRY), CSng(aICardView.Width), dY + CSng(dRY))
+                                    CSng(0), dY + CSng(dRY), CSng(TimelinePanel.Width), dY + CSng(dRY))
 
                                     ' The compatibility warning appears only while the pointer is
                                     ' left of the time column.
@@ -554,7 +554,7 @@ LC0:
                         ' Icons show only while the pen is down and the pointer is near the left
                         ' edge (2×TK2) or the right edge (4×TK2).
                         If (_lastMoveX <= TK2 * 2) Or _
-                        (aICardView.Width - TK2 * 4 <= _lastMoveX) Then
+                        (TimelinePanel.Width - TK2 * 4 <= _lastMoveX) Then
 
                             Dim MHens = AppState.ScheduleRules(iTaisyou).ErrorNumber
                             Dim aFormRate As Single
@@ -566,11 +566,11 @@ LC0:
                                 ' The icon box is one fifth of the panel height, inset by a
                                 ' twelfth on each side. Example: height 500 gives a 100 px box and
                                 ' an icon of about 83 px.
-                                aFormRate = CSng(aICardView.Height / 5)
+                                aFormRate = CSng(TimelinePanel.Height / 5)
                                 Dim fMarginH As Single = CSng(aFormRate / 12)
 
                                 e.Graphics.DrawImage( _
-                                AppState.IconItems(MHens).Image, CSng(aICardView.Width - aFormRate - fMarginH), dY + fMarginH, _
+                                AppState.IconItems(MHens).Image, CSng(TimelinePanel.Width - aFormRate - fMarginH), dY + fMarginH, _
                                 CSng(aFormRate - fMarginH * 2), CSng(aFormRate - fMarginH * 2))
                             End If
 
@@ -580,7 +580,7 @@ LC0:
 
                     If ((_hoverIndex2 = i) And (AppState.IsPenDown = True)) Then
 
-                        Dim dTest = CInt(aICardView.Width - AppState.PenWidth)
+                        Dim dTest = CInt(TimelinePanel.Width - AppState.PenWidth)
 
                         ' Green dot when the hovered row's pointer is within PenWidth of the right
                         ' edge.
@@ -607,8 +607,8 @@ LC0:
 
                 Dim sX1 As Integer
                 Dim sY1 As Integer
-                sX1 = CInt((aICardView.Width - FSize.Width) / 2)
-                sY1 = CInt((aICardView.Height - FSize.Height) / 2)
+                sX1 = CInt((TimelinePanel.Width - FSize.Width) / 2)
+                sY1 = CInt((TimelinePanel.Height - FSize.Height) / 2)
 
                 ' Persists across paints, so the warning alternates red and blue on each repaint.
                 Static blinkStep As Integer = 0
@@ -648,21 +648,21 @@ LC0:
 
 
             e.Graphics.DrawRectangle(New Pen(Color.FromArgb(50, 0, 0, 0)), _
-            0, 0, aICardView.Width, aICardView.Height - 1)
+            0, 0, TimelinePanel.Width, TimelinePanel.Height - 1)
 
             Dim bCol As Color = Color.FromArgb(50, 0, 0, 0)
 
             ' The scroll thumb starts at the first visible row's share of the list and covers
             ' three rows. Example: row 10 of 100 on a 500 px panel gives y 50 to 65. An empty
             ' ScheduleRules makes this divide by zero, and CInt then throws.
-            Dim LFt2 As Integer = CInt(AppState.SnapY / hh3 / AppState.ScheduleRules.Length * aICardView.Height)
+            Dim LFt2 As Integer = CInt(AppState.SnapY / hh3 / AppState.ScheduleRules.Length * TimelinePanel.Height)
 
-            Dim LFt3 As Integer = CInt((AppState.SnapY / hh3 + 3) / AppState.ScheduleRules.Length * aICardView.Height)
+            Dim LFt3 As Integer = CInt((AppState.SnapY / hh3 + 3) / AppState.ScheduleRules.Length * TimelinePanel.Height)
 
-            Dim LRight1 As Integer = CInt(aICardView.Width + -5 * ScaleFactor)
+            Dim LRight1 As Integer = CInt(TimelinePanel.Width + -5 * ScaleFactor)
 
             Dim bCol9 As Color = Color.FromArgb(50, 0, 0, 0)
-            e.Graphics.FillRectangle(New SolidBrush(bCol9), LRight1, 0, 10, aICardView.Height)
+            e.Graphics.FillRectangle(New SolidBrush(bCol9), LRight1, 0, 10, TimelinePanel.Height)
 
             e.Graphics.FillRectangle(New SolidBrush(bCol), LRight1, CInt(LFt2), 10, CInt(LFt3 - LFt2))
 
@@ -677,8 +677,8 @@ LC0:
                 Dim hh2 = CInt(AppState.BlankBitmapA.Width * ScaleFactor * _fontScale)
                 Dim ww2 = CInt(AppState.BlankBitmapA.Height * ScaleFactor * _fontScale)
 
-                Dim ZahyouX = CInt((aICardView.Width - hh2) / 2)
-                Dim zahyouY = CInt((aICardView.Height - ww2) / 2)
+                Dim ZahyouX = CInt((TimelinePanel.Width - hh2) / 2)
+                Dim zahyouY = CInt((TimelinePanel.Height - ww2) / 2)
 
                 Static frameIndex As Integer = 0
 

@@ -143,7 +143,7 @@ Partial Public Class MainForm2
                 fontSize = fontSize - 1 / 4
                 labelFont = New System.Drawing.Font(BaseFont.Name, fontSize * _fontScale * ScaleFactor)
                 labelSize = measureGraphics.MeasureString(measureText, labelFont)
-            Loop While labelSize.Width + leftMargin + rightMargin >= OptionListPanel.Width / zoomScale
+            Loop While labelSize.Width + leftMargin + rightMargin >= TimelinePanel.Width / zoomScale
             '基本サイズを考慮して左上の座標を計算保存してく
             topOffset = CInt((AppState.PenAlpha - fontSize) / 2 * heightRatio)
             AppState.ScheduleRules(ruleIndex).Value = displayText
@@ -414,8 +414,8 @@ Partial Public Class MainForm2
                     choice = MessageBoxHelper.ShowMessageBox("このオプション文字を(上書き保存)/(新規保存)/(キャンセル)しますか", "オプションの保存", 60, "上書き", "新規", "キャンセル")
                     ' Cancel leaves the list untouched and only repaints.
                     If choice = MsgBoxResult.Cancel Then
-                        OptionListPanel.Refresh()
-                        EntryListPanel.Refresh()
+                        TimelinePanel.Refresh()
+                        PictureBoxRec.Refresh()
                         Return False
                     End If
                     ' A Yes result overwrites the rule in place. Any other non-cancel result
@@ -455,8 +455,8 @@ Partial Public Class MainForm2
         SkipToNext()
         ResolveReferences()
         ScrollToOption(newText, True)
-        OptionListPanel.Refresh()
-        EntryListPanel.Refresh()
+        TimelinePanel.Refresh()
+        PictureBoxRec.Refresh()
         ResumePlayback()
         RefreshSchedule()
         If AppState.IsChanged = True Then
@@ -566,8 +566,8 @@ Partial Public Class MainForm2
                     Dim isActive As Boolean
                     choice = MessageBoxHelper.ShowMessageBox("このオプション文字を(上書き保存)/(新規保存)/(キャンセル)しますか", "オプションの保存", 60, "上書き", "新規", "キャンセル")
                     If choice = MsgBoxResult.Cancel Then
-                        OptionListPanel.Refresh()
-                        EntryListPanel.Refresh()
+                        TimelinePanel.Refresh()
+                        PictureBoxRec.Refresh()
                         Return False
                     End If
                     If choice = MsgBoxResult.Yes Then
@@ -598,8 +598,8 @@ Partial Public Class MainForm2
         SkipToNext()
         ResolveReferences()
         ScrollToOption(newText, False)
-        OptionListPanel.Refresh()
-        EntryListPanel.Refresh()
+        TimelinePanel.Refresh()
+        PictureBoxRec.Refresh()
         ResumePlayback()
         RefreshSchedule()
         If AppState.IsChanged = True Then
@@ -656,7 +656,7 @@ Partial Public Class MainForm2
         If wasEmpty = True Then
             ScrollToOption(emptyText, True)
         End If
-        OptionListPanel.Refresh()
+        TimelinePanel.Refresh()
         ThirdDetailTextBox.Text = emptyText
     End Sub
     Private Sub OnClearSecondaryClick(sender As Object, e As System.EventArgs) Handles SecondaryClearButton.Click
@@ -673,7 +673,7 @@ Partial Public Class MainForm2
         If wasEmpty = True Then
             ScrollToOption(emptyText, False)
         End If
-        OptionListPanel.Refresh()
+        TimelinePanel.Refresh()
         FourthDetailTextBox.Text = emptyText
     End Sub
     Private Sub OnOpenFileClick(sender As Object, e As EventArgs)

@@ -62,7 +62,7 @@ Partial Public Class MainForm2
         ListEditButton.Enabled = True
     End Sub
 
-    Private Sub OpenContainingFolder(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OpenContainingFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles PopupItem03.Click
         Dim nPath As String
 
         'モジュールパスを取得
@@ -334,7 +334,7 @@ Partial Public Class MainForm2
         MenuItem18.Enabled = True
 
         RemoveEntryMenuItem.Text = "EXEを一覧から削除"
-        DetailsMenuItem.Text = "詳細情報"
+        PopupItem04.Text = "詳細情報"
         RemoveEntryMenuItem.Enabled = False
         MenuItem242.Visible = False
 
@@ -342,12 +342,12 @@ Partial Public Class MainForm2
         Dim nLastUpdate As Date
 
         If System.IO.File.Exists(nPath) Then
-            OpenFolderMenuItem.Text = "格納フォルダを開く"
-            OpenFolderMenuItem.Enabled = True
-            DetailsMenuItem.Enabled = True
+            PopupItem03.Text = "格納フォルダを開く"
+            PopupItem03.Enabled = True
+            PopupItem04.Enabled = True
 
 
-            DetailsMenuItem.Text = nE & nName2 & nE & " の詳細情報"
+            PopupItem04.Text = nE & nName2 & nE & " の詳細情報"
 
             If True Then
                 MenuItem18.Enabled = True
@@ -425,7 +425,7 @@ Partial Public Class MainForm2
 
         Else
             MenuItem28.Text = "バージョン　調査不能"
-            DetailsMenuItem.Enabled = True
+            PopupItem04.Enabled = True
             Dim nFol1 As String
 
             nFol1 = System.IO.Path.GetDirectoryName(nPath)
@@ -433,14 +433,14 @@ Partial Public Class MainForm2
             bT = False
             If System.IO.Directory.Exists(nFol1) Then
                 bT = True
-                OpenFolderMenuItem.Text = "格納フォルダを開く"
-                OpenFolderMenuItem.Enabled = True
+                PopupItem03.Text = "格納フォルダを開く"
+                PopupItem03.Enabled = True
             Else
-                OpenFolderMenuItem.Text = "格納フォルダ見つからず"
-                OpenFolderMenuItem.Enabled = False
+                PopupItem03.Text = "格納フォルダ見つからず"
+                PopupItem03.Enabled = False
             End If
 
-            DetailsMenuItem.Text = nE & nName2 & AppState.MenuItems(i).Caption & nE & " の詳細情報"
+            PopupItem04.Text = nE & nName2 & AppState.MenuItems(i).Caption & nE & " の詳細情報"
 
             MenuItem29.Text = "更新日時　　調査不能"
             MenuItem27.Text = System.IO.Path.GetFileName(nPath)
@@ -509,17 +509,17 @@ Partial Public Class MainForm2
 
         Dim nP2 As String = System.IO.Path.GetDirectoryName(nPath)
         Dim nP3 As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Galrero\DragDrop機能拡張ランチャ\DragDrop用"
-        If nP2 = nP3 Then OpenFolderMenuItem.Enabled = False
+        If nP2 = nP3 Then PopupItem03.Enabled = False
 
         ' Also covers the same folders with " (x86)" appended to the Program Files path.
         nP3 = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & " (x86)\Galrero\DragDrop機能拡張ランチャ\DragDrop用"
-        If nP2 = nP3 Then OpenFolderMenuItem.Enabled = False
+        If nP2 = nP3 Then PopupItem03.Enabled = False
 
         nP3 = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Galrero\DragDrop機能拡張ランチャ"
-        If nP2 = nP3 Then OpenFolderMenuItem.Enabled = False
+        If nP2 = nP3 Then PopupItem03.Enabled = False
 
         nP3 = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & " (x86)\Galrero\DragDrop機能拡張ランチャ"
-        If nP2 = nP3 Then OpenFolderMenuItem.Enabled = False
+        If nP2 = nP3 Then PopupItem03.Enabled = False
 
         Dim gomi1 As String = AppState.MenuItems(i).Path
         Dim bProtected As Boolean = False

@@ -252,8 +252,8 @@ Partial Public Class MainForm2
     Private Sub OnBrowseFileClick(sender As Object, e As EventArgs)
         Dim sName As String
 
-        If BrowseFileDialog.ShowDialog = DialogResult.None Then Exit Sub
-        sName = BrowseFileDialog.FileName
+        If FileOpenDialog.ShowDialog = DialogResult.None Then Exit Sub
+        sName = FileOpenDialog.FileName
         Call RegisterItem(sName)
 
 
@@ -262,8 +262,8 @@ Partial Public Class MainForm2
     Private Sub OnBrowseFolderClick(sender As Object, e As EventArgs)
         Dim sName As String
 
-        If BrowseFolderDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
-        sName = BrowseFolderDialog.SelectedPath
+        If FolderDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
+        sName = FolderDialog.SelectedPath
         Call RegisterItem(sName)
 
 
@@ -368,7 +368,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnOpenItemLocationClick(sender As Object, e As EventArgs)
+    Private Sub OnOpenItemLocationClick(sender As Object, e As EventArgs) Handles PopupItem08.Click
 
         Dim sAdr As String
 

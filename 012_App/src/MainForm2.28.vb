@@ -46,23 +46,23 @@ Partial Public Class MainForm2
             Me.MenuItem19.Enabled = False
         End If
 
-        DetailsMenuItem.Text = "ファイルの詳細情報"
+        PopupItem09.Text = "ファイルの詳細情報"
         RemoveFromListMenuItem.Text = "FILEを一覧から削除"
-        OpenFolderMenuItem.Text = "格納フォルダを開く"
+        PopupItem08.Text = "格納フォルダを開く"
         MenuItem232.Visible = False
 
         If Directory.Exists(fpop) Then
-            OpenFolderMenuItem.Enabled = True
-            DetailsMenuItem.Enabled = True
-            DetailsMenuItem.Text = conms & tpop & " フォルダ" & conms & " の詳細情報"
+            PopupItem08.Enabled = True
+            PopupItem09.Enabled = True
+            PopupItem09.Text = conms & tpop & " フォルダ" & conms & " の詳細情報"
             ' A name that already ends with フォルダ does not get it appended a second time.
             If VB.Len(tpop) > 5 Then
                 If VB.Right(tpop, 4) = "フォルダ" Then
-                    DetailsMenuItem.Text = conms & tpop & conms & " の詳細情報"
+                    PopupItem09.Text = conms & tpop & conms & " の詳細情報"
                 End If
             End If
             tsp = fpop
-            OpenFolderMenuItem.Text = "フォルダを開く"
+            PopupItem08.Text = "フォルダを開く"
             owdur = True
             Dim dto As DateTime = File.GetLastWriteTime(fpop)
             ' "00" is prefixed and the right two characters kept, giving zero-padded dates. Month
@@ -72,16 +72,16 @@ Partial Public Class MainForm2
             MenuItem32.Text = "格納場所　　" & GetFolderLocationName(fpop)
         ElseIf File.Exists(fpop) Then
             owdur = False
-            OpenFolderMenuItem.Enabled = True
-            OpenFolderMenuItem.Text = "フォルダを開く"
-            DetailsMenuItem.Enabled = True
-            DetailsMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " の詳細情報"
+            PopupItem08.Enabled = True
+            PopupItem08.Text = "フォルダを開く"
+            PopupItem09.Enabled = True
+            PopupItem09.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " の詳細情報"
             Dim dto As DateTime = File.GetLastWriteTime(fpop)
             MenuItem33.Text = "更新日時　　" & dto.Year & "/" & VB.Right("00" & dto.Month, 2) & "/" & VB.Right("00" & dto.Day, 2)
             MenuItem31.Text = Path.GetFileName(fpop)
             MenuItem32.Text = "格納場所　　" & GetFolderLocationName(fpop)
         Else
-            DetailsMenuItem.Enabled = True
+            PopupItem09.Enabled = True
             Dim srdr As String
             ' Path.GetDirectoryName throws on illegal path characters. The empty fallback makes
             ' Directory.Exists false, so the open-folder item is disabled.
@@ -94,9 +94,9 @@ Partial Public Class MainForm2
             If Directory.Exists(srdr) Then
                 exmo = True
             End If
-            OpenFolderMenuItem.Enabled = exmo
-            OpenFolderMenuItem.Text = "格納フォルダ見つからず"
-            DetailsMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " の詳細情報"
+            PopupItem08.Enabled = exmo
+            PopupItem08.Text = "格納フォルダ見つからず"
+            PopupItem09.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " の詳細情報"
             MenuItem33.Text = "更新日時　　調査不能"
             MenuItem31.Text = Path.GetFileName(fpop)
             MenuItem32.Text = "格納場所　　" & srdr
@@ -180,17 +180,17 @@ Partial Public Class MainForm2
         ' both the plain and the " (x86)" form. The comparison is exact and case-sensitive, so a
         ' trailing backslash or a different case does not match.
         remm = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Galrero\DragDrop機能拡張ランチャ\DragDrop用"
-        If tsp = remm Then OpenFolderMenuItem.Enabled = False
+        If tsp = remm Then PopupItem08.Enabled = False
         remm = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & " (x86)\Galrero\DragDrop機能拡張ランチャ\DragDrop用"
-        If tsp = remm Then OpenFolderMenuItem.Enabled = False
+        If tsp = remm Then PopupItem08.Enabled = False
         remm = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Galrero\DragDrop機能拡張ランチャ"
-        If tsp = remm Then OpenFolderMenuItem.Enabled = False
+        If tsp = remm Then PopupItem08.Enabled = False
         remm = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & " (x86)\Galrero\DragDrop機能拡張ランチャ"
-        If tsp = remm Then OpenFolderMenuItem.Enabled = False
+        If tsp = remm Then PopupItem08.Enabled = False
         remm = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Galrero\DragDrop機能拡張ランチャ\説明書"
-        If tsp = remm Then OpenFolderMenuItem.Enabled = False
+        If tsp = remm Then PopupItem08.Enabled = False
         remm = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & " (x86)\Galrero\DragDrop機能拡張ランチャ\説明書"
-        If tsp = remm Then OpenFolderMenuItem.Enabled = False
+        If tsp = remm Then PopupItem08.Enabled = False
 
 
         '時刻項目に関する事
@@ -393,7 +393,7 @@ p10:
         RefreshEntries2()
         SkipToNext()
         ResolveReferences()
-        OptionPictureBox.Refresh()
+        TimelinePanel.Refresh()
         ResumePlayback()
         RefreshSchedule()
     End Sub
@@ -443,7 +443,7 @@ p10:
         CheckDuplicateNames()
         ResolveReferences()
         ScrollToOption(ma, True)
-        OptionPictureBox.Refresh()
+        TimelinePanel.Refresh()
         ThirdTabPage.Refresh()
         ResumePlayback()
         RefreshSchedule()
@@ -487,7 +487,7 @@ p10:
         ResolveReferences()
 
         ScrollToOption(ma, False)
-        OptionPictureBox.Refresh()
+        TimelinePanel.Refresh()
         ThirdTabPage.Refresh()
 
         ResumePlayback()
@@ -547,10 +547,10 @@ p10:
         Dim soda As Integer
         For soda = nowp To tmcnt Step plus
             AppState.SnapY = soda
-            If soda Mod iremmo = 0 Then OptionPictureBox.Refresh()
+            If soda Mod iremmo = 0 Then TimelinePanel.Refresh()
 
         Next
-        OptionPictureBox.Refresh()
+        TimelinePanel.Refresh()
         AppState.ScrollStep = 0
         _lastRefreshTime = Now
         RedrawTimer.Enabled = True

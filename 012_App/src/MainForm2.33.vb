@@ -657,9 +657,9 @@ Partial Public Class MainForm2
         RefreshTimer.Enabled = False
         For y = currentY To targetY Step directionY
             AppState.DragStartY = y
-            If y Mod refreshStepY = 0 Then LowerPanel.Refresh()
+            If y Mod refreshStepY = 0 Then ListPanel.Refresh()
         Next
-        LowerPanel.Refresh()
+        ListPanel.Refresh()
         RefreshTimer.Enabled = True
 
     End Sub

@@ -413,14 +413,14 @@ Partial Public Class MainForm2
     Private Sub OnBrowseFolderClick2(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseFolderButton.Click
 
 
-        Dim result As DialogResult = FolderBrowseDialog.ShowDialog()
+        Dim result As DialogResult = FolderDialog.ShowDialog()
 
         'キャンセルされたか調べる
         If result = DialogResult.Cancel Then
             Exit Sub
         End If
         Dim cx As String
-        cx = FolderBrowseDialog.SelectedPath
+        cx = FolderDialog.SelectedPath
 
         RegisterItem(cx)
 

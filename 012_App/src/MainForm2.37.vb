@@ -95,12 +95,12 @@ Partial Public Class MainForm2
             For jf As Integer = fpm To joy Step de
                 AppState.ScaleFactor = jf
                 If jf Mod b = 0 Then
-                    ExeListPanel.Refresh()
+                    EntryListPicture.Refresh()
                 End If
             Next
             ' Repaints once more so the final offset is drawn even when joy is not a multiple of
             ' b.
-            ExeListPanel.Refresh()
+            EntryListPicture.Refresh()
         Next
 
         DirtyFirstList = True
@@ -109,7 +109,7 @@ Partial Public Class MainForm2
         Call ResolveReferences()
         FirstDetailTextBox.Text = AppState.MenuItems(AppState.ClickCount).Title
         PictureBox2.Refresh()
-        ExeListPanel.Refresh()
+        EntryListPicture.Refresh()
         Call RefreshEntries()
         Call RefreshSchedule()
         ThirdTabPage.Refresh()
@@ -242,17 +242,17 @@ Partial Public Class MainForm2
             For jf As Integer = fpm To joy Step de
                 AppState.DragStartY = jf
                 If jf Mod b = 0 Then
-                    FileListPanel.Refresh()
+                    ListPanel.Refresh()
                 End If
             Next
-            FileListPanel.Refresh()
+            ListPanel.Refresh()
         Next
         AppState.DragStartX = 0
         DirtySecondList = True
         Call ResolveReferences()
         SecondDetailTextBox.Text = AppState.AlternateMenuItems(AppState.DragStartX).Title
         PictureBox1.Refresh()
-        FileListPanel.Refresh()
+        ListPanel.Refresh()
         Call ResetEntryStates()
         Call RefreshSchedule()
         ThirdTabPage.Refresh()
@@ -339,17 +339,17 @@ Partial Public Class MainForm2
             For jf As Integer = fpm To joy Step de
                 AppState.SnapY = jf
                 If jf Mod b = 0 Then
-                    OptionListPanel.Refresh()
+                    TimelinePanel.Refresh()
                 End If
             Next
-            OptionListPanel.Refresh()
+            TimelinePanel.Refresh()
         Next
         AppState.SnapX = 0
         DirtyTimeList = True
         Call ResolveReferences()
         SecondDetailTextBox.Text = AppState.AlternateMenuItems(AppState.DragStartX).Title
         PictureBox1.Refresh()
-        OptionListPanel.Refresh()
+        TimelinePanel.Refresh()
 
         ' The selected entry's rule indices and labels are read only after ResolveReferences has
         ' run over the shortened rule list.
@@ -376,7 +376,7 @@ Partial Public Class MainForm2
         z2 = AppState.ScheduleRules(AppState.ReadCount).Comment
         SecondTextBox.Text = z1
         FirstTextBox.Text = z2
-        FileListPanel.Refresh()
+        ListPanel.Refresh()
         ResumePlayback()
         RefreshSchedule()
         ThirdTabPage.Refresh()

@@ -516,10 +516,10 @@ Partial Public Class MainForm2
             Refresh()
 
             ' The viewer gets the tab control's side margins and the main form's vertical extent.
-            ' Example: Left 8, Width 600 gives width 616. Top 30, BottomPanel.Top 400 and Height
+            ' Example: Left 8, Width 600 gives width 616. Top 30, PictureBoxRec.Top 400 and Height
             ' 40 give height 60 + 440 + 32 = 532.
             marginWidth = MainTabControl.Left * 2
-            formHeight = MainTabControl.Top * 2 + BottomPanel.Top + BottomPanel.Height + 32
+            formHeight = MainTabControl.Top * 2 + PictureBoxRec.Top + PictureBoxRec.Height + 32
 
             .Size = New Size(MainTabControl.Width + marginWidth, formHeight)
             .Location = Location

@@ -124,7 +124,7 @@ Partial Public Class MainForm2
 
         HeaderPanel.Refresh()
         ListPanel.Refresh()
-        SchedulePanel.Refresh()
+        PictureBoxRec.Refresh()
         DetailPanel.Refresh()
 
         Exit Sub
@@ -174,7 +174,7 @@ Partial Public Class MainForm2
         ' The duplicate check and the redraws run after every linked entry holds the new name.
         CheckDuplicateNames()
         RefreshEntries2()
-        SchedulePanel.Refresh()
+        PictureBoxRec.Refresh()
         DetailPanel.Refresh()
 
         ResumePlayback()

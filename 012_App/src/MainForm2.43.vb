@@ -10,18 +10,18 @@ Partial Public Class MainForm2
 
       ' All four panels return to their normal place and size first, so only the panel chosen
       ' below stays enlarged.
-      ExePictureBox.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
-      ExePictureBox.Size = New Size(264 * ScaleFactor, 120 * ScaleFactor)
+      EntryListPicture.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
+      EntryListPicture.Size = New Size(264 * ScaleFactor, 120 * ScaleFactor)
 
-      FilePictureBox.Location = New Point(288 * ScaleFactor, 240 * ScaleFactor)
-      FilePictureBox.Size = New Size(312 * ScaleFactor, 120 * ScaleFactor)
+      ListPanel.Location = New Point(288 * ScaleFactor, 240 * ScaleFactor)
+      ListPanel.Size = New Size(312 * ScaleFactor, 120 * ScaleFactor)
 
-      OptionPictureBox.Location = New Point(616 * ScaleFactor, 240 * ScaleFactor)
-      OptionPictureBox.Size = New Size(336 * ScaleFactor, 120 * ScaleFactor)
+      TimelinePanel.Location = New Point(616 * ScaleFactor, 240 * ScaleFactor)
+      TimelinePanel.Size = New Size(336 * ScaleFactor, 120 * ScaleFactor)
 
 
-      TimePictureBox.Location = New Point(8 * ScaleFactor, 376 * ScaleFactor)
-      TimePictureBox.Size = New Size(944 * ScaleFactor, 152 * ScaleFactor)
+      PictureBoxRec.Location = New Point(8 * ScaleFactor, 376 * ScaleFactor)
+      PictureBoxRec.Size = New Size(944 * ScaleFactor, 152 * ScaleFactor)
 
       ' Mode 0 reapplies the stored AppState.ZoomLevel; any other mode is stored as the new level.
       If layoutMode = 0 Then
@@ -37,7 +37,7 @@ Partial Public Class MainForm2
       Label12.BringToFront()
 
       ' Modes 2 to 4 enlarge their panel 2.4 times and mode 5 uses 1.9; mode 1 hides Label12 and
-      ' keeps scale 1. With ScaleFactor 1.25, mode 2 makes ExePictureBox 792 by 360. Any other
+      ' keeps scale 1. With ScaleFactor 1.25, mode 2 makes EntryListPicture 792 by 360. Any other
       ' mode enlarges no panel, leaves Label12 shown and zoom at 2.4.
       zoom = 2.4
       If layoutMode = 1 Then
@@ -46,25 +46,25 @@ Partial Public Class MainForm2
 
       ElseIf layoutMode = 2 Then
 
-        ExePictureBox.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
-        ExePictureBox.Size = New Size(264 * ScaleFactor * zoom, 120 * ScaleFactor * zoom)
-        ExePictureBox.BringToFront()
+        EntryListPicture.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
+        EntryListPicture.Size = New Size(264 * ScaleFactor * zoom, 120 * ScaleFactor * zoom)
+        EntryListPicture.BringToFront()
 
       ElseIf layoutMode = 3 Then
-        FilePictureBox.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
-        FilePictureBox.Size = New Size(312 * ScaleFactor * zoom, 120 * ScaleFactor * zoom)
-        FilePictureBox.BringToFront()
+        ListPanel.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
+        ListPanel.Size = New Size(312 * ScaleFactor * zoom, 120 * ScaleFactor * zoom)
+        ListPanel.BringToFront()
 
       ElseIf layoutMode = 4 Then
-        OptionPictureBox.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
-        OptionPictureBox.Size = New Size(336 * ScaleFactor * zoom, 120 * ScaleFactor * zoom)
-        OptionPictureBox.BringToFront()
+        TimelinePanel.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
+        TimelinePanel.Size = New Size(336 * ScaleFactor * zoom, 120 * ScaleFactor * zoom)
+        TimelinePanel.BringToFront()
 
       ElseIf layoutMode = 5 Then
         zoom = 1.9
-        TimePictureBox.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
-        TimePictureBox.Size = New Size(944 * ScaleFactor * zoom, 152 * ScaleFactor * zoom)
-        TimePictureBox.BringToFront()
+        PictureBoxRec.Location = New Point(8 * ScaleFactor, 240 * ScaleFactor)
+        PictureBoxRec.Size = New Size(944 * ScaleFactor * zoom, 152 * ScaleFactor * zoom)
+        PictureBoxRec.BringToFront()
       End If
 
       _dpiScale = zoom
@@ -72,10 +72,10 @@ Partial Public Class MainForm2
       Call RecalculateMetrics()
 
 
-      ExePictureBox.Refresh()
-      FilePictureBox.Refresh()
-      OptionPictureBox.Refresh()
-      TimePictureBox.Refresh()
+      EntryListPicture.Refresh()
+      ListPanel.Refresh()
+      TimelinePanel.Refresh()
+      PictureBoxRec.Refresh()
       Label12.Refresh()
 
       ' Starts at -1, so the first call always counts as a change; UpdateLayoutSettings then runs
@@ -132,46 +132,46 @@ Partial Public Class MainForm2
       Select Case selected
         Case ""
         Case "全部均等"
-          TimePictureBox.Enabled = True
-          ExePictureBox.Enabled = True
-          FilePictureBox.Enabled = True
-          OptionPictureBox.Enabled = True
+          PictureBoxRec.Enabled = True
+          EntryListPicture.Enabled = True
+          ListPanel.Enabled = True
+          TimelinePanel.Enabled = True
           ApplyLayout(1)
           _dpiScale = 1
 
         Case "拡大EXE"
           ' Every panel is disabled first, then only the enlarged one is enabled again.
-          TimePictureBox.Enabled = False
-          ExePictureBox.Enabled = False
-          FilePictureBox.Enabled = False
-          OptionPictureBox.Enabled = False
-          ExePictureBox.Enabled = True
-          ExePictureBox.BringToFront()
+          PictureBoxRec.Enabled = False
+          EntryListPicture.Enabled = False
+          ListPanel.Enabled = False
+          TimelinePanel.Enabled = False
+          EntryListPicture.Enabled = True
+          EntryListPicture.BringToFront()
           ApplyLayout(2)
 
         Case "拡大ﾌｧｲﾙ"
-          TimePictureBox.Enabled = False
-          ExePictureBox.Enabled = False
-          FilePictureBox.Enabled = False
-          OptionPictureBox.Enabled = False
-          FilePictureBox.Enabled = True
-          FilePictureBox.BringToFront()
+          PictureBoxRec.Enabled = False
+          EntryListPicture.Enabled = False
+          ListPanel.Enabled = False
+          TimelinePanel.Enabled = False
+          ListPanel.Enabled = True
+          ListPanel.BringToFront()
           ApplyLayout(3)
 
         Case "拡大ｵﾌﾟｼｮﾝ"
-          TimePictureBox.Enabled = False
-          ExePictureBox.Enabled = False
-          FilePictureBox.Enabled = False
-          OptionPictureBox.Enabled = True
-          OptionPictureBox.BringToFront()
+          PictureBoxRec.Enabled = False
+          EntryListPicture.Enabled = False
+          ListPanel.Enabled = False
+          TimelinePanel.Enabled = True
+          TimelinePanel.BringToFront()
           ApplyLayout(4)
 
         Case "拡大時刻"
-          ExePictureBox.Enabled = False
-          FilePictureBox.Enabled = False
-          OptionPictureBox.Enabled = False
-          TimePictureBox.Enabled = True
-          TimePictureBox.BringToFront()
+          EntryListPicture.Enabled = False
+          ListPanel.Enabled = False
+          TimelinePanel.Enabled = False
+          PictureBoxRec.Enabled = True
+          PictureBoxRec.BringToFront()
           ApplyLayout(5)
 
       End Select
@@ -270,8 +270,8 @@ Partial Public Class MainForm2
         Call ResumePlayback()
       End If
 
-      OptionPictureBox.Refresh()
-      TimePictureBox.Refresh()
+      TimelinePanel.Refresh()
+      PictureBoxRec.Refresh()
 
     End Sub
 
@@ -294,8 +294,8 @@ Partial Public Class MainForm2
         Call ResumePlayback()
       End If
 
-      OptionPictureBox.Refresh()
-      TimePictureBox.Refresh()
+      TimelinePanel.Refresh()
+      PictureBoxRec.Refresh()
 
     End Sub
 
@@ -610,8 +610,8 @@ Partial Public Class MainForm2
 
     Private Sub OnOverlayToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles HoverCheckBox.CheckedChanged
       _pendingSave = HoverCheckBox.Checked
-      OptionPictureBox.Refresh()
-      TimePictureBox.Refresh()
+      TimelinePanel.Refresh()
+      PictureBoxRec.Refresh()
 
     End Sub
 
@@ -622,7 +622,7 @@ Partial Public Class MainForm2
     Private Sub OnDaylightSettingChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox7.CheckedChanged
       AppState.ExtendedHours = CheckBox7.Checked
       Call RefreshDisplay()
-      TimePictureBox.Refresh()
+      PictureBoxRec.Refresh()
       If AppState.ExtendedHours Then
         TwentyFourthStatusLabel.Text = "24:00～29:00"
       Else

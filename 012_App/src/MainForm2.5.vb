@@ -181,7 +181,7 @@ ele:    If _hasChanges = False Then
         If sd.Year < 2000 Then sd = DateAdd(DateInterval.Year, AppState.CachedIndex, sd)
         SetTime(sd) : RefreshEntries2()
         ClearSchedule() : SkipToNext() : ClearSchedule() : StopPlayback()
-        ExeFileDialog.Filter = "実行ファイル (*.exe)|*.exe"
+        ExeOpenDialog.Filter = "実行ファイル (*.exe)|*.exe"
         Dim dir As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         ' Downloads is looked for next to Desktop, e.g. <profile>\Desktop gives
         ' <profile>\DownLoads. Then it tries next to Music, and finally uses Documents itself.
@@ -193,11 +193,11 @@ ele:    If _hasChanges = False Then
                 dir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             End If
         End If
-        ExeFileDialog.InitialDirectory = dir
-        ExeFileDialog.FileName = "読み込み.EXE"
+        ExeOpenDialog.InitialDirectory = dir
+        ExeOpenDialog.FileName = "読み込み.EXE"
         dir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        FolderDialog.SelectedPath = dir : DataFileDialog.InitialDirectory = dir
-        DataFileDialog.FileName = "読み込み.file"
+        FolderDialog.SelectedPath = dir : FileOpenDialog.InitialDirectory = dir
+        FileOpenDialog.FileName = "読み込み.file"
         If StartupShortcutExists() = True Then
             AppState.IsCanceled = True
         Else
@@ -293,7 +293,7 @@ ele:    If _hasChanges = False Then
             AppState.StartTime = DateAndTime.DateAdd(DateInterval.Minute, 2, AppState.StartTime)
         End If
 
-        EntryPanel1.AllowDrop = True : EntryPanel2.AllowDrop = True : TrayIcon.Visible = True
+        EntryListPicture.AllowDrop = True : ListPanel.AllowDrop = True : TrayIcon.Visible = True
         AppState.NextRunTime = DateAndTime.Now : AppState.Offset = 0 : AppState.ScaleFactor = 0 : AppState.SelectedColumn = 0
         Dim s1 As String
         CheckBox.Checked = False
@@ -364,7 +364,7 @@ ele:    If _hasChanges = False Then
 
         ' The start reference is set ten years before the last stop time.
         AppState.StartedAt = DateAdd(DateInterval.Year, -10, AppState.LastStopTime) : _baseDate = AppState.StartedAt
-        If WindowState = FormWindowState.Normal Then EntryPanel1.Refresh() : EntryPanel2.Refresh() : EntryPanel4.Refresh() : EntryPanel3.Refresh()
+        If WindowState = FormWindowState.Normal Then EntryListPicture.Refresh() : ListPanel.Refresh() : PictureBoxRec.Refresh() : TimelinePanel.Refresh()
         LastActivity = Now
         LastActivityTime = Now
         ' The first idle check comes ten seconds after startup finishes.

@@ -73,9 +73,9 @@ Partial Public Class MainForm2
         ApplyControlSettings(ReserveLabel3, "864", "704", "296", "112", "MS UI Gothic", 20.25, "R")
         ' The three group panels share top 240 and height 120 and leave 16-pixel gaps. 8 + 264 =
         ' 272, with the next panel at 288. 288 + 312 = 600, with the next at 616. 616 + 336 = 952.
-        ' BottomPanel at 376 starts 16 below them (240 + 120 = 360) and spans 8 to 952, the same
+        ' PictureBoxRec at 376 starts 16 below them (240 + 120 = 360) and spans 8 to 952, the same
         ' outer edges.
-        ApplyControlSettings(LeftGroupPanel, "8", "240", "264", "120", "-", "-", "-")
+        ApplyControlSettings(EntryListPicture, "8", "240", "264", "120", "-", "-", "-")
 
         ' In every popup menu, each item is one pixel narrower than the menu and each separator is
         ' three narrower than an item: 245, 244 and 241 here. Items are 22 high and separators 6.
@@ -111,7 +111,7 @@ Partial Public Class MainForm2
         ApplyControlSettings(Separator2, "-", "-", "241", "6", "-", "-", "-")
         ApplyControlSettings(MenuItem03, "-", "-", "244", "22", "-", "-", "-")
         ApplyControlSettings(MenuItem04, "-", "-", "244", "22", "-", "-", "-")
-        ApplyControlSettings(CenterGroupPanel, "288", "240", "312", "120", "-", "-", "-")
+        ApplyControlSettings(ListPanel, "288", "240", "312", "120", "-", "-", "-")
 
         ApplyControlSettings(ItemContextMenu, "-", "-", "379", "440", "メイリオ", 13, "-")
 
@@ -147,7 +147,7 @@ Partial Public Class MainForm2
         ApplyControlSettings(SixthMenuItem, "-", "-", "378", "22", "-", "-", "-")
         ApplyControlSettings(ReserveLabel4, "896", "704", "296", "112", "MS UI Gothic", 20.25, "R")
 
-        ApplyControlSettings(BottomPanel, "8", "376", "944", "152", "-", "-", "-")
+        ApplyControlSettings(PictureBoxRec, "8", "376", "944", "152", "-", "-", "-")
 
         ApplyControlSettings(RecContextMenu, "-", "-", "269", "540", "メイリオ", 12, "-")
         ApplyControlSettings(MenuItem21, "-", "-", "268", "22", "-", "-", "-")
@@ -231,7 +231,7 @@ Partial Public Class MainForm2
         ' OptionsPanel are both 144 x 216.
         ApplyControlSettings(SideButton1, "16", "144", "112", "56", "MS UI Gothic", 13, "-")
         ApplyControlSettings(SideButton2, "16", "16", "112", "56", "MS UI Gothic", 15, "-")
-        ApplyControlSettings(RightGroupPanel, "616", "240", "336", "120", "-", "-", "-")
+        ApplyControlSettings(TimelinePanel, "616", "240", "336", "120", "-", "-", "-")
 
         ApplyControlSettings(OptionContextMenu, "-", "-", "257", "308", "メイリオ", 14, "-")
 
@@ -402,8 +402,8 @@ Partial Public Class MainForm2
         ApplyControlSettings(PathLabel, "8", "224", "40", "32", "-", "-", "-")
         ApplyControlSettings(Label12, "608", "224", "72", "16", "-", "-", "-")
         ' MainTabControl runs from 8 to 800, leaving an 8-pixel gap before OptionsPanel at 808.
-        ' OptionsPanel's right edge, 808 + 144 = 952, lines up with RightGroupPanel and
-        ' BottomPanel.
+        ' OptionsPanel's right edge, 808 + 144 = 952, lines up with TimelinePanel and
+        ' PictureBoxRec.
         ApplyControlSettings(MainTabControl, "8", "8", "792", "216", "MS UI Gothic", 14, "R")
         ' Every tab page uses 4, 29 and 784 x 183, filling the 792 x 216 tab control: 4 + 784 + 4
         ' = 792 and 29 + 183 + 4 = 216.

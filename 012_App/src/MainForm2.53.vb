@@ -378,10 +378,10 @@ Partial Public Class MainForm2
             SyncLayoutToWindow()
             ' _forceRefresh is true only while these four panels repaint.
             _forceRefresh = True
-            EntryPanel2.Refresh()
-            EntryPanel1.Refresh()
-            EntryPanel3.Refresh()
-            EntryPanel4.Refresh()
+            ListPanel.Refresh()
+            EntryListPicture.Refresh()
+            TimelinePanel.Refresh()
+            PictureBoxRec.Refresh()
             _forceRefresh = False
             If HasSpecialEntries() = False Then i = 100
         Next
@@ -654,10 +654,10 @@ Partial Public Class MainForm2
         Next
 
         SyncLayoutToWindow()
-        EntryPanel1.Refresh()
-        EntryPanel2.Refresh()
-        EntryPanel3.Refresh()
-        EntryPanel4.Refresh()
+        EntryListPicture.Refresh()
+        ListPanel.Refresh()
+        TimelinePanel.Refresh()
+        PictureBoxRec.Refresh()
         _handlingDrag = False
 
     End Sub
@@ -724,10 +724,10 @@ Partial Public Class MainForm2
             ScaleFactor = (curW - _borderWidth) / (baseW - _borderWidth)
             ApplyScaledLayout()
             CenterOnScreen2()
-            EntryPanel1.Refresh()
-            EntryPanel2.Refresh()
-            EntryPanel3.Refresh()
-            EntryPanel4.Refresh()
+            EntryListPicture.Refresh()
+            ListPanel.Refresh()
+            TimelinePanel.Refresh()
+            PictureBoxRec.Refresh()
 
             MainTimer.Enabled = flag
         End If
@@ -737,10 +737,10 @@ Partial Public Class MainForm2
 
 
         Hidden = False
-        EntryPanel1.Refresh()
-        EntryPanel2.Refresh()
-        EntryPanel3.Refresh()
-        EntryPanel4.Refresh()
+        EntryListPicture.Refresh()
+        ListPanel.Refresh()
+        TimelinePanel.Refresh()
+        PictureBoxRec.Refresh()
         MainTabControl.Refresh()
 
     End Sub
@@ -776,7 +776,7 @@ Partial Public Class MainForm2
         NeedsRefresh = True
 
 
-        EntryPanel4.Refresh()
+        PictureBoxRec.Refresh()
         RefreshSchedule()
         MainTimer.Enabled = True
         SubTimer.Enabled = True

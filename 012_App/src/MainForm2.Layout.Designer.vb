@@ -104,18 +104,12 @@ Partial Public Class MainForm2
     Friend WithEvents AddAfterMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AddBeforeMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AddButton As System.Windows.Forms.Button
-    Friend WithEvents aICardView As System.Windows.Forms.PictureBox
-    Friend WithEvents AltMenuPictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents AutoUpdateTimer As System.Windows.Forms.Timer
-    Friend WithEvents BottomPanel As System.Windows.Forms.Panel
-    Friend WithEvents BrowseFileDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents BrowseFolderDialog As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents btfast As System.Windows.Forms.Button
     Friend WithEvents Button機能停止 As System.Windows.Forms.Button
     Friend WithEvents Button継続 As System.Windows.Forms.Button
     Friend WithEvents Button軽微作業 As System.Windows.Forms.Button
     Friend WithEvents CaptureStopButton As System.Windows.Forms.Button
-    Friend WithEvents CenterGroupPanel As System.Windows.Forms.Panel
     Friend WithEvents Chat_DelListMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CheckTimer As System.Windows.Forms.Timer
     Friend WithEvents ClockTimer As System.Windows.Forms.Timer
@@ -123,10 +117,8 @@ Partial Public Class MainForm2
     Friend WithEvents ContentPanel As System.Windows.Forms.Panel
     Friend WithEvents C終了 As System.Windows.Forms.Button
     Friend WithEvents C起動ボタン As System.Windows.Forms.Button
-    Friend WithEvents DataFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents DetailPanel As System.Windows.Forms.Panel
     Friend WithEvents DetailPicture As System.Windows.Forms.PictureBox
-    Friend WithEvents DetailsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DisplayBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents DisplayBox2 As System.Windows.Forms.PictureBox
     Friend WithEvents DisplayBox3 As System.Windows.Forms.PictureBox
@@ -136,13 +128,8 @@ Partial Public Class MainForm2
     Friend WithEvents EntryContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents EntryEditMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EntryList As System.Windows.Forms.PictureBox
-    Friend WithEvents EntryListPanel As System.Windows.Forms.Panel
     Friend WithEvents EntryListPicture As System.Windows.Forms.PictureBox
     Friend WithEvents EntryPanel As System.Windows.Forms.Panel
-    Friend WithEvents EntryPanel1 As System.Windows.Forms.Panel
-    Friend WithEvents EntryPanel2 As System.Windows.Forms.Panel
-    Friend WithEvents EntryPanel3 As System.Windows.Forms.Panel
-    Friend WithEvents EntryPanel4 As System.Windows.Forms.Panel
     Friend WithEvents EntryPictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents ewp As System.Windows.Forms.PictureBox
     Friend WithEvents ewq As System.Windows.Forms.Button
@@ -152,11 +139,8 @@ Partial Public Class MainForm2
     Friend WithEvents ewv As System.Windows.Forms.Button
     Friend WithEvents eww As System.Windows.Forms.PictureBox
     Friend WithEvents ExeDetailMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExeFileDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents ExeListPanel As System.Windows.Forms.Panel
     Friend WithEvents ExeMinimizeMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ExeOpenDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents ExePictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents ExpandMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ExtraButton1 As System.Windows.Forms.Button
     Friend WithEvents ExtraButton2 As System.Windows.Forms.Button
@@ -170,11 +154,8 @@ Partial Public Class MainForm2
     Friend WithEvents eyo As System.Windows.Forms.CheckBox
     Friend WithEvents fib As System.Windows.Forms.Label
     Friend WithEvents FileDetailMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents FileListPanel As System.Windows.Forms.Panel
     Friend WithEvents FileOpenDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents FilePictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents FocusTargetControl As System.Windows.Forms.Button
-    Friend WithEvents FolderBrowseDialog As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents FolderDialog As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents FramedPanel1 As System.Windows.Forms.Panel
     Friend WithEvents FramedPanel2 As System.Windows.Forms.Panel
@@ -190,7 +171,6 @@ Partial Public Class MainForm2
     Friend WithEvents ItemPanel4 As System.Windows.Forms.Panel
     Friend WithEvents LabelAfterBox As System.Windows.Forms.TextBox
     Friend WithEvents LabelBeforeBox As System.Windows.Forms.TextBox
-    Friend WithEvents LeftGroupPanel As System.Windows.Forms.Panel
     Friend WithEvents ListDisplay1 As System.Windows.Forms.PictureBox
     Friend WithEvents ListDisplay2 As System.Windows.Forms.PictureBox
     Friend WithEvents ListDisplay3 As System.Windows.Forms.PictureBox
@@ -202,9 +182,7 @@ Partial Public Class MainForm2
     Friend WithEvents ListPictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents ListScrollButton As System.Windows.Forms.Button
     Friend WithEvents ListTimer As System.Windows.Forms.Timer
-    Friend WithEvents LowerPanel As System.Windows.Forms.Panel
     Friend WithEvents MainPanel As System.Windows.Forms.Panel
-    Friend WithEvents MenuPictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents MidnightCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents MinuteUpDown As System.Windows.Forms.NumericUpDown
@@ -222,8 +200,6 @@ Partial Public Class MainForm2
     Friend WithEvents OptionItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OptionItem3 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OptionItem4 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OptionListPanel As System.Windows.Forms.Panel
-    Friend WithEvents OptionPictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents OptionsView As System.Windows.Forms.PictureBox
     Friend WithEvents OptionTextBox As System.Windows.Forms.TextBox
     Friend WithEvents pic_all As System.Windows.Forms.PictureBox
@@ -283,7 +259,6 @@ Partial Public Class MainForm2
     Friend WithEvents ReserveLabel2 As System.Windows.Forms.Label
     Friend WithEvents ReserveLabel3 As System.Windows.Forms.Label
     Friend WithEvents ReserveLabel4 As System.Windows.Forms.Label
-    Friend WithEvents RightGroupPanel As System.Windows.Forms.Panel
     Friend WithEvents RulePanel As System.Windows.Forms.Panel
     Friend WithEvents RunButton As System.Windows.Forms.Button
     Friend WithEvents RunSelectedButton As System.Windows.Forms.Button
@@ -291,10 +266,7 @@ Partial Public Class MainForm2
     Friend WithEvents SampleCount1MenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SampleCount2MenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SampleCount3MenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ScheduleListPanel As System.Windows.Forms.Panel
     Friend WithEvents ScheduleListView As System.Windows.Forms.PictureBox
-    Friend WithEvents SchedulePanel As System.Windows.Forms.Panel
-    Friend WithEvents SchedulePictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents ScrollTimer As System.Windows.Forms.Timer
     Friend WithEvents SecondaryTimer As System.Windows.Forms.Timer
     Friend WithEvents SecondUpDown As System.Windows.Forms.NumericUpDown
@@ -308,7 +280,6 @@ Partial Public Class MainForm2
     Friend WithEvents SubTimer As System.Windows.Forms.Timer
     Friend WithEvents TargetPanel As System.Windows.Forms.Panel
     Friend WithEvents TimelinePanel As System.Windows.Forms.Panel
-    Friend WithEvents TimePictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents Timer2 As System.Windows.Forms.Timer
     Friend WithEvents ToolPanel As System.Windows.Forms.Panel
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
@@ -337,20 +308,15 @@ Partial Public Class MainForm2
         Me.AddBeforeMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AddButton = New System.Windows.Forms.Button()
         Me.AddScreenSaverButton = New System.Windows.Forms.Button()
-        Me.aICardView = New System.Windows.Forms.PictureBox()
-        Me.AltMenuPictureBox = New System.Windows.Forms.PictureBox()
         Me.ApplyNameButton = New System.Windows.Forms.Button()
         Me.AutoCheckBox = New System.Windows.Forms.CheckBox()
         Me.AutoSaveCheckBox = New System.Windows.Forms.CheckBox()
         Me.AutoUpdateTimer = New System.Windows.Forms.Timer(Me.ComponentsContainer)
         Me.BasePanel = New System.Windows.Forms.Panel()
-        Me.BottomPanel = New System.Windows.Forms.Panel()
         Me.BrowseButton = New System.Windows.Forms.Button()
         Me.BrowseExeButton = New System.Windows.Forms.Button()
         Me.BrowseFileButton = New System.Windows.Forms.Button()
-        Me.BrowseFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.BrowseFolderButton = New System.Windows.Forms.Button()
-        Me.BrowseFolderDialog = New System.Windows.Forms.FolderBrowserDialog()
         Me.btfast = New System.Windows.Forms.Button()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button12 = New System.Windows.Forms.Button()
@@ -361,7 +327,6 @@ Partial Public Class MainForm2
         Me.Button軽微作業 = New System.Windows.Forms.Button()
         Me.CancelButton = New System.Windows.Forms.Button()
         Me.CaptureStopButton = New System.Windows.Forms.Button()
-        Me.CenterGroupPanel = New System.Windows.Forms.Panel()
         Me.ChangeExeButton = New System.Windows.Forms.Button()
         Me.ChangeFileButton = New System.Windows.Forms.Button()
         Me.Chat_DelListMenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -393,7 +358,6 @@ Partial Public Class MainForm2
         Me.CountsPanel = New System.Windows.Forms.Panel()
         Me.C終了 = New System.Windows.Forms.Button()
         Me.C起動ボタン = New System.Windows.Forms.Button()
-        Me.DataFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.DateTimePicker1 = New System.Windows.Forms.DateTimePicker()
         Me.DeleteBackupsButton = New System.Windows.Forms.Button()
         Me.DeleteByCategoryMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -404,7 +368,6 @@ Partial Public Class MainForm2
         Me.DetailLabel = New System.Windows.Forms.Label()
         Me.DetailPanel = New System.Windows.Forms.Panel()
         Me.DetailPicture = New System.Windows.Forms.PictureBox()
-        Me.DetailsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DisplayBox1 = New System.Windows.Forms.PictureBox()
         Me.DisplayBox2 = New System.Windows.Forms.PictureBox()
         Me.DisplayBox3 = New System.Windows.Forms.PictureBox()
@@ -432,13 +395,8 @@ Partial Public Class MainForm2
         Me.EntryContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.ComponentsContainer)
         Me.EntryEditMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EntryList = New System.Windows.Forms.PictureBox()
-        Me.EntryListPanel = New System.Windows.Forms.Panel()
         Me.EntryListPicture = New System.Windows.Forms.PictureBox()
         Me.EntryPanel = New System.Windows.Forms.Panel()
-        Me.EntryPanel1 = New System.Windows.Forms.Panel()
-        Me.EntryPanel2 = New System.Windows.Forms.Panel()
-        Me.EntryPanel3 = New System.Windows.Forms.Panel()
-        Me.EntryPanel4 = New System.Windows.Forms.Panel()
         Me.EntryPictureBox = New System.Windows.Forms.PictureBox()
         Me.ewp = New System.Windows.Forms.PictureBox()
         Me.ewq = New System.Windows.Forms.Button()
@@ -449,11 +407,8 @@ Partial Public Class MainForm2
         Me.eww = New System.Windows.Forms.PictureBox()
         Me.ExecuteLink = New System.Windows.Forms.LinkLabel()
         Me.ExeDetailMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ExeFileDialog = New System.Windows.Forms.OpenFileDialog()
-        Me.ExeListPanel = New System.Windows.Forms.Panel()
         Me.ExeMinimizeMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ExeOpenDialog = New System.Windows.Forms.OpenFileDialog()
-        Me.ExePictureBox = New System.Windows.Forms.PictureBox()
         Me.ExeReportButton = New System.Windows.Forms.Button()
         Me.ExitMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ExpandMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -485,10 +440,8 @@ Partial Public Class MainForm2
         Me.FifthRadioButton = New System.Windows.Forms.RadioButton()
         Me.FifthStatusLabel = New System.Windows.Forms.Label()
         Me.FileDetailMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.FileListPanel = New System.Windows.Forms.Panel()
         Me.FileMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FileOpenDialog = New System.Windows.Forms.OpenFileDialog()
-        Me.FilePictureBox = New System.Windows.Forms.PictureBox()
         Me.FileReportButton = New System.Windows.Forms.Button()
         Me.FirstActionButton = New System.Windows.Forms.Button()
         Me.FirstButton = New System.Windows.Forms.Button()
@@ -511,7 +464,6 @@ Partial Public Class MainForm2
         Me.FirstTargetButton = New System.Windows.Forms.Button()
         Me.FirstTextBox = New System.Windows.Forms.TextBox()
         Me.FocusTargetControl = New System.Windows.Forms.Button()
-        Me.FolderBrowseDialog = New System.Windows.Forms.FolderBrowserDialog()
         Me.FolderDialog = New System.Windows.Forms.FolderBrowserDialog()
         Me.FourteenthButton = New System.Windows.Forms.Button()
         Me.FourteenthLabel = New System.Windows.Forms.Label()
@@ -591,7 +543,6 @@ Partial Public Class MainForm2
         Me.LaunchButton = New System.Windows.Forms.Button()
         Me.LaunchFileMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LaunchPathMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.LeftGroupPanel = New System.Windows.Forms.Panel()
         Me.ListDisplay1 = New System.Windows.Forms.PictureBox()
         Me.ListDisplay2 = New System.Windows.Forms.PictureBox()
         Me.ListDisplay3 = New System.Windows.Forms.PictureBox()
@@ -603,7 +554,6 @@ Partial Public Class MainForm2
         Me.ListPictureBox = New System.Windows.Forms.PictureBox()
         Me.ListScrollButton = New System.Windows.Forms.Button()
         Me.ListTimer = New System.Windows.Forms.Timer(Me.ComponentsContainer)
-        Me.LowerPanel = New System.Windows.Forms.Panel()
         Me.MainPanel = New System.Windows.Forms.Panel()
         Me.MainTabControl = New System.Windows.Forms.TabControl()
         Me.MainTabPage = New System.Windows.Forms.TabPage()
@@ -700,7 +650,6 @@ Partial Public Class MainForm2
         Me.MenuItem7 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem8 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem9 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuPictureBox = New System.Windows.Forms.PictureBox()
         Me.MenuSeparator = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.MidnightCheckBox = New System.Windows.Forms.CheckBox()
@@ -746,8 +695,6 @@ Partial Public Class MainForm2
         Me.OptionItem2 = New System.Windows.Forms.ToolStripMenuItem()
         Me.OptionItem3 = New System.Windows.Forms.ToolStripMenuItem()
         Me.OptionItem4 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.OptionListPanel = New System.Windows.Forms.Panel()
-        Me.OptionPictureBox = New System.Windows.Forms.PictureBox()
         Me.OptionsPanel = New System.Windows.Forms.Panel()
         Me.OptionsView = New System.Windows.Forms.PictureBox()
         Me.OptionTextBox = New System.Windows.Forms.TextBox()
@@ -847,7 +794,6 @@ Partial Public Class MainForm2
         Me.ResetZoomMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RestoreMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ResumeMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.RightGroupPanel = New System.Windows.Forms.Panel()
         Me.RulePanel = New System.Windows.Forms.Panel()
         Me.RunButton = New System.Windows.Forms.Button()
         Me.RunItemButton = New System.Windows.Forms.Button()
@@ -858,10 +804,7 @@ Partial Public Class MainForm2
         Me.SampleCount3MenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SaveFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.SaveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ScheduleListPanel = New System.Windows.Forms.Panel()
         Me.ScheduleListView = New System.Windows.Forms.PictureBox()
-        Me.SchedulePanel = New System.Windows.Forms.Panel()
-        Me.SchedulePictureBox = New System.Windows.Forms.PictureBox()
         Me.ScrollTimer = New System.Windows.Forms.Timer(Me.ComponentsContainer)
         Me.ScrollTrackBar = New System.Windows.Forms.TrackBar()
         Me.SearchTextBox = New System.Windows.Forms.ToolStripTextBox()
@@ -970,7 +913,6 @@ Partial Public Class MainForm2
         Me.ThirteenthRadioButton = New System.Windows.Forms.RadioButton()
         Me.ThirteenthStatusLabel = New System.Windows.Forms.Label()
         Me.TimelinePanel = New System.Windows.Forms.Panel()
-        Me.TimePictureBox = New System.Windows.Forms.PictureBox()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.ComponentsContainer)
         Me.Timer2 = New System.Windows.Forms.Timer(Me.ComponentsContainer)
         Me.ToggleStatusBarMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -1143,13 +1085,10 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.ActionButton2)
         Me.MainTabPage.Controls.Add(Me.AddButton)
         Me.MainTabPage.Controls.Add(Me.AddScreenSaverButton)
-        Me.MainTabPage.Controls.Add(Me.aICardView)
-        Me.MainTabPage.Controls.Add(Me.AltMenuPictureBox)
         Me.MainTabPage.Controls.Add(Me.ApplyNameButton)
         Me.MainTabPage.Controls.Add(Me.AutoCheckBox)
         Me.MainTabPage.Controls.Add(Me.AutoSaveCheckBox)
         Me.MainTabPage.Controls.Add(Me.BasePanel)
-        Me.MainTabPage.Controls.Add(Me.BottomPanel)
         Me.MainTabPage.Controls.Add(Me.BrowseButton)
         Me.MainTabPage.Controls.Add(Me.BrowseExeButton)
         Me.MainTabPage.Controls.Add(Me.BrowseFileButton)
@@ -1164,7 +1103,6 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.Button軽微作業)
         Me.MainTabPage.Controls.Add(Me.CancelButton)
         Me.MainTabPage.Controls.Add(Me.CaptureStopButton)
-        Me.MainTabPage.Controls.Add(Me.CenterGroupPanel)
         Me.MainTabPage.Controls.Add(Me.ChangeExeButton)
         Me.MainTabPage.Controls.Add(Me.ChangeFileButton)
         Me.MainTabPage.Controls.Add(Me.CheckBox)
@@ -1217,13 +1155,8 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.EmergencyStopButton)
         Me.MainTabPage.Controls.Add(Me.EnableOptionCheckBox)
         Me.MainTabPage.Controls.Add(Me.EntryList)
-        Me.MainTabPage.Controls.Add(Me.EntryListPanel)
-        Me.MainTabPage.Controls.Add(Me.EntryListPicture)
+        Me.Controls.Add(Me.EntryListPicture)
         Me.MainTabPage.Controls.Add(Me.EntryPanel)
-        Me.MainTabPage.Controls.Add(Me.EntryPanel1)
-        Me.MainTabPage.Controls.Add(Me.EntryPanel2)
-        Me.MainTabPage.Controls.Add(Me.EntryPanel3)
-        Me.MainTabPage.Controls.Add(Me.EntryPanel4)
         Me.MainTabPage.Controls.Add(Me.EntryPictureBox)
         Me.MainTabPage.Controls.Add(Me.ewp)
         Me.MainTabPage.Controls.Add(Me.ewq)
@@ -1233,8 +1166,6 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.ewv)
         Me.MainTabPage.Controls.Add(Me.eww)
         Me.MainTabPage.Controls.Add(Me.ExecuteLink)
-        Me.MainTabPage.Controls.Add(Me.ExeListPanel)
-        Me.MainTabPage.Controls.Add(Me.ExePictureBox)
         Me.MainTabPage.Controls.Add(Me.ExeReportButton)
         Me.MainTabPage.Controls.Add(Me.ExtraButton1)
         Me.MainTabPage.Controls.Add(Me.ExtraButton2)
@@ -1258,8 +1189,6 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.FifthLabel)
         Me.MainTabPage.Controls.Add(Me.FifthRadioButton)
         Me.SecondTabPage2.Controls.Add(Me.FifthStatusLabel)
-        Me.MainTabPage.Controls.Add(Me.FileListPanel)
-        Me.MainTabPage.Controls.Add(Me.FilePictureBox)
         Me.MainTabPage.Controls.Add(Me.FileReportButton)
         Me.MainTabPage.Controls.Add(Me.FirstActionButton)
         Me.MainTabPage.Controls.Add(Me.FirstButton)
@@ -1351,7 +1280,6 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.LabelBeforeBox)
         Me.MainTabPage.Controls.Add(Me.LabelReportButton)
         Me.MainTabPage.Controls.Add(Me.LaunchButton)
-        Me.MainTabPage.Controls.Add(Me.LeftGroupPanel)
         Me.MainTabPage.Controls.Add(Me.ListDisplay1)
         Me.MainTabPage.Controls.Add(Me.ListDisplay2)
         Me.MainTabPage.Controls.Add(Me.ListDisplay3)
@@ -1359,13 +1287,11 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.ListEditButton)
         Me.MainTabPage.Controls.Add(Me.ListFooterPicture)
         Me.MainTabPage.Controls.Add(Me.ListHeaderPicture)
-        Me.MainTabPage.Controls.Add(Me.ListPanel)
+        Me.Controls.Add(Me.ListPanel)
         Me.MainTabPage.Controls.Add(Me.ListPictureBox)
         Me.MainTabPage.Controls.Add(Me.ListScrollButton)
-        Me.MainTabPage.Controls.Add(Me.LowerPanel)
         Me.MainTabPage.Controls.Add(Me.MainPanel)
         Me.MainTabPage.Controls.Add(Me.MenuButton)
-        Me.MainTabPage.Controls.Add(Me.MenuPictureBox)
         Me.MainTabPage.Controls.Add(Me.MidnightCheckBox)
         Me.MainTabPage.Controls.Add(Me.MigrateToEdgeButton)
         Me.MainTabPage.Controls.Add(Me.MinuteUpDown)
@@ -1391,8 +1317,6 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.OptionComboBox3)
         Me.MainTabPage.Controls.Add(Me.OptionComboBox4)
         Me.MainTabPage.Controls.Add(Me.OptionComboBox5)
-        Me.MainTabPage.Controls.Add(Me.OptionListPanel)
-        Me.MainTabPage.Controls.Add(Me.OptionPictureBox)
         Me.MainTabPage.Controls.Add(Me.OptionsPanel)
         Me.MainTabPage.Controls.Add(Me.OptionsView)
         Me.MainTabPage.Controls.Add(Me.OptionTextBox)
@@ -1410,7 +1334,7 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.PictureBox2)
         Me.MainTabPage.Controls.Add(Me.PictureBoxExe)
         Me.MainTabPage.Controls.Add(Me.PictureBoxFile)
-        Me.MainTabPage.Controls.Add(Me.PictureBoxRec)
+        Me.Controls.Add(Me.PictureBoxRec)
         Me.MainTabPage.Controls.Add(Me.PreviewBox1)
         Me.MainTabPage.Controls.Add(Me.PreviewBox2)
         Me.MainTabPage.Controls.Add(Me.PreviewBox3)
@@ -1439,15 +1363,11 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.ReserveLabel4)
         Me.MainTabPage.Controls.Add(Me.ResetButton)
         Me.MainTabPage.Controls.Add(Me.ResetKeepBackupsButton)
-        Me.MainTabPage.Controls.Add(Me.RightGroupPanel)
         Me.MainTabPage.Controls.Add(Me.RulePanel)
         Me.MainTabPage.Controls.Add(Me.RunButton)
         Me.MainTabPage.Controls.Add(Me.RunItemButton)
         Me.MainTabPage.Controls.Add(Me.RunSelectedButton)
-        Me.MainTabPage.Controls.Add(Me.ScheduleListPanel)
         Me.MainTabPage.Controls.Add(Me.ScheduleListView)
-        Me.MainTabPage.Controls.Add(Me.SchedulePanel)
-        Me.MainTabPage.Controls.Add(Me.SchedulePictureBox)
         Me.SecondTabPage2.Controls.Add(Me.ScrollTrackBar)
         Me.MainTabPage.Controls.Add(Me.SecondActionButton)
         Me.MainTabPage.Controls.Add(Me.SecondaryAddButton)
@@ -1520,8 +1440,7 @@ Partial Public Class MainForm2
         Me.ThirdTabPage.Controls.Add(Me.ThirteenthLabel)
         Me.MainTabPage.Controls.Add(Me.ThirteenthRadioButton)
         Me.SecondTabPage2.Controls.Add(Me.ThirteenthStatusLabel)
-        Me.MainTabPage.Controls.Add(Me.TimelinePanel)
-        Me.MainTabPage.Controls.Add(Me.TimePictureBox)
+        Me.Controls.Add(Me.TimelinePanel)
         Me.MainTabPage.Controls.Add(Me.ToolPanel)
         Me.MainTabPage.Controls.Add(Me.TwelfthButton)
         Me.ThirdTabPage.Controls.Add(Me.TwelfthLabel)
@@ -1550,7 +1469,6 @@ Partial Public Class MainForm2
         Me.Controls.Add(Me.ToolStrip1)
         Me.Controls.Add(Me.TopMenuStrip)
         Me.Controls.Add(Me.MainTabControl)
-        Me.MainTabControl.Dock = System.Windows.Forms.DockStyle.Fill
         ' The lists whose items the code selects by index or compares by text.
         Me.ComboBox4.Items.AddRange(AppState.ScheduleModeNames)
         Me.FirstComboBox.Items.AddRange(New Object() {"CPUグラフ", "CPUバー", "使用率グラフ", "使用率グラフ大", "使用率グラフ長", "使用率グラフ詳"})

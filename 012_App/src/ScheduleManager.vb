@@ -730,9 +730,9 @@ Public Class ScheduleManager
             ' key plus 1e14.
             AppState.SelectedEntries(CInt(SrNo(I))).FileSize = CLng(Sujm(I) + 1.0E+14)
         Next
-        AppState.MainFormInstance.ExeListPanel.Refresh()
-        AppState.MainFormInstance.FileListPanel.Refresh()
-        AppState.MainFormInstance.EntryListPanel.Refresh()
+        AppState.MainFormInstance.EntryListPicture.Refresh()
+        AppState.MainFormInstance.ListPanel.Refresh()
+        AppState.MainFormInstance.PictureBoxRec.Refresh()
         BuildDisplayLabels()
     End Sub
 
@@ -1308,11 +1308,11 @@ Public Class ScheduleManager
         AppState.MainFormInstance.Hidden = False
         If ExeChanged Then
             AppState.MainFormInstance.InvalidateLists(2)
-            AppState.MainFormInstance.ExeListPanel.Refresh()
+            AppState.MainFormInstance.EntryListPicture.Refresh()
         End If
         If FileChanged Then
             AppState.MainFormInstance.InvalidateLists(2)
-            AppState.MainFormInstance.FileListPanel.Refresh()
+            AppState.MainFormInstance.ListPanel.Refresh()
         End If
     End Sub
 
@@ -1659,10 +1659,10 @@ Public Class ScheduleManager
             AppState.DragStartX = AppState.AlternateMenuItems.Length - 1
         End If
         AppState.MainFormInstance.ResolveReferences()
-        AppState.MainFormInstance.FileListPanel.Refresh()
+        AppState.MainFormInstance.ListPanel.Refresh()
         AppState.MainFormInstance.ResetEntryStates()
         AppState.MainFormInstance.RefreshSchedule()
-        AppState.MainFormInstance.ScheduleListPanel.Refresh()
+        AppState.MainFormInstance.PictureBoxRec.Refresh()
     End Sub
 
     ''' <summary>
