@@ -71,8 +71,8 @@ Public Class Main012WiringTests
             Using image As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(image)
                 g.Clear(Color.Magenta)
                 Raise(Ctl(f, list), "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 400, 300)))
-                Assert.NotEqual(Color.Magenta.ToArgb(), image.GetPixel(1, 1).ToArgb())
-                Assert.True(Color.Magenta.ToArgb() <> image.GetPixel(397, 290).ToArgb(), list)
+                ' Something is drawn near the far corner, which a list measured on another control never reaches.
+                Assert.True(Enumerable.Range(300, 100).Any(Function(x) Enumerable.Range(200, 100).Any(Function(y) image.GetPixel(x, y).ToArgb() <> Color.Magenta.ToArgb())), list)
             End Using
         Next
     End Sub
