@@ -578,14 +578,14 @@ Public Class Main012ToolsTests
     Public Sub PanelZoomEnlargesTheChosenListAndAllEqualRestoresIt()
         Dim f As Form = ShownWindow()
         Dim zoom As ComboBox = CType(Ctl(f, "SecondComboBox"), ComboBox)
-        Dim exes As Control = CType(Ctl(f, "ExePictureBox"), Control)
+        Dim exes As Control = CType(Ctl(f, "EntryListPicture"), Control)
         Dim scale As Single = CSng(CObj(f).ScaleFactor)
         zoom.SelectedItem = "拡大EXE"
         Assert.Equal(New Size(CInt(264 * scale * 2.4), CInt(120 * scale * 2.4)), exes.Size)
-        Assert.False(CType(Ctl(f, "FilePictureBox"), Control).Enabled)
+        Assert.False(CType(Ctl(f, "ListPanel"), Control).Enabled)
         zoom.SelectedItem = "全部均等"
         Assert.Equal(New Size(CInt(264 * scale), CInt(120 * scale)), exes.Size)
-        Assert.True(CType(Ctl(f, "FilePictureBox"), Control).Enabled)
+        Assert.True(CType(Ctl(f, "ListPanel"), Control).Enabled)
     End Sub
     <Fact>
     Public Sub TaskLoadsTheSelectedRecordsTimeIntoTheEditor()
