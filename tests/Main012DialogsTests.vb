@@ -37,6 +37,9 @@ Public Class Main012DialogsTests
     <Fact>
     Public Sub ClosingTheMainWindowThroughItsConfirmationSavesTheData()
         Dim home As String = NewHome()
+        For Each shown As Form In Application.OpenForms.Cast(Of Form)().ToList() ' the other 012 classes' windows of the same names, in this process
+            shown.Hide()
+        Next
         Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
             bridge.WaitForExit()
         End Using
