@@ -156,4 +156,13 @@ Public Class Main012WiringTests
             Directory.Delete(bin, True)
         End Try
     End Sub
+    <Fact>
+    Public Sub TimeSpinnersWrapAgainAfterAMinuteChangeWithNoRecords()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        SetS("AutoSaveEnabled", False)
+        For Each spinner As String In {"NumericUpDown1", "NumericUpDown3"} ' minutes, then seconds
+            Ctl(f, spinner).Value = 60
+            Assert.Equal(0D, CDec(Ctl(f, spinner).Value))
+        Next
+    End Sub
 End Class

@@ -447,10 +447,10 @@ Partial Public Class MainForm2
         '分単位で戻った時
         Try
             ' With one entry or fewer, or if the array cannot be read, nothing after the wrap
-            ' runs.
-            If AppState.SelectedEntries.Length <= 1 Then Exit Sub
+            ' runs, and the flag is lowered for the next change.
+            If AppState.SelectedEntries.Length <= 1 Then _isUpdating = False : Exit Sub
         Catch ex As Exception
-            Exit Sub
+            _isUpdating = False : Exit Sub
         End Try
         Call ApplyScheduledTime()
         Dim b_D As Boolean = IsDuplicateEntry()
