@@ -398,8 +398,12 @@ Public Class Main012ListTests
         Dim exe As String = Script("tools/rec.exe", "touch """ & Path.Combine(Work, "ran") & """")   ' notes that it ran
         f.RegisterExecutable(exe)
         SetS("ClickCount", 0) : SetS("ScaleFactor", 0.0F) : SetS("Offset", 0)
-        ' Row 2 (base.exe, rec.exe), at the left edge, where the second click runs the EXE.
-        Dim click As New MouseEventArgs(MouseButtons.Left, 1, 0, 2 * CInt(S("Duration")) + CInt(S("Duration")) \ 2, 0)
+        ' Row 2 (base.exe, rec.exe), in the run column that the list's paint sets, where the second click runs the EXE.
+        SetS("AutoSaveEnabled", False) : f.Hidden = False
+        Using image As New Bitmap(300, 200), g As Graphics = Graphics.FromImage(image)
+            Invoke(Ctl(f, "EntryListPicture"), "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 300, 200)))
+        End Using
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, CInt(GetField(f, "_hitRegionStart")) + 1, 2 * CInt(S("Duration")) + CInt(S("Duration")) \ 2, 0)
         For i As Integer = 1 To 2
             Invoke(f, "OnListMouseDown", f, click)
             Invoke(f, "OnListMouseUp", f, click)

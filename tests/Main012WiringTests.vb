@@ -165,4 +165,17 @@ Public Class Main012WiringTests
             Assert.Equal(0D, CDec(Ctl(f, spinner).Value))
         Next
     End Sub
+    <Fact>
+    Public Sub ExeListPaintedWithItsSelectedRowAndRunColumn()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        SetS("AutoSaveEnabled", False) : SetS("ScaleFactor", 0.0F)
+        f.Hidden = False : f.ScaleFactor = 1 : Ctl(f, "EntryListPicture").Size = New Size(300, 200)
+        Using image As New Bitmap(300, 200), g As Graphics = Graphics.FromImage(image)
+            g.Clear(Color.Magenta)
+            Raise(Ctl(f, "EntryListPicture"), "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 300, 200)))
+            Assert.Equal(Color.Blue.ToArgb(), image.GetPixel(295, 2).ToArgb()) ' the one EXE, selected (ClickCount 0)
+        End Using
+        Assert.Equal(CInt(30 * CSng(f._dpiScale)), CInt(GetField(f, "_hitRegionStart")))
+        Assert.Equal(S("Duration"), GetField(f, "_hitRegionWidth"))
+    End Sub
 End Class

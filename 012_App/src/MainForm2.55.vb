@@ -139,4 +139,30 @@ Partial Public Class MainForm2
         Return False
     End Function
 
+    ''' <summary>
+    ''' Paints the EXE list, for which no files hold a routine: the rows as the mouse handlers count them (Duration
+    ''' pixels each from the scroll offset AppState.ScaleFactor), the selected EXE (ClickCount) in blue, and the run
+    ''' column of a second click (_hitRegionStart, Duration wide), at 30 px as the file list's check column.
+    ''' </summary>
+    Private Sub DrawEntryList(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles EntryListPicture.Paint
+        If AppState.AutoSaveEnabled Or Hidden Then Exit Sub
+        _hitRegionStart = CInt(30 * ScaleFactor * _dpiScale)
+        _hitRegionWidth = AppState.Duration
+        e.Graphics.Clear(EntryListPicture.BackColor)
+        Using nameFont As New Font(BaseFont.Name, AppState.Duration * 0.5F, GraphicsUnit.Pixel)
+            For row As Integer = CInt(Int(AppState.ScaleFactor / AppState.Duration)) To AppState.MenuItems.Length - 1
+                Dim top As Single = row * AppState.Duration - AppState.ScaleFactor
+                If top > EntryListPicture.Height Then Exit For
+                Dim textBrush As Brush = Brushes.Black
+                If row = AppState.ClickCount Then
+                    e.Graphics.FillRectangle(Brushes.Blue, 0, top, EntryListPicture.Width, AppState.Duration)
+                    textBrush = Brushes.White
+                End If
+                e.Graphics.DrawString(CStr(row), nameFont, textBrush, 0, top)
+                e.Graphics.DrawString("▶", nameFont, textBrush, _hitRegionStart, top)
+                e.Graphics.DrawString(System.IO.Path.GetFileName(AppState.MenuItems(row).Title), nameFont, textBrush, _hitRegionStart + _hitRegionWidth, top)
+            Next
+        End Using
+    End Sub
+
 End Class
