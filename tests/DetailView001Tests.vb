@@ -170,8 +170,8 @@ Public Class DetailView001Tests
                 Dim names As New List(Of String)
                 For i As Integer = 1 To 60
                     names.Clear()
-                    For Each id As String In XDoOut("search --onlyvisible --name .").Split(ControlChars.Lf)
-                        If id <> "" Then names.Add(XDoOut("getwindowname " & id).Trim())
+                    For Each id As String In XOut("search --onlyvisible --name .").Split(ControlChars.Lf)
+                        If id <> "" Then names.Add(XOut("getwindowname " & id).Trim())
                     Next
                     If names.Contains("リンク先見つからず") Then Exit For
                     Threading.Thread.Sleep(250)
@@ -200,16 +200,6 @@ Public Class DetailView001Tests
         Assert.Contains(Environment.NewLine & "名前 = ""写真.jpg""" & vbCrLf & "サイズ = ", text)
         Assert.Equal(2, text.Split(New String() {header}, StringSplitOptions.None).Length - 1)
     End Sub
-
-    Private Shared Function XDoOut(arguments As String) As String
-        Dim info As New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        info.StandardOutputEncoding = System.Text.Encoding.UTF8
-        Using p As Process = Process.Start(info)
-            Dim output As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return output
-        End Using
-    End Function
 
     <Fact>
     Public Sub DragWheelAndBarScrollTheList()

@@ -20,15 +20,6 @@ Public Class Main012StartTests
         Return found
     End Function
 
-    Private Shared Function XOut(arguments As String) As String
-        Dim info As New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        Using p As Process = Process.Start(info)
-            Dim text As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return text
-        End Using
-    End Function
-
     ''' <summary>
     ''' Starts the program on the given HOME and answers its notices with OK or Yes (the media
     ''' picker, the start test's explanation, the first-run offers) until done() holds.

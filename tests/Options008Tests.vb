@@ -369,14 +369,6 @@ Public Class Options008Tests
         Throw New Xunit.Sdk.XunitException("no " & text)
     End Function
 
-    Private Shared Function XOut(arguments As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            Dim text As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return text
-        End Using
-    End Function
-
     Private Shared Sub Click(window As String, Optional at As Point = Nothing)
         XDo("mousemove --window " & window & " " & Math.Max(at.X, 8) & " " & Math.Max(at.Y, 8) & " click 1")
     End Sub

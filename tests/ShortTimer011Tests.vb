@@ -52,22 +52,13 @@ Public Class ShortTimer011Tests
         Return File.ReadAllBytes(filePath)
     End Function
 
-    Private Shared Function XDoOut(arguments As String) As String
-        Dim info As New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Process = Process.Start(info)
-            Dim text As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return text.Trim()
-        End Using
-    End Function
-
     ''' <summary>Starts the timer and returns it with its top-level window (titled 短時間Timer until it runs).</summary>
     Private Function StartTimer(home As String, ByRef window As String) As Process
-        Dim before As String() = XDoOut("search --onlyvisible --name Timer$").Split(CChar(vbLf))
+        Dim before As String() = XOut("search --onlyvisible --name Timer$").Trim().Split(CChar(vbLf))
         Dim p As Process = StartExe(Exe, "", home)
         For i As Integer = 1 To 100
             Threading.Thread.Sleep(200)
-            window = Array.Find(XDoOut("search --onlyvisible --name Timer$").Split(CChar(vbLf)), Function(w) w <> "" AndAlso Array.IndexOf(before, w) < 0)
+            window = Array.Find(XOut("search --onlyvisible --name Timer$").Trim().Split(CChar(vbLf)), Function(w) w <> "" AndAlso Array.IndexOf(before, w) < 0)
             If window IsNot Nothing Then Exit For
         Next
         Return p

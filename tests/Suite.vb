@@ -97,6 +97,16 @@ Public Module Suite
         End Using
     End Sub
 
+    ''' <summary>Runs xdotool against this display and gives what it printed (window ids, names, geometry).</summary>
+    Public Function XOut(arguments As String) As String
+        Dim info As New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = System.Text.Encoding.UTF8}
+        Using p As Process = Process.Start(info)
+            Dim text As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return text
+        End Using
+    End Function
+
     Private Const Any As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
     ''' <summary>Calls a private member (a handler) of a form as its event would.</summary>
