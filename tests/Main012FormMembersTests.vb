@@ -9,21 +9,12 @@ Imports System.Reflection
 Public Class Main012FormMembersTests
     Implements IDisposable
     Private Shared ReadOnly Main As Assembly = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
-    Private Shared ReadOnly State As Type = Main.GetType("App.AppState")
     Private ReadOnly Lists As New Main012ListTests()
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "main012m-" & Guid.NewGuid().ToString("N"))
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Lists.Dispose()
         If Directory.Exists(Work) Then Directory.Delete(Work, True)
-    End Sub
-
-    Private Shared Function S(name As String) As Object
-        Return State.GetField(name).GetValue(Nothing)
-    End Function
-
-    Private Shared Sub SetS(name As String, value As Object)
-        State.GetField(name).SetValue(Nothing, value)
     End Sub
 
     Private Shared Function Ctl(f As Object, name As String) As Object

@@ -10,20 +10,11 @@ Imports System.Reflection
 Public Class Main012ListTests
     Implements IDisposable
     Private Shared ReadOnly Main As Assembly = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
-    Private Shared ReadOnly State As Type = Main.GetType("App.AppState")
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "main012-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Data As String = Path.Combine(Work, "data")
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(Work) Then Directory.Delete(Work, True)
-    End Sub
-
-    Private Shared Function S(name As String) As Object
-        Return State.GetField(name).GetValue(Nothing)
-    End Function
-
-    Private Shared Sub SetS(name As String, value As Object)
-        State.GetField(name).SetValue(Nothing, value)
     End Sub
 
     ''' <summary>
@@ -746,3 +737,16 @@ Public Class Main012ListTests
         Assert.Equal(rules, Options(True))
     End Sub
 End Class
+
+''' <summary>The static state of 起動時刻管理02.exe (012, its AppState module), read and set by the 012 test classes.</summary>
+Friend Module Main012State
+    Friend ReadOnly StateType As Type = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe")).GetType("App.AppState")
+
+    Friend Function S(name As String) As Object
+        Return StateType.GetField(name).GetValue(Nothing)
+    End Function
+
+    Friend Sub SetS(name As String, value As Object)
+        StateType.GetField(name).SetValue(Nothing, value)
+    End Sub
+End Module

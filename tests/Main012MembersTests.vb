@@ -9,18 +9,9 @@ Imports System.Reflection
 Public Class Main012MembersTests
     Implements IDisposable
     Private ReadOnly Lists As New Main012ListTests()
-    Private ReadOnly State As Type = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe")).GetType("App.AppState")
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Lists.Dispose()
-    End Sub
-
-    Private Function S(name As String) As Object
-        Return State.GetField(name).GetValue(Nothing)
-    End Function
-
-    Private Sub SetS(name As String, value As Object)
-        State.GetField(name).SetValue(Nothing, value)
     End Sub
 
     ''' <summary>The index of the EXE list's item with this path.</summary>

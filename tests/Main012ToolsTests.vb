@@ -9,19 +9,10 @@ Imports System.Linq
 ''' </summary>
 Public Class Main012ToolsTests
     Private Shared ReadOnly Main As Assembly = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
-    Private Shared ReadOnly State As Type = Main.GetType("App.AppState")
     ''' <summary>The snapshot folder that the main window starts with (the tests point it elsewhere).</summary>
-    Private Shared ReadOnly FirstBasePath As String = CStr(GetField(State.GetField("MainFormInstance").GetValue(Nothing), "BasePath"))
+    Private Shared ReadOnly FirstBasePath As String = CStr(GetField(S("MainFormInstance"), "BasePath"))
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "main012t-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Data As String = Path.Combine(Work, "data")
-
-    Private Shared Function S(name As String) As Object
-        Return State.GetField(name).GetValue(Nothing)
-    End Function
-
-    Private Shared Sub SetS(name As String, value As Object)
-        State.GetField(name).SetValue(Nothing, value)
-    End Sub
 
     ''' <summary>The main window, its data folder a fresh one, its settings file in it.</summary>
     Private Function MainWindow() As Object

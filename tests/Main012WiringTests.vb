@@ -10,18 +10,9 @@ Imports System.Reflection
 Public Class Main012WiringTests
     Implements IDisposable
     Private ReadOnly Lists As New Main012ListTests()
-    Private ReadOnly State As Type = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe")).GetType("App.AppState")
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Lists.Dispose()
-    End Sub
-
-    Private Function S(name As String) As Object
-        Return State.GetField(name).GetValue(Nothing)
-    End Function
-
-    Private Sub SetS(name As String, value As Object)
-        State.GetField(name).SetValue(Nothing, value)
     End Sub
 
     Private Function Ctl(f As Object, name As String) As Object
@@ -112,7 +103,7 @@ Public Class Main012WiringTests
     Public Sub ExitDialogFramesItsButtonsAndCountsAMoveOverIt()
         Dim f As Object = Invoke(Lists, "MainWindow")
         f.ScaleFactor = 1
-        Dim dialog As Form = Activator.CreateInstance(State.Assembly.GetType("App.ExitConfirmForm"))
+        Dim dialog As Form = Activator.CreateInstance(StateType.Assembly.GetType("App.ExitConfirmForm"))
         dialog.GetType().GetProperty("IdleTimer", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(dialog).Enabled = False
         Dim saved As Object = S("IsPlaying")
         Using image As New Bitmap(304, 107), g As Graphics = Graphics.FromImage(image)
