@@ -1,4 +1,3 @@
-Imports System.Runtime.InteropServices
 Imports App.Options
 
 ''' <summary>
@@ -10,11 +9,6 @@ Imports App.Options
 Public Class HostBridgeTests
     Implements IDisposable
 
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv() As String) As Integer
-    End Function
-
-    Private ReadOnly SavedArgs() As String = Environment.GetCommandLineArgs()
     Private ReadOnly SavedPath As String = Environment.GetEnvironmentVariable("PATH")
     Private ReadOnly Home As String = NewHome()
     Private _form As MainForm
@@ -22,7 +16,7 @@ Public Class HostBridgeTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If _form IsNot Nothing Then _form.Dispose()
         App.Options.My.MyProject.Forms.MainForm = Nothing
-        mono_runtime_set_main_args(SavedArgs.Length, SavedArgs)
+        SetProgramPath()
         Environment.SetEnvironmentVariable("PATH", SavedPath)
     End Sub
 
@@ -50,7 +44,7 @@ Public Class HostBridgeTests
         Directory.CreateDirectory(Path.GetDirectoryName(report))
         IO.File.WriteAllText(report, "x")
 
-        mono_runtime_set_main_args(1, {Path.Combine(helpers, "各Exeのオプション作成1.exe")})
+        SetProgramPath(Path.Combine(helpers, "各Exeのオプション作成1.exe"))
         _form = App.Options.My.MyProject.Forms.MainForm
         _form.Show()
         _form.DropLabel.Text = report

@@ -1,21 +1,15 @@
 Imports System.Reflection
 Imports System.Threading
 Imports System.Linq
-Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' 起動時刻管理02.exe (012): snapshot load, the resets, the helper manuals, moving unused files and the
 ''' hand-offs to the helper programs, through the main window as Main012ToolsTests drives it.
 ''' </summary>
 Partial Public Class Main012ToolsTests
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv() As String) As Integer
-    End Function
-
     ''' <summary>
-    ''' Runs the action with Application.StartupPath at a main folder in the work folder (Mono's setter of
-    ''' the program's arguments, as Options008Tests uses it), which holds a copy of the built 使用Files and
-    ''' EXE色々's names.
+    ''' Runs the action with Application.StartupPath at a main folder in the work folder (SetProgramPath),
+    ''' which holds a copy of the built 使用Files and EXE色々's names.
     ''' </summary>
     Private Function InMainFolder(action As Action) As String
         Dim folder As String = Path.Combine(Work, "起動時刻管理")
@@ -33,12 +27,11 @@ Partial Public Class Main012ToolsTests
             File.WriteAllText(Path.Combine(Work, tool.Split("/"c)(1)), "")
             SetS(tool.Split("/"c)(0), Path.Combine(Work, tool.Split("/"c)(1)))
         Next
-        Dim saved() As String = Environment.GetCommandLineArgs()
-        mono_runtime_set_main_args(1, {Path.Combine(folder, "起動時刻管理02.exe")})
+        SetProgramPath(Path.Combine(folder, "起動時刻管理02.exe"))
         Try
             action()
         Finally
-            mono_runtime_set_main_args(saved.Length, saved)
+            SetProgramPath()
         End Try
         Return folder
     End Function

@@ -1,5 +1,4 @@
 Imports System.Linq
-Imports System.Runtime.InteropServices
 Imports App.Options
 
 ''' <summary>
@@ -11,15 +10,6 @@ Imports App.Options
 Public Class Options008Tests
     Implements IDisposable
 
-    ''' <summary>
-    ''' Mono's own setter of the program's arguments: Application.StartupPath is the folder of the first,
-    ''' so a form made in-process looks for its helpers in the main folder copy (put back after each test).
-    ''' </summary>
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv() As String) As Integer
-    End Function
-
-    Private ReadOnly SavedArgs() As String = Environment.GetCommandLineArgs()
     Private ReadOnly SavedPath As String = Environment.GetEnvironmentVariable("PATH")
     Private ReadOnly Home As String = NewHome()
     Private ReadOnly Helpers As String = LayOut()
@@ -59,7 +49,7 @@ Public Class Options008Tests
 
     ''' <summary>The form as the program opens it: the default instance, loaded from the main folder copy.</summary>
     Private Function Open() As MainForm
-        mono_runtime_set_main_args(1, {Path.Combine(Helpers, "各Exeのオプション作成1.exe")})
+        SetProgramPath(Path.Combine(Helpers, "各Exeのオプション作成1.exe")) ' its helpers are looked for there (put back after each test)
         _form = App.Options.My.MyProject.Forms.MainForm
         _form.Show()
         Application.DoEvents()
@@ -83,7 +73,7 @@ Public Class Options008Tests
     Public Sub Dispose() Implements IDisposable.Dispose
         If _form IsNot Nothing Then _form.Dispose()
         App.Options.My.MyProject.Forms.MainForm = Nothing
-        mono_runtime_set_main_args(SavedArgs.Length, SavedArgs)
+        SetProgramPath()
         Environment.SetEnvironmentVariable("PATH", SavedPath)
     End Sub
 

@@ -22,6 +22,20 @@ Public Module Suite
         Return dir
     End Function
 
+    <Runtime.InteropServices.DllImport("__Internal")>
+    Private Function mono_runtime_set_main_args(argc As Integer, argv() As String) As Integer
+    End Function
+
+    Private ReadOnly TestHostArgs() As String = Environment.GetCommandLineArgs()
+
+    ''' <summary>
+    ''' Points Application.StartupPath at the given exe's folder (Mono's setter of the program's arguments:
+    ''' the first is the program), so a form made in this process looks for its files there; with none, back.
+    ''' </summary>
+    Public Sub SetProgramPath(Optional exe As String = Nothing)
+        If exe Is Nothing Then mono_runtime_set_main_args(TestHostArgs.Length, TestHostArgs) Else mono_runtime_set_main_args(1, {exe})
+    End Sub
+
     ''' <summary>A new empty HOME with the ALSA null device, made the HOME of this process.</summary>
     Public Function NewHome() As String
         EndLeftovers()
