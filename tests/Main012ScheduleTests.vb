@@ -849,4 +849,29 @@ Public Class Main012ScheduleTests
         Assert.Equal(True, ItemField("SelectedEntries", 1, "IsPinned"))   ' the menu's own setting of its check changes nothing
         Assert.Equal("1 3 7:45", GetState("ClickCount") & " " & GetState("OpenCount") & " " & DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value & ":" & DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value)
     End Sub
+
+    <Fact>
+    Public Sub ResumeRecordRunsWhenTheWatchSeesAGapInItsChecks()
+        Dim form As Form = WithRecords(2, "memo.txt")
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
+        HelperRecord(1, 11, #12:00:08 AM#)   ' 休止後 0:08
+        Invoke(form, "RefreshSchedule3")
+        ' The sleep/resume watch as the start runs it (Worker, MonitorLoop); its last check set
+        ' back a minute, as a machine that slept leaves it.
+        Dim watch As ComponentModel.BackgroundWorker = DirectCast(GetField(form, "_Worker"), ComponentModel.BackgroundWorker)
+        If Not watch.IsBusy Then watch.RunWorkerAsync()
+        Dim lastCheck As FieldInfo = form.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Single(Function(f) f.Name.EndsWith("_lastCheckTime2"))
+        Dim until As Date = Now.AddSeconds(12)
+        Do While CDate(lastCheck.GetValue(form)).Year = 1 AndAlso Now < until
+            Threading.Thread.Sleep(100)
+        Loop
+        lastCheck.SetValue(form, Now.AddMinutes(-1))
+        Do While Not CBool(GetState("IsWarningSent")) AndAlso Now < until.AddSeconds(6)
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.InRange(CDate(GetState("WarningStartTime")), Now.AddSeconds(-6), Now)
+        Ticks(form, 10, "休止.exe", "")
+        Assert.Equal("休止.exe", SelfTestAnswer(flag))
+    End Sub
 End Class

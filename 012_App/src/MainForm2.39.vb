@@ -140,10 +140,10 @@ Partial Public Class MainForm2
                 _elapsedSeconds = lSa1
                 ' After a long gap the warning state restarts from the resume time, and
                 ' StartedAt is one minute later. Example: resume at 10:00:00 gives StartedAt
-                ' 10:01:00.
+                ' 10:01:00. The next schedule tick works the times out again from it.
                 AppState.IsWarningSent = True : AppState.WarningStartTime = dt : AppState.LastActivityTime = dt
                 AppState.StartedAt = DateAdd(DateInterval.Minute, 1, AppState.LastActivityTime)
-                AppState.IsMaximized = True
+                AppState.IsMaximized = True : NeedsRefresh = True
                 _lastStampSecond = Now.Second
             End If
             _elapsedSeconds = DateDiff(DateInterval.Second, _lastCheckTime2, dt) : _lastCheckTime2 = dt
