@@ -325,6 +325,7 @@ ele:    If _hasChanges = False Then
         Launched = True : NeedsRefresh = True
         NeedsRefresh = True : RefreshSchedule3() : AppState.TimerInstance.LoadTimerSettings() : InitializeDateSelectors()
         LoadSavedPresets() : RefreshEntries2()
+        ShowCentered()
         AppState.AutoSaveEnabled = False
         If wb = True Then
             AppState.SoundInstance.Hide()

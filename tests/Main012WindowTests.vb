@@ -1,0 +1,31 @@
+Imports System.Reflection
+
+''' <summary>
+''' 起動時刻管理02.exe (012): the window's 大 size preset, the tray icon's menu, the helper manuals and the
+''' navigation tour, driven in this process through the main window that Main012ToolsTests shows.
+''' </summary>
+Public Class Main012WindowTests
+    Private ReadOnly Tools As New Main012ToolsTests()
+
+    Private Shared Function Ctl(f As Object, name As String) As Object
+        Return f.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(f)
+    End Function
+
+    <Fact>
+    Public Sub LargeSizePresetFillsTheWorkingAreaWidth()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        Invoke(f, "ResetBaseSize") ' as MainForm2's load
+        Invoke(f, "ShowCentered") ' as the start: the window's limits within the working area
+        Try
+            CType(Ctl(f, "CheckBox4"), CheckBox).Checked = True ' 大
+            Application.DoEvents()
+            Assert.Equal(CInt(S("RowCount")), f.Width)
+            Dim scale As Single = CSng(CObj(f).ScaleFactor)
+            Assert.True(scale > 1)
+            Assert.Equal(CInt(79 * scale), CType(Ctl(f, "HeaderLabel"), Label).Width) ' the layout follows
+            Assert.False(CType(Ctl(f, "CheckBox4"), CheckBox).Checked) ' a momentary button
+        Finally
+            CObj(f).ScaleFactor = 1.0F : Invoke(f, "ApplyScaledLayout") ' the design scale for other tests
+        End Try
+    End Sub
+End Class
