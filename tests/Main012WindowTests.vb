@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 
 ''' <summary>
@@ -27,5 +28,27 @@ Public Class Main012WindowTests
         Finally
             CObj(f).ScaleFactor = 1.0F : Invoke(f, "ApplyScaledLayout") ' the design scale for other tests
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub TrayMenuStopsContinuesAndOpensTheWindow()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        Dim menu As ContextMenuStrip = CType(Ctl(f, "TrayMenu"), ContextMenuStrip)
+        f.GetType().GetMethod("ShowContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(Object), GetType(EventArgs)}, Nothing).
+            Invoke(f, {Ctl(f, "MenuButton"), EventArgs.Empty}) ' MenuButton.Click
+        Assert.True(menu.Visible)
+        Dim item As Func(Of String, ToolStripItem) = Function(text) menu.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = text)
+        item("機能停止").PerformClick()
+        Assert.False(f.Visible)
+        Assert.False(CType(Ctl(f, "ClockTimer"), Windows.Forms.Timer).Enabled)
+        item("継続").PerformClick()
+        Assert.True(f.Visible)
+        Assert.True(CType(Ctl(f, "ClockTimer"), Windows.Forms.Timer).Enabled)
+        Using wm As New WindowManager()
+            f.WindowState = FormWindowState.Minimized
+            Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Minimized))
+            item("開く").PerformClick()
+            Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Normal))
+        End Using
     End Sub
 End Class

@@ -974,8 +974,6 @@ Partial Public Class MainForm2
         Me.EntryContextMenu.Items.Add(Me.FileMenuItem)
         Me.EntryContextMenu.Items.Add(Me.FourthMenuItem)
         Me.PopupMenu3.Items.Add(Me.FullScreenMenuItem)
-        Me.TrayMenu.Items.Add(Me.MenuItem01)
-        Me.TrayMenu.Items.Add(Me.MenuItem02)
         Me.EntryContextMenu.Items.Add(Me.MenuItem03)
         Me.EntryContextMenu.Items.Add(Me.MenuItem04)
         Me.ItemContextMenu.Items.Add(Me.MenuItem05)
@@ -991,9 +989,7 @@ Partial Public Class MainForm2
         Me.ItemContextMenu.Items.Add(Me.MenuItem122)
         Me.OptionContextMenu.Items.Add(Me.MenuItem13)
         Me.OptionContextMenu.Items.Add(Me.MenuItem132)
-        Me.TrayMenu.Items.Add(Me.MenuItem14)
         Me.OptionContextMenu.Items.Add(Me.MenuItem142)
-        Me.TrayMenu.Items.Add(Me.MenuItem15)
         Me.OptionContextMenu.Items.Add(Me.MenuItem152)
         Me.EntryContextMenu.Items.Add(Me.MenuItem16)
         Me.EntryContextMenu.Items.Add(Me.MenuItem162)
@@ -1045,7 +1041,6 @@ Partial Public Class MainForm2
         Me.OptionContextMenu.Items.Add(Me.PopupTextBox)
         Me.ItemContextMenu.Items.Add(Me.PrintMenuItem)
         Me.PopupMenu3.Items.Add(Me.RecentMenuItem)
-        Me.TrayMenu.Items.Add(Me.RedoMenuItem)
         Me.PopupMenu3.Items.Add(Me.ResetZoomMenuItem)
         Me.OptionContextMenu.Items.Add(Me.SaveMenuItem)
         Me.OptionContextMenu.Items.Add(Me.SearchTextBox)
@@ -1060,14 +1055,12 @@ Partial Public Class MainForm2
         Me.ItemContextMenu.Items.Add(Me.Separator6)
         Me.ItemContextMenu.Items.Add(Me.Separator62)
         Me.OptionContextMenu.Items.Add(Me.Separator8)
-        Me.TrayMenu.Items.Add(Me.Separator9)
         Me.ItemContextMenu.Items.Add(Me.SettingsMenuItem)
         Me.ItemContextMenu.Items.Add(Me.SeventhMenuItem)
         Me.ItemContextMenu.Items.Add(Me.SixthMenuItem)
         Me.EntryContextMenu.Items.Add(Me.ThirdMenuItem)
         Me.PopupMenu3.Items.Add(Me.ToggleStatusBarMenuItem)
         Me.PopupMenu3.Items.Add(Me.ToggleToolbarMenuItem)
-        Me.TrayMenu.Items.Add(Me.UndoMenuItem)
         Me.OptionContextMenu.Items.Add(Me.ViewMenuItem)
         Me.PopupMenu3.Items.Add(Me.WindowMenuItem)
         Me.PopupMenu3.Items.Add(Me.ZoomInMenuItem)
@@ -1527,6 +1520,15 @@ Partial Public Class MainForm2
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"
+        ' The tray icon's menu: its items in the order that ApplyScaledLayout sizes them (214 px: six
+        ' 34-px items and the separator). Its open, continue and stop items (Open-, ContinueOpen- and
+        ' StopFunctionToolStripMenuItem in MainForm2.vb's list of the same controls) run the handlers
+        ' that name them RestoreMenuItem, ResumeMenuItem and ShutdownMenuItem.
+        Me.TrayMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem14, Me.MenuItem15, Me.Separator9, Me.MenuItem01, Me.UndoMenuItem, Me.RedoMenuItem, Me.MenuItem02})
+        Me.MenuItem01.Text = "開く" : Me.UndoMenuItem.Text = "継続" : Me.RedoMenuItem.Text = "機能停止"
+        AddHandler Me.MenuItem01.Click, AddressOf OnRestoreRequested
+        AddHandler Me.UndoMenuItem.Click, AddressOf onResumeClick
+        AddHandler Me.RedoMenuItem.Click, AddressOf shutdownSession
         ' The once-a-second ticks: MainTimer checks the start times, ClockTimer runs the launcher
         ' tick (OnScheduleTick).
         Me.MainTimer.Interval = 1000
