@@ -62,6 +62,7 @@ Public Class Main012ScheduleTests
         SetState("IsEnabled", False)
         SetState("StartTime", Now)
         SetState("IsWarningSent", False)
+        SetField(form, "_baseDate", Now.AddYears(-10))   ' as the start sets it: no idle record run yet
         SetField(form, "IsExiting", True)
         SetField(form, "Launched", True)
         Invoke(form, "CreateScaledFont")
@@ -427,16 +428,79 @@ Public Class Main012ScheduleTests
         File.WriteAllBytes(sound, New Byte() {})
         ' 実行のみ.exe as the start finds it, here one that notes what it is given (the suite's
         ' stand-in ends too soon to be seen running).
-        Dim runOnly As String = Path.Combine(home, "実行のみ.exe"), given As String = Path.Combine(home, "given.txt")
-        File.WriteAllText(runOnly, "#!/bin/sh" & vbLf & "echo ""$@"" > '" & given & "'" & vbLf)
-        Process.Start("chmod", "+x '" & runOnly & "'").WaitForExit()
+        Dim given As String = Path.Combine(home, "given.txt")
+        Dim runOnly As String = NotingExe("実行のみ.exe", given)
         SetState("RunOnlyExeName", runOnly)
         Lists(Helper, sound)
         NewList("SelectedEntries", 2)
         Record(1, 2, Now.AddSeconds(2), "Height", 1, "WorkingFolder", sound)
         Invoke(form, "RefreshSchedule3")
         Ticks(form, 5, "実行のみ.exe", home)
-        Assert.Equal(sound, File.ReadAllText(given).Trim())
+        Assert.Equal(runOnly & " " & sound, File.ReadAllText(given).Trim())
+    End Sub
+
+    ''' <summary>A program in the HOME (a script under an exe's name) that notes each start, with its arguments, in a file.</summary>
+    Private Shared Function NotingExe(name As String, given As String) As String
+        Dim exe As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), name)
+        File.WriteAllText(exe, "#!/bin/sh" & vbLf & "echo ""$0 $*"" >> '" & given & "'" & vbLf)
+        Process.Start("chmod", "+x '" & exe & "'").WaitForExit()
+        Return exe
+    End Function
+
+    <Fact>
+    Public Sub DueRecordsOptionsTakeTheClockShorthandThePlaySecondsAndATimedEnd()
+        Dim home As String = NewHome()
+        Dim form As Form = Started()
+        Dim given As String = Path.Combine(home, "given.txt")
+        Dim exes() As String = {"", NotingExe("短時音楽再生.exe", given), NotingExe("end.exe", given), NotingExe("clock.exe", given)}
+        Lists(exes(1), "")
+        Dim list As Array = NewList("MenuItems", 4)
+        For i As Integer = 1 To 3
+            SetItem(list, i, "Title", exes(i), "Path", Path.GetFileNameWithoutExtension(exes(i)))
+        Next
+        ' The sound that a timed end plays, beside the program (here the test host).
+        Dim endSound As String = Path.Combine(Application.StartupPath, "使用Files", "音楽終了.wav")
+        Directory.CreateDirectory(Path.GetDirectoryName(endSound))
+        File.WriteAllBytes(endSound, New Byte() {})
+        NewList("SelectedEntries", 4)
+        Dim due As Date = Now.AddSeconds(2)
+        Record(1, 2, due, "Width", 1, "Arguments", exes(1), "Category", " /演奏開始3秒後終了")
+        Record(2, 2, due, "Width", 2, "Arguments", exes(2), "IconFilePath", " /演奏開始1秒後終了")
+        Record(3, 2, due, "Width", 3, "Arguments", exes(3), "Category", " /専V/15秒時計")
+        Notices()
+        XDo("mousemove 1279 1023")   ' off the notices, which close when the pointer is over them
+        Try
+            Invoke(form, "RefreshSchedule3")
+            Ticks(form, 5, "-", home)
+        Finally
+            File.Delete(endSound)
+        End Try
+        Dim lines() As String = File.ReadAllLines(given)
+        Assert.Contains(exes(1) & " /演奏秒3", lines)   ' the short-music player takes the seconds
+        Assert.Contains(exes(3) & " /表示時間=15/透明度=50/透過/円ぼかし/大きさ=70/フェードインアウト/時計標準", lines)
+        ' Any other EXE runs without the option, and is given the end sound a second later.
+        Assert.Contains(exes(2) & " ", lines)
+        Assert.Contains(exes(2) & " " & Application.StartupPath & "\使用Files\音楽終了.wav", lines)
+        Assert.Contains("EXE実行" & vbCrLf & "短時音楽再生.exe" & vbCrLf & "を実行します", Notices())
+    End Sub
+
+    <Fact>
+    Public Sub IdleRecordRunsOnceThePointerHasRestedItsTimeAndTheCountdownShowsTheWait()
+        Dim form As Form = WithRecords(2, "memo.txt")
+        Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
+        File.WriteAllText(flag, "")
+        For Each redrawEachSecond As String In {"Offset", "DropIndex", "DragIndex", "HoverIndex"}
+            SetState(redrawEachSecond, 0)
+        Next
+        SetField(form, "_holdCount", 0)
+        SetState("LastActivityTime", Now.AddSeconds(-50))
+        HelperRecord(1, 13, #12:00:58 AM#)   ' 未操作 0:58, 8 s from now
+        Invoke(form, "RefreshSchedule3")
+        Threading.Thread.Sleep(1000)
+        Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
+        Assert.Matches("  [67]秒前 \(未操作 5[12]秒継続\)$", Ctl(form, "Label14").Text)
+        Ticks(form, 9, "休止.exe", "")
+        Assert.Equal("休止.exe", SelfTestAnswer(flag))
     End Sub
 
     <Fact>
@@ -860,7 +924,11 @@ Public Class Main012ScheduleTests
         ' The sleep/resume watch as the start runs it (Worker, MonitorLoop); its last check set
         ' back a minute, as a machine that slept leaves it.
         Dim watch As ComponentModel.BackgroundWorker = DirectCast(GetField(form, "_Worker"), ComponentModel.BackgroundWorker)
+        ' Started under a plain context: the test's own would wait for the watch, which never ends.
+        Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(New Threading.SynchronizationContext())
         If Not watch.IsBusy Then watch.RunWorkerAsync()
+        Threading.SynchronizationContext.SetSynchronizationContext(context)
         Dim lastCheck As FieldInfo = form.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Single(Function(f) f.Name.EndsWith("_lastCheckTime2"))
         Dim until As Date = Now.AddSeconds(12)
         Do While CDate(lastCheck.GetValue(form)).Year = 1 AndAlso Now < until
@@ -873,5 +941,46 @@ Public Class Main012ScheduleTests
         Assert.InRange(CDate(GetState("WarningStartTime")), Now.AddSeconds(-6), Now)
         Ticks(form, 10, "休止.exe", "")
         Assert.Equal("休止.exe", SelfTestAnswer(flag))
+    End Sub
+
+    <Fact>
+    Public Sub OptionLabelledFromItsMenuKeepsItsTextAndLabelsItsRecords()
+        Dim form As Form = WithRecords(2, Helper)
+        SetItem(NewList("ScheduleRules", 2), 1, "Name", " /表示時間=15", "IsActive", True)
+        HelperRecord(1, 2, #7:00:00 AM#, "PositionX", 1, "IconFilePath", " /表示時間=15")
+        SetState("SnapX", 1)
+        Dim menu As Object = Ctl(form, "OptionContextMenu"), label As ToolStripItem = DirectCast(GetField(form, "_MenuItem132"), ToolStripItem)
+        Raise(menu, "OnOpening", New ComponentModel.CancelEventArgs())
+        Assert.Equal("ラベルはまだ付加なし", label.Text)
+        DirectCast(GetField(form, "_SearchTextBox"), ToolStripTextBox).Text = "十五秒で消える時計表示"   ' 11 characters: cut to 10
+        ClickItem(form, "MenuItem152")
+        Assert.Equal(" /表示時間=15|十五秒で消える時計表", ItemField("ScheduleRules", 1, "Name") & "|" & ItemField("ScheduleRules", 1, "Comment"))
+        Assert.Equal(" /表示時間=15|十五秒で消える時計表", ItemField("SelectedEntries", 1, "IconFilePath") & "|" & ItemField("SelectedEntries", 1, "Description"))
+        Raise(menu, "OnOpening", New ComponentModel.CancelEventArgs())
+        Assert.Equal("ラベル * 十五秒で消える時計表", label.Text)
+    End Sub
+
+    <Fact>
+    Public Sub NextRunOfTheStartModesWhoseSlotHasPassedOrIsNotSet()
+        NewHome()
+        Dim form As Form = Started()
+        Dim base As New Date(2026, 12, 21, 10, 50, 0)   ' a Monday
+        SetState("StartTime", base)
+        Dim idleSince As Date = Now.AddMinutes(-10)
+        SetState("LastActivityTime", idleSince)
+        Dim dated As Date = Now.Date.AddDays(-20).AddHours(6)
+        NewList("SelectedEntries", 5)
+        Record(0, 1, #12:15:00 AM#)                       ' 毎時: 10:45 has passed, so 11:45
+        Record(1, 3, #9:00:00 AM#)                        ' 月～金 on a weekday: that day
+        Record(2, 12, #6:00:00 AM#, "Position", dated.Month, "RunDuration", dated.Day)   ' 指定日 over a week ago: next year
+        Record(3, 13, #12:00:30 AM#)                      ' 未操作 30 s, long past: 10 s later
+        Record(4, 11, #12:02:00 AM#)                      ' 休止後 with no resume seen: none
+        Dim expected() As Date = {base.Date.AddHours(11).AddMinutes(45), base.Date.AddHours(9), dated.AddYears(1), idleSince.AddSeconds(40)}
+        For i As Integer = 0 To 4
+            Dim args() As Object = {i, False, "", Nothing, base}
+            Invoke(form, "ComputeNextRun", args)
+            Assert.Equal(i < 4, CBool(args(1)))
+            If i < 4 Then Assert.Equal(expected(i), CDate(args(3)))
+        Next
     End Sub
 End Class

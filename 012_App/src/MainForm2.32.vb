@@ -557,8 +557,9 @@ Partial Public Class MainForm2
                                                     Dim gMtitle As String
                                                     ' The entry's Width is used as an index into
                                                     ' AppState.MenuItems, so it must be a valid index
-                                                    ' there.
-                                                    gMtitle = AppState.MenuItems(gMsgNo).Title
+                                                    ' there. Its Path is the EXE's name without folder
+                                                    ' or extension (Title is the full path).
+                                                    gMtitle = AppState.MenuItems(gMsgNo).Path
 
                                                     If Len(gMtitle) >= 4 Then
                                                         If Mid(gMtitle, 1, 4) = "短時音楽" Then
@@ -595,7 +596,7 @@ Partial Public Class MainForm2
                                                     gMsgNo = AppState.SelectedEntries(zn).Width
 
                                                     Dim gMtitle As String
-                                                    gMtitle = AppState.MenuItems(gMsgNo).Title
+                                                    gMtitle = AppState.MenuItems(gMsgNo).Path
 
                                                     If Len(gMtitle) >= 4 Then
                                                         If Mid(gMtitle, 1, 4) = "短時音楽" Then

@@ -131,14 +131,17 @@ Partial Public Class MainForm2
 
     End Sub
 
+    ' MenuItem152 is the option menu's item beside its label box (SearchTextBox), which
+    ' UpdateLabelColors disables while the label is unchanged.
     Private Sub OnNameTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-        Handles ApplyNameButton.Click
+        Handles ApplyNameButton.Click, MenuItem152.Click
 
         Dim mojihensu As String
         mojihensu = SearchTextBox.Text
-        ' An unchanged name returns to view 1 without setting _pendingSave or touching the
+        ' The label is the option's Comment, as the option menu and the duplicate check read it.
+        ' An unchanged label returns to view 1 without setting _pendingSave or touching the
         ' entries.
-        If AppState.ScheduleRules(AppState.SnapX).Name = mojihensu Then
+        If AppState.ScheduleRules(AppState.SnapX).Comment = mojihensu Then
             SwitchView(1)
             Exit Sub
         End If
@@ -151,22 +154,23 @@ Partial Public Class MainForm2
             mojihensu = Mid(mojihensu, 1, 10)
         End If
 
-        AppState.ScheduleRules(AppState.SnapX).Name = mojihensu
+        AppState.ScheduleRules(AppState.SnapX).Comment = mojihensu
         _pendingSave = True
 
-        ' A rule is either an exe rule or a file rule, so only the matching index, name field and
-        ' text box of each selected entry are updated.
+        ' A rule is either a before or an after option, so only the matching index, label field
+        ' (Description or Label, as RefreshEntries2 fills them) and text box of each entry are
+        ' updated.
         Dim exeKanshi As Boolean
         exeKanshi = AppState.ScheduleRules(AppState.SnapX).IsActive
         For i As Integer = 0 To AppState.SelectedEntries.Length - 1
             If exeKanshi = True Then
                 If AppState.SnapX = AppState.SelectedEntries(i).PositionX Then
-                    AppState.SelectedEntries(i).IconFilePath = mojihensu
+                    AppState.SelectedEntries(i).Description = mojihensu
                     SecondTextBox.Text = mojihensu
                 End If
             Else
                 If AppState.SnapX = AppState.SelectedEntries(i).PositionY Then
-                    AppState.SelectedEntries(i).Category = mojihensu
+                    AppState.SelectedEntries(i).Label = mojihensu
                     FirstTextBox.Text = mojihensu
                 End If
             End If
