@@ -33,6 +33,7 @@ Public Class Main012WindowTests
     <Fact>
     Public Sub TrayMenuStopsContinuesAndOpensTheWindow()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        Invoke(New Main012ListTests(), "StartedTaskbarForm") ' the items show the taskbar form too, as the start left it
         Dim menu As ContextMenuStrip = CType(Ctl(f, "TrayMenu"), ContextMenuStrip)
         f.GetType().GetMethod("ShowContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(Object), GetType(EventArgs)}, Nothing).
             Invoke(f, {Ctl(f, "MenuButton"), EventArgs.Empty}) ' MenuButton.Click
@@ -50,5 +51,35 @@ Public Class Main012WindowTests
             item("開く").PerformClick()
             Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Normal))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelperManualOpensFromTheManualsFolderAndItsChooserOpensAnother()
+        Dim f As Object = Invoke(Tools, "RecorderWindow")
+        Dim items As Array = CType(S("MenuItems"), Array)
+        Dim timer As ValueType = CType(items.GetValue(1), ValueType) ' (an Object would be a copy)
+        timer.GetType().GetField("Title").SetValue(timer, S("SimpleTimerExeName")) ' the selected EXE is 簡易タイマー
+        items.SetValue(timer, 1)
+        SetField(f, "_isReadOnly", False)
+        Dim help As Object = S("StartTimeHelpFileName")
+        SetProgramPath(Path.Combine(MainFolder, "起動時刻管理02.exe")) ' the program's folder, where its 説明書 ships
+        SetS("StartTimeHelpFileName", Path.Combine(MainFolder, "説明書", "起動時刻管理ヘルプ.chm")) ' as the start finds it
+        Try
+            Invoke(f, "PrepareMenuDetails", Ctl(f, "EntryContextMenu"), New System.ComponentModel.CancelEventArgs()) ' the EXE menu opens
+            CType(Ctl(f, "FifthMenuItem"), ToolStripMenuItem).PerformClick()
+            Dim shown As Form = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = "ExplanationForm")
+            Try
+                Dim text As TextBox = CType(Ctl(shown, "DescriptionBox"), TextBox)
+                Assert.Equal("＿簡易タイマー_説明書", shown.Text)
+                Assert.Equal("＿簡易タイマー_説明書", text.Text.Trim())
+                CType(Ctl(shown, "ItemSelector"), ComboBox).SelectedItem = "＿休止_説明書" ' the chooser of the manuals
+                Assert.Equal("＿休止_説明書", text.Text.Trim())
+            Finally
+                shown.Close()
+            End Try
+        Finally
+            SetProgramPath()
+            SetS("StartTimeHelpFileName", help)
+        End Try
     End Sub
 End Class
