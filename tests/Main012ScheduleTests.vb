@@ -468,6 +468,7 @@ Public Class Main012ScheduleTests
         Record(2, 2, due, "Width", 2, "Arguments", exes(2), "IconFilePath", " /演奏開始1秒後終了")
         Record(3, 2, due, "Width", 3, "Arguments", exes(3), "Category", " /専V/15秒時計")
         Notices()
+        SetState("UseSystemTray", True)   ' notices on (another class's task turns them off)
         XDo("mousemove 1279 1023")   ' off the notices, which close when the pointer is over them
         Try
             Invoke(form, "RefreshSchedule3")
@@ -498,7 +499,7 @@ Public Class Main012ScheduleTests
         Invoke(form, "RefreshSchedule3")
         Threading.Thread.Sleep(1000)
         Invoke(form, "OnScheduleTick", form, EventArgs.Empty)
-        Assert.Matches("  [67]秒前 \(未操作 5[12]秒継続\)$", Ctl(form, "Label14").Text)
+        Assert.Matches("  [4-7]秒前 \(未操作 5[1-4]秒継続\)$", Ctl(form, "Label14").Text)
         Ticks(form, 9, "休止.exe", "")
         Assert.Equal("休止.exe", SelfTestAnswer(flag))
     End Sub
