@@ -970,18 +970,23 @@ Public Class Main012ScheduleTests
         Dim idleSince As Date = Now.AddMinutes(-10)
         SetState("LastActivityTime", idleSince)
         Dim dated As Date = Now.Date.AddDays(-20).AddHours(6)
-        NewList("SelectedEntries", 5)
+        NewList("SelectedEntries", 6)
         Record(0, 1, #12:15:00 AM#)                       ' 毎時: 10:45 has passed, so 11:45
         Record(1, 3, #9:00:00 AM#)                        ' 月～金 on a weekday: that day
         Record(2, 12, #6:00:00 AM#, "Position", dated.Month, "RunDuration", dated.Day)   ' 指定日 over a week ago: next year
         Record(3, 13, #12:00:30 AM#)                      ' 未操作 30 s, long past: 10 s later
         Record(4, 11, #12:02:00 AM#)                      ' 休止後 with no resume seen: none
-        Dim expected() As Date = {base.Date.AddHours(11).AddMinutes(45), base.Date.AddHours(9), dated.AddYears(1), idleSince.AddSeconds(40)}
-        For i As Integer = 0 To 4
+        Record(5, 12, #6:00:00 AM#, "Position", 0, "RunDuration", Now.Day)   ' 指定日 毎月 (month 0): this month's day
+        Dim expected() As Date = {base.Date.AddHours(11).AddMinutes(45), base.Date.AddHours(9), dated.AddYears(1), idleSince.AddSeconds(40), Nothing, Now.Date.AddHours(6)}
+        For i As Integer = 0 To 5
             Dim args() As Object = {i, False, "", Nothing, base}
             Invoke(form, "ComputeNextRun", args)
-            Assert.Equal(i < 4, CBool(args(1)))
-            If i < 4 Then Assert.Equal(expected(i), CDate(args(3)))
+            Assert.Equal(i <> 4, CBool(args(1)))
+            If i <> 4 Then Assert.Equal(expected(i), CDate(args(3)))
         Next
+        ' 毎時 around the hour change (minute 59 or 0 to 3): nothing is worked out.
+        Dim nearTheHour() As Object = {0, False, "", Nothing, base.AddMinutes(9)}
+        Invoke(form, "ComputeNextRun", nearTheHour)
+        Assert.False(CBool(nearTheHour(1)))
     End Sub
 End Class
