@@ -82,4 +82,20 @@ Public Class Main012WindowTests
             SetS("StartTimeHelpFileName", help)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The first start (as its own process) offers the tour; accepted (the start test's helper answers Yes),
+    ''' the main window is fitted to the working area's width (FitToFullSize), not left at its first size.
+    ''' </summary>
+    <Fact>
+    Public Sub AcceptedTourOfferOfTheFirstStartFitsTheWindowToTheScreenWidth()
+        Dim start As New Main012StartTests()
+        Dim area As Integer = Screen.PrimaryScreen.WorkingArea.Width
+        Dim fitted As Func(Of Boolean) =
+            Function() CType(Invoke(start, "Windows"), List(Of KeyValuePair(Of String, String))).Exists(
+                Function(w) w.Value = "EXE起動時刻管理" AndAlso CInt(Invoke(start, "WindowWidth", w.Key)) > area * 0.95 AndAlso CInt(Invoke(start, "WindowWidth", w.Key)) <= area)
+        Dim p As Process = CType(Invoke(start, "RunUntil", NewHome(), fitted, 300), Process)
+        p.Kill()
+        p.WaitForExit()
+    End Sub
 End Class

@@ -295,6 +295,7 @@ ele:    If _hasChanges = False Then
 
         EntryListPicture.AllowDrop = True : ListPanel.AllowDrop = True : TrayIcon.Visible = True
         AppState.NextRunTime = DateAndTime.Now : AppState.Offset = 0 : AppState.ScaleFactor = 0 : AppState.SelectedColumn = 0
+        ShowCentered()
         Dim s1 As String
         CheckBox.Checked = False
         If AppState.IsReady = True Then
@@ -325,7 +326,6 @@ ele:    If _hasChanges = False Then
         Launched = True : NeedsRefresh = True
         NeedsRefresh = True : RefreshSchedule3() : AppState.TimerInstance.LoadTimerSettings() : InitializeDateSelectors()
         LoadSavedPresets() : RefreshEntries2()
-        ShowCentered()
         AppState.AutoSaveEnabled = False
         If wb = True Then
             AppState.SoundInstance.Hide()
