@@ -746,7 +746,8 @@ Public Class Main012ScheduleTests
     <Fact>
     Public Sub EarlyStartSecondsMoveTickedRecordsEarlier()
         Dim form As Form = WithRecords(2, Helper)
-        Dim due As Date = Now.Date.AddHours(Now.Hour + 1)
+        Dim soon As Date = Now.AddMinutes(1) ' the next hour at least a minute ahead, so that ten seconds before it is still to come
+        Dim due As Date = soon.Date.AddHours(soon.Hour + 1)
         HelperRecord(1, 2, due)
         Dim early As CheckBox = DirectCast(Ctl(form, "SecondCheckBox"), CheckBox)
         Try
