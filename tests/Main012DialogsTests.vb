@@ -25,12 +25,13 @@ Public Class Main012DialogsTests
         Return If(at < 0, 0, CInt(Val(geometry.Substring(at + 10).Split("x"c)(0))))
     End Function
 
-    <Fact(Skip:="open: passes alone and after the 012 start test, but in full runs after the other parts' process tests no close confirmation came within 60 s (cause not found)")>
+    <Fact>
     Public Sub ClosingTheMainWindowThroughItsConfirmationSavesTheData()
         Dim home As String = NewHome()
         For Each shown As Form In Application.OpenForms.Cast(Of Form)().ToList() ' the other 012 classes' windows of the same names, in this process
             shown.Hide()
         Next
+        Application.DoEvents() ' sends the hiding to the display: else the main window of this process stays up there, and is the one closed
         Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
             bridge.WaitForExit()
         End Using
@@ -57,7 +58,7 @@ Public Class Main012DialogsTests
 
             ' A window manager closes the main window as its close box does; 終了 answers the confirmation.
             wm = New WindowManager()
-            until = Now.AddSeconds(60)
+            until = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
             Do
                 Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
                 main = WindowsNamed("EXE起動時刻管理").FirstOrDefault(Function(id) Width(id) > 600) ' found again: Mono may recreate the window
