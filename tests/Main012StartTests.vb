@@ -22,7 +22,8 @@ Public Class Main012StartTests
 
     ''' <summary>
     ''' Starts the program on the given HOME and answers its notices with OK or Yes (the media
-    ''' picker, the start test's explanation, the first-run offers) until done() holds.
+    ''' picker, the start test's explanation, the first-run offers; 新規 to オプションの保存, which a default row of the
+    ''' shipped samples asks when its option is like the selected one) until done() holds.
     ''' </summary>
     Private Shared Function RunUntil(home As String, done As Func(Of Boolean), Optional seconds As Integer = 300) As Process
         Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
@@ -36,7 +37,7 @@ Public Class Main012StartTests
                 Throw New Xunit.Sdk.XunitException("the start did not finish; windows: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
             End If
             For Each w As KeyValuePair(Of String, String) In Windows()
-                If w.Value = "OK" OrElse w.Value = "Yes" Then XDo("mousemove --window " & w.Key & " 3 3 click 1")
+                If w.Value = "OK" OrElse w.Value = "Yes" OrElse w.Value = "新規" Then XDo("mousemove --window " & w.Key & " 3 3 click 1")
             Next
             Threading.Thread.Sleep(2000)
         Loop

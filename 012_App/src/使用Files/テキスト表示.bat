@@ -1,0 +1,3 @@
+@echo off
+echo %~n0
+pause
