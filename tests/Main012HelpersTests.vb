@@ -85,6 +85,57 @@ Partial Public Class Main012ToolsTests
         Assert.True(File.Exists(kept))
     End Sub
 
+    ''' <summary>
+    ''' Presses the 強/中リセット button (FourthButton2) on its left two fifths (strong) or its right part (medium), as
+    ''' the start leaves the window (its Windows tools found) in the main folder, and clicks the answers (the
+    ''' questions' Yes, the two media pickers' OK); the Desktop, where the reset puts its shortcut, made as Windows
+    ''' has it. The program's shared state (AppState) and the window's own fields get their values back after.
+    ''' </summary>
+    Private Sub Reset(f As Object, strong As Boolean, ParamArray answers() As String)
+        Dim button As Button = CType(Ctl(f, "FourthButton2"), Button)
+        Dim kept As New List(Of Tuple(Of FieldInfo, Object))
+        For Each field As FieldInfo In StateType.GetFields(BindingFlags.Static Or BindingFlags.Public).Concat(f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly))
+            kept.Add(Tuple.Create(field, field.GetValue(If(field.IsStatic, Nothing, f))))
+        Next
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
+        Try
+            InMainFolder(Sub()
+                             Invoke(f, "ResolveAppPaths") ' as the start does
+                             Invoke(f, "TrackResetArea", button, New MouseEventArgs(MouseButtons.Left, 1, If(strong, 1, button.Width - 1), 1, 0))
+                             Answering(Sub() Invoke(f, "RunReset", button, EventArgs.Empty), answers) ' its Click
+                         End Sub)
+        Finally
+            For Each field As Tuple(Of FieldInfo, Object) In kept
+                field.Item1.SetValue(If(field.Item1.IsStatic, Nothing, f), field.Item2)
+            Next
+            CType(f, Form).Hide()
+            For Each notice As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "RunNoticeForm").ToArray()
+                notice.Close() ' リセット完了しました
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>The EXE and file list files, as the next start reads them, joined.</summary>
+    Private Function SavedLists() As String
+        Return String.Join("|", {"保存ExeFile.dat", "保存NormalFile.dat"}.Select(Function(name) File.ReadAllText(Path.Combine(Data, name), Text.Encoding.Unicode)))
+    End Function
+
+    <Fact>
+    Public Sub MediumResetRebuildsTheDefaultsAndKeepsTheSnapshots()
+        Dim f As Object = ResetWindow()
+        SetS("RetentionDays", 50)
+        Reset(f, False, "Yes", "OK", "OK") ' 予備保存設定はそのまま残して…初期状態に戻しますか, then the two media pickers
+        Dim lists As String = SavedLists()
+        Assert.DoesNotContain("rec.exe", lists)
+        Assert.Contains("簡易タイマー.exe", lists) ' the helpers and the shipped samples are the defaults
+        Assert.Contains("Sample2.png", lists)
+        S("LauncherInstance").ReloadSettings()
+        Assert.Equal(10, S("RetentionDays"))
+        Dim snapshots() As String = Directory.GetDirectories(Path.Combine(Data, "保存設定")).Select(Function(d) Path.GetFileName(d)).ToArray()
+        Assert.Contains("old", snapshots)
+        Assert.Contains(Now.ToString("yyyy_MM_dd") & "※リセット後", snapshots) ' the reset state, saved as a snapshot
+    End Sub
+
     <Fact>
     Public Sub HelperManualOfferedInTheExeMenu()
         Dim f As Object = RecorderWindow()
