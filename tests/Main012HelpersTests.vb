@@ -137,6 +137,23 @@ Partial Public Class Main012ToolsTests
     End Sub
 
     <Fact>
+    Public Sub StrongResetAlsoDeletesTheSnapshotsAndTheMainFolderCopies()
+        Dim f As Object = ResetWindow()
+        Dim main As String = Path.Combine(Work, "起動時刻管理")
+        SetS("AnyFileSaveFolder", Path.Combine(main, "なんでもFile保存フォルダ")) ' as the start sets it (beside the exe)
+        Dim made() As String = {Path.Combine(main, "なんでもFile保存フォルダ", "a.txt"), Path.Combine(main, "CopyFiles", "a.txt"), Path.Combine(main, "ScriptFiles", "a.bat"), Path.Combine(main, "ScreenSaver", "a.scr"), Path.Combine(AppData(), "Galrero", "半透明Viewer_", "a.dat")}
+        For Each file_ As String In made
+            Directory.CreateDirectory(Path.GetDirectoryName(file_))
+            File.WriteAllText(file_, "x")
+        Next
+        Reset(f, True, "Yes", "Yes", "OK", "OK") ' 跡形もなく削除して…戻しますか, 本当にいいですか, then the two media pickers
+        Assert.All(made, Sub(file_) Assert.False(File.Exists(file_)))
+        Assert.True(Directory.Exists(Path.Combine(main, "なんでもFile保存フォルダ"))) ' emptied
+        Assert.False(Directory.Exists(Path.Combine(Data, "保存設定", "old"))) ' every snapshot (the list then saves the reset state as the first, ※初回保存)
+        Assert.DoesNotContain("rec.exe", SavedLists())
+    End Sub
+
+    <Fact>
     Public Sub HelperManualOfferedInTheExeMenu()
         Dim f As Object = RecorderWindow()
         Dim items As Array = CType(S("MenuItems"), Array)
