@@ -45,7 +45,7 @@ Public Class Main012DialogsTests
             Dim until As Date = Now.AddSeconds(300)
             Do While main = "" OrElse WindowsNamed("初期設定中").Count > 0 OrElse Not saved.All(Function(n) File.Exists(Path.Combine(folder, n)))
                 Assert.True(Now < until AndAlso Not program.HasExited, "the start did not reach the main window")
-                For Each answer As String In WindowsNamed("OK").Concat(WindowsNamed("Yes"))
+                For Each answer As String In WindowsNamed("OK").Concat(WindowsNamed("Yes")).Concat(WindowsNamed("新規")) ' 新規: the オプションの保存 of the shipped samples, as the start test answers it
                     XDo("mousemove --window " & answer & " 3 3 click 1")
                 Next
                 main = WindowsNamed("EXE起動時刻管理").FirstOrDefault(Function(id) Width(id) > 600)
