@@ -72,8 +72,8 @@ Public Class ShortTimer011Tests
             Assert.NotNull(window)
             Threading.Thread.Sleep(1000)
             Assert.False(p.HasExited)
-            Using dial As Image = Image.FromFile(Path.Combine(home, ".config", "Galrero", "DragDrop", "Timer画像.png"))
-                Assert.Equal(256, dial.Width)
+            Using sample As Image = Image.FromFile(Path.Combine(MainFolder, "使用Files", "Sample3.png")), dial As Image = Image.FromFile(Path.Combine(home, ".config", "Galrero", "DragDrop", "Timer画像.png"))
+                Assert.Equal(Math.Min(sample.Width, sample.Height), dial.Width) ' the main folder's sample picture, cut square
             End Using
             p.Kill()
         End Using

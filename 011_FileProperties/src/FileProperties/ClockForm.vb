@@ -1968,7 +1968,7 @@ SaveDown:
             End If
 
 LoadImage:
-            sourceImage = Image.FromFile(sourcePath)
+            sourceImage = Image.FromFile(System.IO.Path.GetFullPath(sourcePath)) ' GDI+ under Mono takes no path written with "\"
             imageWidth = sourceImage.Width
             imageHeight = sourceImage.Height
             If imageWidth >= imageHeight Then
