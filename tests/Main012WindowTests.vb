@@ -31,7 +31,7 @@ Public Class Main012WindowTests
     End Sub
 
     <Fact>
-    Public Sub TrayMenuStopsContinuesAndOpensTheWindow()
+    Public Sub TrayMenuStopsContinuesOpensTheWindowAndExits()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
         Invoke(New Main012ListTests(), "StartedTaskbarForm") ' the items show the taskbar form too, as the start left it
         Dim menu As ContextMenuStrip = CType(Ctl(f, "TrayMenu"), ContextMenuStrip)
@@ -51,6 +51,11 @@ Public Class Main012WindowTests
             item("開く").PerformClick()
             Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Normal))
         End Using
+        ' 終了 ends the process (End), so its handler is checked, not run: the exit handler of ExitMenuItem.
+        Dim exitItem As ToolStripItem = item("終了")
+        Dim handlers As ComponentModel.EventHandlerList = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(exitItem), ComponentModel.EventHandlerList)
+        Dim click As [Delegate] = handlers(GetType(ToolStripItem).GetField("ClickEvent", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing))
+        Assert.Equal({"OnFormClosing"}, click.GetInvocationList().Select(Function(d) d.Method.Name))
     End Sub
 
     <Fact>
@@ -80,6 +85,36 @@ Public Class Main012WindowTests
         Finally
             SetProgramPath()
             SetS("StartTimeHelpFileName", help)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TourBlinksTheControlOfItsStepAndClearsItAtTheEnd()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        Dim timer As Windows.Forms.Timer = CType(Ctl(f, "RefreshTimer"), Windows.Forms.Timer)
+        Dim tour As CheckBox = CType(Ctl(f, "CheckBox"), CheckBox)
+        Dim button As Button = CType(Ctl(f, "FifteenthButton"), Button)
+        Dim colours As New HashSet(Of Color)
+        Dim watch = Sub(seconds As Double)
+                        Dim until As Date = Now.AddSeconds(seconds)
+                        Do While Now < until
+                            Application.DoEvents() : colours.Add(button.BackColor) : Threading.Thread.Sleep(50)
+                        Loop
+                    End Sub
+        timer.Enabled = True ' as the start leaves it
+        Try
+            tour.Checked = True
+            SetS("RepeatLimit", 8) ' a step that points at FifteenthButton
+            watch(3)
+            Assert.Contains(Color.Yellow, colours)
+            Assert.Contains(Color.Red, colours)
+            SetS("RepeatLimit", 22) ' the last step, as it ends the tour
+            tour.Checked = False
+            watch(1)
+            Assert.Equal(Control.DefaultBackColor, button.BackColor)
+        Finally
+            timer.Enabled = False
+            SetS("RepeatLimit", 0)
         End Try
     End Sub
 

@@ -1521,20 +1521,23 @@ Partial Public Class MainForm2
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"
         ' The tray icon's menu: its items in the order that ApplyScaledLayout sizes them (214 px: six
-        ' 34-px items and the separator). Its open, continue and stop items (Open-, ContinueOpen- and
-        ' StopFunctionToolStripMenuItem in MainForm2.vb's list of the same controls) run the handlers
-        ' that name them RestoreMenuItem, ResumeMenuItem and ShutdownMenuItem.
+        ' 34-px items and the separator). Its open, continue, stop and exit items (Open-, ContinueOpen-,
+        ' StopFunction- and ExitToolStripMenuItem in MainForm2.vb's list of the same controls) run the
+        ' handlers that name them RestoreMenuItem, ResumeMenuItem, ShutdownMenuItem and ExitMenuItem.
         Me.TrayMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem14, Me.MenuItem15, Me.Separator9, Me.MenuItem01, Me.UndoMenuItem, Me.RedoMenuItem, Me.MenuItem02})
-        Me.MenuItem01.Text = "開く" : Me.UndoMenuItem.Text = "継続" : Me.RedoMenuItem.Text = "機能停止"
+        Me.MenuItem01.Text = "開く" : Me.UndoMenuItem.Text = "継続" : Me.RedoMenuItem.Text = "機能停止" : Me.MenuItem02.Text = "終了"
         AddHandler Me.MenuItem01.Click, AddressOf OnRestoreRequested
+        AddHandler Me.MenuItem02.Click, AddressOf OnFormClosing
         AddHandler Me.UndoMenuItem.Click, AddressOf onResumeClick
         AddHandler Me.RedoMenuItem.Click, AddressOf shutdownSession
         ' The once-a-second ticks: MainTimer checks the start times, ClockTimer runs the launcher
         ' tick (OnScheduleTick).
         Me.MainTimer.Interval = 1000
         Me.ClockTimer.Interval = 1000
-        Me.RefreshTimer.Interval = 1000
+        Me.RefreshTimer.Interval = 250
         AddHandler Me.ClockTimer.Tick, AddressOf OnScheduleTick
+        ' RefreshTimer, which the start enables and a suspension stops, blinks the tour's guidance.
+        AddHandler Me.RefreshTimer.Tick, AddressOf RefreshDisplayState
         ' The close: the confirmation (ExitConfirmForm) before, the whistle and the saving after.
         AddHandler Me.FormClosing, AddressOf HandleFormClosing
         AddHandler Me.FormClosed, AddressOf HandleFormClosed
