@@ -89,14 +89,18 @@ Partial Public Class Main012ToolsTests
     ''' Presses the 強/中リセット button (FourthButton2) on its left two fifths (strong) or its right part (medium), as
     ''' the start leaves the window (its Windows tools found) in the main folder, and clicks the answers (the
     ''' questions' Yes, the two media pickers' OK); the Desktop, where the reset puts its shortcut, made as Windows
-    ''' has it. The program's shared state (AppState) and the window's own fields get their values back after.
+    ''' has it. The program's shared state (AppState), the window's own fields, size and limits and the CPU gadget's
+    ''' box get their values back after, once check (if any) has read what the reset left.
     ''' </summary>
-    Private Sub Reset(f As Object, strong As Boolean, ParamArray answers() As String)
+    Private Sub Reset(f As Object, strong As Boolean, check As Action, ParamArray answers() As String)
         Dim button As Button = CType(Ctl(f, "FourthButton2"), Button)
         Dim kept As New List(Of Tuple(Of FieldInfo, Object))
         For Each field As FieldInfo In StateType.GetFields(BindingFlags.Static Or BindingFlags.Public).Concat(f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly))
             kept.Add(Tuple.Create(field, field.GetValue(If(field.IsStatic, Nothing, f))))
         Next
+        Dim gadget As CheckBox = CType(Ctl(f, "NinthCheckBox"), CheckBox), shown As Boolean = gadget.Checked
+        If CType(S("TrayInstance"), Form).IsDisposed Then SetS("TrayInstance", Activator.CreateInstance(Main.GetType("App.CpuGadgetForm"))) ' the reset shows it: a fresh one, as AppState makes it, where one was disposed in this process
+        Dim window As Form = CType(f, Form), sizes() As Size = {window.MinimumSize, window.MaximumSize}, bounds As Rectangle = window.Bounds
         Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Try
             InMainFolder(Sub()
@@ -104,7 +108,10 @@ Partial Public Class Main012ToolsTests
                              Invoke(f, "TrackResetArea", button, New MouseEventArgs(MouseButtons.Left, 1, If(strong, 1, button.Width - 1), 1, 0))
                              Answering(Sub() Invoke(f, "RunReset", button, EventArgs.Empty), answers) ' its Click
                          End Sub)
+            If check IsNot Nothing Then check()
         Finally
+            gadget.Checked = shown ' the reset shows the CPU gadget
+            window.MinimumSize = sizes(0) : window.MaximumSize = sizes(1) : window.Bounds = bounds ' the reset fits the window to the screen
             For Each field As Tuple(Of FieldInfo, Object) In kept
                 field.Item1.SetValue(If(field.Item1.IsStatic, Nothing, f), field.Item2)
             Next
@@ -120,23 +127,26 @@ Partial Public Class Main012ToolsTests
         Return String.Join("|", {"保存ExeFile.dat", "保存NormalFile.dat"}.Select(Function(name) File.ReadAllText(Path.Combine(Data, name), Text.Encoding.Unicode)))
     End Function
 
-    <Fact(Skip:="open: a reset changes the shared main window beyond the fields the test puts back, and the tray and corner-popup tests of this class then fail to minimize it (full run of 0bc1793)")>
+    <Fact>
     Public Sub MediumResetRebuildsTheDefaultsAndKeepsTheSnapshots()
         Dim f As Object = ResetWindow()
         SetS("RetentionDays", 50)
-        Reset(f, False, "Yes", "OK", "OK") ' 予備保存設定はそのまま残して…初期状態に戻しますか, then the two media pickers
+        Dim retention As Object = Nothing
+        Reset(f, False, Sub() ' the settings read back before the shared state is given back
+                            S("LauncherInstance").ReloadSettings()
+                            retention = S("RetentionDays")
+                        End Sub, "Yes", "OK", "OK") ' 予備保存設定はそのまま残して…初期状態に戻しますか, then the two media pickers
         Dim lists As String = SavedLists()
         Assert.DoesNotContain("rec.exe", lists)
         Assert.Contains("簡易タイマー.exe", lists) ' the helpers and the shipped samples are the defaults
         Assert.Contains("Sample2.png", lists)
-        S("LauncherInstance").ReloadSettings()
-        Assert.Equal(10, S("RetentionDays"))
+        Assert.Equal(10, retention)
         Dim snapshots() As String = Directory.GetDirectories(Path.Combine(Data, "保存設定")).Select(Function(d) Path.GetFileName(d)).ToArray()
         Assert.Contains("old", snapshots)
         Assert.Contains(Now.ToString("yyyy_MM_dd") & "※リセット後", snapshots) ' the reset state, saved as a snapshot
     End Sub
 
-    <Fact(Skip:="open: as the medium reset test; and after other tests of this class the CPU gadget it shows is disposed")>
+    <Fact>
     Public Sub StrongResetAlsoDeletesTheSnapshotsAndTheMainFolderCopies()
         Dim f As Object = ResetWindow()
         Dim main As String = Path.Combine(Work, "起動時刻管理")
@@ -146,7 +156,7 @@ Partial Public Class Main012ToolsTests
             Directory.CreateDirectory(Path.GetDirectoryName(file_))
             File.WriteAllText(file_, "x")
         Next
-        Reset(f, True, "Yes", "Yes", "OK", "OK") ' 跡形もなく削除して…戻しますか, 本当にいいですか, then the two media pickers
+        Reset(f, True, Nothing, "Yes", "Yes", "OK", "OK") ' 跡形もなく削除して…戻しますか, 本当にいいですか, then the two media pickers
         Assert.All(made, Sub(file_) Assert.False(File.Exists(file_)))
         Assert.True(Directory.Exists(Path.Combine(main, "なんでもFile保存フォルダ"))) ' emptied
         Assert.False(Directory.Exists(Path.Combine(Data, "保存設定", "old"))) ' every snapshot (the list then saves the reset state as the first, ※初回保存)
