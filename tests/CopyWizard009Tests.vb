@@ -42,17 +42,11 @@ Public Class CopyWizard009Tests
         Return Path.Combine(Root, pc, "Program Files")
     End Function
 
-    ''' <summary>Lays out a PC: the wizard beside the main exe and the folders it checks for.</summary>
+    ''' <summary>Lays out a PC: a copy of the built suite (the wizard beside the main exe, with the folders and files it looks for).</summary>
     Private Sub MakePc(pc As String, Optional withMain As Boolean = True)
-        For Each sub_ As String In {"使用Files", "data", "説明書", "EXE色々"}
-            Directory.CreateDirectory(Path.Combine(Folder(pc), sub_))
-        Next
-        For Each file_ As String In {"異Windows間コピー.exe", "WScriptShell.dll"}
-            File.Copy(Path.Combine(MainFolder, file_), Path.Combine(Folder(pc), file_))
-        Next
-        If withMain Then File.WriteAllText(Path.Combine(Folder(pc), "起動時刻管理02.exe"), "MZ")
-        File.WriteAllText(Path.Combine(Folder(pc), "EXE色々", "Dummy.exe"), "MZdummy")
-        File.WriteAllText(Path.Combine(Folder(pc), "使用Files", "Dummy.txt"), "dummy")
+        Directory.CreateDirectory(Path.Combine(Root, pc))
+        Process.Start("cp", "-r """ & MainFolder & """ """ & Folder(pc) & """").WaitForExit()
+        If Not withMain Then File.Delete(Path.Combine(Folder(pc), "起動時刻管理02.exe"))
         Directory.CreateDirectory(Data(pc))
         Directory.CreateDirectory(Path.Combine(Home(pc), "Desktop"))
         File.WriteAllText(Path.Combine(Home(pc), ".asoundrc"), "pcm.!default { type null }" & vbLf & "ctl.!default { type hw card 0 }" & vbLf)
@@ -84,9 +78,9 @@ Public Class CopyWizard009Tests
         Return all.ToArray()
     End Function
 
-    ''' <summary>One record (record 0 is the main program's default record, which is not copied): label, enabled, exe, file, front and back switch, time, three numbers, key, two flags.</summary>
-    Private Function Record(label As String, exe As Integer, file_ As Integer, front As Integer, back As Integer) As String
-        Return String.Join(vbCrLf, {label, "True", exe, file_, front, back, "01/02/03", "4", "5", "6", "key", "False", "False"})
+    ''' <summary>One record (record 0 is the main program's default record, which is not copied): label, enabled, exe, file, front and back switch, time, three numbers, key, two flags (IsPinned, IsStartup).</summary>
+    Private Function Record(label As String, exe As Integer, file_ As Integer, front As Integer, back As Integer, Optional startup As Boolean = False) As String
+        Return String.Join(vbCrLf, {label, "True", exe, file_, front, back, "01/02/03", "4", "5", "6", "key", "False", CStr(startup)})
     End Function
 
     ''' <summary>
@@ -104,7 +98,7 @@ Public Class CopyWizard009Tests
         Dim aText As String = Put(Path.Combine(Home("src"), "Documents", "a.txt"), "a")
         Dim bText As String = Put(Path.Combine(Home("src"), "Documents", "b.txt"), "b")
         SaveMainData("src", {tool, a, b, app}, {memo, aText, bText, picture}, {"前 /a", "LABEL=optA", "後 /b"},
-                     {Record("0  ", 0, 0, 0, 1), Record("1  tool", 1, 1, 2, 3), Record("2  app", 4, 4, 0, 1)})
+                     {Record("0  ", 0, 0, 0, 1), Record("1  tool", 1, 1, 2, 3, startup:=True), Record("2  app", 4, 4, 0, 1)})
         MakePc("dst")
         Put(Path.Combine(Home("dst"), "Desktop", "tool.exe"), "MZtool")
         Put(Path.Combine(Home("dst"), "Documents", "memo.txt"), "memo")
@@ -392,15 +386,40 @@ Public Class CopyWizard009Tests
     End Sub
 
     <Fact>
-    Public Sub RecheckCountsAgainAndKeepsTheResolutionsMade()
+    Public Sub RecheckResolvesWhatIsFoundNowAndKeepsTheResolutionsMade()
         Dim p As Process = BothPcsRead()
         ExeTakesTheDummy()
-        Put(Path.Combine(ProgramFiles("dst"), "App", "app.exe"), "MZapp")
+        Dim planned As String = Put(Path.Combine(Home("dst"), "Pictures", "pic.png"), "pic")
         Click("ファイルがあるか調査")
         WaitStep("コピー元にあってコピー先のコンピュータにないEXE")
+        WaitFor("無いファイル一覧 全 4個 解決")
         WaitFor("無いEXE一覧 全 4個 解決")
+        Assert.Contains(Joined(planned, "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
         Assert.Contains(Joined(Folder("dst") & "\EXE色々\Dummy.exe", "解決"), Unicode(Folder("dst"), "Record情報", "Exe未解決一覧.dat"))
         Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub TheHomeFolderRowMapsToThisPcsHome()
+        MakeBothPcs()
+        Dim tool As String = Path.Combine(Home("src"), "Desktop", "tool.exe")
+        SaveMainData("src", {tool}, {Home("src"), Path.Combine(Home("src"), "Documents", "memo.txt")}, {}, {Record("0  ", 0, 0, 0, 1), Record("1  tool", 1, 1, 0, 1)})
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        WaitFor("無いファイル一覧 全 2個 解決")
+        Assert.Contains(Joined(Home("src"), Home("dst"), "解決"), Unicode(Folder("dst"), "Record情報", "File未解決一覧.dat"))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub SourceReadsTheWindowsToolsThatTheBridgeLays()
+        Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
+            bridge.WaitForExit()
+        End Using
+        MakeBothPcs()
+        SaveMainData("src", {"C:\Windows\explorer.exe"}, {Path.Combine(Home("src"), "Documents", "memo.txt")}, {}, {Record("0  ", 0, 0, 0, 1), Record("1  explorer", 1, 1, 0, 1)})
+        Quit(SourceFirstStep())
+        Assert.Contains("C:\Windows\explorer.exe", ReadUnicode(Path.Combine(StickRecords, "保存Exe情報.dat")))
     End Sub
 
     <Fact>
@@ -518,7 +537,7 @@ Public Class CopyWizard009Tests
         Dim tool As Integer = Array.FindIndex(exes, Function(l) l.StartsWith(Path.Combine(Home("dst"), "Desktop", "tool.exe") & "/"))
         Dim memo As Integer = Array.IndexOf(files, Path.Combine(Home("dst"), "Documents", "memo.txt"))
         Assert.True(tool > 0 And memo > 0, String.Join("|", exes) & String.Join("|", files))
-        Assert.Contains(Joined(CStr(tool), CStr(memo), "2", "3", "01/02/03"), records)
+        Assert.Contains(Joined(CStr(tool), CStr(memo), "2", "3", "01/02/03", "4", "5", "6", ".txt", "False", "True"), records)
         Assert.Contains(Folder("dst") & "\EXE色々\Dummy.exe/0/なし_", exes)
         Assert.True(Directory.Exists(Path.Combine(Data("dst"), "保存設定")))
         Quit(p)

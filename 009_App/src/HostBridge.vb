@@ -31,6 +31,15 @@ Module HostBridge
         Return value
     End Function
 
+    ''' <summary>
+    ''' A path as the other-account check meets it on Windows, where My Documents lies inside the
+    ''' profile folder. Here My Documents is the HOME itself, which is then given as the start of a
+    ''' path in it (with its separator), so that the check finds it to be this user's own.
+    ''' </summary>
+    Public Function ProfilePath(path As String) As String
+        Return If(path = Environment.GetFolderPath(Environment.SpecialFolder.Personal), path & "/", path)
+    End Function
+
     ''' <summary>This host's drives, and the stand-in stick while its folder exists.</summary>
     Public Function GetDrives() As Object()
         Dim drives As New List(Of Object)(DriveInfo.GetDrives())

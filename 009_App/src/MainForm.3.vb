@@ -50,6 +50,7 @@ Partial Public Class MainForm
 
 
     Public Function TryResolveTargetPath(ByVal sourcePath As String, ByRef targetPath As String) As Boolean
+        sourcePath = HostBridge.ProfilePath(sourcePath)
         ' When ExtraCount is 1 and records A and B differ in PcName or CpuCount, no path is mapped
         ' and targetPath keeps whatever the caller passed in.
         If AppState.ExtraCount = 1 Then

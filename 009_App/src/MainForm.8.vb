@@ -225,6 +225,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RefreshItemStatuses()
+        ' The reports hold the resolutions made so far (by hand too), which a row that this check does not find keeps.
+        ResolveExeList()
+        LoadLinkStatus()
         Dim デスクトップフォルダパス1 As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         Dim デスクトップフォルダ名 As String = System.IO.Path.GetDirectoryName(デスクトップフォルダパス1)
         For i1 As Integer = 0 To AppState.BackupProgramItems.Length - 1
@@ -273,6 +276,7 @@ Partial Public Class MainForm
                     AppState.BackupProgramItems(i1).Modified = DateAdd(DateInterval.Year, 30, Now)
                     AppState.BackupProgramItems(i1).Note = 全ブロックグループ1標準元ブロック名
                 End If
+                If .IsSelected AndAlso System.IO.File.Exists(.Description) Then .Extra = GetFileVersion(.Description) : Continue For
                 .IsSelected = False
                 .Description = bh1_TitleOfFilesOrDirectoryActuallyExistingDest
             End With
@@ -337,21 +341,15 @@ Partial Public Class MainForm
                     End If
                 End If
 
+                If .IsSelected AndAlso (System.IO.File.Exists(.Description) OrElse System.IO.Directory.Exists(.Description)) Then Continue For
                 .IsSelected = False
                 .Description = bh1_TitleOfFilesOrDirectoryActuallyExistingDest
                 .Modified = DateAdd(DateInterval.Year, 30, Now)
             End With
         Next
-        Dim pp元フォルダパス As String
-        pp元フォルダパス = AppState.RecordFolder & "\" & AppState.UnresolvedExeList
-        ' The report files are written only when missing, so an existing report is kept as it is.
-        If System.IO.File.Exists(pp元フォルダパス) = False Then
-            SaveExeReport()
-        End If
-        pp元フォルダパス = AppState.RecordFolder & "\" & AppState.UnresolvedFileList
-        If System.IO.File.Exists(pp元フォルダパス) = False Then
-            SaveFileReport()
-        End If
+        ' The reports are written with this check's result, which the lists then read back.
+        SaveExeReport()
+        SaveFileReport()
         BackButton.Enabled = True
         NextButton.Enabled = True
         ResolveExeList()

@@ -186,6 +186,7 @@ Partial Public Class MainForm
                     .Depth = depthText
                     .IsFavorite = True
                     .IsMuted = isMuted
+                    .IsStopped = AppState.BackupExecutionRecords(backupIndex).IsStopped
                 End With
                 addedCount += 1
             Else
