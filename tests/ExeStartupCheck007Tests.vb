@@ -104,6 +104,19 @@ Public Class ExeStartupCheck007Tests
         Assert.False(File.Exists(Path.Combine(main, "調査中断.Flag")))
     End Sub
 
+    <Fact>
+    Public Sub CrossedOutLineIsLeftOutAndTheNextTested()
+        Dim main As String = LayOutMain("休止.exe", "×休止.exe", "無い.exe", "END")
+        Dim home As String = Nothing
+        Using p As Process = StartTester(main, home)
+            Dim report As String = Path.Combine(home, "Desktop", "修正・復元の必要なファイル.txt")
+            WaitFor(report, 60)
+            Assert.Equal("無い.exe　なし", File.ReadAllLines(report)(0))
+            XDo("search --sync --onlyvisible --name ^OK$ mousemove --window %1 5 5 click 1")
+            Assert.True(p.WaitForExit(10000))
+        End Using
+    End Sub
+
     <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(name As IntPtr) As IntPtr
     End Function
     <DllImport("libX11.so.6")> Private Shared Function XInternAtom(display As IntPtr, name As String, onlyIfExists As Boolean) As IntPtr

@@ -285,7 +285,7 @@ Public Class ShortTimer011Tests
         Using picture As New Bitmap(64, 64)
             picture.Save(Path.Combine(home, "dial.png"))
         End Using
-        Using form As ClockForm = LoadClock("dial.png /秒12")
+        Using form As ClockForm = LoadClock(Path.Combine(home, "dial.png").Replace("/", "\") & " /秒12") ' a path is written with "\" (one with "/" reads as options)
             Assert.Equal(File.ReadAllBytes(Path.Combine(home, "dial.png")), File.ReadAllBytes(Path.Combine(home, ".config", "Galrero", "DragDrop", "Timer画像.png")))
         End Using
         Environment.CurrentDirectory = before

@@ -278,8 +278,15 @@ Public Class ViewerCommand013Tests
     End Sub
 
     <Fact>
-    Public Sub SampleShortcutsAreMadeByTheArgument()
-        Using run As New Run("/サンプル短切")
+    Public Sub SampleShortcutsAreMadeByTheArgumentAndTheirFolderOpens()
+        Dim saved As String = Environment.GetEnvironmentVariable("PATH")
+        Dim home As String = NewHome()
+        Dim opener As String = Path.Combine(home, "xdg-open")      ' the system's opener, recording what it is given
+        File.WriteAllText(opener, "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > """ & opener & ".args""" & vbLf)
+        Process.Start("chmod", "+x """ & opener & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", home & ":" & saved)
+        Using run As New Run("/サンプル短切", home)
+            Environment.SetEnvironmentVariable("PATH", saved)
             Dim until As DateTime = Now.AddSeconds(150)
             Do Until run.Program.HasExited OrElse Now > until
                 Dim ok As String = Window("OK")
@@ -289,6 +296,8 @@ Public Class ViewerCommand013Tests
             Assert.True(run.Program.HasExited)
             ' The 12 presets without a picture and the link to the Viewer保存 folder.
             Assert.Equal(13, Directory.GetFiles(Path.Combine(run.Home, "Desktop", "短切色々"), "*.lnk").Length)
+            Assert.True(Video.WaitFor(Function() File.Exists(opener & ".args"), 5), "their folder is opened")
+            Assert.Equal({Path.Combine(home, "Desktop", "短切色々")}, File.ReadAllLines(opener & ".args"))
         End Using
     End Sub
 

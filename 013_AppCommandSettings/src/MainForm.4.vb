@@ -699,7 +699,7 @@ Partial Public Class MainForm
         BuildCommandOptions()
         ' The folder is opened only when the window is in the normal state.
         If Me.WindowState = FormWindowState.Normal Then
-            If IO.Directory.Exists(生成主下書き主フォルダ) Then Process.Start(生成主下書き主フォルダ)
+            If IO.Directory.Exists(生成主下書き主フォルダ) Then HostOpen.Start(生成主下書き主フォルダ)
         End If
 
     End Sub

@@ -291,6 +291,7 @@ SkipDelete:
         If Mid(HFile, 1, 1) = "×" Then
             Noof = Noof + 1
             SF = True
+            HFile = "" ' a line left out is not judged at the next tick
             Exit Sub
         End If
         FileNameLabel.Text = HFile & vbCrLf & vbCrLf & "動作確認中"

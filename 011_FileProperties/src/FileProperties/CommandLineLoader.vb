@@ -318,7 +318,7 @@ Public Class CommandLineLoader
         Try
             ' Loading the image only checks that it decodes. If it does not, the method returns
             ' without copying.
-            Dim img3 As Bitmap = CType(Image.FromFile(timer_image2), Bitmap)
+            Dim img3 As Bitmap = CType(Image.FromFile(System.IO.Path.GetFullPath(timer_image2)), Bitmap) ' GDI+ under Mono takes no path written with "\"
         Catch ex As Exception
             Exit Sub
         End Try
