@@ -90,7 +90,7 @@ Partial Public Class MainForm2
         RulePanel.Refresh()
     End Sub
 
-    Private Sub HandleOpenClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleOpenClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles UpdateButton.Click
         Call OpenEditor()
     End Sub
 
@@ -214,7 +214,7 @@ Partial Public Class MainForm2
         Call ResetState()
     End Sub
 
-    Private Sub HandleRegisterClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleRegisterClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
         Call RegisterNewEntry()
     End Sub
 

@@ -223,7 +223,7 @@ Partial Public Class MainForm2
 
     End Function
 
-    Private Sub RunSelectedExecutable(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
+    Private Sub RunSelectedExecutable(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click, PopupItem04.Click
         Dim nPath As String = AppState.MenuItems(AppState.ClickCount).Title
 
         If System.IO.File.Exists(nPath) = False Then

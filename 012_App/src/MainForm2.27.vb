@@ -403,7 +403,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnRunItemClick(sender As Object, e As EventArgs) Handles RunItemButton.Click
+    Private Sub OnRunItemClick(sender As Object, e As EventArgs) Handles RunItemButton.Click, PopupItem09.Click
 
         Dim targetFilename As String
 

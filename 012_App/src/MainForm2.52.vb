@@ -519,6 +519,26 @@ Partial Public Class MainForm2
         ApplyControlSettings(StatusPictureBox, "584", "134", "120", "46", "-", "-", "-")
         ApplyControlSettings(FifthCheckBox2, "704", "134", "94", "46", "MS UI Gothic", 12, "R")
 
+        ' The registration buttons beside the spin boxes of the time page, and the list and tool buttons
+        ' in a grid on the free right part of the display page (places inferred; README).
+        ApplyControlSettings(AddButton, "336", "8", "112", "36", "MS UI Gothic", 12, "R")
+        ApplyControlSettings(UpdateButton, "336", "48", "112", "36", "MS UI Gothic", 12, "R")
+        ApplyControlSettings(BrowseExeButton, "368", "8", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(BrowseFileButton, "472", "8", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(BrowseFolderButton, "576", "8", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(DropExeButton, "680", "8", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(DropFileButton, "368", "52", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(DuplicateCheckButton, "472", "52", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(RefreshButton, "576", "52", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ReportButton, "680", "52", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ExeReportButton, "368", "96", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(FileReportButton, "472", "96", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(LabelReportButton, "576", "96", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ResetButton, "680", "96", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ResetKeepBackupsButton, "368", "140", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(HelpButton, "472", "140", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(HibernateButton, "576", "140", "96", "36", "MS UI Gothic", 9, "R")
+
         ' Unlike the earlier calls gated on the check boxes, this centering always runs, and only
         ' after every control has its new bounds. The minimum-size and metrics steps follow it so
         ' they see the final layout.
