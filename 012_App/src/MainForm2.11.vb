@@ -666,4 +666,22 @@ Finish:
             AppState.IsDragging = True
         End If
     End Sub
+    ''' <summary>
+    ''' ScrollTimer's tick: the EXE list (ScaleFactor) moves by the step that a drag or the wheel
+    ''' left in Offset, and the file list (DragStartY) by DropIndex, each stopping at its ends.
+    ''' </summary>
+    Private Sub ScrollLists(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollTimer.Tick
+        If AppState.Offset <> 0 Then
+            Dim last As Single = Math.Max(0, (AppState.MenuItems.Length - 1) * AppState.Duration)
+            AppState.ScaleFactor = Math.Max(0, Math.Min(last, AppState.ScaleFactor + AppState.Offset))
+            If AppState.ScaleFactor = 0 OrElse AppState.ScaleFactor = last Then AppState.Offset = 0
+            EntryListPicture.Refresh()
+        End If
+        If AppState.DropIndex <> 0 Then
+            Dim last As Single = Math.Max(0, (AppState.AlternateMenuItems.Length - 1) * AppState.FontSize)
+            AppState.DragStartY = Math.Max(0, Math.Min(last, AppState.DragStartY + AppState.DropIndex))
+            If AppState.DragStartY = 0 OrElse AppState.DragStartY = last Then AppState.DropIndex = 0
+            ListPanel.Refresh()
+        End If
+    End Sub
 End Class

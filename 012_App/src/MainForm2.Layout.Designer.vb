@@ -1536,6 +1536,8 @@ Partial Public Class MainForm2
         Me.MainTimer.Interval = 1000
         Me.ClockTimer.Interval = 1000
         Me.RefreshTimer.Interval = 250
+        ' ScrollTimer moves the EXE and file lists by what a drag or the wheel left (inferred: 50 ms).
+        Me.ScrollTimer.Interval = 50 : Me.ScrollTimer.Enabled = True
         AddHandler Me.ClockTimer.Tick, AddressOf OnScheduleTick
         ' RefreshTimer, which the start enables and a suspension stops, blinks the tour's guidance.
         AddHandler Me.RefreshTimer.Tick, AddressOf RefreshDisplayState

@@ -1,0 +1,135 @@
+Imports System.ComponentModel
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' 起動時刻管理02.exe (012): the main window's controls as a user reaches them: its tab pages, the
+''' registration, option and tool buttons, the list menus' details items and the EXE list's scroll,
+''' each driven through the control (a click on the window, PerformClick, the control's own event).
+''' The main window is the shared one of the process, set up as Main012ListTests and Main012ToolsTests do.
+''' </summary>
+Public Class Main012ControlsTests
+    Implements IDisposable
+    Private ReadOnly Lists As New Main012ListTests()
+    Private ReadOnly Tools As New Main012ToolsTests()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Lists.Dispose()
+    End Sub
+
+    Private Shared Function Ctl(f As Object, name As String) As Object
+        Return f.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly).GetValue(f)
+    End Function
+
+    ''' <summary>Runs the action while the list tests' answerer answers its dialogs in turn (Main012ListTests.Answering).</summary>
+    Private Function Answering(action As Action, ParamArray answers() As String) As String()
+        Return CType(Invoke(Lists, "Answering", action, answers), String())
+    End Function
+
+    ''' <summary>Shows the main window with the tab page of the button selected, as a user has it before a click.</summary>
+    Private Shared Function OnItsPage(f As Object, name As String) As Button
+        Dim button As Button = CType(Ctl(f, name), Button)
+        CType(f, Form).Show()
+        CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(button.Parent, TabPage)
+        Application.DoEvents()
+        Return button
+    End Function
+
+    <Fact>
+    Public Sub EachTabPageShowsItsControlsWhenItsTabIsClicked()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        Dim tabs As TabControl = CType(Ctl(f, "MainTabControl"), TabControl)
+        SetS("AutoSaveEnabled", False) ' the tab change's handler runs, as after the start
+        f.Location = Point.Empty ' in view (the list tests' set-up centres it on no screen)
+        For i As Integer = tabs.TabCount - 1 To 0 Step -1
+            Dim header As Rectangle = tabs.GetTabRect(i)
+            Dim p As Point = tabs.PointToScreen(New Point(header.X + header.Width \ 2, header.Y + header.Height \ 2))
+            XDo("mousemove " & p.X & " " & p.Y & " click 1")
+            Dim until As Date = Now.AddSeconds(5)
+            Do Until tabs.SelectedIndex = i OrElse Now > until
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            Loop
+            Dim page As TabPage = tabs.TabPages(i)
+            Assert.Same(page, tabs.SelectedTab)
+            Assert.NotEqual("", page.Text)
+            Assert.True(page.IsHandleCreated AndAlso page.Visible, page.Text)
+            For Each c As Control In page.Controls
+                Assert.True(c.IsHandleCreated, page.Text & ": " & c.Name)
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub NamedButtonsHaveACaptionAndAPlaceOnTheirPage()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        For Each name As String In {"AddButton", "UpdateButton", "PrimaryAddButton", "SecondaryAddButton", "BrowseExeButton", "BrowseFileButton", "BrowseFolderButton", "DropExeButton", "DropFileButton", "DuplicateCheckButton", "RefreshButton", "ReportButton", "ExeReportButton", "FileReportButton", "LabelReportButton", "ResetButton", "ResetKeepBackupsButton", "HelpButton", "HibernateButton"}
+            Dim button As Button = CType(Ctl(f, name), Button)
+            Assert.NotEqual("", button.Text)
+            Assert.IsType(Of TabPage)(button.Parent)
+            Assert.Same(Ctl(f, "MainTabControl"), button.Parent.Parent)
+            Assert.True(New Rectangle(Point.Empty, button.Parent.Size).Contains(button.Bounds), name)
+        Next
+        ' The buttons that the tour blinks are those that register.
+        Assert.Same(Ctl(f, "AddButton"), Ctl(f, "EmergencyStopButton"))
+        Assert.Same(Ctl(f, "UpdateButton"), Ctl(f, "CaptureStopButton"))
+        ' 何かしたいですか: in the window's bottom row, shown by its check box.
+        Dim combo As ComboBox = CType(Ctl(f, "FourthComboBox"), ComboBox)
+        Assert.Same(f, combo.Parent)
+        Assert.True(CType(Ctl(f, "PictureBoxRec"), Control).Bottom <= combo.Top) ' below the record list
+        CType(Ctl(f, "FourthCheckBox"), CheckBox).Checked = False
+        CType(Ctl(f, "FourthCheckBox"), CheckBox).Checked = True
+        Assert.True(combo.Visible, "visible")
+        Assert.Equal("ラベル決定", CStr(Ctl(f, "MenuItem152").Text))
+    End Sub
+
+    <Fact>
+    Public Sub NewRecordButtonRegistersAndRefusesAnEmptyOne()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        Dim records As Func(Of Integer) = Function() CType(S("SelectedEntries"), Array).Length
+        SetS("ClickCount", 0) : SetS("DragStartX", 0) : SetS("ReadyCount", 0) : SetS("ReadCount", 0)
+        Dim before As Integer = records()
+        OnItsPage(f, "AddButton").PerformClick()
+        Dim notice As Form = Application.OpenForms.Cast(Of Form)().Last(Function(o) o.GetType().Name = "RunNoticeForm")
+        Assert.Equal("全内容がないので登録できません", CType(GetField(notice, "_MessageLabel"), Label).Text)
+        notice.Close()
+        Assert.Equal(before, records())
+        SetS("ClickCount", 1) : SetS("OpenCount", 2)
+        Invoke(f, "SetTime", Now.AddMinutes(2))
+        Assert.Equal({"はい"}, Answering(Sub() OnItsPage(f, "AddButton").PerformClick(), "はい"))
+        Assert.Equal(before + 1, records())
+        ' 書換登録 changes the selected record's time.
+        Dim row As Integer = CInt(S("SelectedRow"))
+        Invoke(f, "SetTime", #8:30:00 AM#)
+        Assert.Equal({"はい"}, Answering(Sub() OnItsPage(f, "UpdateButton").PerformClick(), "はい"))
+        Assert.Equal(before + 1, records())
+        Assert.Equal(8, CInt(CType(S("SelectedEntries"), Array).GetValue(CInt(S("SelectedRow"))).UsageCount))
+    End Sub
+
+    <Fact>
+    Public Sub ExeAndFileMenusDetailsItemsStartTheDetailsProgram()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        Dim bin As String = Path.Combine(Path.GetTempPath(), "main012-details-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(bin)
+        Dim recorder As String = Path.Combine(bin, "details")
+        File.WriteAllText(recorder, "#!/bin/sh" & vbLf & "echo ""$*"" >> '" & recorder & ".args'" & vbLf)
+        Process.Start("chmod", "+x '" & recorder & "'").WaitForExit()
+        Dim saved As Object = S("FileInfoExeName")
+        SetS("FileInfoExeName", recorder)
+        Try
+            SetS("ClickCount", 1) : SetS("DragStartX", 1)
+            For Each pair As String() In {New String() {"EntryContextMenu", "PopupItem04", "MenuItems"}, New String() {"ItemContextMenu", "PopupItem09", "AlternateMenuItems"}}
+                Dim target As String = CType(S(pair(2)), Array).GetValue(1).Title
+                Invoke(Ctl(f, pair(0)), "OnOpening", New CancelEventArgs()) ' the menu opened over the list
+                CType(Ctl(f, pair(1)), ToolStripItem).PerformClick()
+                Dim until As Date = Now.AddSeconds(5)
+                Do Until File.Exists(recorder & ".args") AndAlso File.ReadAllText(recorder & ".args").Contains(target) OrElse Now > until
+                    Threading.Thread.Sleep(50)
+                Loop
+                Assert.Contains(target, File.ReadAllText(recorder & ".args"))
+            Next
+        Finally
+            SetS("FileInfoExeName", saved)
+            Directory.Delete(bin, True)
+        End Try
+    End Sub
+End Class
