@@ -132,4 +132,54 @@ Public Class Main012ControlsTests
             Directory.Delete(bin, True)
         End Try
     End Sub
+    <Fact>
+    Public Sub ExeAndFileRegisteredThroughTheirButtonsDialogs()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        Dim work As String = Path.Combine(Path.GetTempPath(), "main012-browse-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(work)
+        Try
+            For Each pair As String() In {New String() {"BrowseExeButton", "a.exe", "MenuItems"}, New String() {"BrowseFileButton", "a.txt", "AlternateMenuItems"}}
+                Dim chosen As String = Path.Combine(work, pair(1))
+                File.WriteAllText(chosen, "x")
+                Assert.Equal({"DialogForm|" & chosen}, Answering(Sub() OnItsPage(f, pair(0)).PerformClick(), "DialogForm|" & chosen))
+                Assert.Contains(chosen, CType(S(pair(2)), Array).Cast(Of Object)().Select(Function(item) CStr(item.Title)))
+            Next
+        Finally
+            Directory.Delete(work, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OptionAddButtonsAddBeforeAndAfterOptionsOnce()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        Dim rules As Func(Of String()) = Function() CType(S("ScheduleRules"), Array).Cast(Of Object)().Select(Function(r) CStr(r.Name & "|" & r.IsActive)).ToArray()
+        For Each pair As String() In {New String() {"ThirdTextBox", "PrimaryAddButton", " /前の例|True"}, New String() {"FourthTextBox", "SecondaryAddButton", " /後の例|False"}}
+            CType(Ctl(f, pair(0)), TextBox).Text = pair(2).Split("|"c)(0)
+            OnItsPage(f, pair(1)).PerformClick()
+            Assert.Contains(pair(2), rules())
+            Dim count As Integer = rules().Length
+            OnItsPage(f, pair(1)).PerformClick() ' the same text again: refused (with the warning sound)
+            Assert.Equal(count, rules().Length)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DraggingOnTheExeListScrollsIt()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        For i As Integer = 1 To 12
+            f.RegisterExecutable(Path.Combine(Path.GetTempPath(), "main012-scroll-" & i & ".exe"))
+        Next
+        Dim list As Control = CType(Ctl(f, "EntryListPicture"), Control)
+        CType(f, Form).Show()
+        SetS("ScaleFactor", 0.0F)
+        Invoke(list, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 100, 0))
+        Invoke(list, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 20, 0)) ' dragged up 80 px
+        Invoke(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 20, 0))
+        Dim until As Date = Now.AddSeconds(2)
+        Do Until CSng(S("ScaleFactor")) > 0 OrElse Now > until
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        Loop
+        Assert.True(CSng(S("ScaleFactor")) > 0)
+        SetS("Offset", 0) : SetS("ScaleFactor", 0.0F)
+    End Sub
 End Class
