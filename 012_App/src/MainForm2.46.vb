@@ -217,6 +217,9 @@ Partial Public Class MainForm2
         ''表示されているタブの番号を取得
         Dim tabPageNo As String = MainTabControl.SelectedTab.ToString
         Dim selTabPage As TabPage = MainTabControl.SelectedTab
+        ' Mono bridge (README): the window is shown without Mono ever marking it created, so a tab
+        ' page shown later gets no window; creating the window's controls here gives it one.
+        If Not Me.Created Then Me.CreateControl()
 
         If AppState.AutoSaveEnabled = True Then
             Exit Sub
