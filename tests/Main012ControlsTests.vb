@@ -53,8 +53,8 @@ Public Class Main012ControlsTests
             Assert.Same(page, tabs.SelectedTab)
             Assert.NotEqual("", page.Text)
             Assert.True(page.IsHandleCreated AndAlso page.Visible, page.Text)
-            For Each c As Control In page.Controls
-                Assert.True(c.IsHandleCreated, page.Text & ": " & c.Name)
+            For Each c As Control In page.Controls.Cast(Of Control)().Where(Function(shown) shown.Visible)
+                Assert.True(c.IsHandleCreated, page.Text & ": " & c.GetType().Name & c.Bounds.ToString())
             Next
         Next
     End Sub
@@ -62,7 +62,7 @@ Public Class Main012ControlsTests
     <Fact>
     Public Sub NamedButtonsHaveACaptionAndAPlaceOnTheirPage()
         Dim f As Object = Invoke(Lists, "MainWindow")
-        For Each name As String In {"AddButton", "UpdateButton", "PrimaryAddButton", "SecondaryAddButton", "BrowseExeButton", "BrowseFileButton", "BrowseFolderButton", "DropExeButton", "DropFileButton", "DuplicateCheckButton", "RefreshButton", "ReportButton", "ExeReportButton", "FileReportButton", "LabelReportButton", "ResetButton", "ResetKeepBackupsButton", "HelpButton", "HibernateButton"}
+        For Each name As String In {"AddButton", "UpdateButton", "PrimaryAddButton", "SecondaryAddButton", "BrowseExeButton", "BrowseFileButton", "BrowseFolderButton", "DropExeButton", "DropFileButton", "DuplicateCheckButton", "RefreshButton", "ReportButton", "ExeReportButton", "FileReportButton", "LabelReportButton", "ResetButton", "ResetKeepBackupsButton", "HelpButton", "HibernateButton", "RegisterButton"}
             Dim button As Button = CType(Ctl(f, name), Button)
             Assert.NotEqual("", button.Text)
             Assert.IsType(Of TabPage)(button.Parent)

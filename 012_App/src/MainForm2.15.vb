@@ -510,17 +510,17 @@ Partial Public Class MainForm2
         Dim fullMatch As Boolean = CBool(FindExistingRecord("_Recに完全一致ならEnabledFalse"))
         If fullMatch Then
             UpdateButton.Enabled = False
-            RegisterButton.Enabled = False
+            AddButton.Enabled = False
             Exit Sub
         End If
         UpdateButton.Enabled = True
 
         hasMatch = HasMatchingEntry(kind)
         If hasMatch Then
-            RegisterButton.Enabled = False
+            AddButton.Enabled = False
             Exit Sub
         End If
-        RegisterButton.Enabled = True
+        AddButton.Enabled = True
 
         If AppState.SelectedEntries(AppState.SelectedRow).IsStartup Then
             UpdateButton.Enabled = False
@@ -537,7 +537,7 @@ Partial Public Class MainForm2
         End If
         If Not isValid Then
             UpdateButton.Enabled = False
-            RegisterButton.Enabled = False
+            AddButton.Enabled = False
         End If
 
         isValid = False
@@ -550,7 +550,7 @@ Partial Public Class MainForm2
         End If
         If Not isValid Then
             UpdateButton.Enabled = False
-            RegisterButton.Enabled = False
+            AddButton.Enabled = False
         End If
     End Sub
 

@@ -538,6 +538,7 @@ Partial Public Class MainForm2
         ApplyControlSettings(ResetKeepBackupsButton, "368", "140", "96", "36", "MS UI Gothic", 9, "R")
         ApplyControlSettings(HelpButton, "472", "140", "96", "36", "MS UI Gothic", 9, "R")
         ApplyControlSettings(HibernateButton, "576", "140", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(RegisterButton, "680", "140", "96", "36", "MS UI Gothic", 9, "R")
 
         ' Unlike the earlier calls gated on the check boxes, this centering always runs, and only
         ' after every control has its new bounds. The minimum-size and metrics steps follow it so

@@ -1337,7 +1337,7 @@ Partial Public Class MainForm2
         Me.SecondTabPage.Controls.Add(Me.RefreshButton)
         Me.MainTabPage.Controls.Add(Me.RefreshLabel1)
         Me.MainTabPage.Controls.Add(Me.RefreshLabel2)
-        Me.MainTabPage.Controls.Add(Me.RegisterButton)
+        Me.SecondTabPage.Controls.Add(Me.RegisterButton)
         Me.MainTabPage.Controls.Add(Me.RemoveMinorButton)
         Me.MainTabPage.Controls.Add(Me.RemoveUnusedExeButton)
         Me.MainTabPage.Controls.Add(Me.RemoveUnusedFilesButton)
@@ -1516,7 +1516,7 @@ Partial Public Class MainForm2
         Me.DropExeButton.Text = "EXEドロップ" : Me.DropFileButton.Text = "ファイルドロップ" : Me.DuplicateCheckButton.Text = "重複チェック"
         Me.RefreshButton.Text = "今すぐ実行" : Me.ReportButton.Text = "使用状況" : Me.ExeReportButton.Text = "EXE一覧表"
         Me.FileReportButton.Text = "ファイル一覧表" : Me.LabelReportButton.Text = "ラベル一覧表" : Me.ResetButton.Text = "リセット"
-        Me.ResetKeepBackupsButton.Text = "全項目削除" : Me.HelpButton.Text = "ヘルプ" : Me.HibernateButton.Text = "休止"
+        Me.ResetKeepBackupsButton.Text = "全項目削除" : Me.HelpButton.Text = "ヘルプ" : Me.HibernateButton.Text = "休止" : Me.RegisterButton.Text = "なんでも登録"
         Me.MenuItem152.Text = "ラベル決定"
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
