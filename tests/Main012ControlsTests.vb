@@ -182,4 +182,22 @@ Public Class Main012ControlsTests
         Assert.True(CSng(S("ScaleFactor")) > 0)
         SetS("Offset", 0) : SetS("ScaleFactor", 0.0F)
     End Sub
+    <Fact>
+    Public Sub RunNowFromTheRecordMenuRunsEachTime()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        Dim exe As String = CType(S("MenuItems"), Array).GetValue(1).Title
+        File.WriteAllText(exe, "#!/bin/sh" & vbLf & "echo run >> '" & exe & ".runs'" & vbLf)
+        Process.Start("chmod", "+x '" & exe & "'").WaitForExit()
+        Invoke(Lists, "SetRecord", 0, "Width", 1) ' the record runs the EXE
+        Dim runs As Func(Of Integer) = Function() If(File.Exists(exe & ".runs"), File.ReadAllLines(exe & ".runs").Length, 0)
+        For i As Integer = 1 To 2
+            CType(Ctl(f, "MenuItem21"), ToolStripItem).PerformClick() ' 今すぐ実行
+            Dim until As Date = Now.AddSeconds(5)
+            Do Until runs() = i OrElse Now > until
+                Threading.Thread.Sleep(100)
+            Loop
+            Assert.Equal(i, runs())
+            Threading.Thread.Sleep(2100) ' a run in the same or the next second is skipped, as written
+        Next
+    End Sub
 End Class
