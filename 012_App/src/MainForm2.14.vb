@@ -117,8 +117,8 @@ Partial Public Class MainForm2
                 End If
                 文字幅0 = (AppState.LineSpacing + 1)
                 文字幅0 = 文字幅0 * 3
-                Dim Str0 As String = AppState.AlternateMenuItems(行).実在名
-                If AppState.AlternateMenuItems(行).系フォルダ Then
+                Dim Str0 As String = AppState.AlternateMenuItems(行).Path
+                If AppState.AlternateMenuItems(行).IsFolder Then
                     ' The suffix is measured here so the fitted size matches the folder text
                     ' drawn later.
                     Str0 = Str0 & " フォルダ"
@@ -163,26 +163,26 @@ RETR1:
 
             項目 = 行 + 全体行計算
             If 項目 <= AppState.AlternateMenuItems.Length - 1 And 項目 >= 0 Then
-                フォルダ_d = AppState.AlternateMenuItems(項目).実在名
+                フォルダ_d = AppState.AlternateMenuItems(項目).Path
                 Y位置 = 行 * 行行高さ0 + Int(全体行計算 / 行行高さ0) * 0 - 全体空き余白
 
                 No文字色R = 0
                 行描画色R = 0
-                ' Later checks override earlier ones. A disabled assignment beats highlight,
-                ' 窓独尊中枢 beats both, and selection turns the text white last. 行描画色R records
+                ' Later checks override earlier ones. A missing file beats the built-in mark,
+                ' a use by a record (IsEnabled) beats both, and selection turns the text white last. 行描画色R records
                 ' which case won so the selection fill can match it.
                 NO文字ブラシ = New SolidBrush(Color.DarkGray)
-                If AppState.AlternateMenuItems(項目).強調表示 Then
+                If AppState.AlternateMenuItems(項目).IsChecked Then
                     NO文字ブラシ = New SolidBrush(_accentColor)
                 End If
-                If AppState.AlternateMenuItems(項目).割当先 <> "なし" AndAlso Not AppState.AlternateMenuItems(項目).割当有効 Then
+                If AppState.AlternateMenuItems(項目).Path <> "なし" AndAlso Not AppState.AlternateMenuItems(項目).IsSelected Then
                     NO文字ブラシ = New SolidBrush(Color.LightGray)
                     行描画色R = 2
                 End If
-                If AppState.AlternateMenuItems(項目).窓独尊中枢 Then
+                If AppState.AlternateMenuItems(項目).IsEnabled Then
                     NO文字ブラシ = New SolidBrush(Color.Black)
                     行描画色R = 1
-                    If AppState.AlternateMenuItems(項目).強調表示 Then
+                    If AppState.AlternateMenuItems(項目).IsChecked Then
                         NO文字ブラシ = New SolidBrush(Color.Red)
                         行描画色R = 1
                     End If
@@ -202,12 +202,12 @@ RETR1:
                     NO文字ブラシ = New SolidBrush(Color.White)
                 End If
 
-                arrMoto = "(" & AppState.AlternateMenuItems(項目).文字 & ")  " & AppState.AlternateMenuItems(項目).割当先 & AppState.AlternateMenuItems(項目).文字
-                arrSaki = "(" & AppState.AlternateMenuItems(項目).文字 & ")"
-                arrD = AppState.AlternateMenuItems(項目).実在名
+                arrMoto = "(" & AppState.AlternateMenuItems(項目).Caption & ")  " & AppState.AlternateMenuItems(項目).Path & AppState.AlternateMenuItems(項目).Caption
+                arrSaki = "(" & AppState.AlternateMenuItems(項目).Caption & ")"
+                arrD = AppState.AlternateMenuItems(項目).Path
 
-                If AppState.AlternateMenuItems(項目).系フォルダ Then
-                    If AppState.AlternateMenuItems(項目).場所 = Application.StartupPath Then
+                If AppState.AlternateMenuItems(項目).IsFolder Then
+                    If AppState.AlternateMenuItems(項目).Title = Application.StartupPath Then
                         arrD = "起動時刻管理フォルダ"
                     End If
                     ' The padding keeps Right valid for names under four characters. The
@@ -263,8 +263,8 @@ RESETNUMBER0:
 
                 基数N1 = 項目 + AppState.Step
                 NO文字列 = 基数N1.ToString
-                ' A trailing dot marks items with 拡張子有 set.
-                If AppState.AlternateMenuItems(項目).拡張子有 = True Then
+                ' A trailing dot marks items that the selected EXE takes (IsVisible, UpdateFilterFlags).
+                If AppState.AlternateMenuItems(項目).IsVisible = True Then
                     NO文字列 = NO文字列 & "."
                 End If
                 No文字色R = 0
@@ -274,7 +274,7 @@ RESETNUMBER0:
                 No文字幅 = サイズ.Width
                 No文字色R = No文字色R + X位置2
                 If AppState.AlternateMenuItems(項目).NormalBitmap.Width > 4 Then
-                    If AppState.AlternateMenuItems(項目).窓独尊中枢 = True Then
+                    If AppState.AlternateMenuItems(項目).IsEnabled = True Then
                         ' Icons are drawn one pixel inside the row and two pixels smaller than
                         ' the row height.
                         e.Graphics.DrawImage(AppState.AlternateMenuItems(項目).NormalBitmap, No文字色R + 1, Y位置 + 1, 行行高さ0 - 2, 行行高さ0 - 2)
@@ -317,7 +317,7 @@ RESETNUMBER0:
                                 e.Graphics.FillEllipse(skyBrush, Me.ListPanel.Width - AppState.FontSize + y5, Y位置, AppState.FontSize, AppState.FontSize)
                             End If
 
-                            If AppState.AlternateMenuItems(項目).拡張子有 Then
+                            If AppState.AlternateMenuItems(項目).IsVisible Then
                                 If 項目 = AppState.DragStartX Then
                                     e.Graphics.DrawLine(Pens.White, 0, Y位置 + y4, Me.ListPanel.Width, Y位置 + y4)
                                 Else
@@ -357,7 +357,7 @@ RESETNUMBER0:
                             End If
                             If アニメ = 1 Then
                                 Dim stEXE As String = "×"
-                                If AppState.AlternateMenuItems(項目).拡張子有 Then
+                                If AppState.AlternateMenuItems(項目).IsVisible Then
                                     stEXE = "〇"
                                 End If
                                 X位置9 = X位置2 - X位置3 / 2
@@ -370,7 +370,7 @@ RESETNUMBER0:
                                 e.Graphics.FillRectangle(Brushes.White, -2, Y位置, X位置2, y4)
                                 e.Graphics.FillRectangle(Brushes.White, 0, Y位置, No文字幅, y4 + 2 + 2 - 2 - 2)
 
-                                If AppState.AlternateMenuItems(項目).拡張子有 Then
+                                If AppState.AlternateMenuItems(項目).IsVisible Then
                                     ' The white ● or ■ is drawn first as a backdrop, so the 〇
                                     ' or × on top stays readable.
                                     e.Graphics.DrawString("●", Sフォント, Brushes.White, 0 + X位置9, Y位置 + Y位置2 + 0)

@@ -546,6 +546,7 @@ Partial Public Class MainForm2
         AppState.AlternateMenuItems(n_up).HoverBitmap = CreateTintedBitmap(AppState.AlternateMenuItems(n_up).NormalBitmap, "", n_up)
         If Directory.Exists(as_Drag) Then
             AppState.AlternateMenuItems(n_up).IsVisible = True
+            AppState.AlternateMenuItems(n_up).IsFolder = True
             AppState.AlternateMenuItems(n_up).HoverBitmap = CreateTintedBitmap(AppState.AlternateMenuItems(n_up).NormalBitmap, "folda", n_up)
         Else
             AppState.AlternateMenuItems(n_up).IsVisible = False

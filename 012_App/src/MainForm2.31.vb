@@ -272,12 +272,13 @@ Partial Public Class MainForm2
                             Dim warningOffset As Integer = AppState.SelectedEntries(entryIndex).Rank * 60 + AppState.SelectedEntries(entryIndex).SortIndex
                             Dim warningTrigger As Date = DateAdd(DateInterval.Second, warningOffset, AppState.WarningStartTime)
                             ' A trigger that has already passed is pushed 10 seconds later, so
-                            ' it still lies after the check that follows.
+                            ' it still lies after the check that follows. A record that has run
+                            ' since the resume (locked on a trigger of this resume) stays locked.
                             If warningTrigger <= Now Then
                                 warningTrigger = DateAdd(DateInterval.Second, 10, warningTrigger)
                             End If
+                            AppState.SelectedEntries(entryIndex).IsLocked = AppState.SelectedEntries(entryIndex).IsLocked AndAlso AppState.SelectedEntries(entryIndex).CreatedAt >= AppState.WarningStartTime
                             AppState.SelectedEntries(entryIndex).CreatedAt = warningTrigger
-                            AppState.SelectedEntries(entryIndex).IsLocked = False
                             AppState.SelectedEntries(entryIndex).IsNormal = False
                             ' A trigger earlier than _lastCheckTime is marked locked and
                             ' normal.
@@ -472,7 +473,7 @@ Partial Public Class MainForm2
             If menuIndex >= AppState.MenuItems.Length - 1 Then
                 mismatch = True
             Else
-                Dim menuName As String = AppState.MenuItems(menuIndex).Caption
+                Dim menuName As String = AppState.MenuItems(menuIndex).Title
                 If menuName <> argText Then
                     mismatch = True
                 End If
@@ -480,10 +481,10 @@ Partial Public Class MainForm2
 
             If mismatch = True Then
                 Dim menuIdx As Integer
-                ' The search does not stop at a match. With duplicate captions the last one
+                ' The search does not stop at a match. With duplicate titles the last one
                 ' wins, and with no match the stored index is left as it is.
                 For menuIdx = 0 To AppState.MenuItems.Length - 1
-                    Dim candidateName As String = AppState.MenuItems(menuIdx).Caption
+                    Dim candidateName As String = AppState.MenuItems(menuIdx).Title
                     If argText = candidateName Then
                         AppState.SelectedEntries(argIdx).Width = menuIdx
                     End If
@@ -499,7 +500,7 @@ Partial Public Class MainForm2
             If altIndex >= AppState.AlternateMenuItems.Length - 1 Then
                 mismatch = True
             Else
-                Dim altName As String = AppState.AlternateMenuItems(altIndex).Caption
+                Dim altName As String = AppState.AlternateMenuItems(altIndex).Title
                 If altName <> folderText Then
                     mismatch = True
                 End If
@@ -508,7 +509,7 @@ Partial Public Class MainForm2
             If mismatch = True Then
                 Dim altIdx As Integer
                 For altIdx = 0 To AppState.AlternateMenuItems.Length - 1
-                    Dim candidateName As String = AppState.AlternateMenuItems(altIdx).Caption
+                    Dim candidateName As String = AppState.AlternateMenuItems(altIdx).Title
                     If folderText = candidateName Then
                         AppState.SelectedEntries(folderIdx).Height = altIdx
                     End If

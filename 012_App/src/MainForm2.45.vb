@@ -329,6 +329,7 @@ Partial Public Class MainForm2
                                 .HoverBitmap = CreateTintedBitmap(AppState.AlternateMenuItems(new_line_no).NormalBitmap, "folda", new_line_no)
                                 .IsSelected = True
                                 .IsVisible = True
+                                .IsFolder = True
                                 item_cnt_folda = item_cnt_folda + 1
                             End With
 

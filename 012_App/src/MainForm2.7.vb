@@ -163,6 +163,7 @@ Partial Public Class MainForm2
                                         ' there.
                                         AppState.AlternateMenuItems(AppState.AlternateMenuItems.Length - 1).Caption = ""
                                         AppState.AlternateMenuItems(AppState.AlternateMenuItems.Length - 1).IsVisible = True
+                                        AppState.AlternateMenuItems(AppState.AlternateMenuItems.Length - 1).IsFolder = True
                                     End If
 
                                 End If

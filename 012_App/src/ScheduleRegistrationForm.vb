@@ -31,10 +31,10 @@ Public Class ScheduleRegistrationForm
     Private Sub SetDisplayValues()
         ' Only the Yes button sets this to True, so any other way of closing leaves it False.
         AppState.IsOffsetApplied = False
-        AppState.ArgumentsText = AppState.MainFormInstance.OptionBeforeBox.Text
-        AppState.IconPath = AppState.MainFormInstance.OptionAfterBox.Text
-        AppState.ProfileName = AppState.MainFormInstance.LabelBeforeBox.Text
-        AppState.BackupFileName = AppState.MainFormInstance.LabelAfterBox.Text
+        AppState.ArgumentsText = AppState.MainFormInstance.ThirdTextBox.Text
+        AppState.IconPath = AppState.MainFormInstance.FourthTextBox.Text
+        AppState.ProfileName = AppState.MainFormInstance.SecondTextBox.Text
+        AppState.BackupFileName = AppState.MainFormInstance.FirstTextBox.Text
         AppState.ShortcutPath = GetShortName(AppState.MenuItems(AppState.ClickCount).Title)
         AppState.LaunchCommand = GetShortName(AppState.AlternateMenuItems(AppState.DragStartX).Title)
         Dim hourValue As Integer
@@ -43,11 +43,11 @@ Public Class ScheduleRegistrationForm
         Dim secondValue As Integer
         Dim dayValue As Integer
 
-        hourValue = Convert.ToInt32(AppState.MainFormInstance.HourUpDown.Value)
-        minuteValue = Convert.ToInt32(AppState.MainFormInstance.MinuteUpDown.Value)
-        secondValue = Convert.ToInt32(AppState.MainFormInstance.SecondUpDown.Value)
-        monthValue = AppState.MainFormInstance.SelectedMonth
-        dayValue = AppState.MainFormInstance.SelectedDay
+        hourValue = Convert.ToInt32(AppState.MainFormInstance.NumericUpDown2.Value)
+        minuteValue = Convert.ToInt32(AppState.MainFormInstance.NumericUpDown1.Value)
+        secondValue = Convert.ToInt32(AppState.MainFormInstance.NumericUpDown3.Value)
+        monthValue = AppState.MainFormInstance.ExtraFirst
+        dayValue = AppState.MainFormInstance.Day
         AppState.ShortcutTitle = BuildTimeText(AppState.OpenCount, hourValue, minuteValue, secondValue, monthValue, dayValue)
         If IsNewRegistration = False Then '書き換え登録の場合の表示内容を設定
             AppState.TemplateName = GetShortName(AppState.SelectedEntries(AppState.SelectedRow).Arguments)

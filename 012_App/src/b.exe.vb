@@ -403,6 +403,7 @@ Partial Public Class ListFileStore
                             .HoverBitmap = MainFormInstance.CreateTintedBitmap(.NormalBitmap, "folda", FileS)
                             .IsSelected = True
                             .IsVisible = True
+                            .IsFolder = True
 
                         End With
                     Else
@@ -1103,7 +1104,7 @@ Partial Public Class ListFileStore
         TimerInstance.RebuildSortOrder()
         TimerInstance.BuildDisplayLabels()
         SampleCount = OldSampleCount
-        TimerInstance.BuildDisplayLabels()
+        TimerInstance.ApplySortMode()
         ' The selection is moved to follow the same entry to its new position.
         SelectedRow = NewRow
 
