@@ -116,5 +116,16 @@ Partial Public Class Main012ScheduleTests
                 form.Visible = visible
             End Try
         End Sub
+
+        <Fact>
+        Public Sub FileUsedByARecordIsNotOfferedForRemoval()
+            Dim form As Form = WithRecords(2, "memo.txt")
+            HelperRecord(1, 2, #7:00:00 AM#, "Height", 1, "WorkingFolder", ItemField("AlternateMenuItems", 1, "Title"))
+            Invoke(GetState("TimerInstance"), "RebuildSortOrder")   ' counts each item's records, as after a load or a registration
+            SetState("DragStartX", 1)
+            Raise(Ctl(form, "ItemContextMenu"), "OnOpening", New ComponentModel.CancelEventArgs())
+            Assert.False(DirectCast(GetField(form, "_RemoveFromListMenuItem"), ToolStripItem).Enabled)
+            Assert.Equal("時刻登録から消去しないと", DirectCast(GetField(form, "_MenuItem05"), ToolStripItem).Text)
+        End Sub
     End Class
 End Class

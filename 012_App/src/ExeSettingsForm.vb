@@ -35,7 +35,7 @@ Public Class ExeSettingsForm
         Dim アイコンファイル名 As String = ""
         ExtensionTextBox.ReadOnly = True
         EXE名 = AppState.MenuItems(AppState.ClickCount).Title
-        アイコンファイル名 = AppState.MenuItems(AppState.ClickCount).dvw
+        アイコンファイル名 = AppState.MenuItems(AppState.ClickCount).Tooltip
         TypeComboBox.Enabled = False
         ' Built-in names keep the stored icon name and a locked combo. Only other EXEs can change
         ' type and get the semi-transparent check.
@@ -141,7 +141,7 @@ Public Class ExeSettingsForm
                 If EXE種類 = 1 Then
                     AppState.AlternateMenuItems(i).dvx = True
 
-                ElseIf EXE種類 = 2 AndAlso AppState.AlternateMenuItems(i).dvt Then
+                ElseIf EXE種類 = 2 AndAlso AppState.AlternateMenuItems(i).IsChecked Then
                     AppState.AlternateMenuItems(i).dvx = True
 
                 Else

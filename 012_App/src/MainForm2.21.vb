@@ -402,10 +402,10 @@ Partial Public Class MainForm2
                 ' hasLinkedRule then keeps whatever the before test had already set.
                 If Not (beforeText = "") Or Not (afterText = "") Then
                     Try
-                        If beforeText <> "" AndAlso AppState.ScheduleRules(beforeRule).IsLinked Then
+                        If beforeText <> "" AndAlso AppState.ScheduleRules(beforeRule).RetryLimit > 0 Then
                             hasLinkedRule = True
                         End If
-                        If afterText <> "" AndAlso AppState.ScheduleRules(afterRule).IsLinked Then
+                        If afterText <> "" AndAlso AppState.ScheduleRules(afterRule).RetryLimit > 0 Then
                             hasLinkedRule = True
                         End If
                     Catch ex As Exception
@@ -569,7 +569,7 @@ Partial Public Class MainForm2
                             ' linked, not only this one.
                             beforeLabel = "前 _*" & beforeText
                         End If
-                        If Not AppState.ScheduleRules(beforeRule).IsLinked Then
+                        If Not AppState.ScheduleRules(beforeRule).RetryLimit > 0 Then
                             ' Labels under 7 characters are drawn at full italic size. Longer
                             ' ones shrink 1 point at a time until they fit beforeWidth.
                             If Len(beforeText) < 7 Then
@@ -619,7 +619,7 @@ Partial Public Class MainForm2
                                 If isDoubleRow Then
                                     breakPoint4 = 0
                                 End If
-                                If AppState.ScheduleRules(beforeRule).IsLinked Then
+                                If AppState.ScheduleRules(beforeRule).RetryLimit > 0 Then
                                     labelWidth = CInt(eventArgs.Graphics.MeasureString(beforeLabel, italicFont).Width)
                                     eventArgs.Graphics.DrawString(ruleNumber, underlineFont, textBrush, colX + labelWidth, textY)
                                 End If
@@ -639,7 +639,7 @@ Partial Public Class MainForm2
                                 ' Unlike the other branches, this one records _beforeColumnX
                                 ' in any layout.
                                 _beforeColumnX = CInt(colX)
-                                If AppState.ScheduleRules(beforeRule).IsLinked Then
+                                If AppState.ScheduleRules(beforeRule).RetryLimit > 0 Then
                                     eventArgs.Graphics.DrawString(ruleNumber, underlineFont, textBrush, colX + fitLabelWidth, textY)
                                 End If
                             End If
@@ -681,7 +681,7 @@ Partial Public Class MainForm2
                         End If
                         ' An unlinked after label is drawn at full italic size, without
                         ' shrinking, whatever its length.
-                        If Not AppState.ScheduleRules(afterRule).IsLinked Then
+                        If Not AppState.ScheduleRules(afterRule).RetryLimit > 0 Then
                             colX += beforeWidth
                             eventArgs.Graphics.DrawString(afterLabel, italicFont, textBrush, colX, textY)
                             If isDoubleRow Then
@@ -690,7 +690,7 @@ Partial Public Class MainForm2
                             If isDoubleRow Then
                                 breakPoint6 = 0
                             End If
-                        ElseIf Not AppState.ScheduleRules(afterRule).IsLinked Then
+                        ElseIf Not AppState.ScheduleRules(afterRule).RetryLimit > 0 Then
                             If Len(afterText) < 7 Then
                                 colX += beforeWidth
                                 eventArgs.Graphics.DrawString(afterLabel, italicFont, textBrush, colX, textY)
@@ -731,7 +731,7 @@ Partial Public Class MainForm2
                                 If isDoubleRow Then
                                     _afterColumnX = _beforeColumnX + beforeWidth
                                 End If
-                                If AppState.ScheduleRules(afterRule).IsLinked Then
+                                If AppState.ScheduleRules(afterRule).RetryLimit > 0 Then
                                     afterLabelWidth = CInt(eventArgs.Graphics.MeasureString(afterLabel, italicFont).Width)
                                     eventArgs.Graphics.DrawString(afterRuleNumber, afterUnderlineFont, textBrush, colX + afterLabelWidth, textY)
                                 End If
@@ -751,7 +751,7 @@ Partial Public Class MainForm2
                                 If isDoubleRow Then
                                     _afterColumnX = _beforeColumnX + beforeWidth
                                 End If
-                                If AppState.ScheduleRules(afterRule).IsLinked Then
+                                If AppState.ScheduleRules(afterRule).RetryLimit > 0 Then
                                     eventArgs.Graphics.DrawString(afterRuleNumber, afterUnderlineFont, textBrush, colX + afterFitLabelWidth, textY)
                                 End If
                             End If

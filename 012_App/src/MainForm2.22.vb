@@ -433,7 +433,7 @@ A:
             ' exe path is stored before quoting.
             If timedArg <> "" Then
                 baseName = Mid(timedArg, 6, Len(timedArg) - 5 - 4)
-                delaySeconds = AppState.MenuItems(AppState.ClickCount).DelaySeconds
+                delaySeconds = AppState.MenuItems(AppState.ClickCount).Weight
                 Me._hasDisplayTimer = True
                 Me._displayUntil = DateAdd(DateInterval.Second, Val(baseName), Now)
                 Me._displayUntil = DateAdd(DateInterval.Second, delaySeconds, Me._displayUntil)

@@ -162,14 +162,14 @@ LoopTugi:
                     ' over all of these, and the selected row later forces white.
                     Dim BrushC = New SolidBrush(Color.Silver)
 
-                    If (AppState.ScheduleRules(iTaisyou).IsHighlighted = True) Then
+                    If (AppState.ScheduleRules(iTaisyou).IsRepeat = True) Then
                         BrushC = New SolidBrush(_accentColor)
                     End If
 
                     If (AppState.ScheduleRules(iTaisyou).IsActive = True) Then
                         BrushC = New SolidBrush(Color.Black)
                         iC = 1
-                        If (AppState.ScheduleRules(iTaisyou).IsHighlighted = True) Then
+                        If (AppState.ScheduleRules(iTaisyou).IsRepeat = True) Then
                             BrushC = New SolidBrush(Color.Red)
                         End If
                         bCardTag = True
@@ -258,12 +258,12 @@ LoopTugi:
                         "後", BoldFont2, BrushC, sW + TK2, dY + MarginV * 0)
                     End If
 
-                    ' Suffix "*" means an item name is set. "_*" means it also has an exe, and a
-                    ' trailing "." marks a stored rule.
+                    ' Suffix "*" means an item name is set. "_*" means it also has an exe (RetryLimit), and a
+                    ' trailing "." marks a rule that the selected EXE takes (IsError, UpdateTrackFlags).
                     sTaisyou = ""
                     If (AppState.ScheduleRules(iTaisyou).Name <> "") Then
                         sTaisyou = "*"
-                        If (AppState.ScheduleRules(iTaisyou).HasExe = True) Then
+                        If (AppState.ScheduleRules(iTaisyou).RetryLimit > 0) Then
                             sTaisyou = "_*"
                         End If
                     End If
@@ -272,7 +272,7 @@ LoopTugi:
                     ' The shown number is offset by AppState.Step, not by one.
                     Dim iTs As Integer = iTaisyou + AppState.Step
                     Dim mozi As String = iTs.ToString & sTaisyou
-                    If (AppState.ScheduleRules(iTaisyou).IsStored = True) Then
+                    If (AppState.ScheduleRules(iTaisyou).IsError = True) Then
                         mozi = mozi & "."
                     End If
 
@@ -321,7 +321,7 @@ LoopTugi:
                         Dim iTs2 As Integer = iTaisyou + 1
                         Dim iNo_0 As String = iTs2.ToString()
 
-                        If (AppState.ScheduleRules(iTaisyou).HasExe = True) Then
+                        If (AppState.ScheduleRules(iTaisyou).RetryLimit > 0) Then
 
                             Dim FontSizeX As Single = FontSize3.Size
 
@@ -409,7 +409,7 @@ LC0:
                                 ' The overlay line sits one fifth of the panel height down the
                                 ' row, raised by TH9. Screen row 4 is raised 2 px more.
                                 Dim dRY As Single = CSng(TimelinePanel.Height / 5 - TH9)
-                                If (AppState.ScheduleRules(iTaisyou).IsStored = True) Then
+                                If (AppState.ScheduleRules(iTaisyou).IsError = True) Then
 
                                     If (TesutoHensu = True) Then
                                         e.Graphics.DrawLine(Pens.White, _
@@ -471,11 +471,11 @@ LC0:
 
                                 If iOK = 1 Then
 
-                                    ' × marks an unstored rule and 〇 a stored one. ◎ means "専"
+                                    ' × marks a rule that the selected EXE does not take and 〇 one that it takes. ◎ means "専"
                                     ' follows "/" in TagText positions 1 to 5. △ wins over both
                                     ' when LimitText is "不定" or ClickCount is zero.
                                     EXEString = "×"
-                                    If (AppState.ScheduleRules(iTaisyou).IsStored = True) Then
+                                    If (AppState.ScheduleRules(iTaisyou).IsError = True) Then
                                         EXEString = "〇"
 
                                         ' The four spaces keep positions 2 to 5 inside the string
@@ -495,7 +495,7 @@ LC0:
 
                                         Next
 
-                                        If AppState.ScheduleRules(iTaisyou).LimitText = "不定" Then EXEString = "△"
+                                        If AppState.ScheduleRules(iTaisyou).Message = "不定" Then EXEString = "△"
 
                                         If (AppState.ClickCount = 0) Then
                                             EXEString = "△"
@@ -521,7 +521,7 @@ LC0:
                                     CSng(0), dY, CSng(w9), dRY + 2 + 2 - 2 - 2)
 
 
-                                    If (AppState.ScheduleRules(iTaisyou).IsStored = True) Then
+                                    If (AppState.ScheduleRules(iTaisyou).IsError = True) Then
 
                                         ' A white glyph is drawn first, then the symbol on the
                                         ' same spot.

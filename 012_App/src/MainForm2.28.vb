@@ -165,7 +165,7 @@ Partial Public Class MainForm2
             RemoveFromListMenuItem.Text = conms & tpop & AppState.AlternateMenuItems(nk).Caption & conms & " を一覧から削除"
             MenuItem172.Text = tpop & AppState.AlternateMenuItems(nk).Caption
         End If
-        If AppState.AlternateMenuItems(nk).IsTimeRegistered = False AndAlso AppState.AlternateMenuItems(nk).IsImportant = False Then RemoveFromListMenuItem.Enabled = True
+        If AppState.AlternateMenuItems(nk).IsEnabled = False AndAlso AppState.AlternateMenuItems(nk).IsChecked = False Then RemoveFromListMenuItem.Enabled = True
         Dim checked1, unchecked1, total1, checked2, unchecked2, total2 As Integer
         ' Only the second group of counts is shown in this menu.
         AppState.TimerInstance.CountLinkedEntries(-1, AppState.DragStartX, checked1, unchecked1, total1, checked2, unchecked2, total2)
@@ -199,8 +199,8 @@ Partial Public Class MainForm2
         ' entry that is neither important nor time-registered.
         If fpop = "" Then GoTo p10
         If fpop = "なし" Then GoTo p10
-        If AppState.AlternateMenuItems(nk).IsImportant = True Then GoTo p10
-        If AppState.AlternateMenuItems(nk).IsTimeRegistered = True Then GoTo p10
+        If AppState.AlternateMenuItems(nk).IsChecked = True Then GoTo p10
+        If AppState.AlternateMenuItems(nk).IsEnabled = True Then GoTo p10
         RemoveFromListMenuItem.Enabled = True
         MenuItem05.Visible = False
         MenuItem06.Visible = False
@@ -208,9 +208,9 @@ Partial Public Class MainForm2
         Return
 p10:
         RemoveFromListMenuItem.Enabled = False
-        If AppState.AlternateMenuItems(nk).IsImportant = True Then
+        If AppState.AlternateMenuItems(nk).IsChecked = True Then
             MenuItem05.Text = "重要ファイルなので"
-        ElseIf AppState.AlternateMenuItems(nk).IsTimeRegistered = True Then
+        ElseIf AppState.AlternateMenuItems(nk).IsEnabled = True Then
             MenuItem05.Text = "時刻登録から消去しないと"
         End If
         If owdur Then

@@ -359,7 +359,7 @@ Partial Public Class MainForm2
         Dim i As Integer
         For i = 0 To AppState.ScheduleRules.Length - 1
             Dim eventName As String = AppState.ScheduleRules(i).Name
-            Dim eventContext As Boolean = AppState.ScheduleRules(i).IsTitle
+            Dim eventContext As Boolean = AppState.ScheduleRules(i).IsActive
 
             If eventName = msg And eventContext = context Then
                 Return True
@@ -608,10 +608,10 @@ Partial Public Class MainForm2
                 ' The paths are compared ignoring case.
                 If s100.ToLower = s08.ToLower Then
 
-                    Dim i101 As Integer = AppState.AlternateMenuItems(i02).UseCount
+                    Dim i101 As Integer = AppState.AlternateMenuItems(i02).Index
                     Dim b102 As Boolean = AppState.AlternateMenuItems(i02).IsChecked
                     Dim s102 As String = IO.Path.GetFileName(s100)
-                    Dim b103 As Boolean = AppState.AlternateMenuItems(i02).IsFixed
+                    Dim b103 As Boolean = AppState.AlternateMenuItems(i02).IsChecked
 
                     ' Offers to drop the file only if it was never used and is not fixed.
                     If i101 = 0 And b103 = False Then

@@ -620,7 +620,7 @@ Partial Public Class MainForm2
                                             cvat = Mid(bounsu, 6, Len(bounsu) - 5 - 4)
 
                                             Dim runFileNo As Integer
-                                            runFileNo = AppState.MenuItems(AppState.ClickCount).DelaySeconds
+                                            runFileNo = AppState.MenuItems(AppState.ClickCount).Weight
 
 
                                             _hasDisplayTimer = True
@@ -642,7 +642,7 @@ Partial Public Class MainForm2
                                             gArg = Chr(34) & gArg & Chr(34)
                                         End If
 
-                                        If AppState.MenuItems(AppState.SelectedEntries(zn).Width).QuotePath = True Then
+                                        If AppState.MenuItems(AppState.SelectedEntries(zn).Width).IsClickable = True Then
                                             gProc = Chr(34) & gProc & Chr(34)
                                         End If
 

@@ -145,7 +145,7 @@ Partial Public Class MainForm2
             leadSeconds = MenuItems(exeMenuIndex).Weight
             MenuItem46.Text = "EXE実行予定時刻の " & leadSeconds & " 秒前に実行"
             useMenuIndex = SelectedEntries(SelectedRow).Width
-            MenuItem61.Text = "時間項目での使用回数 " & MenuItems(useMenuIndex).UseCount
+            MenuItem61.Text = "時間項目での使用回数 " & MenuItems(useMenuIndex).Index
         Else
             ExeDetailMenuItem.Enabled = False
             ExeMinimizeMenuItem.Enabled = False
@@ -178,7 +178,7 @@ Partial Public Class MainForm2
             MenuItem57.Text = "全ての " + MenuItem40.Text + " の"
             MenuItem41.Text = "格納場所　　" + GetFolderLocationName(fileDetailPath)
             fileMenuIndex = SelectedEntries(SelectedRow).Height
-            MenuItem62.Text = "時間項目での使用回数 " & AlternateMenuItems(fileMenuIndex).UseCount
+            MenuItem62.Text = "時間項目での使用回数 " & AlternateMenuItems(fileMenuIndex).Index
         Else
             FileDetailMenuItem.Enabled = False
         End If
@@ -190,8 +190,8 @@ Partial Public Class MainForm2
         fileDirExists = Directory.Exists(fileCheckPath)
         exeCommand = SelectedEntries(SelectedRow).Arguments
         fileCommand = SelectedEntries(SelectedRow).WorkingFolder
-        exeOn = SelectedEntries(SelectedRow).ExeEnabled
-        fileOn = SelectedEntries(SelectedRow).FileEnabled
+        exeOn = SelectedEntries(SelectedRow).IsVisible
+        fileOn = SelectedEntries(SelectedRow).IsEnabled
         entryActive = SelectedEntries(SelectedRow).IsDefault
         menuIndex = SelectedEntries(SelectedRow).Width
         menuEnabled = MenuItems(menuIndex).IsEnabled

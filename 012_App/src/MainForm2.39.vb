@@ -7,9 +7,9 @@ Partial Public Class MainForm2
         ' Only one of s2 and s3 receives the path, and the other stays Nothing. ss always
         ' holds the chosen path.
         If AppState.ScheduleRules(AppState.SnapX).UsesLink Then
-            s2 = AppState.ScheduleRules(AppState.SnapX).LaunchPath : ss = s2
+            s2 = AppState.ScheduleRules(AppState.SnapX).Name : ss = s2
         Else
-            s3 = AppState.ScheduleRules(AppState.SnapX).LaunchPath : ss = s3
+            s3 = AppState.ScheduleRules(AppState.SnapX).Name : ss = s3
         End If
         Dim boHttp As Boolean = False
         Dim sWork As String

@@ -195,7 +195,7 @@ Partial Public Class MainForm2
       Dim found As Boolean = False
       Dim entryName As String = FirstTextBox.Text
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
-        If AppState.ScheduleRules(index).IsCurrent = False Then
+        If AppState.ScheduleRules(index).IsActive = False Then
           If AppState.ScheduleRules(index).Name = entryName Then
             found = True
             ' Jumping past the end stops at the first match, but only while there are at most
@@ -232,7 +232,7 @@ Partial Public Class MainForm2
       Dim found As Boolean = False
       Dim entryName As String = SecondTextBox.Text
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
-        If AppState.ScheduleRules(index).IsCurrent Then
+        If AppState.ScheduleRules(index).IsActive Then
           If AppState.ScheduleRules(index).Name = entryName Then
             found = True
             index = 10000
@@ -256,7 +256,7 @@ Partial Public Class MainForm2
       Dim foundIndex As Integer = -1
       ' Only current rules are searched, and the id is matched as text taken from ThirdTextBox.
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
-        If AppState.ScheduleRules(index).IsCurrent Then
+        If AppState.ScheduleRules(index).IsActive Then
           If AppState.ScheduleRules(index).Name = entryId Then
             foundIndex = index
             index = 10000
@@ -281,7 +281,7 @@ Partial Public Class MainForm2
       Dim foundIndex As Integer = -1
       For index As Integer = 0 To AppState.ScheduleRules.Length - 1
         ' Only non-current rules are searched, with the id taken from FourthTextBox.
-        If AppState.ScheduleRules(index).IsCurrent = False Then
+        If AppState.ScheduleRules(index).IsActive = False Then
           If AppState.ScheduleRules(index).Name = entryId Then
             foundIndex = index
             index = 10000
