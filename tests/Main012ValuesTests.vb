@@ -127,5 +127,15 @@ Partial Public Class Main012ScheduleTests
             Assert.False(DirectCast(GetField(form, "_RemoveFromListMenuItem"), ToolStripItem).Enabled)
             Assert.Equal("時刻登録から消去しないと", DirectCast(GetField(form, "_MenuItem05"), ToolStripItem).Text)
         End Sub
+
+        <Fact>
+        Public Sub RecordsFileStaysAFileWhenTheSelectedExeTakesIt()
+            Dim form As Form = WithRecords(2, "memo.txt")
+            HelperRecord(1, 2, #7:00:00 AM#, "Height", 1, "Path", "memo", "HotkeyText", ".txt")
+            SetState("ClickCount", 0)
+            Invoke(form, "UpdateFilterFlags")   ' no EXE selected: the file list marks every file as taken
+            Invoke(GetState("TimerInstance"), "BuildDisplayLabels")
+            Assert.Equal("memo.txt", ItemField("SelectedEntries", 1, "ShortcutName"))   ' the record list's file column
+        End Sub
     End Class
 End Class

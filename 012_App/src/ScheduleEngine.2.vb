@@ -118,6 +118,7 @@ Partial Public Class ScheduleEngine
         AppState.AlternateMenuItems(documentsItem).Path = System.IO.Path.GetFileName(documentsFolder)
         AppState.AlternateMenuItems(documentsItem).IsSelected = True
         AppState.AlternateMenuItems(documentsItem).Caption = ""
+        AppState.AlternateMenuItems(documentsItem).IsFolder = True
 
         Dim picker As New MediaPickerForm
         ' The dialog is modal, and its choices are read after it returns. Slot 0 of each

@@ -823,9 +823,9 @@ Public Class ScheduleManager
             Ftm_Str = AppState.SelectedEntries(I).Path
             Ftm_Ext = AppState.SelectedEntries(I).HotkeyText
             Ftm_No = AppState.SelectedEntries(I).Height
-            ' Height must be a valid AlternateMenuItems index. That item's IsVisible serves as
-            ' its folder flag.
-            IsFolder = AppState.AlternateMenuItems(Ftm_No).IsVisible
+            ' Height must be a valid AlternateMenuItems index. That item's IsFolder is
+            ' the folder flag.
+            IsFolder = AppState.AlternateMenuItems(Ftm_No).IsFolder
             If IsFolder Then
                 Ftm_Ext = " ﾌｫﾙﾀﾞ"
             End If
@@ -1240,9 +1240,9 @@ Public Class ScheduleManager
         For I = 0 To AppState.AlternateMenuItems.Length - 1
             Ftm_File = AppState.AlternateMenuItems(I).Title
             WasFound = AppState.AlternateMenuItems(I).IsSelected
-            ' IsVisible doubles as the folder flag and picks which existence test runs. It is
-            ' rewritten whenever the item reappears.
-            IsFolder = AppState.AlternateMenuItems(I).IsVisible
+            ' The folder flag (set where the item is loaded or registered) picks which
+            ' existence test runs.
+            IsFolder = AppState.AlternateMenuItems(I).IsFolder
             If IsFolder Then
                 If Directory.Exists(Ftm_File) Then
                     Ftm_Exists = True
