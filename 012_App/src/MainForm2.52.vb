@@ -539,6 +539,15 @@ Partial Public Class MainForm2
         ApplyControlSettings(HelpButton, "472", "140", "96", "36", "MS UI Gothic", 9, "R")
         ApplyControlSettings(HibernateButton, "576", "140", "96", "36", "MS UI Gothic", 9, "R")
         ApplyControlSettings(RegisterButton, "680", "140", "96", "36", "MS UI Gothic", 9, "R")
+        ' The buttons, links and labels that a handler serves and no line above places: rows of eight
+        ' below the details page's own controls, which the page scrolls to (places inferred; README).
+        Dim handledControls As Control() = {LaunchButton, RunItemButton, FirstSourceButton, FirstTargetButton, PrimaryClearButton, SecondaryClearButton, RenameCurrentButton, RenameOtherButton, _
+            CopyFirstButton, CopySecondButton, CopyFocusedButton, ExecuteLink, SettingsButton, OpenFolderButton, AddScreenSaverButton, MigrateToEdgeButton, _
+            ImportSettingsButton, DeleteBackupsButton, RemoveMinorButton, PropertyTrayButton, MenuButton, OtherButton1, OtherButton2, AutoCheckBox, _
+            PrimaryEntryLabel, SecondaryEntryLabel, RefreshLabel1, RefreshLabel2, HoverLabel}
+        For i As Integer = 0 To handledControls.Length - 1
+            ApplyControlSettings(handledControls(i), CStr(8 + (i Mod 8) * 96), CStr(224 + (i \ 8) * 44), "88", "36", "MS UI Gothic", 9, "R")
+        Next
 
         ' Unlike the earlier calls gated on the check boxes, this centering always runs, and only
         ' after every control has its new bounds. The minimum-size and metrics steps follow it so

@@ -31,6 +31,8 @@ Partial Public Class MainForm2
         ' Based on the client height at this point, after the scaling calls above: a 1040-pixel
         ' work area and a 520-pixel client give 1040 / 520 * 0.8 = 1.6.
         ScaleFactor = CSng(workArea.Height / ClientSize.Height * ratio)
+        ' As ApplyScale does, the factor keeps the client within the largest size that AdjustWindowSize fits to the screen.
+        ScaleFactor = Math.Min(ScaleFactor, Math.Min(_maxClientWidth / BaseClientWidth, _maxClientHeight / BaseClientHeight))
         ApplyLayout()
         _allowMinimizedLayout = True
         Me.Show()

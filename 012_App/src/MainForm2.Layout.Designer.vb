@@ -1518,6 +1518,14 @@ Partial Public Class MainForm2
         Me.FileReportButton.Text = "ファイル一覧表" : Me.LabelReportButton.Text = "ラベル一覧表" : Me.ResetButton.Text = "リセット"
         Me.ResetKeepBackupsButton.Text = "全項目削除" : Me.HelpButton.Text = "ヘルプ" : Me.HibernateButton.Text = "休止" : Me.RegisterButton.Text = "なんでも登録"
         Me.MenuItem152.Text = "ラベル決定"
+        Me.LaunchButton.Text = "EXE実行" : Me.RunItemButton.Text = "ファイル詳細" : Me.FirstSourceButton.Text = "EXE未選択" : Me.FirstTargetButton.Text = "ファイル未選択"
+        Me.PrimaryClearButton.Text = "前クリア" : Me.SecondaryClearButton.Text = "後クリア" : Me.RenameCurrentButton.Text = "前ラベル変更" : Me.RenameOtherButton.Text = "後ラベル変更"
+        Me.CopyFirstButton.Text = "EXEコピー" : Me.CopySecondButton.Text = "ファイルコピー" : Me.CopyFocusedButton.Text = "選択コピー" : Me.ExecuteLink.Text = "実行"
+        Me.SettingsButton.Text = "時刻イベントの設定" : Me.OpenFolderButton.Text = "プログラムフォルダ" : Me.AddScreenSaverButton.Text = "スクリーンセーバー登録" : Me.MigrateToEdgeButton.Text = "Edgeへ移行"
+        Me.ImportSettingsButton.Text = "他の設定から読込" : Me.DeleteBackupsButton.Text = "予備保存削除" : Me.RemoveMinorButton.Text = "小規模化" : Me.PropertyTrayButton.Text = "プロパティ表示トレイ"
+        Me.MenuButton.Text = "メニュー" : Me.OtherButton1.Text = "他" : Me.OtherButton2.Text = "他" : Me.AutoCheckBox.Text = "自動"
+        Me.PrimaryEntryLabel.Text = "前オプション" : Me.SecondaryEntryLabel.Text = "後オプション" : Me.RefreshLabel1.Text = "再表示" : Me.RefreshLabel2.Text = "再表示" : Me.HoverLabel.Text = "表示"
+        Me.MainTabPage.AutoScroll = True
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"
