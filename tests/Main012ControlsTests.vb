@@ -183,6 +183,26 @@ Public Class Main012ControlsTests
         SetS("Offset", 0) : SetS("ScaleFactor", 0.0F)
     End Sub
     <Fact>
+    Public Sub ClearButtonBelowTheDetailsPageClearsTheBeforeOptionWhenScrolledToAndClicked()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        f.Location = Point.Empty
+        Dim button As Button = OnItsPage(f, "PrimaryClearButton") ' 前クリア, placed below the page's own controls
+        Dim page As TabPage = CType(button.Parent, TabPage)
+        Assert.Equal("前クリア", button.Text)
+        Dim before As TextBox = CType(Ctl(f, "ThirdTextBox"), TextBox)
+        before.Text = " /15秒時計"
+        page.ScrollControlIntoView(button) : Application.DoEvents()
+        Assert.True(page.ClientRectangle.Contains(button.Bounds))
+        Dim p As Point = button.PointToScreen(New Point(button.Width \ 2, button.Height \ 2))
+        XDo("mousemove " & p.X & " " & p.Y & " click 1")
+        Dim until As Date = Now.AddSeconds(5)
+        Do Until before.Text = "" OrElse Now > until
+            Application.DoEvents() : Threading.Thread.Sleep(50)
+        Loop
+        Assert.Equal("", before.Text)
+        page.AutoScrollPosition = Point.Empty
+    End Sub
+    <Fact>
     Public Sub RunNowFromTheRecordMenuRunsEachTime()
         Dim f As Object = Invoke(Lists, "MainWindow")
         Dim exe As String = CType(S("MenuItems"), Array).GetValue(1).Title

@@ -547,6 +547,7 @@ Partial Public Class MainForm2
             PrimaryEntryLabel, SecondaryEntryLabel, RefreshLabel1, RefreshLabel2, HoverLabel}
         For i As Integer = 0 To handledControls.Length - 1
             ApplyControlSettings(handledControls(i), CStr(8 + (i Mod 8) * 96), CStr(224 + (i \ 8) * 44), "88", "36", "MS UI Gothic", 9, "R")
+            handledControls(i).BringToFront() ' above the page's Panel, which spans it
         Next
 
         ' Unlike the earlier calls gated on the check boxes, this centering always runs, and only
