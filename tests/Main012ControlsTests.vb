@@ -87,6 +87,7 @@ Public Class Main012ControlsTests
         Dim f As Object = Invoke(Lists, "MainWindow")
         Dim records As Func(Of Integer) = Function() CType(S("SelectedEntries"), Array).Length
         SetS("ClickCount", 0) : SetS("DragStartX", 0) : SetS("ReadyCount", 0) : SetS("ReadCount", 0)
+        Invoke(f, "SetTime", Now.AddMinutes(3)) ' the time is set first: the buttons' states follow the editor (UpdateButtonStates)
         Dim before As Integer = records()
         OnItsPage(f, "AddButton").PerformClick()
         Dim notice As Form = Application.OpenForms.Cast(Of Form)().Last(Function(o) o.GetType().Name = "RunNoticeForm")
