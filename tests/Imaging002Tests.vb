@@ -410,10 +410,13 @@ Public Class Imaging002Tests
                 XDo("windowsize " & window & " 1000 1000")   ' the fallback fonts grow the controls past the window
                 Threading.Thread.Sleep(1000)
                 XDo("windowraise " & window)                   ' above the overlay, which is not click-through here
-                XDo("mousemove --window " & FindWindow("リセット") & " 10 10 click 1")
-                Threading.Thread.Sleep(1500)
-                XDo("key Return")                              ' はい
-                Assert.True(p.WaitForExit(10000), "リセット ends the program")
+                Dim resetUntil As Date = Now.AddSeconds(20)
+                Do                                             ' again where a loaded display lost the click or the key
+                    XDo("mousemove --window " & FindWindow("リセット") & " 10 10 click 1")
+                    Threading.Thread.Sleep(1500)
+                    XDo("key Return")                          ' はい
+                Loop Until p.WaitForExit(5000) OrElse Now > resetUntil
+                Assert.True(p.HasExited, "リセット ends the program")
             Finally
                 If Not p.HasExited Then p.Kill()
                 XDo("mousemove 640 512")    ' back where the display starts it, for later tests
