@@ -660,6 +660,18 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
+    Public Sub ModeChosenWithAPressOnTheBoxKeepsTheMinutesWhenTheHourChanges()
+        Dim form As Form = WithRecords(1)
+        Dim modes As ComboBox = DirectCast(Ctl(form, "ComboBox4"), ComboBox)
+        SetState("OpenCount", 0) : modes.SelectedIndex = -1   ' as a 起動後 record leaves the editor
+        Raise(modes, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))   ' Mono raises no MouseClick when the list opens
+        modes.SelectedIndex = 2   ' 毎日
+        Invoke(form, "SetTime", #9:07:00 PM#)
+        DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value = 20
+        Assert.Equal("2 20:7", GetState("OpenCount") & " " & DirectCast(Ctl(form, "NumericUpDown2"), NumericUpDown).Value & ":" & DirectCast(Ctl(form, "NumericUpDown1"), NumericUpDown).Value)
+    End Sub
+
+    <Fact>
     Public Sub RecordsThatShareTheSelectedExeAreUncheckedThenDeletedFromItsMenu()
         Dim form As Form = WithRecords(4, "memo.txt")
         HelperRecord(1, 2, #7:00:00 AM#, "Title", "休止")

@@ -219,7 +219,7 @@ Partial Public Class MainForm2
         _itemMeasured = True
     End Sub
 
-    Private Sub OnMouseSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox4.MouseClick
+    Private Sub OnMouseSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox4.MouseClick, ComboBox4.MouseDown
         PendingRefresh = True
     End Sub
 
