@@ -539,14 +539,26 @@ Partial Public Class MainForm2
         ApplyControlSettings(HelpButton, "472", "140", "96", "36", "MS UI Gothic", 9, "R")
         ApplyControlSettings(HibernateButton, "576", "140", "96", "36", "MS UI Gothic", 9, "R")
         ApplyControlSettings(RegisterButton, "680", "140", "96", "36", "MS UI Gothic", 9, "R")
-        ' The buttons, links and labels that a handler serves and no line above places: rows of eight
+        ' The controls that a handler or a caller names and no line above places: rows of eight
         ' below the details page's own controls, which the page scrolls to (places inferred; README).
         Dim handledControls As Control() = {LaunchButton, RunItemButton, FirstSourceButton, FirstTargetButton, PrimaryClearButton, SecondaryClearButton, RenameCurrentButton, RenameOtherButton, _
             CopyFirstButton, CopySecondButton, CopyFocusedButton, ExecuteLink, SettingsButton, OpenFolderButton, AddScreenSaverButton, MigrateToEdgeButton, _
             ImportSettingsButton, DeleteBackupsButton, RemoveMinorButton, PropertyTrayButton, MenuButton, OtherButton1, OtherButton2, AutoCheckBox, _
-            PrimaryEntryLabel, SecondaryEntryLabel, RefreshLabel1, RefreshLabel2, HoverLabel}
+            PrimaryEntryLabel, SecondaryEntryLabel, RefreshLabel1, RefreshLabel2, HoverLabel, _
+            ApplyNameButton, BasePanel, ChangeExeButton, ChangeFileButton, CountsPanel, DeleteUnusedButton, DetailLabel, Interval500RadioButton, _
+            Interval1000RadioButton, Interval2000RadioButton, Interval4000RadioButton, OptionComboBox1, OptionComboBox2, OptionComboBox3, OptionComboBox4, OptionComboBox5, _
+            RemoveUnusedExeButton, RemoveUnusedFilesButton, RemoveUnusedOptionsButton, ActionButton1, ActionButton2, btfast, Button継続, Button機能停止, _
+            Button軽微作業, C起動ボタン, C終了, ComboBoxMode, ContentPanel, DetailPanel, DetailPicture, DisplayBox1, _
+            DisplayBox2, DisplayBox3, DisplayBox4, DisplayPanel, EntryList, EntryPanel, EntryPictureBox, ewp, _
+            ewq, ewr, ewt, ewu, ewv, eww, exz, eye, _
+            fib, FocusTargetControl, FramedPanel1, FramedPanel2, FramedPanel3, HeaderPanel, IEも開く, ItemDisplay, _
+            ItemPanel1, ItemPanel2, ItemPanel3, ItemPanel4, ListDisplay1, ListDisplay2, ListDisplay3, ListDisplay4, _
+            ListEditButton, ListFooterPicture, ListHeaderPicture, ListScrollButton, MainPanel, MidnightCheckBox, MoveModeCheck, NextButton, _
+            OptionsView, OptionTextBox, pic_all, pic_disable, pic_up, PictureBamen定位置, QuestionButton, RulePanel, _
+            RunButton, RunSelectedButton, ScheduleListView, SideMenuPanel, SourcePanel, TargetPanel, ToolPanel, UpperPanel, _
+            ViewerPanel, クリックして記録書き込み, ログ_起動記録, 予約を設定, 実行, 起動時に選択再IEも開く}
         For i As Integer = 0 To handledControls.Length - 1
-            ApplyControlSettings(handledControls(i), CStr(8 + (i Mod 8) * 96), CStr(224 + (i \ 8) * 44), "88", "36", "MS UI Gothic", 9, "R")
+            ApplyControlSettings(handledControls(i), CStr(8 + (i Mod 8) * 96), CStr(880 + (i \ 8) * 44), "88", "36", "MS UI Gothic", 9, "R")
             handledControls(i).BringToFront() ' above the page's Panel, which spans it
         Next
 

@@ -1525,6 +1525,13 @@ Partial Public Class MainForm2
         Me.ImportSettingsButton.Text = "他の設定から読込" : Me.DeleteBackupsButton.Text = "予備保存削除" : Me.RemoveMinorButton.Text = "小規模化" : Me.PropertyTrayButton.Text = "プロパティ表示トレイ"
         Me.MenuButton.Text = "メニュー" : Me.OtherButton1.Text = "他" : Me.OtherButton2.Text = "他" : Me.AutoCheckBox.Text = "自動"
         Me.PrimaryEntryLabel.Text = "前オプション" : Me.SecondaryEntryLabel.Text = "後オプション" : Me.RefreshLabel1.Text = "再表示" : Me.RefreshLabel2.Text = "再表示" : Me.HoverLabel.Text = "表示"
+        Me.ApplyNameButton.Text = "ラベル決定" : Me.ChangeExeButton.Text = "EXE変更" : Me.ChangeFileButton.Text = "ファイル変更" : Me.DeleteUnusedButton.Text = "未使用未登録ファイル削除"
+        Me.Interval500RadioButton.Text = "0.5秒" : Me.Interval1000RadioButton.Text = "1秒" : Me.Interval2000RadioButton.Text = "2秒" : Me.Interval4000RadioButton.Text = "4秒"
+        Me.RemoveUnusedExeButton.Text = "未使用EXE削除" : Me.RemoveUnusedFilesButton.Text = "未使用ファイル削除" : Me.RemoveUnusedOptionsButton.Text = "未使用オプション削除"
+        Me.btfast.Text = "高速" : Me.Button継続.Text = "継続" : Me.Button機能停止.Text = "機能停止" : Me.Button軽微作業.Text = "軽微作業" : Me.C起動ボタン.Text = "起動" : Me.C終了.Text = "終了"
+        Me.IEも開く.Text = "IEも開く" : Me.ListEditButton.Text = "リスト編集" : Me.ListScrollButton.Text = "リストスクロール" : Me.MidnightCheckBox.Text = "深夜表示" : Me.MoveModeCheck.Text = "移動"
+        Me.NextButton.Text = "次" : Me.QuestionButton.Text = "？" : Me.RunButton.Text = "実行" : Me.RunSelectedButton.Text = "選択実行" : Me.クリックして記録書き込み.Text = "クリックして記録書き込み"
+        Me.予約を設定.Text = "予約を設定" : Me.実行.Text = "実行" : Me.起動時に選択再IEも開く.Text = "起動時に選択再IEも開く"
         Me.MainTabPage.AutoScroll = True
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
