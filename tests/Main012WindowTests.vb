@@ -31,6 +31,23 @@ Public Class Main012WindowTests
     End Sub
 
     <Fact>
+    Public Sub SmallWindowRestoresTheMainWindowAtTheStartSize()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        Invoke(f, "ResetBaseSize") ' as MainForm2's load
+        Invoke(f, "ShowCentered") ' the start sizes the window
+        Dim start As Size = f.Size
+        Try
+            f.Size = New Size(start.Width \ 2, start.Height \ 2) ' as openbox mapped it again: its size during the load
+            Dim forms As Object = f.GetType().Assembly.GetType("App.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+            Dim small As Form = CType(forms.GetType().GetProperty("MainForm").GetValue(forms), Form)
+            GetType(Control).GetMethod("OnGotFocus", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(small, {EventArgs.Empty}) ' the small window clicked
+            Assert.Equal(start, f.Size)
+        Finally
+            CObj(f).ScaleFactor = 1.0F : Invoke(f, "ApplyScaledLayout") ' the design scale for other tests
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TrayMenuStopsContinuesOpensTheWindowAndExits()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
         Invoke(New Main012ListTests(), "StartedTaskbarForm") ' the items show the taskbar form too, as the start left it

@@ -133,6 +133,7 @@ Public Class MainForm
         If SharedState2.ReservedCode = 0 Then
             Me.BringToFront()
             MainFormInstance.BringToFront()
+            If Not MainFormInstance._startBounds.IsEmpty Then MainFormInstance.Bounds = MainFormInstance._startBounds : MainFormInstance._startBounds = Rectangle.Empty
         End If
     End Sub
 

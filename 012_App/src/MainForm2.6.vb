@@ -44,6 +44,8 @@ Partial Public Class MainForm2
         Me.Left = CInt(area.Width / 2 - BaseClientWidth * ScaleFactor / 2)
         Me.Top = CInt(area.Height / 2 - BaseClientHeight * ScaleFactor / 2)
         Me.Size = New Size(CInt(BaseClientWidth * ScaleFactor), CInt(BaseClientHeight * ScaleFactor))
+        ' Kept for the first restore: a window manager may map the window again at the size it had during the load.
+        _startBounds = New Rectangle(CInt(area.Width / 2 - BaseClientWidth * ScaleFactor / 2), CInt(area.Height / 2 - BaseClientHeight * ScaleFactor / 2), CInt(BaseClientWidth * ScaleFactor), CInt(BaseClientHeight * ScaleFactor))
         AppState.AutoSaveEnabled = False
         Me.Show()
         Me.Refresh()

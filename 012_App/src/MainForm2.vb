@@ -572,6 +572,7 @@ Partial Public Class MainForm2
     Public _savedHeight As Integer
     Public _savedLeft As Integer
     Public _savedTop As Integer
+    Public _startBounds As Rectangle
     ''' <summary>
     ''' Array fields are Nothing until assigned. Reading Length on one throws
     ''' NullReferenceException, and UBound throws ArgumentNullException, so check for Nothing
