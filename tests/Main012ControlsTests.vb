@@ -165,23 +165,27 @@ Public Class Main012ControlsTests
     End Sub
 
     <Fact>
-    Public Sub DraggingOnTheExeListScrollsIt()
+    Public Sub DraggingOnTheExeAndOptionListsScrollsThem()
         Dim f As Object = Invoke(Lists, "MainWindow")
         For i As Integer = 1 To 12
             f.RegisterExecutable(Path.Combine(Path.GetTempPath(), "main012-scroll-" & i & ".exe"))
         Next
-        Dim list As Control = CType(Ctl(f, "EntryListPicture"), Control)
         CType(f, Form).Show()
-        SetS("ScaleFactor", 0.0F)
-        Invoke(list, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 100, 0))
-        Invoke(list, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 20, 0)) ' dragged up 80 px
-        Invoke(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 20, 0))
-        Dim until As Date = Now.AddSeconds(2)
-        Do Until CSng(S("ScaleFactor")) > 0 OrElse Now > until
-            Application.DoEvents() : Threading.Thread.Sleep(20)
-        Loop
-        Assert.True(CSng(S("ScaleFactor")) > 0)
-        SetS("Offset", 0) : SetS("ScaleFactor", 0.0F)
+        ' Each list's drag leaves a step (Offset, ScrollOffset) that ScrollTimer spends on its position until an end.
+        For Each pair As String() In {New String() {"EntryListPicture", "ScaleFactor", "Offset"}, New String() {"TimelinePanel", "SnapY", "ScrollOffset"}}
+            Dim list As Control = CType(Ctl(f, pair(0)), Control)
+            Dim zero As Object = Convert.ChangeType(0, S(pair(1)).GetType())
+            SetS(pair(1), zero)
+            Invoke(list, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 100, 0))
+            Invoke(list, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 20, 0)) ' dragged up 80 px
+            Invoke(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 20, 0))
+            Dim until As Date = Now.AddSeconds(10)
+            Do Until CSng(S(pair(1))) > 0 AndAlso CInt(S(pair(2))) = 0 OrElse Now > until
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            Loop
+            Assert.True(CSng(S(pair(1))) > 0 AndAlso CInt(S(pair(2))) = 0, pair(0))
+            SetS(pair(2), 0) : SetS(pair(1), zero)
+        Next
     End Sub
     <Fact>
     Public Sub ClearButtonBelowTheDetailsPageClearsTheBeforeOptionWhenScrolledToAndClicked()

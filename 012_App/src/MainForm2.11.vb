@@ -668,7 +668,8 @@ Finish:
     End Sub
     ''' <summary>
     ''' ScrollTimer's tick: the EXE list (ScaleFactor) moves by the step that a drag or the wheel
-    ''' left in Offset, and the file list (DragStartY) by DropIndex, each stopping at its ends.
+    ''' left in Offset, the file list (DragStartY) by DropIndex and the option list (SnapY) by
+    ''' ScrollOffset, each stopping at its ends.
     ''' </summary>
     Private Sub ScrollLists(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollTimer.Tick
         If AppState.Offset <> 0 Then
@@ -682,6 +683,12 @@ Finish:
             AppState.DragStartY = Math.Max(0, Math.Min(last, AppState.DragStartY + AppState.DropIndex))
             If AppState.DragStartY = 0 OrElse AppState.DragStartY = last Then AppState.DropIndex = 0
             ListPanel.Refresh()
+        End If
+        If AppState.ScrollOffset <> 0 Then
+            Dim last As Single = Math.Max(0, (AppState.ScheduleRules.Length - 1) * AppState.PenWidth)
+            AppState.SnapY = CInt(Math.Max(0, Math.Min(last, AppState.SnapY + AppState.ScrollOffset)))
+            If AppState.SnapY = 0 OrElse AppState.SnapY = last Then AppState.ScrollOffset = 0
+            TimelinePanel.Refresh()
         End If
     End Sub
 End Class
