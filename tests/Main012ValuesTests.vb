@@ -66,6 +66,28 @@ Partial Public Class Main012ScheduleTests
         End Sub
 
         <Fact>
+        Public Sub RewriteConfirmationMarksOnlyTheOptionThatTheEditorChanged()
+            Dim form As Form = WithRecords(2, "memo.txt")
+            HelperRecord(1, 2, #7:00:00 AM#, "IconFilePath", " /前", "Category", " /後")
+            SetState("SelectedRow", 1) : SetState("ClickCount", 1) : SetState("DragStartX", 1) : SetState("OpenCount", 2)
+            Invoke(form, "SetTime", #8:30:00 AM#)
+            Ctl(form, "ThirdTextBox").Text = " /前"
+            Ctl(form, "FourthTextBox").Text = " /新"
+            Dim red As String = ""
+            Using confirm As Timer = Answer(Function(open)
+                                               If open.GetType().Name <> "ScheduleRegistrationForm" Then Return False
+                                               For Each label As String In {"NewOptionLabel", "NewOptionArgsLabel"}
+                                                   red &= (DirectCast(GetField(open, "_" & label), Label).ForeColor = Color.Red) & "|"
+                                               Next
+                                               DirectCast(GetField(open, "_NoButton"), Button).PerformClick()
+                                               Return True
+                                           End Function)
+                Invoke(form, "OpenEditor")
+            End Using
+            Assert.Equal("False|True|", red)
+        End Sub
+
+        <Fact>
         Public Sub RecordListKeepsItsOrderAfterARegistration()
             Dim form As Form = WithRecords(3, "memo.txt")
             HelperRecord(1, 2, #9:00:00 AM#)

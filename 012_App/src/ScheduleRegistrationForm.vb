@@ -196,12 +196,12 @@ Public Class ScheduleRegistrationForm
             NewFileLabel.ForeColor = Color.Red
         End If
         ' A label value is never compared by itself. It turns red together with its option.
-        If AppState.SelectedEntries(AppState.SelectedRow).IconFilePath <> AppState.MainFormInstance.OptionBeforeBox.Text Then
+        If AppState.SelectedEntries(AppState.SelectedRow).IconFilePath <> AppState.MainFormInstance.ThirdTextBox.Text Then
             NewOptionLabel.ForeColor = Color.Red
             NewLabelValueLabel.ForeColor = Color.Red
 
         End If
-        If AppState.SelectedEntries(AppState.SelectedRow).Category <> AppState.MainFormInstance.OptionAfterBox.Text Then
+        If AppState.SelectedEntries(AppState.SelectedRow).Category <> AppState.MainFormInstance.FourthTextBox.Text Then
             NewOptionArgsLabel.ForeColor = Color.Red
             NewSubLabelValueLabel.ForeColor = Color.Red
         End If
