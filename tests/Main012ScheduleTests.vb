@@ -363,11 +363,11 @@ Public Class Main012ScheduleTests
         File.WriteAllText(flag, "")
         HelperRecord(1, 2, #7:00:00 AM#, "Title", "休止", "WorkingFolder", Helper)
         SetState("SelectedRow", 1)
-        SetField(form, "_linkLabelExeLeft", 300)   ' where the list's paint draws the EXE's name
+        SetField(form, "_iconColumnX", 300)   ' where the list's paint draws the EXE's name
         Try
             Answering(Sub() ClickRecordList(form, 305), DialogResult.Yes)   ' 「休止」 を単体で開きますか？
         Finally
-            SetField(form, "_linkLabelExeLeft", 0)
+            SetField(form, "_iconColumnX", 0)
         End Try
         Assert.Equal("休止.exe", SelfTestAnswer(flag))
     End Sub
@@ -379,18 +379,20 @@ Public Class Main012ScheduleTests
         Using image As New Bitmap(30, 20)
             image.Save(picture, Drawing.Imaging.ImageFormat.Png)
         End Using
+        picture = Path.GetDirectoryName(picture) & "\" & Path.GetFileName(picture)   ' joined with "\" as the lists join it
+        SetItem(DirectCast(GetState("AlternateMenuItems"), Array), 1, "Title", picture)
         HelperRecord(1, 2, #7:00:00 AM#, "Height", 1, "WorkingFolder", picture)
         SetState("SelectedRow", 1)
-        SetField(form, "_linkLabelRecLeft", 400)   ' where the list's paint draws the file's name
+        SetField(form, "_thumbnailColumnX", 400)   ' where the list's paint draws the file's name
         Try
             ClickRecordList(form, 405)
         Finally
-            SetField(form, "_linkLabelRecLeft", 0)
+            SetField(form, "_thumbnailColumnX", 0)
         End Try
         Dim viewer As Object = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = "GifViewerForm")
-        Dim shown As String = viewer.FilePath & " " & viewer.Annotation & viewer.Caption
+        Dim shown As String = viewer.FilePath & " " & viewer.Annotation & viewer.Caption & viewer.GifImage.Width
         viewer.Close()
-        Assert.Equal(picture & " 毎日 07:00:00  ☑ ", shown)
+        Assert.Equal(picture & " 毎日 07:00:00  ☑ 30", shown)
     End Sub
 
     ''' <summary>The texts of the open notices (RunNoticeForm), which are closed.</summary>

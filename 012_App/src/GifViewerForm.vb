@@ -188,7 +188,7 @@ Public Class GifViewerForm
         End Try
 
         Try
-            GifImage = Image.FromFile(fileName)
+            GifImage = Image.FromFile(System.IO.Path.GetFullPath(fileName)) ' GDI+ under Mono takes no path written with "\"
         Catch
             IsBusy = False
             Exit Sub
@@ -242,7 +242,7 @@ Public Class GifViewerForm
         FileCopy(fileName, files)
         CopiedFilePath = files
         Try
-            GifImage = Image.FromFile(files)
+            GifImage = Image.FromFile(System.IO.Path.GetFullPath(files))
         Catch
             IsBusy = False
             Exit Sub

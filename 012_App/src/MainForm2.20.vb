@@ -93,7 +93,7 @@ Partial Public Class MainForm2
                 If previousSelected = AppState.SelectedRow Then
                     '単体でファイルを起動
                     MousePositionX = e.X
-                    w = _linkLabelRecLeft
+                    w = _thumbnailColumnX
                     ' The link hit zone runs from w − 2·font_size to w + 19·font_size. It is
                     ' stored rounded by CInt, which rounds halves to even. Example: w 100 and
                     ' font_size 1.5 give 97 to 128.5, stored as 97 and 128.
@@ -108,7 +108,7 @@ Partial Public Class MainForm2
                     End If
 
                     '単体でファイルを起動
-                    w = _linkLabelExeLeft
+                    w = _iconColumnX
                     _linkHitLeft = CInt(w - 2 * font_size)
                     _linkHitRight = CInt(w + 17 * font_size + 2 * font_size)
 

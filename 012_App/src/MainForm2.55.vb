@@ -13,7 +13,7 @@ Partial Public Class MainForm2
     Private _afterColumnLeft, _afterColumnRight, _afterColumnX, _beforeColumnLeft, _beforeColumnRight, _beforeColumnX As Integer
     Private _checkColumnLeft, _checkColumnRight, _exeColumnLeft, _exeColumnRight, _fileColumnLeft, _fileColumnRight As Integer
     Private _hideColumnLeft, _hideColumnRight, _iconColumnX, _selectedColumnX, _thumbnailColumnX, _timeColumnLeft, _timeColumnRight As Integer
-    Private _linkHitLeft, _linkHitRight, _linkLabelExeLeft, _linkLabelRecLeft, _splitLeft, _splitRight As Integer
+    Private _linkHitLeft, _linkHitRight, _splitLeft, _splitRight As Integer
     Private _holdCount, _nextWait, _tickCount, _screenHeight, _screenWidth, _workAreaHeight, _workAreaWidth As Integer
     Private _checkFontSize As Single, _trayFontRatio As Single = 1
     Private _scanStartedAt, _scanEndedAt, _viewerAlarmAt As Date
