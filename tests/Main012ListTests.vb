@@ -463,7 +463,10 @@ Public Class Main012ListTests
         Using bmp As New Bitmap(20, 20)
             bmp.Save(picture, Drawing.Imaging.ImageFormat.Png)
         End Using
+        picture = Path.GetDirectoryName(picture) & "\good.png"   ' joined with "\" as the lists join it
         f.RegisterItem(picture)
+        Dim thumbnail As Bitmap = CType(S("AlternateMenuItems"), Array).Cast(Of Object)().First(Function(item) CStr(item.Title) = picture).NormalBitmap
+        Assert.Equal(48, thumbnail.Width)   ' its thumbnail, not the plain icon
         Invoke(f, "OpenItem", "")
         Dim viewer As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(form) form.GetType().Name = "GifViewerForm")
         Assert.NotNull(viewer)

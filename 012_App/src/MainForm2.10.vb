@@ -554,7 +554,7 @@ SkipSetup:
         Select Case extension
             Case ".jpg", ".jpeg", ".jpe", ".jfif", ".png", ".bmp", ".dib", ".tiff", ".tif", ".gif", ".wmf", ".emf", ".exif"
                 Try
-                    Dim source As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(filePath)
+                    Dim source As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(System.IO.Path.GetFullPath(filePath)) ' GDI+ under Mono takes no path written with "\"
                     Dim thumb As New System.Drawing.Bitmap(48, 48)
                     Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(thumb)
                     ' Both corners of the source are mapped into the 48×48 space, and the image is
