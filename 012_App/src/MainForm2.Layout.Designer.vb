@@ -1183,7 +1183,7 @@ Partial Public Class MainForm2
         Me.MainTabPage.Controls.Add(Me.FirstActionButton)
         Me.TabPage2.Controls.Add(Me.FirstButton)
         Me.TabPage2.Controls.Add(Me.FirstButton2)
-        Me.MainTabPage.Controls.Add(Me.FirstCheckBox)
+        Me.FirstTabPage.Controls.Add(Me.FirstCheckBox)
         Me.MainTabPage.Controls.Add(Me.FirstCheckBox2)
         Me.MainTabPage.Controls.Add(Me.FirstComboBox)
         Me.MainTabPage.Controls.Add(Me.FirstDetailTextBox)
@@ -1516,7 +1516,7 @@ Partial Public Class MainForm2
         Me.DropExeButton.Text = "EXEドロップ" : Me.DropFileButton.Text = "ファイルドロップ" : Me.DuplicateCheckButton.Text = "重複チェック"
         Me.RefreshButton.Text = "今すぐ実行" : Me.ReportButton.Text = "使用状況" : Me.ExeReportButton.Text = "EXE一覧表"
         Me.FileReportButton.Text = "ファイル一覧表" : Me.LabelReportButton.Text = "ラベル一覧表" : Me.ResetButton.Text = "リセット"
-        Me.ResetKeepBackupsButton.Text = "全項目削除" : Me.HelpButton.Text = "ヘルプ" : Me.HibernateButton.Text = "休止" : Me.RegisterButton.Text = "なんでも登録"
+        Me.ResetKeepBackupsButton.Text = "全項目削除" : Me.HelpButton.Text = "ヘルプ" : Me.HibernateButton.Text = "休止" : Me.RegisterButton.Text = "なんでも登録" : Me.FirstCheckBox.Text = "実行しない"
         Me.MenuItem152.Text = "ラベル決定"
         Me.LaunchButton.Text = "EXE実行" : Me.RunItemButton.Text = "ファイル詳細" : Me.FirstSourceButton.Text = "EXE未選択" : Me.FirstTargetButton.Text = "ファイル未選択"
         Me.PrimaryClearButton.Text = "前クリア" : Me.SecondaryClearButton.Text = "後クリア" : Me.RenameCurrentButton.Text = "前ラベル変更" : Me.RenameOtherButton.Text = "後ラベル変更"
