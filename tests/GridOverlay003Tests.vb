@@ -1,4 +1,4 @@
-Imports GridOverlay
+﻿Imports GridOverlay
 
 ''' <summary>方眼紙表示1.exe (003_GridOverlay).</summary>
 Public Class GridOverlay003Tests
@@ -207,9 +207,12 @@ Public Class GridOverlay003Tests
             Try
                 Threading.Thread.Sleep(5000)
                 Assert.False(p.HasExited)
-                XDo("windowraise " & FindWindow("方眼紙表示"))      ' above the grid, which is not click-through here
-                XDo("mousemove --window " & FindWindow("終了") & " 10 10 click 1")
-                Assert.True(p.WaitForExit(10000), "終了 ends the program")
+                Dim until As Date = Now.AddSeconds(20)
+                Do                                              ' again where a loaded display was not up yet or lost the click
+                    XDo("windowraise " & FindWindow("方眼紙表示"))  ' above the grid, which is not click-through here
+                    XDo("mousemove --window " & FindWindow("終了") & " 10 10 click 1")
+                Loop Until p.WaitForExit(5000) OrElse Now > until
+                Assert.True(p.HasExited, "終了 ends the program")
             Finally
                 If Not p.HasExited Then p.Kill()
                 XDo("mousemove 640 512")    ' back where the display starts it, for later tests
@@ -286,7 +289,7 @@ Friend Module Dialogs
 
     ''' <summary>The X window of a control or form by its caption (xdotool's own name search misses Japanese names).</summary>
     Public Function FindWindow(caption As String) As String
-        Dim info As New ProcessStartInfo("xdotool", "search --name .") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim info As New ProcessStartInfo("xdotool", "search --onlyvisible --name .") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using p As Process = Process.Start(info)
             For Each id As String In p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
                 Dim nameInfo As New ProcessStartInfo("xdotool", "getwindowname " & id) With {.UseShellExecute = False, .RedirectStandardOutput = True}
