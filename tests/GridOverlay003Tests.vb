@@ -1,4 +1,5 @@
-﻿Imports GridOverlay
+﻿Imports System.Linq
+Imports GridOverlay
 
 ''' <summary>方眼紙表示1.exe (003_GridOverlay).</summary>
 Public Class GridOverlay003Tests
@@ -203,6 +204,7 @@ Public Class GridOverlay003Tests
     <Fact>
     Public Sub ExitButtonEndsTheProgram()
         Dim home As String = NewHome()
+        Dim others As List(Of String) = WindowsNamed("終了") ' this process's (012's C終了)
         Using p As Process = StartExe(Exe, "", home)
             Try
                 Threading.Thread.Sleep(5000)
@@ -210,7 +212,7 @@ Public Class GridOverlay003Tests
                 Dim until As Date = Now.AddSeconds(20)
                 Do                                              ' again where a loaded display was not up yet or lost the click
                     XDo("windowraise " & FindWindow("方眼紙表示"))  ' above the grid, which is not click-through here
-                    XDo("mousemove --window " & FindWindow("終了") & " 10 10 click 1")
+                    XDo("mousemove --window " & FindWindow("終了", others) & " 10 10 click 1")
                 Loop Until p.WaitForExit(5000) OrElse Now > until
                 Assert.True(p.HasExited, "終了 ends the program")
             Finally
@@ -287,17 +289,11 @@ Friend Module Dialogs
         t.Start()
     End Sub
 
-    ''' <summary>The X window of a control or form by its caption (xdotool's own name search misses Japanese names).</summary>
-    Public Function FindWindow(caption As String) As String
-        Dim info As New ProcessStartInfo("xdotool", "search --onlyvisible --name .") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Process = Process.Start(info)
-            For Each id As String In p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Dim nameInfo As New ProcessStartInfo("xdotool", "getwindowname " & id) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-                Using q As Process = Process.Start(nameInfo)
-                    If q.StandardOutput.ReadToEnd().TrimEnd(ChrW(10)) = caption Then Return id
-                End Using
-            Next
-        End Using
-        Return ""
+    ''' <summary>
+    ''' The X window of a control or form by its caption (xdotool's own name search misses Japanese names),
+    ''' leaving out the given ones: windows of the same name that were up before the program started.
+    ''' </summary>
+    Public Function FindWindow(caption As String, Optional others As IEnumerable(Of String) = Nothing) As String
+        Return If(WindowsNamed(caption).Except(If(others, New String() {})).FirstOrDefault(), "")
     End Function
 End Module

@@ -401,6 +401,7 @@ Public Class Imaging002Tests
         Dim home As String = NewHomeWithPictures()
         Dim flag As String = Path.Combine(AppData(), "TestFile.Flag")
         Dim other As String = Path.Combine(DataFolder, "other.dat")
+        Dim others As List(Of String) = WindowsNamed("リセット") ' this process's (012's ResetButton)
         Using p As Process = StartExe(Exe, "", home)
             Try
                 Threading.Thread.Sleep(5000)
@@ -412,7 +413,7 @@ Public Class Imaging002Tests
                 XDo("windowraise " & window)                   ' above the overlay, which is not click-through here
                 Dim resetUntil As Date = Now.AddSeconds(20)
                 Do                                             ' again where a loaded display lost the click or the key
-                    XDo("mousemove --window " & FindWindow("リセット") & " 10 10 click 1")
+                    XDo("mousemove --window " & FindWindow("リセット", others) & " 10 10 click 1")
                     Threading.Thread.Sleep(1500)
                     XDo("key Return")                          ' はい
                 Loop Until p.WaitForExit(5000) OrElse Now > resetUntil

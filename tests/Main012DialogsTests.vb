@@ -10,15 +10,6 @@ Public Class Main012DialogsTests
 
     Private Shared ReadOnly MainExe As String = Path.Combine(MainFolder, "起動時刻管理02.exe")
 
-    ''' <summary>The visible windows of this display whose name is the given one.</summary>
-    Private Shared Function WindowsNamed(name As String) As List(Of String)
-        Dim found As New List(Of String)
-        For Each id As String In XOut("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If XOut("getwindowname " & id).Trim() = name Then found.Add(id)
-        Next
-        Return found
-    End Function
-
     Private Shared Function Width(id As String) As Integer
         Dim geometry As String = XOut("getwindowgeometry " & id)
         Dim at As Integer = geometry.IndexOf("Geometry: ")
@@ -58,6 +49,7 @@ Public Class Main012DialogsTests
 
             ' A window manager closes the main window as its close box does; 終了 answers the confirmation.
             wm = New WindowManager()
+            Dim others As List(Of String) = WindowsNamed("終了") ' the main window's own 終了 (C終了), not the confirmation's
             until = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
             Do
                 Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
@@ -65,7 +57,7 @@ Public Class Main012DialogsTests
                 If main IsNot Nothing Then XDo("windowactivate --sync " & main)
                 XDo("key alt+F4")
                 Thread.Sleep(1500)
-                Dim answer As String = WindowsNamed("終了").FirstOrDefault()
+                Dim answer As String = WindowsNamed("終了").Except(others).FirstOrDefault()
                 If answer IsNot Nothing Then XDo("mousemove --window " & answer & " 4 4 click 1") : Exit Do
             Loop
             Assert.True(program.WaitForExit(30000), "the program did not end")

@@ -121,6 +121,15 @@ Public Module Suite
         End Using
     End Function
 
+    ''' <summary>The visible windows of this display whose name is the given one.</summary>
+    Public Function WindowsNamed(name As String) As List(Of String)
+        Dim found As New List(Of String)
+        For Each id As String In XOut("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            If XOut("getwindowname " & id).Trim() = name Then found.Add(id)
+        Next
+        Return found
+    End Function
+
     Private Const Any As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
     ''' <summary>Calls a private member (a handler) of a form as its event would.</summary>
