@@ -44,6 +44,7 @@ Public Class Main012ListTests
         SetS("SelectedEntries", Array.CreateInstance(CType(S("SelectedEntries"), Array).GetType().GetElementType(), 1))
         SetRecord(0, "AlphaLevel", CByte(14))
         SetS("ClickCount", 0) : SetS("DragStartX", 0) : SetS("DragStartY", 0) : SetS("SnapX", 0) : SetS("SnapY", 0) : SetS("SelectedRow", 0)
+        SetS("ReadyCount", 0) : SetS("ReadCount", 0) ' the options selected, in the new option list (an earlier test's index may lie past its end)
         Return f
     End Function
 
