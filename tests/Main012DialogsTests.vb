@@ -16,13 +16,6 @@ Public Class Main012DialogsTests
         Return If(at < 0, 0, CInt(Val(geometry.Substring(at + 10).Split("x"c)(0))))
     End Function
 
-    ''' <summary>Where a window is on the screen (getwindowgeometry's Position).</summary>
-    Private Shared Function Place(id As String) As Point
-        Dim geometry As String = XOut("getwindowgeometry " & id)
-        Dim xy() As String = geometry.Substring(geometry.IndexOf("Position: ") + 10).Split(" "c)(0).Split(","c)
-        Return New Point(CInt(Val(xy(0))), CInt(Val(xy(1))))
-    End Function
-
     <Fact>
     Public Sub ClosingTheMainWindowThroughItsConfirmationSavesTheData()
         Dim home As String = NewHome()
@@ -59,16 +52,14 @@ Public Class Main012DialogsTests
             until = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
             Do
                 Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
-                main = WindowsNamed("EXE起動時刻管理").FirstOrDefault(Function(id) Width(id) > 600) ' found again: Mono may recreate the window
+                main = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Width(id) > 600) ' found again: Mono may recreate the window
                 If main IsNot Nothing Then XDo("windowactivate --sync " & main)
                 XDo("key alt+F4")
                 Thread.Sleep(1500)
-                Dim question As String = WindowsNamed("起動時刻管理を終了しますか").FirstOrDefault()
-                If question IsNot Nothing Then ' its 終了 is the one nearest to it (the main window's C終了, also 終了, lies far below)
-                    Dim near As Point = Place(question)
-                    Dim answer As String = WindowsNamed("終了").OrderBy(Function(id) Math.Abs(Place(id).X - near.X) + Math.Abs(Place(id).Y - near.Y)).First()
-                    XDo("mousemove --window " & answer & " 4 4 click 1") : Exit Do
-                End If
+                ' The forms and their own controls only: the main window's C終了 (also 終了) lies deeper, on its page, and
+                ' a scan of all its controls outlasts the 7 s after which the confirmation closes itself as 継続.
+                Dim answer As String = WindowsNamed("終了", 4).FirstOrDefault()
+                If answer IsNot Nothing Then XDo("mousemove --window " & answer & " 4 4 click 1") : Exit Do
             Loop
             Assert.True(program.WaitForExit(30000), "the program did not end")
             For Each name As String In saved

@@ -121,10 +121,10 @@ Public Module Suite
         End Using
     End Function
 
-    ''' <summary>The visible windows of this display whose name is the given one.</summary>
-    Public Function WindowsNamed(name As String) As List(Of String)
+    ''' <summary>The visible windows of this display whose name is the given one (to the given depth: 2 is a form under openbox, 4 its own controls).</summary>
+    Public Function WindowsNamed(name As String, Optional depth As Integer = -1) As List(Of String)
         Dim found As New List(Of String)
-        For Each id As String In XOut("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        For Each id As String In XOut("search --onlyvisible --maxdepth " & depth & " --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
             If XOut("getwindowname " & id).Trim() = name Then found.Add(id)
         Next
         Return found
