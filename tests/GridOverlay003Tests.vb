@@ -1,4 +1,4 @@
-﻿Imports System.Linq
+Imports System.Linq
 Imports GridOverlay
 
 ''' <summary>方眼紙表示1.exe (003_GridOverlay).</summary>
