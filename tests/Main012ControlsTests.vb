@@ -216,13 +216,13 @@ Public Class Main012ControlsTests
         Invoke(Lists, "SetRecord", 0, "Width", 1) ' the record runs the EXE
         Dim runs As Func(Of Integer) = Function() If(File.Exists(exe & ".runs"), File.ReadAllLines(exe & ".runs").Length, 0)
         For i As Integer = 1 To 2
+            Threading.Thread.Sleep(2100) ' a run in the same or the next second as the last (this test's or an earlier test's) is skipped, as written
             CType(Ctl(f, "MenuItem21"), ToolStripItem).PerformClick() ' 今すぐ実行
             Dim until As Date = Now.AddSeconds(5)
             Do Until runs() = i OrElse Now > until
                 Threading.Thread.Sleep(100)
             Loop
             Assert.Equal(i, runs())
-            Threading.Thread.Sleep(2100) ' a run in the same or the next second is skipped, as written
         Next
     End Sub
 End Class
