@@ -33,7 +33,7 @@ Public Class Main012DialogsTests
         Try
             ' The start, its notices answered, up to the main window (MainForm2, scaled from 964 x 569).
             Dim main As String = ""
-            Dim until As Date = Now.AddSeconds(600) ' 4 min alone: the scans for its notices are slow, and slower on a loaded machine
+            Dim until As Date = Now.AddSeconds(600) ' the start takes about 4 min alone (its notices wait for their answers), more on a loaded machine
             Do While main = "" OrElse WindowsNamed("初期設定中").Count > 0 OrElse Not saved.All(Function(n) File.Exists(Path.Combine(folder, n)))
                 Assert.True(Now < until AndAlso Not program.HasExited, "the start did not reach the main window")
                 For Each answer As String In WindowsNamed("OK").Concat(WindowsNamed("Yes")).Concat(WindowsNamed("新規")) ' 新規: the オプションの保存 of the shipped samples, as the start test answers it
