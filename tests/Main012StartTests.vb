@@ -25,7 +25,7 @@ Public Class Main012StartTests
     ''' picker, the start test's explanation, the first-run offers; 新規 to オプションの保存, which a default row of the
     ''' shipped samples asks when its option is like the selected one) until done() holds.
     ''' </summary>
-    Private Shared Function RunUntil(home As String, done As Func(Of Boolean), Optional seconds As Integer = 300) As Process
+    Private Shared Function RunUntil(home As String, done As Func(Of Boolean), Optional seconds As Integer = 600) As Process ' 3 min alone (its notices wait for their answers); past 300 s under the full run's load
         Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
             bridge.WaitForExit()
         End Using
@@ -33,8 +33,9 @@ Public Class Main012StartTests
         Dim until As Date = Now.AddSeconds(seconds)
         Do Until done()
             If Now > until OrElse p.HasExited Then
+                Dim ended As String = If(p.HasExited, "the program ended (exit code " & p.ExitCode & ")", "the start did not finish")
                 If Not p.HasExited Then p.Kill()
-                Throw New Xunit.Sdk.XunitException("the start did not finish; windows: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
+                Throw New Xunit.Sdk.XunitException(ended & "; windows: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
             End If
             For Each w As KeyValuePair(Of String, String) In Windows()
                 If w.Value = "OK" OrElse w.Value = "Yes" OrElse w.Value = "新規" Then XDo("mousemove --window " & w.Key & " 3 3 click 1")

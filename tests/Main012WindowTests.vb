@@ -146,7 +146,7 @@ Public Class Main012WindowTests
         Dim fitted As Func(Of Boolean) =
             Function() CType(Invoke(start, "Windows"), List(Of KeyValuePair(Of String, String))).Exists(
                 Function(w) w.Value = "EXE起動時刻管理" AndAlso CInt(Invoke(start, "WindowWidth", w.Key)) > area * 0.95 AndAlso CInt(Invoke(start, "WindowWidth", w.Key)) <= area)
-        Dim p As Process = CType(Invoke(start, "RunUntil", NewHome(), fitted, 300), Process)
+        Dim p As Process = CType(Invoke(start, "RunUntil", NewHome(), fitted, 600), Process)
         p.Kill()
         p.WaitForExit()
     End Sub
