@@ -8,14 +8,6 @@ Imports System.Threading
 ''' </summary>
 Public Class Main012DialogsTests
 
-    Private Shared ReadOnly MainExe As String = Path.Combine(MainFolder, "起動時刻管理02.exe")
-
-    Private Shared Function Width(id As String) As Integer
-        Dim geometry As String = XOut("getwindowgeometry " & id)
-        Dim at As Integer = geometry.IndexOf("Geometry: ")
-        Return If(at < 0, 0, CInt(Val(geometry.Substring(at + 10).Split("x"c)(0))))
-    End Function
-
     <Fact>
     Public Sub ClosingTheMainWindowThroughItsConfirmationSavesTheData()
         Dim home As String = NewHome()
@@ -23,25 +15,13 @@ Public Class Main012DialogsTests
             shown.Hide()
         Next
         Application.DoEvents() ' sends the hiding to the display: else the main window of this process stays up there, and is the one closed
-        Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
-            bridge.WaitForExit()
-        End Using
         Dim folder As String = Path.Combine(AppData(), "Galrero", "起動時刻管理2")
         Dim saved() As String = {"保存ExeFile.dat", "保存NormalFile.dat", "保存SwitchFile.dat", "保存RecordFile.dat", "起動時刻管理設定.dat"}
-        Dim program As Process = StartExe(MainExe, "", home)
+        Dim program As Process = Nothing
         Dim wm As WindowManager = Nothing
         Try
-            ' The start, its notices answered, up to the main window (MainForm2, scaled from 964 x 569).
-            Dim main As String = ""
-            Dim until As Date = Now.AddSeconds(600) ' the start takes about 4 min alone (its notices wait for their answers), more on a loaded machine
-            Do While main = "" OrElse WindowsNamed("初期設定中").Count > 0 OrElse Not saved.All(Function(n) File.Exists(Path.Combine(folder, n)))
-                Assert.True(Now < until AndAlso Not program.HasExited, "the start did not reach the main window")
-                For Each answer As String In WindowsNamed("OK").Concat(WindowsNamed("Yes")).Concat(WindowsNamed("新規")) ' 新規: the オプションの保存 of the shipped samples, as the start test answers it
-                    XDo("mousemove --window " & answer & " 3 3 click 1")
-                Next
-                main = WindowsNamed("EXE起動時刻管理").FirstOrDefault(Function(id) Width(id) > 600)
-                Thread.Sleep(2000)
-            Loop
+            ' The start, its notices answered as the start test answers them, up to the main window and the saved lists.
+            program = Main012StartTests.RunUntil(home, Function() saved.All(Function(n) File.Exists(Path.Combine(folder, n))) AndAlso Main012StartTests.MainWindowShown())
             Thread.Sleep(3000)
             Assert.False(program.HasExited, "the program ended by itself after its start")
             Dim before As Date = Now
@@ -49,10 +29,10 @@ Public Class Main012DialogsTests
 
             ' A window manager closes the main window as its close box does; 終了 answers the confirmation.
             wm = New WindowManager()
-            until = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
+            Dim until As Date = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
             Do
                 Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
-                main = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Width(id) > 600) ' found again: Mono may recreate the window
+                Dim main As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Main012StartTests.WindowWidth(id) > 600) ' found again: Mono may recreate the window
                 If main IsNot Nothing Then XDo("windowactivate --sync " & main)
                 XDo("key alt+F4")
                 Thread.Sleep(1500)
@@ -66,7 +46,7 @@ Public Class Main012DialogsTests
                 Assert.True(File.GetLastWriteTime(Path.Combine(folder, name)) > before, name & " not saved at the exit")
             Next
         Finally
-            If Not program.HasExited Then program.Kill()
+            If program IsNot Nothing AndAlso Not program.HasExited Then program.Kill()
             If wm IsNot Nothing Then wm.Dispose()
         End Try
     End Sub

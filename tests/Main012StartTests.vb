@@ -12,7 +12,7 @@ Public Class Main012StartTests
     Private Shared ReadOnly MainExe As String = Path.Combine(MainFolder, "起動時刻管理02.exe")
 
     ''' <summary>The visible windows of this display, id and name.</summary>
-    Private Shared Function Windows() As List(Of KeyValuePair(Of String, String))
+    Friend Shared Function Windows() As List(Of KeyValuePair(Of String, String))
         Dim found As New List(Of KeyValuePair(Of String, String))
         For Each id As String In XOut("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
             found.Add(New KeyValuePair(Of String, String)(id, XOut("getwindowname " & id).Trim()))
@@ -25,7 +25,7 @@ Public Class Main012StartTests
     ''' picker, the start test's explanation, the first-run offers; 新規 to オプションの保存, which a default row of the
     ''' shipped samples asks when its option is like the selected one) until done() holds.
     ''' </summary>
-    Private Shared Function RunUntil(home As String, done As Func(Of Boolean), Optional seconds As Integer = 600) As Process ' 3 min alone (its notices wait for their answers); past 300 s under the full run's load
+    Friend Shared Function RunUntil(home As String, done As Func(Of Boolean), Optional seconds As Integer = 600) As Process ' 3 min alone (its notices wait for their answers); past 300 s under the full run's load
         Using bridge As Process = Process.Start("bash", """" & Path.Combine(RepoRoot, "012_App", "windows-tools.sh") & """")
             bridge.WaitForExit()
         End Using
@@ -45,7 +45,7 @@ Public Class Main012StartTests
         Return p
     End Function
 
-    Private Shared Function WindowWidth(id As String) As Integer
+    Friend Shared Function WindowWidth(id As String) As Integer
         Dim geometry As String = XOut("getwindowgeometry " & id)
         Dim at As Integer = geometry.IndexOf("Geometry: ")
         If at < 0 Then Return 0
@@ -57,7 +57,7 @@ Public Class Main012StartTests
     End Function
 
     ''' <summary>The main window (MainForm2, scaled from 964 x 569) is up and the wait window gone.</summary>
-    Private Shared Function MainWindowShown() As Boolean
+    Friend Shared Function MainWindowShown() As Boolean
         Dim shown As List(Of KeyValuePair(Of String, String)) = Windows()
         Return shown.Exists(Function(w) w.Value = "EXE起動時刻管理" AndAlso WindowWidth(w.Key) > 600) AndAlso
             Not shown.Exists(Function(w) w.Value = "初期設定中")

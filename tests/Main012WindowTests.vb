@@ -141,12 +141,11 @@ Public Class Main012WindowTests
     ''' </summary>
     <Fact>
     Public Sub AcceptedTourOfferOfTheFirstStartFitsTheWindowToTheScreenWidth()
-        Dim start As New Main012StartTests()
         Dim area As Integer = Screen.PrimaryScreen.WorkingArea.Width
         Dim fitted As Func(Of Boolean) =
-            Function() CType(Invoke(start, "Windows"), List(Of KeyValuePair(Of String, String))).Exists(
-                Function(w) w.Value = "EXE起動時刻管理" AndAlso CInt(Invoke(start, "WindowWidth", w.Key)) > area * 0.95 AndAlso CInt(Invoke(start, "WindowWidth", w.Key)) <= area)
-        Dim p As Process = CType(Invoke(start, "RunUntil", NewHome(), fitted, 600), Process)
+            Function() Main012StartTests.Windows().Exists(
+                Function(w) w.Value = "EXE起動時刻管理" AndAlso Main012StartTests.WindowWidth(w.Key) > area * 0.95 AndAlso Main012StartTests.WindowWidth(w.Key) <= area)
+        Dim p As Process = Main012StartTests.RunUntil(NewHome(), fitted)
         p.Kill()
         p.WaitForExit()
     End Sub
