@@ -29,7 +29,7 @@ Public Class ViewerCommand013Tests
                 Dim shown As Boolean = Video.WaitFor(Function()
                                                          Application.DoEvents()
                                                          Return Window("Viewerコマンド設定") IsNot Nothing
-                                                     End Function, 20)
+                                                     End Function, 60) ' 20 s passed once under the full run's load
                 If Not shown Then Dispose()   ' the Using that would end them gets no object
                 Assert.True(shown, "the main window shows")
             End If
