@@ -399,7 +399,7 @@ Partial Public Class MainForm
                         Dim うんこ1 As String = ""
                         Dim 元ファイルパス１のＣＲＣ As String = ComputeFileHash(元ファイルパス１, "", うんこ1)
                         If 元ファイルパス１のＣＲＣ = 比較するＣＲＣ Then
-                            見つかったファイルパス = 元ファイルパス１
+                            見つかったファイルパス = AppState.CopyFilesFolder & "\" & System.IO.Path.GetFileName(元ファイルパス１)
                             Return True
                         End If
                     End If
