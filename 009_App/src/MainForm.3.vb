@@ -293,7 +293,7 @@ Partial Public Class MainForm
 
             filePath = AppState.FileItems(i).FileName
 
-            header = ""
+            header = "" : hashText = ""
             If File.Exists(filePath) Then
                 hashText = ComputeFileHash(filePath, "", header)
             ElseIf Directory.Exists(filePath) = True Then
