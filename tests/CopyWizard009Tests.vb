@@ -316,6 +316,19 @@ Public Class CopyWizard009Tests
         Return p
     End Function
 
+    ''' <summary>With every exe and file resolved: 作成 builds the records, which are merged into this PC's lists and saved.</summary>
+    Private Sub BuildMergeAndSave()
+        Click("レコード情報作成")
+        Answer("OK")
+        WaitStep("レコード情報とコピー先のコンピュータ内の保存情報を合体させます")
+        Answer("OK")
+        WaitStep("生成合体した保存情報を所定のファイルに保存します")
+        Answer("Yes")
+        Answer("Yes")
+        Answer("OK")
+        WaitStep("コピー作業が終了したので")
+    End Sub
+
     ' ---- the jobs ------------------------------------------------------------------------
 
     <Fact>
@@ -521,15 +534,7 @@ Public Class CopyWizard009Tests
         ExeTakesTheDummy()
         FileTakesTheDummy()
         Answer("OK")
-        Click("レコード情報作成")
-        Answer("OK")
-        WaitStep("レコード情報とコピー先のコンピュータ内の保存情報を合体させます")
-        Answer("OK")
-        WaitStep("生成合体した保存情報を所定のファイルに保存します")
-        Answer("Yes")
-        Answer("Yes")
-        Answer("OK")
-        WaitStep("コピー作業が終了したので")
+        BuildMergeAndSave()
         Dim exes As String() = File.ReadAllLines(Path.Combine(Data("dst"), "保存ExeFile.dat"), Encoding.Unicode)
         Dim files As String() = File.ReadAllLines(Path.Combine(Data("dst"), "保存NormalFile.dat"), Encoding.Unicode)
         Dim records As String = Joined(File.ReadAllLines(Path.Combine(Data("dst"), "保存RecordFile.dat"), Encoding.Unicode))
@@ -541,6 +546,40 @@ Public Class CopyWizard009Tests
         Assert.Contains(Folder("dst") & "\EXE色々\Dummy.exe/0/なし_", exes)
         Assert.True(Directory.Exists(Path.Combine(Data("dst"), "保存設定")))
         Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub ASecondRoundFindsTheCarriedFileInCopyFilesAndAddsItNoMore()
+        MakeBothPcs()
+        ' As the first round left the destination: pic.png carried into CopyFiles and in its list of files.
+        Put(Path.Combine(Folder("dst"), "CopyFiles", "pic.png"), "pic")
+        SaveMainData("dst", {Path.Combine(Home("dst"), "Desktop", "other.exe")}, {Folder("dst") & "\CopyFiles\pic.png"}, {}, {Record("0  ", 0, 0, 0, 1), Record("1  other", 1, 1, 0, 1)})
+        SourceSavesToStick()
+        Dim p As Process = DestinationReads()
+        WaitFor("無いファイル一覧 全 4個 解決")
+        ExeTakesTheDummy()
+        Click("無いファイル一覧")
+        CloseWindow("ﾌｧｲﾙ　解決数")
+        Answer("OK")
+        Answer("OK")
+        WaitStep("いままで準備した保存情報からレコード情報を作成します")
+        Answer("OK")
+        BuildMergeAndSave()
+        Dim files As String() = File.ReadAllLines(Path.Combine(Data("dst"), "保存NormalFile.dat"), Encoding.Unicode)
+        Assert.Single(Array.FindAll(files, Function(l) l.Replace("/", "\").EndsWith("\CopyFiles\pic.png")))
+        Quit(p)
+    End Sub
+
+    <Fact>
+    Public Sub AMissingFileTravelsWithNoChecksum()
+        MakeBothPcs()
+        Dim gone As String = Path.Combine(Home("src"), "Documents", "gone.txt")
+        SaveMainData("src", {Path.Combine(Home("src"), "Desktop", "tool.exe")}, {Path.Combine(Home("src"), "Documents", "memo.txt"), gone}, {}, {Record("0  ", 0, 0, 0, 1), Record("1  tool", 1, 1, 0, 1)})
+        Quit(SourceFirstStep())
+        Dim rows As String() = File.ReadAllLines(Path.Combine(StickRecords, "保存File情報.dat"), Encoding.Unicode)
+        Dim at As Integer = Array.IndexOf(rows, gone)
+        ' After the path: kind, mapped path, number, 存在しない, time, then the checksum (memo.txt's before the mend).
+        Assert.Equal({"存在しない", ""}, {rows(at + 4), rows(at + 6)})
     End Sub
 
     <Fact>
