@@ -35,22 +35,34 @@ Public Class Main012ControlsTests
         Return button
     End Function
 
+    ''' <summary>Clicks the page's tab on the screen, as a user selects it (the tab change's handler runs, as after the start).</summary>
+    Private Shared Sub ClickTab(f As Form, page As TabPage)
+        Dim tabs As TabControl = CType(Ctl(f, "MainTabControl"), TabControl)
+        SetS("AutoSaveEnabled", False)
+        f.Location = Point.Empty ' in view (the list tests' set-up centres it on no screen)
+        Dim header As Rectangle = tabs.GetTabRect(tabs.TabPages.IndexOf(page))
+        If header.Right > tabs.Width - 40 Then
+            tabs.SelectedTab = page ' beyond the tab row's scroll arrows at this size, which bring it into the row
+        Else
+            Dim p As Point = tabs.PointToScreen(New Point(header.X + header.Width \ 2, header.Y + header.Height \ 2))
+            XDo("mousemove " & p.X & " " & p.Y & " click 1")
+        End If
+        Dim until As Date = Now.AddSeconds(5)
+        Do Until tabs.SelectedTab Is page OrElse Now > until
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        Loop
+        Assert.Same(page, tabs.SelectedTab)
+    End Sub
+
     <Fact>
     Public Sub EachTabPageShowsItsControlsWhenItsTabIsClicked()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
         Dim tabs As TabControl = CType(Ctl(f, "MainTabControl"), TabControl)
-        SetS("AutoSaveEnabled", False) ' the tab change's handler runs, as after the start
-        f.Location = Point.Empty ' in view (the list tests' set-up centres it on no screen)
+        ' ヘルプ, 状態 and 予備保存設定 are tabs of the window, as the tab change's handler compares them
+        Assert.Subset(New HashSet(Of Object)(tabs.TabPages.Cast(Of Object)()), New HashSet(Of Object)({Ctl(f, "FirstTabPage2"), Ctl(f, "SecondTabPage2"), Ctl(f, "ThirdTabPage2")}))
         For i As Integer = tabs.TabCount - 1 To 0 Step -1
-            Dim header As Rectangle = tabs.GetTabRect(i)
-            Dim p As Point = tabs.PointToScreen(New Point(header.X + header.Width \ 2, header.Y + header.Height \ 2))
-            XDo("mousemove " & p.X & " " & p.Y & " click 1")
-            Dim until As Date = Now.AddSeconds(5)
-            Do Until tabs.SelectedIndex = i OrElse Now > until
-                Application.DoEvents() : Threading.Thread.Sleep(20)
-            Loop
             Dim page As TabPage = tabs.TabPages(i)
-            Assert.Same(page, tabs.SelectedTab)
+            ClickTab(f, page)
             Assert.NotEqual("", page.Text)
             Assert.True(page.IsHandleCreated AndAlso page.Visible, page.Text)
             For Each c As Control In page.Controls.Cast(Of Control)().Where(Function(shown) shown.Visible)
@@ -67,7 +79,7 @@ Public Class Main012ControlsTests
             Assert.NotEqual("", button.Text)
             Assert.IsType(Of TabPage)(button.Parent)
             Assert.Same(Ctl(f, "MainTabControl"), button.Parent.Parent)
-            Assert.True(New Rectangle(Point.Empty, button.Parent.Size).Contains(button.Bounds), name)
+            Assert.True(New Rectangle(Point.Empty, button.Parent.Size).Contains(button.Bounds) OrElse CType(button.Parent, TabPage).AutoScroll, name) ' in view, or below where its page scrolls
         Next
         ' The buttons that the tour blinks are those that register.
         Assert.Same(Ctl(f, "AddButton"), Ctl(f, "EmergencyStopButton"))
@@ -224,5 +236,98 @@ Public Class Main012ControlsTests
             Loop
             Assert.Equal(i, runs())
         Next
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotTabListsTheSavedSettingsAndItsButtonSavesUnderTheNameItOffers()
+        Dim f As Form = CType(Invoke(Tools, "SnapshotWindow", CObj(New String() {"first"})), Form)
+        f.Show()
+        ClickTab(f, CType(Ctl(f, "ThirdTabPage2"), TabPage)) ' 予備保存設定: its selection lists the saved settings (LoadSavedPresets)
+        Assert.Contains("first", CType(Ctl(f, "SelectionComboBox"), ComboBox).Items.Cast(Of Object)().Select(Function(o) o.ToString()))
+        Dim name As String = Ctl(f, "NameTextBox").Text
+        Assert.Equal(Now.ToString("yyyy_MM_dd") & "保存1", name)
+        Dim save As Button = CType(Ctl(f, "SixthActionButton"), Button) ' 新規保存
+        Assert.Same(Ctl(f, "ThirdTabPage2"), save.Parent)
+        Answering(Sub() save.PerformClick(), "Yes")
+        Assert.True(File.Exists(Path.Combine(CStr(GetField(Tools, "Data")), "保存設定", name, "起動時刻管理設定.dat")))
+    End Sub
+
+    <Fact>
+    Public Sub HelpTabShowsItsHintAndTheMouseInItOpensTheText()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        Ctl(f, "InputTextBox").Text = "簡易説明" ' as the start reads it from 使用files\簡易説明.txt
+        SetField(f, "_isReadOnly", False)
+        ClickTab(f, CType(Ctl(f, "FirstTabPage2"), TabPage))
+        Dim hint As Label = CType(Ctl(f, "HelpHintLabel"), Label)
+        Assert.Equal("ここをクリックして開く", hint.Text)
+        Assert.Same(hint, hint.Parent.GetChildAtPoint(hint.Location + New Size(hint.Width \ 2, hint.Height \ 2))) ' over the text box
+        Dim p As Point = hint.PointToScreen(New Point(hint.Width \ 2, hint.Height \ 2))
+        XDo("mousemove " & (p.X - 20) & " " & p.Y & " mousemove " & p.X & " " & p.Y)
+        Dim viewer As Form = Nothing
+        Dim until As Date = Now.AddSeconds(5)
+        Do While viewer Is Nothing AndAlso Now < until
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+            viewer = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.GetType().Name = "ExplanationForm" AndAlso o.Visible)
+        Loop
+        Assert.NotNull(viewer)
+        Assert.Equal("簡易説明", Ctl(viewer, "DescriptionBox").Text)
+        viewer.Close()
+        SetField(f, "_isReadOnly", False)
+    End Sub
+
+    <Fact>
+    Public Sub DetailsTabShowsItsRowsInFrontOfTheBlankControlsAtTheirPlaces()
+        Dim f As Form = CType(Invoke(Lists, "MainWindow"), Form)
+        f.Show()
+        Dim page As TabPage = CType(Ctl(f, "MainTabPage"), TabPage)
+        ClickTab(f, page)
+        For Each name As String In {"FirstDetailTextBox", "SecondDetailTextBox", "ThirdDetailTextBox"}
+            Dim row As Control = CType(Ctl(f, name), Control)
+            For x As Integer = row.Left + 4 To row.Right - 4 Step 16
+                Dim found As Control = page.GetChildAtPoint(New Point(x, row.Top + row.Height \ 2))
+                Assert.True(row Is found, name & " at " & x & ": " & found.Name & found.Bounds.ToString())
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TaskChooserLiesFreeWhileTheTourIsOff()
+        ' The window as it starts with the tour off (nothing then runs the tour check box's branches): the tour's
+        ' message line, which lies over 何かしたいですか, shows only while the tour runs.
+        Dim shown As Func(Of Object, Boolean) = Function(c) CBool(GetType(Control).GetField("is_visible", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(c)) ' its own flag: the form is not shown
+        Using fresh As Form = CType(Activator.CreateInstance(S("MainFormInstance").GetType()), Form)
+            Assert.False(CType(Ctl(fresh, "CheckBox"), CheckBox).Checked)
+            Assert.False(shown(Ctl(fresh, "Label1")))
+            Assert.True(shown(Ctl(fresh, "FourthComboBox")) AndAlso shown(Ctl(fresh, "FourthCheckBox")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WheelOverTheExeFileAndOptionListsGivesEachItsScrollStep()
+        Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
+        f.Location = Point.Empty
+        CType(Ctl(f, "ScrollTimer"), Windows.Forms.Timer).Enabled = False ' the steps stay as the wheel leaves them
+        For Each flag As String In {"IsTopmostPending", "IsBold", "IsGridVisible", "IsPenDown"} ' the lists' mouse-over flags, as no list has the mouse
+            SetS(flag, False)
+        Next
+        ' In the order that lets a flag that a list's leave leaves set (as in-process) shadow no later list: the wheel's first match wins.
+        For Each pair As String() In {New String() {"TimelinePanel", "ScrollOffset"}, New String() {"ListPanel", "DropIndex"}, New String() {"EntryListPicture", "Offset"}}
+            SetS(pair(1), 0)
+            Dim list As Control = CType(Ctl(f, pair(0)), Control)
+            Dim p As Point = list.PointToScreen(New Point(list.Width \ 2, list.Height \ 2))
+            XDo("mousemove " & (p.X - 10) & " " & p.Y & " sleep 0.3 mousemove " & p.X & " " & p.Y & " sleep 0.3 click 5") ' one notch down
+            Dim until As Date = Now.AddSeconds(5)
+            Do Until CInt(S(pair(1))) <> 0 OrElse Now > until
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            Loop
+            Assert.True(CInt(S(pair(1))) = 4, pair(0) & ": " & CStr(S(pair(1))) & String.Join(",", {"IsTopmostPending", "IsBold", "IsGridVisible", "IsPenDown", "Offset"}.Select(Function(n) n & "=" & CStr(S(n)))))
+            SetS(pair(1), 0)
+            XDo("mousemove 1 1") ' out of the list, as a user moves on
+            until = Now.AddSeconds(0.5)
+            Do Until Now > until
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            Loop
+        Next
+        CType(Ctl(f, "ScrollTimer"), Windows.Forms.Timer).Enabled = True
     End Sub
 End Class

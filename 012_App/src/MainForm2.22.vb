@@ -16,7 +16,7 @@ Partial Public Class MainForm2
         ElseIf AppState.IsGridVisible Then
             AppState.HoverIndex = numNotches
         ElseIf AppState.IsPenDown Then
-            AppState.PenOffset = numNotches
+            AppState.ScrollOffset = numNotches ' the option list's step, which ScrollLists moves it by
         End If
     End Sub
 

@@ -519,26 +519,26 @@ Partial Public Class MainForm2
         ApplyControlSettings(StatusPictureBox, "584", "134", "120", "46", "-", "-", "-")
         ApplyControlSettings(FifthCheckBox2, "704", "134", "94", "46", "MS UI Gothic", 12, "R")
 
-        ' The registration buttons beside the spin boxes of the time page, and the list and tool buttons
-        ' in a grid on the free right part of the display page (places inferred; README).
+        ' The registration buttons above the spin boxes of the time page, and the list and tool buttons
+        ' in a grid below the display page's own controls, which the page scrolls to (places inferred; README).
         ApplyControlSettings(AddButton, "336", "8", "112", "36", "MS UI Gothic", 12, "R")
-        ApplyControlSettings(UpdateButton, "336", "48", "112", "36", "MS UI Gothic", 12, "R")
-        ApplyControlSettings(BrowseExeButton, "368", "8", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(BrowseFileButton, "472", "8", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(BrowseFolderButton, "576", "8", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(DropExeButton, "680", "8", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(DropFileButton, "368", "52", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(DuplicateCheckButton, "472", "52", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(RefreshButton, "576", "52", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(ReportButton, "680", "52", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(ExeReportButton, "368", "96", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(FileReportButton, "472", "96", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(LabelReportButton, "576", "96", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(ResetButton, "680", "96", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(ResetKeepBackupsButton, "368", "140", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(HelpButton, "472", "140", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(HibernateButton, "576", "140", "96", "36", "MS UI Gothic", 9, "R")
-        ApplyControlSettings(RegisterButton, "680", "140", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(UpdateButton, "200", "8", "112", "36", "MS UI Gothic", 12, "R")
+        ApplyControlSettings(BrowseExeButton, "368", "192", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(BrowseFileButton, "472", "192", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(BrowseFolderButton, "576", "192", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(DropExeButton, "680", "192", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(DropFileButton, "368", "236", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(DuplicateCheckButton, "472", "236", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(RefreshButton, "576", "236", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ReportButton, "680", "236", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ExeReportButton, "368", "280", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(FileReportButton, "472", "280", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(LabelReportButton, "576", "280", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ResetButton, "680", "280", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(ResetKeepBackupsButton, "368", "324", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(HelpButton, "472", "324", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(HibernateButton, "576", "324", "96", "36", "MS UI Gothic", 9, "R")
+        ApplyControlSettings(RegisterButton, "680", "324", "96", "36", "MS UI Gothic", 9, "R")
         ' The controls that a handler or a caller names and no line above places: rows of eight
         ' below the details page's own controls, which the page scrolls to (places inferred; README).
         Dim handledControls As Control() = {LaunchButton, RunItemButton, FirstSourceButton, FirstTargetButton, PrimaryClearButton, SecondaryClearButton, RenameCurrentButton, RenameOtherButton, _
