@@ -1506,6 +1506,7 @@ Partial Public Class MainForm2
         Me.FileReportButton.Text = "ファイル一覧表" : Me.LabelReportButton.Text = "ラベル一覧表" : Me.ResetButton.Text = "リセット"
         Me.ResetKeepBackupsButton.Text = "全項目削除" : Me.HelpButton.Text = "ヘルプ" : Me.HibernateButton.Text = "休止" : Me.RegisterButton.Text = "なんでも登録" : Me.FirstCheckBox.Text = "実行しない"
         Me.MenuItem152.Text = "ラベル決定"
+        Me.SixthActionButton.Text = "新規保存" : Me.SeventhActionButton.Text = "上書き保存" : Me.FourthActionButton.Text = "名前変更" : Me.EighthActionButton.Text = "読み込み" : Me.FifthActionButton.Text = "削除" ' 予備保存設定's buttons, by their handlers' messages
         Me.LaunchButton.Text = "EXE実行" : Me.RunItemButton.Text = "ファイル詳細" : Me.FirstSourceButton.Text = "EXE未選択" : Me.FirstTargetButton.Text = "ファイル未選択"
         Me.PrimaryClearButton.Text = "前クリア" : Me.SecondaryClearButton.Text = "後クリア" : Me.RenameCurrentButton.Text = "前ラベル変更" : Me.RenameOtherButton.Text = "後ラベル変更"
         Me.CopyFirstButton.Text = "EXEコピー" : Me.CopySecondButton.Text = "ファイルコピー" : Me.CopyFocusedButton.Text = "選択コピー" : Me.ExecuteLink.Text = "実行"
