@@ -305,28 +305,23 @@ Public Class Main012ControlsTests
     <Fact>
     Public Sub WheelOverTheExeFileAndOptionListsGivesEachItsScrollStep()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
-        f.Location = Point.Empty
-        CType(Ctl(f, "ScrollTimer"), Windows.Forms.Timer).Enabled = False ' the steps stay as the wheel leaves them
-        For Each flag As String In {"IsTopmostPending", "IsBold", "IsGridVisible", "IsPenDown"} ' the lists' mouse-over flags, as no list has the mouse
-            SetS(flag, False)
+        CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(Ctl(f, "MainTabPage"), TabPage) ' a page on which the lists take the mouse at once (on オプション they wait 10 s after its text box)
+        For Each shown As String In {"IsDialogShown", "IsPopupShown", "IsMenuShown", "IsItemLoading", "_isReadOnly"} ' no dialog, popup, menu, loading or viewer, as other tests may leave them
+            SetField(f, shown, False)
         Next
-        ' In the order that lets a flag that a list's leave leaves set (as in-process) shadow no later list: the wheel's first match wins.
-        For Each pair As String() In {New String() {"TimelinePanel", "ScrollOffset"}, New String() {"ListPanel", "DropIndex"}, New String() {"EntryListPicture", "Offset"}}
+        For Each over As String In {"IsTopmostPending", "IsBold", "IsGridVisible", "IsPenDown"} ' the lists' mouse-over flags: no list has the mouse
+            SetS(over, False)
+        Next
+        CType(Ctl(f, "ScrollTimer"), Windows.Forms.Timer).Enabled = False ' the steps stay as the wheel leaves them
+        ' The mouse enters each list, the wheel turns one notch down on the window (its MouseWheel), the mouse leaves.
+        For Each pair As String() In {New String() {"EntryListPicture", "Offset"}, New String() {"ListPanel", "DropIndex"}, New String() {"TimelinePanel", "ScrollOffset"}}
             SetS(pair(1), 0)
             Dim list As Control = CType(Ctl(f, pair(0)), Control)
-            Dim p As Point = list.PointToScreen(New Point(list.Width \ 2, list.Height \ 2))
-            XDo("mousemove " & (p.X - 10) & " " & p.Y & " sleep 0.3 mousemove " & p.X & " " & p.Y & " sleep 0.3 click 5") ' one notch down
-            Dim until As Date = Now.AddSeconds(5)
-            Do Until CInt(S(pair(1))) <> 0 OrElse Now > until
-                Application.DoEvents() : Threading.Thread.Sleep(20)
-            Loop
-            Assert.True(CInt(S(pair(1))) = 4, pair(0) & ": " & CStr(S(pair(1))) & String.Join(",", {"IsTopmostPending", "IsBold", "IsGridVisible", "IsPenDown", "Offset"}.Select(Function(n) n & "=" & CStr(S(n)))))
+            Invoke(list, "OnMouseEnter", EventArgs.Empty)
+            Invoke(f, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, list.Left + 10, list.Top + 10, -120))
+            Assert.True(CInt(S(pair(1))) = 4, pair(0) & ": " & CStr(S(pair(1))) & String.Join(",", {"IsTopmostPending", "IsBold", "IsGridVisible", "IsPenDown"}.Select(Function(n) n & "=" & CStr(S(n)))))
+            Invoke(list, "OnMouseLeave", EventArgs.Empty)
             SetS(pair(1), 0)
-            XDo("mousemove 1 1") ' out of the list, as a user moves on
-            until = Now.AddSeconds(0.5)
-            Do Until Now > until
-                Application.DoEvents() : Threading.Thread.Sleep(20)
-            Loop
         Next
         CType(Ctl(f, "ScrollTimer"), Windows.Forms.Timer).Enabled = True
     End Sub
