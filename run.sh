@@ -13,6 +13,12 @@ mkdir -p "$HOME/.config" "$HOME/Desktop" "$HOME/Pictures" "$HOME/Music" "$HOME/V
 if ! grep -q '[0-9]' /proc/asound/cards 2>/dev/null && [ ! -e "$HOME/.asoundrc" ]; then
   printf 'pcm.!default { type null }\nctl.!default { type hw card 0 }\n' > "$HOME/.asoundrc"
 fi
+# The forms' font MS UI Gothic is missing: IPAGothic (fonts-ipafont-gothic), whose line is as tall, stands for it;
+# in the fallback font Mono leaves blank a label whose line is taller than the label (README).
+if [ ! -e "$HOME/.config/fontconfig/fonts.conf" ] && [ -n "$(fc-list IPAGothic)" ]; then
+  mkdir -p "$HOME/.config/fontconfig"
+  printf '<?xml version="1.0"?>\n<fontconfig>\n <alias binding="same"><family>MS UI Gothic</family><prefer><family>IPAGothic</family></prefer></alias>\n</fontconfig>\n' > "$HOME/.config/fontconfig/fonts.conf"
+fi
 # libgdiplus takes a "\" path literally: 011's dial picture is saved and read through this link (README).
 mkdir -p "$HOME/.config/Galrero/DragDrop"
 [ -L "$HOME/.config\\Galrero\\DragDrop\\Timer画像.png" ] || ln -s ".config/Galrero/DragDrop/Timer画像.png" "$HOME/.config\\Galrero\\DragDrop\\Timer画像.png"

@@ -12,8 +12,11 @@ Public Class Main012ControlsTests
     Implements IDisposable
     Private ReadOnly Lists As New Main012ListTests()
     Private ReadOnly Tools As New Main012ToolsTests()
+    Private _moved As Form
+    Private _movedFrom As Point
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If _moved IsNot Nothing Then _moved.Location = _movedFrom ' out of the way of the programs that later tests click
         Lists.Dispose()
     End Sub
 
@@ -36,9 +39,10 @@ Public Class Main012ControlsTests
     End Function
 
     ''' <summary>Clicks the page's tab on the screen, as a user selects it (the tab change's handler runs, as after the start).</summary>
-    Private Shared Sub ClickTab(f As Form, page As TabPage)
+    Private Sub ClickTab(f As Form, page As TabPage)
         Dim tabs As TabControl = CType(Ctl(f, "MainTabControl"), TabControl)
         SetS("AutoSaveEnabled", False)
+        If _moved Is Nothing Then _moved = f : _movedFrom = f.Location
         f.Location = Point.Empty ' in view (the list tests' set-up centres it on no screen)
         Dim header As Rectangle = tabs.GetTabRect(tabs.TabPages.IndexOf(page))
         If header.Right > tabs.Width - 40 Then

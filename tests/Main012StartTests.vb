@@ -15,7 +15,7 @@ Public Class Main012StartTests
     Friend Shared Function Windows() As List(Of KeyValuePair(Of String, String))
         Dim found As New List(Of KeyValuePair(Of String, String))
         For Each id As String In XOut("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            found.Add(New KeyValuePair(Of String, String)(id, XOut("getwindowname " & id).Trim()))
+            If Not OwnWindow(id) Then found.Add(New KeyValuePair(Of String, String)(id, XOut("getwindowname " & id).Trim()))
         Next
         Return found
     End Function

@@ -161,7 +161,7 @@ Public Class ShortVideo010Tests
         Dim clip As String = MakeAvi(home, 10)
         Dim watch As Stopwatch = Stopwatch.StartNew()
         Using p As Process = StartOn(clip, "/専用短時動画/開始秒1/再生秒2", home)
-            Assert.True(WaitFor(Function() Windows("^[0-9]/2  [0-9]+$").Length > 0, 10), "the player counts the seconds in its title")
+            Assert.True(WaitFor(Function() Windows("^[0-9]/2  [0-9]+$").Length > 0, 30), "the player counts the seconds in its title")
             Assert.True(p.WaitForExit(10000))
             Assert.InRange(watch.Elapsed.TotalSeconds, 2, 8)
         End Using

@@ -121,6 +121,21 @@ Public Module Suite
         End Using
     End Function
 
+    Private OwnClient As Long = -1
+
+    ''' <summary>
+    ''' Whether the window is this process's own (X gives each client one range of ids, 2^21 wide under Xvfb's
+    ''' 256 clients): the in-process forms that tests leave here (012's label 透明度 50%) are no started program's.
+    ''' </summary>
+    Public Function OwnWindow(id As String) As Boolean
+        If OwnClient < 0 Then
+            Using probe As New Form()
+                OwnClient = probe.Handle.ToInt64() >> 21
+            End Using
+        End If
+        Return (CLng(id) >> 21) = OwnClient
+    End Function
+
     ''' <summary>The visible windows of this display whose name is the given one (to the given depth: 2 is a form under openbox, 4 its own controls).</summary>
     Public Function WindowsNamed(name As String, Optional depth As Integer = -1) As List(Of String)
         Dim found As New List(Of String)

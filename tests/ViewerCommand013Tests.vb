@@ -101,7 +101,7 @@ Public Class ViewerCommand013Tests
 
     Private Shared Sub Add(list As Dictionary(Of String, String), id As String, title As String, visible As HashSet(Of String))
         Dim name As String = Text.RegularExpressions.Regex.Replace(title, "\s", "")
-        If visible.Contains(id) AndAlso (Not list.ContainsKey(name) OrElse CLng(list(name)) < CLng(id)) Then list(name) = id
+        If Not OwnWindow(id) AndAlso visible.Contains(id) AndAlso (Not list.ContainsKey(name) OrElse CLng(list(name)) < CLng(id)) Then list(name) = id
     End Sub
 
     Private Shared Function Bash(script As String) As String
