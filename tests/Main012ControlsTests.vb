@@ -259,7 +259,7 @@ Public Class Main012ControlsTests
     <Fact>
     Public Sub HelpTabShowsItsHintAndTheMouseInItOpensTheText()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
-        Ctl(f, "InputTextBox").Text = "簡易説明" ' as the start reads it from 使用files\簡易説明.txt
+        Ctl(f, "InputTextBox").Text = "簡易説明" ' as the start reads it from 使用Files\簡易説明.txt
         SetField(f, "_isReadOnly", False)
         ClickTab(f, CType(Ctl(f, "FirstTabPage2"), TabPage))
         Dim hint As Label = CType(Ctl(f, "HelpHintLabel"), Label)

@@ -336,7 +336,7 @@ ele:    If _hasChanges = False Then
         SwapMatchingEntries()
 
 
-        Dim text2 As String = Application.StartupPath & "\" & "使用files\簡易説明.txt"
+        Dim text2 As String = Application.StartupPath & "\" & "使用Files\簡易説明.txt"
         If File.Exists(text2) Then
             InputTextBox.Text = File.ReadAllText(text2, System.Text.Encoding.Default)
         End If
