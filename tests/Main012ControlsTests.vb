@@ -33,6 +33,7 @@ Public Class Main012ControlsTests
     Private Shared Function OnItsPage(f As Object, name As String) As Button
         Dim button As Button = CType(Ctl(f, name), Button)
         CType(f, Form).Show()
+        Application.DoEvents() ' an earlier test's click on a tab lands first (else it selects that tab again)
         CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(button.Parent, TabPage)
         Application.DoEvents()
         Return button
@@ -181,14 +182,15 @@ Public Class Main012ControlsTests
     End Sub
 
     <Fact>
-    Public Sub DraggingOnTheExeAndOptionListsScrollsThem()
+    Public Sub DraggingOnTheExeOptionAndRecordListsScrollsThem()
         Dim f As Object = Invoke(Lists, "MainWindow")
         For i As Integer = 1 To 12
             f.RegisterExecutable(Path.Combine(Path.GetTempPath(), "main012-scroll-" & i & ".exe"))
         Next
+        SetS("SelectedEntries", Array.CreateInstance(CType(S("SelectedEntries"), Array).GetType().GetElementType(), 12)) ' twice the record list's six rows
         CType(f, Form).Show()
         ' Each list's drag leaves a step (Offset, ScrollOffset) that ScrollTimer spends on its position until an end.
-        For Each pair As String() In {New String() {"EntryListPicture", "ScaleFactor", "Offset"}, New String() {"TimelinePanel", "SnapY", "ScrollOffset"}}
+        For Each pair As String() In {New String() {"EntryListPicture", "ScaleFactor", "Offset"}, New String() {"TimelinePanel", "SnapY", "ScrollOffset"}, New String() {"PictureBoxRec", "SelectedColumn", "HoverIndex"}}
             Dim list As Control = CType(Ctl(f, pair(0)), Control)
             Dim zero As Object = Convert.ChangeType(0, S(pair(1)).GetType())
             SetS(pair(1), zero)
@@ -307,7 +309,7 @@ Public Class Main012ControlsTests
     End Sub
 
     <Fact>
-    Public Sub WheelOverTheExeFileAndOptionListsGivesEachItsScrollStep()
+    Public Sub WheelOverTheExeFileRecordAndOptionListsGivesEachItsScrollStep()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
         CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(Ctl(f, "MainTabPage"), TabPage) ' a page on which the lists take the mouse at once (on オプション they wait 10 s after its text box)
         For Each shown As String In {"IsDialogShown", "IsPopupShown", "IsMenuShown", "IsItemLoading", "_isReadOnly"} ' no dialog, popup, menu, loading or viewer, as other tests may leave them
@@ -317,8 +319,9 @@ Public Class Main012ControlsTests
             SetS(over, False)
         Next
         CType(Ctl(f, "ScrollTimer"), Windows.Forms.Timer).Enabled = False ' the steps stay as the wheel leaves them
-        ' The mouse enters each list, the wheel turns one notch down on the window (its MouseWheel), the mouse leaves.
-        For Each pair As String() In {New String() {"EntryListPicture", "Offset"}, New String() {"ListPanel", "DropIndex"}, New String() {"TimelinePanel", "ScrollOffset"}}
+        ' The mouse enters each list, the wheel turns one notch down on the window (its MouseWheel), the mouse leaves
+        ' (the record list's leave lets the option list, after it in the wheel's order, have the wheel).
+        For Each pair As String() In {New String() {"EntryListPicture", "Offset"}, New String() {"ListPanel", "DropIndex"}, New String() {"PictureBoxRec", "HoverIndex"}, New String() {"TimelinePanel", "ScrollOffset"}}
             SetS(pair(1), 0)
             Dim list As Control = CType(Ctl(f, pair(0)), Control)
             Invoke(list, "OnMouseEnter", EventArgs.Empty)
@@ -328,5 +331,22 @@ Public Class Main012ControlsTests
             SetS(pair(1), 0)
         Next
         CType(Ctl(f, "ScrollTimer"), Windows.Forms.Timer).Enabled = True
+    End Sub
+
+    <Fact>
+    Public Sub MovingOverTheRecordListMarksTheRowUnderThePointer()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        Dim records As Control = CType(Ctl(f, "PictureBoxRec"), Control)
+        CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(Ctl(f, "MainTabPage"), TabPage) ' as the wheel test: no dialog, popup, menu, loading or viewer
+        For Each shown As String In {"IsDialogShown", "IsPopupShown", "IsMenuShown", "IsItemLoading", "_isReadOnly"}
+            SetField(f, shown, False)
+        Next
+        SetS("HoverIndex", 0)
+        Invoke(records, "OnMouseEnter", EventArgs.Empty)
+        Invoke(records, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 10, records.Height * 5 \ 12, 0)) ' the middle of the third of its six rows
+        Assert.Equal(2, GetField(f, "_hoverIndex"))
+        Assert.True(S("IsGridVisible"))
+        Invoke(records, "OnMouseLeave", EventArgs.Empty)
+        Assert.False(S("IsGridVisible"))
     End Sub
 End Class

@@ -9,7 +9,7 @@ Imports System.Threading
 Public Class Main012DialogsTests
 
     <Fact>
-    Public Sub ClosingTheMainWindowThroughItsConfirmationSavesTheData()
+    Public Sub TheCloseConfirmationLeftAloneEndsAndSavesAndAMovedMouseKeepsTheProgram()
         Dim home As String = NewHome()
         For Each shown As Form In Application.OpenForms.Cast(Of Form)().ToList() ' the other 012 classes' windows of the same names, in this process
             shown.Hide()
@@ -27,20 +27,31 @@ Public Class Main012DialogsTests
             Dim before As Date = Now
             Thread.Sleep(1100)
 
-            ' A window manager closes the main window as its close box does; 終了 answers the confirmation.
+            ' A window manager closes the main window as its close box does; the confirmation comes with the pointer on 継続.
             wm = New WindowManager()
-            Dim until As Date = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
-            Do
-                Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
-                Dim main As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Main012StartTests.WindowWidth(id) > 600) ' found again: Mono may recreate the window
-                If main IsNot Nothing Then XDo("windowactivate --sync " & main)
-                XDo("key alt+F4")
-                Thread.Sleep(1500)
-                ' The forms and their own controls only: the main window's C終了 (also 終了) lies deeper, on its page, and
-                ' a scan of all its controls outlasts the 7 s after which the confirmation closes itself as 継続.
-                Dim answer As String = WindowsNamed("終了", 4).FirstOrDefault()
-                If answer IsNot Nothing Then XDo("mousemove --window " & answer & " 4 4 click 1") : Exit Do
-            Loop
+            For Each moved As Boolean In {True, False}
+                Dim until As Date = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
+                Dim keep As String
+                Do
+                    Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
+                    Dim main As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Main012StartTests.WindowWidth(id) > 600) ' found again: Mono may recreate the window
+                    If main IsNot Nothing Then XDo("windowactivate --sync " & main)
+                    XDo("key alt+F4")
+                    Thread.Sleep(1500)
+                    ' The forms and their own controls only: the main window's C継続 and C終了 lie deeper, on its page.
+                    keep = WindowsNamed("継続", 4).FirstOrDefault()
+                Loop While keep Is Nothing OrElse WindowsNamed("終了", 4).Count = 0
+                Dim at() As String = XOut("getmouselocation --shell").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim box() As String = XOut("getwindowgeometry --shell " & keep).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim v As Func(Of String(), String, Integer) = Function(lines, key) CInt(lines.First(Function(l) l.StartsWith(key & "=")).Substring(key.Length + 1))
+                Assert.InRange(v(at, "X") - v(box, "X"), 0, v(box, "WIDTH")) : Assert.InRange(v(at, "Y") - v(box, "Y"), 0, v(box, "HEIGHT"))
+                ' Its timer (7 s) then takes 継続 when the mouse moved, else 終了.
+                If moved Then
+                    XDo("mousemove_relative 90 0")
+                    Thread.Sleep(12000)
+                    Assert.False(program.HasExited, "a moved mouse ended the program")
+                End If
+            Next
             Assert.True(program.WaitForExit(30000), "the program did not end")
             For Each name As String In saved
                 Assert.True(File.GetLastWriteTime(Path.Combine(folder, name)) > before, name & " not saved at the exit")

@@ -1,10 +1,10 @@
 Public Class ExitConfirmForm
 
-    Dim _fontScale As Single
-    Dim _sizeScale As Single
+    Dim _fontScale As Single = AppState.MainFormInstance._fontScale ' the main window's scales, as its other dialogs take them
+    Dim _sizeScale As Single = AppState.MainFormInstance.ScaleFactor
     Public _exitRequested As Boolean
     Public _pinnedToCorner As Boolean
-    Private _moveThreshold As Integer
+    Private _moveThreshold As Integer = 50 ' pixels of cursor travel that count as a move (value inferred; README)
     '表示時のマウス位置を保存
     Public _lastCursorPosition As Point
     Private _moveCount As Integer
@@ -22,7 +22,7 @@ Public Class ExitConfirmForm
     ''' <summary>
     ''' 終了画面表示開始時に呼ばれる
     ''' </summary>
-    Private Sub ExitConfirmForm_Shown(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ExitConfirmForm_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
 
         ' This flag is never changed here, so the repositioning branch below runs whether or not
         ' IsSilent is set.

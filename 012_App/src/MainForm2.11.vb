@@ -668,8 +668,8 @@ Finish:
     End Sub
     ''' <summary>
     ''' ScrollTimer's tick: the EXE list (ScaleFactor) moves by the step that a drag or the wheel
-    ''' left in Offset, the file list (DragStartY) by DropIndex and the option list (SnapY) by
-    ''' ScrollOffset, each stopping at its ends.
+    ''' left in Offset, the file list (DragStartY) by DropIndex, the option list (SnapY) by
+    ''' ScrollOffset and the record list (SelectedColumn) by HoverIndex, each stopping at its ends.
     ''' </summary>
     Private Sub ScrollLists(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollTimer.Tick
         If AppState.Offset <> 0 Then
@@ -689,6 +689,12 @@ Finish:
             AppState.SnapY = CInt(Math.Max(0, Math.Min(last, AppState.SnapY + AppState.ScrollOffset)))
             If AppState.SnapY = 0 OrElse AppState.SnapY = last Then AppState.ScrollOffset = 0
             TimelinePanel.Refresh()
+        End If
+        If AppState.HoverIndex <> 0 Then
+            Dim last As Single = Math.Max(0, (AppState.SelectedEntries.Length - 1) * AppState.GridSize)
+            AppState.SelectedColumn = CInt(Math.Max(0, Math.Min(last, AppState.SelectedColumn + AppState.HoverIndex)))
+            If AppState.SelectedColumn = 0 OrElse AppState.SelectedColumn = last Then AppState.HoverIndex = 0
+            PictureBoxRec.Refresh()
         End If
     End Sub
 End Class

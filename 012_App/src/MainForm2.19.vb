@@ -57,7 +57,7 @@ Partial Public Class MainForm2
 
         If _isReadOnly Then AppState.IsGridVisible = True
 
-        MainPanel.Focus()
+        PictureBoxRec.Focus()
 
         ' The warning appears only once per form instance, because the Static flag is never reset.
         ' The click that shows it does nothing else.
@@ -140,11 +140,11 @@ Partial Public Class MainForm2
             _needsRedraw = True
         End If
 
-        MainPanel.Refresh()
+        PictureBoxRec.Refresh()
 
 L1:
 
-        MainPanel.Focus()
+        PictureBoxRec.Focus()
         AppState.ColumnSpacing = 0
 
         'クリック時でもキー入力ができるようにするため
@@ -152,7 +152,7 @@ L1:
 
     End Sub
 
-    Private Sub OnPanelEnter(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnPanelEnter(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBoxRec.MouseEnter
 
         If IsPopupShown Or IsItemLoading Or IsMenuShown Then Exit Sub
 
@@ -166,23 +166,23 @@ L1:
         AppState.IsHidden = True
 
         AppState.IsGridVisible = True
-        MainPanel.Focus()
+        PictureBoxRec.Focus()
 
         _hoverArmed = True
 
     End Sub
 
-    Private Sub OnPanelLeave(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnPanelLeave(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBoxRec.MouseLeave
 
         If IsPopupShown Or IsItemLoading Or IsMenuShown Then Exit Sub
 
         AppState.IsGridVisible = False
-        MainPanel.Refresh()
+        PictureBoxRec.Refresh()
 
     End Sub
 
     'マウスで画像をスライドしつつ見る
-    Private Sub OnPanelMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnPanelMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBoxRec.MouseMove
         Dim x As Integer = e.X
         Dim y As Integer = e.Y
 
@@ -205,14 +205,14 @@ L1:
                 If AppState.IsGridVisible = False Then
                     If IsOptionTabActive() = False Then Exit Sub
                     AppState.IsGridVisible = True
-                    MainPanel.Focus()
+                    PictureBoxRec.Focus()
                 End If
                 '前マウスカーソル位置から座標が変わってて
                 If AppState.IsHidden = False AndAlso _lastCursorPosition <> Cursor.Position Then
                     If IsOptionTabActive() = False Then Exit Sub
                     AppState.IsGridVisible = True
                     AppState.IsHidden = True
-                    MainPanel.Focus()
+                    PictureBoxRec.Focus()
                     _dragStartTime = Now
                 End If
             End If
@@ -228,12 +228,12 @@ L1:
                 _dragStartX = x
                 _dragStartY = y
                 _isEndHandleHit = True
-                MainPanel.Refresh()
+                PictureBoxRec.Refresh()
             ElseIf x < AppState.DefaultWidth + AppState.AccentGreen + 30 AndAlso (AppState.DefaultWidth * 0 < x And x < AppState.DefaultWidth + AppState.AccentGreen + 30) Then
                 _dragStartX = x
                 _dragStartY = y
                 _isSelectionDirty = True
-                MainPanel.Refresh()
+                PictureBoxRec.Refresh()
             End If
 
         End If
@@ -255,8 +255,8 @@ L1:
 
                 ' The panel is split into six rows. Example: y = 250 on a 600-pixel panel gives
                 ' 2.5, so row 2 with fraction 0.5.
-                row = Int(_lastMouseY3 / MainPanel.Height * 6)
-                rowFraction = _lastMouseY3 / MainPanel.Height * 6 - row
+                row = Int(_lastMouseY3 / PictureBoxRec.Height * 6)
+                rowFraction = _lastMouseY3 / PictureBoxRec.Height * 6 - row
                 originalRow = row
 
                 '行の中のy座標の40%と60%で前の行か次の行に移る
@@ -268,7 +268,7 @@ L1:
 
                 _hoverIndex = row
 
-                MainPanel.Refresh()
+                PictureBoxRec.Refresh()
 
             End If
 
