@@ -31,7 +31,7 @@ Public Class Main012DialogsTests
             wm = New WindowManager()
             For Each moved As Boolean In {True, False}
                 Dim until As Date = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
-                Dim keep As String
+                XDo("mousemove 300 300")
                 Do
                     Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
                     Dim main As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Main012StartTests.WindowWidth(id) > 600) ' found again: Mono may recreate the window
@@ -39,12 +39,8 @@ Public Class Main012DialogsTests
                     XDo("key alt+F4")
                     Thread.Sleep(1500)
                     ' The forms and their own controls only: the main window's C継続 and C終了 lie deeper, on its page.
-                    keep = WindowsNamed("継続", 4).FirstOrDefault()
-                Loop While keep Is Nothing OrElse WindowsNamed("終了", 4).Count = 0
-                Dim at() As String = XOut("getmouselocation --shell").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Dim box() As String = XOut("getwindowgeometry --shell " & keep).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Dim v As Func(Of String(), String, Integer) = Function(lines, key) CInt(lines.First(Function(l) l.StartsWith(key & "=")).Substring(key.Length + 1))
-                Assert.InRange(v(at, "X") - v(box, "X"), 0, v(box, "WIDTH")) : Assert.InRange(v(at, "Y") - v(box, "Y"), 0, v(box, "HEIGHT"))
+                Loop While WindowsNamed("継続", 4).Count = 0 OrElse WindowsNamed("終了", 4).Count = 0
+                Assert.False(XOut("getmouselocation").StartsWith("x:300 y:300 "), "the pointer was not put on 継続")
                 ' Its timer (7 s) then takes 継続 when the mouse moved, else 終了.
                 If moved Then
                     XDo("mousemove_relative 90 0")

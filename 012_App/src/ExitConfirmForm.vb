@@ -137,6 +137,7 @@ Public Class ExitConfirmForm
         ' The first cursor position is taken before the cursor is moved onto Continue. The
         ' baseline is taken again after this pause, so that jump does not count as user movement.
         System.Threading.Thread.Sleep(100)
+        Application.DoEvents() ' Mono: the window manager places the dialog after the jump; the mouse events that this raises land before the baseline
 
         '命令実行後マウスカーソル位置を保存
         _lastCursorPosition = Cursor.Position
