@@ -32,14 +32,19 @@ Public Class Main012DialogsTests
             For Each moved As Boolean In {True, False}
                 Dim until As Date = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
                 XDo("mousemove 300 300")
+                ' The forms and their own controls only (the main window's C継続 lies deeper, on its page), named in one call:
+                ' left alone the confirmation ends the program after 7 s, so it must be seen before.
+                Dim shown As Func(Of Boolean) = Function() XOut("search --onlyvisible --maxdepth 4 --name . getwindowname %@").Split({vbLf}, StringSplitOptions.None).Contains("継続")
                 Do
-                    Assert.True(Now < until, "no close confirmation (ExitConfirmForm)")
+                    Assert.True(Now < until AndAlso Not program.HasExited, "no close confirmation (ExitConfirmForm), moved " & moved)
                     Dim main As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Main012StartTests.WindowWidth(id) > 600) ' found again: Mono may recreate the window
                     If main IsNot Nothing Then XDo("windowactivate --sync " & main)
                     XDo("key alt+F4")
-                    Thread.Sleep(1500)
-                    ' The forms and their own controls only: the main window's C継続 and C終了 lie deeper, on its page.
-                Loop While WindowsNamed("継続", 4).Count = 0 OrElse WindowsNamed("終了", 4).Count = 0
+                    Dim wait As Date = Now.AddSeconds(8)
+                    Do Until shown() OrElse Now > wait
+                        Thread.Sleep(200)
+                    Loop
+                Loop Until shown()
                 Assert.False(XOut("getmouselocation").StartsWith("x:300 y:300 "), "the pointer was not put on 継続")
                 ' Its timer (7 s) then takes 継続 when the mouse moved, else 終了.
                 If moved Then
