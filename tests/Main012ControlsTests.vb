@@ -262,6 +262,8 @@ Public Class Main012ControlsTests
     Public Sub HelpTabShowsItsHintAndTheMouseInItOpensTheText()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
         Ctl(f, "InputTextBox").Text = "簡易説明" ' as the start reads it from 使用Files\簡易説明.txt
+        Dim help As Object = S("StartTimeHelpFileName")
+        SetS("StartTimeHelpFileName", Path.Combine(MainFolder, "説明書", "起動時刻管理ヘルプ.chm")) ' as the start finds it: the viewer lists its folder
         SetField(f, "_isReadOnly", False)
         ClickTab(f, CType(Ctl(f, "FirstTabPage2"), TabPage))
         Dim hint As Label = CType(Ctl(f, "HelpHintLabel"), Label)
@@ -279,6 +281,7 @@ Public Class Main012ControlsTests
         Assert.Equal("簡易説明", Ctl(viewer, "DescriptionBox").Text)
         viewer.Close()
         SetField(f, "_isReadOnly", False)
+        SetS("StartTimeHelpFileName", help)
     End Sub
 
     <Fact>
