@@ -8,7 +8,7 @@ Imports System.Reflection
 ''' </summary>
 Public Class Main012FormMembersTests
     Implements IDisposable
-    Private Shared ReadOnly Main As Assembly = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
+    Private Shared ReadOnly Main As Assembly = MainProgram()
     Private ReadOnly Lists As New Main012ListTests()
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "main012m-" & Guid.NewGuid().ToString("N"))
 

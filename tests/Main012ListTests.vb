@@ -9,7 +9,7 @@ Imports System.Reflection
 ''' </summary>
 Public Class Main012ListTests
     Implements IDisposable
-    Private Shared ReadOnly Main As Assembly = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
+    Private Shared ReadOnly Main As Assembly = MainProgram()
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "main012-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Data As String = Path.Combine(Work, "data")
 
@@ -744,7 +744,7 @@ End Class
 
 ''' <summary>The static state of 起動時刻管理02.exe (012, its AppState module), read and set by the 012 test classes.</summary>
 Friend Module Main012State
-    Friend ReadOnly StateType As Type = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe")).GetType("App.AppState")
+    Friend ReadOnly StateType As Type = MainProgram().GetType("App.AppState")
 
     Friend Function S(name As String) As Object
         Return StateType.GetField(name).GetValue(Nothing)

@@ -5,8 +5,7 @@ Imports System.Reflection
 ''' classes are reached in the built exe (its App namespace is shared with other parts).
 ''' </summary>
 Public Class Main012ScheduleTests
-    Private Shared ReadOnly Exe As String = Path.Combine(MainFolder, "起動時刻管理02.exe")
-    Private Shared ReadOnly Program As Assembly = Assembly.LoadFrom(Exe)
+    Private Shared ReadOnly Program As Assembly = MainProgram()
     Private Shared ReadOnly State As Type = Program.GetType("App.AppState")
     Private Const Any As BindingFlags = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 

@@ -8,7 +8,7 @@ Imports System.Linq
 ''' gets a fresh data folder; message boxes are answered by clicking their button with xdotool.
 ''' </summary>
 Public Class Main012ToolsTests
-    Private Shared ReadOnly Main As Assembly = Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
+    Private Shared ReadOnly Main As Assembly = MainProgram()
     ''' <summary>The snapshot folder that the main window starts with (the tests point it elsewhere).</summary>
     Private Shared ReadOnly FirstBasePath As String = CStr(GetField(S("MainFormInstance"), "BasePath"))
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "main012t-" & Guid.NewGuid().ToString("N"))

@@ -152,6 +152,20 @@ Public Module Suite
         Return target.GetType().GetMethod(name, Any).Invoke(target, args)
     End Function
 
+    ''' <summary>
+    ''' 起動時刻管理02.exe (012) for the tests that run it in this process. An exception in one of its handlers then goes to
+    ''' the console as Mono writes it, without the Application.Exit that Mono adds when nothing handles it: that close asks
+    ''' 012's exit confirmation, which left alone closes the shared windows and ends this process.
+    ''' </summary>
+    Public Function MainProgram() As Assembly
+        Static handled As Boolean
+        If Not handled Then
+            AddHandler Application.ThreadException, Sub(sender, e) Console.WriteLine(e.Exception)
+            handled = True
+        End If
+        Return Assembly.LoadFrom(Path.Combine(MainFolder, "起動時刻管理02.exe"))
+    End Function
+
     Public Function GetField(target As Object, name As String) As Object
         Return target.GetType().GetField(name, Any).GetValue(target)
     End Function
