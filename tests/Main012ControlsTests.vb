@@ -311,13 +311,21 @@ Public Class Main012ControlsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' 詳細 selected, a page on which the lists take the mouse at once (on オプション they wait 10 s after its text box),
+    ''' and no dialog, popup, menu, loading or viewer, as other tests may leave them.
+    ''' </summary>
+    Private Shared Sub ListsTakeTheMouse(f As Object)
+        CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(Ctl(f, "MainTabPage"), TabPage)
+        For Each shown As String In {"IsDialogShown", "IsPopupShown", "IsMenuShown", "IsItemLoading", "_isReadOnly"}
+            SetField(f, shown, False)
+        Next
+    End Sub
+
     <Fact>
     Public Sub WheelOverTheExeFileRecordAndOptionListsGivesEachItsScrollStep()
         Dim f As Form = CType(Invoke(Tools, "ShownWindow"), Form)
-        CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(Ctl(f, "MainTabPage"), TabPage) ' a page on which the lists take the mouse at once (on オプション they wait 10 s after its text box)
-        For Each shown As String In {"IsDialogShown", "IsPopupShown", "IsMenuShown", "IsItemLoading", "_isReadOnly"} ' no dialog, popup, menu, loading or viewer, as other tests may leave them
-            SetField(f, shown, False)
-        Next
+        ListsTakeTheMouse(f)
         For Each over As String In {"IsTopmostPending", "IsBold", "IsGridVisible", "IsPenDown"} ' the lists' mouse-over flags: no list has the mouse
             SetS(over, False)
         Next
@@ -340,10 +348,7 @@ Public Class Main012ControlsTests
     Public Sub MovingOverTheRecordListMarksTheRowUnderThePointer()
         Dim f As Object = Invoke(Lists, "MainWindow")
         Dim records As Control = CType(Ctl(f, "PictureBoxRec"), Control)
-        CType(Ctl(f, "MainTabControl"), TabControl).SelectedTab = CType(Ctl(f, "MainTabPage"), TabPage) ' as the wheel test: no dialog, popup, menu, loading or viewer
-        For Each shown As String In {"IsDialogShown", "IsPopupShown", "IsMenuShown", "IsItemLoading", "_isReadOnly"}
-            SetField(f, shown, False)
-        Next
+        ListsTakeTheMouse(f)
         SetS("HoverIndex", 0)
         Invoke(records, "OnMouseEnter", EventArgs.Empty)
         Invoke(records, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 10, records.Height * 5 \ 12, 0)) ' the middle of the third of its six rows

@@ -672,29 +672,21 @@ Finish:
     ''' ScrollOffset and the record list (SelectedColumn) by HoverIndex, each stopping at its ends.
     ''' </summary>
     Private Sub ScrollLists(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollTimer.Tick
-        If AppState.Offset <> 0 Then
-            Dim last As Single = Math.Max(0, (AppState.MenuItems.Length - 1) * AppState.Duration)
-            AppState.ScaleFactor = Math.Max(0, Math.Min(last, AppState.ScaleFactor + AppState.Offset))
-            If AppState.ScaleFactor = 0 OrElse AppState.ScaleFactor = last Then AppState.Offset = 0
-            EntryListPicture.Refresh()
-        End If
-        If AppState.DropIndex <> 0 Then
-            Dim last As Single = Math.Max(0, (AppState.AlternateMenuItems.Length - 1) * AppState.FontSize)
-            AppState.DragStartY = Math.Max(0, Math.Min(last, AppState.DragStartY + AppState.DropIndex))
-            If AppState.DragStartY = 0 OrElse AppState.DragStartY = last Then AppState.DropIndex = 0
-            ListPanel.Refresh()
-        End If
-        If AppState.ScrollOffset <> 0 Then
-            Dim last As Single = Math.Max(0, (AppState.ScheduleRules.Length - 1) * AppState.PenWidth)
-            AppState.SnapY = CInt(Math.Max(0, Math.Min(last, AppState.SnapY + AppState.ScrollOffset)))
-            If AppState.SnapY = 0 OrElse AppState.SnapY = last Then AppState.ScrollOffset = 0
-            TimelinePanel.Refresh()
-        End If
-        If AppState.HoverIndex <> 0 Then
-            Dim last As Single = Math.Max(0, (AppState.SelectedEntries.Length - 1) * AppState.GridSize)
-            AppState.SelectedColumn = CInt(Math.Max(0, Math.Min(last, AppState.SelectedColumn + AppState.HoverIndex)))
-            If AppState.SelectedColumn = 0 OrElse AppState.SelectedColumn = last Then AppState.HoverIndex = 0
-            PictureBoxRec.Refresh()
-        End If
+        AppState.ScaleFactor = ScrollStep(AppState.ScaleFactor, AppState.Offset, AppState.MenuItems.Length, AppState.Duration, EntryListPicture)
+        AppState.DragStartY = ScrollStep(AppState.DragStartY, AppState.DropIndex, AppState.AlternateMenuItems.Length, AppState.FontSize, ListPanel)
+        AppState.SnapY = CInt(ScrollStep(AppState.SnapY, AppState.ScrollOffset, AppState.ScheduleRules.Length, AppState.PenWidth, TimelinePanel))
+        AppState.SelectedColumn = CInt(ScrollStep(AppState.SelectedColumn, AppState.HoverIndex, AppState.SelectedEntries.Length, AppState.GridSize, PictureBoxRec))
     End Sub
+    ''' <summary>
+    ''' One list's position moved by its step, within 0 and its last row's top; the step ends (0) at either end.
+    ''' The list is redrawn while its step lasts.
+    ''' </summary>
+    Private Function ScrollStep(ByVal position As Single, ByRef stepValue As Integer, ByVal rows As Integer, ByVal rowHeight As Integer, ByVal list As Control) As Single
+        If stepValue = 0 Then Return position
+        Dim last As Single = Math.Max(0, (rows - 1) * rowHeight)
+        position = Math.Max(0, Math.Min(last, position + stepValue))
+        If position = 0 OrElse position = last Then stepValue = 0
+        list.Refresh()
+        Return position
+    End Function
 End Class
