@@ -28,7 +28,15 @@ Public Class Main012DialogsTests
             Thread.Sleep(1100)
 
             ' A window manager closes the main window as its close box does; the confirmation comes with the pointer on 継続.
+            ' The load goes on after the main window shows: it hides that window and ends with the small EXE起時管 window
+            ' (README), whose close asks the same confirmation.
             wm = New WindowManager()
+            Dim windows As Func(Of String) = Function() String.Join(" | ", Main012StartTests.Windows().ConvertAll(Function(w) w.Value))
+            Dim loaded As Date = Now.AddSeconds(300)
+            Do Until WindowsNamed("EXE起時管", 4).Exists(Function(id) Not OwnWindow(id))
+                If Now > loaded OrElse program.HasExited Then Throw New Xunit.Sdk.XunitException("the load did not end with the small window, ended " & program.HasExited & "; windows: " & windows())
+                Thread.Sleep(2000)
+            Loop
             For Each moved As Boolean In {True, False}
                 Dim until As Date = Now.AddSeconds(120) ' a loaded machine: the program took 55 s to take the focus that the close goes to
                 XDo("mousemove 300 300")
@@ -36,9 +44,11 @@ Public Class Main012DialogsTests
                 ' left alone the confirmation ends the program after 7 s, so it must be seen before.
                 Dim shown As Func(Of Boolean) = Function() XOut("search --onlyvisible --maxdepth 4 --name . getwindowname %@").Split({vbLf}, StringSplitOptions.None).Contains("継続")
                 Do
-                    Assert.True(Now < until AndAlso Not program.HasExited, "no close confirmation (ExitConfirmForm), moved " & moved)
-                    Dim main As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Main012StartTests.WindowWidth(id) > 600) ' found again: Mono may recreate the window
-                    If main IsNot Nothing Then XDo("windowactivate --sync " & main)
+                    If Now > until OrElse program.HasExited Then Throw New Xunit.Sdk.XunitException("no close confirmation (ExitConfirmForm), moved " & moved & ", ended " & program.HasExited & "; windows: " & windows())
+                    ' The main window, found again (Mono may recreate it), else the small one; never this process's hidden ones.
+                    Dim target As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Not OwnWindow(id) AndAlso Main012StartTests.WindowWidth(id) > 600)
+                    If target Is Nothing Then target = WindowsNamed("EXE起時管", 2).FirstOrDefault(Function(id) Not OwnWindow(id))
+                    If target IsNot Nothing Then XDo("windowactivate --sync " & target)
                     XDo("key alt+F4")
                     Dim wait As Date = Now.AddSeconds(8)
                     Do Until shown() OrElse Now > wait
