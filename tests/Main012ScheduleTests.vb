@@ -194,6 +194,16 @@ Public Class Main012ScheduleTests
         Return form
     End Function
 
+    ''' <summary>
+    ''' A whole minute one or two minutes ahead, so that seconds before it are still to come, and today: a 毎日 record's
+    ''' time past midnight may be taken as today's, gone (seen in a full run at 23:08 with the next hour).
+    ''' </summary>
+    Private Shared Function SoonToday() As Date
+        Dim soon As Date = Now.AddMinutes(2)
+        If soon.Date > Now.Date Then Threading.Thread.Sleep(soon.Date - Now) : soon = Now.AddMinutes(2)
+        Return soon.Date.AddHours(soon.Hour).AddMinutes(soon.Minute)
+    End Function
+
     ''' <summary>Record i that starts the helper exe (the EXE list's row 1).</summary>
     Private Shared Sub HelperRecord(i As Integer, kind As Integer, at As Date, ParamArray more() As Object)
         Record(i, kind, at, "Width", 1, "Arguments", Helper)
@@ -750,7 +760,7 @@ Public Class Main012ScheduleTests
         SetState("ClickCount", 1)
         Invoke(form, "OnDelayAdjustClick", form, New MouseEventArgs(MouseButtons.Left, 1, 10000, 5, 0))   ' the right third: one more
         Assert.Equal("－　<<　3秒前に実行　>>　＋", DirectCast(GetField(form, "_MenuItem24"), ToolStripMenuItem).Text)
-        Dim due As Date = Now.Date.AddHours(Now.Hour + 1)
+        Dim due As Date = SoonToday()
         HelperRecord(1, 2, due)
         Invoke(form, "RefreshSchedule3")
         Assert.Equal(due.AddSeconds(-3), ItemField("SelectedEntries", 1, "UpdatedAt"))
@@ -759,8 +769,7 @@ Public Class Main012ScheduleTests
     <Fact>
     Public Sub EarlyStartSecondsMoveTickedRecordsEarlier()
         Dim form As Form = WithRecords(2, Helper)
-        Dim soon As Date = Now.AddMinutes(1) ' the next hour at least a minute ahead, so that ten seconds before it is still to come
-        Dim due As Date = soon.Date.AddHours(soon.Hour + 1)
+        Dim due As Date = SoonToday()
         HelperRecord(1, 2, due)
         Dim early As CheckBox = DirectCast(Ctl(form, "SecondCheckBox"), CheckBox)
         Try
