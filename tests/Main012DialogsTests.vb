@@ -31,10 +31,9 @@ Public Class Main012DialogsTests
             ' The load goes on after the main window shows: it hides that window and ends with the small EXE起時管 window
             ' (README), whose close asks the same confirmation.
             wm = New WindowManager()
-            Dim windows As Func(Of String) = Function() String.Join(" | ", Main012StartTests.Windows().ConvertAll(Function(w) w.Value))
             Dim loaded As Date = Now.AddSeconds(300)
             Do Until WindowsNamed("EXE起時管", 4).Exists(Function(id) Not OwnWindow(id))
-                If Now > loaded OrElse program.HasExited Then Throw New Xunit.Sdk.XunitException("the load did not end with the small window, ended " & program.HasExited & "; windows: " & windows())
+                If Now > loaded OrElse program.HasExited Then Throw New Xunit.Sdk.XunitException("the load did not end with the small window, ended " & program.HasExited & "; windows: " & Main012StartTests.WindowNames())
                 Thread.Sleep(2000)
             Loop
             For Each moved As Boolean In {True, False}
@@ -44,7 +43,7 @@ Public Class Main012DialogsTests
                 ' left alone the confirmation ends the program after 7 s, so it must be seen before.
                 Dim shown As Func(Of Boolean) = Function() XOut("search --onlyvisible --maxdepth 4 --name . getwindowname %@").Split({vbLf}, StringSplitOptions.None).Contains("継続")
                 Do
-                    If Now > until OrElse program.HasExited Then Throw New Xunit.Sdk.XunitException("no close confirmation (ExitConfirmForm), moved " & moved & ", ended " & program.HasExited & "; windows: " & windows())
+                    If Now > until OrElse program.HasExited Then Throw New Xunit.Sdk.XunitException("no close confirmation (ExitConfirmForm), moved " & moved & ", ended " & program.HasExited & "; windows: " & Main012StartTests.WindowNames())
                     ' The main window, found again (Mono may recreate it), else the small one; never this process's hidden ones.
                     Dim target As String = WindowsNamed("EXE起動時刻管理", 4).FirstOrDefault(Function(id) Not OwnWindow(id) AndAlso Main012StartTests.WindowWidth(id) > 600)
                     If target Is Nothing Then target = WindowsNamed("EXE起時管", 2).FirstOrDefault(Function(id) Not OwnWindow(id))

@@ -20,6 +20,11 @@ Public Class Main012StartTests
         Return found
     End Function
 
+    ''' <summary>The names of the visible windows, for a failure's message.</summary>
+    Friend Shared Function WindowNames() As String
+        Return String.Join(" | ", Windows().ConvertAll(Function(w) w.Value))
+    End Function
+
     ''' <summary>
     ''' Starts the program on the given HOME and answers its notices with OK or Yes (the media
     ''' picker, the start test's explanation, the first-run offers; 新規 to オプションの保存, which a default row of the
@@ -35,7 +40,7 @@ Public Class Main012StartTests
             If Now > until OrElse p.HasExited Then
                 Dim ended As String = If(p.HasExited, "the program ended (exit code " & p.ExitCode & ")", "the start did not finish")
                 If Not p.HasExited Then p.Kill()
-                Throw New Xunit.Sdk.XunitException(ended & "; windows: " & String.Join(" | ", Windows().ConvertAll(Function(w) w.Value)))
+                Throw New Xunit.Sdk.XunitException(ended & "; windows: " & WindowNames())
             End If
             For Each w As KeyValuePair(Of String, String) In Windows()
                 If w.Value = "OK" OrElse w.Value = "Yes" OrElse w.Value = "新規" Then XDo("mousemove --window " & w.Key & " 3 3 click 1")
