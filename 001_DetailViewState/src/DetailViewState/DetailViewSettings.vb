@@ -256,12 +256,18 @@ Public Class DetailViewSettings
         End While
 
         ' The header is read and discarded. The footer and trailing counts are never read here.
-        Input(fileNo, lineText)
+        Try
+            Input(fileNo, lineText)
 
-        For index = 0 To bitWords.Length - 1
-            Input(fileNo, value)
-            bitWords(index) = value
-        Next
+            For index = 0 To bitWords.Length - 1
+                Input(fileNo, value)
+                bitWords(index) = value
+            Next
+        Catch ex3 As Exception
+            FileClose(fileNo)
+            System.IO.File.Delete(LoadingFilePath)
+            Throw
+        End Try
 
         FileClose(fileNo)
 
@@ -435,7 +441,7 @@ Public Class DetailViewSettings
         dataFolder = userFolder & "\Galrero\DragDrop"
         If Directory.Exists(dataFolder) = False Then Directory.CreateDirectory(dataFolder)
 
-        PositionFileName = dataFolder & "\" & PositionFileName
+        PositionFileName = dataFolder & "\" & Path.GetFileName(PositionFileName)
 
 
         Dim retryCount As Integer
