@@ -60,7 +60,7 @@ Namespace DetailViewState
         Private _ratingRow As Integer = -1
         Private _ratingStars As String
         Private _rotation As Integer = 0
-        Private _orientationColumn As Integer
+        Private _orientationColumn As Integer = -1
         Private _orientation As Integer
         Public _isCommentEnabled As Boolean = False
         Public _arguments As String 'オプション コマンド
@@ -680,7 +680,11 @@ Namespace DetailViewState
             If Me.ShowLinkTargetCheck.Checked Then
                 folderPath = _linkTarget
             End If
-            files = System.IO.Directory.GetFiles(folderPath)
+            Try
+                files = System.IO.Directory.GetFiles(folderPath)
+            Catch ex As UnauthorizedAccessException
+                files = New String() {}
+            End Try
             fileCount = files.Length
             Dim i As Integer
             For i = 0 To files.Length - 1
@@ -972,7 +976,7 @@ Namespace DetailViewState
             ReDim Preserve _rowNames(rowCount), _rowValues(rowCount), _rowSourceIndex(rowCount)
             Dim rowName As String
             Dim fullPath As String
-            Dim fileSize As Integer
+            Dim fileSize As Long
             For i = 0 To _rowNames.Length - 1
                 rowName = _rowNames(i)
                 ' For a file of 1024 bytes or more, the exact byte count is appended to the
@@ -1200,6 +1204,7 @@ Namespace DetailViewState
             Dim markSize As SizeF
             Dim padding As Integer
             Dim listFont As New Font("HG明朝E", _lineHeight)
+            listFont.Dispose()
             listFont = New Font(_listFontName, 9 * SharedState.ScaleFactor * _uiScale)
 
             ''1画面の行数を取得
@@ -1273,6 +1278,7 @@ Namespace DetailViewState
                             e.Graphics.DrawString(starText, listFont, redBrush, starLeft + padding - 0, rowTop + textTop - 1)
                             e.Graphics.DrawString(starText, listFont, redBrush, starLeft + padding - 0, rowTop + textTop + 1)
                             e.Graphics.DrawString(starText, listFont, Brushes.Yellow, starLeft + padding, rowTop + textTop)
+                            redBrush.Dispose()
                         End If
                     End If
                 End If
@@ -1306,6 +1312,7 @@ Namespace DetailViewState
 
                     ' A marked rating row is tinted red instead of blue.
                     If _ratingRow = i + _topRow Then
+                        selectBrush.Dispose()
                         selectBrush = New SolidBrush(Color.FromArgb(60, 255, 0, 0))
                     End If
                     sourceIndex = _rowSourceIndex(i + _topRow)
@@ -1313,8 +1320,12 @@ Namespace DetailViewState
                     If SharedState.BitFlags(sourceIndex) = True Then
                         e.Graphics.FillRectangle(selectBrush, 0, rowTop, ImagePreview.Width, rowBottom - rowTop) ''選択行に色を付ける
                     End If
+                    linePen.Dispose()
+                    stripeBrush.Dispose()
+                    selectBrush.Dispose()
                 End If
             Next
+            listFont.Dispose()
         End Sub
 
         Private Sub MainForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
@@ -1373,6 +1384,7 @@ Namespace DetailViewState
                 Call ReadShortcutDetails(_targetPath, _linkTarget, _iconLocation, linkExists)
             Else
                 Me.ShowLinkTargetCheck.Enabled = False
+                Me.ShowLinkTargetCheck.Checked = False
             End If
 
             Call LoadTarget()
@@ -1401,6 +1413,7 @@ Namespace DetailViewState
                 ReadShortcutDetails(_targetPath, _linkTarget, _iconLocation, linkExists)
             Else
                 Me.ShowLinkTargetCheck.Enabled = False
+                Me.ShowLinkTargetCheck.Checked = False
             End If
 
             LoadTarget()
@@ -1518,6 +1531,8 @@ Namespace DetailViewState
             End If
             If System.IO.Directory.Exists(targetName) = True Then
                 _isFolder = True
+                _hasImage = False
+                _hasFrames = False
                 ' The Shell reads a folder's details from its parent, so _folderPath is the parent
                 ' and _fileName is the folder's own name.
                 _folderPath = System.IO.Path.GetDirectoryName(targetName)
@@ -1572,6 +1587,8 @@ Namespace DetailViewState
             IconPreview.Height = _iconHeight
 
             If isImage = False Then
+                _hasImage = False
+                _hasFrames = False
                 Exit Sub
             End If
             IconPreview.Top = _iconTop - 8
@@ -1747,7 +1764,10 @@ Namespace DetailViewState
 
             g = Graphics.FromImage(rotated)
             g.DrawImage(image, rotatePoints)
+            g.Dispose()
+            image.Dispose()
             image = rotated.Clone
+            rotated.Dispose()
         End Sub
 
         ''' <summary>
@@ -2585,6 +2605,8 @@ Namespace DetailViewState
             Dim markSize As SizeF
             Dim measureBitmap As New Bitmap(10, 10)
             Dim measureGraphics As Graphics = Graphics.FromImage(measureBitmap)
+            zoomFont.Dispose()
+            zoomFont = New Font(DefaultFont.Name, 9 * SharedState.ScaleFactor * _uiScale)
             markSize = measureGraphics.MeasureString("■", zoomFont)
             _lineHeight = markSize.Height
             CalculateColumnWidths()
