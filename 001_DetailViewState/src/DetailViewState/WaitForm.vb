@@ -78,11 +78,14 @@ Public Class WaitForm
                 i = i - 7
             End If
             cl0 = _stripeColors(i)
-            g.DrawLine(New Pen(cl0, 2), j - l, 0, j + k - l, k)
-            g.DrawLine(New Pen(cl0, 2), j, 0, j + k, k)
-            g.DrawLine(New Pen(cl0, 2), j + l, 0, j + k + l, k)
-            g.DrawLine(New Pen(cl0, 2), j + l * 2, 0, j + k + l * 2, k)
+            Using p As New Pen(cl0, 2)
+                g.DrawLine(p, j - l, 0, j + k - l, k)
+                g.DrawLine(p, j, 0, j + k, k)
+                g.DrawLine(p, j + l, 0, j + k + l, k)
+                g.DrawLine(p, j + l * 2, 0, j + k + l * 2, k)
+            End Using
         Next
+        g.Dispose()
 
         PictureBox1.Image = _stripeImage.Clone
 
@@ -137,7 +140,11 @@ Public Class WaitForm
         g = Graphics.FromImage(img2)
         ' ScaleFactor is the reference width hn divided by this system's measured glyph width.
         ' ListFont scales the default font by it: 9pt at 0.9 gives 8.1pt.
-        w2 = g.MeasureString("■", New Font(" ", 80))
+        Using measureFont As New Font(" ", 80)
+            w2 = g.MeasureString("■", measureFont)
+        End Using
+        g.Dispose()
+        img2.Dispose()
         hm = 312.7084 / 2
         hn = 156.35416
         w = w2.Width
@@ -158,6 +165,7 @@ Public Class WaitForm
         Dim fnt As Font = New Font( _
             Windows.Forms.Control.DefaultFont.Name, _
             9 * SharedState.ScaleFactor * _scale)
+        fnt.Dispose()
 
         Label1.Font = New Font("MS UI Gothic", 20 * SharedState.ScaleFactor * _scale, FontStyle.Regular, GraphicsUnit.Point, CType((128), Byte))
         Me.Label1.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
