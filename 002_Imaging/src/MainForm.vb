@@ -579,6 +579,7 @@ Public Class MainForm
                 Call ComputeScaledPosition(sw1, sh1, xb, yb, dw1, dh1, sw1, sh1)
                 g.DrawImage(AppState.SpareBitmap, w2, h2, xb - w2, yb - h2)
         End Select
+        g.Dispose()
     End Sub
 
     '全画面黒の画像を作る　2013/03/15
@@ -1253,6 +1254,7 @@ A0:
         sh3 = ""
         ' Only the first dropped item is used, and st ends up equal to that path.
         Dim FileList() As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
+        If FileList Is Nothing OrElse FileList.Length = 0 Then Exit Sub
         st2 = CType(FileList(0), String) & ControlChars.NewLine
         st = Mid(st2, 1, Len(st2) - 2)
 
