@@ -241,7 +241,7 @@ Public Class SettingsFile
 
 
     ''' <summary>
-    ''' There is no EOF check. The file must contain the end line, or Input reads past the end
+    ''' There is no EOF check. The file must contain the end line, or LineInput reads past the end
     ''' and throws.
     ''' </summary>
     Private Sub 全変数ファイル入力()
@@ -251,9 +251,8 @@ Public Class SettingsFile
         Dim ウィンPTの値 As String = ""
         file = FreeFile()
         FileOpen(file, SettingsFileName, OpenMode.Input)
-        ' Input splits on commas, so a value containing ',' reads back as two items and shifts
-        ' every later field.
-        Input(file, ウィンPTの値)
+        ' LineInput reads whole lines, so a value may contain ','.
+        ウィンPTの値 = LineInput(file)
         '先頭行が一致しない場合は異常
         If ウィンPTの値 <> 開始行 Then
             StatusCode = 1
@@ -268,7 +267,7 @@ Public Class SettingsFile
             End If
             全文字データ(全文字データ個数) = ウィンPTの値
 
-            Input(file, ウィンPTの値)
+            ウィンPTの値 = LineInput(file)
         Loop
 
         FileClose(file)
@@ -390,7 +389,7 @@ Public Class SettingsFile
         Dim 記録データ As String = ""
         Dim 最終行 As Integer = 0
         Do Until EOF(file)
-            Input(file, 記録データ)
+            記録データ = LineInput(file)
             初期全行数 = 初期全行数 + 1
             If 記録データ = 開始行 Then
                 初期開始判定 = True
