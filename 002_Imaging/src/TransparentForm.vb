@@ -58,7 +58,7 @@ Public Class TransparentForm
             Dim a As BlendFunction
             '元のビットマに透明度も指定
             a.BlendOp = 0 'AC_SRC_OVER
-            a.BlendFlags = &H2
+            a.BlendFlags = 0
             ' DefaultAlpha must be 0 to 255 or CByte throws OverflowException. It scales each
             ' pixel's own alpha, so 128 gives about 50% (128/255).
             a.SourceConstantAlpha = CByte(AppState.DefaultAlpha)
@@ -100,6 +100,7 @@ Public Class TransparentForm
         End Try
         '余分にあるキャプチャを消すため（理由不明だが）
         bmp = New Bitmap(10, 10)
+        bmp.Dispose()
 
     End Sub
 
