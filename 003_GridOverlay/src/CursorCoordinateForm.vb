@@ -56,7 +56,11 @@ Public Class CursorCoordinateForm
         Dim bmp As New Bitmap(96, 96)
         Dim 基準幅, 値 As Single
         Dim g As Graphics = Graphics.FromImage(bmp)
-        計測サイズ = g.MeasureString("■", New Font(" ", 80))
+        Using 計測フォント As New Font(" ", 80)
+            計測サイズ = g.MeasureString("■", 計測フォント)
+        End Using
+        g.Dispose()
+        bmp.Dispose()
         基準幅 = 156.35416F
         値 = 計測サイズ.Width
         換算係数 = 基準幅 / 値
