@@ -31,9 +31,9 @@ Partial Public Class GridOverlayForm
             hBitmap = bmp.GetHbitmap(Color.FromArgb(0))   'ビットマップのハンドルを得る
             oldBmp = SelectObject(memDC, hBitmap)  'デバイス・コンテキストにビットマップを選択
             'フォームの不透明度を制御する値
-            Dim BlendF As New LayeredWindowBlend With {.BlendOp = 0, .BlendFlags = 2, .SourceConstantAlpha = CByte(MaxAlpha), .AlphaFormat = BlendAlphaFormat}
+            Dim BlendF As New LayeredWindowBlend With {.BlendOp = 0, .BlendFlags = 0, .SourceConstantAlpha = CByte(MaxAlpha), .AlphaFormat = BlendAlphaFormat}
             Me.Size = New Size(bmp.Width, bmp.Height)
-            UpdateLayeredWindow(Me.Handle, screenDC, New Point(Me.Left, Me.Top), New Size(Me.Width, Me.Height), memDC, New Point(Me.Left, Me.Top), 0, BlendF, UpdateLayeredAlpha)
+            UpdateLayeredWindow(Me.Handle, screenDC, New Point(Me.Left, Me.Top), New Size(Me.Width, Me.Height), memDC, New Point(0, 0), 0, BlendF, UpdateLayeredAlpha)
         Catch ex As TypeLoadException
             ' Bridge (README): no user32/gdi32 off Windows; GridPictureBox already shows the grid.
         Finally
