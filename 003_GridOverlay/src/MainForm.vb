@@ -32,9 +32,12 @@ Public Class MainForm
     ''' be above zero for the Step loops, and HalfCellSize must be non-zero for the Mod tests.
     ''' </summary>
     Private Sub Bitmap作り()
+        If AppState.GridBitmap IsNot Nothing AndAlso AppState.GridBitmap IsNot AppState.GridForm.GridPictureBox.Image Then AppState.GridBitmap.Dispose()
         AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
         Dim g As Graphics = Graphics.FromImage(AppState.GridBitmap)
-        g.DrawRectangle(New Pen(AppState.GridLineColor, AppState.CoordinateMargin), 0, 0, AppState.CursorPollCount - 2, AppState.RetryCount - 2)
+        Dim 線ペン As New Pen(AppState.GridLineColor, AppState.CoordinateMargin)
+        Dim 区切りペン As New Pen(AppState.GridAccentColor, AppState.CoordinateMargin)
+        g.DrawRectangle(線ペン, 0, 0, AppState.CursorPollCount - 2, AppState.RetryCount - 2)
 
         '線
         Dim 本数 As Integer = 0
@@ -50,7 +53,7 @@ Public Class MainForm
             Else
                 x = i
             End If
-            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(New Pen(AppState.GridLineColor, AppState.CoordinateMargin), x, 0, x, AppState.RetryCount)
+            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, x, 0, x, AppState.RetryCount)
             本数 += 1
         Next
 
@@ -62,7 +65,7 @@ Public Class MainForm
             Else
                 y = i
             End If
-            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(New Pen(AppState.GridLineColor, AppState.CoordinateMargin), 0, y, AppState.CursorPollCount, y)
+            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, 0, y, AppState.CursorPollCount, y)
             本数 += 1
         Next
 
@@ -76,7 +79,7 @@ Public Class MainForm
                 x = i
             End If
             ' With a pitch of 20 and a division of 5, an accent line falls every 100 px.
-            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), x, 0, x, AppState.RetryCount)
+            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, x, 0, x, AppState.RetryCount)
             本数 += 1
         Next
 
@@ -88,7 +91,7 @@ Public Class MainForm
             Else
                 y = i
             End If
-            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), 0, y, AppState.CursorPollCount, y)
+            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, 0, y, AppState.CursorPollCount, y)
             本数 += 1
         Next
 
@@ -97,12 +100,12 @@ Public Class MainForm
         ' 100 = 0, so the line goes at x = 1599.
         If (AppState.CursorPollCount - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
             Dim 右線 As Integer = AppState.CursorPollCount - 2
-            g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), 右線, 0, 右線, AppState.RetryCount)
+            g.DrawLine(区切りペン, 右線, 0, 右線, AppState.RetryCount)
         End If
 
         If (AppState.RetryCount - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
             Dim 下線 As Integer = AppState.RetryCount - 2
-            g.DrawLine(New Pen(AppState.GridAccentColor, AppState.CoordinateMargin), 0, 下線, AppState.CursorPollCount, 下線)
+            g.DrawLine(区切りペン, 0, 下線, AppState.CursorPollCount, 下線)
         End If
 
         '横の座標
@@ -137,11 +140,11 @@ Public Class MainForm
 
         ' Black copies offset by one pixel in four directions, with white drawn on top, keep the
         ' label readable over any background.
-        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 1, 文字Y + 2 - 0)
-        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X + 1, 文字Y + 2 - 0)
-        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 - 1)
-        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 + 1)
-        g.DrawString(横文字, DefaultFont, New SolidBrush(Color.White), 文字X, 文字Y + 2)
+        g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X - 1, 文字Y + 2 - 0)
+        g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X + 1, 文字Y + 2 - 0)
+        g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X - 0, 文字Y + 2 - 1)
+        g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X - 0, 文字Y + 2 + 1)
+        g.DrawString(横文字, DefaultFont, Brushes.White, 文字X, 文字Y + 2)
 
         左値 = AppState.GridSpacing
         If AppState.AutoHide Then
@@ -160,11 +163,11 @@ Public Class MainForm
         ' The left label is drawn only when the work area does not start at screen x = 0. It shows
         ' that offset.
         If 左値 <> 0 Then
-            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 1, 文字Y + 2 - 0)
-            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X + 1, 文字Y + 2 - 0)
-            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 - 1)
-            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 文字Y + 2 + 1)
-            g.DrawString(横文字, DefaultFont, New SolidBrush(Color.White), 文字X, 文字Y + 2)
+            g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X - 1, 文字Y + 2 - 0)
+            g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X + 1, 文字Y + 2 - 0)
+            g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X - 0, 文字Y + 2 - 1)
+            g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X - 0, 文字Y + 2 + 1)
+            g.DrawString(横文字, DefaultFont, Brushes.White, 文字X, 文字Y + 2)
         End If
 
         ' The labels are right-aligned just left of each accent line.
@@ -179,11 +182,11 @@ Public Class MainForm
             ' A tick label is drawn only if it stays at least 15 px clear of the left and right
             ' end labels.
             If 左端X + 横サイズ.Width + 15 <= 文字X And 文字X <= 右端X - 横サイズ.Width - 15 Then
-                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X - 1, 2)
-                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X + 1, 2)
-                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 1)
-                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.Black), 文字X - 0, 3)
-                g.DrawString(CStr(目盛り), DefaultFont, New SolidBrush(Color.White), 文字X, 2)
+                g.DrawString(CStr(目盛り), DefaultFont, Brushes.Black, 文字X - 1, 2)
+                g.DrawString(CStr(目盛り), DefaultFont, Brushes.Black, 文字X + 1, 2)
+                g.DrawString(CStr(目盛り), DefaultFont, Brushes.Black, 文字X - 0, 1)
+                g.DrawString(CStr(目盛り), DefaultFont, Brushes.Black, 文字X - 0, 3)
+                g.DrawString(CStr(目盛り), DefaultFont, Brushes.White, 文字X, 2)
             End If
         Next
 
@@ -218,11 +221,11 @@ Public Class MainForm
 
         ' 縦X is never assigned, so it keeps the default 0 and the vertical labels sit at the left
         ' edge.
-        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 1, 縦Y + 2 - 0)
-        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X + 1, 縦Y + 2 - 0)
-        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 - 1)
-        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 + 1)
-        g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.White), 縦X, 縦Y + 2)
+        g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X - 1, 縦Y + 2 - 0)
+        g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X + 1, 縦Y + 2 - 0)
+        g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X - 0, 縦Y + 2 - 1)
+        g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X - 0, 縦Y + 2 + 1)
+        g.DrawString(縦文字, DefaultFont, Brushes.White, 縦X, 縦Y + 2)
 
         上値 = AppState.GridOffset
         If AppState.AutoHide Then
@@ -239,11 +242,11 @@ Public Class MainForm
         上端Y = 縦Y
 
         If 上値 <> 0 Then
-            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 1, 縦Y + 2 - 0)
-            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X + 1, 縦Y + 2 - 0)
-            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 - 1)
-            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.Black), 縦X - 0, 縦Y + 2 + 1)
-            g.DrawString(縦文字, DefaultFont, New SolidBrush(Color.White), 縦X, 縦Y + 2)
+            g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X - 1, 縦Y + 2 - 0)
+            g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X + 1, 縦Y + 2 - 0)
+            g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X - 0, 縦Y + 2 - 1)
+            g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X - 0, 縦Y + 2 + 1)
+            g.DrawString(縦文字, DefaultFont, Brushes.White, 縦X, 縦Y + 2)
         End If
 
         For 縦位置 As Integer = 0 To AppState.ScreenHeight Step AppState.HalfCellSize * AppState.GridCellSize
@@ -258,13 +261,14 @@ Public Class MainForm
             ' Uses the same 15 px clearance from the top and bottom end labels as the horizontal
             ' ticks.
             If 上端Y + 縦サイズ.Height + 15 <= 縦Y And 縦Y <= 下端Y - 縦サイズ.Height - 15 Then
-                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 2, 縦Y - 1)
-                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 2, 縦Y + 1)
-                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 1, 縦Y - 0)
-                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.Black), 3, 縦Y - 0)
-                g.DrawString(CStr(縦位置), DefaultFont, New SolidBrush(Color.White), 2, 縦Y)
+                g.DrawString(CStr(縦位置), DefaultFont, Brushes.Black, 2, 縦Y - 1)
+                g.DrawString(CStr(縦位置), DefaultFont, Brushes.Black, 2, 縦Y + 1)
+                g.DrawString(CStr(縦位置), DefaultFont, Brushes.Black, 1, 縦Y - 0)
+                g.DrawString(CStr(縦位置), DefaultFont, Brushes.Black, 3, 縦Y - 0)
+                g.DrawString(CStr(縦位置), DefaultFont, Brushes.White, 2, 縦Y)
             End If
         Next
+        線ペン.Dispose() : 区切りペン.Dispose() : g.Dispose()
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -368,7 +372,9 @@ Public Class MainForm
     Sub RefreshGrid()
         Bitmap作り()
         ' The picture box gets a clone, while the original bitmap goes to SetLayeredBitmap.
+        Dim 旧画像 As Image = AppState.GridForm.GridPictureBox.Image
         AppState.GridForm.GridPictureBox.Image = CType(AppState.GridBitmap.Clone, Image)
+        If 旧画像 IsNot Nothing Then 旧画像.Dispose()
         AppState.GridForm.GridPictureBox.Refresh() : AppState.GridForm.Refresh()
         AppState.GridForm.SetLayeredBitmap(AppState.GridBitmap)
     End Sub
@@ -435,6 +441,7 @@ Public Class MainForm
         AppState.GridLineColor = LineColorDialog.Color
         RefreshGrid()
 
+        LineColorButton.ForeColor = AppState.GridLineColor
         LineColorButton.BackColor = AppState.GridLineColor
 
         SamplePictureBox.Refresh()
@@ -468,24 +475,27 @@ Public Class MainForm
         End If
 
         myColor = Color.FromArgb(255, r, g, b)
+        Dim 縁ブラシ As New SolidBrush(myColor)
+        Dim 文字ブラシ As New SolidBrush(AppState.GridLineColor)
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 0, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 0, Yi + 1)
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi + 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 1, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 1, Yi + 1)
 
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 2, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 2, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 2)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 2)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 0, Yi - 2)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 0, Yi + 2)
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(AppState.GridLineColor), Xi, Yi)
+        e.Graphics.DrawString(tekisutu, frt, 文字ブラシ, Xi, Yi)
+        縁ブラシ.Dispose() : 文字ブラシ.Dispose() : frt.Dispose()
 
     End Sub
 
@@ -525,24 +535,27 @@ Public Class MainForm
         End If
 
         myColor = Color.FromArgb(255, r, g, b)
+        Dim 縁ブラシ As New SolidBrush(myColor)
+        Dim 文字ブラシ As New SolidBrush(AppState.GridAccentColor)
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 1, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 0, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 0, Yi + 1)
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi - 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi + 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 1, Yi - 1)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 1, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 1, Yi + 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 1, Yi - 1)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 1, Yi + 1)
 
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 2, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 2, Yi - 0)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi + 0, Yi - 2)
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(myColor), Xi - 0, Yi + 2)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 2, Yi - 0)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi + 0, Yi - 2)
+        e.Graphics.DrawString(tekisutu, frt, 縁ブラシ, Xi - 0, Yi + 2)
 
-        e.Graphics.DrawString(tekisutu, frt, New SolidBrush(AppState.GridAccentColor), Xi, Yi)
+        e.Graphics.DrawString(tekisutu, frt, 文字ブラシ, Xi, Yi)
+        縁ブラシ.Dispose() : 文字ブラシ.Dispose() : frt.Dispose()
 
     End Sub
 
@@ -587,7 +600,7 @@ Public Class MainForm
         AppState.GridForm.GridPictureBox.Width = AppState.CursorPollCount : AppState.GridForm.GridPictureBox.Height = AppState.RetryCount
 
         ' The bitmap must match the new window size before RefreshGrid draws into it.
-        AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+        AppState.GridBitmap.Dispose() : AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
 
         RefreshGrid()
 
@@ -622,6 +635,7 @@ Public Class MainForm
         myBitmap64.Save("_方眼紙64.png")
 
         Dim myBitmap96 As New Bitmap(96, 96) '96
+        g.Dispose()
         g = Graphics.FromImage(myBitmap96)
         g.DrawImage(myBitmap64, 16, 16)
         g.FillRectangle(Brushes.White, 0, 0, 96, 96)
@@ -630,6 +644,7 @@ Public Class MainForm
         g.DrawRectangle(Pens.Blue, 1, 1, 93, 93)
 
         myBitmap96.Save("_方眼紙96.png")
+        g.Dispose() : myBitmap64.Dispose() : myBitmap96.Dispose()
 
     End Sub
 
@@ -676,7 +691,7 @@ Public Class MainForm
                 AppState.CursorPollCount = AppState.GridMarginX + 1 : AppState.RetryCount = AppState.FrameDelay + 1
                 .Width = AppState.GridMarginX : .Height = AppState.FrameDelay : .Left = AppState.DefaultCellSize : .Top = AppState.CellCount
                 .Width = AppState.CursorPollCount : .Height = AppState.RetryCount : .GridPictureBox.Width = AppState.CursorPollCount : .GridPictureBox.Height = AppState.RetryCount
-                AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+                AppState.GridBitmap.Dispose() : AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
             End With
 
         End If
@@ -694,42 +709,44 @@ Public Class MainForm
     Private Sub PictureBoxサンプル_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles SamplePictureBox.Paint
         Dim w As Integer = SamplePictureBox.Width
         Dim h As Integer = SamplePictureBox.Height
+        Dim 線ペン As New Pen(AppState.GridLineColor)
+        Dim 区切りペン As New Pen(AppState.GridAccentColor)
 
-        e.Graphics.DrawRectangle(New Pen(AppState.GridLineColor), 0, 0, w - 1, h - 1)
+        e.Graphics.DrawRectangle(線ペン, 0, 0, w - 1, h - 1)
 
         For k = 0 To 8
             Dim x As Integer = Int(w / 8 * k)
-            e.Graphics.DrawLine(New Pen(AppState.GridLineColor), x, 0, x, h)
+            e.Graphics.DrawLine(線ペン, x, 0, x, h)
         Next
 
         For k = 0 To 7
             Dim y As Integer = Int(h / 7 * k)
-            e.Graphics.DrawLine(New Pen(AppState.GridLineColor), 0, y, w, y)
+            e.Graphics.DrawLine(線ペン, 0, y, w, y)
         Next
 
         For k = 1 To 8 Step 3
             Dim x As Integer = Int(w / 8 * k)
-            e.Graphics.DrawLine(New Pen(AppState.GridAccentColor), x, 0, x, h)
+            e.Graphics.DrawLine(区切りペン, x, 0, x, h)
         Next
 
         For k = 2 To 7 Step 3
             Dim y As Integer = Int(h / 7 * k)
-            e.Graphics.DrawLine(New Pen(AppState.GridAccentColor), 0, y, w, y)
+            e.Graphics.DrawLine(区切りペン, 0, y, w, y)
         Next
-
+        線ペン.Dispose() : 区切りペン.Dispose()
 
     End Sub
 
     ''' <summary>
-    ''' Reads only the first and third characters of the version string. For example, "6.1.7601"
-    ''' gives Windows7, and "10.0..." reads as 1 and 0, giving 不明.
+    ''' Reads only the major and minor parts of the version string. For example, "6.1.7601"
+    ''' gives Windows7, and "10.0..." reads as 10 and 0, giving 不明.
     ''' </summary>
     Private Sub OS調べる()
         Dim OS_Ver As String = My.Computer.Info.OSVersion
         Dim Ver_小数点上 As Integer
-        Ver_小数点上 = CInt(Mid(OS_Ver, 1, 1))
+        Ver_小数点上 = CInt(Split(OS_Ver, ".")(0))
         Dim Ver_小数点下 As Integer
-        Ver_小数点下 = CInt(Mid(OS_Ver, 3, 1))
+        Ver_小数点下 = CInt(Split(OS_Ver, ".")(1))
 
         Dim OS As String = "不明"
 
