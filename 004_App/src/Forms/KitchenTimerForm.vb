@@ -141,6 +141,7 @@ Public Class KitchenTimerForm
             ' a 1 px margin inside the 48 px icon. Setting i1 to 1 ends the loop; if nothing fits,
             ' size 5 is used.
             Do
+                フォント13.Dispose()
                 フォント13 = New Font(" ", i1, System.Drawing.FontStyle.Bold)
                 Dim サイ2 As SizeF = gr.MeasureString("時間", フォント13)
                 If サイ2.Width <= 46 Then i1 = 1
@@ -160,6 +161,7 @@ Public Class KitchenTimerForm
                 gr.DrawString("時間", フォント13, 赤色, 中央座標2_横 - 0, 中央座標2_縦 - 1)
                 gr.DrawString("時間", フォント13, 赤色, 中央座標2_横 - 0, 中央座標2_縦 + 1)
                 gr.DrawString("時間", フォント13, Brushes.White, 中央座標2_横, 中央座標2_縦)
+                赤色.Dispose()
             Else
                 gr.FillEllipse(Brushes.DarkCyan, 0, 0, 48, 48)
                 gr.DrawString("時間", フォント13, Brushes.White, 中央座標2_横 - 1, 中央座標2_縦 - 0)
@@ -168,16 +170,21 @@ Public Class KitchenTimerForm
                 gr.DrawString("時間", フォント13, Brushes.White, 中央座標2_横 - 0, 中央座標2_縦 + 1)
                 gr.DrawString("時間", フォント13, Brushes.Blue, 中央座標2_横, 中央座標2_縦)
             End If
+            フォント13.Dispose()
         Else
             gr.FillEllipse(Brushes.White, 0, 0, 48, 48)
 
-            gr.DrawEllipse(New Pen(Color.Red, 3), 0, 0, 48, 48)
+            Using 赤ペン As New Pen(Color.Red, 3)
+                gr.DrawEllipse(赤ペン, 0, 0, 48, 48)
+            End Using
             ' And binds tighter than Or. The face is highlighted on every whole minute, every
             ' tenth second of the last minute, and odd seconds of the last five. 120, 50 and 3
             ' highlight; 4 does not.
             If 秒進め Mod 60 = 0 Or 秒進め <= 60 And 秒進め Mod 10 = 0 Or 秒進め <= 5 And 秒進め Mod 2 = 1 Then
                 gr.FillEllipse(Brushes.Yellow, 0, 0, 48, 48)
-                gr.DrawEllipse(New Pen(Color.Blue, 3), 0, 0, 48, 48)
+                Using 青ペン As New Pen(Color.Blue, 3)
+                    gr.DrawEllipse(青ペン, 0, 0, 48, 48)
+                End Using
             End If
             Dim 中央座標_横 As Integer = 2
             Dim 中央座標_縦 As Integer = 11
@@ -223,6 +230,7 @@ Public Class KitchenTimerForm
             Dim i1 As Integer = 40
             ' Same fitting rule as above.
             Do
+                フォント.Dispose()
                 フォント = New Font(" ", i1, System.Drawing.FontStyle.Bold)
                 Dim サイズ As SizeF = gr.MeasureString(文字列, フォント)
                 If サイズ.Width <= 46 Then i1 = 1
@@ -240,9 +248,11 @@ Public Class KitchenTimerForm
             Next i
             ' Black text over the nine white copies at offsets -1 to 1 gives a white outline.
             gr.DrawString(文字列, フォント, System.Drawing.Brushes.Black, 中央座標_横, 中央座標_縦)
+            フォント.Dispose()
 
         End If
 
+        gr.Dispose()
         後bmp = CType(アイコン画像.Clone(), Bitmap)
         ' 後bmp, cloned just above, is what 減色変換 reads; each picture box gets its own copy.
         Me.ClockIconBox.Image = CType(アイコン画像.Clone(), Bitmap)
@@ -387,6 +397,7 @@ Public Class KitchenTimerForm
         If aa_何番目 = 256 Then aa_何番目 = 0
         a_赤 = s * v
         a_緑 = t * v
+        a_青 = u * v
     End Sub
 
     Private Sub 透過クリア()
@@ -766,6 +777,7 @@ Public Class KitchenTimerForm
         If MinutesInput.Value = 600 Then
             MinutesInput.Value = 599
             SecondsInput.Value = 59
+            秒進め = CType(MinutesInput.Value * 60 + SecondsInput.Value, Integer)
         End If
         チェック中 = False
         If カウンタースタート = True Then Exit Sub
@@ -813,7 +825,10 @@ Public Class KitchenTimerForm
 
         秒進め = CType(MinutesInput.Value * 60 + SecondsInput.Value, Integer)
         ' A total of 0 becomes 1 s. チェック中 is still True, so this change does not re-enter.
-        If 秒進め = 0 Then SecondsInput.Value = 1
+        If 秒進め = 0 Then
+            SecondsInput.Value = 1
+            秒進め = 1
+        End If
 
         チェック中 = False
 
