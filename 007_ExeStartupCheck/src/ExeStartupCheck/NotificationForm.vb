@@ -13,7 +13,7 @@ Public Class NotificationForm
     ''' <summary>
     ''' 表示位置のずらし量の積算
     ''' </summary>
-    Private _積算 As Integer = 0
+    Private Shared _積算 As Integer = 0
     ''' <summary>
     ''' 作業領域の横幅
     ''' </summary>
@@ -119,6 +119,9 @@ Public Class NotificationForm
             Dim bp As New Bitmap(100, 100)
             Dim g As Graphics = Graphics.FromImage(bp)
             Dim 文字サイズ As SizeF = g.MeasureString("あ", aFont)
+            g.Dispose()
+            bp.Dispose()
+            aFont.Dispose()
             'フォームの高さを設定する()
             Me.Height = Me.Height + CInt(Int(文字サイズ.Height * (go行数 - 2)))
             'Label1の高さを設定する()
