@@ -232,6 +232,8 @@ Public Class DescriptionForm
         フォームサイズＹ = Top
         フォームサイズ幅 = Width
         フォームサイズ高 = Height
+        前終了サイズＸ = DescriptionBox.Width
+        前終了サイズＹ = DescriptionBox.Height
         ドラッグ中 = True
         時間T = Now()
 
@@ -246,6 +248,7 @@ Public Class DescriptionForm
             フォームサイズＹ = Top
             フォームサイズ幅 = Width
             フォームサイズ高 = Height
+            Exit Sub
         Else
             ' Moving with no button held only refreshes the start snapshot and the timestamp,
             ' which keeps the handle visible.
