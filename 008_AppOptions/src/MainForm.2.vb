@@ -70,6 +70,7 @@ Partial Public Class MainForm
         Dim ファイル位置y As Integer = CInt(LogoPictureBox.Height / 2 - new黒ファイルサイズ / 2)
 
         g.DrawImage(登録黒いbit, ファイル位置x, ファイル位置y, new黒ファイルサイズ, new黒ファイルサイズ)
+        g.Dispose()
         LogoPictureBox.Image = CType(モト黒いBitmap.Clone, Image)
 
 
@@ -88,6 +89,7 @@ Partial Public Class MainForm
         Dim ファイルx As Integer = 0
         Dim ファイルy As Integer = 0
         g3.DrawImage(MyHicon, ファイルx, ファイルy, 中央サイズ, 中央サイズ)
+        g3.Dispose()
         ' The clone is kept, so the source bitmaps can be disposed on the next lines.
         _iconBitmap = CType(MyBitmap.Clone, Bitmap)
         MyHicon.Dispose()
@@ -177,7 +179,7 @@ Partial Public Class MainForm
     ''' are never tried.
     ''' </summary>
     Private Function FindLauncher(ByVal 拡張子 As String) As String
-        Dim 配列() As String = {"", "_", "1", "1_", "2", "2_", "3", "3_", "4", "4_", "5", "5_", "6", "6_", "7", "7_", " 8", "8_", "9", "9_", "10", "10_", "end", "", "", ""}
+        Dim 配列() As String = {"", "_", "1", "1_", "2", "2_", "3", "3_", "4", "4_", "5", "5_", "6", "6_", "7", "7_", "8", "8_", "9", "9_", "10", "10_", "end", "", "", ""}
         Dim localfile As String
 
         Dim i As Integer
