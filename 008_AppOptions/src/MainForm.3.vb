@@ -125,7 +125,7 @@ HH10:
                         files = Directory.GetFiles(searchPath, "*", SearchOption.TopDirectoryOnly)
 
                     Else
-                        files = Directory.GetFiles(searchPath, "*", SearchOption.AllDirectories)
+                        files = CollectAllFiles(searchPath)
                     End If
                     Dim oldLength As Integer = FoundFiles.Length
                     ' The new upper bound leaves room for exactly this folder's files after the
@@ -182,6 +182,23 @@ HH20:
         End If
         ' RefreshResultsIfNeeded treats a disabled button as a finished search.
         ApplyButton2.Enabled = False
+    End Sub
+    Private Function CollectAllFiles(ByVal folder As String) As String()
+        Dim result As New System.Collections.Generic.List(Of String)
+        AddFilesRecursive(folder, result)
+        Return result.ToArray()
+    End Function
+    Private Sub AddFilesRecursive(ByVal folder As String, ByVal result As System.Collections.Generic.List(Of String))
+        Dim subFolders() As String
+        Try
+            result.AddRange(Directory.GetFiles(folder))
+            subFolders = Directory.GetDirectories(folder)
+        Catch ex As Exception
+            Exit Sub
+        End Try
+        For Each subFolder As String In subFolders
+            AddFilesRecursive(subFolder, result)
+        Next
     End Sub
     Private Sub BuildExtensionList()
 
@@ -269,7 +286,7 @@ HH20:
         extFilter = PathTextBox.Text
         If extFilter = "" Then GoTo GG10
         If extFilter = "*" Or extFilter = "*.*" Then GoTo GG10
-        If Len(extFilter) >= 3 Then extFilter = extFilter.ToLower
+        extFilter = extFilter.ToLower
         ' This turns "*.jpg", ".jpg" and "jpg" all into ".jpg".
         If Mid(extFilter, 1, 1) = "*" Then extFilter = Mid(extFilter, 2, Len(extFilter) - 1)
         If Mid(extFilter, 1, 1) <> "." Then extFilter = "." & extFilter
@@ -492,6 +509,7 @@ HF10:
     End Sub
 
     Private Sub LoadFileList()
+        ReDim FoundFiles(0)
         If File.Exists(DataFilePath) And CurrentFolder = "登録ファイル一覧" Then
             Dim entries(0) As String
             Dim listPath As String
@@ -613,7 +631,7 @@ HF10:
             blankImage = New System.Drawing.Bitmap(80, 80)
             ' The clone is a separate bitmap, so disposing the original leaves the picture box
             ' image usable.
-            LogoPictureBox.Image = DirectCast(blankImage.Clone(), System.Drawing.Image)
+            SetPreviewImage(DirectCast(blankImage.Clone(), System.Drawing.Image))
             blankImage.Dispose()
             DropLabel.Text = "ファイルなし"
             Exit Sub
