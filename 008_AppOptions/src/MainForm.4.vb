@@ -12,19 +12,22 @@ Partial Public Class MainForm
             Dim bmp As New Bitmap(80, 80)
             ' A blank 80×80 image is shown first. It is also the canvas for the icon if
             ' Bitmap.FromFile fails before bmp is replaced.
-            LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+            SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
             Dim g As Graphics
             Try
 
                 Dim InputImage As Bitmap = CType(Bitmap.FromFile(filePath), Bitmap)
                 'Bitmapオブジェクトを作成
 
-                bmp = New Bitmap(InputImage.Width, InputImage.Height)
+                Dim 新bmp As New Bitmap(InputImage.Width, InputImage.Height)
+                bmp.Dispose()
+                bmp = 新bmp
                 'ImageオブジェクトのGraphicsオブジェクトを作成
                 g = Graphics.FromImage(bmp)
                 g.DrawImage(InputImage, 0, 0, InputImage.Width, InputImage.Height)
+                g.Dispose()
                 'リソースを解放する
-                LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
                 ' The PictureBox holds a clone, so source and copy can be disposed. Disposing
                 ' InputImage also releases the lock Bitmap.FromFile keeps on the file.
                 InputImage.Dispose()
@@ -47,15 +50,17 @@ Partial Public Class MainForm
                     Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
 
                     g.DrawImage(ICON_Cast, Image_X, Image_Y, Image_サイズ, Image_サイズ)
+                    g.Dispose()
 
-                    LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                    SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
                     ICON_Cast.Dispose()
                     bmp.Dispose()
 
                 Catch ex2 As System.Exception
 
+                    bmp.Dispose()
                     bmp = New Bitmap(80, 80)
-                    LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                    SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
 
                     bmp.Dispose()
                     DropLabel.Text = "ファイル使用不能"
@@ -79,8 +84,11 @@ Partial Public Class MainForm
                 Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
 
                 g.DrawImage(InputImage, Image_X, Image_Y, Image_サイズ, Image_サイズ)
+                g.Dispose()
 
-                LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
+                bmp.Dispose()
+                DirectCast(InputImage, IDisposable).Dispose()
 
             Else
                 ' A path that is neither a file nor a folder gets a red crossed 32-pixel
@@ -98,12 +106,22 @@ Partial Public Class MainForm
                 g.DrawRectangle(Pens.Red, Image_X, Image_Y, Image_サイズ, Image_サイズ)
                 g.DrawLine(Pens.Red, Image_X, Image_Y + Image_サイズ, Image_X + Image_サイズ, Image_Y)
                 g.DrawLine(Pens.Red, Image_X, Image_Y, Image_X + Image_サイズ, Image_Y + Image_サイズ)
+                g.Dispose()
 
-                LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+                SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
+                bmp.Dispose()
                 DropLabel.Text = ""
 
             End If
 
+        End If
+    End Sub
+
+    Private Sub SetPreviewImage(ByVal image As System.Drawing.Image)
+        Dim 旧画像 As System.Drawing.Image = LogoPictureBox.Image
+        LogoPictureBox.Image = image
+        If 旧画像 IsNot Nothing Then
+            旧画像.Dispose()
         End If
     End Sub
 
@@ -162,7 +180,7 @@ Partial Public Class MainForm
             行 = DetailTextBox.Lines(行番号)
         Catch ex As Exception
             bmp = New Bitmap(80, 80)
-            LogoPictureBox.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+            SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
             bmp.Dispose()
             DropLabel.Text = "ファイルなし"
             Exit Sub
