@@ -190,7 +190,9 @@ Partial Public Class MainForm
         ' The band starts at 90% of the height. Seven tick lines (0 to 6) split the width into six
         ' equal parts.
         Dim hy As Int32 = CInt(PreviewImage.Height / 10 * 9)
-        paintArgs.Graphics.FillRectangle(New System.Drawing.SolidBrush(fillColor), 0, hy, PreviewImage.Width, hy + 10)
+        Using fillBrush As New System.Drawing.SolidBrush(fillColor)
+            paintArgs.Graphics.FillRectangle(fillBrush, 0, hy, PreviewImage.Width, hy + 10)
+        End Using
 
         Dim ix As Int32
         Dim iy As Int32
