@@ -112,8 +112,9 @@ Partial Public Class MainForm
             Dim gray As Integer = 220
             ' An alpha of 168 of 255 lays a translucent light grey over the icon, so a disabled
             ' button looks dimmed.
-            Dim brush As New SolidBrush(Color.FromArgb(168, gray, gray, gray))
-            e.Graphics.FillRectangle(brush, 0, 0, DeleteButton.Width, DeleteButton.Height)
+            Using brush As New SolidBrush(Color.FromArgb(168, gray, gray, gray))
+                e.Graphics.FillRectangle(brush, 0, 0, DeleteButton.Width, DeleteButton.Height)
+            End Using
         End If
     End Sub
 
