@@ -124,32 +124,33 @@ Public Class FormExe
                 If 現在 = 選択No Then
                     Dim BackBrush As New SolidBrush(Color.FromArgb(30, 0, 0, 0))
                     e.Graphics.FillRectangle(BackBrush, X, Y - 1, PictureBoxExe.Width, 行高さ + 2)
+                    BackBrush.Dispose()
                 End If
 
                 With AppState.BackupProgramItems(現在)
                     前文字 = .FileName
                     後文字 = .Description
                     ファイル名 = .DisplayName
-                    Dim br1 As SolidBrush = New SolidBrush(Color.Black)
-                    Dim br2 As SolidBrush = New SolidBrush(Color.Red)
+                    Dim br1 As Brush = Brushes.Black
+                    Dim br2 As Brush = Brushes.Red
 
                     ファイル名 = ファイル名 + ".exe"
 
                     Dim r As String = "未解決"
                     If .IsSelected = True Then
-                        br1 = New SolidBrush(Color.Gray)
-                        br2 = New SolidBrush(Color.Gray)
+                        br1 = Brushes.Gray
+                        br2 = Brushes.Gray
                         r = "解決"
                     Else
                         ' Orange marks an open item whose use count is 0.
                         If .Index = 0 Then
-                            br2 = New SolidBrush(Color.Orange)
+                            br2 = Brushes.Orange
                         End If
                     End If
 
                     '予定は変えない
                     If .IsPinned = True Then
-                        br2 = New SolidBrush(Color.Gray)
+                        br2 = Brushes.Gray
                         r = "予約"
                     End If
 
@@ -159,12 +160,12 @@ Public Class FormExe
                     ' red 未解決, even for resolved or pinned items. IsLocked is refreshed by 表示更新
                     ' and 未解決数設定.
                     If .IsLocked = False Then
-                        br3 = New SolidBrush(Color.OrangeRed)
+                        br3 = Brushes.OrangeRed
                         Dim BSize As SizeF = e.Graphics.MeasureString(ファイル名, Control.DefaultFont)
                         Dim BStr As String = "指定位置に存在しない"
                         e.Graphics.DrawString(BStr, Control.DefaultFont, br3, (X + 40) + BSize.Width + 20, Y)
                         r = "未解決"
-                        br2 = New SolidBrush(Color.Red)
+                        br2 = Brushes.Red
                     End If
 
                     e.Graphics.DrawString(r, Control.DefaultFont, br2, X, Y)
@@ -205,7 +206,9 @@ Public Class FormExe
             Dim bufColor As Color = Color.FromArgb(100, 255, 0, 0)
             Dim bufT_y As Integer = T - TAこれ - 1
             e.Graphics.FillRectangle(BackColor1, L - TAこれ, bufT_y - TAこれ, TAこれ, TAこれ)
-            e.Graphics.DrawString(T_str, T_font, New SolidBrush(bufColor), (L - (TAこれ) + Ashift), (bufT_y - TAこれ) + bufT + 1)
+            Dim bufBrush As New SolidBrush(bufColor)
+            e.Graphics.DrawString(T_str, T_font, bufBrush, (L - (TAこれ) + Ashift), (bufT_y - TAこれ) + bufT + 1)
+            bufBrush.Dispose()
 
         End If
 
@@ -228,6 +231,8 @@ Public Class FormExe
 
         e.Graphics.FillRectangle(BackColor1, B_X - 4, BarUp, 4, BarHei)
         e.Graphics.FillRectangle(BackColor1, B_X - 4, BarUp, 4, BarHei)
+        BackColor1.Dispose()
+        T_font.Dispose()
 
 
     End Sub
