@@ -94,12 +94,12 @@ Public Class LauncherStore
                     g_CleanReWrite = False
                     s = Mid(s, 1, Len(s) - 1)
                     ' Scans right to left from the second-to-last character and stops at the first
-                    ' lowercase "e" or "/". At a "/" the text after it becomes the catalog key and
-                    ' the line is cut before it. For example, "C:\a.exe/2/Ab" gives the key "Ab"
-                    ' and leaves "C:\a.exe/2".
+                    ' "/" or at a lowercase "e" directly followed by "/". At a "/" the text after it
+                    ' becomes the catalog key and the line is cut before it. For example,
+                    ' "C:\a.exe/2/Ab" gives the key "Ab" and leaves "C:\a.exe/2".
                     For i As Integer = Len(s) - 1 To 1 Step -1
                         check2 = Mid(s, i, 1)
-                        If check2 = "e" Then
+                        If check2 = "e" And Mid(s, i + 1, 1) = "/" Then
                             s = Mid(s, 1, i)
                             i = 0
                         ElseIf check2 = "/" Then
@@ -184,9 +184,9 @@ Public Class LauncherStore
         sr2.Close()
 
         ' Even when "_" lines were read, the list is rewritten if every entry shares one Height
-        ' value. This reads ProgramItems(1), so at least one entry must have loaded.
+        ' value. This reads the last slot, which is the placeholder when no entry loaded.
         Dim w1 As Boolean = False
-        Dim kk As Integer = ProgramItems(1).Height
+        Dim kk As Integer = ProgramItems(ProgramItems.Length - 1).Height
         For i As Integer = 1 To ProgramItems.Length - 1
             Dim l As Integer = ProgramItems(i).Height
             If kk <> l Then
@@ -573,10 +573,10 @@ j:
                 If s = "" Then Exit Do
                 If s.ToLower = "end" Then Exit Do
 
-                If Len(s) > 7 Then
+                If Len(s) > 6 Then
 
                     ' A LABEL= line attaches up to 10 characters to the entry added last. It is
-                    ' only recognised when the whole line has more than 7 characters.
+                    ' only recognised when the whole line has more than 6 characters.
                     If Mid(s, 1, 6) = "LABEL=" Then
                         Dim s4 As String = Mid(s, 7, Len(s) - 6)
                         If Len(s4) >= 10 Then s4 = Mid(s4, 1, 10)
