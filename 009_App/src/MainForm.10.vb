@@ -66,10 +66,10 @@ Partial Public Class MainForm
             If s2 = "XP" Then
                 s = "XPからコピー"
             ElseIf s2 = "TA" Then
-                If n >= 5 Then
-                    If VB.Right(s, 5).ToUpper() = "VISTA" Then
-                        s = "Vistaからコピー"
-                    End If
+                If n >= 5 AndAlso VB.Right(s, 5).ToUpper() = "VISTA" Then
+                    s = "Vistaからコピー"
+                Else
+                    s = "不明Windowsからコピー"
                 End If
             ElseIf s1 = "7" Then
                 s = "Win7からコピー"
