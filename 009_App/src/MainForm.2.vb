@@ -536,7 +536,7 @@ filesFound:
 
         sourceText = sourceText & AppState.LinkRecordB.Source & " " & AppState.LinkRecordB.Target & " " & AppState.LinkRecordB.Note
 
-        If (sourceText = "" Or sourceText = "　　") And isNewSetup = False Then
+        If (sourceText = "" Or sourceText = "　　" Or sourceText = "  ") And isNewSetup = False Then
 
             sourceText = "－　－　－　－"
 
@@ -583,6 +583,7 @@ filesFound:
         Dim fontSize As Integer
         Dim cFont As Drawing.Font
         Dim isTooWide As Boolean, availableWidth As Integer
+        Static _lastFont As Drawing.Font = Nothing
 
         fontSize = 20
 
@@ -595,6 +596,8 @@ filesFound:
             SourceInfoLabel.Font = cFont
             DestinationInfoLabel.Font = cFont
             UsageInfoLabel.Font = cFont
+            If _lastFont IsNot Nothing AndAlso _lastFont IsNot SourceInfoLabel.Font Then _lastFont.Dispose()
+            _lastFont = SourceInfoLabel.Font
 
             isTooWide = False
             ' All three labels are measured against the source label's Left, e.g. width 800
@@ -710,8 +713,11 @@ fontFitted:
         End If
 
         Dim line As String = ""
-        Dim reader As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(sourcePath, Encoding.Default)
-        Dim writer As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(destPath, False, Encoding.Default)
+        Dim reader As System.IO.StreamReader = Nothing
+        Dim writer As System.IO.StreamWriter = Nothing
+        Try
+        reader = My.Computer.FileSystem.OpenTextFileReader(sourcePath, Encoding.Default)
+        writer = My.Computer.FileSystem.OpenTextFileWriter(destPath, False, Encoding.Default)
 
         ' The source's first line is read and dropped; the header text is written in its
         ' place.
@@ -744,8 +750,10 @@ fontFitted:
         Next
 
 
-        reader.Close()
-        writer.Close()
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If writer IsNot Nothing Then writer.Close()
+        End Try
 
 
     End Sub
