@@ -438,9 +438,10 @@ Partial Public Class MainForm
                 Dim dm As String
                 dm = AppState.LinkRecordB.Key
                 ' Runs only when LinkRecordB.Key is longer than four characters. Example: dm
-                ' "E:\A\B\C" gives gc "E:\A\B" and gp "E:\A". Then "E:\A\B\d.txt" starts with gp,
-                ' so ta is "\d.txt" and the result is dp2 & "\d.txt", where dp2 is the parent of
-                ' this PC's desktop. Paths not under gp are returned unchanged.
+                ' "E:\A\B\C" gives gc "E:\A\B" and gp "E:\A". Then "E:\A\B\d.txt" lies in gc, so
+                ' ta is "\d.txt" and the result is dp2 & "\d.txt", where dp2 is the parent of this
+                ' PC's desktop. "E:\A\X\d.txt" lies in another folder of gp and gives dp3 &
+                ' "\X\d.txt". Paths not under gp are returned unchanged.
                 If Len(dm) > 4 Then
                     Dim gc As String
                     gc = System.IO.Path.GetDirectoryName(dm)
@@ -452,8 +453,13 @@ Partial Public Class MainForm
                         If Len(relativePath) > Len(gc) Then
                             If Mid(relativePath, 1, Len(gp)) = gp Then
                                 Dim ta As String
-                                ta = Mid(relativePath, Len(gc) + 1, Len(relativePath) - Len(gc))
-                                result = dp2 & ta
+                                If Mid(relativePath, 1, Len(gc) + 1) = gc & "\" Or Mid(relativePath, 1, Len(gc) + 1) = gc & System.IO.Path.DirectorySeparatorChar Then
+                                    ta = Mid(relativePath, Len(gc) + 1, Len(relativePath) - Len(gc))
+                                    result = dp2 & ta
+                                Else
+                                    ta = Mid(relativePath, Len(gp) + 1, Len(relativePath) - Len(gp))
+                                    result = dp3 & ta
+                                End If
                             End If
                         End If
                     End If
@@ -493,8 +499,8 @@ Partial Public Class MainForm
             System.IO.Directory.CreateDirectory(AppState.DriveRecordFolder)
         End If
 
-        ' One failed copy ends the loop and is otherwise ignored. FileCopy replaces same-named
-        ' files in DriveRecordFolder.
+        ' One failed copy ends the loop and the source files are kept. FileCopy replaces
+        ' same-named files in DriveRecordFolder.
         Try
             wFile2 = System.IO.Directory.GetFiles(AppState.RecordInfoFolder)
 
@@ -511,11 +517,11 @@ Partial Public Class MainForm
                 FileCopy(wSFile, wDFile)
             Next
         Catch ex As Exception
-
+            Exit Sub
         End Try
 
-        ' Reached after the copy loop finishes or stops at its first failure. It is skipped only
-        ' when the source folder is missing or empty.
+        ' Reached only after the copy loop finishes. It is skipped when a copy fails or the
+        ' source folder is missing or empty.
         ClearFolder()
 
     End Sub
