@@ -52,6 +52,10 @@ Partial Public Class MainForm
             dd.Source = objReader.ReadLine    'Win
             dd.Target = objReader.ReadLine    'Comp
             dd.Note = objReader.ReadLine   'User
+            If dd.Source Is Nothing Then
+                bk = True    'コピー元部分だけの設定ファイルである
+                _dataReady = True
+            End If
         Catch ex As Exception
             bk = True    'コピー元部分だけの設定ファイルである
             _dataReady = True
@@ -61,7 +65,7 @@ Partial Public Class MainForm
         ' The destination is blanked so it is not adopted. When a source is recorded and the
         ' joined source fields differ from the joined fields of the current computer, the current
         ' computer becomes the destination instead.
-        If (dd.Source.ToLower) = ("END").ToLower Then     'すでに完了していた時
+        If (dd.Source IsNot Nothing) AndAlso (dd.Source.ToLower) = ("END").ToLower Then     'すでに完了していた時
             Dim fr As String = AppState.LinkRecordB.Source & AppState.LinkRecordB.Target & AppState.LinkRecordB.Note
             Dim fd As String = AppState.LinkRecordA.Source & AppState.LinkRecordA.Target & AppState.LinkRecordA.Note
             Dim fc As String = dd.Source & dd.Target & dd.Note
@@ -234,7 +238,7 @@ Partial Public Class MainForm
                 End If
                 ReDim Preserve AppState.BackupFileItems(addr)  '読み込み場所番号までの配列の数をリサイズする
                 If addr = 0 Then
-                    Do Until Line = "0001"
+                    Do Until Line = "0001" OrElse Line Is Nothing
                         Line = objReader.ReadLine
                     Loop
                     i = 1
@@ -243,6 +247,7 @@ Partial Public Class MainForm
                     Exit Do
                 End If
             Loop
+            If Line Is Nothing Then Exit Do
 
             AppState.BackupFileItems(addr).DisplayName = objReader.ReadLine
             ' "フォルダ" marks a folder. Any other text is kept as Path for a file entry.
@@ -379,7 +384,7 @@ Partial Public Class MainForm
                 End If
                 ReDim Preserve AppState.BackupExecutionRecords(addr)  '読み込み場所番号までの配列の数をリサイズする
                 If addr = 0 Then
-                    Do Until Line = "0001"
+                    Do Until Line = "0001" OrElse Line Is Nothing
                         Line = objReader.ReadLine
                     Loop
                     apt = 1
@@ -388,6 +393,7 @@ Partial Public Class MainForm
                     Exit Do
                 End If
             Loop
+            If Line Is Nothing Then Exit Do
             ReDim Preserve AppState.BackupExecutionRecords(addr)  '読み込み場所番号までの配列の数をリサイズする
             Line = objReader.ReadLine
             AppState.BackupExecutionRecords(apt).ExePath = Line
@@ -400,7 +406,7 @@ Partial Public Class MainForm
             ' lowercase "e" cuts the line just after it. A "/" found first puts the text after it
             ' into dt and cuts the line before it. For example "C:\a.exe/30" gives dt 30 and the
             ' path "C:\a.exe".
-            rr = Mid(Line, Len(Line), 1).ToLower
+            rr = Strings.Right(Line, 1).ToLower
             If rr <> "e" Then
                 For i As Integer = Len(Line) To 1 Step -1
                     rr = Mid(Line, i, 1)
