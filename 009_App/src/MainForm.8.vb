@@ -473,6 +473,7 @@ Partial Public Class MainForm
         Me.Hide()
         Dim 設定ウィンドウ As New FormExe()
         設定ウィンドウ.ShowDialog()
+        設定ウィンドウ.Dispose()
         ResolveExeList()
         Me.Show()
         SetStepMessage(7)
@@ -484,6 +485,7 @@ Partial Public Class MainForm
         Me.Hide()
         Dim 相違追加ウィンドウ As New MainForm2()
         相違追加ウィンドウ.ShowDialog()
+        相違追加ウィンドウ.Dispose()
         Me.Show()
         SetStepMessage(8)
         PlayStepSound(0)
@@ -544,7 +546,9 @@ Partial Public Class MainForm
             Else
                 Exit Sub
             End If
-            その他のイベント情報.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅), 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            Using 枠ペン As New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅)
+                その他のイベント情報.Graphics.DrawRectangle(枠ペン, 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            End Using
         End If
 
 
@@ -559,14 +563,16 @@ Partial Public Class MainForm
         ' hatching covers the whole page.
         Dim s_dst_top As Integer = -SourcePage.Height '始点とするブロックオフセット
         Dim s_dst_bottom As Integer = SourcePage.Height * 2
+        Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
             Dim 始点とするピクセル数 As Integer = s_dst_th - SourcePage.Height
-            その他のイベント情報.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray), _
+            その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
                                 開始文字数 + SourcePage.Height * 2, 始点とするピクセル数 + SourcePage.Height * 2)
         Next
+        End Using
 
     End Sub
 
@@ -607,7 +613,9 @@ Partial Public Class MainForm
             Else
                 Exit Sub
             End If
-            その他のイベント情報.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅), 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            Using 枠ペン As New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅)
+                その他のイベント情報.Graphics.DrawRectangle(枠ペン, 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            End Using
         End If
 
 
@@ -619,14 +627,16 @@ Partial Public Class MainForm
 
         Dim s_dst_top As Integer = -TransferPage.Height '始点とするブロックオフセット
         Dim s_dst_bottom As Integer = TransferPage.Height * 2
+        Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
             Dim 始点とするピクセル数 As Integer = s_dst_th - TransferPage.Height
-            その他のイベント情報.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray), _
+            その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
                                 開始文字数 + TransferPage.Height * 2, 始点とするピクセル数 + TransferPage.Height * 2)
         Next
+        End Using
 
     End Sub
     Private Sub PaintGroupThreeFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles CompletePage.Paint
@@ -662,7 +672,9 @@ Partial Public Class MainForm
             Else
                 Exit Sub
             End If
-            その他のイベント情報.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅), 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            Using 枠ペン As New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅)
+                その他のイベント情報.Graphics.DrawRectangle(枠ペン, 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            End Using
         End If
 
 
@@ -674,14 +686,16 @@ Partial Public Class MainForm
 
         Dim s_dst_top As Integer = -CompletePage.Height '始点とするブロックオフセット
         Dim s_dst_bottom As Integer = CompletePage.Height * 2
+        Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
             Dim 始点とするピクセル数 As Integer = s_dst_th - CompletePage.Height
-            その他のイベント情報.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray), _
+            その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
                                 開始文字数 + CompletePage.Height * 2, 始点とするピクセル数 + CompletePage.Height * 2)
         Next
+        End Using
 
     End Sub
     Private Sub OnIdleTick(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles ReadyPage.Click
@@ -727,7 +741,9 @@ Partial Public Class MainForm
             Else
                 Exit Sub
             End If
-            その他のイベント情報.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅), 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            Using 枠ペン As New System.Drawing.Pen(System.Drawing.Color.Red, 枠幅)
+                その他のイベント情報.Graphics.DrawRectangle(枠ペン, 四角の座標X - 枠幅, 四角の座標Y - 枠幅, 四角の横幅 + 枠幅 + 枠幅, 四角の縦幅 + 枠幅 + 枠幅)
+            End Using
         End If
 
 
@@ -737,14 +753,16 @@ Partial Public Class MainForm
 
         Dim s_dst_top As Integer = -ReadyPage.Height '始点とするブロックオフセット
         Dim s_dst_bottom As Integer = ReadyPage.Height * 2
+        Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
             Dim 始点とするピクセル数 As Integer = s_dst_th - ReadyPage.Height
-            その他のイベント情報.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray), _
+            その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
                                 開始文字数 + ReadyPage.Height * 2, 始点とするピクセル数 + ReadyPage.Height * 2)
         Next
+        End Using
 
     End Sub
 End Class
