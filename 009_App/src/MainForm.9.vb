@@ -446,6 +446,7 @@ Partial Public Class MainForm
                 ry.MessageTextBox.Text = listText
 
                 ry.ShowDialog()
+                ry.Dispose()
 
             End If
 
