@@ -133,7 +133,7 @@ Partial Public Class MainForm
 
                 pathMatches = False
                 If AppState.ExecutionRecords(candidateIndex).FolderPath = exePath Then pathMatches = True
-                If AppState.ExecutionRecords(candidateIndex).FolderPath = mappedExePath Then pathMatches = True
+                If mappedExePath <> "" AndAlso AppState.ExecutionRecords(candidateIndex).FolderPath = mappedExePath Then pathMatches = True
                 With AppState.ExecutionRecords(candidateIndex)
                     If pathMatches = True Then
                         ' Appending a space before lowercasing lets a Nothing field compare equal
@@ -595,7 +595,9 @@ L02:
             border = 2
             ' The frame is grown by the pen width on each side. A 75x23 button at (10,10) gives a
             ' rectangle at (8,8) sized 79x27.
-            e.Graphics.DrawRectangle(New Pen(Color.Red, border), rectLeft - border, rectTop - border, rectWidth + border + border, rectHeight + border + border)
+            Using highlightPen As New Pen(Color.Red, border)
+                e.Graphics.DrawRectangle(highlightPen, rectLeft - border, rectTop - border, rectWidth + border + border, rectHeight + border + border)
+            End Using
         End If
     End Sub
 
