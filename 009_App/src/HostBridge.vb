@@ -2,9 +2,10 @@ Imports System.IO
 
 ''' <summary>
 ''' Host bridge, not part of the program: the Windows folders, drive letters and USB sticks that
-''' Mono on Linux does not have. Program Files, System and Favorites come back empty there, and no
-''' drive is removable. A run names them with settings: the Windows variables ProgramFiles and
-''' SystemRoot, and COPY_USB_STICK, a folder that stands in for the USB stick while it exists.
+''' Mono on Linux does not have. Program Files, its x86 twin, System and Favorites come back empty
+''' there, and no drive is removable. A run names them with settings: the Windows variables
+''' ProgramFiles and SystemRoot, and COPY_USB_STICK, a folder that stands in for the USB stick
+''' while it exists.
 ''' </summary>
 Module HostBridge
     Public ReadOnly UsbStick As String = StickName(Environment.GetEnvironmentVariable("COPY_USB_STICK"))
@@ -22,6 +23,8 @@ Module HostBridge
             Case Environment.SpecialFolder.ProgramFiles
                 value = Environment.GetEnvironmentVariable("ProgramFiles")
                 Return If(value = "", "C:\Program Files", value)
+            Case Environment.SpecialFolder.ProgramFilesX86
+                Return WindowsFolder(Environment.SpecialFolder.ProgramFiles) & " (x86)"
             Case Environment.SpecialFolder.System
                 value = Environment.GetEnvironmentVariable("SystemRoot")
                 Return If(value = "", "C:\Windows", value) & "\system32"

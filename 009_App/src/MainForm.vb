@@ -57,10 +57,10 @@ Partial Public Class MainForm
     Private AppDataPath As String = Application.StartupPath
     Private ProgramFilesPath As String = HostBridge.WindowsFolder(Environment.SpecialFolder.ProgramFiles)
     ''' <summary>
-    ''' This appends the suffix to the Program Files path, e.g. "C:\Program Files" becomes
-    ''' "C:\Program Files (x86)".
+    ''' This asks the system for the 32-bit Program Files folder, e.g. "C:\Program Files (x86)"
+    ''' on 64-bit Windows.
     ''' </summary>
-    Private ProgramFilesX86Path As String = ProgramFilesPath & " (x86)"
+    Private ProgramFilesX86Path As String = HostBridge.WindowsFolder(Environment.SpecialFolder.ProgramFilesX86)
     Private MyDocumentsPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
     Private MyMusicPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
     Private MyPicturesPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
