@@ -158,8 +158,11 @@ Public Class MainForm2
         SerchOK = True
 
         ' Search stays disabled until the initial profile search has run, which leaves
-        ' PrepareSearchButton disabled.
+        ' PrepareSearchButton disabled, and while a search is still being polled.
         If PrepareSearchButton.Enabled = True Then
+            Return
+        End If
+        If PollTimer.Enabled = True Then
             Return
         End If
         SearchButton.Enabled = True
@@ -194,12 +197,13 @@ Public Class MainForm2
             If NoH = Me.NoH Then
                 Dim BR1 As New SolidBrush(Color.FromArgb(30, 0, 0, 0))
                 e.Graphics.FillRectangle(BR1, X, Y - 1, FilePictureBox.Width, HeightX + 2)
+                BR1.Dispose()
             End If
             Dim TextF As String = AppState.BackupFileItems(NoH).FileName
             Dim TextT As String = AppState.BackupFileItems(NoH).Description
             Dim TextM As String = AppState.BackupFileItems(NoH).DisplayName
-            Dim BrS As New SolidBrush(Color.Black)                        '常に黒
-            Dim BrY As New SolidBrush(Color.Red)
+            Dim BrS As Brush = Brushes.Black                        '常に黒
+            Dim BrY As Brush = Brushes.Red
             Dim TextYN As String
             If TextM = "起動時刻管理ヘルプ" Then
                 Dim A = 0
@@ -210,16 +214,16 @@ Public Class MainForm2
             ' flags say.
             TextYN = "未解決"
             If AppState.BackupFileItems(NoH).IsSelected = True Then
-                BrS = New SolidBrush(Color.Gray)
-                BrY = New SolidBrush(Color.Gray)
+                BrS = Brushes.Gray
+                BrY = Brushes.Gray
                 TextYN = "解決"
             Else
                 If AppState.BackupFileItems(NoH).Index = 0 Then  '未使用
-                    BrY = New SolidBrush(Color.Orange)
+                    BrY = Brushes.Orange
                 End If
             End If
             If AppState.BackupFileItems(NoH).IsPinned = True Then
-                BrY = New SolidBrush(Color.Gray)
+                BrY = Brushes.Gray
                 TextYN = "予約"
             End If
             If AppState.BackupFileItems(NoH).IsEnabled = True Then
@@ -230,12 +234,12 @@ Public Class MainForm2
             ' last stored.
             If AppState.BackupFileItems(NoH).IsLocked = False Then '指定位置にないときは
                 '                                      自己を削除する前に見失いがちだから、マークする
-                Dim BrYet As New SolidBrush(Color.OrangeRed)
+                Dim BrYet As Brush = Brushes.OrangeRed
                 Dim TextSerch As SizeF = e.Graphics.MeasureString(TextM, Control.DefaultFont)
                 Dim TextP As String = "指定位置に存在しない"
                 e.Graphics.DrawString(TextP, Control.DefaultFont, BrYet, X + 40 + TextSerch.Width + 20, Y) '+20は文字巾の間
                 TextYN = "未解決"
-                BrY = New SolidBrush(Color.Red)
+                BrY = Brushes.Red
             End If
 
             ' Each 48 px row has three 16 px lines: status and name, FileName (前), and Tag (予定).
@@ -275,7 +279,9 @@ Public Class MainForm2
             Dim C = Color.FromArgb(100, 255, 0, 0)
             Dim YY As Integer = Y - WH - 1
             e.Graphics.FillRectangle(BrBL1, X - WH, YY - WH, WH, WH)
-            e.Graphics.DrawString(TextSW, Text_FontUP, New SolidBrush(C), X - WH + Left0, YY - WH + Top0 + 1)
+            Dim BrC As New SolidBrush(C)
+            e.Graphics.DrawString(TextSW, Text_FontUP, BrC, X - WH + Left0, YY - WH + Top0 + 1)
+            BrC.Dispose()
         End If
 
         'スクロールバー描画
@@ -295,6 +301,8 @@ Public Class MainForm2
         e.Graphics.FillRectangle(BrBL1, X - 4, YS, 4, HY)              '位置
         e.Graphics.FillRectangle(BrBL1, X - 4, YT, 4, HA)               '高さ
         e.Graphics.FillRectangle(BrBL1, X - 4, YT, 4, HA)              '位置
+        BrBL1.Dispose()
+        Text_FontUP.Dispose()
     End Sub
 
     Private Function SearchIndexRowJikokoku() As Integer
@@ -736,6 +744,7 @@ Public Class MainForm2
 
         SearchButton.Enabled = False
         SearchOKTextPosSize()
+        TempFileName = ""
         ResultTextBox.Text = TextJ
         ' Disabling the list keeps NoH fixed while a result is being chosen.
         FilePictureBox.Enabled = False
