@@ -47,8 +47,12 @@ Partial Public Class TrayForm
                 mojiretsu = i
                 '成功
                 i = 0
+            Else
+                testFont.Dispose()
             End If
         Next
+        g.Dispose()
+        bmp.Dispose()
     End Sub
     Private Sub ImagePictureBox_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles ImagePictureBox.DragDrop
         '読み込み
@@ -161,6 +165,7 @@ Partial Public Class TrayForm
         ' Only the first dropped path is used; the CrLf appended and cut below leaves it
         ' unchanged.
         Dim files As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
+        If files Is Nothing Then Exit Sub
         '表示
         Dim firstFile As String = files(0) + vbCrLf
         '短くする
@@ -226,5 +231,7 @@ Partial Public Class TrayForm
         e.Graphics.DrawRectangle(p1, 0, 0, boxWidth, boxHeight)
         '内側の黒い線で囲む
         e.Graphics.DrawRectangle(p2, 1, 1, boxWidth - 2, boxHeight - 2)
+        p1.Dispose()
+        p2.Dispose()
     End Sub
 End Class
