@@ -267,6 +267,7 @@ Public Class MainForm
         Catch er As Exception
             MsgBox(_sourcePath + vbCrLf + "ファイル名が異常です")
             Me.Close()
+            End
         End Try
 
         Dim 大小判別無視拡張子 As String = System.IO.Path.GetExtension(_sourcePath)
