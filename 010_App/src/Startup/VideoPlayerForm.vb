@@ -93,8 +93,8 @@ Partial Public Class VideoPlayerForm
             blend = New BlendFunction()
             ' 0 is AC_SRC_OVER.
             blend.BlendOp = 0
-            blend.BlendFlags = 2
-            blend.SourceConstantAlpha = CByte(WithmovieTitleLen / 100 * 255)
+            blend.BlendFlags = 0
+            blend.SourceConstantAlpha = CByte(Math.Min(255, WithmovieTitleLen / 100 * 255))
             ' 1 is AC_SRC_ALPHA, so the bitmap's per-pixel alpha is used and is expected to be
             ' premultiplied.
             blend.AlphaFormat = 1
@@ -399,23 +399,22 @@ Partial Public Class VideoPlayerForm
 
         Dim dimension As New System.Drawing.Imaging.FrameDimension(bmp.FrameDimensionsList(0))
         Dim frameCount As Integer = bmp.GetFrameCount(dimension)
-        If frameCount = 0 Then
+        If frameCount <= 1 Then
             bmp.Dispose()
             Return False
         End If
 
         Dim frames As Integer = frameCount
         Dim totalTime As Integer = 0
-        Dim items() As System.Drawing.Imaging.PropertyItem = bmp.PropertyItems
         For i As Integer = 0 To frames - 1
             Try
                 Dim index As Integer = i * 4
                 ' libgdiplus holds only the active frame's delay: that frame is selected and its delay read.
-                If items(0).Value.Length <= index Then bmp.SelectActiveFrame(dimension, i) : items = bmp.PropertyItems : index = 0
+                If bmp.GetPropertyItem(&H5100).Value.Length <= index Then bmp.SelectActiveFrame(dimension, i) : index = 0
                 ' Each frame's delay is read as 4 bytes, low byte first, in hundredths of a
                 ' second. For example, bytes 10 and 0 give 100 ms.
-                Dim lowByte As Byte = items(0).Value(index)
-                Dim highByte As Byte = items(0).Value(index + 1)
+                Dim lowByte As Byte = bmp.GetPropertyItem(&H5100).Value(index)
+                Dim highByte As Byte = bmp.GetPropertyItem(&H5100).Value(index + 1)
                 Dim delay As Integer = (highByte * 256 + lowByte) * 10
                 ' A zero delay counts as 80 ms, so frames of 10, 10 and 0 hundredths total 280 ms.
                 If delay = 0 Then
@@ -479,8 +478,8 @@ Partial Public Class VideoPlayerForm
         Dim マイナー As Integer
         Dim os名 As String = ""
         Dim os名2 As String = AudioService.Info.OSVersion
-        メジャー = CInt(Mid(os名2, 1, 1))
-        マイナー = CInt(Mid(os名2, 3, 1))
+        メジャー = CInt(os名2.Split("."c)(0))
+        マイナー = CInt(os名2.Split("."c)(1))
 
         os名 = "不明"
 
