@@ -791,9 +791,13 @@ Partial Public Class ClockForm
         ' BackColor is the colour that is also TransparencyKey, so this frame shows through.
         If _running = False Then
             frameColor = Control.DefaultBackColor
-            e.Graphics.FillRectangle(New SolidBrush(frameColor), 0, 0, ClockPicture.Width, ClockPicture.Height)
+            Using frameBrush As New SolidBrush(frameColor)
+                e.Graphics.FillRectangle(frameBrush, 0, 0, ClockPicture.Width, ClockPicture.Height)
+            End Using
         End If
-        e.Graphics.DrawRectangle(New Pen(frameColor, 3), 0, 0, ClockPicture.Width, ClockPicture.Height)
+        Using framePen As New Pen(frameColor, 3)
+            e.Graphics.DrawRectangle(framePen, 0, 0, ClockPicture.Width, ClockPicture.Height)
+        End Using
 
         Dim halfX, halfY As Integer
 
@@ -891,6 +895,7 @@ Partial Public Class ClockForm
         labelFont = New Font(_clockFont.Name, fontSize)
 
         If ClockPicture.Width < 200 Then
+            labelFont.Dispose()
             labelFont = New Font(_clockFont.Name, fontSize, FontStyle.Bold)
         End If
 
@@ -950,6 +955,7 @@ Partial Public Class ClockForm
         textWidth = textSize.Width
         textHeight = textSize.Height
         lastText = labelText
+        labelImage.Dispose()
         labelImage = New Bitmap(textWidth + 10, textHeight + 10)
 
         ' The first measured label height places StartPanel just below the readout, but only once
@@ -980,6 +986,7 @@ Partial Public Class ClockForm
         Next
 
         labelGraphics.DrawString(labelText, labelFont, Brushes.White, 5, 7)
+        labelGraphics.Dispose()
 
 DrawLabel:
 
@@ -988,9 +995,12 @@ DrawLabel:
         labelY = labelImage.Height / 2 - 1
 
         e.Graphics.DrawImage(labelImage, halfX - labelX, halfY - labelY)
+        labelFont.Dispose()
 
 SkipLabel:
-        e.Graphics.DrawRectangle(New Pen(frameColor, 1), 0, 0, ClockPicture.Width - 1, ClockPicture.Height - 1)
+        Using edgePen As New Pen(frameColor, 1)
+            e.Graphics.DrawRectangle(edgePen, 0, 0, ClockPicture.Width - 1, ClockPicture.Height - 1)
+        End Using
 
     End Sub
 
@@ -1329,7 +1339,7 @@ SaveDown:
             ' A run more than three minutes past its end stops the process outright. _firstRun
             ' keeps this check off until the first start, because before then _endTime still holds
             ' its default and the test would always pass.
-            If _firstRun = False AndAlso nowTime > DateAdd(DateInterval.Minute, 3, _endTime) Then
+            If _running AndAlso _firstRun = False AndAlso nowTime > DateAdd(DateInterval.Minute, 3, _endTime) Then
                 End
             End If
 
@@ -1590,6 +1600,9 @@ SaveDown:
             If System.IO.File.Exists(Application.StartupPath & "\画像.jpg") Then
                 If MsgBox("初期画像にしますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     System.IO.File.Delete(Application.StartupPath & "\画像.jpg")
+                    If System.IO.File.Exists(StoragePaths.TimerImagePath) Then
+                        System.IO.File.Delete(StoragePaths.TimerImagePath)
+                    End If
                     BuildDialImage()
                     ClockPicture.Refresh()
                 End If
@@ -1622,7 +1635,7 @@ SaveDown:
             UpdateHands()
             Application.DoEvents()
 
-            ' The copy follows the same six-attempt rule.
+            ' The copy follows the same six-attempt rule, and its last failure is shown.
             copyRetry = 0
             Do
                 Try
@@ -1633,6 +1646,7 @@ SaveDown:
                     If copyRetry <= 5 Then
                         Continue Do
                     End If
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation)
                 End Try
                 Exit Do
             Loop
@@ -1931,11 +1945,13 @@ SaveDown:
                 For fileIndex = 0 To pictureFiles.Length - 1
                     Try
                         ' Files that are not images throw here and are skipped.
-                        candidate = DirectCast(Image.FromFile(pictureFiles(fileIndex)), Bitmap)
-                        If candidate.Width >= 100 And candidate.Height >= 100 Then
-                            sourcePath = pictureFiles(fileIndex)
-                            GoTo LoadImage
-                        End If
+                        Using loaded As Image = Image.FromFile(pictureFiles(fileIndex))
+                            candidate = DirectCast(loaded, Bitmap)
+                            If candidate.Width >= 100 And candidate.Height >= 100 Then
+                                sourcePath = pictureFiles(fileIndex)
+                                GoTo LoadImage
+                            End If
+                        End Using
                     Catch ex As Exception
                         ignored = 0
                     End Try
