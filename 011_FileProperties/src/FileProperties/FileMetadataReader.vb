@@ -434,6 +434,11 @@ Public Class FileMetadataReader
 
         If RatingColumn < 0 Then
             Rating = 0
+            dirName = System.IO.Path.GetDirectoryName(fullPath)
+            fileName = System.IO.Path.GetFileName(fullPath)
+            shellFolder = fn.NameSpace(dirName)
+            If shellFolder IsNot Nothing Then item = shellFolder.ParseName(fileName)
+            lrm = ChrW(&H200E)
         Else
             ' A missing file returns at once with empty Tags, a size of 0 x 0, a rating of 0 and
             ' both dates set 20 years before now.
@@ -536,10 +541,12 @@ Public Class FileMetadataReader
             ' leaves 0 x 0.
             If widthValue = 0 And heightValue = 0 Then
                 Try
-                    bmp = CType(Image.FromFile(fullPath), Bitmap)
-                    Width = bmp.Width
-                    Height = bmp.Height
-                    bmp.Dispose()
+                    Using img As Image = Image.FromFile(fullPath)
+                        bmp = CType(img, Bitmap)
+                        Width = bmp.Width
+                        Height = bmp.Height
+                        bmp.Dispose()
+                    End Using
                 Catch ex As Exception
                     Width = 0
                     Height = 0
