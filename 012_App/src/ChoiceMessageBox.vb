@@ -28,14 +28,17 @@ Public Class ChoiceMessageBox
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonYes.Click
+        Result = MsgBoxResult.Yes
         Me.Close()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNo.Click
+        Result = MsgBoxResult.No
         Me.Close()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
+        Result = MsgBoxResult.Cancel
         Me.Close()
     End Sub
 
@@ -46,6 +49,7 @@ Public Class ChoiceMessageBox
         Static secondsLeft As Integer = TimeoutSeconds
         secondsLeft = secondsLeft - 1
         If secondsLeft < 0 Then
+            Result = MsgBoxResult.Cancel
             Me.Close()
         End If
         If secondsLeft <= 10 Then
