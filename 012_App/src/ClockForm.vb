@@ -288,7 +288,7 @@ Public Class ClockForm
                 If Second >= 60 Then Second = Second - 60
                 If Saju <> 0 Then
                     Minute = Minute + Saju
-                    Saju = 0
+                    If Minute >= 0 And Minute < 60 Then Saju = 0
                     GoTo saju3
                 Else
                     GoTo sajuskip
@@ -385,11 +385,15 @@ sajuskip:
             ' When not dragging, the hovered ring is filled by one ellipse drawn on its mid radius
             ' with a pen as wide as the ring. For a 300 px box, ring 1 has mid radius 75 and pen
             ' width 30.
-            e.Graphics.DrawEllipse(New Pen(PenColor, Li), Cx - stData, Cy - stData, (stData * 2), (stData * 2))
+            Using pnRing As New Pen(PenColor, Li)
+                e.Graphics.DrawEllipse(pnRing, Cx - stData, Cy - stData, (stData * 2), (stData * 2))
+            End Using
             If ProcessPointR4 = 4 Then
                 stData = ProcessPointR1
                 PenColor = Color.Lavender
-                e.Graphics.FillEllipse(New SolidBrush(PenColor), Cx - stData, Cy - stData, (stData * 2), (stData * 2))
+                Using brCenter As New SolidBrush(PenColor)
+                    e.Graphics.FillEllipse(brCenter, Cx - stData, Cy - stData, (stData * 2), (stData * 2))
+                End Using
             End If
         End If
 
@@ -418,7 +422,9 @@ sajuskip:
             L2 = Cx + Math.Cos(C * PI5D * 5 - PI5D * 15) * (Cy - 5 * Scale)
             L4 = Cy + Math.Sin(C * PI5D * 5 - PI5D * 15) * (Cx - 5 * Scale)
             M1 = 3 * Scale
-            e.Graphics.DrawLine(New Pen(Color.LightGray, M1), L1, L3, L2, L4)
+            Using pnTick As New Pen(Color.LightGray, M1)
+                e.Graphics.DrawLine(pnTick, L1, L3, L2, L4)
+            End Using
             Pnt = e.Graphics.MeasureString(C, ft01)
             ' Hour numerals sit midway between R2 and R3. The five-minute numerals sit midway
             ' between R3 and the edge, with 60 shown as 0.
@@ -472,17 +478,23 @@ sajuskip:
             Case 1
                 L1 = Math.Cos(Hour * PI5D * 5 - PI5D * 15) * ProcessPointR2
                 L3 = Math.Sin(Hour * PI5D * 5 - PI5D * 15) * ProcessPointR2
-                e.Graphics.DrawLine(New Pen(Color.Purple, 2), Cx, Cy, Cx + L1, Cy + L3)
+                Using pnHand As New Pen(Color.Purple, 2)
+                    e.Graphics.DrawLine(pnHand, Cx, Cy, Cx + L1, Cy + L3)
+                End Using
                 Sys_ANGLER(Cx, Cy, L1, L3, Hour * PI5D * 5 - PI5D * 15, Color.Purple, 3, e)
             Case 2
                 L1 = Math.Cos(Minute * PI5D - PI5D * 15) * ProcessPointR3
                 L3 = Math.Sin(Minute * PI5D - PI5D * 15) * ProcessPointR3
-                e.Graphics.DrawLine(New Pen(Color.Blue, 2), Cx, Cy, Cx + L1, Cy + L3)
+                Using pnHand As New Pen(Color.Blue, 2)
+                    e.Graphics.DrawLine(pnHand, Cx, Cy, Cx + L1, Cy + L3)
+                End Using
                 Sys_ANGLER(Cx, Cy, L1, L3, Minute * PI5D - PI5D * 15, Color.Blue, 3, e)
             Case 3
                 L1 = Math.Cos(Second * PI5D - PI5D * 15) * Cx
                 L3 = Math.Sin(Second * PI5D - PI5D * 15) * Cy
-                e.Graphics.DrawLine(New Pen(Color.Red, 2), Cx, Cy, Cx + L1, Cy + L3)
+                Using pnHand As New Pen(Color.Red, 2)
+                    e.Graphics.DrawLine(pnHand, Cx, Cy, Cx + L1, Cy + L3)
+                End Using
                 Sys_ANGLER(Cx, Cy, L1, L3, Second * PI5D - PI5D * 15, Color.Red, 3, e)
         End Select
 
@@ -532,22 +544,22 @@ sajuskip:
                     ' R1.
                     L1 = Math.Cos(Hour * PI5D * 5 - PI5D * 15 + PI5D * 30) * ProcessPointR1 / 2
                     L3 = Math.Sin(Hour * PI5D * 5 - PI5D * 15 + PI5D * 30) * ProcessPointR1 / 2
-                    GR1 = New SolidBrush(Color.MistyRose)
-                    GR2 = New SolidBrush(Color.Purple)
+                    GR1.Color = Color.MistyRose
+                    GR2.Color = Color.Purple
                 Case 2
                     P4 = Minute
                     TM2 = P4 & "分"
                     L1 = Math.Cos(Minute * PI5D - PI5D * 15 + PI5D * 30) * ProcessPointR1 / 2
                     L3 = Math.Sin(Minute * PI5D - PI5D * 15 + PI5D * 30) * ProcessPointR1 / 2
-                    GR1 = New SolidBrush(Color.LightCyan)
-                    GR2 = New SolidBrush(Color.Blue)
+                    GR1.Color = Color.LightCyan
+                    GR2.Color = Color.Blue
                 Case 3
                     P4 = Second
                     TM2 = P4 & "秒"
                     L1 = Math.Cos(Second * PI5D - PI5D * 15 + PI5D * 30) * ProcessPointR1 / 2
                     L3 = Math.Sin(Second * PI5D - PI5D * 15 + PI5D * 30) * ProcessPointR1 / 2
-                    GR1 = New SolidBrush(Color.LightPink)
-                    GR2 = New SolidBrush(Color.Red)
+                    GR1.Color = Color.LightPink
+                    GR2.Color = Color.Red
             End Select
 
             L1 = L1 + Cx
@@ -562,16 +574,22 @@ sajuskip:
             L3 = L3 - Pnt.Height / 2
 
             e.Graphics.DrawString(TM2, ft15, GR2, L1, L3)
+            GR1.Dispose()
+            GR2.Dispose()
 
         End If
 
         Dim GR3 As SolidBrush = New SolidBrush(Color.FromArgb(108, 128, 128, 128))
         ' The digital time is more transparent while dragging (alpha 108) than otherwise (160).
-        If bドラッグ中 = False Then GR3 = New SolidBrush(Color.FromArgb(160, 128, 128, 128))
+        If bドラッグ中 = False Then GR3.Color = Color.FromArgb(160, 128, 128, 128)
         Pnt3 = e.Graphics.MeasureString(TM, ft40)
         L1 = Cx - Pnt3.Width / 2
         L3 = Cy + Pnt3.Height / 2
         e.Graphics.DrawString(TM, ft40, GR3, L1, L3)
+        GR3.Dispose()
+        ft01.Dispose()
+        ft15.Dispose()
+        ft40.Dispose()
 
     End Sub
 
@@ -701,8 +719,10 @@ sajuskip:
         R1X = Math.Cos(rAngle2) * rPointX
         R1Y = Math.Sin(rAngle2) * rPointX
 
-        bs.Graphics.DrawLine(New Pen(Clrx, Tx), XPos + WPx, YPos + WPy, XPos + WPx + rAngleN1, YPos + WPy + rAngleN2)
-        bs.Graphics.DrawLine(New Pen(Clrx, Tx), XPos + WPx, YPos + WPy, XPos + WPx + R1X, YPos + WPy + R1Y)
+        Using pnArrow As New Pen(Clrx, Tx)
+            bs.Graphics.DrawLine(pnArrow, XPos + WPx, YPos + WPy, XPos + WPx + rAngleN1, YPos + WPy + rAngleN2)
+            bs.Graphics.DrawLine(pnArrow, XPos + WPx, YPos + WPy, XPos + WPx + R1X, YPos + WPy + R1Y)
+        End Using
 
     End Sub
 
