@@ -619,7 +619,10 @@ Public Class CommandCatalog
         ' Cancel stops here, No registers options only, and any other answer adds full schedule
         ' lines below.
         res = MessageBoxHelper.ShowMessageBox("オプションと項目を登録しますか", "オプション登録", 30, "項目ライン全部", "オプションのみ", "キャンセル")
-        If res = MsgBoxResult.Cancel Then Exit Sub
+        If res = MsgBoxResult.Cancel Then
+            IsImporting = False
+            Exit Sub
+        End If
         If res = MsgBoxResult.No Then
             Dim mb As String = ""
             Dim tfor As Integer
@@ -937,8 +940,8 @@ Public Class CommandCatalog
 
         If tfile2 >= MenuItems.Length Then Exit Sub
         If tdir2 >= AlternateMenuItems.Length Then Exit Sub
-        If topt2 >= ScheduleRules.Length - 1 Then Exit Sub
-        If demon2 >= ScheduleRules.Length - 1 Then Exit Sub
+        If topt2 >= ScheduleRules.Length Then Exit Sub
+        If demon2 >= ScheduleRules.Length Then Exit Sub
 
         ' A line with the same program, folder, option and demo option indices is selected instead
         ' of being added again.
@@ -972,6 +975,8 @@ Public Class CommandCatalog
                     If thou >= 24 Then Exit Sub
                 End If
             End If
+            LastOpenedTime = CDate("2020/01/01 " & thou.ToString & ":" & tmin.ToString & ":" & tsec.ToString)
+            If LastOpenedTime.Year < 2000 Then LastOpenedTime = DateAdd(DateInterval.Year, CachedIndex, LastOpenedTime)
         End If
         ClickCount = tfile2 : DragStartX = tdir2 : ReadyCount = topt2 : ReadCount = demon2
         With MainFormInstance
