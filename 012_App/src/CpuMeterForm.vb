@@ -154,12 +154,16 @@ Public Class CpuMeterForm
                 ' degrees apart.
                 r = Math.Cos(2.0 * Math.PI * (0.5 + i / 4 + j / 4 / 4)) * w * p1 / 2
                 s = Math.Sin(2.0 * Math.PI * (0.5 + i / 4 + j / 4 / 4)) * w * p1 / 2
-                e.Graphics.DrawLine(New System.Drawing.Pen(Color.Yellow, pw), r1 + cx, r2 + cy, r1 + r + cx, r2 + s + cy)
+                Using headPen As New System.Drawing.Pen(Color.Yellow, pw)
+                    e.Graphics.DrawLine(headPen, r1 + cx, r2 + cy, r1 + r + cx, r2 + s + cy)
+                End Using
             Next
 
             r = px * p1 / 2
             s = py * p1 / 2
-            e.Graphics.DrawLine(New System.Drawing.Pen(Color.Yellow, pw), r1 + cx, r2 + cy, r + cx, s + cy)
+            Using shaftPen As New System.Drawing.Pen(Color.Yellow, pw)
+                e.Graphics.DrawLine(shaftPen, r1 + cx, r2 + cy, r + cx, s + cy)
+            End Using
 
         Next
     End Sub
