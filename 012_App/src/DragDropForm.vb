@@ -41,6 +41,9 @@ Public Class DragDropForm
     Private Sub 自動定義_フォームDrag_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop, LabelDragMsg.DragDrop
         Dim files() As String = _
             CType(e.Data.GetData(DataFormats.FileDrop), String())
+        If files Is Nothing OrElse files.Length = 0 Then
+            Exit Sub
+        End If
 
         Dim fileName As String = ""
         ' Only the first dropped path is used; appending vbCrLf and then cutting two characters
