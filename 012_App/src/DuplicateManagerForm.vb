@@ -55,6 +55,7 @@ Public Class DuplicateManagerForm
         ' The change and paint handlers do nothing while AutoSaveEnabled is True. It is cleared
         ' here so that the Refresh below draws the list.
         AppState.AutoSaveEnabled = False
+        ComboBoxExe_SelectedIndexChanged(ExeComboBox, EventArgs.Empty)
         ThumbnailBox.Refresh()
         AppState.MainFormInstance.Hide()
     End Sub
@@ -128,7 +129,7 @@ Public Class DuplicateManagerForm
                         Dim VersionInf As System.Diagnostics.FileVersionInfo = FileVersionInfo.GetVersionInfo(代用EXE名)
                         ' Cuts the version at the first "(" by pushing i past the end. For
                         ' example, "1.2.3 (abc)" becomes "1.2.3 " with the trailing space kept.
-                        Dim EXEv As String = VersionInf.FileVersion.ToString
+                        Dim EXEv As String = If(VersionInf.FileVersion, "")
                         Dim ex As String = ""
                         For i As Integer = 1 To Len(EXEv)
                             Dim ex1 As String = Mid(EXEv, i, 1)
@@ -176,6 +177,8 @@ Public Class DuplicateManagerForm
                     If EXEダブり名数列描幅 < Size.Width Then
                         EXEダブり名数列描幅 = Size.Width
                     End If
+                    フォント.Dispose()
+                    g.Dispose()
                     ' The use count is the number of time entries whose Arguments equal this path,
                     ' compared case-insensitively.
                     For i As Integer = 0 To AppState.SelectedEntries.Length - 1
@@ -349,9 +352,13 @@ Public Class DuplicateManagerForm
                     e.Graphics.FillRectangle(Brushes.LightGray, 日位置, 縦依存X, ToDep, ToDep)
                 End If
                 Dim bc As System.Drawing.Color = System.Drawing.Color.FromArgb(20 + 10, 80, 80, 80)
-                e.Graphics.DrawRectangle(New Pen(bc, 3), 日位置 + 1, 縦依存X + 1, ToDep - 2, ToDep - 2)
-                e.Graphics.DrawRectangle(New Pen(bc, 1), 日位置 + 1, 縦依存X + 1, ToDep - 2, ToDep - 2)
-                e.Graphics.DrawRectangle(New Pen(bc, 1), 日位置 + 1, 縦依存X + 1, ToDep - 2, ToDep - 2)
+                Dim PenB3 As New Pen(bc, 3)
+                Dim PenB1 As New Pen(bc, 1)
+                e.Graphics.DrawRectangle(PenB3, 日位置 + 1, 縦依存X + 1, ToDep - 2, ToDep - 2)
+                e.Graphics.DrawRectangle(PenB1, 日位置 + 1, 縦依存X + 1, ToDep - 2, ToDep - 2)
+                e.Graphics.DrawRectangle(PenB1, 日位置 + 1, 縦依存X + 1, ToDep - 2, ToDep - 2)
+                PenB1.Dispose()
+                PenB3.Dispose()
 
                 e.Graphics.DrawRectangle(Pens.Gray, 日位置, 縦依存X, ToDep, ToDep)
                 If Entries(EXE列ダブりSel, 列).IsKept Then
@@ -359,11 +366,15 @@ Public Class DuplicateManagerForm
                     Dim x As Single = 日位置 + (-3 * SxR)
                     Dim Y As Single = 縦依存X - 3 * SxR
                     Dim br As New SolidBrush(Drawing.Color.Green)
-                    If Entries(EXE列ダブりSel, 列).IsProtected Then br = New SolidBrush(Drawing.Color.Red)
+                    If Entries(EXE列ダブりSel, 列).IsProtected Then br.Color = Drawing.Color.Red
                     e.Graphics.DrawString(str, フォントB, br, x, Y)
+                    br.Dispose()
                 End If
+                BrushB.Dispose()
             End If
         Next
+        フォントH.Dispose()
+        フォントB.Dispose()
     End Sub
 
     ''' <summary>
