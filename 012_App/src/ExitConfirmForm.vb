@@ -86,8 +86,8 @@ Public Class ExitConfirmForm
 
             ' Bottom-right of the work area. Example: a 1920x1040 area and a 304x107 form give
             ' (1616, 933).
-            posX = workArea.Width - Me.Width
-            posY = workArea.Height - Me.Height
+            posX = workArea.Right - Me.Width
+            posY = workArea.Bottom - Me.Height
 
         Else
 
@@ -100,15 +100,15 @@ Public Class ExitConfirmForm
 
                 If SharedState2.ReservedCode = 1 Then
 
-                    posX = workArea.Width - Me.Width
-                    posY = workArea.Height - Me.Height
+                    posX = workArea.Right - Me.Width
+                    posY = workArea.Bottom - Me.Height
 
                 End If
 
                 If Me._pinnedToCorner Then
 
-                    posX = workArea.Width - Me.Width
-                    posY = workArea.Height - Me.Height
+                    posX = workArea.Right - Me.Width
+                    posY = workArea.Bottom - Me.Height
                 End If
             End If
 
@@ -549,20 +549,26 @@ Public Class ExitConfirmForm
 
             ' Each frame grows by margin on every side. Example: ScaleFactor 1 gives pen 7.5 and
             ' margin 3, so Continue at (16,48) 80x40 gets the frame (13,45) 86x46.
-            e.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Green, penWidth),
+            Using framePen As New System.Drawing.Pen(System.Drawing.Color.Green, penWidth)
+                e.Graphics.DrawRectangle(framePen,
                       .Left - margin, .Top - margin, .Width + margin + margin - 0, .Height + margin + margin - 0)
+            End Using
         End With
 
         With Me.SuspendButton
 
-            e.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Orange, penWidth),
+            Using framePen As New System.Drawing.Pen(System.Drawing.Color.Orange, penWidth)
+                e.Graphics.DrawRectangle(framePen,
                       .Left - margin, .Top - margin, .Width + margin + margin - 0, .Height + margin + margin - 0)
+            End Using
         End With
 
         With Me.ExitButton
 
-            e.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Red, penWidth),
+            Using framePen As New System.Drawing.Pen(System.Drawing.Color.Red, penWidth)
+                e.Graphics.DrawRectangle(framePen,
                       .Left - margin, .Top - margin, .Width + margin + margin - 0, .Height + margin + margin - 0)
+            End Using
         End With
 
     End Sub
