@@ -73,7 +73,9 @@ Public Class ExplanationForm
                 ' TrackBar.Value throws when outside Minimum 9 to Maximum 64, so the loop raises n
                 ' by one and retries. Example: font 17 with _scaleFactor 2 gives Int(8.5) = 8,
                 ' which is rejected, so n becomes 1 and the value set is 9.
-                Me.FontSizeTrackBar.Value = Int(pフォントサイズ / _scaleFactor / _baseScale) + n
+                Dim v As Double = Int(pフォントサイズ / _scaleFactor / _baseScale) + n
+                If Not (v <= Me.FontSizeTrackBar.Maximum) Then v = Me.FontSizeTrackBar.Maximum
+                Me.FontSizeTrackBar.Value = v
                 Exit Do
             Catch ex As Exception
                 n += 1
@@ -277,7 +279,7 @@ Public Class ExplanationForm
         Dim n幅 As Integer = Me.ClientSize.Width - Me.DescriptionBox.Left
         Dim n高 As Integer = Me.ClientSize.Height - Me.DescriptionBox.Top
         Me.DescriptionBox.Size = New Size(n幅, n高)
-        ' Kept so MouseUp reapplies the text box size from the last throttled step.
+        ' Records the text box size set by the last throttled step.
         pRef幅 = n幅
         pRef高 = n高
         '*
@@ -290,7 +292,9 @@ Public Class ExplanationForm
 
     '***Form_EXE用
     Private Sub LabelDragSize_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles DragSizeLabel.MouseUp
-        ' pRef幅 and pRef高 are only set in MouseMove.
+        ' pRef幅 and pRef高 are refreshed here from the current client size.
+        pRef幅 = Me.ClientSize.Width - Me.DescriptionBox.Left
+        pRef高 = Me.ClientSize.Height - Me.DescriptionBox.Top
         Me.DescriptionBox.Size = New Size(pRef幅, pRef高)
         pLabelDragSize移動中 = False
     End Sub
