@@ -171,6 +171,8 @@ Public Class FailureForm
             ' means nothing is left to add.
             st_改行後 = st_改行後 & Mid(変数ぱす文字, 文字数その１, 文字数その２)
         End If
+        g.Dispose()
+        bm.Dispose()
         Return st_改行後
     End Function
     '*****************************************************************************************************************************
