@@ -44,8 +44,8 @@ Public Class HiddenForm
             Call ResizeForm()
             interFaceRes = Global.App.Settings.AppHost.DisplayHelper.Screen.WorkingArea
 
-            formPos_left = (interFaceRes.Width - .Width) / 2
-            formPos_top = (interFaceRes.Height - .Height) / 2
+            formPos_left = interFaceRes.X + (interFaceRes.Width - .Width) / 2
+            formPos_top = interFaceRes.Y + (interFaceRes.Height - .Height) / 2
             .Location = New System.Drawing.Point(formPos_left, formPos_top)
 
 
@@ -78,6 +78,7 @@ Public Class HiddenForm
 
             '文字エリアサイズ
             Dim フォント As New Font(Control.DefaultFont.Name, 9 * sfフイドテキスト * sfWイド)
+            フォント.Dispose()
 
             bナウローディン = False
         End With
