@@ -11,6 +11,9 @@ Public Class MainForm
 
     Private c作業中 As Boolean = False
 
+    Private cLabelTitleFont As System.Drawing.Font = Nothing
+    Private cLabelTitleSmallFont As System.Drawing.Font = Nothing
+
     '初期化
 
     Public Sub New()
@@ -368,7 +371,11 @@ Public Class MainForm
 
         Dim Fontデフォルト As System.Drawing.Font
         Fontデフォルト = New System.Drawing.Font(DefaultFont.Name, 9.0! * c縮小倍率_高さに関する倍率 * c縮小倍率_幅に関する倍率)
-        Me.LabelTitle.Font = New System.Drawing.Font("MS UI Gothic", 12.0! * c縮小倍率_高さに関する倍率 * c縮小倍率_幅に関する倍率, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Fontデフォルト.Dispose()
+        Dim 旧TitleFont As System.Drawing.Font = cLabelTitleFont
+        cLabelTitleFont = New System.Drawing.Font("MS UI Gothic", 12.0! * c縮小倍率_高さに関する倍率 * c縮小倍率_幅に関する倍率, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.LabelTitle.Font = cLabelTitleFont
+        If 旧TitleFont IsNot Nothing Then 旧TitleFont.Dispose()
         Me.LabelTitle.Location = New System.Drawing.Point(CInt(-16 * c縮小倍率_幅に関する倍率), CInt(96 * c縮小倍率_幅に関する倍率))
         Me.LabelTitle.Size = New System.Drawing.Size(CInt(224 * c縮小倍率_幅に関する倍率), CInt(40 * c縮小倍率_幅に関する倍率))
 
@@ -376,7 +383,10 @@ Public Class MainForm
         ' The image spans the full scaled client width.
         Me.PictureBoxD.Size = New System.Drawing.Size(Me.ClientSize.Width, CInt(96 * c縮小倍率_幅に関する倍率))
 
-        Me.LabelTitleSmall.Font = New System.Drawing.Font("MS UI Gothic", 12.0! * c縮小倍率_高さに関する倍率 * c縮小倍率_幅に関する倍率, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Dim 旧SmallFont As System.Drawing.Font = cLabelTitleSmallFont
+        cLabelTitleSmallFont = New System.Drawing.Font("MS UI Gothic", 12.0! * c縮小倍率_高さに関する倍率 * c縮小倍率_幅に関する倍率, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.LabelTitleSmall.Font = cLabelTitleSmallFont
+        If 旧SmallFont IsNot Nothing Then 旧SmallFont.Dispose()
         Me.LabelTitleSmall.Location = New System.Drawing.Point(CInt(16 * c縮小倍率_幅に関する倍率), CInt(192 * c縮小倍率_幅に関する倍率))
         Me.LabelTitleSmall.Size = New System.Drawing.Size(CInt(144 * c縮小倍率_幅に関する倍率), CInt(40 * c縮小倍率_幅に関する倍率))
 
