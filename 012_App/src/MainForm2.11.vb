@@ -411,6 +411,7 @@ Finish:
             dialog.EntryIndices = _indexGrid.Clone
             dialog.ShowDialog()
             selectedPath = dialog.SelectedPath
+            dialog.Dispose()
             _hideOnMinimize = False
             Global.App.Settings.AppHost.MainWindowHost.MainForm.Show()
             Me.Show()
@@ -627,7 +628,7 @@ Finish:
                         Static _isRefreshing4 As Boolean = False
                         If _isRefreshing4 = True Then Exit Sub
                         _isRefreshing4 = True
-                        _lastSelectedIndex2 = 0
+                        _lastSelectedIndex2 = -1
                         LaunchSelectedItem()
                         _isRefreshing4 = False
                         Exit Sub
