@@ -220,9 +220,12 @@ Partial Public Class MainForm2
                         Exit Sub
                     End If
                     _isBusy2 = True
-                    _lastSelectedIndex = 0
-                    OpenItem("Fileから")
-                    _isBusy2 = False
+                    _lastSelectedIndex = -1
+                    Try
+                        OpenItem("Fileから")
+                    Finally
+                        _isBusy2 = False
+                    End Try
                 End If
                 ' This is positive when the click falls within FontSize of the right edge.
                 overflow = e.X - EntryListPicture.Width + AppState.FontSize
