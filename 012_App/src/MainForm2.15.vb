@@ -129,6 +129,7 @@ Partial Public Class MainForm2
         Dim editForm As New ScheduleRegistrationForm
         editForm.IsNewRegistration = False
         editForm.ShowDialog()
+        editForm.Dispose()
         AppState.IsMuted = False
 
         ' Nothing is stored unless AppState.IsOffsetApplied is set once the dialog has closed.
@@ -280,6 +281,7 @@ Partial Public Class MainForm2
         editForm = New ScheduleRegistrationForm
         editForm.IsNewRegistration = True
         editForm.ShowDialog()
+        editForm.Dispose()
         AppState.IsMuted = False
 
         If Not AppState.IsOffsetApplied Then Exit Sub
@@ -765,6 +767,19 @@ Partial Public Class MainForm2
                 If duplicateFound Then Exit For
             Next
         Loop While duplicateFound
+
+        AppState.ClickCount = savedClick
+        AppState.DragStartX = savedDrag
+        AppState.OpenCount = savedOpen
+        AppState.LastOpenedTime = savedTime
+        AppState.ReadyCount = savedReady
+        AppState.ReadCount = savedRead
+        ExtraFirst = savedExtra
+        Day = savedDay
+        If savedRow > AppState.SelectedEntries.Length - 1 Then
+            savedRow = AppState.SelectedEntries.Length - 1
+        End If
+        AppState.SelectedRow = savedRow
     End Sub
 
 End Class
