@@ -364,7 +364,7 @@ Partial Public Class MainForm2
             Case "休止後"
                 AppState.OpenCount = 11
                 Dim resumeBase As Date = BuildDateTime()
-                Dim resumeTime As Date = CDate(resumeBase.Year & "/" & resumeBase.Month & "/" & resumeBase.Day & " " & resumeBase.Hour & ":" & resumeBase.Minute & ":00")
+                Dim resumeTime As Date = CDate(resumeBase.Year & "/" & resumeBase.Month & "/" & resumeBase.Day & " 00:" & resumeBase.Minute & ":" & resumeBase.Second)
                 If resumeTime.Year < 2000 Then
                     resumeTime = DateAdd(DateInterval.Year, AppState.CachedIndex, resumeTime)
                 End If
