@@ -90,6 +90,7 @@ Partial Public Class MainForm2
             If index < 0 Then index = 0
             ' Clamp to the valid range. With no entries, index ends at -1.
             If index > AppState.SelectedEntries.Length - 1 Then index = AppState.SelectedEntries.Length - 1
+            If index < 0 Then GoTo L1
 
             Static _lastSelectedIndex3 As Integer = 0
 
