@@ -44,9 +44,11 @@ Partial Public Class MainForm2
                 Dim startindex_mod As Integer
                 startindex_mod = CInt(ComputeSampleIndex())
 
-                ' Clamps the hit row to the entry range before it indexes WindowBoundsList.
+                ' Clamps the hit row to the entry range before it indexes WindowBoundsList. With no
+                ' entries the click ends here.
                 If startindex_mod < 0 Then startindex_mod = 0
                 If startindex_mod > AppState.SelectedEntries.Length - 1 Then startindex_mod = AppState.SelectedEntries.Length - 1
+                If startindex_mod < 0 Then Exit Sub
 
                 ' Static, so the previous row survives between clicks.
                 Static previousRow As Integer = 0
@@ -681,14 +683,14 @@ Partial Public Class MainForm2
                 If AppState.DragStartX >= AppState.AlternateMenuItems.Length - 1 Then
                     AppState.DragStartX = AppState.AlternateMenuItems.Length - 1
                 End If
-                ' Unlike the two clamps above, these reset to a fixed index, and the >= test
-                ' also replaces the last valid index. Example: with five rules, ReadyCount 4
-                ' becomes 0 and ReadCount 4 becomes 1.
-                If AppState.ReadyCount >= AppState.ScheduleRules.Length - 1 Then
+                ' Unlike the two clamps above, these reset an index past the last rule to a
+                ' fixed index. Example: with five rules, ReadyCount 5 becomes 0 and ReadCount 5
+                ' becomes 1.
+                If AppState.ReadyCount > AppState.ScheduleRules.Length - 1 Then
                     AppState.ReadyCount = 0
                 End If
-                If AppState.ReadCount >= AppState.ScheduleRules.Length - 1 Then
-                    AppState.ReadCount = 1
+                If AppState.ReadCount > AppState.ScheduleRules.Length - 1 Then
+                    AppState.ReadCount = If(AppState.ScheduleRules.Length > 1, 1, 0)
                 End If
 
                 Dim menuPath As String
@@ -872,12 +874,12 @@ Partial Public Class MainForm2
 
         forceRefresh = False
         If _tickCount > 30 Then
-            If lastColumn = AppState.SelectedColumn Then
+            If lastColumn = AppState.SelectedColumn And lastRow = AppState.SelectedRow And lastEndTime = AppState.EndTime And lastStartTime = AppState.StartedAt Then
                 Exit Sub
             End If
-            ' Up to tick 30, every call redraws. After that, this line is reached only when
-            ' SelectedColumn changed, and it still skips the redraw unless the row or one of
-            ' the two times changed too.
+            ' Up to tick 30, every call redraws. After that, this line is reached when
+            ' SelectedColumn, the row or a time changed, and it still skips the redraw unless
+            ' the row or one of the two times changed.
             If lastRow = AppState.SelectedRow And lastEndTime = AppState.EndTime And lastStartTime = AppState.StartedAt And Not forceRefresh And _tickCount >= 30 Then
                 Exit Sub
             End If
