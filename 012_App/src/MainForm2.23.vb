@@ -139,6 +139,7 @@ Partial Public Class MainForm2
                 Next
             End If
         Next
+        HasDuplicateNames = duplicated Or duplicatedTitle
     End Sub
 
     Private Sub OnItemSelected(ByVal sender As Object, ByVal e As System.EventArgs)
