@@ -230,7 +230,7 @@ Partial Public Class MainForm2
             Exit Sub
         End If
 
-        Shell(AppState.FileInfoExeName & " " & nPath, AppWinStyle.NormalFocus)
+        Shell(AppState.FileInfoExeName & " """ & nPath & """", AppWinStyle.NormalFocus)
 
     End Sub
 
@@ -482,6 +482,8 @@ Partial Public Class MainForm2
         ' The viewer item is shown only for existing files, matching the check in
         ' RunSelectedExecutable.
         MenuItem26.Visible = System.IO.File.Exists(nPath)
+        MenuItem26.Enabled = System.IO.File.Exists(AppState.FileInfoExeName)
+        If Not System.IO.File.Exists(AppState.FileInfoExeName) Then PopupItem04.Enabled = False
 
         Dim nUseCount As Integer = AppState.MenuItems(i).Weight
 
@@ -565,7 +567,7 @@ Partial Public Class MainForm2
         ElseIf AppState.MenuItems(i).IsEnabled = True Then
             MenuItem03.Text = "時刻登録から消去しないと"
         End If
-        MenuItem03.Visible = True
+        MenuItem03.Visible = AppState.MenuItems(i).IsChecked Or AppState.MenuItems(i).IsEnabled
         MenuItem04.Visible = True
 
         ' The なし placeholder is locked without any explanation text.
