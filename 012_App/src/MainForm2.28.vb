@@ -18,8 +18,14 @@ Partial Public Class MainForm2
         nk = AppState.DragStartX
         fpop = AppState.AlternateMenuItems(nk).Title
         ' When FullPath is empty, tsp stays Nothing, and none of the install-folder comparisons
-        ' below match.
-        If fpop <> "" Then tsp = Path.GetDirectoryName(fpop)
+        ' below match. A path with characters illegal in paths is then handled as an empty one.
+        If fpop <> "" Then
+            Try
+                tsp = Path.GetDirectoryName(fpop)
+            Catch ex As Exception
+                fpop = ""
+            End Try
+        End If
         Dim owdur As Boolean = False
         ' IsItemLoading is set here and is not cleared in this handler.
         IsItemLoading = True
@@ -56,7 +62,7 @@ Partial Public Class MainForm2
             PopupItem09.Enabled = True
             PopupItem09.Text = conms & tpop & " フォルダ" & conms & " の詳細情報"
             ' A name that already ends with フォルダ does not get it appended a second time.
-            If VB.Len(tpop) > 5 Then
+            If VB.Len(tpop) >= 4 Then
                 If VB.Right(tpop, 4) = "フォルダ" Then
                     PopupItem09.Text = conms & tpop & conms & " の詳細情報"
                 End If
@@ -83,7 +89,7 @@ Partial Public Class MainForm2
         Else
             PopupItem09.Enabled = True
             Dim srdr As String
-            ' Path.GetDirectoryName throws on illegal path characters. The empty fallback makes
+            ' Path.GetDirectoryName throws on an empty path. The empty fallback makes
             ' Directory.Exists false, so the open-folder item is disabled.
             Try
                 srdr = Path.GetDirectoryName(fpop)
@@ -104,7 +110,7 @@ Partial Public Class MainForm2
             If MenuItem31.Text = "" Then MenuItem31.Text = "なし"
 
             Dim lcpash As String
-            lcpash = AppState.AlternateMenuItems(nk).Title
+            lcpash = fpop
             Dim ktyp As String
             ktyp = ""
 
@@ -152,6 +158,7 @@ Partial Public Class MainForm2
         End If
         MenuItem34.Visible = defo
         MenuItem34.Enabled = File.Exists(AppState.FileInfoExeName)
+        If Not File.Exists(AppState.FileInfoExeName) Then PopupItem09.Enabled = False
 
         If owdur = True Then
             Dim dempbbo As String = tpop
@@ -218,7 +225,7 @@ p10:
         Else
             MenuItem06.Text = "ファイルは一覧から削除できず"
         End If
-        MenuItem05.Visible = True
+        MenuItem05.Visible = AppState.AlternateMenuItems(nk).IsChecked Or AppState.AlternateMenuItems(nk).IsEnabled
         MenuItem06.Visible = True
         ' For an entry named なし, removal stays disabled but no reason is shown.
         If fpop = "なし" Then
@@ -306,14 +313,13 @@ p10:
             MenuItem07.Visible = False
             MenuItem08.Visible = False
         Else
-            ' IsRepeat is checked before IsRequired. If neither is set, MenuItem07 keeps its
-            ' previous text.
+            ' IsRepeat is checked before IsRequired. If neither is set, MenuItem07 is hidden.
             If AppState.ScheduleRules(nk).IsRepeat = True Then
                 MenuItem07.Text = "重要オプションなので"
             ElseIf AppState.ScheduleRules(nk).IsRequired = True Then
                 MenuItem07.Text = "時刻登録から消去しないと"
             End If
-            MenuItem07.Visible = True
+            MenuItem07.Visible = AppState.ScheduleRules(nk).IsRepeat Or AppState.ScheduleRules(nk).IsRequired
             MenuItem08.Visible = True
         End If
 
