@@ -172,6 +172,7 @@ Partial Public Class MainForm2
         For i As Single = tmpFontSize To 0.25 Step -0.25
             btpFontSize = i
             cntFontSize = i
+            f01.Dispose()
             f01 = New Font(_pageFontName, i * _fontScale)
 
             sz01 = g01.MeasureString(AppState.PendingTitle, f01)
@@ -190,6 +191,7 @@ Partial Public Class MainForm2
             '横幅が長い場合
             For j2 As Single = cntFontSize To 0.25 Step -0.25
                 btpFontSize = j2
+                f01.Dispose()
                 f01 = New Font(_pageFontName, j2 * _fontScale)
                 sz01 = g01.MeasureString(AppState.PendingTitle, f01)
                 If sz01.Width <= ThirdTextBox.ClientSize.Width Then
@@ -211,6 +213,8 @@ Partial Public Class MainForm2
 
         ' If nothing fits, f01 is the last size tried, 0.25 times _fontScale.
         ThirdTextBox.Font = f01
+        g01.Dispose()
+        bmp01.Dispose()
         ThirdTextBox.Refresh()
         ThirdTextBox.Cursor = System.Windows.Forms.Cursors.IBeam 'Windows標準のIビームに設定
 
@@ -311,6 +315,7 @@ Partial Public Class MainForm2
         For i As Single = tmpFontSize To 0.25 Step -0.25
             btpFontSize = i
             cntFontSize = i
+            f01.Dispose()
             f01 = New Font(_textFontName, i * _fontScale)
 
             sz01 = g01.MeasureString(AppState.PendingMessage, f01)
@@ -327,6 +332,7 @@ Partial Public Class MainForm2
             '横幅が長い場合
             For j2 As Single = cntFontSize To 0.25 Step -0.25
                 btpFontSize = j2
+                f01.Dispose()
                 f01 = New Font(_textFontName, j2 * _fontScale)
                 sz01 = g01.MeasureString(AppState.PendingMessage, f01)
                 If sz01.Width <= FourthTextBox.ClientSize.Width Then
@@ -344,6 +350,8 @@ Partial Public Class MainForm2
         Loop
 
         FourthTextBox.Font = f01
+        g01.Dispose()
+        bmp01.Dispose()
         FourthTextBox.Refresh()
         FourthTextBox.Cursor = System.Windows.Forms.Cursors.IBeam 'Windows標準のIビームに設定
 
@@ -840,6 +848,7 @@ Partial Public Class MainForm2
     ShowFileMenuItem.Click
         Dim s As String = AppState.SelectedEntries(AppState.SelectedRow).Arguments
 
+        If s = "" Then Exit Sub
         Dim s04 As String = System.IO.Path.GetDirectoryName(s)
         Dim s05 As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Galrero\DragDrop機能拡張ランチャ\DragDrop用"
 
@@ -858,6 +867,7 @@ Partial Public Class MainForm2
     OpenLocationMenuItem.Click
 
         Dim s06 As String = AppState.SelectedEntries(AppState.SelectedRow).WorkingFolder
+        If s06 = "" Then Exit Sub
         Dim s07 As String = System.IO.Path.GetDirectoryName(s06)
 
         ' A folder is opened directly, before the exclusions, so they only apply to files.
