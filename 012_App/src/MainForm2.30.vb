@@ -104,8 +104,8 @@ Partial Public Class MainForm2
         If AppState.IsWarningSent Then 予備カウント = 0
 
         Static _isScanning As Boolean = False
-        ' A second call during a scan returns at once; the flag clears only at the end, so an
-        ' exception mid-scan leaves later scans skipped.
+        ' A second call during a scan returns at once; the flag clears when the scan ends, even
+        ' if it ends with an exception.
         If _isScanning Then
             Exit Sub
         End If
@@ -113,6 +113,7 @@ Partial Public Class MainForm2
             Thread.Sleep(100)
         Loop
         _isScanning = True
+        Try
 
         Dim 予鈴Fa As Boolean = False
         ' IsDirty is set when any level 13 entry is ticked.
@@ -375,7 +376,9 @@ Partial Public Class MainForm2
         Next
 
         UpdateNextTriggers
-        _isScanning = False
+        Finally
+            _isScanning = False
+        End Try
         _pendingState = False
     End Sub
 
