@@ -90,7 +90,9 @@ Partial Public Class MainForm2
             If Mid(CStr(filePath), 1, 1) = """" Then
                 filePath = Mid(CStr(filePath), 2, Len(filePath) - 2)
             End If
-            targetName = System.IO.Path.GetFileName(CStr(filePath))
+            If Mid(CStr(filePath), 2, 2) <> ":\" Then
+                targetName = System.IO.Path.GetFileName(CStr(filePath))
+            End If
         End If
 
         ' With nothing to run, no form is shown.
@@ -338,11 +340,9 @@ Partial Public Class MainForm2
 
                     helpPath = Application.StartupPath & "\説明書\" & "※半透明Viewerのオプション一覧_説明書" & ".txt"
 
-                    ' A missing manual exits the whole method, so the viewer is not launched
-                    ' either.
-                    If System.IO.File.Exists(helpPath) = False Then
-                        Exit Sub
-                    End If
+                    ' A missing manual skips the manual window only; the viewer is still
+                    ' launched.
+                    If System.IO.File.Exists(helpPath) = True Then
 
                     Dim frm As ExplanationForm
                     frm = New ExplanationForm()
@@ -390,6 +390,7 @@ Partial Public Class MainForm2
                         '----------------------------------------
                         HelpFormInstance = frm
                     End With
+                    End If
 
                 End If
 
