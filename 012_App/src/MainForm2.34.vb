@@ -117,8 +117,8 @@ Partial Public Class MainForm2
             exePath = SelectedEntries(SelectedRow).Arguments
             ' This keeps the FileVersion text up to the first "(". For example "6.1.7601.17514
             ' (win7)" gives "6.1.7601.17514 " with its trailing space. Setting charIndex to 10000
-            ' ends the loop. If anything here throws, the error is swallowed and MenuItem37 keeps
-            ' its previous text.
+            ' ends the loop. If anything here throws, MenuItem37 shows the version as XXXX, as the
+            ' EXE list's menu does.
             Try
                 versionInfo = FileVersionInfo.GetVersionInfo(exePath)
                 versionText = versionInfo.FileVersion.ToString()
@@ -133,6 +133,7 @@ Partial Public Class MainForm2
                 Next
                 MenuItem37.Text = "バージョン　" + version
             Catch caughtError
+                MenuItem37.Text = "バージョン　XXXX"
             End Try
             exeModified = File.GetLastWriteTime(exePath)
             ' Right("00" & n, 2) zero-pads the month and day, so 3 becomes "03". The year is not
