@@ -385,6 +385,8 @@ Partial Public Class MainForm2
             Dim grMeasure As Graphics = Graphics.FromImage(bmMeasure)
             ' The sample is sized for counts of up to three digits on each side of the slash.
             Dim 文字列の大きさ As SizeF = grMeasure.MeasureString(" 999/999", fnt)
+            grMeasure.Dispose()
+            bmMeasure.Dispose()
             If 文字列の大きさ.Width <= HeaderLabel.Width Then
                 Exit Do
             End If
@@ -538,6 +540,7 @@ Partial Public Class MainForm2
         幅 = ScheduleListView.Width
         高さ = ScheduleListView.Height
         e.Graphics.DrawRectangle(ペン, 左 - 1, 上 - 1, 幅 + 1, 高さ + 1)
+        ペン.Dispose()
     End Sub
 
     Private Function IsPlacementStable() As Boolean
