@@ -1035,6 +1035,11 @@ Again:
         ' The chosen file is read, not written, so it must already exist.
         manualPath = SaveFileDialog.FileName
 
+        If Not IO.File.Exists(manualPath) Then
+            HelpHintLabel.Enabled = True
+            Exit Sub
+        End If
+
         manualName = IO.Path.GetFileNameWithoutExtension(manualPath)
 
 
