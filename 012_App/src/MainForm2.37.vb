@@ -16,7 +16,7 @@ Partial Public Class MainForm2
         ' method.
         RedrawTimer.Enabled = False
         WatchTimer.Enabled = False
-        AppState.ClickCount = UBound(AppState.AlternateMenuItems)
+        AppState.ClickCount = UBound(AppState.MenuItems)
         ' The scroll starts from that row's offset, at one Duration per row.
         AppState.ScaleFactor = (AppState.ClickCount + 0) * AppState.Duration
         ' Walks from the last index down, so removing entry p and shifting the later entries left
@@ -107,7 +107,11 @@ Partial Public Class MainForm2
         ' Selection returns to the first item before its title is shown.
         AppState.ClickCount = 0
         Call ResolveReferences()
-        FirstDetailTextBox.Text = AppState.MenuItems(AppState.ClickCount).Title
+        If UBound(AppState.MenuItems) >= 0 Then
+            FirstDetailTextBox.Text = AppState.MenuItems(AppState.ClickCount).Title
+        Else
+            FirstDetailTextBox.Text = ""
+        End If
         PictureBox2.Refresh()
         EntryListPicture.Refresh()
         Call RefreshEntries()
@@ -250,7 +254,11 @@ Partial Public Class MainForm2
         AppState.DragStartX = 0
         DirtySecondList = True
         Call ResolveReferences()
-        SecondDetailTextBox.Text = AppState.AlternateMenuItems(AppState.DragStartX).Title
+        If UBound(AppState.AlternateMenuItems) >= 0 Then
+            SecondDetailTextBox.Text = AppState.AlternateMenuItems(AppState.DragStartX).Title
+        Else
+            SecondDetailTextBox.Text = ""
+        End If
         PictureBox1.Refresh()
         ListPanel.Refresh()
         Call ResetEntryStates()
@@ -421,7 +429,7 @@ Partial Public Class MainForm2
             AppState.TrayInstance.Hide()
         End If
         If _isFullyOpaque = True Then
-            AppState.TrayInstance.OpacityLevel = 1
+            AppState.TrayInstance.OpacityLevel = 255
         Else
             Select Case _opacityMode
                 Case 0
