@@ -15,7 +15,7 @@ Partial Public Class MainForm2
         Dim sWork As String
         Static _urlOpened As Boolean = False
         sWork = ss
-        If sWork.ToLower = ".url" Then boHttp = True 'urlファイルかどうか
+        If sWork.ToLower.EndsWith(".url") Then boHttp = True 'urlファイルかどうか
         sWork = s2
         ' Only the first four characters are compared, so "http" and "https" both match. "
         ' htt" matches a link with one leading space.
@@ -251,9 +251,9 @@ Partial Public Class MainForm2
             fC = .Width : fD = .Height
         End With
 
-        If Width = _lastWidth And Height = _lastHeight Then Exit Sub
+        If Width = _lastWidth And Height = _lastHeight Then _isInLayout = False : Exit Sub
 
-        If _isSizeLocked Then Exit Sub
+        If _isSizeLocked Then _isInLayout = False : Exit Sub
 
         If CheckBox2.Checked Then GoTo 追加処理11001
 
@@ -412,6 +412,7 @@ Partial Public Class MainForm2
 
         Dim cF2_Default As New Font(System.Windows.Forms.Control.DefaultFont.Name, 80.0!)
         sf = grGR.MeasureString("■", cF2_Default)
+        cF2_Default.Dispose() : grGR.Dispose() : btGR.Dispose()
         Dim ls0 As Single = 156.3542!
         Dim dwi As Single = 119.999985! '最大サイズを算出する元になる
         Dim dhi_shita As Single
