@@ -103,6 +103,7 @@ Partial Class MainForm2
         Try
             Dim dialog As New ExitConfirmForm()
             dialog.ShowDialog()
+            dialog.Dispose()
             If Not AppState.IsExiting Then
                 UpdateHourlyBackground()
                 _shutdownPending = False
@@ -116,6 +117,7 @@ Partial Class MainForm2
     Private Sub ShowConfirmDialogAndClose()
         Dim dialog As New ExitConfirmForm()
         dialog.ShowDialog()
+        dialog.Dispose()
         If Not AppState.IsExiting Then
             _shutdownPending = False
             Return
