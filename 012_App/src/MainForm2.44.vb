@@ -64,11 +64,11 @@ Partial Public Class MainForm2
         If _hasPendingSave Then NameTextBox.Text = Strings.Left(NameTextBox.Text, Len(NameTextBox.Text) - 5) & "※旧Ver退避"
 
         If AppState.AutoSaveEnabled = False Then
-            NameTextBox.Text = Strings.Left(NameTextBox.Text, Len(NameTextBox.Text) - 5) & "※保存"
+            NameTextBox.Text = Strings.Left(NameTextBox.Text, InStr(NameTextBox.Text, "※") - 1) & "※保存"
         End If
         SavePreset()
         ' The first-run snapshot is the only item, so index 0 selects it.
-        SelectionComboBox.SelectedIndex = 0
+        If SelectionComboBox.Items.Count > 0 Then SelectionComboBox.SelectedIndex = 0
         _hasPendingSave = False
     End Sub
 
@@ -317,6 +317,7 @@ Partial Public Class MainForm2
 
         MainTabControl.Enabled = False
         folderPath = BasePath & "\" & SelectionComboBox.SelectedItem.ToString
+        If Mid(SelectionComboBox.SelectedItem.ToString, 1, 2) = "旧:" Then folderPath = LegacyBasePath & "\" & Mid(SelectionComboBox.SelectedItem.ToString, 3)
         ' The file list is taken before SaveStateAndRefresh runs, so a file that call newly
         ' creates is not copied in this pass.
         files = System.IO.Directory.GetFiles(AppState.StartTimeLogFolder)
