@@ -224,7 +224,7 @@ Public Class Main012ToolsTests
     <Fact>
     Public Sub TaskTimerLengthNamesTheToolForTheOptionCreator()
         Dim f As Object = RecorderWindow()
-        Answering(Sub() PickTask(f, "タイマーの長さを設定したい"), "No")
+        InMainFolder(Sub() Answering(Sub() PickTask(f, "タイマーの長さを設定したい"), "No")) ' where the option creator is, so it asks before opening
         Assert.Equal("簡易タイマー", File.ReadAllText(Path.Combine(CStr(S("AppDataFolder")), "Galrero", "DragDrop", "Option操作.dat")))
     End Sub
     <Fact>

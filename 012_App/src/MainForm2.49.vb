@@ -75,6 +75,7 @@ Partial Public Class MainForm2
             _isUpdating = False
 
             clockWindow.Close()  '時刻選択画面を閉じる
+            clockWindow.Dispose()
             clockWindow = Nothing
 
             ConfirmCheckBox.Checked = False
@@ -702,15 +703,15 @@ Partial Public Class MainForm2
 
                     Dim shortcutArgs As String = ""
                     ResolveShortcut(shortcutPath, exePath, shortcutArgs, isDirectory)
+                End If
 
-                    ' Only a shortcut whose target is missing disables the button and stops here.
-                    If File.Exists(exePath) = False Then
+                ' A missing helper, or a shortcut whose target is missing, disables the button and stops here.
+                If File.Exists(exePath) = False Then
 
-                        AppState.ShowInfoMessage("「各Exeのオプション作成.exe」がありません")
-                        FirstButton2.Enabled = False
+                    AppState.ShowInfoMessage("「各Exeのオプション作成.exe」がありません")
+                    FirstButton2.Enabled = False
 
-                        Exit Sub '存在しないばあいボタン認識できない
-                    End If
+                    Exit Sub '存在しないばあいボタン認識できない
                 End If
             End If
         End If
