@@ -480,6 +480,8 @@ ele:    If _hasChanges = False Then
                         Dim pathafter As String = AppState.StartTimeLogFolder & "\" & Path.GetFileName(pathbefore)
                         FileSystem.FileCopy(pathbefore, pathafter)
                     Next
+                Else
+                    Return False
                 End If
             Catch ex As Exception
                 Return False
@@ -493,8 +495,8 @@ ele:    If _hasChanges = False Then
     Private Sub RestoreReserveFiles()
         Dim dirbox As String = AppState.StartTimeLogFolder & "\" & "予備"
         Dim file() As String
-        file = Directory.GetFiles(dirbox)
         Try
+            file = Directory.GetFiles(dirbox)
             For i As Integer = 0 To file.Length - 1
                 Dim pathbefore As String = file(i)
                 Dim pathafter As String = AppState.StartTimeLogFolder & "\" & Path.GetFileName(pathbefore)
