@@ -116,7 +116,7 @@ Partial Public Class MainForm2
                 If System.IO.File.Exists(argumentText) = False Then canExpand = False
             End If
             If workingFolder <> "" Then
-                If System.IO.File.Exists(argumentText) = False Then canExpand = False
+                If System.IO.File.Exists(workingFolder) = False And System.IO.Directory.Exists(workingFolder) = False Then canExpand = False
             End If
             If argumentText = "" And workingFolder = "" And iconFilePath = "" And category = "" Then
                 canExpand = False
@@ -517,7 +517,9 @@ Partial Public Class MainForm2
                 Return CType(Media.Assets.FolderImage.Clone, Bitmap)
             End If
             If System.IO.File.Exists(targetPath) = True Then
-                iconImage = System.Drawing.Icon.ExtractAssociatedIcon(targetPath).ToBitmap
+                Using associatedIcon As System.Drawing.Icon = System.Drawing.Icon.ExtractAssociatedIcon(targetPath)
+                    iconImage = associatedIcon.ToBitmap
+                End Using
                 If extension.ToLower = ".bat" Then
                     ' This must run before CopyBitmap for .bat icons.
                     InitPlainMatrix()
@@ -605,7 +607,7 @@ Partial Public Class MainForm2
                     '使用されている項目は消せない
                     ' Either separator matches (under Mono GetFiles keeps the "\" of the folder it was given, and a
                     ' list's path may be written with "/").
-                    For listIndex As Integer = 1 To CType(AppState.AlternateMenuItems.Length - 1, Integer)
+                    For listIndex As Integer = 0 To CType(AppState.AlternateMenuItems.Length - 1, Integer)
                         Dim itemPath As String = AppState.AlternateMenuItems(listIndex).Title
                         If itemPath <> "" Then
                             If filePath.ToLower.Replace("\", "/") = itemPath.ToLower.Replace("\", "/") Then
