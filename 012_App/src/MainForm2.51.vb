@@ -16,7 +16,7 @@ Partial Public Class MainForm2
         System.Threading.Thread.Sleep(1000)
 
         Dim gx As Integer = f1.Left
-        Dim gy As Integer = f1.Height
+        Dim gy As Integer = f1.Top
         Dim dh As Integer = 1080
         For jj As Integer = 0 To dh + dh Step 2
             Dim fy As Integer = jj
