@@ -44,7 +44,11 @@ Partial Public Class MainForm2
 
         ' The probe font is 20 scaled by both _fontScale and ScaleFactor. With _fontScale 1 and
         ' ScaleFactor 1.5 it is 30 pt. Only the height of the measured size is used.
-        Dim textSize As SizeF = gr.MeasureString("x", New Font(Control.DefaultFont.Name, CSng(20 * _fontScale * ScaleFactor)))
+        Dim probeFont As New Font(Control.DefaultFont.Name, CSng(20 * _fontScale * ScaleFactor))
+        Dim textSize As SizeF = gr.MeasureString("x", probeFont)
+        probeFont.Dispose()
+        gr.Dispose()
+        btt.Dispose()
         ' The ratio compares AppState.MinWidth with the height of one line of text at the scaled
         ' size. The tray menu font below is 20 times this ratio. For example, a MinWidth of 60
         ' against a 30-pixel line gives 2, so the tray font is 40.
