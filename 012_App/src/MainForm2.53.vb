@@ -226,7 +226,7 @@ Partial Public Class MainForm2
         Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
         _borderWidth = AppState.SoundInstance.Width - cW
         _borderHeight = AppState.SoundInstance.Height - cH
-        _targetStep = 10
+        _targetStep = 5
         Dim v As Int32 = _targetStep
         Dim dw As Int32 = CInt(AppState.RowCount / 10 * 5)
         Dim h As Int32 = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
@@ -535,9 +535,11 @@ Partial Public Class MainForm2
         ' The handle is grey when the slider matches the applied size and cyan while a different
         ' step is only pending. It is red while a resize is running.
         If _targetStep = _appliedStep Then
+            bBrushS.Dispose()
             bBrushS = bBrush.Clone()
         End If
         If _busy2 Then
+            bBrushS.Dispose()
             bBrushS = New SolidBrush(Color.Red)
         End If
 
@@ -558,6 +560,11 @@ Partial Public Class MainForm2
         dw = CInt((StatusPictureBox.Width / 2) - (sizeF2.Width / 2))
         h = CInt(StatusPictureBox.Height - sizeF2.Height - 1)
         e.Graphics.DrawString(t, fnt2, Brushes.Black, dw, h)
+        fnt2.Dispose()
+        pen.Dispose()
+        bBrush.Dispose()
+        bBrushS.Dispose()
+        brushS.Dispose()
 
     End Sub
 
