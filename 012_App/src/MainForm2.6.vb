@@ -39,13 +39,13 @@ Partial Public Class MainForm2
         Me.Width = CInt(BaseClientWidth * ScaleFactor)
         Me.Height = CInt(BaseClientHeight * ScaleFactor)
         area = My.Computer.Screen.WorkingArea
-        ' Centering uses the work area's width and height only, not its origin: a width of 1920, a
+        ' Centering is offset by the work area's origin: a left of 0, a width of 1920, a
         ' base of 600 and a factor of 1.6 give 960 - 480 = 480.
-        Me.Left = CInt(area.Width / 2 - BaseClientWidth * ScaleFactor / 2)
-        Me.Top = CInt(area.Height / 2 - BaseClientHeight * ScaleFactor / 2)
+        Me.Left = CInt(area.Left + area.Width / 2 - BaseClientWidth * ScaleFactor / 2)
+        Me.Top = CInt(area.Top + area.Height / 2 - BaseClientHeight * ScaleFactor / 2)
         Me.Size = New Size(CInt(BaseClientWidth * ScaleFactor), CInt(BaseClientHeight * ScaleFactor))
         ' Kept for the first restore: a window manager may map the window again at the size it had during the load.
-        _startBounds = New Rectangle(CInt(area.Width / 2 - BaseClientWidth * ScaleFactor / 2), CInt(area.Height / 2 - BaseClientHeight * ScaleFactor / 2), CInt(BaseClientWidth * ScaleFactor), CInt(BaseClientHeight * ScaleFactor))
+        _startBounds = New Rectangle(CInt(area.Left + area.Width / 2 - BaseClientWidth * ScaleFactor / 2), CInt(area.Top + area.Height / 2 - BaseClientHeight * ScaleFactor / 2), CInt(BaseClientWidth * ScaleFactor), CInt(BaseClientHeight * ScaleFactor))
         AppState.AutoSaveEnabled = False
         Me.Show()
         Me.Refresh()
