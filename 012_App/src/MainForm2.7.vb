@@ -204,7 +204,7 @@ Partial Public Class MainForm2
                     Dim targetExists As Boolean
                     ResolveShortcut(shortcutFile, targetPath, iconPath, targetExists)
 
-                    If AppState.AlternateMenuItems.Length - 1 <= AppState.PollIntervalMs Then
+                    If AppState.MenuItems.Length - 1 <= AppState.PollIntervalMs Then
                         If IO.File.Exists(targetPath) = True Then
                             Dim found As Boolean
                             found = False
@@ -395,8 +395,8 @@ Partial Public Class MainForm2
 
     ''' <summary>
     ''' Reads an existing shortcut through WScript.Shell. Save is never called, so the file is left
-    ''' unchanged. Every file in a menu folder passes through here, and CreateShortcut only accepts
-    ''' names ending in .lnk or .url.
+    ''' unchanged. Every file in a menu folder passes through here; CreateShortcut only accepts
+    ''' names ending in .lnk or .url, so any other name gives an empty target.
     ''' </summary>
     Public Sub ResolveShortcut(ByVal shortcutFile As String, ByRef targetPath As String, ByRef iconPath As String, ByRef targetExists As Boolean)
 
@@ -404,6 +404,12 @@ Partial Public Class MainForm2
         Dim linkPath As String
         Dim iconLength As Integer
         Dim wshShell As Object
+        Dim shortcutExt As String = IO.Path.GetExtension(shortcutFile).ToLower
+        If shortcutExt <> ".lnk" And shortcutExt <> ".url" Then
+            targetPath = ""
+            targetExists = False
+            Exit Sub
+        End If
         wshShell = CreateObject("WScript.Shell")
 
         Dim shortcut As Object
@@ -415,7 +421,11 @@ Partial Public Class MainForm2
         target = shortcut.targetpath
         targetPath = target
         ' ShortcutArguments keeps only the arguments of the most recent shortcut read.
-        ShortcutArguments = shortcut.arguments
+        If shortcutExt = ".url" Then
+            ShortcutArguments = ""
+        Else
+            ShortcutArguments = shortcut.arguments
+        End If
 
         ' targetExists is True for an existing file or folder. The callers in this class test the
         ' path again themselves.
@@ -429,6 +439,10 @@ Partial Public Class MainForm2
 
 
 
+        If shortcutExt = ".url" Then
+            iconPath = ""
+            Exit Sub
+        End If
         iconPath = shortcut.Iconlocation.ToString
         iconLocation = shortcut.Iconlocation.ToString
 
