@@ -14,8 +14,10 @@ Partial Public Class MainForm2
         drawColor = Color.LightGray
         ' With offset 4 the lines run from 8 to 24 on each axis, drawing an X with an 8-pixel
         ' margin.
-        gfx.DrawLine(New Pen(drawColor, 4), 0 + offset * 2, 0 + offset * 2, 32 - offset * 2, 32 - offset * 2)
-        gfx.DrawLine(New Pen(drawColor, 4), 0 + offset * 2, 32 - offset * 2, 32 - offset * 2, 0 + offset * 2)
+        Using linePen As New Pen(drawColor, 4)
+            gfx.DrawLine(linePen, 0 + offset * 2, 0 + offset * 2, 32 - offset * 2, 32 - offset * 2)
+            gfx.DrawLine(linePen, 0 + offset * 2, 32 - offset * 2, 32 - offset * 2, 0 + offset * 2)
+        End Using
 
         offset = 1
         ' SetPixel replaces pixels without blending. This clears a 4-pixel frame on every side to
@@ -36,10 +38,12 @@ Partial Public Class MainForm2
         Next
 
         ' The transparent frame of NormalIcon lets the light gray fill show through as a border.
+        gfx.Dispose()
         gfx = Graphics.FromImage(AppState.HoverIcon)
         gfx.FillRectangle(Brushes.LightGray, 0, 0, 32, 32)
         gfx.DrawImage(AppState.NormalIcon, 0, 0, 32, 32)
 
+        gfx.Dispose()
         gfx = Graphics.FromImage(AppState.PressedIcon)
         gfx.FillRectangle(Brushes.LightGray, 0, 0, 32, 32)
         gfx.DrawImage(AppState.NormalIcon, 0, 0, 32, 32)
@@ -48,6 +52,8 @@ Partial Public Class MainForm2
         ' Alpha 150 of 255 lays a near-white wash over the pressed copy.
         foregroundBrush = New SolidBrush(Color.FromArgb(150, 240, 240, 240))
         gfx.FillRectangle(foregroundBrush, 0, 0, 32, 32)
+        foregroundBrush.Dispose()
+        gfx.Dispose()
 
         Dim iy As Integer
         Dim ix As Integer
@@ -111,7 +117,7 @@ Partial Public Class MainForm2
             Dim dir2 As String
             Dim dir3 As String
             Dim isMove As Boolean
-            dir1 = System.IO.Path.GetDirectoryName(d)
+            dir1 = If(d = "", d, System.IO.Path.GetDirectoryName(d))
             dir2 = System.IO.Path.GetDirectoryName(AppState.SimpleTimerExeName)
             dir3 = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
 
@@ -223,6 +229,7 @@ Partial Public Class MainForm2
                 Dim tt7 As String = AppState.MenuItems(kangaeru_i).Title
                 Dim tt8 As String = AppState.MenuItems(kangaeru_i).Title
                 Dim ext2 As String = System.IO.Path.GetExtension(tt8).ToLower
+                tt6 = ""
 
                 If ext2 = ".exe" Then
                     tt6 = tt7
@@ -230,7 +237,7 @@ Partial Public Class MainForm2
                 End If
 
 
-                If tt5.ToLower = tt6.ToLower Then
+                If tt5 <> "" AndAlso tt5.ToLower = tt6.ToLower Then
                     'デスクトップでも同じじゃなければ
                     If tt8.ToLower = fs.ToLower Then
 
