@@ -21,6 +21,7 @@ Module MessageBoxHelper
         ' DialogResult and MsgBoxResult share numeric values for OK, Cancel, Yes and No, so the
         ' cast maps them directly.
         result = CType(msgForm.ShowDialog(), MsgBoxResult)
+        msgForm.Dispose()
         Return result
     End Function
 
