@@ -61,18 +61,23 @@ Public Class OpenPopupForm
             End Select
 
             ' The -1 is needed because DrawRectangle covers width+1 pixels.
-            e.Graphics.DrawRectangle(New System.Drawing.Pen(印), i, i, Me.Label1.Width - i - i - 1, Me.Label1.Height - i - i - 1)
+            Using 筆 As New System.Drawing.Pen(印)
+                e.Graphics.DrawRectangle(筆, i, i, Me.Label1.Width - i - i - 1, Me.Label1.Height - i - i - 1)
+            End Using
         Next
         If マウスオン中 Then
             Dim _1px太線 As Integer = 8
             印 = System.Drawing.Color.LightYellow
 
-            e.Graphics.DrawRectangle(New System.Drawing.Pen(印), _1px太線, _1px太線, Me.Label1.Width - _1px太線 - _1px太線 - 1, Me.Label1.Height - _1px太線 - _1px太線 - 1)
+            Using 縁筆 As New System.Drawing.Pen(印)
+                e.Graphics.DrawRectangle(縁筆, _1px太線, _1px太線, Me.Label1.Width - _1px太線 - _1px太線 - 1, Me.Label1.Height - _1px太線 - _1px太線 - 1)
+            End Using
 
             ' Alpha 190 of 255 lets the text show through the hover fill.
-            Dim 透過色 As New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(190, 印.R, 印.G, 印.B))
+            Using 透過色 As New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(190, 印.R, 印.G, 印.B))
 
-            e.Graphics.FillRectangle(透過色, _1px太線, _1px太線, Me.Label1.Width - _1px太線 - _1px太線 - 1, Me.Label1.Height - _1px太線 - _1px太線 - 1)
+                e.Graphics.FillRectangle(透過色, _1px太線, _1px太線, Me.Label1.Width - _1px太線 - _1px太線 - 1, Me.Label1.Height - _1px太線 - _1px太線 - 1)
+            End Using
         End If
     End Sub
 
