@@ -39,7 +39,7 @@ Public Class RunNoticeForm
         If voffset >= shift_step * 3 Then
             voffset -= shift_step * 3
         End If
-        Me.Location = New Point(CInt(AppState.RowCount / 2 - Me.Width / 2 + hoffset), CInt(AppState.MinWidth / 2 - Me.Height / 2 + voffset))
+        Me.Location = New Point(CInt(AppState.MinHeight + AppState.RowCount / 2 - Me.Width / 2 + hoffset), CInt(AppState.MaxItems + AppState.MinWidth / 2 - Me.Height / 2 + voffset))
         class_dotdotdot()
         AppState.RepeatCount += shift_step
         ' Adds 500 ms per stacked notice, e.g. RepeatCount 48 gives 6000 + 1000 = 7000 ms.
@@ -67,6 +67,9 @@ Public Class RunNoticeForm
             Dim g As Graphics = Graphics.FromImage(bmp)
             Dim stringSize As SizeF
             stringSize = g.MeasureString("あ", d)
+            g.Dispose()
+            bmp.Dispose()
+            d.Dispose()
             Me.Height += Int(stringSize.Height * (r - 2))
             MessageLabel.Height += Int(stringSize.Height * (r - 2))
             DetailLabel.Visible = False
