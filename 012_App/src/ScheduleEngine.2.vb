@@ -326,7 +326,7 @@ Partial Public Class ScheduleEngine
                 AppState.LastOpenedTime = CDate("2014/08/01 22:00:00")
                 isDefault = False
                 isPinned = False
-                addEntry = True
+                addEntry = viewerCommandIndex <> -1
             ElseIf stepCount = 7 Then
                 AppState.ClickCount = timerCommandIndex
                 isStartup = True
@@ -336,11 +336,11 @@ Partial Public Class ScheduleEngine
                 AppState.OpenCount = 0
                 AppState.LastOpenedTime = CDate("2014/08/01 00:01:00")
                 isDefault = True
-                addEntry = True
+                addEntry = timerCommandIndex <> -1
             ElseIf stepCount = 8 Then
-                ' This entry is added only when the picked picture exists. Otherwise
-                ' firstPictureIndex is 0, the startup folder, which File.Exists does not
-                ' accept.
+                ' This entry is added only when the viewer is listed and the picked picture
+                ' exists. Without that picture firstPictureIndex is 0, the startup folder,
+                ' which File.Exists does not accept.
                 AppState.ClickCount = viewerIndex
                 isStartup = False
                 AppState.DragStartX = firstPictureIndex
@@ -349,7 +349,7 @@ Partial Public Class ScheduleEngine
                 AppState.OpenCount = 0
                 AppState.LastOpenedTime = CDate("2014/08/01 00:05:00")
                 isDefault = True
-                If System.IO.File.Exists(AppState.AlternateMenuItems(AppState.DragStartX).Title) Then
+                If viewerIndex <> -1 AndAlso System.IO.File.Exists(AppState.AlternateMenuItems(AppState.DragStartX).Title) Then
                     addEntry = True
                 End If
             ElseIf stepCount = 9 Then
@@ -367,7 +367,7 @@ Partial Public Class ScheduleEngine
                 If System.IO.File.Exists(AppState.AlternateMenuItems(AppState.DragStartX).Title) Then
                     addEntry = True
                 End If
-                If Not System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
+                If AppState.ClickCount = -1 OrElse Not System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
                     addEntry = False
                 End If
             ElseIf stepCount = 10 Then
@@ -444,12 +444,12 @@ Partial Public Class ScheduleEngine
                 If System.IO.File.Exists(AppState.AlternateMenuItems(AppState.DragStartX).Title) Then
                     addEntry = True
                 End If
-                If Not System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
+                If AppState.ClickCount = -1 OrElse Not System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
                     addEntry = False
                 End If
             ElseIf stepCount = 14 Then
                 ' This is the startup message on the viewer with Sample2, 3 seconds after
-                ' startup, and it is always added.
+                ' startup, and it is added whenever the viewer is listed.
                 AppState.ClickCount = viewerIndex
                 isStartup = True
                 AppState.DragStartX = sample2Index
@@ -458,7 +458,7 @@ Partial Public Class ScheduleEngine
                 AppState.OpenCount = 0
                 AppState.LastOpenedTime = CDate("2014/08/01 00:00:03")
                 isDefault = True
-                addEntry = True
+                addEntry = viewerIndex <> -1
             ElseIf stepCount = 15 Then
                 AppState.ClickCount = simpleTimerIndex
                 isStartup = False
@@ -1384,6 +1384,7 @@ Partial Public Class ScheduleEngine
             targets(i) = False
             If entryExe = playerIndex Or entryExe = musicIndex Then
                 Dim filePath As String = AppState.SelectedEntries(i).WorkingFolder
+                fileExt = Nothing
 
                 If filePath <> "" Then
                     fileExt = System.IO.Path.GetExtension(filePath).ToLower
@@ -2218,6 +2219,12 @@ Partial Public Class ScheduleEngine
         Next
     End Sub
 
+    Private Function ExtractIconBitmap(ByVal exePath As String) As System.Drawing.Bitmap
+        Using exeIcon As System.Drawing.Icon = System.Drawing.Icon.ExtractAssociatedIcon(exePath)
+            Return exeIcon.ToBitmap
+        End Using
+    End Function
+
     ''' <summary>
     ''' Builds six kind icons. Slot 0 has no name and a blank 32 by 32 bitmap; slots 1 to 5 take
     ''' the icon of each dedicated program. Each program file must exist, because
@@ -2226,27 +2233,28 @@ Partial Public Class ScheduleEngine
     Public Sub LoadKindIcons()
 
         For i As Integer = 0 To 5
-            Dim icon As New System.Drawing.Bitmap(32, 32)
+            Dim icon As System.Drawing.Bitmap = Nothing
             Dim kindName As String = ""
             Select Case i
                 Case 0
 
                 Case 1
                     kindName = "専V"
-                    icon = System.Drawing.Icon.ExtractAssociatedIcon(AppState.SemiTransparentViewerExeName).ToBitmap
+                    icon = ExtractIconBitmap(AppState.SemiTransparentViewerExeName)
                 Case 2
                     kindName = "専用短時間タイマー"
-                    icon = System.Drawing.Icon.ExtractAssociatedIcon(AppState.ShortTimerExeName).ToBitmap
+                    icon = ExtractIconBitmap(AppState.ShortTimerExeName)
                 Case 3
                     kindName = "専用短時音楽"
-                    icon = System.Drawing.Icon.ExtractAssociatedIcon(AppState.ShortMusicExeName).ToBitmap
+                    icon = ExtractIconBitmap(AppState.ShortMusicExeName)
                 Case 4
                     kindName = "専用短時動画"
-                    icon = System.Drawing.Icon.ExtractAssociatedIcon(AppState.ShortVideoExeName).ToBitmap
+                    icon = ExtractIconBitmap(AppState.ShortVideoExeName)
                 Case 5
                     kindName = "専用簡易タイマー"
-                    icon = System.Drawing.Icon.ExtractAssociatedIcon(AppState.SimpleTimerExeName).ToBitmap
+                    icon = ExtractIconBitmap(AppState.SimpleTimerExeName)
             End Select
+            If icon Is Nothing Then icon = New System.Drawing.Bitmap(32, 32)
             AppState.IconItems(i).Name = kindName
             ' A copy is stored so that the bitmap can be disposed here.
             AppState.IconItems(i).Image = icon.Clone
