@@ -12,7 +12,7 @@ Public Class ScheduleRegistrationForm
 
     End Sub
 
-    Private Sub Form_Closed() Handles Me.FormClosed
+    Private Sub Form_Closed() Handles Me.Load
         ' The form takes its own copy of the main form's icon.
         Me.Icon = CType(AppState.MainFormInstance.Icon.Clone, System.Drawing.Icon)
     End Sub
@@ -302,7 +302,7 @@ Public Class ScheduleRegistrationForm
                 ElseIf hour = 0 Then
                     result = "毎時" & minute & "分前"
                 ElseIf hour <> 0 Then
-                    result = "毎時" & minute & "時間前"
+                    result = "毎時" & hour & "時間前"
                 End If
             Case AppState.ErrorCode.ResumeFromSleep '休止の復帰
                 result = "休止後" & Microsoft.VisualBasic.Right("00" & minute, 2) & "分" & Microsoft.VisualBasic.Right("00" & second, 2) & "秒後"
