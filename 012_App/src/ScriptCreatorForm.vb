@@ -110,8 +110,8 @@ Public Class ScriptCreatorForm
             Dim dense As String = ReadFile(Me.m作成中File)
 
             ' The draft ends with the 4-character extension marker written at close. Only ".bat",
-            ' ".vbs" and " .js" are recognised. Any other ending stays in the text, and m拡張子 keeps
-            ' ".bat".
+            ' ".vbs", " .js" and ".txt" are recognised. Any other ending stays in the text, and
+            ' m拡張子 keeps ".bat".
             Dim dext As String = Strings.Right(dense, 4)
 
             Dim f拡張子 As Boolean = True
@@ -127,6 +127,10 @@ Public Class ScriptCreatorForm
             ElseIf dext = " .js" Then
 
                 m拡張子 = ".js"
+
+            ElseIf dext = ".txt" Then
+
+                m拡張子 = ".txt"
 
             Else
 
