@@ -40,7 +40,7 @@ Public Class StartupWaitForm
         Dim wk As System.Drawing.Rectangle = My.Computer.Screen.WorkingArea
         ' Replaces the designer's CenterScreen: 30 px below centre, or 120 px above when the
         ' start-time log folder exists.
-        Me.Location = New System.Drawing.Point(CInt((wk.Width - Me.Width) / 2), CInt((wk.Height - Me.Height) / 2 + 30 - p))
+        Me.Location = New System.Drawing.Point(CInt(wk.X + (wk.Width - Me.Width) / 2), CInt(wk.Y + (wk.Height - Me.Height) / 2 + 30 - p))
 
     End Sub
 
@@ -77,6 +77,7 @@ Public Class StartupWaitForm
         Me.ClientSize = New System.Drawing.Size(CInt(170 * サイズ比), CInt(43 * サイズ比))
 
         Dim fn As New System.Drawing.Font(DefaultFont.Name, 9 * なまり * サイズ比)
+        fn.Dispose()
         SettingsLabel.Font = New System.Drawing.Font("MS UI Gothic", 10 * なまり * サイズ比, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         SettingsLabel.Location = New System.Drawing.Point(CInt(12 * サイズ比), CInt(4 * サイズ比))
         SettingsLabel.Size = New System.Drawing.Size(CInt(146 * サイズ比), CInt(20 * サイズ比))
