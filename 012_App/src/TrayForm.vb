@@ -10,6 +10,9 @@ Public Class TrayForm
     Dim w_本体の高さ As Integer
     Public _screenWidth As Integer
     Public _screenHeight As Integer
+    Dim w_画面左 As Integer
+    Dim w_画面上 As Integer
+    Private w_メニュー文字 As Font
     Dim disp_上位置_Y As Integer
     Dim disp_下位置_Y As Integer
     Dim mup_左 As Boolean
@@ -71,6 +74,8 @@ Public Class TrayForm
         Dim ワーキングエリア = Screen.PrimaryScreen.WorkingArea
         _screenWidth = ワーキングエリア.Width
         _screenHeight = ワーキングエリア.Height
+        w_画面左 = ワーキングエリア.Left
+        w_画面上 = ワーキングエリア.Top
         w_本体の左位置 = Me.Left
         w_本体の上位置 = Me.Top
 
@@ -92,9 +97,13 @@ Public Class TrayForm
                 w_ボタン文字_最終文字サイズ = w_ボタン文字_文字幅指定
                 ' Setting the size to 0 here, then subtracting 1, ends the loop.
                 w_ボタン文字_文字幅指定 = 0
+            Else
+                font_シミュレート.Dispose()
             End If
             w_ボタン文字_文字幅指定 -= 1
         Loop While w_ボタン文字_文字幅指定 >= 1
+        gp1.Dispose()
+        bmp1.Dispose()
 
         ' The form stays hidden until LoadIconAndShow.
         Me.Hide()
@@ -157,22 +166,22 @@ Public Class TrayForm
             ' Offsets are measured from the press point inside the picture box. Because the form
             ' moves with the pointer, each move applies only the new delta.
             If ポイントdiff_X <> 0 Or ポイントdiff_Y <> 0 Then
-                ' Keeps the form inside the working area: Left stays in 0 to _screenWidth - width,
-                ' e.g. 0 to 1792 for 1920 and 128.
-                If (w_本体の左位置 + ポイントdiff_X > 0) And (w_本体の左位置 + ポイントdiff_X + w_本体の幅 < _screenWidth) Then
+                ' Keeps the form inside the working area: Left stays in its left edge to that edge
+                ' + _screenWidth - width, e.g. 0 to 1792 for 1920 and 128 with no left taskbar.
+                If (w_本体の左位置 + ポイントdiff_X > w_画面左) And (w_本体の左位置 + ポイントdiff_X + w_本体の幅 < w_画面左 + _screenWidth) Then
                     w_本体の左位置 = w_本体の左位置 + ポイントdiff_X
-                ElseIf w_本体の左位置 + ポイントdiff_X <= 0 Then
-                    w_本体の左位置 = 0
-                ElseIf w_本体の左位置 + ポイントdiff_X + w_本体の幅 >= _screenWidth Then
-                    w_本体の左位置 = _screenWidth - w_本体の幅
+                ElseIf w_本体の左位置 + ポイントdiff_X <= w_画面左 Then
+                    w_本体の左位置 = w_画面左
+                ElseIf w_本体の左位置 + ポイントdiff_X + w_本体の幅 >= w_画面左 + _screenWidth Then
+                    w_本体の左位置 = w_画面左 + _screenWidth - w_本体の幅
                 End If
 
-                If (w_本体の上位置 + ポイントdiff_Y > 0) And (w_本体の上位置 + ポイントdiff_Y + w_本体の高さ < _screenHeight) Then
+                If (w_本体の上位置 + ポイントdiff_Y > w_画面上) And (w_本体の上位置 + ポイントdiff_Y + w_本体の高さ < w_画面上 + _screenHeight) Then
                     w_本体の上位置 = w_本体の上位置 + ポイントdiff_Y
-                ElseIf w_本体の上位置 + ポイントdiff_Y <= 0 Then
-                    w_本体の上位置 = 0
-                ElseIf w_本体の上位置 + ポイントdiff_Y + w_本体の高さ >= _screenHeight Then
-                    w_本体の上位置 = _screenHeight - w_本体の高さ
+                ElseIf w_本体の上位置 + ポイントdiff_Y <= w_画面上 Then
+                    w_本体の上位置 = w_画面上
+                ElseIf w_本体の上位置 + ポイントdiff_Y + w_本体の高さ >= w_画面上 + _screenHeight Then
+                    w_本体の上位置 = w_画面上 + _screenHeight - w_本体の高さ
                 End If
                 Me.Location = New Point(w_本体の左位置, w_本体の上位置)
             End If
@@ -376,6 +385,9 @@ Public Class TrayForm
         w_ボタン文字配置_画像_Y = (PreviewPictureBox.Height) - siz_.Height - 2 - 2
 
         e.Graphics.DrawString(str表示_EXE_Short, w_フォント, Brushes.Black, w_ボタン文字配置_画像_X, w_ボタン文字配置_画像_Y)
+        w_フォント.Dispose()
+        pen_黒.Dispose()
+        pen_白.Dispose()
     End Sub
 
     Public Sub LoadIconAndShow()
@@ -425,7 +437,12 @@ Public Class TrayForm
         Me.OptionAfterTextItem.Text = str_オプション後
 
         Dim w_フォント_new As New Font(Control.DefaultFont.Name, 9 * AppState.MainFormInstance.右クリックボタン_文字大きさ)
+        Dim w_フォント_old As Font = w_メニュー文字
         Me.TrayMenu.Font = w_フォント_new
+        w_メニュー文字 = w_フォント_new
+        If w_フォント_old IsNot Nothing Then
+            w_フォント_old.Dispose()
+        End If
     End Sub
 
     ''' <summary>
