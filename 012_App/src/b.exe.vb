@@ -95,7 +95,7 @@ Partial Public Class ListFileStore
                     Line = Mid(Line, 1, Len(Line) - 1)
                     For i As Integer = Len(Line) - 1 To 1 Step -1
                         A = Mid(Line, i, 1)
-                        If A = "e" Then
+                        If A = "e" AndAlso InStr(Line, "/") = 0 Then
                             Line = Mid(Line, 1, i)
                             i = 0
                         ElseIf A = "/" Then
@@ -171,7 +171,7 @@ Partial Public Class ListFileStore
 
         '2020.02.15フォルダ名が1つの時はフォルダを作らない
         Dim onlyOneFlag As Boolean = False
-        Dim fName0 As Integer = MenuItems(1).Level
+        Dim fName0 As Integer = If(MenuItems.Length > 1, MenuItems(1).Level, 0)
         Dim fNamei As Integer
         For i As Integer = 1 To MenuItems.Length - 1
             fNamei = MenuItems(i).Level
@@ -424,12 +424,12 @@ Partial Public Class ListFileStore
                     End If
                 End If
             Loop
-            ExeFileReader.Close()
 
         Catch ex As Exception
             IsSaved = True
 
         End Try
+        ExeFileReader.Close()
         '2.0.6.0-02.2017.07.24
         If Subok = True Then
             '【注意】OpenTextFileReaderで、ジャスト開いてる状態で、IO.File.Deleteするのを避けるべし
@@ -590,7 +590,7 @@ Partial Public Class ListFileStore
                 End If
 
                 '2016.06.20新たに追加
-                If Len(Line) > 7 Then
+                If Len(Line) >= 7 Then
                     If Mid(Line, 1, 6) = "LABEL=" Then
                         Dim S As String = Mid(Line, 7, Len(Line) - 6)
                         If Len(S) >= 10 Then
