@@ -69,6 +69,7 @@ Partial Public Class MainForm
                 _outputBitmap = New Bitmap(aru.Width, aru.Height)
                 Dim g2 As Graphics = Graphics.FromImage(_outputBitmap)
                 g2.DrawImage(aru, 0, 0, aru.Width, aru.Height)
+                aru.Dispose()
                 zuzus = """"
                 file_name_short2 = foder_short & "\" & baka & ".lnk"
                 ' The image path is quoted so a path with spaces stays one argument. Example:
@@ -270,7 +271,9 @@ Partial Public Class MainForm
                 Dim keredo_b As Integer = Rnd() * 150 + 100
                 Dim brush1 = New SolidBrush(Color.FromArgb(255, keredo_R, keredo_g, keredo_b))
                 g.FillEllipse(brush1, x - kankaku_d, y - kankaku_d, kankaku_d + kankaku_d, kankaku_d + kankaku_d)
+                brush1.Dispose()
             Next j
+            g.Dispose()
             PreviewPictureBox.Image = kaize.Clone
 
             Dim file_sample As String = file_sanpuru & "\Sample" & CStr(i) & ".png"
@@ -330,6 +333,7 @@ Partial Public Class MainForm
             Dim puusan As New Bitmap(kumasan.Width, kumasan.Height)
             Dim tora_san As Graphics = Graphics.FromImage(puusan)
             tora_san.DrawImage(kumasan, 0, 0, kumasan.Width, kumasan.Height)
+            tora_san.Dispose()
             ' Disposing the loaded image releases its file. The copy is what is returned.
             kumasan.Dispose()
 
@@ -342,6 +346,7 @@ Partial Public Class MainForm
                     ViewerOptions.Preferences.Imgrote(puusan, CStr(lion))
                 End If
             Catch ex As Exception
+                puusan.Dispose()
                 GoTo non_bitmap
             End Try
             Return puusan
@@ -353,6 +358,7 @@ non_bitmap:
         g3.DrawRectangle(New Pen(Color.Red, 8), 0, 0, aka.Width, aka.Height)
         g3.DrawLine(New Pen(Color.Red, 4), 0, 0, aka.Width, aka.Height)
         g3.DrawLine(New Pen(Color.Red, 4), aka.Width, 0, 0, aka.Height)
+        g3.Dispose()
 
         Return aka
     End Function
@@ -413,6 +419,7 @@ non_bitmap:
                     End If
                 Next
 
+                If kokepos = 0 Then Continue For
                 Dim nomo1 As String = Mid(chika, 1, kokepos - 1)
                 ' The value is everything after the first "=". Example: "a=bc" gives kokepos 2 and
                 ' a value of "bc".
@@ -467,6 +474,7 @@ non_bitmap:
                 ippai = ippai & biiku
             End If
         Next
+        If sttr_songwriter > 0 AndAlso ColorNames(sttr_songwriter) Is Nothing Then ColorNames(sttr_songwriter) = ippai
 
         ' AppTitle is rebuilt in normalised "*ext;" form and also marks that a list was loaded.
         AppTitle = ""
