@@ -39,6 +39,7 @@ Public Class IconBuilder
         Dim bmptemp As New Bitmap(timeCapture.Width, timeCapture.Height)
         Dim g As Graphics = Graphics.FromImage(bmptemp)
         g.DrawImage(timeCapture, 0, 0, timeCapture.Width, timeCapture.Height)
+        g.Dispose()
         timeCapture.Dispose()
         Return bmptemp
     End Function
@@ -135,22 +136,26 @@ Public Class IconBuilder
         g.DrawImage(timeShotBmp, X0, Y0, X1 - X0, Y1 - Y0)
 
 
+        g.Dispose()
         g = Graphics.FromImage(Bitmap48)
         MapPointToImage(0, 0, X0, Y0, 48, 48, timeShotBmp.Width, timeShotBmp.Height)
         MapPointToImage(timeShotBmp.Width, timeShotBmp.Height, X1, Y1, 48, 48, timeShotBmp.Width, timeShotBmp.Height)
         g.DrawImage(timeShotBmp, X0, Y0, X1 - X0, Y1 - Y0)
 
 
+        g.Dispose()
         g = Graphics.FromImage(Bitmap32)
         MapPointToImage(0, 0, X0, Y0, 32, 32, timeShotBmp.Width, timeShotBmp.Height)
         MapPointToImage(timeShotBmp.Width, timeShotBmp.Height, X1, Y1, 32, 32, timeShotBmp.Width, timeShotBmp.Height)
         g.DrawImage(timeShotBmp, X0, Y0, X1 - X0, Y1 - Y0)
 
 
+        g.Dispose()
         g = Graphics.FromImage(Bitmap16)
         MapPointToImage(0, 0, X0, Y0, 16, 16, timeShotBmp.Width, timeShotBmp.Height)
         MapPointToImage(timeShotBmp.Width, timeShotBmp.Height, X1, Y1, 16, 16, timeShotBmp.Width, timeShotBmp.Height)
         g.DrawImage(timeShotBmp, X0, Y0, X1 - X0, Y1 - Y0)
+        g.Dispose()
 
     End Sub
     Private Sub バイナリーインフォ()
