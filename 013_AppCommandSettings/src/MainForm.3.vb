@@ -301,8 +301,8 @@ Partial Public Class MainForm
             If ViewerOptions.Brightness > 65 Then
                 ViewerOptions.Brightness = 65
                 MarginNumeric.Value = ViewerOptions.Brightness
-                DebugCheckBox.Checked = True
             End If
+            DebugCheckBox.Checked = True
         End If
         BuildCommandOptions()
     End Sub
@@ -639,11 +639,11 @@ con1:
         End If
         s = OpenDialog.FileName
         If Not File.Exists(s) Then Exit Sub '存在しない場合スルー
-        Status = OpenDialog.FileName
         If Not IsExtensionAllowed(s) Then
             MsgBox("このファイルの拡張子は読み込めません")
             Exit Sub
         End If
+        Status = OpenDialog.FileName
         s2 = OpenDialog.FileName
         _outputBitmap = LoadPreviewImage(s2)
         PreviewPictureBox.Image = CType(_outputBitmap.Clone, Image)
