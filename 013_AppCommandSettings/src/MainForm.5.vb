@@ -32,6 +32,7 @@ Partial Public Class MainForm
         Dim rect As SolidBrush
         rect = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
         e.Graphics.FillRectangle(rect, 幅座標, 高さ座標, 矩形の1辺の長さ, 矩形の1辺の長さ)
+        rect.Dispose()
 
         ' The white frame sits one pixel inside the black one. The outlines come after the fill so
         ' the fill does not tint them.
@@ -62,6 +63,7 @@ Partial Public Class MainForm
         Me.Hide()
         Dim dlg2 As New MaskTrayForm
         dlg2.ShowDialog()
+        dlg2.Dispose()
         Me.Show()
 
 
