@@ -197,6 +197,9 @@ Public Class MaskTrayForm
         'ドロップされたすべてのファイル名を取得
 
         Dim Mybuf() As String = e.Data.GetData(DataFormats.FileDrop)
+        If Mybuf Is Nothing OrElse Mybuf.Length = 0 Then
+            Return
+        End If
 
         ' Only the first dropped path is used. The two characters appended here are removed again
         ' below, so the result equals Mybuf(0).
@@ -348,8 +351,13 @@ Public Class MaskTrayForm
         Dim rectForTik As New System.Drawing.Rectangle(0, 0, 256, 256)
 
         ' 図形描画時に設定を反映するんだって
-        graphics.DrawImage(imObj, rectForTik, 0, 0, imObj.Width, imObj.Height, _
-                        GraphicsUnit.Pixel, imageAttr)
+        Try
+            graphics.DrawImage(imObj, rectForTik, 0, 0, imObj.Width, imObj.Height, _
+                            GraphicsUnit.Pixel, imageAttr)
+        Finally
+            graphics.Dispose()
+            imObj.Dispose()
+        End Try
         Dim i As Integer
         i = ViewerOptions.Preferences.EncodeKey(targetfilename)
 
@@ -365,8 +373,11 @@ Public Class MaskTrayForm
             ' reaches the saved file unchanged. Only sources that were not already gray get it.
             newImObj.SetPixel(0, 0, Color.FromArgb(254, 253, 252, 251))
         End If
-        imObj.Dispose()
+        Dim oldImage As Image = MaskPictureBox.Image
         Me.MaskPictureBox.Image = newImObj
+        If oldImage IsNot Nothing Then
+            oldImage.Dispose()
+        End If
         ' When the save fails, the strips are not rebuilt, but the picture box still shows the new
         ' single mask.
         If IsOnePngfileNameImage(newImObj) = False Then
@@ -413,6 +424,8 @@ Public Class MaskTrayForm
         e.Graphics.DrawRectangle(Pen白, 0, 0, W, H)
         '白色の黒枠
         e.Graphics.DrawRectangle(Pen黒, 0 + 1, 0 + 1, W - (1 + 1), H - (1 + 1))
+        Pen黒.Dispose()
+        Pen白.Dispose()
         ' The drop hint is shown only while the pointer is over the picture box.
         If 白完成 = True Then
             e.Graphics.DrawImage(trayImage, 0, 0, MaskPictureBox.Width, MaskPictureBox.Height)
@@ -476,6 +489,7 @@ Public Class MaskTrayForm
 
     Public Sub RebuildMaskStrip()
         Dim pichsize As Integer = 64
+        allViewBitmap.Dispose()
         allViewBitmap = New Bitmap(320, 32 * 4)
         Dim zx As String
         Dim g As Graphics = Graphics.FromImage(allViewBitmap)
@@ -503,17 +517,23 @@ Public Class MaskTrayForm
             Catch ex As Exception
             End Try
         Next
+        g.Dispose()
         ' Removing MaskAllPos.png and resetting maskAllPos to 1 x 1 is what makes
         ' MakeMaskAllImages rebuild both strips. Without this, its width guard or its
         ' both-files-exist branch would reuse the old strips.
         Dim maskAllPosFilename As String = ViewerOptions.StoragePrefix & "\MaskAllPos.png"
         System.IO.File.Delete(maskAllPosFilename)
 
+        maskAllPos.Dispose()
         maskAllPos = New Bitmap(1, 1)
 
         MakeMaskAllImages()
         ' The picture box gets a copy, so allViewBitmap can be replaced on the next rebuild.
+        Dim oldImage As Image = MaskPictureBox.Image
         MaskPictureBox.Image = allViewBitmap.Clone
+        If oldImage IsNot Nothing Then
+            oldImage.Dispose()
+        End If
 
     End Sub
 
@@ -567,6 +587,8 @@ Public Class MaskTrayForm
         End If
 
 
+        maskAllPos.Dispose()
+        maskAllNeg.Dispose()
         maskAllPos = New Bitmap(32 * 10, 32)
         maskAllNeg = New Bitmap(32 * 10, 32)
         Dim g1 As Graphics
@@ -597,6 +619,8 @@ Public Class MaskTrayForm
             Catch ex As Exception
             End Try
         Next
+        g1.Dispose()
+        g2.Dispose()
         ' Only the negative strip is inverted, after all slots are drawn and before both strips
         ' are saved.
         My.Forms.MainForm.InvertBitmap(maskAllNeg)
