@@ -85,6 +85,8 @@ Public Class SettingsFile
         ViewerOptions.IsHalfTone = True : ViewerOptions.IsDithered = False : ViewerOptions.IsSmoothed = False : ViewerOptions.WatermarkText = "半透明@\nViewer" : ViewerOptions.TextColor = "赤" : ViewerOptions.IsCompact = False : ViewerOptions.IsAutoSave = False : ViewerOptions.IsLocked = False : ViewerOptions.IsHidden = False : ViewerOptions.LastPresetName = ViewerOptions.PresetName
         ViewerOptions.IsMirrored = False : ViewerOptions.IsWrapping = True : ViewerOptions.IsAnimated = True : ViewerOptions.IsAntiAliased = True
         ViewerOptions.Rotation = 0 : ViewerOptions.IsDouble = False : ViewerOptions.IsHorizontal = False : ViewerOptions.Padding = 0 : ViewerOptions.IsReversed = False : ViewerOptions.Gap = 0
+        ' 2 is the index of 赤 (TextColor above) in the colour combo, whose index Angle holds.
+        ViewerOptions.Angle = 2
         ViewerOptions.IsVertical = False
         ViewerOptions.IsTransparentBackground = False
     End Sub
@@ -272,7 +274,7 @@ Public Class SettingsFile
 
         ff = FreeFile()
         FileOpen(ff, SettingsFilePath, OpenMode.Input)
-        Input(ff, h)
+        h = LineInput(ff)
         ' Status 1 does not stop the read. LoadSettings applies the values first and then replaces
         ' them with defaults.
         If h <> headerLine Then SaveStatus = 1
@@ -291,7 +293,7 @@ Public Class SettingsFile
             If UBound(dataLines) < lineCount Then ReDim Preserve dataLines(lineCount + 100)
             dataLines(lineCount) = h
 
-            Input(ff, h)
+            h = LineInput(ff)
         Loop
 
         FileClose(ff)
