@@ -379,7 +379,7 @@ Partial Public Class ScheduleEngine
                 AppState.OpenCount = 0
                 AppState.LastOpenedTime = CDate("2014/08/01 00:01:00")
                 isDefault = True
-                If System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
+                If simpleTimerIndex <> -1 AndAlso System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
                     addEntry = True
                 End If
             ElseIf stepCount = 11 Then
@@ -468,7 +468,7 @@ Partial Public Class ScheduleEngine
                 AppState.OpenCount = 0
                 AppState.LastOpenedTime = CDate("2014/08/01 00:01:00")
                 isDefault = False
-                If System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
+                If simpleTimerIndex <> -1 AndAlso System.IO.File.Exists(AppState.MenuItems(AppState.ClickCount).Title) Then
                     addEntry = True
                 End If
             Else
