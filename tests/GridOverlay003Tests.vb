@@ -152,11 +152,11 @@ Public Class GridOverlay003Tests
     <Fact>
     Public Sub WorkAreaChangeResizesAndRedraws()
         OnGrid(Sub(form)
-            AppState.GridMarginX = 640      ' the work area as it was before a change
+            AppState.LastWorkAreaWidth = 640      ' the work area as it was before a change
             AppState.GridBitmap = New Bitmap(10, 10)
             Invoke(form, "Timer1_Tick", form, EventArgs.Empty)
             Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
-            Assert.Equal(area.Width, AppState.GridMarginX)
+            Assert.Equal(area.Width, AppState.LastWorkAreaWidth)
             Assert.Equal(area.Width + 1, AppState.GridBitmap.Width)
             Assert.Equal(Color.Gray.ToArgb(), Pixel(100, 510))
         End Sub)

@@ -29,14 +29,14 @@ Module AppState
     Public IsPaused As Boolean = False
 
     '各種実体
-    Public GridMarginX As Integer
-    Public FrameDelay As Integer
-    Public DefaultCellSize As Integer
-    Public CellCount As Integer
+    Public LastWorkAreaWidth As Integer
+    Public LastWorkAreaHeight As Integer
+    Public LastWorkAreaLeft As Integer
+    Public LastWorkAreaTop As Integer
     Public ScreenWidth As Integer
     Public ScreenHeight As Integer
-    Public GridSpacing As Integer
-    Public GridOffset As Integer
-    Public CursorPollCount As Integer
-    Public RetryCount As Integer
+    Public WorkAreaLeft As Integer
+    Public WorkAreaTop As Integer
+    Public GridWidth As Integer
+    Public GridHeight As Integer
 End Module

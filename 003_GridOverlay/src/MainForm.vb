@@ -28,16 +28,16 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Draws the grid into a new bitmap of CursorPollCount x RetryCount pixels. GridCellSize must
+    ''' Draws the grid into a new bitmap of GridWidth x GridHeight pixels. GridCellSize must
     ''' be above zero for the Step loops, and HalfCellSize must be non-zero for the Mod tests.
     ''' </summary>
     Private Sub Bitmap作り()
         If AppState.GridBitmap IsNot Nothing AndAlso AppState.GridBitmap IsNot AppState.GridForm.GridPictureBox.Image Then AppState.GridBitmap.Dispose()
-        AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+        AppState.GridBitmap = New Bitmap(AppState.GridWidth, AppState.GridHeight)
         Dim g As Graphics = Graphics.FromImage(AppState.GridBitmap)
         Dim 線ペン As New Pen(AppState.GridLineColor, AppState.CoordinateMargin)
         Dim 区切りペン As New Pen(AppState.GridAccentColor, AppState.CoordinateMargin)
-        g.DrawRectangle(線ペン, 0, 0, AppState.CursorPollCount - 2, AppState.RetryCount - 2)
+        g.DrawRectangle(線ペン, 0, 0, AppState.GridWidth - 2, AppState.GridHeight - 2)
 
         '線
         Dim 本数 As Integer = 0
@@ -48,24 +48,24 @@ Public Class MainForm
             ' In work-area mode the bitmap starts at the work area's corner. Subtracting its
             ' offset keeps lines on whole screen coordinates. For example, with a work area at x =
             ' 40 and a pitch of 20, lines land at bitmap x = -40, -20, 0, ...
-            If AppState.AutoHide And Not (AppState.GridSpacing = 0) Then
-                x = i - AppState.GridSpacing
+            If AppState.AutoHide And Not (AppState.WorkAreaLeft = 0) Then
+                x = i - AppState.WorkAreaLeft
             Else
                 x = i
             End If
-            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, x, 0, x, AppState.RetryCount)
+            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, x, 0, x, AppState.GridHeight)
             本数 += 1
         Next
 
         本数 = 0
-        For i As Integer = 0 To AppState.RetryCount Step AppState.GridCellSize
+        For i As Integer = 0 To AppState.GridHeight Step AppState.GridCellSize
             Dim y As Integer
             If AppState.AutoHide Then
-                y = i - AppState.GridOffset
+                y = i - AppState.WorkAreaTop
             Else
                 y = i
             End If
-            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, 0, y, AppState.CursorPollCount, y)
+            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, 0, y, AppState.GridWidth, y)
             本数 += 1
         Next
 
@@ -74,38 +74,38 @@ Public Class MainForm
         For i As Integer = 0 To AppState.ScreenWidth Step AppState.GridCellSize
             Dim x As Integer
             If AppState.AutoHide Then
-                x = i - AppState.GridSpacing
+                x = i - AppState.WorkAreaLeft
             Else
                 x = i
             End If
             ' With a pitch of 20 and a division of 5, an accent line falls every 100 px.
-            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, x, 0, x, AppState.RetryCount)
+            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, x, 0, x, AppState.GridHeight)
             本数 += 1
         Next
 
         本数 = 0
-        For i As Integer = 0 To AppState.RetryCount Step AppState.GridCellSize
+        For i As Integer = 0 To AppState.GridHeight Step AppState.GridCellSize
             Dim y As Integer
             If AppState.AutoHide Then
-                y = i - AppState.GridOffset
+                y = i - AppState.WorkAreaTop
             Else
                 y = i
             End If
-            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, 0, y, AppState.CursorPollCount, y)
+            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, 0, y, AppState.GridWidth, y)
             本数 += 1
         Next
 
         ' When the right edge lands exactly on a division, it gets an accent line two pixels
         ' inside the bitmap. For example, a 1600-wide work area gives a bitmap 1601 wide; 1600 Mod
         ' 100 = 0, so the line goes at x = 1599.
-        If (AppState.CursorPollCount - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
-            Dim 右線 As Integer = AppState.CursorPollCount - 2
-            g.DrawLine(区切りペン, 右線, 0, 右線, AppState.RetryCount)
+        If (AppState.GridWidth - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
+            Dim 右線 As Integer = AppState.GridWidth - 2
+            g.DrawLine(区切りペン, 右線, 0, 右線, AppState.GridHeight)
         End If
 
-        If (AppState.RetryCount - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
-            Dim 下線 As Integer = AppState.RetryCount - 2
-            g.DrawLine(区切りペン, 0, 下線, AppState.CursorPollCount, 下線)
+        If (AppState.GridHeight - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
+            Dim 下線 As Integer = AppState.GridHeight - 2
+            g.DrawLine(区切りペン, 0, 下線, AppState.GridWidth, 下線)
         End If
 
         '横の座標
@@ -114,21 +114,21 @@ Public Class MainForm
         Dim 横値, 文字X, 文字Y, 左値, 左端X, 右端X As Integer
 
         文字Y = 0
-        横サイズ = g.MeasureString(CStr(AppState.CursorPollCount), DefaultFont)
-        横文字 = "*" & CStr(AppState.CursorPollCount)
+        横サイズ = g.MeasureString(CStr(AppState.GridWidth), DefaultFont)
+        横文字 = "*" & CStr(AppState.GridWidth)
         横値 = AppState.ScreenWidth
         文字Y = 0
         If AppState.AutoHide Then
-            If AppState.GridSpacing <> 0 Then
+            If AppState.WorkAreaLeft <> 0 Then
                 横値 = AppState.ScreenWidth
                 横文字 = "/" & CStr(横値)
                 横サイズ = g.MeasureString(横文字, DefaultFont)
-                文字X = CInt(AppState.ScreenWidth - 横サイズ.Width - AppState.GridSpacing)
+                文字X = CInt(AppState.ScreenWidth - 横サイズ.Width - AppState.WorkAreaLeft)
             Else
-                横値 = AppState.CursorPollCount
+                横値 = AppState.GridWidth
                 横文字 = "/" & CStr(横値 - 1)
                 横サイズ = g.MeasureString(横文字, DefaultFont)
-                文字X = CInt(AppState.CursorPollCount - 横サイズ.Width)
+                文字X = CInt(AppState.GridWidth - 横サイズ.Width)
             End If
         Else
             横値 = AppState.ScreenWidth
@@ -146,10 +146,10 @@ Public Class MainForm
         g.DrawString(横文字, DefaultFont, Brushes.Black, 文字X - 0, 文字Y + 2 + 1)
         g.DrawString(横文字, DefaultFont, Brushes.White, 文字X, 文字Y + 2)
 
-        左値 = AppState.GridSpacing
+        左値 = AppState.WorkAreaLeft
         If AppState.AutoHide Then
-            文字X = (0 - AppState.GridSpacing) * 0
-            左値 = AppState.GridSpacing
+            文字X = (0 - AppState.WorkAreaLeft) * 0
+            左値 = AppState.WorkAreaLeft
             横文字 = "/" & CStr(左値)
             横サイズ = g.MeasureString(横文字, DefaultFont)
         Else
@@ -175,7 +175,7 @@ Public Class MainForm
             Dim 目盛り As Integer = 横位置
             横サイズ = g.MeasureString(CStr(目盛り), DefaultFont)
             If AppState.AutoHide Then
-                文字X = CInt(横位置 + 2 - AppState.GridSpacing - 横サイズ.Width)
+                文字X = CInt(横位置 + 2 - AppState.WorkAreaLeft - 横サイズ.Width)
             Else
                 文字X = CInt(横位置 + 2 - 横サイズ.Width)
             End If
@@ -200,16 +200,16 @@ Public Class MainForm
         縦値 = AppState.ScreenHeight
         文字Y = 20
         If AppState.AutoHide Then
-            If AppState.GridOffset <> 0 Then
+            If AppState.WorkAreaTop <> 0 Then
                 縦値 = AppState.ScreenHeight
                 縦文字 = "/" & CStr(縦値)
                 縦サイズ = g.MeasureString(縦文字, DefaultFont)
-                縦Y = CInt(AppState.ScreenHeight - 縦サイズ.Height - AppState.GridOffset)
+                縦Y = CInt(AppState.ScreenHeight - 縦サイズ.Height - AppState.WorkAreaTop)
             Else
-                縦値 = AppState.RetryCount - 1
+                縦値 = AppState.GridHeight - 1
                 縦文字 = "/" & CStr(縦値)
                 縦サイズ = g.MeasureString(縦文字, DefaultFont)
-                縦Y = CInt(AppState.RetryCount - 1 - 縦サイズ.Height)
+                縦Y = CInt(AppState.GridHeight - 1 - 縦サイズ.Height)
             End If
         Else
             縦値 = AppState.ScreenHeight
@@ -227,10 +227,10 @@ Public Class MainForm
         g.DrawString(縦文字, DefaultFont, Brushes.Black, 縦X - 0, 縦Y + 2 + 1)
         g.DrawString(縦文字, DefaultFont, Brushes.White, 縦X, 縦Y + 2)
 
-        上値 = AppState.GridOffset
+        上値 = AppState.WorkAreaTop
         If AppState.AutoHide Then
-            縦Y = (0 - AppState.GridOffset) * 0
-            上値 = AppState.GridOffset
+            縦Y = (0 - AppState.WorkAreaTop) * 0
+            上値 = AppState.WorkAreaTop
             縦文字 = "/" & CStr(上値)
             縦サイズ = g.MeasureString(縦文字, DefaultFont)
         Else
@@ -254,7 +254,7 @@ Public Class MainForm
             縦サイズ = g.MeasureString(CStr(縦目盛り), DefaultFont)
             縦Y = 縦位置 + 2
             If AppState.AutoHide Then
-                縦Y = CInt(縦位置 + 2 - AppState.GridOffset - 横サイズ.Height)
+                縦Y = CInt(縦位置 + 2 - AppState.WorkAreaTop - 横サイズ.Height)
             Else
                 縦Y = CInt(縦位置 + 2 - 横サイズ.Height)
             End If
@@ -289,8 +289,8 @@ Public Class MainForm
         AppState.ScreenWidth = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
         AppState.ScreenHeight = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
 
-        AppState.GridSpacing = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.X
-        AppState.GridOffset = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Y
+        AppState.WorkAreaLeft = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.X
+        AppState.WorkAreaTop = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Y
 
         ' The grid window is made almost invisible while it is moved and resized. 透明度設定 brings it
         ' back.
@@ -299,15 +299,15 @@ Public Class MainForm
         Dim rcWork As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
         ' The +1 lets a line at the far edge coordinate fit. For example, a 1920-wide area gives a
         ' bitmap 1921 wide, with columns 0 to 1920.
-        AppState.CursorPollCount = rcWork.Width + 1 : AppState.RetryCount = rcWork.Height + 1 : AppState.GridForm.Left = rcWork.Left : AppState.GridForm.Top = rcWork.Top : AppState.GridForm.Width = AppState.CursorPollCount : AppState.GridForm.Height = AppState.RetryCount : AppState.GridForm.GridPictureBox.Width = AppState.CursorPollCount : AppState.GridForm.GridPictureBox.Height = AppState.RetryCount
+        AppState.GridWidth = rcWork.Width + 1 : AppState.GridHeight = rcWork.Height + 1 : AppState.GridForm.Left = rcWork.Left : AppState.GridForm.Top = rcWork.Top : AppState.GridForm.Width = AppState.GridWidth : AppState.GridForm.Height = AppState.GridHeight : AppState.GridForm.GridPictureBox.Width = AppState.GridWidth : AppState.GridForm.GridPictureBox.Height = AppState.GridHeight
 
-        AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+        AppState.GridBitmap = New Bitmap(AppState.GridWidth, AppState.GridHeight)
 
         ' This snapshot of the work area is what タイマー compares against to detect screen changes.
-        AppState.GridMarginX = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
-        AppState.FrameDelay = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
-        AppState.DefaultCellSize = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Left
-        AppState.CellCount = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Top
+        AppState.LastWorkAreaWidth = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
+        AppState.LastWorkAreaHeight = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
+        AppState.LastWorkAreaLeft = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Left
+        AppState.LastWorkAreaTop = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Top
 
         GridCheckBox.Checked = True : WorkAreaCheckBox.Checked = True
         ' ForeColor equals BackColor, which hides the button's own caption. The Paint handlers
@@ -588,19 +588,19 @@ Public Class MainForm
 
         If AppState.AutoHide Then
             Dim rcWork As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
-            AppState.CursorPollCount = rcWork.Width + 1 : AppState.RetryCount = rcWork.Height + 1 : AppState.GridForm.Left = rcWork.Left : AppState.GridForm.Top = rcWork.Top
+            AppState.GridWidth = rcWork.Width + 1 : AppState.GridHeight = rcWork.Height + 1 : AppState.GridForm.Left = rcWork.Left : AppState.GridForm.Top = rcWork.Top
         Else
             Dim rcWork As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
             ' Nothing becomes 0 for these Integer properties, so the window goes to the screen's
             ' top-left corner.
-            AppState.CursorPollCount = rcWork.Width + 1 : AppState.RetryCount = rcWork.Height + 1 : AppState.GridForm.Left = Nothing : AppState.GridForm.Top = Nothing
+            AppState.GridWidth = rcWork.Width + 1 : AppState.GridHeight = rcWork.Height + 1 : AppState.GridForm.Left = Nothing : AppState.GridForm.Top = Nothing
         End If
 
-        AppState.GridForm.Width = AppState.CursorPollCount : AppState.GridForm.Height = AppState.RetryCount
-        AppState.GridForm.GridPictureBox.Width = AppState.CursorPollCount : AppState.GridForm.GridPictureBox.Height = AppState.RetryCount
+        AppState.GridForm.Width = AppState.GridWidth : AppState.GridForm.Height = AppState.GridHeight
+        AppState.GridForm.GridPictureBox.Width = AppState.GridWidth : AppState.GridForm.GridPictureBox.Height = AppState.GridHeight
 
         ' The bitmap must match the new window size before RefreshGrid draws into it.
-        AppState.GridBitmap.Dispose() : AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+        AppState.GridBitmap.Dispose() : AppState.GridBitmap = New Bitmap(AppState.GridWidth, AppState.GridHeight)
 
         RefreshGrid()
 
@@ -670,28 +670,28 @@ Public Class MainForm
         sLeft = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Left
         [sTop] = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Top
         ' The Else part runs only when at least one of the four values differs.
-        If sWidth = AppState.GridMarginX And sHieght = AppState.FrameDelay And sLeft = AppState.DefaultCellSize And [sTop] = AppState.CellCount Then Exit Sub Else AppState.GridForm.Opacity = 0.01
+        If sWidth = AppState.LastWorkAreaWidth And sHieght = AppState.LastWorkAreaHeight And sLeft = AppState.LastWorkAreaLeft And [sTop] = AppState.LastWorkAreaTop Then Exit Sub Else AppState.GridForm.Opacity = 0.01
 
-        AppState.GridMarginX = sWidth
-        AppState.FrameDelay = sHieght
-        AppState.DefaultCellSize = sLeft
-        AppState.CellCount = [sTop]
+        AppState.LastWorkAreaWidth = sWidth
+        AppState.LastWorkAreaHeight = sHieght
+        AppState.LastWorkAreaLeft = sLeft
+        AppState.LastWorkAreaTop = [sTop]
 
         With Screen.PrimaryScreen '形態判別 
             AppState.ScreenWidth = .Bounds.Width
             AppState.ScreenHeight = .Bounds.Height
-            AppState.GridSpacing = .WorkingArea.Left
-            AppState.GridOffset = .WorkingArea.Top
+            AppState.WorkAreaLeft = .WorkingArea.Left
+            AppState.WorkAreaTop = .WorkingArea.Top
         End With
 
         ' Only work-area mode resizes the window. Full-screen mode keeps its size but redraws with
         ' the new offsets.
         If AppState.AutoHide Then
             With AppState.GridForm
-                AppState.CursorPollCount = AppState.GridMarginX + 1 : AppState.RetryCount = AppState.FrameDelay + 1
-                .Width = AppState.GridMarginX : .Height = AppState.FrameDelay : .Left = AppState.DefaultCellSize : .Top = AppState.CellCount
-                .Width = AppState.CursorPollCount : .Height = AppState.RetryCount : .GridPictureBox.Width = AppState.CursorPollCount : .GridPictureBox.Height = AppState.RetryCount
-                AppState.GridBitmap.Dispose() : AppState.GridBitmap = New Bitmap(AppState.CursorPollCount, AppState.RetryCount)
+                AppState.GridWidth = AppState.LastWorkAreaWidth + 1 : AppState.GridHeight = AppState.LastWorkAreaHeight + 1
+                .Width = AppState.LastWorkAreaWidth : .Height = AppState.LastWorkAreaHeight : .Left = AppState.LastWorkAreaLeft : .Top = AppState.LastWorkAreaTop
+                .Width = AppState.GridWidth : .Height = AppState.GridHeight : .GridPictureBox.Width = AppState.GridWidth : .GridPictureBox.Height = AppState.GridHeight
+                AppState.GridBitmap.Dispose() : AppState.GridBitmap = New Bitmap(AppState.GridWidth, AppState.GridHeight)
             End With
 
         End If
