@@ -8,7 +8,7 @@ Public Class GridOverlay003Tests
     ''' <summary>The settings window as the program starts it (Load runs), on a fresh HOME.</summary>
     Private Function StartGrid() As MainForm
         NewHome()
-        AppState.GridLineColor = Color.LightGray : AppState.GridAccentColor = Color.Gray : AppState.AutoHide = True
+        AppState.GridLineColor = Color.LightGray : AppState.GridAccentColor = Color.Gray : AppState.WorkAreaOnly = True
         AppState.GridForm = New GridOverlayForm() : AppState.CoordinateForm = New CursorCoordinateForm()
         Dim form As New MainForm()
         form.Show()
@@ -71,12 +71,12 @@ Public Class GridOverlay003Tests
     Public Sub FullScreenModeSizesTheGridToTheScreen()
         OnGrid(Sub(form)
             form.WorkAreaCheckBox.Checked = False
-            Assert.False(AppState.AutoHide)
+            Assert.False(AppState.WorkAreaOnly)
             Assert.Equal(Screen.PrimaryScreen.Bounds.Width + 1, AppState.GridBitmap.Width)
             Assert.Equal(0, AppState.GridForm.Left)
             Assert.Equal(Color.Gray.ToArgb(), Pixel(100, 510))
             form.WorkAreaCheckBox.Checked = True
-            Assert.True(AppState.AutoHide)
+            Assert.True(AppState.WorkAreaOnly)
             Assert.Equal(Screen.PrimaryScreen.WorkingArea.Width + 1, AppState.GridBitmap.Width)
         End Sub)
     End Sub

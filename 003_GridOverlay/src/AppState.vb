@@ -2,9 +2,9 @@ Module AppState
     '設定
     Public GridCellSize As Integer = 16
     ''' <summary>
-    ''' Set by hand, not derived; keep it half of GridCellSize (16 gives 8).
+    ''' Every LinesPerDivision-th grid line is a division line, drawn in GridAccentColor.
     ''' </summary>
-    Public HalfCellSize As Integer = 8
+    Public LinesPerDivision As Integer = 8
     ''' <summary>
     ''' Module fields initialize together, so first use of any AppState member constructs these
     ''' forms.
@@ -15,10 +15,10 @@ Module AppState
     Public GridAccentColor As Color = Color.Gray
 
     '各々設定
-    Public MaxAlpha As Integer = 200
-    Public CoordinateMargin As Integer = 4
-    Public AutoHide As Boolean = True
-    Public ShowDebug As Boolean = False
+    Public GridOpacity As Integer = 200
+    Public LineThickness As Integer = 4
+    Public WorkAreaOnly As Boolean = True
+    Public WidthScrolling As Boolean = False
 
     '全体
     Public TestFormInstance As New TestForm

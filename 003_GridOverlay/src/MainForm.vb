@@ -29,43 +29,43 @@ Public Class MainForm
 
     ''' <summary>
     ''' Draws the grid into a new bitmap of GridWidth x GridHeight pixels. GridCellSize must
-    ''' be above zero for the Step loops, and HalfCellSize must be non-zero for the Mod tests.
+    ''' be above zero for the Step loops, and LinesPerDivision must be non-zero for the Mod tests.
     ''' </summary>
     Private Sub Bitmap作り()
         If AppState.GridBitmap IsNot Nothing AndAlso AppState.GridBitmap IsNot AppState.GridForm.GridPictureBox.Image Then AppState.GridBitmap.Dispose()
         AppState.GridBitmap = New Bitmap(AppState.GridWidth, AppState.GridHeight)
         Dim g As Graphics = Graphics.FromImage(AppState.GridBitmap)
-        Dim 線ペン As New Pen(AppState.GridLineColor, AppState.CoordinateMargin)
-        Dim 区切りペン As New Pen(AppState.GridAccentColor, AppState.CoordinateMargin)
+        Dim 線ペン As New Pen(AppState.GridLineColor, AppState.LineThickness)
+        Dim 区切りペン As New Pen(AppState.GridAccentColor, AppState.LineThickness)
         g.DrawRectangle(線ペン, 0, 0, AppState.GridWidth - 2, AppState.GridHeight - 2)
 
         '線
         Dim 本数 As Integer = 0
-        ' Every HalfCellSize-th line is left out here and drawn in the accent colour by the later
+        ' Every LinesPerDivision-th line is left out here and drawn in the accent colour by the later
         ' loops. Those loops run second, so accent lines sit on top.
         For i As Integer = 0 To AppState.ScreenWidth Step AppState.GridCellSize
             Dim x As Integer
             ' In work-area mode the bitmap starts at the work area's corner. Subtracting its
             ' offset keeps lines on whole screen coordinates. For example, with a work area at x =
             ' 40 and a pitch of 20, lines land at bitmap x = -40, -20, 0, ...
-            If AppState.AutoHide And Not (AppState.WorkAreaLeft = 0) Then
+            If AppState.WorkAreaOnly And Not (AppState.WorkAreaLeft = 0) Then
                 x = i - AppState.WorkAreaLeft
             Else
                 x = i
             End If
-            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, x, 0, x, AppState.GridHeight)
+            If 本数 Mod AppState.LinesPerDivision <> 0 Then g.DrawLine(線ペン, x, 0, x, AppState.GridHeight)
             本数 += 1
         Next
 
         本数 = 0
         For i As Integer = 0 To AppState.GridHeight Step AppState.GridCellSize
             Dim y As Integer
-            If AppState.AutoHide Then
+            If AppState.WorkAreaOnly Then
                 y = i - AppState.WorkAreaTop
             Else
                 y = i
             End If
-            If 本数 Mod AppState.HalfCellSize <> 0 Then g.DrawLine(線ペン, 0, y, AppState.GridWidth, y)
+            If 本数 Mod AppState.LinesPerDivision <> 0 Then g.DrawLine(線ペン, 0, y, AppState.GridWidth, y)
             本数 += 1
         Next
 
@@ -73,37 +73,37 @@ Public Class MainForm
         本数 = 0
         For i As Integer = 0 To AppState.ScreenWidth Step AppState.GridCellSize
             Dim x As Integer
-            If AppState.AutoHide Then
+            If AppState.WorkAreaOnly Then
                 x = i - AppState.WorkAreaLeft
             Else
                 x = i
             End If
             ' With a pitch of 20 and a division of 5, an accent line falls every 100 px.
-            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, x, 0, x, AppState.GridHeight)
+            If 本数 Mod AppState.LinesPerDivision = 0 Then g.DrawLine(区切りペン, x, 0, x, AppState.GridHeight)
             本数 += 1
         Next
 
         本数 = 0
         For i As Integer = 0 To AppState.GridHeight Step AppState.GridCellSize
             Dim y As Integer
-            If AppState.AutoHide Then
+            If AppState.WorkAreaOnly Then
                 y = i - AppState.WorkAreaTop
             Else
                 y = i
             End If
-            If 本数 Mod AppState.HalfCellSize = 0 Then g.DrawLine(区切りペン, 0, y, AppState.GridWidth, y)
+            If 本数 Mod AppState.LinesPerDivision = 0 Then g.DrawLine(区切りペン, 0, y, AppState.GridWidth, y)
             本数 += 1
         Next
 
         ' When the right edge lands exactly on a division, it gets an accent line two pixels
         ' inside the bitmap. For example, a 1600-wide work area gives a bitmap 1601 wide; 1600 Mod
         ' 100 = 0, so the line goes at x = 1599.
-        If (AppState.GridWidth - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
+        If (AppState.GridWidth - 1) Mod (AppState.LinesPerDivision * AppState.GridCellSize) = 0 Then
             Dim 右線 As Integer = AppState.GridWidth - 2
             g.DrawLine(区切りペン, 右線, 0, 右線, AppState.GridHeight)
         End If
 
-        If (AppState.GridHeight - 1) Mod (AppState.HalfCellSize * AppState.GridCellSize) = 0 Then
+        If (AppState.GridHeight - 1) Mod (AppState.LinesPerDivision * AppState.GridCellSize) = 0 Then
             Dim 下線 As Integer = AppState.GridHeight - 2
             g.DrawLine(区切りペン, 0, 下線, AppState.GridWidth, 下線)
         End If
@@ -118,7 +118,7 @@ Public Class MainForm
         横文字 = "*" & CStr(AppState.GridWidth)
         横値 = AppState.ScreenWidth
         文字Y = 0
-        If AppState.AutoHide Then
+        If AppState.WorkAreaOnly Then
             If AppState.WorkAreaLeft <> 0 Then
                 横値 = AppState.ScreenWidth
                 横文字 = "/" & CStr(横値)
@@ -147,7 +147,7 @@ Public Class MainForm
         g.DrawString(横文字, DefaultFont, Brushes.White, 文字X, 文字Y + 2)
 
         左値 = AppState.WorkAreaLeft
-        If AppState.AutoHide Then
+        If AppState.WorkAreaOnly Then
             文字X = (0 - AppState.WorkAreaLeft) * 0
             左値 = AppState.WorkAreaLeft
             横文字 = "/" & CStr(左値)
@@ -171,10 +171,10 @@ Public Class MainForm
         End If
 
         ' The labels are right-aligned just left of each accent line.
-        For 横位置 As Integer = 0 To AppState.ScreenWidth Step AppState.HalfCellSize * AppState.GridCellSize
+        For 横位置 As Integer = 0 To AppState.ScreenWidth Step AppState.LinesPerDivision * AppState.GridCellSize
             Dim 目盛り As Integer = 横位置
             横サイズ = g.MeasureString(CStr(目盛り), DefaultFont)
-            If AppState.AutoHide Then
+            If AppState.WorkAreaOnly Then
                 文字X = CInt(横位置 + 2 - AppState.WorkAreaLeft - 横サイズ.Width)
             Else
                 文字X = CInt(横位置 + 2 - 横サイズ.Width)
@@ -199,7 +199,7 @@ Public Class MainForm
         縦サイズ = g.MeasureString(横文字, DefaultFont)
         縦値 = AppState.ScreenHeight
         文字Y = 20
-        If AppState.AutoHide Then
+        If AppState.WorkAreaOnly Then
             If AppState.WorkAreaTop <> 0 Then
                 縦値 = AppState.ScreenHeight
                 縦文字 = "/" & CStr(縦値)
@@ -228,7 +228,7 @@ Public Class MainForm
         g.DrawString(縦文字, DefaultFont, Brushes.White, 縦X, 縦Y + 2)
 
         上値 = AppState.WorkAreaTop
-        If AppState.AutoHide Then
+        If AppState.WorkAreaOnly Then
             縦Y = (0 - AppState.WorkAreaTop) * 0
             上値 = AppState.WorkAreaTop
             縦文字 = "/" & CStr(上値)
@@ -249,11 +249,11 @@ Public Class MainForm
             g.DrawString(縦文字, DefaultFont, Brushes.White, 縦X, 縦Y + 2)
         End If
 
-        For 縦位置 As Integer = 0 To AppState.ScreenHeight Step AppState.HalfCellSize * AppState.GridCellSize
+        For 縦位置 As Integer = 0 To AppState.ScreenHeight Step AppState.LinesPerDivision * AppState.GridCellSize
             Dim 縦目盛り As Integer = 縦位置
             縦サイズ = g.MeasureString(CStr(縦目盛り), DefaultFont)
             縦Y = 縦位置 + 2
-            If AppState.AutoHide Then
+            If AppState.WorkAreaOnly Then
                 縦Y = CInt(縦位置 + 2 - AppState.WorkAreaTop - 横サイズ.Height)
             Else
                 縦Y = CInt(縦位置 + 2 - 横サイズ.Height)
@@ -383,9 +383,9 @@ Public Class MainForm
         If 初期化Prg Then Exit Sub
         AppState.GridCellSize = System.Convert.ToInt32(WidthUpDown.Value)
 
-        ' ShowDebug is True only while the scroll bar is driving this change. Skipping the
+        ' WidthScrolling is True only while the scroll bar is driving this change. Skipping the
         ' write-back here avoids fighting the scroll in progress.
-        If AppState.ShowDebug = False Then WidthScrollBar.Value = AppState.GridCellSize
+        If AppState.WidthScrolling = False Then WidthScrollBar.Value = AppState.GridCellSize
         ' Line thickness is capped at half the pitch. For example, a pitch of 20 allows at most
         ' 10.
         ThicknessUpDown.Maximum = Int(AppState.GridCellSize / 2)
@@ -404,21 +404,21 @@ Public Class MainForm
         Static 前回値 As Integer = WidthScrollBar.Value
         前回値 = WidthScrollBar.Value
 
-        AppState.ShowDebug = True
+        AppState.WidthScrolling = True
         Dim baisu As Integer = WidthScrollBar.Value
         WidthUpDown.Value = baisu
-        AppState.ShowDebug = False
+        AppState.WidthScrolling = False
     End Sub
 
     Private Sub NumericUpDown区切り幅_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DivisionWidthUpDown.ValueChanged
         If 初期化Prg Then Exit Sub
 
         'NumericUpDown
-        AppState.HalfCellSize = System.Convert.ToInt32(DivisionWidthUpDown.Value)
+        AppState.LinesPerDivision = System.Convert.ToInt32(DivisionWidthUpDown.Value)
 
         ' Setting a scroll bar's Value in code does not raise Scroll, so this sync does not loop
         ' back into the scroll handler.
-        DivisionScrollBar.Value = AppState.HalfCellSize
+        DivisionScrollBar.Value = AppState.LinesPerDivision
 
         RefreshGrid()
     End Sub
@@ -562,11 +562,11 @@ Public Class MainForm
     Private Sub NumericUpDown透明度_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpacityUpDown.ValueChanged
         If 初期化Prg Then Exit Sub
         'NumericUpDown
-        AppState.MaxAlpha = System.Convert.ToInt32(OpacityUpDown.Value)
-        OpacityScrollBar.Value = AppState.MaxAlpha
+        AppState.GridOpacity = System.Convert.ToInt32(OpacityUpDown.Value)
+        OpacityScrollBar.Value = AppState.GridOpacity
         ' The up-down works in percent. For example, 50 becomes Opacity 0.5.
-        AppState.GridForm.Opacity = AppState.MaxAlpha / 100
-        If AppState.MaxAlpha >= 100 Then AppState.MaxAlpha = 100
+        AppState.GridForm.Opacity = AppState.GridOpacity / 100
+        If AppState.GridOpacity >= 100 Then AppState.GridOpacity = 100
         RefreshGrid()
     End Sub
 
@@ -581,12 +581,12 @@ Public Class MainForm
     Private Sub CheckBox作業領域のみ_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WorkAreaCheckBox.CheckedChanged
         If 初期化Prg Then Exit Sub
 
-        AppState.AutoHide = WorkAreaCheckBox.Checked
+        AppState.WorkAreaOnly = WorkAreaCheckBox.Checked
 
-        ' The grid is hidden while it is resized, then restored to MaxAlpha at the end.
+        ' The grid is hidden while it is resized, then restored to GridOpacity at the end.
         AppState.GridForm.Opacity = 0.01
 
-        If AppState.AutoHide Then
+        If AppState.WorkAreaOnly Then
             Dim rcWork As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
             AppState.GridWidth = rcWork.Width + 1 : AppState.GridHeight = rcWork.Height + 1 : AppState.GridForm.Left = rcWork.Left : AppState.GridForm.Top = rcWork.Top
         Else
@@ -604,15 +604,15 @@ Public Class MainForm
 
         RefreshGrid()
 
-        AppState.GridForm.Opacity = AppState.MaxAlpha / 100
+        AppState.GridForm.Opacity = AppState.GridOpacity / 100
     End Sub
 
     Private Sub NumericUpDown太さ_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ThicknessUpDown.ValueChanged
         If 初期化Prg Then Exit Sub
 
-        AppState.CoordinateMargin = System.Convert.ToInt32(ThicknessUpDown.Value)
+        AppState.LineThickness = System.Convert.ToInt32(ThicknessUpDown.Value)
 
-        ThicknessScrollBar.Value = AppState.CoordinateMargin
+        ThicknessScrollBar.Value = AppState.LineThickness
 
         RefreshGrid()
     End Sub
@@ -686,7 +686,7 @@ Public Class MainForm
 
         ' Only work-area mode resizes the window. Full-screen mode keeps its size but redraws with
         ' the new offsets.
-        If AppState.AutoHide Then
+        If AppState.WorkAreaOnly Then
             With AppState.GridForm
                 AppState.GridWidth = AppState.LastWorkAreaWidth + 1 : AppState.GridHeight = AppState.LastWorkAreaHeight + 1
                 .Width = AppState.LastWorkAreaWidth : .Height = AppState.LastWorkAreaHeight : .Left = AppState.LastWorkAreaLeft : .Top = AppState.LastWorkAreaTop
@@ -696,7 +696,7 @@ Public Class MainForm
 
         End If
 
-        AppState.GridForm.Opacity = AppState.MaxAlpha / 100
+        AppState.GridForm.Opacity = AppState.GridOpacity / 100
 
         RefreshGrid()
     End Sub
