@@ -188,7 +188,7 @@ Public Class GridOverlay003Tests
             Dim form As MainForm = StartGrid()
             Try
                 form.WindowState = FormWindowState.Normal
-                Invoke(form, "最大化ボタン_Click", form, EventArgs.Empty)
+                Invoke(form, "Button閉じる_Click", form, EventArgs.Empty)
                 Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Minimized))
                 Assert.True(AppState.GridForm.Visible)
                 Invoke(form, "Form1_MenuStart", form, EventArgs.Empty)

@@ -760,7 +760,7 @@ Public Class MainForm
     ''' <summary>
     ''' This only minimizes the window; the overlay keeps running.
     ''' </summary>
-    Private Sub 最大化ボタン_Click(sender As System.Object, e As System.EventArgs) Handles CloseButton.Click
+    Private Sub Button閉じる_Click(sender As System.Object, e As System.EventArgs) Handles CloseButton.Click
         Me.WindowState = FormWindowState.Minimized
     End Sub
 
