@@ -362,6 +362,15 @@ Public Class CopyWizard009Tests
     End Sub
 
     <Fact>
+    Public Sub ASourceWithNoExesSavesItsFilesToTheStick()
+        MakeBothPcs()
+        Dim memo As String = Path.Combine(Home("src"), "Documents", "memo.txt")
+        SaveMainData("src", {}, {memo}, {}, {Record("0  ", 0, 0, 0, 1), Record("1  memo", 0, 1, 0, 1)})
+        Quit(SourceFirstStep())
+        Assert.Contains(memo, ReadUnicode(Path.Combine(StickRecords, "保存File情報.dat")))
+    End Sub
+
+    <Fact>
     Public Sub PullingTheStickOutEndsTheWizard()
         MakeBothPcs()
         Dim p As Process = SourceFirstStep()
