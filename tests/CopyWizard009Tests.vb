@@ -408,6 +408,14 @@ Public Class CopyWizard009Tests
     End Sub
 
     <Fact>
+    Public Sub DestinationReadsASourceWithNoFilesAndOnlyTheDefaultRecord()
+        MakeBothPcs()
+        SaveMainData("src", {Path.Combine(Home("src"), "Desktop", "tool.exe")}, {}, {}, {Record("0  ", 0, 0, 0, 1)})
+        SourceSavesToStick()
+        Quit(DestinationReads())
+    End Sub
+
+    <Fact>
     Public Sub RecheckResolvesWhatIsFoundNowAndKeepsTheResolutionsMade()
         Dim p As Process = BothPcsRead()
         ExeTakesTheDummy()
