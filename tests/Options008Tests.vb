@@ -233,6 +233,18 @@ Public Class Options008Tests
     End Sub
 
     <Fact>
+    Public Sub AnUpperCaseShortExtensionFilterMatches()
+        Dim form As MainForm = Open()
+        File.WriteAllText(Path.Combine(Home, "Desktop", "d.cs"), "")
+        SearchDesktop(form)
+        form.PathTextBox.Text = "CS"
+        Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.Yes)
+        form.EnableCheckBox.Checked = True
+        answering.Stop()
+        Assert.Equal("「.cs」該当 1 / 総数 4", form.DragHintLabel.Text)
+    End Sub
+
+    <Fact>
     Public Sub PickingALineInEitherListSelectsItsFile()
         Dim form As MainForm = Open()
         SearchDesktop(form)
