@@ -19,13 +19,14 @@ Public Class ShortVideo010Tests
         Return file
     End Function
 
-    ''' <summary>A 1x1 animated GIF of three frames with delays of 1 s, 1.5 s and 0 (which counts as 80 ms).</summary>
-    Private Shared Function MakeGif(folder As String) As String
+    ''' <summary>A 1x1 animated GIF of three frames with delays of 1 s, 1.5 s and 0 (which counts as 80 ms), with a comment "hello" before them if asked.</summary>
+    Private Shared Function MakeGif(folder As String, Optional withComment As Boolean = False) As String
         Dim frame As Func(Of Integer, Byte()) = Function(delay) New Byte() {&H21, &HF9, 4, 0, CByte(delay), 0, 0, 0,
             &H2C, 0, 0, 0, 0, 1, 0, 1, 0, 0, 2, 2, &H44, 1, 0}
         Dim file As String = Path.Combine(folder, "anim.gif")
+        Dim comment As Byte() = If(withComment, New Byte() {&H21, &HFE, 5, &H68, &H65, &H6C, &H6C, &H6F, 0}, New Byte() {})
         Using s As New MemoryStream()
-            For Each part As Byte() In {Ascii("GIF89a"), New Byte() {1, 0, 1, 0, &H80, 0, 0, 0, 0, 0, 255, 255, 255}, frame(100), frame(150), frame(0), New Byte() {&H3B}}
+            For Each part As Byte() In {Ascii("GIF89a"), New Byte() {1, 0, 1, 0, &H80, 0, 0, 0, 0, 0, 255, 255, 255}, comment, frame(100), frame(150), frame(0), New Byte() {&H3B}}
                 s.Write(part, 0, part.Length)
             Next
             IO.File.WriteAllBytes(file, s.ToArray())
@@ -151,6 +152,14 @@ Public Class ShortVideo010Tests
         Dim home As String = NewHome()
         Using player As Video.VideoPlayerForm = StartInProcess(Win(MakeGif(home)) & " /専短動")
             ' 1 s + 1.5 s + 0.08 s is 3 s rounded, and the player adds one second.
+            Assert.Equal(" 00:00 ( 00:00 ～ 00:04 )", player.TimeLabel.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnimatedGifWithACommentPlaysForTheSumOfItsFrameDelays()
+        Dim home As String = NewHome()
+        Using player As Video.VideoPlayerForm = StartInProcess(Win(MakeGif(home, withComment:=True)) & " /専短動")
             Assert.Equal(" 00:00 ( 00:00 ～ 00:04 )", player.TimeLabel.Text)
         End Using
     End Sub
