@@ -31,7 +31,7 @@ Partial Public Class GridOverlayForm
             hBitmap = bmp.GetHbitmap(Color.FromArgb(0))   'ビットマップのハンドルを得る
             oldBmp = SelectObject(memDC, hBitmap)  'デバイス・コンテキストにビットマップを選択
             'フォームの不透明度を制御する値
-            Dim BlendF As New LayeredWindowBlend With {.BlendOp = 0, .BlendFlags = 0, .SourceConstantAlpha = CByte(GridOpacity), .AlphaFormat = BlendAlphaFormat}
+            Dim BlendF As New LayeredWindowBlend With {.BlendOp = BlendOpOver, .BlendFlags = 0, .SourceConstantAlpha = CByte(GridOpacity), .AlphaFormat = BlendAlphaFormat}
             Me.Size = New Size(bmp.Width, bmp.Height)
             UpdateLayeredWindow(Me.Handle, screenDC, New Point(Me.Left, Me.Top), New Size(Me.Width, Me.Height), memDC, New Point(0, 0), 0, BlendF, UpdateLayeredAlpha)
         Catch ex As TypeLoadException
