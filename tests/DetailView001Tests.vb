@@ -111,6 +111,19 @@ Public Class DetailView001Tests
     End Sub
 
     <Fact>
+    Public Sub FileOverTwoGigabytesListsItsByteCount()
+        Dim video As String = Path.Combine(NewHome(), "長い動画.mp4")
+        Try
+            Using stream As New FileStream(video, FileMode.Create)
+                stream.SetLength(3L * 1024 * 1024 * 1024)   ' sparse: it takes no room on disk
+            End Using
+            Assert.EndsWith("(3,221,225,472バイト)", RowsOn(video)("サイズ"))
+        Finally
+            File.Delete(video)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FolderListsItsFileCountAndTotalSize()
         Dim home As String = NewHome()
         Dim folder As String = Path.Combine(home, "束")
