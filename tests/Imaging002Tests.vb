@@ -323,6 +323,21 @@ Public Class Imaging002Tests
     End Sub
 
     <Fact>
+    Public Sub FolderWithACommaIsKeptForTheNextStart()
+        Dim folder As String = MakePictures(Path.Combine(NewHomeWithPictures(), "a,b"), Color.Black)
+        Dim form As MainForm = StartImaging()
+        AppState.SaveFolder = folder
+        Settings()
+        Finish(form)
+        form = StartImaging()
+        Try
+            Assert.Equal(folder, form.FolderLabel.Text)
+        Finally
+            Finish(form)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClosePromptYesExitsAndNoMinimizes()
         NewHomeWithPictures()
         Using New WindowManager()
