@@ -325,7 +325,7 @@ Public Class MainForm
         DivisionWidthUpDown.Value = 5
         WidthUpDown.Value = 20
 
-        AppState.GridForm.Show() : Bitmap作り() : AppState.GridForm.GridPictureBox.Image = CType(AppState.GridBitmap, Image) : 透明度設定()
+        AppState.GridForm.Show() : Bitmap作り() : AppState.GridForm.GridPictureBox.Image = AppState.GridBitmap : 透明度設定()
 
         ' The designer value is 100, so this change fires the handler, which sets the grid to 0.5
         ' opacity.
@@ -469,7 +469,7 @@ Public Class MainForm
         Dim r, g, b As Integer
 
         r = myColor.R : g = myColor.G : b = myColor.B
-        If CInt(r + g + b) < 384 Then
+        If r + g + b < 384 Then
             r = 255 : g = 255 : b = 255
         Else : r = 50 : g = 50 : b = 50
         End If
@@ -523,13 +523,11 @@ Public Class MainForm
         Xi = (LineColorButton.Width - mozi大きさ.Width) / 2
         Yi = (LineColorButton.Height - mozi大きさ.Height) / 2 + 1
 
-        Xi = Int(Xi) : Yi = Int(Yi)
-
         Dim myColor As Color = AppState.GridAccentColor
         Dim r, g, b As Integer
 
         r = myColor.R : g = myColor.G : b = myColor.B
-        If CInt(r + g + b) < 384 Then
+        If r + g + b < 384 Then
             r = 255 : g = 255 : b = 255
         Else : r = 50 : g = 50 : b = 50
         End If
