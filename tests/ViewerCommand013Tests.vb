@@ -211,6 +211,15 @@ Public Class ViewerCommand013Tests
     End Sub
 
     <Fact>
+    Public Sub AnExtensionListWithoutTheLastSemicolonKeepsItsLastEntry()
+        Using form As New App.CommandSettings.MainForm()
+            Invoke(form, "ParseExtensionFilter", "*.png;*.jpg")
+            Assert.True(form.IsExtensionAllowed(".jpg"))
+            Assert.False(form.IsExtensionAllowed(".gif"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RunStartsTheViewerWithThePictureAndTheOptions()
         Using run As New Run()
             Dim picture As String = MakePng(run.Home)
