@@ -170,6 +170,21 @@ Public Class ViewerCommand013Tests
         End Using
     End Sub
 
+    ''' <summary>The settings file saved and read back in this process, with a text option that holds a comma.</summary>
+    <Fact>
+    Public Sub ATextOptionWithACommaIsReadBackWhole()
+        App.CommandSettings.ViewerOptions.StoragePrefix = Path.Combine(NewHome(), "settings")
+        Dim settings As New App.CommandSettings.SettingsFile()
+        settings.Initialize()
+        App.CommandSettings.ViewerOptions.WatermarkText = "半透明, Viewer"
+        App.CommandSettings.ViewerOptions.IsBold = True   ' the option saved after the text
+        settings.SaveToFile()
+        settings.ResetToDefaults()
+        settings.LoadSettings()
+        Assert.Equal("半透明, Viewer", App.CommandSettings.ViewerOptions.WatermarkText)
+        Assert.True(App.CommandSettings.ViewerOptions.IsBold)
+    End Sub
+
     <Fact>
     Public Sub OptionsOverAHundredCharactersAreWarned()
         Using run As New Run()
