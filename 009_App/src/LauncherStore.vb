@@ -291,7 +291,7 @@ j:
         Next
     End Sub
 
-    Public Sub AppState()
+    Public Sub LoadNormalList()
 
         Dim myProdPath2 As String = AppRootFolder & "\" & NormalFileDataName
         Dim beforemyProdPath2 As String = myProdPath2

@@ -10,10 +10,10 @@ Partial Public Class MainForm
         ' loaded.
         Static _setupDone As Boolean = False
         If _setupDone = False Then
-            ProcessPrimary()
-            ProcessSecondary()
-            LoadSettings()
-            ProcessTertiary()
+            LoadExeList()
+            LoadNormalList()
+            LoadSwitchList()
+            LoadRecordList()
             _setupDone = True
         End If
 
@@ -245,10 +245,10 @@ L04:
 
         ' Two or fewer records are taken to mean the data has not been loaded yet.
         If AppState.ExecutionRecords.Length <= 2 Then
-            ProcessPrimary()
-            ProcessSecondary()
-            LoadSettings()
-            ProcessTertiary()
+            LoadExeList()
+            LoadNormalList()
+            LoadSwitchList()
+            LoadRecordList()
         End If
 
         If _hasMissingFiles = True Then
@@ -326,7 +326,7 @@ L02:
     End Sub
 
 
-    Private Sub ClearPendingChanges()
+    Private Sub SortSwitchList()
         AppState.Instance.SortSwitchList()
     End Sub
 
@@ -411,10 +411,10 @@ L02:
             Directory.CreateDirectory(AppState.NewPrefixFolder)
         End If
 
-        Call ProcessQuaternary()
-        Call RefreshHelpItems()
-        Call ProcessQuinary()
-        Call ProcessSenary()
+        Call SaveExeList()
+        Call SaveNormalList()
+        Call SaveSwitchList()
+        Call SaveRecordList()
         Call CopyDataFile()
 
         Dim dataName As String
@@ -609,10 +609,10 @@ L02:
 
         ' Same five steps in the same order as StagePackageFiles, without the index mapping or the
         ' data-file copies.
-        Call ProcessQuaternary()
-        Call RefreshHelpItems()
-        Call ProcessQuinary()
-        Call ProcessSenary()
+        Call SaveExeList()
+        Call SaveNormalList()
+        Call SaveSwitchList()
+        Call SaveRecordList()
         Call CopyDataFile()
 
     End Sub

@@ -77,11 +77,11 @@ Partial Public Class MainForm
 
 
         'GridViewの設定を反映
-        Call ProcessPrimary()
-        Call ProcessSecondary()
+        Call LoadExeList()
+        Call LoadNormalList()
 
         'テキストボックスの回復
-        Call LoadSettings()
+        Call LoadSwitchList()
 
 
         'Gridの情報を設定の中に戻す
@@ -810,7 +810,7 @@ erl400:
         Else
 
             ' This runs only when at least one option was added.
-            ClearPendingChanges()
+            SortSwitchList()
             If diffCount = 0 Then
                 Report = Report & CStr(fileCount) & "個のオプションを追加" & vbCrLf & vbCrLf
             Else

@@ -320,7 +320,7 @@ Partial Public Class MainForm
 
         Dim hasRecordFiles, isNewSetup As Boolean
 
-        LoadSettings()
+        LoadSwitchList()
 
         isNewSetup = False
         hasRecordFiles = False
@@ -757,12 +757,12 @@ fontFitted:
 
 
     End Sub
-    Private Sub ProcessPrimary()
+    Private Sub LoadExeList()
         AppState.Instance.LoadExeList()
     End Sub
 
-    Private Sub ProcessSecondary()
-        AppState.Instance.AppState()
+    Private Sub LoadNormalList()
+        AppState.Instance.LoadNormalList()
     End Sub
     Private Sub FixHelpFilePaths()
 
@@ -799,30 +799,30 @@ fontFitted:
 
         ' The normal list is saved once, only if some entry changed.
         If changed Then
-            RefreshHelpItems()
+            SaveNormalList()
         End If
 
     End Sub
 
-    Private Sub LoadSettings()
+    Private Sub LoadSwitchList()
         AppState.Instance.LoadSwitchList()
     End Sub
 
-    Private Sub ProcessTertiary()
+    Private Sub LoadRecordList()
         AppState.Instance.LoadRecordList()
     End Sub
 
-    Private Sub ProcessQuaternary()
+    Private Sub SaveExeList()
         AppState.Instance.SaveExeList()
     End Sub
 
-    Private Sub RefreshHelpItems()
+    Private Sub SaveNormalList()
         AppState.Instance.SaveNormalList()
     End Sub
-    Private Sub ProcessQuinary()
+    Private Sub SaveSwitchList()
         AppState.Instance.SaveSwitchList()
     End Sub
-    Private Sub ProcessSenary()
+    Private Sub SaveRecordList()
         AppState.Instance.SaveRecordList()
     End Sub
 

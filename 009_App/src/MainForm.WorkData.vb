@@ -39,7 +39,7 @@ Partial Public Class MainForm
             End Try
 
             'すべてコピーにおいて生成したファイルをパソコンから削除する
-            ProcessSecondary()
+            LoadNormalList()
             'このソフトで生成したタスクを消去する
             LoadFileEntries()
             'このソフトが生成したファイルを削除する
@@ -408,10 +408,10 @@ next3:
         ' _canRefresh stays False while the loaders set control values, and it is set back to True
         ' only at the end. While it is False, those changes are not acted on.
         _canRefresh = False
-        ProcessPrimary()
-        ProcessSecondary()
-        LoadSettings()
-        ProcessTertiary()
+        LoadExeList()
+        LoadNormalList()
+        LoadSwitchList()
+        LoadRecordList()
 
         ' This flag is checked only after all four loaders have run, so every one of them runs
         ' even when a file is missing.
