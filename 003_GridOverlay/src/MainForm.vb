@@ -401,12 +401,8 @@ Public Class MainForm
     Private Sub HScrollBar幅_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles WidthScrollBar.Scroll
         If 初期化Prg Then Exit Sub
 
-        Static 前回値 As Integer = WidthScrollBar.Value
-        前回値 = WidthScrollBar.Value
-
         AppState.WidthScrolling = True
-        Dim baisu As Integer = WidthScrollBar.Value
-        WidthUpDown.Value = baisu
+        WidthUpDown.Value = WidthScrollBar.Value
         AppState.WidthScrolling = False
     End Sub
 
@@ -429,8 +425,7 @@ Public Class MainForm
     Private Sub HScrollBar区切り幅_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles DivisionScrollBar.Scroll
         If 初期化Prg Then Exit Sub
 
-        Dim baisu As Single = DivisionScrollBar.Value
-        DivisionWidthUpDown.Value = baisu
+        DivisionWidthUpDown.Value = DivisionScrollBar.Value
     End Sub
 
     Private Sub Button幅色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LineColorButton.Click
