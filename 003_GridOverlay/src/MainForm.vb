@@ -655,18 +655,18 @@ Public Class MainForm
     ''' when the taskbar changes. Otherwise it records the new area and redraws.
     ''' </summary>
     Private Sub タイマー()
-        Dim sWidth, sHieght As Integer, sLeft, [sTop] As Integer
+        Dim sWidth, sHeight As Integer, sLeft, [sTop] As Integer
 
 
         sWidth = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
-        sHieght = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
+        sHeight = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
         sLeft = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Left
         [sTop] = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Top
         ' The Else part runs only when at least one of the four values differs.
-        If sWidth = AppState.LastWorkAreaWidth And sHieght = AppState.LastWorkAreaHeight And sLeft = AppState.LastWorkAreaLeft And [sTop] = AppState.LastWorkAreaTop Then Exit Sub Else AppState.GridForm.Opacity = 0.01
+        If sWidth = AppState.LastWorkAreaWidth And sHeight = AppState.LastWorkAreaHeight And sLeft = AppState.LastWorkAreaLeft And [sTop] = AppState.LastWorkAreaTop Then Exit Sub Else AppState.GridForm.Opacity = 0.01
 
         AppState.LastWorkAreaWidth = sWidth
-        AppState.LastWorkAreaHeight = sHieght
+        AppState.LastWorkAreaHeight = sHeight
         AppState.LastWorkAreaLeft = sLeft
         AppState.LastWorkAreaTop = [sTop]
 
