@@ -4,12 +4,12 @@ Namespace FileProperties
 ''' overwrites the previous file's results. ReadColumnIndexes must run before the read methods.
 ''' </summary>
 Public Class FileMetadataReader
-    Dim fn As Shell32.ShellClass
+    Dim shellApp As Shell32.ShellClass
     ''' <summary>
     ''' One shell object is made per reader and reused for every folder lookup.
     ''' </summary>
     Sub New()
-        fn = New Shell32.ShellClass
+        shellApp = New Shell32.ShellClass
     End Sub
 
     ''' <summary>
@@ -54,7 +54,7 @@ Public Class FileMetadataReader
         Dim dirName As String = System.IO.Path.GetDirectoryName(fullPath)
         Dim shellFolder As Shell32.Folder
         Dim fileName As String = System.IO.Path.GetFileName(fullPath)
-        shellFolder = fn.NameSpace(dirName)
+        shellFolder = shellApp.NameSpace(dirName)
         Dim item As Shell32.FolderItem = shellFolder.ParseName(fileName)
         Dim cnt As Integer = 0
         Dim found As Boolean
@@ -392,7 +392,7 @@ Public Class FileMetadataReader
         Dim dirName As String = System.IO.Path.GetDirectoryName(fullPath)
         Dim shellFolder As Shell32.Folder
         Dim fileName As String = System.IO.Path.GetFileName(fullPath)
-        shellFolder = fn.NameSpace(dirName)
+        shellFolder = shellApp.NameSpace(dirName)
         Dim item As Shell32.FolderItem = shellFolder.ParseName(fileName)
         detail = shellFolder.GetDetailsOf(item, OrientationColumn).ToString
         If detail = "標準" Then
@@ -436,7 +436,7 @@ Public Class FileMetadataReader
             Rating = 0
             dirName = System.IO.Path.GetDirectoryName(fullPath)
             fileName = System.IO.Path.GetFileName(fullPath)
-            shellFolder = fn.NameSpace(dirName)
+            shellFolder = shellApp.NameSpace(dirName)
             If shellFolder IsNot Nothing Then item = shellFolder.ParseName(fileName)
             lrm = ChrW(&H200E)
         Else
@@ -454,7 +454,7 @@ Public Class FileMetadataReader
             End If
             dirName = System.IO.Path.GetDirectoryName(fullPath)
             fileName = System.IO.Path.GetFileName(fullPath)
-            shellFolder = fn.NameSpace(dirName)
+            shellFolder = shellApp.NameSpace(dirName)
             item = shellFolder.ParseName(fileName)
             ' Shell text can begin with U+200E, the left-to-right mark; it is skipped so the
             ' rating is taken from the next character.
