@@ -41,7 +41,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub CopyFilesFromUsb(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles StartButton.Click
+    Private Sub CopyFilesFromUsb(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles UsbCopyLoadButton.Click
         ' Static keeps this flag for the life of the form, so the confirmation and the first
         ' status refresh happen only on the first click.
         Static 初めの一度 As Boolean = True
@@ -218,8 +218,8 @@ Partial Public Class MainForm
         LoadDriveList()
     End Sub
 
-    Private Sub OnRefreshRequested(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles HelpButton.Click
-        ' HelpButton reruns the full status check.
+    Private Sub FileCheckButton_Click(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles FileCheckButton.Click
+        ' FileCheckButton reruns the full status check.
         RefreshItemStatuses()
 
     End Sub
@@ -350,8 +350,8 @@ Partial Public Class MainForm
         ' The reports are written with this check's result, which the lists then read back.
         SaveExeReport()
         SaveFileReport()
-        BackButton.Enabled = True
-        NextButton.Enabled = True
+        MissingExesButton.Enabled = True
+        MissingFilesButton.Enabled = True
         ResolveExeList()
         LoadLinkStatus()
         PlayStepSound(0)
@@ -466,9 +466,9 @@ Partial Public Class MainForm
         Return 標準名
     End Function
 
-    Private Sub OpenOptionsDialog(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles BackButton.Click
+    Private Sub OpenMissingExesScreen(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles MissingExesButton.Click
         ResolveExeList()
-        ' The main form stays hidden while the modal options window is open, and ResolveExeList
+        ' The main form stays hidden while the modal missing-EXE window is open, and ResolveExeList
         ' runs again after that window closes.
         Me.Hide()
         Dim 設定ウィンドウ As New FormExe()
@@ -480,7 +480,7 @@ Partial Public Class MainForm
         PlayStepSound(0)
     End Sub
 
-    Private Sub OpenSetupDialog(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles NextButton.Click
+    Private Sub OpenMissingFilesScreen(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles MissingFilesButton.Click
         LoadLinkStatus()
         Me.Hide()
         Dim 相違追加ウィンドウ As New MainForm2()
@@ -489,12 +489,12 @@ Partial Public Class MainForm
         Me.Show()
         SetStepMessage(8)
         PlayStepSound(0)
-        ' Once the second window has closed, ExeMode is set before OnFinishClick is called
+        ' Once the second window has closed, ExeMode is set before CheckCompletion is called
         ' directly with this click's arguments.
         ExeMode = True
-        OnFinishClick(送り手, その他のイベント情報)
+        CheckCompletion(送り手, その他のイベント情報)
     End Sub
-    Private Sub OnProfileSelected(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles DriveComboBox.SelectedIndexChanged
+    Private Sub OnDriveSelected(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles DriveComboBox.SelectedIndexChanged
         If _isEnabledFlag Then Exit Sub
 
         UpdateRecordFolder()
@@ -519,8 +519,8 @@ Partial Public Class MainForm
         DriveComboBox.Enabled = False
     End Sub
 
-    Private Sub PaintGroupOneFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles SourcePage.Paint
-        If SourcePage.Enabled = True Then
+    Private Sub PaintGroupOneFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles ReadPage.Paint
+        If ReadPage.Enabled = True Then
             Dim sa As System.Windows.Forms.Button
             Dim 枠幅 As Integer = 2
             Dim 四角の座標X As Integer
@@ -552,7 +552,7 @@ Partial Public Class MainForm
         End If
 
 
-        If SourcePage.Enabled = True Then Exit Sub
+        If ReadPage.Enabled = True Then Exit Sub
 
         '以下　背景斜線を引く（置き換えボタン無効時）
 
@@ -561,23 +561,23 @@ Partial Public Class MainForm
         ' On a disabled page, gray 45-degree lines are drawn every 4 pixels. Starting rows run
         ' from -2 x Height to +Height, and each line spans 2 x Height both across and down, so the
         ' hatching covers the whole page.
-        Dim s_dst_top As Integer = -SourcePage.Height '始点とするブロックオフセット
-        Dim s_dst_bottom As Integer = SourcePage.Height * 2
+        Dim s_dst_top As Integer = -ReadPage.Height '始点とするブロックオフセット
+        Dim s_dst_bottom As Integer = ReadPage.Height * 2
         Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
-            Dim 始点とするピクセル数 As Integer = s_dst_th - SourcePage.Height
+            Dim 始点とするピクセル数 As Integer = s_dst_th - ReadPage.Height
             その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
-                                開始文字数 + SourcePage.Height * 2, 始点とするピクセル数 + SourcePage.Height * 2)
+                                開始文字数 + ReadPage.Height * 2, 始点とするピクセル数 + ReadPage.Height * 2)
         Next
         End Using
 
     End Sub
 
-    Private Sub PaintGroupTwoFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles TransferPage.Paint
-        If TransferPage.Enabled = True Then
+    Private Sub PaintGroupTwoFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles CheckPage.Paint
+        If CheckPage.Enabled = True Then
             Dim sa As System.Windows.Forms.Button
             Dim 枠幅 As Integer = 2
             Dim 四角の座標X As Integer
@@ -593,19 +593,19 @@ Partial Public Class MainForm
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
             ElseIf _copyMode = 5 Then
-                sa = HelpButton
+                sa = FileCheckButton
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
             ElseIf _copyMode = 6 Then
-                sa = BackButton
+                sa = MissingExesButton
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
             ElseIf _copyMode = 7 Then
-                sa = NextButton
+                sa = MissingFilesButton
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
@@ -619,28 +619,28 @@ Partial Public Class MainForm
         End If
 
 
-        If TransferPage.Enabled = True Then Exit Sub
+        If CheckPage.Enabled = True Then Exit Sub
 
         '以下　背景斜線を引く（置き換えボタン無効時）
 
         Dim 始点とするピクセルオフセット As Integer = 4
 
-        Dim s_dst_top As Integer = -TransferPage.Height '始点とするブロックオフセット
-        Dim s_dst_bottom As Integer = TransferPage.Height * 2
+        Dim s_dst_top As Integer = -CheckPage.Height '始点とするブロックオフセット
+        Dim s_dst_bottom As Integer = CheckPage.Height * 2
         Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
-            Dim 始点とするピクセル数 As Integer = s_dst_th - TransferPage.Height
+            Dim 始点とするピクセル数 As Integer = s_dst_th - CheckPage.Height
             その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
-                                開始文字数 + TransferPage.Height * 2, 始点とするピクセル数 + TransferPage.Height * 2)
+                                開始文字数 + CheckPage.Height * 2, 始点とするピクセル数 + CheckPage.Height * 2)
         Next
         End Using
 
     End Sub
-    Private Sub PaintGroupThreeFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles CompletePage.Paint
-        If CompletePage.Enabled = True Then
+    Private Sub PaintGroupThreeFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles FileCopyPage.Paint
+        If FileCopyPage.Enabled = True Then
             Dim sa As System.Windows.Forms.Button
             Dim 枠幅 As Integer = 2
             Dim 四角の座標X As Integer
@@ -656,14 +656,14 @@ Partial Public Class MainForm
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
             ElseIf _copyMode = 11 Then
-                sa = StartButton
+                sa = UsbCopyLoadButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
             ElseIf _copyMode = 12 Then
-                sa = RetryButton
+                sa = CheckCompletionButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
@@ -678,32 +678,32 @@ Partial Public Class MainForm
         End If
 
 
-        If CompletePage.Enabled = True Then Exit Sub
+        If FileCopyPage.Enabled = True Then Exit Sub
 
         '以下　背景斜線を引く（置き換えボタン無効時）
 
         Dim 始点とするピクセルオフセット As Integer = 4
 
-        Dim s_dst_top As Integer = -CompletePage.Height '始点とするブロックオフセット
-        Dim s_dst_bottom As Integer = CompletePage.Height * 2
+        Dim s_dst_top As Integer = -FileCopyPage.Height '始点とするブロックオフセット
+        Dim s_dst_bottom As Integer = FileCopyPage.Height * 2
         Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
-            Dim 始点とするピクセル数 As Integer = s_dst_th - CompletePage.Height
+            Dim 始点とするピクセル数 As Integer = s_dst_th - FileCopyPage.Height
             その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
-                                開始文字数 + CompletePage.Height * 2, 始点とするピクセル数 + CompletePage.Height * 2)
+                                開始文字数 + FileCopyPage.Height * 2, 始点とするピクセル数 + FileCopyPage.Height * 2)
         Next
         End Using
 
     End Sub
-    Private Sub OnIdleTick(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles ReadyPage.Click
+    Private Sub RecordAddPage_Click(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles RecordAddPage.Click
 
     End Sub
 
-    Private Sub PaintGroupFourFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles ReadyPage.Paint
-        If ReadyPage.Enabled = True Then
+    Private Sub PaintGroupFourFocus(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.Windows.Forms.PaintEventArgs) Handles RecordAddPage.Paint
+        If RecordAddPage.Enabled = True Then
 
             Dim sa As System.Windows.Forms.Button
             Dim 枠幅 As Integer = 2
@@ -713,27 +713,27 @@ Partial Public Class MainForm
             Dim 四角の縦幅 As Integer
             ' _copyMode 13 to 16 belong to this page.
             If _copyMode = 13 Then
-                sa = ScanButton
+                sa = BuildRecordsButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
             ElseIf _copyMode = 14 Then
-                sa = StopButton
+                sa = MergeRecordsButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
             ElseIf _copyMode = 15 Then
-                Dim r2 As System.Windows.Forms.Button = ApplyButton
+                Dim r2 As System.Windows.Forms.Button = FinalSetButton
                 四角の座標X = r2.Left
                 四角の座標Y = r2.Top
                 四角の横幅 = r2.Width
                 四角の縦幅 = r2.Height
             ElseIf _copyMode = 16 Then
-                Dim 上側 As System.Windows.Forms.Button = ExportButton
+                Dim 上側 As System.Windows.Forms.Button = DeleteWorkDataOnlyButton
                 四角の座標X = 上側.Left
                 四角の座標Y = 上側.Top
                 四角の横幅 = 上側.Width
@@ -747,20 +747,20 @@ Partial Public Class MainForm
         End If
 
 
-        If ReadyPage.Enabled = True Then Exit Sub
+        If RecordAddPage.Enabled = True Then Exit Sub
 
         Dim 始点とするピクセルオフセット As Integer = 4
 
-        Dim s_dst_top As Integer = -ReadyPage.Height '始点とするブロックオフセット
-        Dim s_dst_bottom As Integer = ReadyPage.Height * 2
+        Dim s_dst_top As Integer = -RecordAddPage.Height '始点とするブロックオフセット
+        Dim s_dst_bottom As Integer = RecordAddPage.Height * 2
         Using 斜線ペン As New System.Drawing.Pen(System.Drawing.Color.Gray)
         For s_dst_th As Integer = s_dst_top To s_dst_bottom Step 始点とするピクセルオフセット
 
             Dim 開始文字数 As Integer = 0
-            Dim 始点とするピクセル数 As Integer = s_dst_th - ReadyPage.Height
+            Dim 始点とするピクセル数 As Integer = s_dst_th - RecordAddPage.Height
             その他のイベント情報.Graphics.DrawLine(斜線ペン, _
                                 開始文字数, 始点とするピクセル数, _
-                                開始文字数 + ReadyPage.Height * 2, 始点とするピクセル数 + ReadyPage.Height * 2)
+                                開始文字数 + RecordAddPage.Height * 2, 始点とするピクセル数 + RecordAddPage.Height * 2)
         Next
         End Using
 

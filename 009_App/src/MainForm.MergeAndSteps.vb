@@ -4,7 +4,7 @@ Imports System.Media
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub OnMergeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles StopButton.Click
+    Private Sub OnMergeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MergeRecordsButton.Click
 
         ' The four loading steps run only on the first click. Later clicks reuse the data already
         ' loaded.
@@ -201,10 +201,10 @@ Partial Public Class MainForm
 
 
 ' Reached only through GoTo. Records appended earlier in this loop stay in ExecutionRecords, and
-' ApplyButton stays disabled until a later run succeeds.
+' FinalSetButton stays disabled until a later run succeeds.
 L04:
             MsgBox("存在しないファイルが見つかって合体に失敗しました" & vbCrLf & "全ての設定を再確認して下さい")
-            ApplyButton.Enabled = False
+            FinalSetButton.Enabled = False
             Exit Sub
         Next
 
@@ -229,19 +229,19 @@ L04:
 
         MsgBox(Report)
 
-        ApplyButton.Enabled = True
+        FinalSetButton.Enabled = True
         Call SetStepMessage(15)
         Call PlayStepSound(0)
 
         ' Called directly, so the overwrite prompt appears right after the merge report. The same
-        ' method also handles ApplyButton.
+        ' method also handles FinalSetButton.
         Call CommitStagedFiles(sender, e)
 
         Exit Sub
 
     End Sub
 
-    Private Sub OnCheckSetup(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub DisplayTestButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DisplayTestButton.Click
 
         ' Two or fewer records are taken to mean the data has not been loaded yet.
         If AppState.ExecutionRecords.Length <= 2 Then
@@ -432,7 +432,7 @@ L02:
 
     End Sub
 
-    Private Sub CommitStagedFiles(ByVal sender As Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
+    Private Sub CommitStagedFiles(ByVal sender As Object, ByVal e As System.EventArgs) Handles FinalSetButton.Click
 
         Dim answer As MsgBoxResult = MsgBox(("生成した新レコードを上書き保存して更新させますか"), MsgBoxStyle.YesNo)
         If answer = MsgBoxResult.No Then Exit Sub
@@ -471,9 +471,9 @@ L02:
             End Try
         End If
 
-        ScanButton.Enabled = False
-        StopButton.Enabled = False
-        ApplyButton.Enabled = False
+        BuildRecordsButton.Enabled = False
+        MergeRecordsButton.Enabled = False
+        FinalSetButton.Enabled = False
 
         MsgBox(("最終セット完了しました"))
 
@@ -485,14 +485,14 @@ L02:
 
     Private Sub OnPageTabChanged(ByVal sender As Object, ByVal e As EventArgs) Handles WizardTabs.SelectedIndexChanged
         If WizardTabs.SelectedIndex = 3 Then
-            ' Starts True and is cleared on the first visit, so OnFinishClick runs only the first
+            ' Starts True and is cleared on the first visit, so CheckCompletion runs only the first
             ' time tab 3 is selected.
             Static _chInitDone As Boolean = True
             If _chInitDone = False Then
                 Exit Sub
             End If
             _chInitDone = False
-            Call OnFinishClick(sender, e)
+            Call CheckCompletion(sender, e)
         End If
     End Sub
 
@@ -524,10 +524,10 @@ L02:
             Case 17 : message = "終了します　おつかれさまでした"
         End Select
 
-        SourcePage.Refresh()
-        TransferPage.Refresh()
-        CompletePage.Refresh()
-        ReadyPage.Refresh()
+        ReadPage.Refresh()
+        CheckPage.Refresh()
+        FileCopyPage.Refresh()
+        RecordAddPage.Refresh()
         Me.Refresh()
 
         StatusLabel.Text = message
@@ -585,7 +585,7 @@ L02:
         ' framed.
         If _copyMode = 3 Or _copyMode = 8 Or _copyMode = 10 Or _copyMode = 17 Then
             Dim rectLeft, rectTop, rectWidth, rectHeight As Integer
-            With OptionsButton
+            With QuitButton
                 rectLeft = .Left
                 rectTop = .Top
                 rectWidth = .Width
@@ -601,11 +601,11 @@ L02:
         End If
     End Sub
 
-    Private Sub OnExitClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionsButton.Click
+    Private Sub OnExitClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles QuitButton.Click
         Me.Close()
     End Sub
 
-    Private Sub RunPreparationSteps(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfirmButton.Click
+    Private Sub SaveDataButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveDataButton.Click
 
         ' Same five steps in the same order as StagePackageFiles, without the index mapping or the
         ' data-file copies.

@@ -2,7 +2,7 @@ Partial Public Class MainForm
     Inherits Form
 
 #Region "設定補正外部"
-    Private Sub OnFinishClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetryButton.Click
+    Private Sub CheckCompletion(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckCompletionButton.Click
 
         'フォルダが存在しない場合は何もしない
         If System.IO.Directory.Exists(AppState.RecordInfoFolder) = False Then
@@ -46,10 +46,10 @@ Partial Public Class MainForm
             SetStepMessage(13)
 
             If AppState.ExtraCount = 1 Then
-                ReadyPage.Enabled = True
+                RecordAddPage.Enabled = True
             End If
             'タブ選択
-            WizardTabs.SelectedTab = ReadyPage
+            WizardTabs.SelectedTab = RecordAddPage
             PlayStepSound(0)
         Else
             If ExeMode = False Then
@@ -59,21 +59,21 @@ Partial Public Class MainForm
 
             End If
 
-            WizardTabs.SelectedTab = TransferPage
+            WizardTabs.SelectedTab = CheckPage
         End If
 
-        ' fileExist stays False on failure, so ScanButton is enabled only after success with
-        ' ExtraCount = 1. Apply and Stop are always disabled here.
-        ScanButton.Enabled = fileExist
-        ApplyButton.Enabled = False
-        StopButton.Enabled = False
+        ' fileExist stays False on failure, so BuildRecordsButton is enabled only after success with
+        ' ExtraCount = 1. FinalSetButton and MergeRecordsButton are always disabled here.
+        BuildRecordsButton.Enabled = fileExist
+        FinalSetButton.Enabled = False
+        MergeRecordsButton.Enabled = False
 
     End Sub
 #End Region
 
 
 #Region "設定補正"
-    Private Sub OnVerifyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanButton.Click
+    Private Sub BuildRecords(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BuildRecordsButton.Click
 
 
         'GridViewの設定を反映
@@ -540,7 +540,7 @@ Partial Public Class MainForm
 
 
         'ここまで来たら全て適合なので公表
-        StopButton.Enabled = True
+        MergeRecordsButton.Enabled = True
         Microsoft.VisualBasic.MsgBox("全てのExe、ファイル、フォルダの設定を確認しました")
         SetStepMessage(14)
 
@@ -551,7 +551,7 @@ Partial Public Class MainForm
 
         Exit Sub
 end200:
-        StopButton.Enabled = False
+        MergeRecordsButton.Enabled = False
         Microsoft.VisualBasic.MsgBox("全てのExe、ファイル、フォルダの設定を再確認して下さい")
 
     End Sub

@@ -35,7 +35,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub HandleFormLoad2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub HandleFormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim dummyText As String
 
@@ -371,10 +371,10 @@ Partial Public Class MainForm
         End If
 
 
-        SourcePage.Enabled = False
-        TransferPage.Enabled = False
+        ReadPage.Enabled = False
+        CheckPage.Enabled = False
         UsbCopySaveButton.Enabled = False
-        StartButton.Enabled = False
+        UsbCopyLoadButton.Enabled = False
 
         ' ExtraCount 0 is the source computer and any other value the destination, as the
         ' label suffix below shows.
@@ -397,9 +397,9 @@ Partial Public Class MainForm
                 End If
 
                 UsbCopySaveButton.Enabled = True
-                SourcePage.Enabled = True
+                ReadPage.Enabled = True
 
-                WizardTabs.SelectedTab = CompletePage
+                WizardTabs.SelectedTab = FileCopyPage
                 SetStepMessage(9)
 
 
@@ -411,12 +411,12 @@ Partial Public Class MainForm
 cr_setup_enabled:
 
                 UsbCopySaveButton.Enabled = True
-                SourcePage.Enabled = True
+                ReadPage.Enabled = True
 
-                WizardTabs.SelectedTab = SourcePage
+                WizardTabs.SelectedTab = ReadPage
 
 
-                CompletePage.Enabled = False
+                FileCopyPage.Enabled = False
                 SetStepMessage(1)
 
             End If
@@ -425,10 +425,10 @@ cr_setup_enabled:
 
             If AppState.ExtraCount = 1 Then
 
-                TransferPage.Enabled = True
-                StartButton.Enabled = True
+                CheckPage.Enabled = True
+                UsbCopyLoadButton.Enabled = True
 
-                WizardTabs.SelectedTab = TransferPage
+                WizardTabs.SelectedTab = CheckPage
 
 
             End If
@@ -444,7 +444,7 @@ cr_setup_enabled:
                 LoadLinkStatus()
 
                 UsbCopySaveButton.Enabled = True
-                RetryButton.Enabled = False
+                CheckCompletionButton.Enabled = False
 
 
             End If
@@ -469,8 +469,8 @@ cr_setup_enabled:
 
             ' Skipped by the GoTo when the Files folder holds files; a missing or empty folder
             ' disables starting.
-            StartButton.Enabled = False
-            ReadyPage.Enabled = False
+            UsbCopyLoadButton.Enabled = False
+            RecordAddPage.Enabled = False
 
 filesFound:
 
@@ -489,9 +489,9 @@ filesFound:
             ' Both unresolved lists are needed before the destination can go on; otherwise it
             ' stays at step 4.
             If listsExist = False Then
-                ReadyPage.Enabled = False
+                RecordAddPage.Enabled = False
 
-                CompletePage.Enabled = False
+                FileCopyPage.Enabled = False
                 SetStepMessage(4)
 
             Else
@@ -501,8 +501,8 @@ filesFound:
 
                     If files.Length <> Nothing Then
                         '// 症状は新規にセットアップするのでなく既存項目の復元でいいかとメッセージ表示
-                        StartButton.Enabled = True
-                        WizardTabs.SelectedTab = CompletePage
+                        UsbCopyLoadButton.Enabled = True
+                        WizardTabs.SelectedTab = FileCopyPage
                         SetStepMessage(11)
 
                     End If
@@ -514,15 +514,15 @@ filesFound:
 
         If AppState.ExtraCount = 0 Then
 
-            ReadyPage.Enabled = False
+            RecordAddPage.Enabled = False
 
         Else
 
             ' The ready marker is checked last, so it overrides any tab chosen earlier.
             filePath = AppState.RecordFolder & "\" & AppState.ExeAndFileReadyName
             If System.IO.File.Exists(filePath) = True Then
-                ReadyPage.Enabled = True
-                WizardTabs.SelectedTab = ReadyPage
+                RecordAddPage.Enabled = True
+                WizardTabs.SelectedTab = RecordAddPage
                 SetStepMessage(13)
 
             End If

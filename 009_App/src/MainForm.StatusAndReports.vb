@@ -93,9 +93,9 @@ Partial Public Class MainForm
         ' the method exits earlier with the counters at 0 and the button text unchanged.
         If AppState.ScanEnd = 0 Then
             AppState.IsScanning = True
-            NextButton.Text = "無いファイル一覧" & vbCrLf & "全 " & AppState.ScanStart & "個 解決"
+            MissingFilesButton.Text = "無いファイル一覧" & vbCrLf & "全 " & AppState.ScanStart & "個 解決"
         Else
-            NextButton.Text = "無いファイル一覧" & vbCrLf & "未解決 " & AppState.ScanEnd & "  解決 " & AppState.ScanStart
+            MissingFilesButton.Text = "無いファイル一覧" & vbCrLf & "未解決 " & AppState.ScanEnd & "  解決 " & AppState.ScanStart
         End If
     End Sub
 
@@ -351,10 +351,7 @@ Partial Public Class MainForm
             MsgBox(title & vbCrLf & expected & vbCrLf & actual)
         End If
     End Sub
-    ''' <summary>
-    ''' Wired to SetupButton.Click.
-    ''' </summary>
-    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles UsbSaveButton.Click
+    Private Sub UsbSaveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UsbSaveButton.Click
         InitializeForm()
 
     End Sub
@@ -381,7 +378,7 @@ Partial Public Class MainForm
         _canRefresh = True
 
     End Sub
-    Private Sub OnToggleClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetButton.Click
+    Private Sub DeleteAllWorkDataButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteAllWorkDataButton.Click
         ' This flag is set here and not reset by this handler.
         _isRecordMerged = True
         ' _dataKept is true during ClearMovedData only when ExtraCount is 0, and it is cleared
@@ -400,7 +397,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
+    Private Sub StartOverButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StartOverButton.Click
 
         _dataKept = False
         ' Unlike the merge handler, the value set here is left in place after ClearMovedData
@@ -410,7 +407,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnRecheckRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportButton.Click
+    Private Sub DeleteWorkDataOnlyButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteWorkDataOnlyButton.Click
         ' _dataKept is always true here, whatever ExtraCount is.
         _dataKept = True
         If AppState.ExtraCount = 0 Then _dataKept = True

@@ -634,9 +634,9 @@ Partial Public Class MainForm
         ' IsRunning becomes True only when no entry was read as unresolved.
         If AppState.CountY = 0 Then
             AppState.IsRunning = True
-            BackButton.Text = "無いEXE一覧" & vbCrLf & "全 " & AppState.CountX & "個 解決"
+            MissingExesButton.Text = "無いEXE一覧" & vbCrLf & "全 " & AppState.CountX & "個 解決"
         Else
-            BackButton.Text = "無いEXE一覧" & vbCrLf & "未解決 " & AppState.CountY & "  解決 " & AppState.CountX
+            MissingExesButton.Text = "無いEXE一覧" & vbCrLf & "未解決 " & AppState.CountY & "  解決 " & AppState.CountX
         End If
     End Sub
 End Class

@@ -363,10 +363,7 @@ next3:
 
     End Sub
 
-    ''' <summary>
-    ''' This runs when LoadInfoButton is clicked, not when the form is shown.
-    ''' </summary>
-    Private Sub HandleFormShown(sender As System.Object, e As System.EventArgs) Handles RecordLoadButton.Click
+    Private Sub RecordLoadButton_Click(sender As System.Object, e As System.EventArgs) Handles RecordLoadButton.Click
         'このボタンを押す時にはすでに2番目のコピー作業のヘルプ画面にいて、このボタンのメッセージ作成については1番目のコピー作業の中に書いてある
         InitializeState()
         UsbSaveButton.Enabled = True
@@ -436,7 +433,7 @@ next3:
         _canRefresh = True
     End Sub
 
-    Private Sub HandleCopyClick(sender As System.Object, e As System.EventArgs) Handles UsbLoadButton.Click
+    Private Sub UsbLoadButton_Click(sender As System.Object, e As System.EventArgs) Handles UsbLoadButton.Click
         'このボタンを押す時にはすでに5番目のコピー作業のヘルプ画面にいて、このボタンのメッセージ作成については2番目のコピー作業の中に書いてある
         ConfirmCopyRun()
         RefreshItemStatuses()
@@ -493,7 +490,7 @@ next3:
         BackupCopyFiles()
         BackupMiscFiles()
         CopyScriptFiles()
-        HelpButton.Enabled = True
+        FileCheckButton.Enabled = True
         SetStepMessage(5)
         PlayStepSound(0)
         _isStarted = True '各コピー作業画面を移動してきたか否かに使用(移動してきていたら初期化してはダメなので)

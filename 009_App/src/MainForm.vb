@@ -16,39 +16,35 @@ Partial Public Class MainForm
     Friend WithEvents RecordLoadButton As System.Windows.Forms.Button
     Friend WithEvents UsbLoadButton As System.Windows.Forms.Button
     Friend WithEvents UsbCopySaveButton As System.Windows.Forms.Button
-    Friend WithEvents StartButton As System.Windows.Forms.Button
+    Friend WithEvents UsbCopyLoadButton As System.Windows.Forms.Button
     Friend WithEvents DriveComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents ContentPanel As System.Windows.Forms.Panel
     Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
-    ''' <summary>
-    ''' Shadows hides the inherited Form.HelpButton property, so this name means the button only
-    ''' when the form is typed as MainForm.
-    ''' </summary>
-    Friend Shadows WithEvents HelpButton As System.Windows.Forms.Button
+    Friend WithEvents FileCheckButton As System.Windows.Forms.Button
     Friend WithEvents WizardTabs As System.Windows.Forms.TabControl
-    Friend WithEvents SourcePage As System.Windows.Forms.TabPage
-    Friend WithEvents TransferPage As System.Windows.Forms.TabPage
-    Friend WithEvents CompletePage As System.Windows.Forms.TabPage
-    Friend WithEvents NextButton As System.Windows.Forms.Button
-    Friend WithEvents BackButton As System.Windows.Forms.Button
+    Friend WithEvents ReadPage As System.Windows.Forms.TabPage
+    Friend WithEvents CheckPage As System.Windows.Forms.TabPage
+    Friend WithEvents FileCopyPage As System.Windows.Forms.TabPage
+    Friend WithEvents MissingFilesButton As System.Windows.Forms.Button
+    Friend WithEvents MissingExesButton As System.Windows.Forms.Button
     Friend WithEvents OverlayLabel As System.Windows.Forms.Label
-    Friend WithEvents CloseButton As System.Windows.Forms.Button
+    Friend WithEvents StartOverButton As System.Windows.Forms.Button
     Friend WithEvents FileDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents ReadyPage As System.Windows.Forms.TabPage
-    Friend WithEvents RetryButton As System.Windows.Forms.Button
-    Friend WithEvents ScanButton As System.Windows.Forms.Button
-    Friend WithEvents StopButton As System.Windows.Forms.Button
-    Friend WithEvents SaveButton As System.Windows.Forms.Button
-    Friend WithEvents ApplyButton As System.Windows.Forms.Button
-    Friend WithEvents ResetButton As System.Windows.Forms.Button
-    Friend WithEvents ExportButton As System.Windows.Forms.Button
+    Friend WithEvents RecordAddPage As System.Windows.Forms.TabPage
+    Friend WithEvents CheckCompletionButton As System.Windows.Forms.Button
+    Friend WithEvents BuildRecordsButton As System.Windows.Forms.Button
+    Friend WithEvents MergeRecordsButton As System.Windows.Forms.Button
+    Friend WithEvents DisplayTestButton As System.Windows.Forms.Button
+    Friend WithEvents FinalSetButton As System.Windows.Forms.Button
+    Friend WithEvents DeleteAllWorkDataButton As System.Windows.Forms.Button
+    Friend WithEvents DeleteWorkDataOnlyButton As System.Windows.Forms.Button
     Friend WithEvents StatusLabel As System.Windows.Forms.Label
     Friend WithEvents NoteLabel As System.Windows.Forms.Label
     Friend WithEvents SourceInfoLabel As System.Windows.Forms.Label
     Friend WithEvents DestinationInfoLabel As System.Windows.Forms.Label
-    Friend WithEvents OptionsButton As System.Windows.Forms.Button
+    Friend WithEvents QuitButton As System.Windows.Forms.Button
     Friend WithEvents UsageInfoLabel As System.Windows.Forms.Label
-    Friend WithEvents ConfirmButton As System.Windows.Forms.Button
+    Friend WithEvents SaveDataButton As System.Windows.Forms.Button
 
     Public _copyVersionText As String = "起動時刻コピー18年08月33日"
     Public _managerVersionText As String = "起動時刻管理18年03月34日"
@@ -128,40 +124,40 @@ Partial Public Class MainForm
         Me.RecordLoadButton = New System.Windows.Forms.Button()
         Me.UsbLoadButton = New System.Windows.Forms.Button()
         Me.UsbCopySaveButton = New System.Windows.Forms.Button()
-        Me.StartButton = New System.Windows.Forms.Button()
+        Me.UsbCopyLoadButton = New System.Windows.Forms.Button()
         Me.DriveComboBox = New System.Windows.Forms.ComboBox()
         Me.ContentPanel = New System.Windows.Forms.Panel()
-        Me.HelpButton = New System.Windows.Forms.Button()
+        Me.FileCheckButton = New System.Windows.Forms.Button()
         Me.RefreshTimer = New System.Windows.Forms.Timer(Me._components)
         Me.WizardTabs = New System.Windows.Forms.TabControl()
-        Me.SourcePage = New System.Windows.Forms.TabPage()
-        Me.CloseButton = New System.Windows.Forms.Button()
-        Me.TransferPage = New System.Windows.Forms.TabPage()
-        Me.NextButton = New System.Windows.Forms.Button()
-        Me.BackButton = New System.Windows.Forms.Button()
-        Me.CompletePage = New System.Windows.Forms.TabPage()
-        Me.ResetButton = New System.Windows.Forms.Button()
-        Me.RetryButton = New System.Windows.Forms.Button()
-        Me.ReadyPage = New System.Windows.Forms.TabPage()
-        Me.ConfirmButton = New System.Windows.Forms.Button()
-        Me.ExportButton = New System.Windows.Forms.Button()
-        Me.ApplyButton = New System.Windows.Forms.Button()
-        Me.SaveButton = New System.Windows.Forms.Button()
-        Me.StopButton = New System.Windows.Forms.Button()
-        Me.ScanButton = New System.Windows.Forms.Button()
+        Me.ReadPage = New System.Windows.Forms.TabPage()
+        Me.StartOverButton = New System.Windows.Forms.Button()
+        Me.CheckPage = New System.Windows.Forms.TabPage()
+        Me.MissingFilesButton = New System.Windows.Forms.Button()
+        Me.MissingExesButton = New System.Windows.Forms.Button()
+        Me.FileCopyPage = New System.Windows.Forms.TabPage()
+        Me.DeleteAllWorkDataButton = New System.Windows.Forms.Button()
+        Me.CheckCompletionButton = New System.Windows.Forms.Button()
+        Me.RecordAddPage = New System.Windows.Forms.TabPage()
+        Me.SaveDataButton = New System.Windows.Forms.Button()
+        Me.DeleteWorkDataOnlyButton = New System.Windows.Forms.Button()
+        Me.FinalSetButton = New System.Windows.Forms.Button()
+        Me.DisplayTestButton = New System.Windows.Forms.Button()
+        Me.MergeRecordsButton = New System.Windows.Forms.Button()
+        Me.BuildRecordsButton = New System.Windows.Forms.Button()
         Me.OverlayLabel = New System.Windows.Forms.Label()
         Me.FileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.StatusLabel = New System.Windows.Forms.Label()
         Me.NoteLabel = New System.Windows.Forms.Label()
         Me.SourceInfoLabel = New System.Windows.Forms.Label()
         Me.DestinationInfoLabel = New System.Windows.Forms.Label()
-        Me.OptionsButton = New System.Windows.Forms.Button()
+        Me.QuitButton = New System.Windows.Forms.Button()
         Me.UsageInfoLabel = New System.Windows.Forms.Label()
         Me.WizardTabs.SuspendLayout()
-        Me.SourcePage.SuspendLayout()
-        Me.TransferPage.SuspendLayout()
-        Me.CompletePage.SuspendLayout()
-        Me.ReadyPage.SuspendLayout()
+        Me.ReadPage.SuspendLayout()
+        Me.CheckPage.SuspendLayout()
+        Me.FileCopyPage.SuspendLayout()
+        Me.RecordAddPage.SuspendLayout()
         Me.SuspendLayout()
         '
         'UsbSaveButton
@@ -201,14 +197,14 @@ Partial Public Class MainForm
         Me.UsbCopySaveButton.Text = "使用ファイルを読み込んで" & vbCrLf & "USBに保存"
         Me.UsbCopySaveButton.UseVisualStyleBackColor = True
         '
-        'StartButton
+        'UsbCopyLoadButton
         '
-        Me.StartButton.Location = New System.Drawing.Point(8, 72)
-        Me.StartButton.Name = "ButtonUSBcopyファイル書込み"
-        Me.StartButton.Size = New System.Drawing.Size(240, 48)
-        Me.StartButton.TabIndex = 4
-        Me.StartButton.Text = "USBから読み込んで" & vbCrLf & "ファイル書込み"
-        Me.StartButton.UseVisualStyleBackColor = True
+        Me.UsbCopyLoadButton.Location = New System.Drawing.Point(8, 72)
+        Me.UsbCopyLoadButton.Name = "ButtonUSBcopyファイル書込み"
+        Me.UsbCopyLoadButton.Size = New System.Drawing.Size(240, 48)
+        Me.UsbCopyLoadButton.TabIndex = 4
+        Me.UsbCopyLoadButton.Text = "USBから読み込んで" & vbCrLf & "ファイル書込み"
+        Me.UsbCopyLoadButton.UseVisualStyleBackColor = True
         '
         'DriveComboBox
         '
@@ -227,15 +223,15 @@ Partial Public Class MainForm
         Me.ContentPanel.Size = New System.Drawing.Size(400, 312)
         Me.ContentPanel.TabIndex = 6
         '
-        'HelpButton
+        'FileCheckButton
         '
-        Me.HelpButton.Enabled = False
-        Me.HelpButton.Location = New System.Drawing.Point(8, 72)
-        Me.HelpButton.Name = "Buttonファイルがあるか調査"
-        Me.HelpButton.Size = New System.Drawing.Size(232, 48)
-        Me.HelpButton.TabIndex = 6
-        Me.HelpButton.Text = "ファイルがあるか調査"
-        Me.HelpButton.UseVisualStyleBackColor = True
+        Me.FileCheckButton.Enabled = False
+        Me.FileCheckButton.Location = New System.Drawing.Point(8, 72)
+        Me.FileCheckButton.Name = "Buttonファイルがあるか調査"
+        Me.FileCheckButton.Size = New System.Drawing.Size(232, 48)
+        Me.FileCheckButton.TabIndex = 6
+        Me.FileCheckButton.Text = "ファイルがあるか調査"
+        Me.FileCheckButton.UseVisualStyleBackColor = True
         '
         'RefreshTimer
         '
@@ -243,10 +239,10 @@ Partial Public Class MainForm
         '
         'WizardTabs
         '
-        Me.WizardTabs.Controls.Add(Me.SourcePage)
-        Me.WizardTabs.Controls.Add(Me.TransferPage)
-        Me.WizardTabs.Controls.Add(Me.CompletePage)
-        Me.WizardTabs.Controls.Add(Me.ReadyPage)
+        Me.WizardTabs.Controls.Add(Me.ReadPage)
+        Me.WizardTabs.Controls.Add(Me.CheckPage)
+        Me.WizardTabs.Controls.Add(Me.FileCopyPage)
+        Me.WizardTabs.Controls.Add(Me.RecordAddPage)
         Me.WizardTabs.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.WizardTabs.Location = New System.Drawing.Point(16, 128)
         Me.WizardTabs.Name = "TabControl1"
@@ -254,163 +250,163 @@ Partial Public Class MainForm
         Me.WizardTabs.Size = New System.Drawing.Size(400, 272)
         Me.WizardTabs.TabIndex = 7
         '
-        'SourcePage
+        'ReadPage
         '
-        Me.SourcePage.Controls.Add(Me.CloseButton)
-        Me.SourcePage.Controls.Add(Me.RecordLoadButton)
-        Me.SourcePage.Controls.Add(Me.UsbSaveButton)
-        Me.SourcePage.Location = New System.Drawing.Point(4, 30)
-        Me.SourcePage.Name = "TabPage読込"
-        Me.SourcePage.Padding = New System.Windows.Forms.Padding(3)
-        Me.SourcePage.Size = New System.Drawing.Size(392, 238)
-        Me.SourcePage.TabIndex = 0
-        Me.SourcePage.Text = "初期読込"
-        Me.SourcePage.UseVisualStyleBackColor = True
+        Me.ReadPage.Controls.Add(Me.StartOverButton)
+        Me.ReadPage.Controls.Add(Me.RecordLoadButton)
+        Me.ReadPage.Controls.Add(Me.UsbSaveButton)
+        Me.ReadPage.Location = New System.Drawing.Point(4, 30)
+        Me.ReadPage.Name = "TabPage読込"
+        Me.ReadPage.Padding = New System.Windows.Forms.Padding(3)
+        Me.ReadPage.Size = New System.Drawing.Size(392, 238)
+        Me.ReadPage.TabIndex = 0
+        Me.ReadPage.Text = "初期読込"
+        Me.ReadPage.UseVisualStyleBackColor = True
         '
-        'CloseButton
+        'StartOverButton
         '
-        Me.CloseButton.Location = New System.Drawing.Point(8, 128)
-        Me.CloseButton.Name = "Button初期読込やりなおし"
-        Me.CloseButton.Size = New System.Drawing.Size(232, 48)
-        Me.CloseButton.TabIndex = 2
-        Me.CloseButton.Text = "やりなおし（消去）"
-        Me.CloseButton.UseVisualStyleBackColor = True
+        Me.StartOverButton.Location = New System.Drawing.Point(8, 128)
+        Me.StartOverButton.Name = "Button初期読込やりなおし"
+        Me.StartOverButton.Size = New System.Drawing.Size(232, 48)
+        Me.StartOverButton.TabIndex = 2
+        Me.StartOverButton.Text = "やりなおし（消去）"
+        Me.StartOverButton.UseVisualStyleBackColor = True
         '
-        'TransferPage
+        'CheckPage
         '
-        Me.TransferPage.Controls.Add(Me.NextButton)
-        Me.TransferPage.Controls.Add(Me.BackButton)
-        Me.TransferPage.Controls.Add(Me.HelpButton)
-        Me.TransferPage.Controls.Add(Me.UsbLoadButton)
-        Me.TransferPage.Location = New System.Drawing.Point(4, 30)
-        Me.TransferPage.Name = "TabPage調査"
-        Me.TransferPage.Padding = New System.Windows.Forms.Padding(3)
-        Me.TransferPage.Size = New System.Drawing.Size(392, 238)
-        Me.TransferPage.TabIndex = 1
-        Me.TransferPage.Text = "有無調査"
-        Me.TransferPage.UseVisualStyleBackColor = True
+        Me.CheckPage.Controls.Add(Me.MissingFilesButton)
+        Me.CheckPage.Controls.Add(Me.MissingExesButton)
+        Me.CheckPage.Controls.Add(Me.FileCheckButton)
+        Me.CheckPage.Controls.Add(Me.UsbLoadButton)
+        Me.CheckPage.Location = New System.Drawing.Point(4, 30)
+        Me.CheckPage.Name = "TabPage調査"
+        Me.CheckPage.Padding = New System.Windows.Forms.Padding(3)
+        Me.CheckPage.Size = New System.Drawing.Size(392, 238)
+        Me.CheckPage.TabIndex = 1
+        Me.CheckPage.Text = "有無調査"
+        Me.CheckPage.UseVisualStyleBackColor = True
         '
-        'NextButton
+        'MissingFilesButton
         '
-        Me.NextButton.Enabled = False
-        Me.NextButton.Location = New System.Drawing.Point(8, 184)
-        Me.NextButton.Name = "Button無いファイル一覧"
-        Me.NextButton.Size = New System.Drawing.Size(232, 48)
-        Me.NextButton.TabIndex = 8
-        Me.NextButton.Text = "無いファイル一覧"
-        Me.NextButton.UseVisualStyleBackColor = True
+        Me.MissingFilesButton.Enabled = False
+        Me.MissingFilesButton.Location = New System.Drawing.Point(8, 184)
+        Me.MissingFilesButton.Name = "Button無いファイル一覧"
+        Me.MissingFilesButton.Size = New System.Drawing.Size(232, 48)
+        Me.MissingFilesButton.TabIndex = 8
+        Me.MissingFilesButton.Text = "無いファイル一覧"
+        Me.MissingFilesButton.UseVisualStyleBackColor = True
         '
-        'BackButton
+        'MissingExesButton
         '
-        Me.BackButton.Enabled = False
-        Me.BackButton.Location = New System.Drawing.Point(8, 128)
-        Me.BackButton.Name = "Button無いEXE一覧"
-        Me.BackButton.Size = New System.Drawing.Size(232, 48)
-        Me.BackButton.TabIndex = 7
-        Me.BackButton.Text = "無いEXE一覧"
-        Me.BackButton.UseVisualStyleBackColor = True
+        Me.MissingExesButton.Enabled = False
+        Me.MissingExesButton.Location = New System.Drawing.Point(8, 128)
+        Me.MissingExesButton.Name = "Button無いEXE一覧"
+        Me.MissingExesButton.Size = New System.Drawing.Size(232, 48)
+        Me.MissingExesButton.TabIndex = 7
+        Me.MissingExesButton.Text = "無いEXE一覧"
+        Me.MissingExesButton.UseVisualStyleBackColor = True
         '
-        'CompletePage
+        'FileCopyPage
         '
-        Me.CompletePage.Controls.Add(Me.ResetButton)
-        Me.CompletePage.Controls.Add(Me.RetryButton)
-        Me.CompletePage.Controls.Add(Me.UsbCopySaveButton)
-        Me.CompletePage.Controls.Add(Me.StartButton)
-        Me.CompletePage.Location = New System.Drawing.Point(4, 30)
-        Me.CompletePage.Name = "TabPageコピー"
-        Me.CompletePage.Size = New System.Drawing.Size(392, 238)
-        Me.CompletePage.TabIndex = 2
-        Me.CompletePage.Text = "ﾌｧｲﾙｺﾋﾟｰ"
-        Me.CompletePage.UseVisualStyleBackColor = True
+        Me.FileCopyPage.Controls.Add(Me.DeleteAllWorkDataButton)
+        Me.FileCopyPage.Controls.Add(Me.CheckCompletionButton)
+        Me.FileCopyPage.Controls.Add(Me.UsbCopySaveButton)
+        Me.FileCopyPage.Controls.Add(Me.UsbCopyLoadButton)
+        Me.FileCopyPage.Location = New System.Drawing.Point(4, 30)
+        Me.FileCopyPage.Name = "TabPageコピー"
+        Me.FileCopyPage.Size = New System.Drawing.Size(392, 238)
+        Me.FileCopyPage.TabIndex = 2
+        Me.FileCopyPage.Text = "ﾌｧｲﾙｺﾋﾟｰ"
+        Me.FileCopyPage.UseVisualStyleBackColor = True
         '
-        'ResetButton
+        'DeleteAllWorkDataButton
         '
-        Me.ResetButton.Location = New System.Drawing.Point(8, 184)
-        Me.ResetButton.Name = "Button作業データの全削除"
-        Me.ResetButton.Size = New System.Drawing.Size(240, 48)
-        Me.ResetButton.TabIndex = 6
-        Me.ResetButton.Text = "作業データの完全削除"
-        Me.ResetButton.UseVisualStyleBackColor = True
+        Me.DeleteAllWorkDataButton.Location = New System.Drawing.Point(8, 184)
+        Me.DeleteAllWorkDataButton.Name = "Button作業データの全削除"
+        Me.DeleteAllWorkDataButton.Size = New System.Drawing.Size(240, 48)
+        Me.DeleteAllWorkDataButton.TabIndex = 6
+        Me.DeleteAllWorkDataButton.Text = "作業データの完全削除"
+        Me.DeleteAllWorkDataButton.UseVisualStyleBackColor = True
         '
-        'RetryButton
+        'CheckCompletionButton
         '
-        Me.RetryButton.Location = New System.Drawing.Point(8, 128)
-        Me.RetryButton.Name = "Buttonコピー完了か確認"
-        Me.RetryButton.Size = New System.Drawing.Size(240, 48)
-        Me.RetryButton.TabIndex = 5
-        Me.RetryButton.Text = "コピー完了か確認"
-        Me.RetryButton.UseVisualStyleBackColor = True
+        Me.CheckCompletionButton.Location = New System.Drawing.Point(8, 128)
+        Me.CheckCompletionButton.Name = "Buttonコピー完了か確認"
+        Me.CheckCompletionButton.Size = New System.Drawing.Size(240, 48)
+        Me.CheckCompletionButton.TabIndex = 5
+        Me.CheckCompletionButton.Text = "コピー完了か確認"
+        Me.CheckCompletionButton.UseVisualStyleBackColor = True
         '
-        'ReadyPage
+        'RecordAddPage
         '
-        Me.ReadyPage.Controls.Add(Me.ConfirmButton)
-        Me.ReadyPage.Controls.Add(Me.ExportButton)
-        Me.ReadyPage.Controls.Add(Me.ApplyButton)
-        Me.ReadyPage.Controls.Add(Me.SaveButton)
-        Me.ReadyPage.Controls.Add(Me.StopButton)
-        Me.ReadyPage.Controls.Add(Me.ScanButton)
-        Me.ReadyPage.Location = New System.Drawing.Point(4, 30)
-        Me.ReadyPage.Name = "TabPageレコード追加"
-        Me.ReadyPage.Size = New System.Drawing.Size(392, 238)
-        Me.ReadyPage.TabIndex = 3
-        Me.ReadyPage.Text = "ﾚｺｰﾄﾞ追加"
-        Me.ReadyPage.UseVisualStyleBackColor = True
+        Me.RecordAddPage.Controls.Add(Me.SaveDataButton)
+        Me.RecordAddPage.Controls.Add(Me.DeleteWorkDataOnlyButton)
+        Me.RecordAddPage.Controls.Add(Me.FinalSetButton)
+        Me.RecordAddPage.Controls.Add(Me.DisplayTestButton)
+        Me.RecordAddPage.Controls.Add(Me.MergeRecordsButton)
+        Me.RecordAddPage.Controls.Add(Me.BuildRecordsButton)
+        Me.RecordAddPage.Location = New System.Drawing.Point(4, 30)
+        Me.RecordAddPage.Name = "TabPageレコード追加"
+        Me.RecordAddPage.Size = New System.Drawing.Size(392, 238)
+        Me.RecordAddPage.TabIndex = 3
+        Me.RecordAddPage.Text = "ﾚｺｰﾄﾞ追加"
+        Me.RecordAddPage.UseVisualStyleBackColor = True
         '
-        'ConfirmButton
+        'SaveDataButton
         '
-        Me.ConfirmButton.Location = New System.Drawing.Point(264, 80)
-        Me.ConfirmButton.Name = "ButtonSaveData保存"
-        Me.ConfirmButton.Size = New System.Drawing.Size(120, 48)
-        Me.ConfirmButton.TabIndex = 11
-        Me.ConfirmButton.Text = "SaveData保存"
-        Me.ConfirmButton.UseVisualStyleBackColor = True
-        Me.ConfirmButton.Visible = False
+        Me.SaveDataButton.Location = New System.Drawing.Point(264, 80)
+        Me.SaveDataButton.Name = "ButtonSaveData保存"
+        Me.SaveDataButton.Size = New System.Drawing.Size(120, 48)
+        Me.SaveDataButton.TabIndex = 11
+        Me.SaveDataButton.Text = "SaveData保存"
+        Me.SaveDataButton.UseVisualStyleBackColor = True
+        Me.SaveDataButton.Visible = False
         '
-        'ExportButton
+        'DeleteWorkDataOnlyButton
         '
-        Me.ExportButton.Location = New System.Drawing.Point(8, 184)
-        Me.ExportButton.Name = "Button作業データの全削除2"
-        Me.ExportButton.Size = New System.Drawing.Size(240, 48)
-        Me.ExportButton.TabIndex = 10
-        Me.ExportButton.Text = "作業データのみ全削除"
-        Me.ExportButton.UseVisualStyleBackColor = True
+        Me.DeleteWorkDataOnlyButton.Location = New System.Drawing.Point(8, 184)
+        Me.DeleteWorkDataOnlyButton.Name = "Button作業データの全削除2"
+        Me.DeleteWorkDataOnlyButton.Size = New System.Drawing.Size(240, 48)
+        Me.DeleteWorkDataOnlyButton.TabIndex = 10
+        Me.DeleteWorkDataOnlyButton.Text = "作業データのみ全削除"
+        Me.DeleteWorkDataOnlyButton.UseVisualStyleBackColor = True
         '
-        'ApplyButton
+        'FinalSetButton
         '
-        Me.ApplyButton.Location = New System.Drawing.Point(8, 128)
-        Me.ApplyButton.Name = "Buttonレコード最終セット"
-        Me.ApplyButton.Size = New System.Drawing.Size(240, 48)
-        Me.ApplyButton.TabIndex = 9
-        Me.ApplyButton.Text = "レコード最終セット"
-        Me.ApplyButton.UseVisualStyleBackColor = True
+        Me.FinalSetButton.Location = New System.Drawing.Point(8, 128)
+        Me.FinalSetButton.Name = "Buttonレコード最終セット"
+        Me.FinalSetButton.Size = New System.Drawing.Size(240, 48)
+        Me.FinalSetButton.TabIndex = 9
+        Me.FinalSetButton.Text = "レコード最終セット"
+        Me.FinalSetButton.UseVisualStyleBackColor = True
         '
-        'SaveButton
+        'DisplayTestButton
         '
-        Me.SaveButton.Location = New System.Drawing.Point(264, 16)
-        Me.SaveButton.Name = "Button表示試験"
-        Me.SaveButton.Size = New System.Drawing.Size(120, 56)
-        Me.SaveButton.TabIndex = 8
-        Me.SaveButton.Text = "表示試験" & vbCrLf & "dummy"
-        Me.SaveButton.UseVisualStyleBackColor = True
-        Me.SaveButton.Visible = False
+        Me.DisplayTestButton.Location = New System.Drawing.Point(264, 16)
+        Me.DisplayTestButton.Name = "Button表示試験"
+        Me.DisplayTestButton.Size = New System.Drawing.Size(120, 56)
+        Me.DisplayTestButton.TabIndex = 8
+        Me.DisplayTestButton.Text = "表示試験" & vbCrLf & "dummy"
+        Me.DisplayTestButton.UseVisualStyleBackColor = True
+        Me.DisplayTestButton.Visible = False
         '
-        'StopButton
+        'MergeRecordsButton
         '
-        Me.StopButton.Location = New System.Drawing.Point(8, 72)
-        Me.StopButton.Name = "Buttonレコード情報合体"
-        Me.StopButton.Size = New System.Drawing.Size(240, 48)
-        Me.StopButton.TabIndex = 7
-        Me.StopButton.Text = "レコード情報合体"
-        Me.StopButton.UseVisualStyleBackColor = True
+        Me.MergeRecordsButton.Location = New System.Drawing.Point(8, 72)
+        Me.MergeRecordsButton.Name = "Buttonレコード情報合体"
+        Me.MergeRecordsButton.Size = New System.Drawing.Size(240, 48)
+        Me.MergeRecordsButton.TabIndex = 7
+        Me.MergeRecordsButton.Text = "レコード情報合体"
+        Me.MergeRecordsButton.UseVisualStyleBackColor = True
         '
-        'ScanButton
+        'BuildRecordsButton
         '
-        Me.ScanButton.Location = New System.Drawing.Point(8, 16)
-        Me.ScanButton.Name = "Buttonレコード情報作成"
-        Me.ScanButton.Size = New System.Drawing.Size(240, 48)
-        Me.ScanButton.TabIndex = 6
-        Me.ScanButton.Text = "レコード情報作成"
-        Me.ScanButton.UseVisualStyleBackColor = True
+        Me.BuildRecordsButton.Location = New System.Drawing.Point(8, 16)
+        Me.BuildRecordsButton.Name = "Buttonレコード情報作成"
+        Me.BuildRecordsButton.Size = New System.Drawing.Size(240, 48)
+        Me.BuildRecordsButton.TabIndex = 6
+        Me.BuildRecordsButton.Text = "レコード情報作成"
+        Me.BuildRecordsButton.UseVisualStyleBackColor = True
         '
         'OverlayLabel
         '
@@ -464,15 +460,15 @@ Partial Public Class MainForm
         Me.DestinationInfoLabel.TabIndex = 12
         Me.DestinationInfoLabel.Text = "コピー先"
         '
-        'OptionsButton
+        'QuitButton
         '
-        Me.OptionsButton.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.OptionsButton.Location = New System.Drawing.Point(296, 8)
-        Me.OptionsButton.Name = "Button一旦終了"
-        Me.OptionsButton.Size = New System.Drawing.Size(120, 32)
-        Me.OptionsButton.TabIndex = 13
-        Me.OptionsButton.Text = "一旦終了"
-        Me.OptionsButton.UseVisualStyleBackColor = True
+        Me.QuitButton.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.QuitButton.Location = New System.Drawing.Point(296, 8)
+        Me.QuitButton.Name = "Button一旦終了"
+        Me.QuitButton.Size = New System.Drawing.Size(120, 32)
+        Me.QuitButton.TabIndex = 13
+        Me.QuitButton.Text = "一旦終了"
+        Me.QuitButton.UseVisualStyleBackColor = True
         '
         'UsageInfoLabel
         '
@@ -490,7 +486,7 @@ Partial Public Class MainForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(431, 480)
         Me.Controls.Add(Me.UsageInfoLabel)
-        Me.Controls.Add(Me.OptionsButton)
+        Me.Controls.Add(Me.QuitButton)
         Me.Controls.Add(Me.DestinationInfoLabel)
         Me.Controls.Add(Me.SourceInfoLabel)
         Me.Controls.Add(Me.NoteLabel)
@@ -505,10 +501,10 @@ Partial Public Class MainForm
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "起動時刻管理のデータコピー"
         Me.WizardTabs.ResumeLayout(False)
-        Me.SourcePage.ResumeLayout(False)
-        Me.TransferPage.ResumeLayout(False)
-        Me.CompletePage.ResumeLayout(False)
-        Me.ReadyPage.ResumeLayout(False)
+        Me.ReadPage.ResumeLayout(False)
+        Me.CheckPage.ResumeLayout(False)
+        Me.FileCopyPage.ResumeLayout(False)
+        Me.RecordAddPage.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
     End Sub
