@@ -13,7 +13,7 @@ Public Class CommandLineLoader
     Public SupportedExtensions(5) As String
     Public TotalSeconds As Integer = 0
     Public ImageSize As Integer = 0
-    Private SilentOption As Boolean = False
+    Private TimeHasColon As Boolean = False
 
 
     '.exeを変えてテスト用にする
@@ -55,7 +55,7 @@ Public Class CommandLineLoader
         Dim err As Boolean = False
         If argFile = "" Then Exit Sub
         Dim flag_pickup As Boolean = fn_Pickup_File_OptionSigh(argFile) 'パラメータ取得
-        Dim flag_otherOption As Boolean
+        Dim flag_pathMoved As Boolean
         Dim moji As String
         'ファイル名が含まれている場合
         If flag_pickup = False Then
@@ -91,13 +91,13 @@ Public Class CommandLineLoader
 
             '先頭が「/」ならファイル名を前に移動
             If Mid(argFile, 1, 1) = "/" Then
-                flag_otherOption = False
+                flag_pathMoved = False
                 flag_readCommand = True
-                fn_Rebirth_File_Option(argFile, flag_otherOption) '最後尾に設定引数を設置してファイルを移動
+                fn_Rebirth_File_Option(argFile, flag_pathMoved) '最後尾に設定引数を設置してファイルを移動
                 If argFile = "" Then
                     err = True
                 End If
-                If flag_otherOption = False Then err = True
+                If flag_pathMoved = False Then err = True
             End If
 
         End If
@@ -227,10 +227,10 @@ Public Class CommandLineLoader
     End Sub
 
 
-    Private Sub Set_Timer(ByVal intsys_sec As Object)
+    Private Sub Set_Timer(ByVal timerFile As Object)
         ' Directory.Exists is checked first, so a folder name that passes the extension check
         ' still ends the program.
-        If System.IO.Directory.Exists(intsys_sec) = True Then
+        If System.IO.Directory.Exists(timerFile) = True Then
             'フォルダ
             With My.Forms.ClockForm
                 ._shouldExit = True
@@ -240,13 +240,13 @@ Public Class CommandLineLoader
                 End
             End With
         End If
-        If System.IO.File.Exists(intsys_sec) = True Then
-            Dim kato As String = Path.GetExtension(intsys_sec).ToLower
+        If System.IO.File.Exists(timerFile) = True Then
+            Dim kato As String = Path.GetExtension(timerFile).ToLower
             Select Case kato
                 Case ".wav"
-                    Open_Sound(intsys_sec)
+                    Open_Sound(timerFile)
                 Case ".bmp", ".dib", ".jpg", ".jpeg", ".jpe", ".jfif", ".gif", ".png", ".tif", ".tiff"
-                    Open_timer_image(intsys_sec)
+                    Open_timer_image(timerFile)
                 ' An extension that passed the list check but is neither WAV nor an image falls
                 ' back to the bundled sample image. The process ends when that image is missing.
                 Case Else
@@ -378,7 +378,7 @@ Public Class CommandLineLoader
     End Sub
 
     'パラメータの設定がある場合
-    Private Sub fn_Rebirth_File_Option(ByRef strArgument As String, ByRef SilentMode As Boolean)
+    Private Sub fn_Rebirth_File_Option(ByRef strArgument As String, ByRef pathMoved As Boolean)
         'ドライブ文字(C:\の":"の部分を得る)
         Dim workPoint As Integer = -1
         For i = 2 To Len(strArgument) - 1
@@ -389,13 +389,13 @@ Public Class CommandLineLoader
             End If
         Next
         If workPoint = -1 Then
-            SilentMode = False : Exit Sub
+            pathMoved = False : Exit Sub
         End If
         Dim work2 As String = Mid(strArgument, 1, workPoint - 1)
         Dim work3 As String = Mid(strArgument, workPoint, Len(strArgument) - workPoint + 1)
 
 
-        SilentMode = True
+        pathMoved = True
         strArgument = (work3 & " " & work2)
     End Sub
 
@@ -519,12 +519,12 @@ Public Class CommandLineLoader
                 ' A colon anywhere in a value of two or more characters switches TIMER to h:m:s
                 ' parsing. For example, "/TIMER=1:30" sets 90 seconds. The 秒 option always uses
                 ' Val, so "1:30" there gives 1.
-                SilentOption = False
+                TimeHasColon = False
                 If Len(after_a) >= 2 Then
                     For i2 = 1 To Len(after_a)
                         Dim moji3 As String = Mid(after_a, i2, 1)
                         If moji3 = ":" Then
-                            SilentOption = True
+                            TimeHasColon = True
                             i2 = 100000
                         End If
                     Next
@@ -548,7 +548,7 @@ Public Class CommandLineLoader
             Case "TIMER", "タイマー", "時間"
                 work2 = Val(strchi)
                 Dim ix As Integer = 0
-                If SilentOption = False Then
+                If TimeHasColon = False Then
                     Me.intTime = Val(strchi)
                     Me.TotalSeconds = Me.intTime
                 Else
