@@ -1730,10 +1730,10 @@ SaveDown:
     End Sub
 
     Private Sub MeasureSoundLength()
-        Timer1Disable()
+        TimeAlarmPlays()
     End Sub
 
-    Private Sub Timer1Disable()
+    Private Sub TimeAlarmPlays()
         TickTimer.Enabled = False
         My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
