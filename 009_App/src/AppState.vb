@@ -118,13 +118,13 @@ Module AppState
     End Structure
 
     Public Structure LinkRecord
-        Dim Source As String
-        Dim Target As String
-        Dim Extra As String
-        Dim Label As String
-        Dim Note As String
-        Dim IsValid As Boolean
-        Dim Key As String
+        Dim WindowsName As String
+        Dim ComputerName As String
+        Dim ProgramFilesFolder As String
+        Dim ProgramFilesX86Folder As String
+        Dim UserName As String
+        Dim Is32Bit As Boolean
+        Dim DesktopPath As String
     End Structure
 
     Public Enum ToggleState
@@ -167,9 +167,9 @@ Module AppState
     Public SearchIndex As Integer
     Public TempText As String
     Public ExtraCount As Integer
-    Public LinkRecordA As LinkRecord
-    Public LinkRecordB As LinkRecord
-    Public LinkRecordC As LinkRecord
+    Public ThisPc As LinkRecord
+    Public SourcePc As LinkRecord
+    Public DestinationPc As LinkRecord
     ''' <summary>
     ''' Compared with ExecutionRecord.FolderPath in AssignLinkTargets to find the player
     ''' program's group; SecondaryTarget does the same for the web program.

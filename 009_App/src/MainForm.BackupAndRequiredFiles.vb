@@ -55,8 +55,8 @@ Partial Public Class MainForm
 
         ' The label is chosen by priority: a different OS first, then a different PC name, then
         ' the user name.
-        If AppState.LinkRecordC.Source <> AppState.LinkRecordB.Source Then
-            s = AppState.LinkRecordB.Source
+        If AppState.DestinationPc.WindowsName <> AppState.SourcePc.WindowsName Then
+            s = AppState.SourcePc.WindowsName
             ' Padding keeps each suffix at full length for short names. For example, "7" gives "
             ' 7" for s2. "Windows 8.1" gives s3 = "8.1".
             s1 = VB.Right("   " & s, 1).ToUpper()
@@ -84,8 +84,8 @@ Partial Public Class MainForm
         End If
 
         Dim pc As String
-        If AppState.LinkRecordC.Target <> AppState.LinkRecordB.Target Then
-            pc = AppState.LinkRecordB.Target
+        If AppState.DestinationPc.ComputerName <> AppState.SourcePc.ComputerName Then
+            pc = AppState.SourcePc.ComputerName
             ' Only the first 7 characters of the PC name are used. For example, "DESKTOP-ABC"
             ' gives "PC_DESKTOPからコピー".
             If Len(pc) >= 7 Then
@@ -96,7 +96,7 @@ Partial Public Class MainForm
         End If
 
         ' This is reached only when the OS and PC names both match.
-        Dim us As String = AppState.LinkRecordB.Note & "からコピー"
+        Dim us As String = AppState.SourcePc.UserName & "からコピー"
         Return us
     End Function
 

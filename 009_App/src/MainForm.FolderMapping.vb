@@ -359,15 +359,15 @@ Partial Public Class MainForm
 
                 result = ProgramFilesPath & relativePath
                 typeName = folderType
-                ' The x86 folder is consulted only when LinkRecordB is valid and LinkRecordA is
+                ' The x86 folder is consulted only when SourcePc is 32-bit and ThisPc is
                 ' not. An existing x86 directory always wins. An existing x86 file wins unless
                 ' PreferProgramFiles is set, and then the Program Files path is returned whether
                 ' or not it exists.
-                If AppState.LinkRecordB.IsValid = False Then
+                If AppState.SourcePc.Is32Bit = False Then
                     Exit Select
                 End If
 
-                If AppState.LinkRecordA.IsValid = False Then
+                If AppState.ThisPc.Is32Bit = False Then
                     Dim 確r As String
                     確r = ProgramFilesX86Path & relativePath
 
@@ -436,8 +436,8 @@ Partial Public Class MainForm
 
                 '起動状況リストから、現在動作中のコンピュータのパスを取得。
                 Dim dm As String
-                dm = AppState.LinkRecordB.Key
-                ' Runs only when LinkRecordB.Key is longer than four characters. Example: dm
+                dm = AppState.SourcePc.DesktopPath
+                ' Runs only when SourcePc.DesktopPath is longer than four characters. Example: dm
                 ' "E:\A\B\C" gives gc "E:\A\B" and gp "E:\A". Then "E:\A\B\d.txt" lies in gc, so
                 ' ta is "\d.txt" and the result is dp2 & "\d.txt", where dp2 is the parent of this
                 ' PC's desktop. "E:\A\X\d.txt" lies in another folder of gp and gives dp3 &

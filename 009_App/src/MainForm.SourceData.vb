@@ -51,11 +51,11 @@ Partial Public Class MainForm
 
     Public Function TryResolveTargetPath(ByVal sourcePath As String, ByRef targetPath As String) As Boolean
         sourcePath = HostBridge.ProfilePath(sourcePath)
-        ' When ExtraCount is 1 and records A and B differ in PcName or CpuCount, no path is mapped
+        ' When ExtraCount is 1 and this PC and the source differ in Windows or computer name, no path is mapped
         ' and targetPath keeps whatever the caller passed in.
         If AppState.ExtraCount = 1 Then
-            If AppState.LinkRecordA.Source <> AppState.LinkRecordB.Source Or _
-               AppState.LinkRecordA.Target <> AppState.LinkRecordB.Target Then
+            If AppState.ThisPc.WindowsName <> AppState.SourcePc.WindowsName Or _
+               AppState.ThisPc.ComputerName <> AppState.SourcePc.ComputerName Then
                 Return False
             End If
         End If
@@ -615,11 +615,11 @@ Partial Public Class MainForm
             Directory.CreateDirectory(AppState.RecordInfoFolder)
         End If
 
-        ' Record C is used only when ExtraCount is 1 and C has a PcName. Then B and C are written;
-        ' otherwise A is written.
+        ' DestinationPc is used only when ExtraCount is 1 and it has a Windows name. Then SourcePc and
+        ' DestinationPc are written; otherwise ThisPc is written.
         Dim useOwnRecord As Boolean : useOwnRecord = True
         If AppState.ExtraCount = 1 Then
-            If AppState.LinkRecordC.Source <> "" Then useOwnRecord = False
+            If AppState.DestinationPc.WindowsName <> "" Then useOwnRecord = False
         End If
 
         'デスクトップのパス
@@ -639,26 +639,26 @@ Partial Public Class MainForm
 
         '------------------------------------------------------
         If useOwnRecord = True Then
-            writer.WriteLine(AppState.LinkRecordA.Source)
-            writer.WriteLine(AppState.LinkRecordA.Target)
-            writer.WriteLine(AppState.LinkRecordA.Note)
-            writer.WriteLine(AppState.LinkRecordA.Label)
-            writer.WriteLine(AppState.LinkRecordA.Extra)
+            writer.WriteLine(AppState.ThisPc.WindowsName)
+            writer.WriteLine(AppState.ThisPc.ComputerName)
+            writer.WriteLine(AppState.ThisPc.UserName)
+            writer.WriteLine(AppState.ThisPc.ProgramFilesX86Folder)
+            writer.WriteLine(AppState.ThisPc.ProgramFilesFolder)
             'Desktopパス
             writer.WriteLine(desktopPath)
 
-        ElseIf AppState.ExtraCount = 1 AndAlso AppState.LinkRecordC.Source <> "" Then
-            writer.WriteLine(AppState.LinkRecordB.Source)
-            writer.WriteLine(AppState.LinkRecordB.Target)
-            writer.WriteLine(AppState.LinkRecordB.Note)
-            writer.WriteLine(AppState.LinkRecordB.Label)
-            writer.WriteLine(AppState.LinkRecordB.Extra)
+        ElseIf AppState.ExtraCount = 1 AndAlso AppState.DestinationPc.WindowsName <> "" Then
+            writer.WriteLine(AppState.SourcePc.WindowsName)
+            writer.WriteLine(AppState.SourcePc.ComputerName)
+            writer.WriteLine(AppState.SourcePc.UserName)
+            writer.WriteLine(AppState.SourcePc.ProgramFilesX86Folder)
+            writer.WriteLine(AppState.SourcePc.ProgramFilesFolder)
             'Desktopパス
             writer.WriteLine(desktopPath)
 
-            writer.WriteLine(AppState.LinkRecordC.Source)
-            writer.WriteLine(AppState.LinkRecordC.Target)
-            writer.WriteLine(AppState.LinkRecordC.Note)
+            writer.WriteLine(AppState.DestinationPc.WindowsName)
+            writer.WriteLine(AppState.DestinationPc.ComputerName)
+            writer.WriteLine(AppState.DestinationPc.UserName)
         End If
 
         writer.WriteLine("END")

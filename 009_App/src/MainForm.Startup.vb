@@ -534,7 +534,7 @@ filesFound:
 
         sourceText = ""
 
-        sourceText = sourceText & AppState.LinkRecordB.Source & " " & AppState.LinkRecordB.Target & " " & AppState.LinkRecordB.Note
+        sourceText = sourceText & AppState.SourcePc.WindowsName & " " & AppState.SourcePc.ComputerName & " " & AppState.SourcePc.UserName
 
         If (sourceText = "" Or sourceText = "　　" Or sourceText = "  ") And isNewSetup = False Then
 
@@ -547,7 +547,7 @@ filesFound:
 
         destText = ""
 
-        destText = destText & AppState.LinkRecordC.Source & " " & AppState.LinkRecordC.Target & " " & AppState.LinkRecordC.Note
+        destText = destText & AppState.DestinationPc.WindowsName & " " & AppState.DestinationPc.ComputerName & " " & AppState.DestinationPc.UserName
 
         If destText = "" Or destText = "　　" Or destText = "  " Or isNewSetup = True Then
             '// 未定義
@@ -555,8 +555,8 @@ filesFound:
             destText = "－　－　－　－"
         End If
 
-        ' An empty g field alone shows the placeholder, even when c and f are set.
-        If AppState.LinkRecordC.Source = "" Then
+        ' An empty Windows name alone shows the placeholder, even when the other two names are set.
+        If AppState.DestinationPc.WindowsName = "" Then
 
             destText = "－　－　－　－"
 
@@ -566,7 +566,7 @@ filesFound:
 
 
         usageText = ""
-        usageText = usageText & AppState.LinkRecordA.Source & " " & AppState.LinkRecordA.Target & " " & AppState.LinkRecordA.Note
+        usageText = usageText & AppState.ThisPc.WindowsName & " " & AppState.ThisPc.ComputerName & " " & AppState.ThisPc.UserName
         UsageInfoLabel.Text = "使用コンピュータ:　　　" & usageText
 
         If AppState.ExtraCount = 0 Then

@@ -132,8 +132,8 @@ Partial Public Class MainForm
         Else
 
             writer.WriteLine(message) : writer.WriteLine(" ")
-            ' LinkRecordB is shown as the original PC and LinkRecordA as this PC.
-            Dim header$ = " 元のパソコン (" + AppState.LinkRecordB.Source + " , ユーザー名: " + AppState.LinkRecordB.Note + ") にあって" & vbCrLf & "このパソコン (" + AppState.LinkRecordA.Source + " , ユーザー名: " + AppState.LinkRecordA.Note + ")にないEXEファイル　:"
+            ' SourcePc is shown as the original PC and ThisPc as this PC.
+            Dim header$ = " 元のパソコン (" + AppState.SourcePc.WindowsName + " , ユーザー名: " + AppState.SourcePc.UserName + ") にあって" & vbCrLf & "このパソコン (" + AppState.ThisPc.WindowsName + " , ユーザー名: " + AppState.ThisPc.UserName + ")にないEXEファイル　:"
             writer.WriteLine(header) : writer.WriteLine(" ")
             For i = 0 To AppState.BackupProgramItems.Length - 1
                 With AppState.BackupProgramItems(i)
@@ -191,7 +191,7 @@ Partial Public Class MainForm
 
 
             writer.WriteLine(message) : writer.WriteLine(" ")
-            Dim header$ = " 元のパソコン (" + AppState.LinkRecordB.Source + " , ユーザー名: " + AppState.LinkRecordB.Note + ") にあって" & vbCrLf & "このパソコン (" + AppState.LinkRecordA.Source + " , ユーザー名: " + AppState.LinkRecordA.Note + ")にないファイル　:"
+            Dim header$ = " 元のパソコン (" + AppState.SourcePc.WindowsName + " , ユーザー名: " + AppState.SourcePc.UserName + ") にあって" & vbCrLf & "このパソコン (" + AppState.ThisPc.WindowsName + " , ユーザー名: " + AppState.ThisPc.UserName + ")にないファイル　:"
             writer.WriteLine(header) : writer.WriteLine(" ")
             For i = 0 To AppState.BackupFileItems.Length - 1
                 With AppState.BackupFileItems(i)
@@ -321,11 +321,11 @@ Partial Public Class MainForm
         End If
 
 
-        ' Side effect: the report headers read LinkRecordA.Source and UserName, so this must run
+        ' Side effect: the report headers read ThisPc.WindowsName and UserName, so this must run
         ' before the reports are saved.
-        AppState.LinkRecordA.Source = result
-        AppState.LinkRecordA.Target = My.Computer.Name
-        AppState.LinkRecordA.Note = Environment.UserName
+        AppState.ThisPc.WindowsName = result
+        AppState.ThisPc.ComputerName = My.Computer.Name
+        AppState.ThisPc.UserName = Environment.UserName
 
         Dim programFiles$ = HostBridge.WindowsFolder(Environment.SpecialFolder.ProgramFiles)
         Dim programFilesX86$ = programFiles + " (x86)"
@@ -334,11 +334,11 @@ Partial Public Class MainForm
         If Directory.Exists(programFilesX86) = False Then
             programFilesX86 = programFiles : programFiles = programFiles
         End If
-        AppState.LinkRecordA.Label = programFilesX86 : AppState.LinkRecordA.Extra = programFiles
-        If AppState.LinkRecordA.Extra = AppState.LinkRecordA.Label Then
-            AppState.LinkRecordA.IsValid = True
+        AppState.ThisPc.ProgramFilesX86Folder = programFilesX86 : AppState.ThisPc.ProgramFilesFolder = programFiles
+        If AppState.ThisPc.ProgramFilesFolder = AppState.ThisPc.ProgramFilesX86Folder Then
+            AppState.ThisPc.Is32Bit = True
         Else
-            AppState.LinkRecordA.IsValid = False
+            AppState.ThisPc.Is32Bit = False
         End If
 
         Return result

@@ -24,35 +24,35 @@ Partial Public Class MainForm
         '設定ファイルからコピー元情報の読み込み
         Line = objReader.ReadLine
         Line = objReader.ReadLine
-        AppState.LinkRecordB.Source = objReader.ReadLine    'Win
-        AppState.LinkRecordB.Target = objReader.ReadLine    'Comp
-        AppState.LinkRecordB.Note = objReader.ReadLine   'User
-        AppState.LinkRecordB.Label = objReader.ReadLine   'HD名
-        AppState.LinkRecordB.Extra = objReader.ReadLine   '動作コメント
+        AppState.SourcePc.WindowsName = objReader.ReadLine    'Win
+        AppState.SourcePc.ComputerName = objReader.ReadLine    'Comp
+        AppState.SourcePc.UserName = objReader.ReadLine   'User
+        AppState.SourcePc.ProgramFilesX86Folder = objReader.ReadLine   'HD名
+        AppState.SourcePc.ProgramFilesFolder = objReader.ReadLine   '動作コメント
         Line = objReader.ReadLine
         ' The check ignores case, so "END" or "End" here means no copy time was written, and "なし"
         ' is stored as the key.
         If (Line.ToLower) <> "end" Then
-            AppState.LinkRecordB.Key = Line    'USBデータに書き込んだコピータイム
+            AppState.SourcePc.DesktopPath = Line    'USBデータに書き込んだコピータイム
         Else
-            AppState.LinkRecordB.Key = "なし"    'END
+            AppState.SourcePc.DesktopPath = "なし"    'END
         End If
         ' The source record counts as valid only when the drive-name line and the action-comment
         ' line are identical.
-        If AppState.LinkRecordB.Label = AppState.LinkRecordB.Extra Then
-            AppState.LinkRecordB.IsValid = True
+        If AppState.SourcePc.ProgramFilesX86Folder = AppState.SourcePc.ProgramFilesFolder Then
+            AppState.SourcePc.Is32Bit = True
         Else
-            AppState.LinkRecordB.IsValid = False
+            AppState.SourcePc.Is32Bit = False
         End If
 
         'コピー先情報
         Dim dd As AppState.LinkRecord   '設定ファイルから読み取る場合の変数
         bk = False    'コピー元部分だけの設定ファイルか
         Try
-            dd.Source = objReader.ReadLine    'Win
-            dd.Target = objReader.ReadLine    'Comp
-            dd.Note = objReader.ReadLine   'User
-            If dd.Source Is Nothing Then
+            dd.WindowsName = objReader.ReadLine    'Win
+            dd.ComputerName = objReader.ReadLine    'Comp
+            dd.UserName = objReader.ReadLine   'User
+            If dd.WindowsName Is Nothing Then
                 bk = True    'コピー元部分だけの設定ファイルである
                 _dataReady = True
             End If
@@ -65,14 +65,14 @@ Partial Public Class MainForm
         ' The destination is blanked so it is not adopted. When a source is recorded and the
         ' joined source fields differ from the joined fields of the current computer, the current
         ' computer becomes the destination instead.
-        If (dd.Source IsNot Nothing) AndAlso (dd.Source.ToLower) = ("END").ToLower Then     'すでに完了していた時
-            Dim fr As String = AppState.LinkRecordB.Source & AppState.LinkRecordB.Target & AppState.LinkRecordB.Note
-            Dim fd As String = AppState.LinkRecordA.Source & AppState.LinkRecordA.Target & AppState.LinkRecordA.Note
-            Dim fc As String = dd.Source & dd.Target & dd.Note
+        If (dd.WindowsName IsNot Nothing) AndAlso (dd.WindowsName.ToLower) = ("END").ToLower Then     'すでに完了していた時
+            Dim fr As String = AppState.SourcePc.WindowsName & AppState.SourcePc.ComputerName & AppState.SourcePc.UserName
+            Dim fd As String = AppState.ThisPc.WindowsName & AppState.ThisPc.ComputerName & AppState.ThisPc.UserName
+            Dim fc As String = dd.WindowsName & dd.ComputerName & dd.UserName
             _dataReady = True
-            dd.Source = ""    'コピー先を記録しない
-            If (AppState.LinkRecordB.Source <> "") AndAlso (Not fd = fr) Then
-                dd = AppState.LinkRecordA     '現在のコンピュータをコピー先とする
+            dd.WindowsName = ""    'コピー先を記録しない
+            If (AppState.SourcePc.WindowsName <> "") AndAlso (Not fd = fr) Then
+                dd = AppState.ThisPc     '現在のコンピュータをコピー先とする
             End If
         End If
 
@@ -83,25 +83,25 @@ Partial Public Class MainForm
         msj = vbCrLf
         msj = msj & vbCrLf
         msj = msj & "コピー元のコンピュータ　" & vbCrLf
-        msj = msj & "ウインドウズ名　" & AppState.LinkRecordB.Source & vbCrLf
-        msj = msj & "コンピュータ名　" & AppState.LinkRecordB.Target & vbCrLf
-        msj = msj & "ユーザー名　　　" & AppState.LinkRecordB.Note & vbCrLf
+        msj = msj & "ウインドウズ名　" & AppState.SourcePc.WindowsName & vbCrLf
+        msj = msj & "コンピュータ名　" & AppState.SourcePc.ComputerName & vbCrLf
+        msj = msj & "ユーザー名　　　" & AppState.SourcePc.UserName & vbCrLf
         msj = msj & vbCrLf
         msj = msj & "コピー先のコンピュータ　" & vbCrLf
-        msj = msj & "ウインドウズ名　" & dd.Source & vbCrLf
-        msj = msj & "コンピュータ名　" & dd.Target & vbCrLf
-        msj = msj & "ユーザー名　　　" & dd.Note & vbCrLf
+        msj = msj & "ウインドウズ名　" & dd.WindowsName & vbCrLf
+        msj = msj & "コンピュータ名　" & dd.ComputerName & vbCrLf
+        msj = msj & "ユーザー名　　　" & dd.UserName & vbCrLf
         msj = msj & vbCrLf
         msj = msj & "現在のコンピュータ　" & vbCrLf
-        msj = msj & "ウインドウズ名　" & AppState.LinkRecordA.Source & vbCrLf
-        msj = msj & "コンピュータ名　" & AppState.LinkRecordA.Target & vbCrLf
-        msj = msj & "ユーザー名　　　" & AppState.LinkRecordA.Note
+        msj = msj & "ウインドウズ名　" & AppState.ThisPc.WindowsName & vbCrLf
+        msj = msj & "コンピュータ名　" & AppState.ThisPc.ComputerName & vbCrLf
+        msj = msj & "ユーザー名　　　" & AppState.ThisPc.UserName
 
         ' aok stays True unless a destination is recorded and the source Windows name does not end
         ' in "//".
         Dim aok As Boolean = True '自分がコピー元かコピー先コンピュータかどうか
-        If (dd.Source <> "") AndAlso (dd.Source <> "END") Then    'コピー先が記録されている
-            Dim ff As String = Strings.Right(AppState.LinkRecordB.Source, 2)
+        If (dd.WindowsName <> "") AndAlso (dd.WindowsName <> "END") Then    'コピー先が記録されている
+            Dim ff As String = Strings.Right(AppState.SourcePc.WindowsName, 2)
             ' A source Windows name ending in "//" marks a simulated copy, so the identity check
             ' is skipped.
             If ff = "//" Then    '模擬コピー作業中
@@ -109,10 +109,10 @@ Partial Public Class MainForm
                 aok = False
                 ' A computer matches only when all three fields (Windows name, computer name and
                 ' user) are equal.
-                If (dd.Source = AppState.LinkRecordA.Source) AndAlso (dd.Target = AppState.LinkRecordA.Target) AndAlso (dd.Note = AppState.LinkRecordA.Note) Then    'コピー先が自分かどうか
+                If (dd.WindowsName = AppState.ThisPc.WindowsName) AndAlso (dd.ComputerName = AppState.ThisPc.ComputerName) AndAlso (dd.UserName = AppState.ThisPc.UserName) Then    'コピー先が自分かどうか
                     aok = True
                 End If
-                If (AppState.LinkRecordB.Source = AppState.LinkRecordA.Source) AndAlso (AppState.LinkRecordB.Target = AppState.LinkRecordA.Target) AndAlso (AppState.LinkRecordB.Note = AppState.LinkRecordA.Note) Then    'コピー元が自分かどうか
+                If (AppState.SourcePc.WindowsName = AppState.ThisPc.WindowsName) AndAlso (AppState.SourcePc.ComputerName = AppState.ThisPc.ComputerName) AndAlso (AppState.SourcePc.UserName = AppState.ThisPc.UserName) Then    'コピー元が自分かどうか
                     aok = True
                 End If
                 'コピー元でもコピー先でもなければ中止する
@@ -143,14 +143,14 @@ Partial Public Class MainForm
                 ' The recorded destination is adopted only when the destination lines were read
                 ' without an exception.
                 If bk = False Then
-                    AppState.LinkRecordC = dd     '記録した作業のコピー先を採用する
+                    AppState.DestinationPc = dd     '記録した作業のコピー先を採用する
                 End If
             End If
         End If
 
         ' ExtraCount of 1 makes the current computer the destination and overrides any recorded
         ' one.
-        If AppState.ExtraCount = 1 Then AppState.LinkRecordC = AppState.LinkRecordA
+        If AppState.ExtraCount = 1 Then AppState.DestinationPc = AppState.ThisPc
 
         Return True    'コピー元先を読み取った
     End Function

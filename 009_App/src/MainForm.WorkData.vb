@@ -446,21 +446,21 @@ next3:
         'ないときはすべてがクリアされるので大丈夫
         If _dataReady = True Then
             ' The question and BackupSettingsBeforeMerge run only when _dataReady is True.
-            ' Otherwise the copy steps below start without asking. The message shows LinkRecordB
-            ' as the source computer and LinkRecordA as the target.
+            ' Otherwise the copy steps below start without asking. The message shows SourcePc
+            ' as the source computer and ThisPc as the target.
             Dim b As String = ""
 
             b += "コピー元のコンピュータ　" & vbCrLf
 
-            b += "ウインドウズ名　" & AppState.LinkRecordB.Source & vbCrLf
-            b += "コンピュータ名　" & AppState.LinkRecordB.Target & vbCrLf
-            b += "ユーザー名　　　" & AppState.LinkRecordB.Note & vbCrLf
+            b += "ウインドウズ名　" & AppState.SourcePc.WindowsName & vbCrLf
+            b += "コンピュータ名　" & AppState.SourcePc.ComputerName & vbCrLf
+            b += "ユーザー名　　　" & AppState.SourcePc.UserName & vbCrLf
             b += vbCrLf
             b += "コピー先のコンピュータ　" & vbCrLf
 
-            b += "ウインドウズ名　" & AppState.LinkRecordA.Source & vbCrLf
-            b += "コンピュータ名　" & AppState.LinkRecordA.Target & vbCrLf
-            b += "ユーザー名　　　" & AppState.LinkRecordA.Note
+            b += "ウインドウズ名　" & AppState.ThisPc.WindowsName & vbCrLf
+            b += "コンピュータ名　" & AppState.ThisPc.ComputerName & vbCrLf
+            b += "ユーザー名　　　" & AppState.ThisPc.UserName
 
             b += vbCrLf & vbCrLf
             b += "上記のコンピュータ間でデータ移行しますか" & vbCrLf
@@ -503,18 +503,19 @@ next3:
     Private Function AreComputersSame() As Boolean
         DetectWindowsVersion()
         LoadComputerState()
-        ' Any difference in c, d, qi, f or g gives False. An empty LinkRecordB.Target or an empty
-        ' LinkRecordC.Source then forces True, whatever the comparisons found. Example: c is the same,
-        ' f differs, and both checked fields are non-empty; the result is False and ExtraCount
-        ' becomes 1. With LinkRecordB.Target empty, the same values give True and ExtraCount 0.
+        ' Any difference in the five fields gives False. An empty SourcePc.ComputerName or an empty
+        ' DestinationPc.WindowsName then forces True, whatever the comparisons found. Example: the
+        ' computer names match, the user names differ, and both checked fields are non-empty; the
+        ' result is False and ExtraCount becomes 1. With SourcePc.ComputerName empty, the same
+        ' values give True and ExtraCount 0.
         Dim g As Boolean = True
-        If AppState.LinkRecordB.Target <> AppState.LinkRecordA.Target Then g = False
-        If AppState.LinkRecordB.Label <> AppState.LinkRecordA.Label Then g = False
-        If AppState.LinkRecordB.Extra <> AppState.LinkRecordA.Extra Then g = False
-        If AppState.LinkRecordB.Note <> AppState.LinkRecordA.Note Then g = False
-        If AppState.LinkRecordB.Source <> AppState.LinkRecordA.Source Then g = False
-        If AppState.LinkRecordB.Target = "" Then g = True
-        If AppState.LinkRecordC.Source = "" Then g = True
+        If AppState.SourcePc.ComputerName <> AppState.ThisPc.ComputerName Then g = False
+        If AppState.SourcePc.ProgramFilesX86Folder <> AppState.ThisPc.ProgramFilesX86Folder Then g = False
+        If AppState.SourcePc.ProgramFilesFolder <> AppState.ThisPc.ProgramFilesFolder Then g = False
+        If AppState.SourcePc.UserName <> AppState.ThisPc.UserName Then g = False
+        If AppState.SourcePc.WindowsName <> AppState.ThisPc.WindowsName Then g = False
+        If AppState.SourcePc.ComputerName = "" Then g = True
+        If AppState.DestinationPc.WindowsName = "" Then g = True
         If g = True Then
             AppState.ExtraCount = 0
         End If
