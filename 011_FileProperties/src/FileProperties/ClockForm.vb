@@ -2108,8 +2108,8 @@ CopySound:
     End Sub
 
     Private Sub InitializeBaseSize()
-        _baseWidth = 466
-        _baseHeight = 320
+        _baseWidth = _initialWidth
+        _baseHeight = _initialHeight
         _scaleFactor = 1
     End Sub
 
@@ -2123,7 +2123,7 @@ CopySound:
         Dim controlFont As Font
         ' Coordinates are the InitializeComponent pixel values times _scaleFactor, which
         ' InitializeBaseSize sets to 1.
-        Me.ClientSize = New Size(466 * _scaleFactor, 320 * _scaleFactor)
+        Me.ClientSize = New Size(_initialWidth * _scaleFactor, _initialHeight * _scaleFactor)
         controlFont = New Font(Control.DefaultFont.Name, 15 * _fontScale * _scaleFactor)
 
         ClockPicture.Location = New Point(0 * _scaleFactor, 0 * _scaleFactor)
