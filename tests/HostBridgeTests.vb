@@ -47,9 +47,9 @@ Public Class HostBridgeTests
         SetProgramPath(Path.Combine(helpers, "各Exeのオプション作成1.exe"))
         _form = App.Options.My.MyProject.Forms.MainForm
         _form.Show()
-        _form.DropLabel.Text = report
-        _form.DebugCheckBox.Checked = True
-        _form.UseSslCheckBox.Checked = True
+        _form.Label挿入File名.Text = report
+        _form.CheckBoxファイルを開く.Checked = True
+        _form.CheckBoxフォルダを開く.Checked = True
 
         For i As Integer = 1 To 100
             If IO.File.Exists(opened) AndAlso IO.File.ReadAllLines(opened).Length = 2 Then Exit For

@@ -81,56 +81,56 @@ Public Class Options008Tests
     Public Sub ShortTimerBuildsItsOptionsAndStartsTheTimerWithThem()
         Dim form As MainForm = Open()
         Dim song As String = MusicFile("a b.wav")
-        form.DropLabel.Text = song
-        form.MainTabControl.SelectedTab = form.GeneralTab2
-        form.RetryUpDown.Value = 2
-        form.DelayUpDown.Value = 30
-        form.ModeRadioThree.Checked = True
-        form.ScaleRadioTwo.Checked = True
-        Assert.Equal("/専用短時間タイマー/時間02:30/滑らか/小", form.SearchTextBox.Text)
-        Assert.Contains("""" & song & """", form.UnitLabel.Text)
-        form.CancelButton2.PerformClick()
+        form.Label挿入File名.Text = song
+        form.TabControl1.SelectedTab = form.TabPage短時間タイマー
+        form.NumericUpDown短時間タイマー分.Value = 2
+        form.NumericUpDown短時間タイマー秒.Value = 30
+        form.RadioButton短時間タイマー滑らか.Checked = True
+        form.RadioButton短時間タイマー大きさ小.Checked = True
+        Assert.Equal("/専用短時間タイマー/時間02:30/滑らか/小", form.TextBox短時間タイマーOption.Text)
+        Assert.Contains("""" & song & """", form.Label短時間タイマ_実行FullString.Text)
+        form.Button短時間タイマー実行.PerformClick()
         Assert.Equal({song, "/専用短時間タイマー/時間02:30/滑らか/小"}, ArgsOf("短時間タイマー.exe"))
-        Assert.True(form.ExportButton.Enabled)
+        Assert.True(form.Button短時間タイマー記憶.Enabled)
     End Sub
 
     <Fact>
     Public Sub SimpleTimerBuildsTimerOrClockOptionsAndStartsTheTimer()
         Dim form As MainForm = Open()
-        form.MainTabControl.SelectedTab = form.LogTab
-        form.VerboseCheckBox.Checked = True
-        form.DelayInput.Value = 1
-        form.RetryCountInput.Value = 2
-        form.ThresholdInput.Value = 5
-        Assert.Equal("/専用簡易タイマー/TIMER01:02:05", form.PathTextBox2.Text)
-        Assert.Equal("1時間02分05秒間ｶｳﾝﾄ", form.ErrorLabel.Text)
-        form.ExpireEntriesCheckBox.Checked = True
-        Assert.False(form.VerboseCheckBox.Checked)
-        Assert.Equal("/専用簡易タイマー/CLOCK20:30:00", form.PathTextBox2.Text)
-        form.SaveButton.PerformClick()
+        form.TabControl1.SelectedTab = form.TabPage簡易タイマー
+        form.CheckBox簡易タイマー_タイマー時間.Checked = True
+        form.NumericUpDown簡易タイマー_タイマー時.Value = 1
+        form.NumericUpDown簡易タイマー_タイマー分.Value = 2
+        form.NumericUpDown簡易タイマー_タイマー秒.Value = 5
+        Assert.Equal("/専用簡易タイマー/TIMER01:02:05", form.TextBox簡易タイマーOption.Text)
+        Assert.Equal("1時間02分05秒間ｶｳﾝﾄ", form.Label簡易タイマー_タイマー時間.Text)
+        form.CheckBox簡易タイマー_終了時刻.Checked = True
+        Assert.False(form.CheckBox簡易タイマー_タイマー時間.Checked)
+        Assert.Equal("/専用簡易タイマー/CLOCK20:30:00", form.TextBox簡易タイマーOption.Text)
+        form.Button簡易タイマー実行.PerformClick()
         Assert.Equal({"/専用簡易タイマー/CLOCK20:30:00"}, ArgsOf("簡易タイマー.exe"))
-        Assert.True(form.BrowseButton.Enabled)
+        Assert.True(form.Button簡易タイマー記憶.Enabled)
     End Sub
 
     <Fact>
     Public Sub ShortMusicBuildsItsOptionsAndPlaysWithThem()
         Dim form As MainForm = Open()
         Dim song As String = MusicFile("a b.wav")
-        form.DropLabel.Text = song
-        form.MainTabControl.SelectedTab = form.AdvancedTab2
-        form.WholeSongCheckBox.Checked = False
-        form.ReadOnlyCheckBox.Checked = True
-        form.ScaleUpDown.Value = 1
-        form.QualityUpDown.Value = 30
-        form.TimeoutUpDown.Value = 20
-        form.MusicRepeatCheckBox.Checked = True
-        form.MusicRepeatBox.Value = 3
-        Assert.Equal("/専用短時音楽/開始時刻xx:01:30/演奏秒20/繰り返し3", form.FilterTextBox.Text)
-        form.WholeSongCheckBox.Checked = True
-        Assert.Equal("/専用短時音楽/開始時刻xx:01:30/終了まで", form.FilterTextBox.Text)
-        form.BrowseButton2.PerformClick()
+        form.Label挿入File名.Text = song
+        form.TabControl1.SelectedTab = form.TabPage短時音楽
+        form.CheckBox短時音楽_一曲全部.Checked = False
+        form.CheckBox短時音楽_開始時間.Checked = True
+        form.NumericUpDown短時音楽_開始分.Value = 1
+        form.NumericUpDown短時音楽_開始秒.Value = 30
+        form.NumericUpDown短時音楽_演奏秒.Value = 20
+        form.CheckBox短時音楽_繰り返し.Checked = True
+        form.NumericUpDown短時音楽_繰り返し.Value = 3
+        Assert.Equal("/専用短時音楽/開始時刻xx:01:30/演奏秒20/繰り返し3", form.TextBox短時音楽Option.Text)
+        form.CheckBox短時音楽_一曲全部.Checked = True
+        Assert.Equal("/専用短時音楽/開始時刻xx:01:30/終了まで", form.TextBox短時音楽Option.Text)
+        form.Button短時音楽実行.PerformClick()
         Assert.Equal({song, "/専用短時音楽/開始時刻xx:01:30/終了まで"}, ArgsOf("短時音楽再生.exe"))
-        Assert.True(form.ResetButton.Enabled)
+        Assert.True(form.Button短時音楽記憶.Enabled)
     End Sub
 
     <Fact>
@@ -139,54 +139,54 @@ Public Class Options008Tests
         Dim song As String = MusicFile("c.wav")
         Dim changes() As String = {"演奏秒,20", "開始位置,5", "終了位置,30", "繰り返し,3", "予備,0", "ファイル,""" & song & """"}
         File.WriteAllText(Path.Combine(AppData(), "Galrero", "DragDrop", "簡易音楽変更設定.dat"), String.Join(vbCrLf, changes) & vbCrLf)
-        form.MainTabControl.SelectedTab = form.AdvancedTab2
+        form.TabControl1.SelectedTab = form.TabPage短時音楽
         Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.Yes)
-        form.BrowseButton2.PerformClick()
+        form.Button短時音楽実行.PerformClick()
         answering.Stop()
         Assert.Equal("演奏中に修正した箇所を変更しますか", Messages.Single())
-        Assert.Equal(song, form.DropLabel.Text)
-        Assert.Equal("/専用短時音楽/演奏秒20/開始位置5/終了位置30/繰り返し3", form.FilterTextBox.Text)
+        Assert.Equal(song, form.Label挿入File名.Text)
+        Assert.Equal("/専用短時音楽/演奏秒20/開始位置5/終了位置30/繰り返し3", form.TextBox短時音楽Option.Text)
     End Sub
 
     <Fact>
     Public Sub ShortVideoTakesThePickedPositionAndStartsThePlayer()
         Dim form As MainForm = Open()
-        form.MainTabControl.SelectedTab = form.NetworkTab
-        form.ShortVideoStartSecondsUpDown.Value = 90
-        form.PageSizeInput.Value = 15
-        Dim picked As New MouseEventArgs(MouseButtons.Left, 1, form.PreviewImage.Width \ 2, form.PreviewImage.Height \ 4, 0)
-        Invoke(form, "OnPreviewMouseDown", form.PreviewImage, picked)
-        Assert.Equal("位置(50,25)", form.FooterLabel2.Text)
-        Assert.Equal("始 0:01:30 ～ 終 0:01:45", form.VideoSecondsLabel.Text)
-        Assert.Equal("/専用短時動画/開始秒90/再生秒15/透明度80/位置x50/位置y25/大きさ35", form.SearchTextBox2.Text)
-        form.RefreshButton.PerformClick()
+        form.TabControl1.SelectedTab = form.TabPage短時動画
+        form.NumericUpDown短時動画_開始秒.Value = 90
+        form.NumericUpDown短時動画_再生秒.Value = 15
+        Dim picked As New MouseEventArgs(MouseButtons.Left, 1, form.PictureBox短時動画位置.Width \ 2, form.PictureBox短時動画位置.Height \ 4, 0)
+        Invoke(form, "OnPreviewMouseDown", form.PictureBox短時動画位置, picked)
+        Assert.Equal("位置(50,25)", form.Label短時動画_座標.Text)
+        Assert.Equal("始 0:01:30 ～ 終 0:01:45", form.Label動画秒.Text)
+        Assert.Equal("/専用短時動画/開始秒90/再生秒15/透明度80/位置x50/位置y25/大きさ35", form.TextBox短時動画Option.Text)
+        form.Button短時動画実行.PerformClick()
         Assert.Equal({"/専用短時動画/開始秒90/再生秒15/透明度80/位置x50/位置y25/大きさ35"}, ArgsOf("短時動画再生.exe"))
-        Assert.True(form.ClearButton.Enabled)
+        Assert.True(form.Button短時動画記憶.Enabled)
     End Sub
 
     <Fact>
     Public Sub RecordingKeepsWhatWasStartedOnceToCrossOutOrClear()
         Dim form As MainForm = Open()
-        form.MainTabControl.SelectedTab = form.GeneralTab2
-        form.CancelButton2.PerformClick()
+        form.TabControl1.SelectedTab = form.TabPage短時間タイマー
+        form.Button短時間タイマー実行.PerformClick()
         Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.OK)
-        form.ExportButton.PerformClick()
-        Assert.Equal("✔　短時間タイマー" & vbCrLf & "ファイル指定なし" & vbCrLf & " /専用短時間タイマー/時間05:00" & vbCrLf & vbCrLf, form.NameTextBox.Text)
-        Assert.Same(form.GeneralTab, form.MainTabControl.SelectedTab)
-        Assert.True(form.DeleteButton.Enabled)
-        form.MainTabControl.SelectedTab = form.GeneralTab2
-        form.CancelButton2.PerformClick()
-        form.ExportButton.PerformClick()
+        form.Button短時間タイマー記憶.PerformClick()
+        Assert.Equal("✔　短時間タイマー" & vbCrLf & "ファイル指定なし" & vbCrLf & " /専用短時間タイマー/時間05:00" & vbCrLf & vbCrLf, form.TextBox記録.Text)
+        Assert.Same(form.TabPage送る, form.TabControl1.SelectedTab)
+        Assert.True(form.Button送って終了.Enabled)
+        form.TabControl1.SelectedTab = form.TabPage短時間タイマー
+        form.Button短時間タイマー実行.PerformClick()
+        form.Button短時間タイマー記憶.PerformClick()
         answering.Stop()
         Assert.Equal("ファイル/オプションの組み合わせがすでに記録されています", Messages.Last())
-        Assert.Equal(4, form.NameTextBox.Lines.Length - 1)
-        Dim mark As Point = form.NameTextBox.GetPositionFromCharIndex(0) + New Size(2, 2)
-        Invoke(form, "ToggleRecordCheckMark", form.NameTextBox, New MouseEventArgs(MouseButtons.Left, 1, mark.X, mark.Y, 0))
-        Assert.StartsWith("×　短時間タイマー", form.NameTextBox.Text)
-        form.MainTabControl.SelectedTab = form.GeneralTab
-        form.EditButton.PerformClick()
-        Assert.Equal("", form.NameTextBox.Text)
-        Assert.False(form.DeleteButton.Enabled)
+        Assert.Equal(4, form.TextBox記録.Lines.Length - 1)
+        Dim mark As Point = form.TextBox記録.GetPositionFromCharIndex(0) + New Size(2, 2)
+        Invoke(form, "ToggleRecordCheckMark", form.TextBox記録, New MouseEventArgs(MouseButtons.Left, 1, mark.X, mark.Y, 0))
+        Assert.StartsWith("×　短時間タイマー", form.TextBox記録.Text)
+        form.TabControl1.SelectedTab = form.TabPage送る
+        form.Button全部削除.PerformClick()
+        Assert.Equal("", form.TextBox記録.Text)
+        Assert.False(form.Button送って終了.Enabled)
     End Sub
 
     <Fact>
@@ -195,9 +195,9 @@ Public Class Options008Tests
         File.WriteAllText(kept, "")
         File.WriteAllText(Path.Combine(DataFolder, "保存NormalFile.dat"), String.Join(vbCrLf, {"header", kept, Path.Combine(Home, "gone.txt"), "なし", Path.Combine(Home, "Music"), kept, "", Path.Combine(Home, "Videos")}), Text.Encoding.Unicode)
         Dim form As MainForm = Open()
-        Assert.Same(form.AboutTab, form.MainTabControl.SelectedTab)
-        Assert.Equal("該当 2 / 総数 2", form.DragHintLabel.Text)
-        Assert.Equal({"1(1) /kept.txt", "2(2) /Music"}, form.DetailTextBox.Lines.Take(2))
+        Assert.Same(form.TabPageファイル読込, form.TabControl1.SelectedTab)
+        Assert.Equal("該当 2 / 総数 2", form.Label検索数.Text)
+        Assert.Equal({"1(1) /kept.txt", "2(2) /Music"}, form.RichTextBox_AllFileNameのみ.Lines.Take(2))
     End Sub
 
     ''' <summary>Desktop: a.txt, c.png and sub/b.txt, and a "Visual Studio…" folder that the search skips.</summary>
@@ -208,9 +208,9 @@ Public Class Options008Tests
         For Each name As String In {"a.txt", "c.png", "sub/b.txt", "Visual Studio 2019/x.txt"}
             File.WriteAllText(Path.Combine(desktop, name), "")
         Next
-        form.ProfileComboBox.SelectedItem = "デスクトップ"
-        Assert.True(form.ApplyButton2.Enabled)
-        form.ApplyButton2.PerformClick()
+        form.ComboBox検索フォルダ.SelectedItem = "デスクトップ"
+        Assert.True(form.Button検索開始.Enabled)
+        form.Button検索開始.PerformClick()
         Return desktop
     End Function
 
@@ -218,18 +218,18 @@ Public Class Options008Tests
     Public Sub SearchListsAFolderAndFiltersByExtension()
         Dim form As MainForm = Open()
         SearchDesktop(form)
-        Assert.Equal("該当 3 / 総数 3", form.DragHintLabel.Text)
-        Assert.Equal({"PNG", "TXT"}, form.SortComboBox.Items.Cast(Of String)())
-        form.SortComboBox.SelectedItem = "TXT"
-        Assert.Equal("「.txt」該当 2 / 総数 3", form.DragHintLabel.Text)
-        Assert.True(form.EnableCheckBox.Checked)
-        form.PathTextBox.Text = "png"
-        Assert.False(form.EnableCheckBox.Checked)
+        Assert.Equal("該当 3 / 総数 3", form.Label検索数.Text)
+        Assert.Equal({"PNG", "TXT"}, form.ComboBox拡張子.Items.Cast(Of String)())
+        form.ComboBox拡張子.SelectedItem = "TXT"
+        Assert.Equal("「.txt」該当 2 / 総数 3", form.Label検索数.Text)
+        Assert.True(form.CheckBox拡張子指定.Checked)
+        form.TextBox拡張子.Text = "png"
+        Assert.False(form.CheckBox拡張子指定.Checked)
         Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.Yes)
-        form.EnableCheckBox.Checked = True
+        form.CheckBox拡張子指定.Checked = True
         answering.Stop()
         Assert.Equal("再検索しますか", Messages.Single())
-        Assert.Equal("「.png」該当 1 / 総数 3", form.DragHintLabel.Text)
+        Assert.Equal("「.png」該当 1 / 総数 3", form.Label検索数.Text)
     End Sub
 
     <Fact>
@@ -237,39 +237,39 @@ Public Class Options008Tests
         Dim form As MainForm = Open()
         File.WriteAllText(Path.Combine(Home, "Desktop", "d.cs"), "")
         SearchDesktop(form)
-        form.PathTextBox.Text = "CS"
+        form.TextBox拡張子.Text = "CS"
         Dim answering As Windows.Forms.Timer = AnswerBoxes(DialogResult.Yes)
-        form.EnableCheckBox.Checked = True
+        form.CheckBox拡張子指定.Checked = True
         answering.Stop()
-        Assert.Equal("「.cs」該当 1 / 総数 4", form.DragHintLabel.Text)
+        Assert.Equal("「.cs」該当 1 / 総数 4", form.Label検索数.Text)
     End Sub
 
     <Fact>
     Public Sub PickingALineInEitherListSelectsItsFile()
         Dim form As MainForm = Open()
         SearchDesktop(form)
-        PickLine(form, "HighlightParentheses", form.DetailTextBox, form.DetailTextBox.GetFirstCharIndexFromLine(1))
-        Dim picked As String = form.DropLabel.Text
+        PickLine(form, "HighlightParentheses", form.RichTextBox_AllFileNameのみ, form.RichTextBox_AllFileNameのみ.GetFirstCharIndexFromLine(1))
+        Dim picked As String = form.Label挿入File名.Text
         Assert.Equal(form.FoundFiles(2), picked)
-        Assert.Equal("挿入ファイル名", form.DropTargetLabel.Text)
-        form.AutoSaveCheckBox.Checked = False
-        PickLine(form, "SelectResultAtPoint", form.LogTextBox, 0)
-        Assert.Equal(form.FoundFiles(1), form.DropLabel.Text)
-        Assert.NotEqual(picked, form.DropLabel.Text)
+        Assert.Equal("挿入ファイル名", form.Label挿入File名Label.Text)
+        form.CheckBoxファイル名のみ.Checked = False
+        PickLine(form, "SelectResultAtPoint", form.RichTextBox_AllFile, 0)
+        Assert.Equal(form.FoundFiles(1), form.Label挿入File名.Text)
+        Assert.NotEqual(picked, form.Label挿入File名.Text)
     End Sub
 
     <Fact>
     Public Sub DroppingAFileOrItsShortcutSelectsTheFile()
         Dim form As MainForm = Open()
         Dim target As String = MusicFile("drop.wav")
-        Invoke(form, "OnFileDropped", form.DropLabel, Dropped(target))
-        Assert.Equal(target, form.DropLabel.Text)
-        form.DropLabel.Text = ""
+        Invoke(form, "OnFileDropped", form.Label挿入File名, Dropped(target))
+        Assert.Equal(target, form.Label挿入File名.Text)
+        form.Label挿入File名.Text = ""
         Dim link As WshShortcut = New WshShell().CreateShortcut(Path.Combine(Home, "drop.lnk"))
         link.TargetPath = target
         link.Save()
-        Invoke(form, "OnFileDropped", form.DropTargetLabel, Dropped(Path.Combine(Home, "drop.lnk")))
-        Assert.Equal(target, form.DropLabel.Text)
+        Invoke(form, "OnFileDropped", form.Label挿入File名Label, Dropped(Path.Combine(Home, "drop.lnk")))
+        Assert.Equal(target, form.Label挿入File名.Text)
     End Sub
 
     ''' <summary>An empty file of this name in Music.</summary>
@@ -293,13 +293,13 @@ Public Class Options008Tests
     Public Sub TheTwoOpenBoxesStartTheFileAndShowItInItsFolder()
         Environment.SetEnvironmentVariable("PATH", Helpers & ":" & SavedPath)
         Dim form As MainForm = Open()
-        form.DropLabel.Text = Path.Combine(Helpers, "tool.sh")
-        form.DebugCheckBox.Checked = True
+        form.Label挿入File名.Text = Path.Combine(Helpers, "tool.sh")
+        form.CheckBoxファイルを開く.Checked = True
         Assert.Equal({""}, ArgsOf("tool.sh"))
-        Assert.False(form.DebugCheckBox.Checked)
-        form.UseSslCheckBox.Checked = True
-        Assert.Equal({"/select," & form.DropLabel.Text}, ArgsOf("explorer.exe"))
-        Assert.False(form.UseSslCheckBox.Checked)
+        Assert.False(form.CheckBoxファイルを開く.Checked)
+        form.CheckBoxフォルダを開く.Checked = True
+        Assert.Equal({"/select," & form.Label挿入File名.Text}, ArgsOf("explorer.exe"))
+        Assert.False(form.CheckBoxフォルダを開く.Checked)
     End Sub
 
     <Fact>
@@ -309,13 +309,13 @@ Public Class Options008Tests
         Dim shipped As String = Path.Combine(MainFolder, "説明書", "＿各EXEのオプション説明書.txt")
         File.Copy(shipped, Path.Combine(help, Path.GetFileName(shipped)))      ' the manual that the suite ships
         Dim form As MainForm = Open()
-        form.ImportButton.PerformClick()
+        form.Button_説明書_オプション本体.PerformClick()
         Dim window As DescriptionForm = Application.OpenForms.OfType(Of DescriptionForm)().Single()
         Assert.Equal(File.ReadAllText(shipped), window.DescriptionBox.Text)
-        Assert.False(form.ImportButton.Enabled)
+        Assert.False(form.Button_説明書_オプション本体.Enabled)
         window.Close()
-        Assert.True(form.ImportButton.Enabled)
-        form.ImportButton.PerformClick()
+        Assert.True(form.Button_説明書_オプション本体.Enabled)
+        form.Button_説明書_オプション本体.PerformClick()
         Application.OpenForms.OfType(Of DescriptionForm)().Single().Close()
     End Sub
 
@@ -326,24 +326,24 @@ Public Class Options008Tests
         File.WriteAllText(request, "短時音楽")
         Dim form As MainForm = Open()
         Assert.False(File.Exists(request))
-        Assert.Equal("「.wma」該当 1 / 総数 2", form.DragHintLabel.Text)
-        PickLine(form, "HighlightParentheses", form.DetailTextBox, 0)
-        Assert.Equal(Path.Combine(Home, "Music", "a.wma"), form.DropLabel.Text)
-        Assert.Same(form.AdvancedTab2, form.MainTabControl.SelectedTab)
+        Assert.Equal("「.wma」該当 1 / 総数 2", form.Label検索数.Text)
+        PickLine(form, "HighlightParentheses", form.RichTextBox_AllFileNameのみ, 0)
+        Assert.Equal(Path.Combine(Home, "Music", "a.wma"), form.Label挿入File名.Text)
+        Assert.Same(form.TabPage短時音楽, form.TabControl1.SelectedTab)
     End Sub
 
     <Fact>
     Public Sub TabIconsSwitchTabsAndMarkTheMissingFile()
         Dim form As MainForm = Open()
         For Each pair As KeyValuePair(Of String, TabPage) In New Dictionary(Of String, TabPage) From {
-                {"SelectShortTimerTab", form.GeneralTab2}, {"SelectShortMusicTab", form.AdvancedTab2},
-                {"SelectShortVideoTab", form.NetworkTab}, {"SelectSimpleTimerTab", form.LogTab}, {"SelectOptionsTab", form.AboutTab}}
+                {"SelectShortTimerTab", form.TabPage短時間タイマー}, {"SelectShortMusicTab", form.TabPage短時音楽},
+                {"SelectShortVideoTab", form.TabPage短時動画}, {"SelectSimpleTimerTab", form.TabPage簡易タイマー}, {"SelectOptionsTab", form.TabPageファイル読込}}
             Invoke(form, pair.Key, form, EventArgs.Empty)
-            Assert.Same(pair.Value, form.MainTabControl.SelectedTab)
+            Assert.Same(pair.Value, form.TabControl1.SelectedTab)
         Next
         Invoke(form, "SelectShortVideoTab", form, EventArgs.Empty)
-        Assert.Equal(Color.Yellow, form.DropTargetLabel.BackColor)
-        Assert.StartsWith("""" & Helpers & "\短時動画再生.exe""", form.CacheSizeLabel.Text)
+        Assert.Equal(Color.Yellow, form.Label挿入File名Label.BackColor)
+        Assert.StartsWith("""" & Helpers & "\短時動画再生.exe""", form.Label短時動画_実行FullString.Text)
     End Sub
 
     ''' <summary>
@@ -353,7 +353,7 @@ Public Class Options008Tests
     ''' </summary>
     Private Function StartOptions(ByRef tabCentres() As Point) As Process
         Dim form As MainForm = Open()
-        tabCentres = Enumerable.Range(0, form.MainTabControl.TabCount).Select(Function(i) form.MainTabControl.Location + CType(form.MainTabControl.GetTabRect(i).Location, Size) + New Size(20, 10)).ToArray()
+        tabCentres = Enumerable.Range(0, form.TabControl1.TabCount).Select(Function(i) form.TabControl1.Location + CType(form.TabControl1.GetTabRect(i).Location, Size) + New Size(20, 10)).ToArray()
         form.Dispose()
         Application.DoEvents()
         Dim p As Process = StartExe(Path.Combine(Helpers, "各Exeのオプション作成1.exe"), "", Home)

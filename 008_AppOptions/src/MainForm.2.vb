@@ -6,17 +6,17 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     '短時間 フォーム
-    Friend WithEvents SortComboBox As System.Windows.Forms.ComboBox
-    Friend WithEvents MusicRepeatBox As System.Windows.Forms.NumericUpDown
-    Friend WithEvents MusicRepeatCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents ExtensionLabel As System.Windows.Forms.Label
-    Friend WithEvents PositionCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents WholeSongCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents SecondLabel As System.Windows.Forms.Label
-    Friend WithEvents StartSecondLabel As System.Windows.Forms.Label
-    Friend WithEvents ShortVideoStartSecondsUpDown As System.Windows.Forms.NumericUpDown
-    Friend WithEvents VideoSecondsLabel As System.Windows.Forms.Label
-    Friend WithEvents BlinkLabel As System.Windows.Forms.Label
+    Friend WithEvents ComboBox拡張子 As System.Windows.Forms.ComboBox
+    Friend WithEvents NumericUpDown短時音楽_繰り返し As System.Windows.Forms.NumericUpDown
+    Friend WithEvents CheckBox短時音楽_繰り返し As System.Windows.Forms.CheckBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox短時音楽_位置指定 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox短時音楽_一曲全部 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents NumericUpDown短時動画_開始秒 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label動画秒 As System.Windows.Forms.Label
+    Friend WithEvents LabelCombo点滅用 As System.Windows.Forms.Label
 
     ''' <summary>
     ''' The marker is written only when it is missing, so an existing CommandData.dat is never
@@ -46,17 +46,17 @@ Partial Public Class MainForm
         LoadVideoSettings()
         LoadSimpleSettings()
 
-        MainTabs.SelectedTab = LoggingTab   '　初期タブ 
+        TabControl2.SelectedTab = TabPage演奏時間   '　初期タブ 
 
         'ImageFileマークを確定
-        PrintImage.Image = CType(My.Resources.RegisteredFileMark.Clone, Image)
-        LogoPictureBox.Image = CType(PrintImage.Image.Clone, Image)
+        PictureBoxIcon_ファイル読み込み.Image = CType(My.Resources.RegisteredFileMark.Clone, Image)
+        PictureBox画像.Image = CType(PictureBoxIcon_ファイル読み込み.Image.Clone, Image)
 
-        ' These boxes take the same bounds as InputTextBox, so they sit on top of one another.
-        OutputTextBox.Location = InputTextBox.Location
-        OutputTextBox.Size = InputTextBox.Size
-        LogTextBox.Location = InputTextBox.Location     '起動用ボタン
-        LogTextBox.Size = InputTextBox.Size
+        ' These boxes take the same bounds as TextBoxAllFile, so they sit on top of one another.
+        TextBoxAllFileNameのみ.Location = TextBoxAllFile.Location
+        TextBoxAllFileNameのみ.Size = TextBoxAllFile.Size
+        RichTextBox_AllFile.Location = TextBoxAllFile.Location     '起動用ボタン
+        RichTextBox_AllFile.Size = TextBoxAllFile.Size
 
         '黒いファイルマークを作成して格納
         Dim モト黒いBitmap As New Bitmap(80, 80)
@@ -66,12 +66,12 @@ Partial Public Class MainForm
         Dim new黒ファイルサイズ As Integer = 40
         ' Centres the 40-pixel mark using the logo box size. For an 80x80 box this gives 20,20,
         ' the centre of the 80x80 bitmap.
-        Dim ファイル位置x As Integer = CInt(LogoPictureBox.Width / 2 - new黒ファイルサイズ / 2)
-        Dim ファイル位置y As Integer = CInt(LogoPictureBox.Height / 2 - new黒ファイルサイズ / 2)
+        Dim ファイル位置x As Integer = CInt(PictureBox画像.Width / 2 - new黒ファイルサイズ / 2)
+        Dim ファイル位置y As Integer = CInt(PictureBox画像.Height / 2 - new黒ファイルサイズ / 2)
 
         g.DrawImage(登録黒いbit, ファイル位置x, ファイル位置y, new黒ファイルサイズ, new黒ファイルサイズ)
         g.Dispose()
-        LogoPictureBox.Image = CType(モト黒いBitmap.Clone, Image)
+        PictureBox画像.Image = CType(モト黒いBitmap.Clone, Image)
 
 
         '短時間ファイル Mark画像
@@ -96,82 +96,82 @@ Partial Public Class MainForm
         MyBitmap.Dispose()
 
         '非表示のコントロール
-        DetailTextBox.Location = LogTextBox.Location
-        DetailTextBox.Size = LogTextBox.Size
-        DropLabel.Text = ""
-        DropTargetLabel.Text = "＊＊　　ファイルなし　：　「ファイル読込タブ」でファイルを選択して下さい　　＊＊"
+        RichTextBox_AllFileNameのみ.Location = RichTextBox_AllFile.Location
+        RichTextBox_AllFileNameのみ.Size = RichTextBox_AllFile.Size
+        Label挿入File名.Text = ""
+        Label挿入File名Label.Text = "＊＊　　ファイルなし　：　「ファイル読込タブ」でファイルを選択して下さい　　＊＊"
 
-        MainTabControl.SelectedTab = AboutTab
-        ProfileComboBox.SelectedItem = "登録ファイル一覧"
+        TabControl1.SelectedTab = TabPageファイル読込
+        ComboBox検索フォルダ.SelectedItem = "登録ファイル一覧"
         ' Runs the search once with "登録ファイル一覧" selected, so the list is filled at startup.
         OnSearchButtonClick(sender, e)
 
-        AutoSaveCheckBox.Checked = True  '簡易画面フォルダ表示
+        CheckBoxファイル名のみ.Checked = True  '簡易画面フォルダ表示
 
         ApplyPendingOption()
         _initialized = False
     End Sub
-    Private Sub EmptyHandlerOne(ByVal sender As Object, ByVal e As System.EventArgs) Handles GeneralTab2.Click
+    Private Sub EmptyHandlerOne(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時間タイマー.Click
     End Sub
-    Private Sub EmptyHandlerTwo(ByVal sender As Object, ByVal e As System.EventArgs) Handles AdvancedTab2.Click
+    Private Sub EmptyHandlerTwo(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時音楽.Click
     End Sub
-    Private Sub EmptyHandlerThree(ByVal sender As Object, ByVal e As System.EventArgs) Handles NetworkTab.Click
+    Private Sub EmptyHandlerThree(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時動画.Click
     End Sub
-    Private Sub EmptyHandlerFour(ByVal sender As Object, ByVal e As System.EventArgs) Handles LogTab.Click
+    Private Sub EmptyHandlerFour(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage簡易タイマー.Click
     End Sub
 
     ''' <summary>
     ''' Each command tab rebuilds its preview when shown. The file-dependent tabs also mark the drop
     ''' label when no file is chosen.
     ''' </summary>
-    Private Sub OnSelectedTabChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainTabControl.SelectedIndexChanged
+    Private Sub OnSelectedTabChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
 
         'ファイル読込 タブ展開時削除
         Dim タブ変更時のタブのテキスト As Boolean = False
-        If MainTabControl.SelectedTab.Name = Me.GeneralTab2.Name Then   'ファイル読込 タブ展開時削除 
+        If TabControl1.SelectedTab.Name = Me.TabPage短時間タイマー.Name Then   'ファイル読込 タブ展開時削除 
             UpdateTimerDisplay()
 
             ShowShortTimerCommand()  '見た目の設定
 
             タブ変更時のタブのテキスト = True
-        ElseIf MainTabControl.SelectedTab.Name = Me.AdvancedTab2.Name Then
+        ElseIf TabControl1.SelectedTab.Name = Me.TabPage短時音楽.Name Then
             UpdateLabels()
 
             ShowShortMusicCommand()  '見た目の設定
 
             タブ変更時のタブのテキスト = True
-        ElseIf MainTabControl.SelectedTab.Name = Me.NetworkTab.Name Then
+        ElseIf TabControl1.SelectedTab.Name = Me.TabPage短時動画.Name Then
             UpdateShortVideoSettings()
 
             ShowShortVideoCommand()  '見た目の設定
             タブ変更時のタブのテキスト = True
-        ElseIf MainTabControl.SelectedTab.Name = Me.LogTab.Name Then
+        ElseIf TabControl1.SelectedTab.Name = Me.TabPage簡易タイマー.Name Then
             ShowSimpleTimerCommand()
 
             ShowSimpleTimerCommand()  '見た目の設定
-        ElseIf MainTabControl.SelectedTab.Name = Me.GeneralTab.Name Then
+        ElseIf TabControl1.SelectedTab.Name = Me.TabPage送る.Name Then
             ' Delete is enabled only when the name has at least 10 characters.
-            If NameTextBox.Text.Length < 10 Then
-                DeleteButton.Enabled = False
+            If TextBox記録.Text.Length < 10 Then
+                Button送って終了.Enabled = False
             Else
-                DeleteButton.Enabled = True
+                Button送って終了.Enabled = True
 
             End If
 
         End If
 
         ' Colours are reset on every switch, so a warning from one tab does not stay on the next.
-        DropTargetLabel.BackColor = Control.DefaultBackColor
-        DropTargetLabel.ForeColor = Control.DefaultForeColor
+        Label挿入File名Label.BackColor = Control.DefaultBackColor
+        Label挿入File名Label.ForeColor = Control.DefaultForeColor
 
         If タブ変更時のタブのテキスト = True Then
-            If DropLabel.Text = "" Then
-                DropTargetLabel.BackColor = Color.Yellow
-                DropTargetLabel.ForeColor = Color.Red
+            If Label挿入File名.Text = "" Then
+                Label挿入File名Label.BackColor = Color.Yellow
+                Label挿入File名Label.ForeColor = Color.Red
             End If
         End If
 
-        DropTargetLabel.Refresh()
+        Label挿入File名Label.Refresh()
     End Sub
 
     ''' <summary>
@@ -262,8 +262,8 @@ Partial Public Class MainForm
         _shortTimerOptions.Category = "05:00"
         _shortTimerOptions.Width = 180
 
-        HeaderLabel2.Text = _shortTimerOptions.FileName
-        PreviewPictureBox.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerTitle).ToBitmap, Image)
+        Label短時間タイマーFileName.Text = _shortTimerOptions.FileName
+        PictureBoxIcon_短時間タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerTitle).ToBitmap, Image)
 
     End Sub
     Private Sub LoadMusicSettings()
@@ -276,17 +276,17 @@ Partial Public Class MainForm
         _musicSettings.Bitrate = 0
         _musicSettings.Channels = 15
 
-        ErrorLabel2.Text = _musicSettings.TrackTitle
-        IconPictureBox.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(ProgramPath).ToBitmap, Image)
+        Label短時音楽FileName.Text = _musicSettings.TrackTitle
+        PictureBoxIcon_短時音楽.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(ProgramPath).ToBitmap, Image)
 
         '　表示 秒時間の制御
 
-        PortInput.Value = _musicSettings.Channels
-        TimeoutInput.Value = _musicSettings.Bitrate
-        TimeoutInput.Minimum = 0
-        TimeoutInput.Maximum = _musicSettings.Channels - 1
-        PortInput.Minimum = _musicSettings.Bitrate + 1
-        PortInput.Maximum = 600   '初期化時自動入力を制限
+        NumericUpDown短時音楽_終了位置.Value = _musicSettings.Channels
+        NumericUpDown短時音楽_開始位置.Value = _musicSettings.Bitrate
+        NumericUpDown短時音楽_開始位置.Minimum = 0
+        NumericUpDown短時音楽_開始位置.Maximum = _musicSettings.Channels - 1
+        NumericUpDown短時音楽_終了位置.Minimum = _musicSettings.Bitrate + 1
+        NumericUpDown短時音楽_終了位置.Maximum = 600   '初期化時自動入力を制限
     End Sub
     Private Sub LoadVideoSettings()
         _conversionSettings.Caption = Path.GetFileName(PlayerPath)
@@ -300,16 +300,16 @@ Partial Public Class MainForm
         _conversionSettings.IsRepeat = False
         _conversionSettings.IsVisible = False
         _conversionSettings.IsActive = False
-        EmailLabel.Text = _conversionSettings.Caption
-        ThumbnailImage.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(PlayerPath).ToBitmap, Image)
+        Label短時動画FileName.Text = _conversionSettings.Caption
+        PictureBoxIcon_短時動画.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(PlayerPath).ToBitmap, Image)
     End Sub
     Private Sub LoadSimpleSettings()
 
         _simpleSettings.Key = Path.GetFileName(_playerPath)
         _simpleSettings.Value = _playerPath
 
-        StatusLabel2.Text = _simpleSettings.Key
-        CloseImage.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_playerPath).ToBitmap, Image)
+        Label簡易タイマーFileName.Text = _simpleSettings.Key
+        PictureBoxIcon_簡易タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_playerPath).ToBitmap, Image)
 
     End Sub
 
@@ -322,7 +322,7 @@ Partial Public Class MainForm
         ' In hand-edit mode the box text is shown as it stands, and no option is rebuilt from the
         ' settings. The caller has already stored it in Author.
         If タブ文字変更 = "Text書換から" Then
-            実行テキスト欄 = SearchTextBox.Text
+            実行テキスト欄 = TextBox短時間タイマーOption.Text
 
             GoTo 表示
         End If
@@ -370,7 +370,7 @@ Partial Public Class MainForm
 
         ' Author is assigned just before this write, so the TextChanged handler finds the same
         ' text and exits instead of re-entering with the hand-edit mode.
-        SearchTextBox.Text = 実行テキスト欄   '画面隠し
+        TextBox短時間タイマーOption.Text = 実行テキスト欄   '画面隠し
 
 表示:
         Dim Text As String = ""
@@ -382,18 +382,18 @@ Partial Public Class MainForm
 
         ' The preview lines are the program, the quoted file, then the options. The same two
         ' checkboxes drop the file and the options at launch.
-        If ShowHiddenCheckBox.Checked = False Then
-            If DropLabel.Text <> "" Then
-                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+        If CheckBox短時間タイマ_ファイルなし.Checked = False Then
+            If Label挿入File名.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & Label挿入File名.Text & 引数
             End If
         End If
 
-        If CompressCheckBox.Checked = False Then
-            If SearchTextBox.Text <> "" Then
-                Text = Text & vbNewLine & "  " & SearchTextBox.Text
+        If CheckBox短時間タイマ_コマンドなし.Checked = False Then
+            If TextBox短時間タイマーOption.Text <> "" Then
+                Text = Text & vbNewLine & "  " & TextBox短時間タイマーOption.Text
             End If
         End If
-        UnitLabel.Text = Text
+        Label短時間タイマ_実行FullString.Text = Text
 
     End Sub
     Private Sub ShowShortMusicCommand()
@@ -404,7 +404,7 @@ Partial Public Class MainForm
         Dim 実行テキスト欄 As String = "/専用短時音楽"   '一般
 
         If タブ文字変更 = "Text書換から" Then
-            実行テキスト欄 = FilterTextBox.Text
+            実行テキスト欄 = TextBox短時音楽Option.Text
 
             GoTo 表示
         End If
@@ -442,7 +442,7 @@ Partial Public Class MainForm
 
         _musicSettings.Genre = 実行テキスト欄
 
-        FilterTextBox.Text = 実行テキスト欄   '画面隠し
+        TextBox短時音楽Option.Text = 実行テキスト欄   '画面隠し
 
 表示:
         Dim Text As String = ""
@@ -450,18 +450,18 @@ Partial Public Class MainForm
         Dim 引数 As String = """"
         Text = 引数 & ProgramPath & 引数
 
-        If LoggingCheckBox.Checked = False Then
-            If DropLabel.Text <> "" Then
-                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+        If CheckBox短時音楽_ファイルなし.Checked = False Then
+            If Label挿入File名.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & Label挿入File名.Text & 引数
             End If
         End If
 
-        If NotifyCheckBox.Checked = False Then
-            If FilterTextBox.Text <> "" Then
-                Text = Text & vbNewLine & "  " & FilterTextBox.Text
+        If CheckBox短時音楽_コマンドなし.Checked = False Then
+            If TextBox短時音楽Option.Text <> "" Then
+                Text = Text & vbNewLine & "  " & TextBox短時音楽Option.Text
             End If
         End If
-        CountLabel2.Text = Text
+        Label短時音楽_実行FullString.Text = Text
     End Sub
     Private Sub ShowShortVideoCommand()
         ShowShortVideoCommand("通常")
@@ -471,7 +471,7 @@ Partial Public Class MainForm
         Dim 実行テキスト欄 As String = "/専用短時動画"   '一般
 
         If タブ文字変更 = "Text書換から" Then
-            実行テキスト欄 = SearchTextBox2.Text
+            実行テキスト欄 = TextBox短時動画Option.Text
 
             GoTo 表示
         End If
@@ -511,7 +511,7 @@ Partial Public Class MainForm
 
         _conversionSettings.Prefix = 実行テキスト欄
 
-        SearchTextBox2.Text = 実行テキスト欄   '画面隠し
+        TextBox短時動画Option.Text = 実行テキスト欄   '画面隠し
 
 
 表示:
@@ -520,18 +520,18 @@ Partial Public Class MainForm
         Dim 引数 As String = """"
         Text = 引数 & PlayerPath & 引数
 
-        If EnableCacheCheckBox.Checked = False Then
-            If DropLabel.Text <> "" Then
-                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+        If CheckBox短時動画_ファイルなし.Checked = False Then
+            If Label挿入File名.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & Label挿入File名.Text & 引数
             End If
         End If
 
-        If EnableLoggingCheckBox.Checked = False Then
-            If SearchTextBox2.Text <> "" Then
-                Text = Text & vbNewLine & "  " & SearchTextBox2.Text
+        If CheckBox短時動画_コマンドなし.Checked = False Then
+            If TextBox短時動画Option.Text <> "" Then
+                Text = Text & vbNewLine & "  " & TextBox短時動画Option.Text
             End If
         End If
-        CacheSizeLabel.Text = Text
+        Label短時動画_実行FullString.Text = Text
 
     End Sub
     Private Sub ShowSimpleTimerCommand()
@@ -542,7 +542,7 @@ Partial Public Class MainForm
         Dim 実行テキスト欄 As String = "/専用簡易タイマー"   '一般
 
         If タブ文字変更 = "Text書換から" Then
-            実行テキスト欄 = PathTextBox2.Text
+            実行テキスト欄 = TextBox簡易タイマーOption.Text
 
             GoTo 表示
         End If
@@ -561,7 +561,7 @@ Partial Public Class MainForm
         End If
 
         _simpleSettings.Group = 実行テキスト欄
-        PathTextBox2.Text = 実行テキスト欄
+        TextBox簡易タイマーOption.Text = 実行テキスト欄
 
 表示:
         Dim Text As String = ""
@@ -569,106 +569,106 @@ Partial Public Class MainForm
         Dim 引数 As String = """"
         Text = 引数 & _playerPath & 引数
 
-        If ConfirmCheckBox.Checked = False Then
-            If DropLabel.Text <> "" Then
-                Text = Text & vbNewLine & "  " & 引数 & DropLabel.Text & 引数
+        If CheckBox簡易タイマー_ファイルなし.Checked = False Then
+            If Label挿入File名.Text <> "" Then
+                Text = Text & vbNewLine & "  " & 引数 & Label挿入File名.Text & 引数
             End If
         End If
 
-        If ReadOnlyCheckBox2.Checked = False Then
-            If PathTextBox2.Text <> "" Then
-                Text = Text & vbNewLine & "  " & PathTextBox2.Text
+        If CheckBox簡易タイマー_コマンドなし.Checked = False Then
+            If TextBox簡易タイマーOption.Text <> "" Then
+                Text = Text & vbNewLine & "  " & TextBox簡易タイマーOption.Text
             End If
         End If
-        CountLabel.Text = Text
+        Label簡易タイマー_実行FullString.Text = Text
 
 
     End Sub
     '                短時間P3RadioButtonサイズ
-    Private Sub OnTimerSizeHuge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioThree.CheckedChanged
+    Private Sub OnTimerSizeHuge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ特大.CheckedChanged
         _shortTimerOptions.Height = 3
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnTimerSizeLarge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioFour.CheckedChanged
+    Private Sub OnTimerSizeLarge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ大.CheckedChanged
         _shortTimerOptions.Height = 2
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnTimerSizeMedium(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioOne.CheckedChanged
+    Private Sub OnTimerSizeMedium(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ普通.CheckedChanged
         _shortTimerOptions.Height = 1
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnTimerSizeSmall(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScaleRadioTwo.CheckedChanged
+    Private Sub OnTimerSizeSmall(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ小.CheckedChanged
         _shortTimerOptions.Height = 0
         ShowShortTimerCommand()
     End Sub
     '          短時間 OR 短時間P4'時間
-    Private Sub OnUltraSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioFour.CheckedChanged
+    Private Sub OnUltraSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー超滑らか.CheckedChanged
         _shortTimerOptions.Index = 1
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioThree.CheckedChanged
+    Private Sub OnSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー滑らか.CheckedChanged
         _shortTimerOptions.Index = 0
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnNormalSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioTwo.CheckedChanged
+    Private Sub OnNormalSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー普通.CheckedChanged
         _shortTimerOptions.Index = 2
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnRoughClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeRadioOne.CheckedChanged
+    Private Sub OnRoughClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー粗い.CheckedChanged
         _shortTimerOptions.Index = 3
         ShowShortTimerCommand()
     End Sub
     '               短時音楽P2再生
-    Private Sub OnSettingsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompressCheckBox.CheckedChanged
+    Private Sub OnSettingsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox短時間タイマ_コマンドなし.CheckedChanged
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnOptionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowHiddenCheckBox.CheckedChanged
+    Private Sub OnOptionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox短時間タイマ_ファイルなし.CheckedChanged
         ShowShortTimerCommand()
     End Sub
 
     '                短時間P2タイマー秒
-    Private Sub OnMinuteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetryUpDown.ValueChanged
+    Private Sub OnMinuteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown短時間タイマー分.ValueChanged
         ' -1 wraps to 59 and 60 to 0. Writing Value back raises ValueChanged again, and that
         ' second pass leaves the value unchanged.
-        Dim 秒設定 As Integer = System.Convert.ToInt32(RetryUpDown.Value)
+        Dim 秒設定 As Integer = System.Convert.ToInt32(NumericUpDown短時間タイマー分.Value)
         If 秒設定 = -1 Then 秒設定 = 59
         If 秒設定 = 60 Then 秒設定 = 0
 
-        RetryUpDown.Value = CType(秒設定, Decimal)
+        NumericUpDown短時間タイマー分.Value = CType(秒設定, Decimal)
 
         UpdateTimerDisplay()
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnSecondChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelayUpDown.ValueChanged
-        Dim 秒設定 As Integer = System.Convert.ToInt32(DelayUpDown.Value)
+    Private Sub OnSecondChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown短時間タイマー秒.ValueChanged
+        Dim 秒設定 As Integer = System.Convert.ToInt32(NumericUpDown短時間タイマー秒.Value)
         If 秒設定 = -1 Then 秒設定 = 50
         If 秒設定 = 60 Then 秒設定 = 0
 
-        DelayUpDown.Value = CType(秒設定, Decimal)
+        NumericUpDown短時間タイマー秒.Value = CType(秒設定, Decimal)
 
         UpdateTimerDisplay()
         ShowShortTimerCommand()
     End Sub
     Private Sub UpdateTimerDisplay()
         '時と分
-        Dim 終了時刻 As String = Strings.Right("00" & RetryUpDown.Value.ToString, 2) & ":" & Strings.Right("00" & DelayUpDown.Value.ToString, 2)
+        Dim 終了時刻 As String = Strings.Right("00" & NumericUpDown短時間タイマー分.Value.ToString, 2) & ":" & Strings.Right("00" & NumericUpDown短時間タイマー秒.Value.ToString, 2)
         _shortTimerOptions.Category = 終了時刻
-        HintLabel.Text = "ﾀｲﾏｰ時間 " & 終了時刻
+        Label短時間タイマー時間.Text = "ﾀｲﾏｰ時間 " & 終了時刻
 
         'タイマー秒へ書き込み
-        Dim タイマー秒 As Integer = System.Convert.ToInt32(RetryUpDown.Value * 60 + DelayUpDown.Value)
-        DescriptionLabel.Text = "( " & タイマー秒 & " 秒 )"
+        Dim タイマー秒 As Integer = System.Convert.ToInt32(NumericUpDown短時間タイマー分.Value * 60 + NumericUpDown短時間タイマー秒.Value)
+        Label短時間タイマー秒.Text = "( " & タイマー秒 & " 秒 )"
         _shortTimerOptions.Width = タイマー秒
 
         ShowShortTimerCommand()
 
     End Sub
     '                                Text書換テキスト欄
-    Private Sub OnTextAreaLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.MouseLeave
+    Private Sub OnTextAreaLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.MouseLeave
         ' Line breaks typed into the option box are removed once the pointer leaves, and only
         ' after an edit, so the command stays on one line.
         If _isDirty Then
-            Dim 文字列 As String = SearchTextBox.Text
+            Dim 文字列 As String = TextBox短時間タイマーOption.Text
             Dim 結果 As String = ""
 
             For i As Integer = 1 To Len(文字列)
@@ -676,19 +676,19 @@ Partial Public Class MainForm
                 If 文字 = vbCr Or 文字 = vbLf Then Continue For
                 結果 &= 文字
             Next
-            SearchTextBox.Text = 結果
+            TextBox短時間タイマーOption.Text = 結果
         End If
         ' Reset after the write above, because that write raises TextChanged, which sets the flag
         ' again whenever line breaks were removed.
         _isDirty = False
     End Sub
-    Private Sub OnNoteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.TextChanged
+    Private Sub OnNoteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.TextChanged
 
         ' Programmatic writes from ShowShortTimerCommand arrive here with Author already equal, so
         ' only a user edit gets past this check.
-        If _shortTimerOptions.Author = SearchTextBox.Text Then Exit Sub
+        If _shortTimerOptions.Author = TextBox短時間タイマーOption.Text Then Exit Sub
 
-        _shortTimerOptions.Author = SearchTextBox.Text
+        _shortTimerOptions.Author = TextBox短時間タイマーOption.Text
         ' The user's text is used as the command as it stands, so later option changes replace it
         ' only when the preview is rebuilt.
         ShowShortTimerCommand("Text書換から")
@@ -696,9 +696,9 @@ Partial Public Class MainForm
     End Sub
 
     '                　　ファイA
-    Private Sub OnPreviewPaint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CancelButton2.Paint
-        Dim フレーム幅 As Integer = CancelButton2.Width
-        Dim フレーム高さ As Integer = CancelButton2.Height
+    Private Sub OnPreviewPaint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時間タイマー実行.Paint
+        Dim フレーム幅 As Integer = Button短時間タイマー実行.Width
+        Dim フレーム高さ As Integer = Button短時間タイマー実行.Height
 
         Const 画像サイズ As Integer = 32
         Const ずれサイズ As Integer = 16
@@ -706,17 +706,17 @@ Partial Public Class MainForm
         Dim フレームy As Integer = CInt(フレーム高さ / 2 - 画像サイズ / 2)
         フレームx = フレームy
 
-        e.Graphics.DrawImage(PreviewPictureBox.Image, フレームx, フレームy)
+        e.Graphics.DrawImage(PictureBoxIcon_短時間タイマー.Image, フレームx, フレームy)
 
     End Sub
     '                　　起動ボタン
-    Private Sub OnLaunchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancelButton2.Click
+    Private Sub OnLaunchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時間タイマー実行.Click
         _clickCount = 0
 
         _shortTimerOptions.Description = ""     '　通信表示用
         _shortTimerOptions.Extension = ""  '　通信実行用
         Dim 引用符 As String = """"              '"F:\File"
-        Dim f As String = DropLabel.Text
+        Dim f As String = Label挿入File名.Text
         ' These placeholder texts count as no file.
         If f = "" Or f = "なし" Or f = "Fileなし" Or f = "ファイルなし" Then
             f = ""
@@ -735,11 +735,11 @@ Partial Public Class MainForm
         End If
         _shortTimerOptions.Extension = t      '　通信実行用
 
-        If CompressCheckBox.Checked = True Then
+        If CheckBox短時間タイマ_コマンドなし.Checked = True Then
             t = ""
             _shortTimerOptions.Extension = ""
         End If
-        If ShowHiddenCheckBox.Checked = True Then
+        If CheckBox短時間タイマ_ファイルなし.Checked = True Then
             f = ""
             _shortTimerOptions.Description = ""
         End If
@@ -749,7 +749,7 @@ Partial Public Class MainForm
         ' Description and Extension keep exactly what was sent, after the checkbox removals above.
         Process.Start(_shortTimerTitle, 送信)
 
-        ExportButton.Enabled = True
-        FlashControl(ExportButton)
+        Button短時間タイマー記憶.Enabled = True
+        FlashControl(Button短時間タイマー記憶)
     End Sub
 End Class

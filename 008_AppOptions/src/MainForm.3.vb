@@ -3,9 +3,9 @@ Imports System.IO
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub ApplySelectedFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProfileComboBox.SelectedIndexChanged
+    Private Sub ApplySelectedFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox検索フォルダ.SelectedIndexChanged
         Dim folderPath As String
-        Dim selectedName As String = ProfileComboBox.SelectedItem
+        Dim selectedName As String = ComboBox検索フォルダ.SelectedItem
         folderPath = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         Select Case selectedName
             Case "デスクトップ"
@@ -42,34 +42,34 @@ Partial Public Class MainForm
             Exit Sub
         End If
 HH10:
-        FooterLabel.Text = folderPath
+        LabelRootFolda.Text = folderPath
         CurrentFolder = folderPath
-        ApplyButton2.Enabled = True
-        EnableCheckBox.Enabled = True
-        DragHintLabel.Focus()
+        Button検索開始.Enabled = True
+        CheckBox拡張子指定.Enabled = True
+        Label検索数.Focus()
 
         Dim blinkWait As Integer
         blinkWait = 30
         ' The three blinks hold the UI thread for about 180 ms.
         For blinkCount As Integer = 1 To 3
-            ApplyButton2.BackColor = System.Drawing.Color.Red
-            ApplyButton2.Refresh()
+            Button検索開始.BackColor = System.Drawing.Color.Red
+            Button検索開始.Refresh()
             System.Threading.Thread.Sleep(blinkWait)
-            ApplyButton2.BackColor = System.Windows.Forms.Control.DefaultBackColor
-            ApplyButton2.Refresh()
+            Button検索開始.BackColor = System.Windows.Forms.Control.DefaultBackColor
+            Button検索開始.Refresh()
             System.Threading.Thread.Sleep(blinkWait)
         Next blinkCount
 
-        If AutoSaveCheckBox.Checked = True Then DetailTextBox.Focus() Else LogTextBox.Focus()
+        If CheckBoxファイル名のみ.Checked = True Then RichTextBox_AllFileNameのみ.Focus() Else RichTextBox_AllFile.Focus()
     End Sub
 
-    Private Sub OnSearchButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton2.Click
+    Private Sub OnSearchButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button検索開始.Click
         RunSearch()
     End Sub
     Private Sub RunSearch()
         Dim directories() As String
         Dim searchPath As System.String
-        LayoutPanel.Enabled = False
+        Panel検索.Enabled = False
         If CurrentFolder = "登録ファイル一覧" Then
             LoadFileList()
             GoTo HH20
@@ -79,13 +79,13 @@ HH10:
         Catch ex As Exception
 
             MsgBox("読み込めないフォルダが存在するので強制終了します")
-            LayoutPanel.Enabled = True
+            Panel検索.Enabled = True
             Exit Sub
 
         End Try
-        DragHintLabel.Text = "検索中 : しばらくお待ちください"
-        DragHintLabel.ForeColor = System.Drawing.Color.Red
-        DragHintLabel.Refresh()
+        Label検索数.Text = "検索中 : しばらくお待ちください"
+        Label検索数.ForeColor = System.Drawing.Color.Red
+        Label検索数.Refresh()
         ' Slot 0 is always left empty, and results start at index 1. The result list, the totals
         ' and BuildExtensionList all rely on this.
         ReDim FoundFiles(0)
@@ -102,17 +102,17 @@ HH10:
             If Len(skipPrefix) >= Len(System.IO.Path.GetFileName(searchPath)) OrElse _
             Mid(System.IO.Path.GetFileName(searchPath), 1, Len(skipPrefix)) <> skipPrefix Then
 
-                DragHintLabel.Text = "検索中 : しばらくお待ちください " & dirIndex & "/  " & directories.Length - 1 & " Dir"
-                DragHintLabel.Refresh()
+                Label検索数.Text = "検索中 : しばらくお待ちください " & dirIndex & "/  " & directories.Length - 1 & " Dir"
+                Label検索数.Refresh()
                 ' Events are pumped for each folder so that the right mouse button can be read as
                 ' a request to stop.
                 Application.DoEvents()
                 System.Threading.Thread.Sleep(50)
                 If Control.MouseButtons = MouseButtons.Right Then
                     If MsgBox("検索途中ですが終了しますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                        DragHintLabel.Text = "検索途中終了"
-                        DragHintLabel.Refresh()
-                        LayoutPanel.Enabled = True
+                        Label検索数.Text = "検索途中終了"
+                        Label検索数.Refresh()
+                        Panel検索.Enabled = True
                         Exit Sub
                     End If
                 End If
@@ -160,28 +160,28 @@ HH20:
         ShowSearchResults()
         _isMuted = True
 
-        LogTextBox.Refresh()
-        DetailTextBox.Refresh()
-        If SortComboBox.Items.Count >= 2 Then
-            SortComboBox.Enabled = True
+        RichTextBox_AllFile.Refresh()
+        RichTextBox_AllFileNameのみ.Refresh()
+        If ComboBox拡張子.Items.Count >= 2 Then
+            ComboBox拡張子.Enabled = True
             Dim blinkWait As Integer
             blinkWait = 30
-            With BlinkLabel
-                .Location = SortComboBox.Location
-                .Size = SortComboBox.Size
+            With LabelCombo点滅用
+                .Location = ComboBox拡張子.Location
+                .Size = ComboBox拡張子.Size
                 For blinkCount As Integer = 1 To 3
                     .Visible = True
                     .Refresh()
                     System.Threading.Thread.Sleep(blinkWait)
                     .Visible = False
-                    SortComboBox.Refresh()
+                    ComboBox拡張子.Refresh()
                     System.Threading.Thread.Sleep(blinkWait)
                 Next blinkCount
 
             End With
         End If
         ' RefreshResultsIfNeeded treats a disabled button as a finished search.
-        ApplyButton2.Enabled = False
+        Button検索開始.Enabled = False
     End Sub
     Private Function CollectAllFiles(ByVal folder As String) As String()
         Dim result As New System.Collections.Generic.List(Of String)
@@ -229,8 +229,8 @@ HH20:
                     _extensionFilters(extCount) = extension
                 End If
                 If fileIndex Mod 97 = 0 Then
-                    DragHintLabel.Text = "/検索中 : しばらくお待ちください " & extCount & " / " & fileIndex & "/  " & FoundFiles.Length - 1
-                    DragHintLabel.Refresh()
+                    Label検索数.Text = "/検索中 : しばらくお待ちください " & extCount & " / " & fileIndex & "/  " & FoundFiles.Length - 1
+                    Label検索数.Refresh()
                     Application.DoEvents()
                 End If
             End If
@@ -265,25 +265,25 @@ HH20:
 
             Next j
         Next pass
-        SortComboBox.Items.Clear()
+        ComboBox拡張子.Items.Clear()
         ' Index 0 is skipped because it holds the sorted empty sentinel.
         For j As Integer = 1 To extCount
-            SortComboBox.Items.Add(_extensionFilters(j))
+            ComboBox拡張子.Items.Add(_extensionFilters(j))
         Next j
     End Sub
     Private Sub ShowSearchResults()
         Dim matchCount As Integer
-        DragHintLabel.Text = "検索中 : しばらくお待ちください"
-        DragHintLabel.ForeColor = System.Drawing.Color.Orange
-        DragHintLabel.Refresh()
-        LayoutPanel.Enabled = False
-        LogTextBox.Enabled = False
-        DetailTextBox.Enabled = False
+        Label検索数.Text = "検索中 : しばらくお待ちください"
+        Label検索数.ForeColor = System.Drawing.Color.Orange
+        Label検索数.Refresh()
+        Panel検索.Enabled = False
+        RichTextBox_AllFile.Enabled = False
+        RichTextBox_AllFileNameのみ.Enabled = False
         Dim extFilter As String
         Dim allText As String = ""
         Dim nameText As String = ""
 
-        extFilter = PathTextBox.Text
+        extFilter = TextBox拡張子.Text
         If extFilter = "" Then GoTo GG10
         If extFilter = "*" Or extFilter = "*.*" Then GoTo GG10
         extFilter = extFilter.ToLower
@@ -292,7 +292,7 @@ HH20:
         If Mid(extFilter, 1, 1) <> "." Then extFilter = "." & extFilter
         matchCount = 0
         ' With the checkbox cleared, the typed filter is ignored and every entry is listed.
-        If EnableCheckBox.Checked = True Then GoTo GG20
+        If CheckBox拡張子指定.Checked = True Then GoTo GG20
 GG10:
         extFilter = ""
         ' The bound rounds the last index up to the next multiple of 5000. For example, 12,345
@@ -325,15 +325,15 @@ GG10:
                     End Try
 
                     If allIndex Mod 297 = 0 Then
-                        DragHintLabel.Text = "検索中 : しばらくお待ちください " & matchCount & " / " & allIndex & "/  " & FoundFiles.Length - 1
-                        DragHintLabel.Refresh()
+                        Label検索数.Text = "検索中 : しばらくお待ちください " & matchCount & " / " & allIndex & "/  " & FoundFiles.Length - 1
+                        Label検索数.Refresh()
                         Application.DoEvents()
 
                         If Control.MouseButtons = MouseButtons.Right Then
                             If MsgBox("検索途中ですが終了しますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                                DragHintLabel.Text = "検索途中終了"
-                                DragHintLabel.Refresh()
-                                LayoutPanel.Enabled = True
+                                Label検索数.Text = "検索途中終了"
+                                Label検索数.Refresh()
+                                Panel検索.Enabled = True
 
                                 allText += pathBuffer
                                 nameText += nameBuffer
@@ -389,15 +389,15 @@ GG20:
                     End Try
 
                     If matchIndex Mod 297 = 0 Then
-                        DragHintLabel.Text = "検索中 : しばらくお待ちください " & matchCount & " / " & matchIndex & "/  " & FoundFiles.Length - 1
-                        DragHintLabel.Refresh()
+                        Label検索数.Text = "検索中 : しばらくお待ちください " & matchCount & " / " & matchIndex & "/  " & FoundFiles.Length - 1
+                        Label検索数.Refresh()
                         Application.DoEvents()
 
                         If Control.MouseButtons = MouseButtons.Right Then
                             If MsgBox("検索途中ですが終了しますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                                DragHintLabel.Text = "検索途中終了"
-                                DragHintLabel.Refresh()
-                                LayoutPanel.Enabled = True
+                                Label検索数.Text = "検索途中終了"
+                                Label検索数.Refresh()
+                                Panel検索.Enabled = True
 
                                 allText += matchPathBuffer
                                 nameText += matchNameBuffer
@@ -424,47 +424,47 @@ GG20:
         GoTo GG40
 
 GG30:
-        DragHintLabel.Text = "検索途中終了"
-        DragHintLabel.Refresh()
+        Label検索数.Text = "検索途中終了"
+        Label検索数.Refresh()
         Application.DoEvents()
-        LogTextBox.Text = allText
+        RichTextBox_AllFile.Text = allText
         Application.DoEvents()
-        DetailTextBox.Text = nameText
+        RichTextBox_AllFileNameのみ.Text = nameText
         Application.DoEvents()
 
         GoTo GG60
 
 GG40:
         Application.DoEvents()
-        LogTextBox.Text = allText
+        RichTextBox_AllFile.Text = allText
         Application.DoEvents()
 
-        DetailTextBox.Text = nameText
+        RichTextBox_AllFileNameのみ.Text = nameText
         Application.DoEvents()
-        DragHintLabel.Text = ""
+        Label検索数.Text = ""
         If extFilter <> "" Then
-            DragHintLabel.Text = "「" & extFilter & "」"
+            Label検索数.Text = "「" & extFilter & "」"
         End If
-        LayoutPanel.Enabled = True
-        With DragHintLabel
+        Panel検索.Enabled = True
+        With Label検索数
             ' The total is one less than the array length because slot 0 is empty.
             .Text += "該当 " & matchCount & " / 総数 " & FoundFiles.Length - 1
         End With
 GG60:
-        DragHintLabel.BackColor = System.Windows.Forms.Control.DefaultBackColor
-        DragHintLabel.BackColor = AboutTab.BackColor
-        DragHintLabel.ForeColor = System.Windows.Forms.Control.DefaultForeColor
-        DragHintLabel.Refresh()
+        Label検索数.BackColor = System.Windows.Forms.Control.DefaultBackColor
+        Label検索数.BackColor = TabPageファイル読込.BackColor
+        Label検索数.ForeColor = System.Windows.Forms.Control.DefaultForeColor
+        Label検索数.Refresh()
         Application.DoEvents()
-        LogTextBox.Enabled = True
-        DetailTextBox.Enabled = True
-        If LogTextBox.Visible Then LogTextBox.Focus()
-        ' When both boxes are visible, DetailTextBox ends up with focus because it is focused
+        RichTextBox_AllFile.Enabled = True
+        RichTextBox_AllFileNameのみ.Enabled = True
+        If RichTextBox_AllFile.Visible Then RichTextBox_AllFile.Focus()
+        ' When both boxes are visible, RichTextBox_AllFileNameのみ ends up with focus because it is focused
         ' last.
-        If DetailTextBox.Visible Then DetailTextBox.Focus()
+        If RichTextBox_AllFileNameのみ.Visible Then RichTextBox_AllFileNameのみ.Focus()
     End Sub
 
-    Private Sub OnRefreshTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnableCheckBox.CheckedChanged
+    Private Sub OnRefreshTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox拡張子指定.CheckedChanged
         If _isAutoStarting Then Exit Sub
         RefreshResultsIfNeeded()
     End Sub
@@ -476,7 +476,7 @@ GG60:
         ElseIf _isSaving Then
             Exit Sub
         Else
-            If EnableCheckBox.Checked = False Then
+            If CheckBox拡張子指定.Checked = False Then
                 If _hasPendingCheck Then
                     _hasPendingCheck = False
                     Exit Sub
@@ -486,9 +486,9 @@ GG60:
             End If
         End If
 
-        ' A disabled ApplyButton2 marks a completed search, since RunSearch disables it at the
+        ' A disabled Button検索開始 marks a completed search, since RunSearch disables it at the
         ' end. The display is rebuilt from FoundFiles without rescanning the disk.
-        If (Directory.Exists(CurrentFolder) Or CurrentFolder = "登録ファイル一覧") AndAlso ApplyButton2.Enabled = False Then
+        If (Directory.Exists(CurrentFolder) Or CurrentFolder = "登録ファイル一覧") AndAlso Button検索開始.Enabled = False Then
 
             Dim notice As String = ""
             If FoundFiles.Length >= 3000 Then
@@ -504,8 +504,8 @@ HF10:
             End If
         End If
 
-        LogTextBox.Refresh()
-        DetailTextBox.Refresh()
+        RichTextBox_AllFile.Refresh()
+        RichTextBox_AllFileNameのみ.Refresh()
     End Sub
 
     Private Sub LoadFileList()
@@ -580,36 +580,36 @@ HF10:
 
         End If
     End Sub
-    Private Sub OpenResultOnRightClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LogTextBox.MouseDown
+    Private Sub OpenResultOnRightClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFile.MouseDown
 
         If e.Button = MouseButtons.Right Then
             SelectResultAtPoint(e.X, e.Y)
-            Dim targetPath As String = DropLabel.Text
-            ' DropLabel.Text was just set by SelectResultAtPoint, and only an existing file or
+            Dim targetPath As String = Label挿入File名.Text
+            ' Label挿入File名.Text was just set by SelectResultAtPoint, and only an existing file or
             ' folder is opened.
             If System.IO.File.Exists(targetPath) = False And System.IO.Directory.Exists(targetPath) = False Then Exit Sub
 
-            LogTextBox.Enabled = False
+            RichTextBox_AllFile.Enabled = False
             HostOpen.Start(targetPath)
             ' The text box stays disabled for 2 seconds, so mouse presses in that time do not
             ' start the file again.
             System.Threading.Thread.Sleep(2000)
-            LogTextBox.Enabled = True
-            LogTextBox.Focus()
+            RichTextBox_AllFile.Enabled = True
+            RichTextBox_AllFile.Focus()
         End If
     End Sub
-    Private Sub FocusResults(ByVal sender As Object, ByVal e As System.EventArgs) Handles LogTextBox.MouseEnter
+    Private Sub FocusResults(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox_AllFile.MouseEnter
 
-        LogTextBox.Focus()
+        RichTextBox_AllFile.Focus()
     End Sub
 
 
-    Private Sub OnResultMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LogTextBox.MouseUp
+    Private Sub OnResultMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFile.MouseUp
         SelectResultAtPoint(e.X, e.Y)
     End Sub
 
     Private Sub SelectResultAtPoint(ByVal x As Integer, ByVal y As Integer)
-        DragHintLabel.Focus()
+        Label検索数.Focus()
         Dim closeIndex As Integer
         Dim charText As String, lineText As String
         Dim charIndex As Integer, lineIndex As Integer, lineStart As Integer
@@ -617,23 +617,23 @@ HF10:
         Dim mousePoint As System.Drawing.Point
 
         mousePoint = New System.Drawing.Point(x, y)
-        charIndex = LogTextBox.GetCharIndexFromPosition(mousePoint) '－－マウス座標の文字インデックスを取得する
+        charIndex = RichTextBox_AllFile.GetCharIndexFromPosition(mousePoint) '－－マウス座標の文字インデックスを取得する
 
-        lineIndex = LogTextBox.GetLineFromCharIndex(charIndex)
+        lineIndex = RichTextBox_AllFile.GetLineFromCharIndex(charIndex)
 
-        lineStart = LogTextBox.GetFirstCharIndexFromLine(lineIndex) '行の先頭文字のインデックス
+        lineStart = RichTextBox_AllFile.GetFirstCharIndexFromLine(lineIndex) '行の先頭文字のインデックス
         _currentLine = lineIndex
         Try
             ' A point past the text, or empty text, throws here. The preview is then cleared with
             ' a blank 80×80 image.
-            lineText = LogTextBox.Lines(lineIndex)
+            lineText = RichTextBox_AllFile.Lines(lineIndex)
         Catch exm As Exception
             blankImage = New System.Drawing.Bitmap(80, 80)
             ' The clone is a separate bitmap, so disposing the original leaves the picture box
             ' image usable.
             SetPreviewImage(DirectCast(blankImage.Clone(), System.Drawing.Image))
             blankImage.Dispose()
-            DropLabel.Text = "ファイルなし"
+            Label挿入File名.Text = "ファイルなし"
             Exit Sub
         End Try
         closeIndex = 1
@@ -645,12 +645,12 @@ HF10:
                 pos = Len(lineText)
             End If
         Next pos
-        LogTextBox.SelectionStart = lineStart
-        LogTextBox.SelectionLength = Len(lineText)
+        RichTextBox_AllFile.SelectionStart = lineStart
+        RichTextBox_AllFile.SelectionLength = Len(lineText)
 
         ' The selection covers the prefix up to the first ")". For example, in "12(345)
         ' /C:\a.txt" the ")" is at position 7, so "12(345)" is selected.
-        LogTextBox.SelectionLength = closeIndex
+        RichTextBox_AllFile.SelectionLength = closeIndex
 
         Dim slashIndex As Integer = 0
         For pos As Integer = 1 To Len(lineText)
@@ -664,10 +664,10 @@ HF10:
         ' without "/" is used whole.
         If slashIndex >= 1 Then lineText = Mid(lineText, slashIndex, Len(lineText) - slashIndex + 1)
 
-        DropLabel.Text = lineText
+        Label挿入File名.Text = lineText
         LoadPreview(lineText)
 
-        LogTextBox.Focus()
+        RichTextBox_AllFile.Focus()
     End Sub
 
 End Class

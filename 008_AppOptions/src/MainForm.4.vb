@@ -32,7 +32,7 @@ Partial Public Class MainForm
                 ' InputImage also releases the lock Bitmap.FromFile keeps on the file.
                 InputImage.Dispose()
                 bmp.Dispose()
-                LogoPictureBox.SizeMode = PictureBoxSizeMode.Zoom
+                PictureBox画像.SizeMode = PictureBoxSizeMode.Zoom
 
             Catch ex As System.Exception
 
@@ -46,8 +46,8 @@ Partial Public Class MainForm
                     Dim Image_X, Image_Y As Integer
                     Dim Image_サイズ As Integer = 16 * 2.5
 
-                    Image_X = (LogoPictureBox.Width / 2) - (Image_サイズ / 2)
-                    Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
+                    Image_X = (PictureBox画像.Width / 2) - (Image_サイズ / 2)
+                    Image_Y = (PictureBox画像.Height / 2) - (Image_サイズ / 2)
 
                     g.DrawImage(ICON_Cast, Image_X, Image_Y, Image_サイズ, Image_サイズ)
                     g.Dispose()
@@ -63,7 +63,7 @@ Partial Public Class MainForm
                     SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
 
                     bmp.Dispose()
-                    DropLabel.Text = "ファイル使用不能"
+                    Label挿入File名.Text = "ファイル使用不能"
                 End Try
 
             End Try
@@ -80,8 +80,8 @@ Partial Public Class MainForm
                 g = Graphics.FromImage(bmp)
                 Dim Image_サイズ As Integer = 16 * 2.5
 
-                Image_X = (LogoPictureBox.Width / 2) - (Image_サイズ / 2)
-                Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
+                Image_X = (PictureBox画像.Width / 2) - (Image_サイズ / 2)
+                Image_Y = (PictureBox画像.Height / 2) - (Image_サイズ / 2)
 
                 g.DrawImage(InputImage, Image_X, Image_Y, Image_サイズ, Image_サイズ)
                 g.Dispose()
@@ -92,7 +92,7 @@ Partial Public Class MainForm
 
             Else
                 ' A path that is neither a file nor a folder gets a red crossed 32-pixel
-                ' square, and DropLabel is cleared.
+                ' square, and Label挿入File名 is cleared.
                 Dim bmp As New Bitmap(80, 80)
                 Dim g As Graphics
                 g = Graphics.FromImage(bmp)
@@ -100,8 +100,8 @@ Partial Public Class MainForm
                 Dim Image_X, Image_Y As Integer
                 Dim Image_サイズ As Integer = 16 * 2 * 1
 
-                Image_X = (LogoPictureBox.Width / 2) - (Image_サイズ / 2)
-                Image_Y = (LogoPictureBox.Height / 2) - (Image_サイズ / 2)
+                Image_X = (PictureBox画像.Width / 2) - (Image_サイズ / 2)
+                Image_Y = (PictureBox画像.Height / 2) - (Image_サイズ / 2)
 
                 g.DrawRectangle(Pens.Red, Image_X, Image_Y, Image_サイズ, Image_サイズ)
                 g.DrawLine(Pens.Red, Image_X, Image_Y + Image_サイズ, Image_X + Image_サイズ, Image_Y)
@@ -110,7 +110,7 @@ Partial Public Class MainForm
 
                 SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
                 bmp.Dispose()
-                DropLabel.Text = ""
+                Label挿入File名.Text = ""
 
             End If
 
@@ -118,23 +118,23 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SetPreviewImage(ByVal image As System.Drawing.Image)
-        Dim 旧画像 As System.Drawing.Image = LogoPictureBox.Image
-        LogoPictureBox.Image = image
+        Dim 旧画像 As System.Drawing.Image = PictureBox画像.Image
+        PictureBox画像.Image = image
         If 旧画像 IsNot Nothing Then
             旧画像.Dispose()
         End If
     End Sub
 
-    Private Sub OpenFileOnRightClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DetailTextBox.MouseDown
+    Private Sub OpenFileOnRightClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFileNameのみ.MouseDown
         '右クリックでファイル起動
 
         If e.Button = MouseButtons.Right Then
-            ' HighlightParentheses writes the path into DropLabel, so it must run before
-            ' DropLabel.Text is read.
+            ' HighlightParentheses writes the path into Label挿入File名, so it must run before
+            ' Label挿入File名.Text is read.
             HighlightParentheses(e.X, e.Y)
             Dim path_ As String
 
-            path_ = DropLabel.Text
+            path_ = Label挿入File名.Text
 
             If Not IO.File.Exists(path_) And Not IO.Directory.Exists(path_) Then
                 Exit Sub
@@ -143,20 +143,20 @@ Partial Public Class MainForm
             ' The UI thread sleeps 2 seconds after the launch, with the box disabled until
             ' then. Paths that are neither a file nor a folder, such as the placeholder texts,
             ' launch nothing.
-            DetailTextBox.Enabled = False
+            RichTextBox_AllFileNameのみ.Enabled = False
             HostOpen.Start(path_)
             Thread.Sleep(2000)
-            DetailTextBox.Enabled = True
-            DetailTextBox.Focus()
+            RichTextBox_AllFileNameのみ.Enabled = True
+            RichTextBox_AllFileNameのみ.Focus()
         End If
 
     End Sub
 
-    Private Sub FocusEditor(ByVal sender As Object, ByVal e As System.EventArgs) Handles DetailTextBox.MouseHover
-        DetailTextBox.Focus()
+    Private Sub FocusEditor(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox_AllFileNameのみ.MouseHover
+        RichTextBox_AllFileNameのみ.Focus()
     End Sub
 
-    Private Sub HandleMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DetailTextBox.MouseUp
+    Private Sub HandleMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFileNameのみ.MouseUp
         HighlightParentheses(e.X, e.Y)
     End Sub
 
@@ -168,26 +168,26 @@ Partial Public Class MainForm
         Dim i As Integer
         Dim 一文字, 番号文字 As String
 
-        文字位置 = DetailTextBox.GetCharIndexFromPosition(New Point(x, y))
-        行頭 = DetailTextBox.GetFirstCharIndexOfCurrentLine()
-        行番号 = DetailTextBox.GetLineFromCharIndex(文字位置)
-        行頭 = DetailTextBox.GetFirstCharIndexFromLine(行番号)
+        文字位置 = RichTextBox_AllFileNameのみ.GetCharIndexFromPosition(New Point(x, y))
+        行頭 = RichTextBox_AllFileNameのみ.GetFirstCharIndexOfCurrentLine()
+        行番号 = RichTextBox_AllFileNameのみ.GetLineFromCharIndex(文字位置)
+        行頭 = RichTextBox_AllFileNameのみ.GetFirstCharIndexFromLine(行番号)
         _currentLine = 行番号
 
         ' Lines is empty when the box has no text, so index 0 throws here. The text "ファイルなし"
         ' is one the play buttons treat as no file.
         Try
-            行 = DetailTextBox.Lines(行番号)
+            行 = RichTextBox_AllFileNameのみ.Lines(行番号)
         Catch ex As Exception
             bmp = New Bitmap(80, 80)
             SetPreviewImage(DirectCast(bmp.Clone(), System.Drawing.Image))
             bmp.Dispose()
-            DropLabel.Text = "ファイルなし"
+            Label挿入File名.Text = "ファイルなし"
             Exit Sub
         End Try
 
-        DetailTextBox.SelectionStart = 行頭
-        DetailTextBox.SelectionLength = Len(行)
+        RichTextBox_AllFileNameのみ.SelectionStart = 行頭
+        RichTextBox_AllFileNameのみ.SelectionLength = Len(行)
 
         開始位置 = 0
         終了位置 = 0
@@ -214,7 +214,7 @@ Partial Public Class MainForm
             行 = FoundFiles(番号)
         End If
 
-        DropLabel.Text = 行
+        Label挿入File名.Text = 行
         LoadPreview(行)
 
         ' _clickCount 0 and 1 only select and preview, while 2 to 4 also switch tabs. DoEvents
@@ -226,28 +226,28 @@ Partial Public Class MainForm
         Select Case _clickCount
             Case 1
             Case 2
-                MainTabControl.SelectedTab = GeneralTab2
+                TabControl1.SelectedTab = TabPage短時間タイマー
                 Application.DoEvents()
-                FlashControl(CancelButton2)
+                FlashControl(Button短時間タイマー実行)
             Case 3
-                MainTabControl.SelectedTab = AdvancedTab2
-                WholeSongCheckBox.Checked = False
+                TabControl1.SelectedTab = TabPage短時音楽
+                CheckBox短時音楽_一曲全部.Checked = False
                 Application.DoEvents()
-                FlashControl(LoggingTab)
-                FlashControl(BrowseButton2)
+                FlashControl(TabPage演奏時間)
+                FlashControl(Button短時音楽実行)
             Case 4
-                MainTabControl.SelectedTab = NetworkTab
+                TabControl1.SelectedTab = TabPage短時動画
                 Application.DoEvents()
-                FlashControl(RefreshButton)
+                FlashControl(Button短時動画実行)
         End Select
     End Sub
 
-    Private Sub HandleNoOp(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.Enter
+    Private Sub HandleNoOp(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox拡張子.Enter
     End Sub
 
-    Private Sub RemoveSpaces(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.MouseLeave
+    Private Sub RemoveSpaces(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox拡張子.MouseLeave
         'Text書換後に空白削除
-        Dim 元の文字 As String = PathTextBox.Text
+        Dim 元の文字 As String = TextBox拡張子.Text
         Dim 新しい文字 As String = ""
         Dim i As Integer
         Dim 一文字 As String
@@ -263,22 +263,22 @@ Partial Public Class MainForm
         Next
 
         ' Text is written back only when a space was removed, since assigning it raises
-        ' TextChanged, which unchecks EnableCheckBox.
+        ' TextChanged, which unchecks CheckBox拡張子指定.
         If 元の文字 <> 新しい文字 Then
             My.Computer.Audio.PlaySystemSound(SystemSounds.Asterisk)
-            PathTextBox.Text = 新しい文字
+            TextBox拡張子.Text = 新しい文字
         End If
     End Sub
 
-    Private Sub MarkCheckSuppressed(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.TextChanged
+    Private Sub MarkCheckSuppressed(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox拡張子.TextChanged
         If _isSaving Then
             Exit Sub
         End If
         _hasPendingCheck = True
-        EnableCheckBox.Checked = False
+        CheckBox拡張子指定.Checked = False
     End Sub
 
-    Private Sub ToggleView(ByVal sender As Object, ByVal e As System.EventArgs) Handles AutoSaveCheckBox.CheckedChanged
+    Private Sub ToggleView(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxファイル名のみ.CheckedChanged
         Dim 選択長, 文字位置, 行番号, 表示行頭 As Integer
         Dim 行 As String
         Dim 現在行頭, 括弧位置, 選択長2, 文字位置2, 行番号2, 表示行頭2 As Integer
@@ -289,45 +289,45 @@ Partial Public Class MainForm
         ' A failure here, such as _currentLine being past the last line, is swallowed after
         ' the boxes have already been swapped.
         Try
-            If AutoSaveCheckBox.Checked Then
-                DetailTextBox.Visible = True
-                LogTextBox.Visible = False
+            If CheckBoxファイル名のみ.Checked Then
+                RichTextBox_AllFileNameのみ.Visible = True
+                RichTextBox_AllFile.Visible = False
 
-                文字位置 = LogTextBox.GetCharIndexFromPosition(New Point(4, 4))
-                表示行頭 = LogTextBox.GetFirstCharIndexOfCurrentLine()
-                行番号 = LogTextBox.GetLineFromCharIndex(文字位置)
-                表示行頭 = DetailTextBox.GetFirstCharIndexFromLine(行番号)
-                現在行頭 = DetailTextBox.GetFirstCharIndexFromLine(_currentLine)
-                行 = DetailTextBox.Lines(_currentLine)
+                文字位置 = RichTextBox_AllFile.GetCharIndexFromPosition(New Point(4, 4))
+                表示行頭 = RichTextBox_AllFile.GetFirstCharIndexOfCurrentLine()
+                行番号 = RichTextBox_AllFile.GetLineFromCharIndex(文字位置)
+                表示行頭 = RichTextBox_AllFileNameのみ.GetFirstCharIndexFromLine(行番号)
+                現在行頭 = RichTextBox_AllFileNameのみ.GetFirstCharIndexFromLine(_currentLine)
+                行 = RichTextBox_AllFileNameのみ.Lines(_currentLine)
                 選択長 = Len(行)
 
                 ' Moving the caret to the end first and then back makes ScrollToCaret bring
                 ' the sampled top line to the top of the box. Line numbers carry across
                 ' unchanged, so both boxes must hold the same lines in the same order.
-                DetailTextBox.SelectionStart = DetailTextBox.Text.Length - 1
-                DetailTextBox.ScrollToCaret()
-                DetailTextBox.SelectionStart = 表示行頭
-                DetailTextBox.SelectionLength = 4
-                DetailTextBox.ScrollToCaret()
-                DetailTextBox.Focus()
-                DetailTextBox.Refresh()
-                DetailTextBox.SelectionStart = 現在行頭
-                DetailTextBox.SelectionLength = 選択長
-                DetailTextBox.Focus()
-                DetailTextBox.Refresh()
+                RichTextBox_AllFileNameのみ.SelectionStart = RichTextBox_AllFileNameのみ.Text.Length - 1
+                RichTextBox_AllFileNameのみ.ScrollToCaret()
+                RichTextBox_AllFileNameのみ.SelectionStart = 表示行頭
+                RichTextBox_AllFileNameのみ.SelectionLength = 4
+                RichTextBox_AllFileNameのみ.ScrollToCaret()
+                RichTextBox_AllFileNameのみ.Focus()
+                RichTextBox_AllFileNameのみ.Refresh()
+                RichTextBox_AllFileNameのみ.SelectionStart = 現在行頭
+                RichTextBox_AllFileNameのみ.SelectionLength = 選択長
+                RichTextBox_AllFileNameのみ.Focus()
+                RichTextBox_AllFileNameのみ.Refresh()
                 Exit Sub
             End If
 
-            DetailTextBox.Visible = False
-            LogTextBox.Visible = True
-            DropLabel.Focus()
+            RichTextBox_AllFileNameのみ.Visible = False
+            RichTextBox_AllFile.Visible = True
+            Label挿入File名.Focus()
 
-            文字位置2 = DetailTextBox.GetCharIndexFromPosition(New Point(4, 4))
-            表示行頭2 = DetailTextBox.GetFirstCharIndexOfCurrentLine()
-            行番号2 = DetailTextBox.GetLineFromCharIndex(文字位置2)
-            表示行頭2 = LogTextBox.GetFirstCharIndexFromLine(行番号2)
-            現在行頭2 = LogTextBox.GetFirstCharIndexFromLine(_currentLine)
-            行2 = LogTextBox.Lines(_currentLine)
+            文字位置2 = RichTextBox_AllFileNameのみ.GetCharIndexFromPosition(New Point(4, 4))
+            表示行頭2 = RichTextBox_AllFileNameのみ.GetFirstCharIndexOfCurrentLine()
+            行番号2 = RichTextBox_AllFileNameのみ.GetLineFromCharIndex(文字位置2)
+            表示行頭2 = RichTextBox_AllFile.GetFirstCharIndexFromLine(行番号2)
+            現在行頭2 = RichTextBox_AllFile.GetFirstCharIndexFromLine(_currentLine)
+            行2 = RichTextBox_AllFile.Lines(_currentLine)
             選択長2 = Len(行2)
 
             括弧位置 = 1
@@ -339,23 +339,23 @@ Partial Public Class MainForm
                 End If
             Next
 
-            LogTextBox.SelectionStart = LogTextBox.Text.Length - 1
-            LogTextBox.ScrollToCaret()
-            LogTextBox.SelectionStart = 表示行頭2
-            LogTextBox.SelectionLength = 4
-            LogTextBox.ScrollToCaret()
-            LogTextBox.Refresh()
-            LogTextBox.SelectionStart = 現在行頭2
-            ' In LogTextBox only the text up to and including the first ")" is selected;
+            RichTextBox_AllFile.SelectionStart = RichTextBox_AllFile.Text.Length - 1
+            RichTextBox_AllFile.ScrollToCaret()
+            RichTextBox_AllFile.SelectionStart = 表示行頭2
+            RichTextBox_AllFile.SelectionLength = 4
+            RichTextBox_AllFile.ScrollToCaret()
+            RichTextBox_AllFile.Refresh()
+            RichTextBox_AllFile.SelectionStart = 現在行頭2
+            ' In RichTextBox_AllFile only the text up to and including the first ")" is selected;
             ' without one, just the first character.
-            LogTextBox.SelectionLength = 括弧位置
-            LogTextBox.Focus()
-            LogTextBox.Refresh()
+            RichTextBox_AllFile.SelectionLength = 括弧位置
+            RichTextBox_AllFile.Focus()
+            RichTextBox_AllFile.Refresh()
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub PlayMusic(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton2.Click
+    Private Sub PlayMusic(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時音楽実行.Click
         _clickCount = 0
         _musicSettings.Comment = ""
         _musicSettings.Path = ""
@@ -363,7 +363,7 @@ Partial Public Class MainForm
         Dim ファイル名, オプション, 引数 As String
         Dim 引用符 As String = """"
 
-        ファイル名 = DropLabel.Text
+        ファイル名 = Label挿入File名.Text
         ' These four texts mean no file. Comment and Path record the file and options actually
         ' sent, and are cleared again when a check box drops them.
         If ファイル名 = "" Or ファイル名 = "なし" Or ファイル名 = "Fileなし" Or ファイル名 = "ファイルなし" Then
@@ -381,14 +381,14 @@ Partial Public Class MainForm
         End If
         _musicSettings.Path = オプション
 
-        ' NotifyCheckBox drops the options and LoggingCheckBox drops the file, so with both
+        ' CheckBox短時音楽_コマンドなし drops the options and CheckBox短時音楽_ファイルなし drops the file, so with both
         ' checked the program runs with no arguments.
-        If NotifyCheckBox.Checked Then
+        If CheckBox短時音楽_コマンドなし.Checked Then
             オプション = ""
             _musicSettings.Path = ""
         End If
 
-        If LoggingCheckBox.Checked Then
+        If CheckBox短時音楽_ファイルなし.Checked Then
             ファイル名 = ""
             _musicSettings.Comment = ""
         End If
@@ -398,7 +398,7 @@ Partial Public Class MainForm
         Me.Hide()
         Dim コマンド As String = ProgramPath & " " & 引数
         ' Shell waits until the launched program exits, with the form hidden meanwhile. Only
-        ' then are settings changed during playback read back. Example: DropLabel C:\a.mp3 and
+        ' then are settings changed during playback read back. Example: Label挿入File名 C:\a.mp3 and
         ' Genre -x give the arguments "C:\a.mp3" -x, with the path in quotes.
         Shell(コマンド, AppWinStyle.MinimizedNoFocus, True)
         Me.Show()
@@ -406,9 +406,9 @@ Partial Public Class MainForm
         LoadSavedSettings()
         Me.Show()
 
-        ResetButton.Enabled = True
-        AdvancedTab2.Refresh()
-        FlashControl(ResetButton)
+        Button短時音楽記憶.Enabled = True
+        TabPage短時音楽.Refresh()
+        FlashControl(Button短時音楽記憶)
     End Sub
 
     ''' <summary>
@@ -473,43 +473,43 @@ Partial Public Class MainForm
             数値 = CInt(Val(値))
             ' Maximum grows to fit the saved length and never drops below 600. Example:
             ' maximum 300 with a saved 400 gives 600, while a saved 900 gives 900.
-            If TimeoutUpDown.Maximum <= 数値 Then
-                TimeoutUpDown.Maximum = 数値
-                If TimeoutUpDown.Maximum <= 600 Then
-                    TimeoutUpDown.Maximum = 600
+            If NumericUpDown短時音楽_演奏秒.Maximum <= 数値 Then
+                NumericUpDown短時音楽_演奏秒.Maximum = 数値
+                If NumericUpDown短時音楽_演奏秒.Maximum <= 600 Then
+                    NumericUpDown短時音楽_演奏秒.Maximum = 600
                 End If
             End If
-            TimeoutUpDown.Value = 数値
+            NumericUpDown短時音楽_演奏秒.Value = 数値
 
             ' Both ranges are opened to 0–999 and the end value is parked at 999 before
-            ' loading. UpdateLabels, fired by ValueChanged, keeps TimeoutInput.Maximum at
-            ' PortInput−1 and PortInput.Minimum at TimeoutInput+1. So a saved start up to 998
+            ' loading. UpdateLabels, fired by ValueChanged, keeps NumericUpDown短時音楽_開始位置.Maximum at
+            ' NumericUpDown短時音楽_終了位置−1 and NumericUpDown短時音楽_終了位置.Minimum at NumericUpDown短時音楽_開始位置+1. So a saved start up to 998
             ' always fits, and the saved end must then be greater than the saved start, or the
             ' Catch defaults apply.
-            TimeoutInput.Minimum = 0
-            TimeoutInput.Maximum = 999
-            PortInput.Minimum = 0
-            PortInput.Maximum = 999
-            PortInput.Value = 999
+            NumericUpDown短時音楽_開始位置.Minimum = 0
+            NumericUpDown短時音楽_開始位置.Maximum = 999
+            NumericUpDown短時音楽_終了位置.Minimum = 0
+            NumericUpDown短時音楽_終了位置.Maximum = 999
+            NumericUpDown短時音楽_終了位置.Value = 999
 
             Input(ファイル番号, 項目)
             Input(ファイル番号, 値)
             数値 = CInt(Val(値))
-            TimeoutInput.Value = 数値
+            NumericUpDown短時音楽_開始位置.Value = 数値
 
             Input(ファイル番号, 項目)
             Input(ファイル番号, 値)
             数値 = CInt(Val(値))
-            PortInput.Value = 数値
+            NumericUpDown短時音楽_終了位置.Value = 数値
 
             Input(ファイル番号, 項目)
             Input(ファイル番号, 値)
             数値 = CInt(Val(値))
-            MusicRepeatBox.Value = 数値
+            NumericUpDown短時音楽_繰り返し.Value = 数値
             ' A count of 2 or more turns repeat on; smaller counts leave the check box as it
             ' was.
             If 数値 >= 2 Then
-                MusicRepeatCheckBox.Checked = True
+                CheckBox短時音楽_繰り返し.Checked = True
             End If
 
             Input(ファイル番号, 項目)
@@ -518,12 +518,12 @@ Partial Public Class MainForm
             Input(ファイル番号, 項目)
             Input(ファイル番号, 値)
             ' The stored path has surrounding quotes, and TrimQuotes strips one at each end.
-            DropLabel.Text = TrimQuotes(値)
+            Label挿入File名.Text = TrimQuotes(値)
 
             ' Position mode is turned on and whole-song mode off, so the loaded range is
             ' enabled and used.
-            PositionCheckBox.Checked = True
-            WholeSongCheckBox.Checked = False
+            CheckBox短時音楽_位置指定.Checked = True
+            CheckBox短時音楽_一曲全部.Checked = False
             UpdateLabels()
             _musicSettings.Path = _musicSettings.Genre
         Catch ex As Exception
@@ -531,15 +531,15 @@ Partial Public Class MainForm
             ' without the range ties being re-applied between steps. It is cleared before the
             ' single UpdateLabels call at the end.
             _initialized = True
-            TimeoutInput.Minimum = 0
-            TimeoutInput.Maximum = 999
-            PortInput.Minimum = 0
-            PortInput.Maximum = 999
-            PortInput.Value = 999
-            TimeoutInput.Value = 0
-            PortInput.Value = 15
-            MusicRepeatBox.Value = 2
-            TimeoutUpDown.Value = 15
+            NumericUpDown短時音楽_開始位置.Minimum = 0
+            NumericUpDown短時音楽_開始位置.Maximum = 999
+            NumericUpDown短時音楽_終了位置.Minimum = 0
+            NumericUpDown短時音楽_終了位置.Maximum = 999
+            NumericUpDown短時音楽_終了位置.Value = 999
+            NumericUpDown短時音楽_開始位置.Value = 0
+            NumericUpDown短時音楽_終了位置.Value = 15
+            NumericUpDown短時音楽_繰り返し.Value = 2
+            NumericUpDown短時音楽_演奏秒.Value = 15
             _initialized = False
             UpdateLabels()
         End Try
@@ -567,11 +567,11 @@ Partial Public Class MainForm
         Return text
     End Function
 
-    Private Sub PaintPlayButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles BrowseButton2.Paint
+    Private Sub PaintPlayButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時音楽実行.Paint
 
         Dim 左真ん中Height As Integer
-        Dim 左真ん中Width As Integer = BrowseButton2.Width
-        左真ん中Height = BrowseButton2.Height
+        Dim 左真ん中Width As Integer = Button短時音楽実行.Width
+        左真ん中Height = Button短時音楽実行.Height
 
         ' X is overwritten by Y, so the icon sits as far from the left as from the top and is
         ' vertically centered for a 32-pixel icon. Example: height 40 gives (4, 4), and height
@@ -580,14 +580,14 @@ Partial Public Class MainForm
         Dim 左真ん中初期Y As Integer = (左真ん中Height / 2) - 16
         左真ん中初期X = 左真ん中初期Y
 
-        e.Graphics.DrawImage(IconPictureBox.Image, 左真ん中初期X, 左真ん中初期Y)
+        e.Graphics.DrawImage(PictureBoxIcon_短時音楽.Image, 左真ん中初期X, 左真ん中初期Y)
     End Sub
 
-    Private Sub CleanLyricsText(ByVal sender As Object, ByVal e As System.EventArgs) Handles FilterTextBox.MouseLeave
+    Private Sub CleanLyricsText(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.MouseLeave
         ' Line breaks are stripped only after an edit flagged by OnTextEdited, not on every
         ' mouse leave.
         If _isPaused Then
-            Dim 元の文字 As String = FilterTextBox.Text
+            Dim 元の文字 As String = TextBox短時音楽Option.Text
             Dim 新しい文字 As String = ""
             Dim i As Integer
             Dim 一文字 As String
@@ -600,17 +600,17 @@ Partial Public Class MainForm
                 新しい文字 &= 一文字
             Next
 
-            FilterTextBox.Text = 新しい文字
+            TextBox短時音楽Option.Text = 新しい文字
         End If
         ' Cleared after the write-back, because the write-back goes through OnTextEdited,
         ' which can set the flag again.
         _isPaused = False
     End Sub
 
-    Private Sub OnTextEdited(ByVal sender As Object, ByVal e As System.EventArgs) Handles FilterTextBox.TextChanged
+    Private Sub OnTextEdited(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.TextChanged
         ' Genre holds the option text that PlayMusic appends to the command line.
-        If _musicSettings.Genre <> FilterTextBox.Text Then
-            _musicSettings.Genre = FilterTextBox.Text
+        If _musicSettings.Genre <> TextBox短時音楽Option.Text Then
+            _musicSettings.Genre = TextBox短時音楽Option.Text
             ShowShortMusicCommand("Text書換から")
             _isPaused = True
         End If
@@ -622,15 +622,15 @@ Partial Public Class MainForm
         End If
 
         Dim 表示文字 As String = ""
-        Dim 時 As Integer = Convert.ToInt32(OpacityUpDown.Value)
-        Dim 分 As Integer = Convert.ToInt32(ScaleUpDown.Value)
-        Dim 秒 As Integer = Convert.ToInt32(QualityUpDown.Value)
+        Dim 時 As Integer = Convert.ToInt32(NumericUpDown短時音楽_開始時.Value)
+        Dim 分 As Integer = Convert.ToInt32(NumericUpDown短時音楽_開始分.Value)
+        Dim 秒 As Integer = Convert.ToInt32(NumericUpDown短時音楽_開始秒.Value)
 
         ' Hours appear only when non-zero, and any negative part shows as "xx". Example: 0 h 5
         ' m 3 s gives "05:03", and 1 h gives "01:05:03". Values above 99 keep only their last
         ' two digits. All zero, or the check box off, gives an empty text, shown as dashes.
         If 時 = 0 And 分 = 0 And 秒 = 0 Then
-        ElseIf ReadOnlyCheckBox.Checked Then
+        ElseIf CheckBox短時音楽_開始時間.Checked Then
             If 時 < 0 Then
                 表示文字 &= "xx:"
             ElseIf 時 <> 0 Then
@@ -650,21 +650,21 @@ Partial Public Class MainForm
         End If
 
         If 表示文字 = "" Then
-            SuffixLabel.Text = "－　－　－　－"
+            Label短時音楽_開始時間.Text = "－　－　－　－"
         Else
-            SuffixLabel.Text = "開始 " & 表示文字
+            Label短時音楽_開始時間.Text = "開始 " & 表示文字
         End If
         _musicSettings.Artist = 表示文字
 
         表示文字 = ""
-        時 = Convert.ToInt32(ThresholdUpDown.Value)
-        分 = Convert.ToInt32(LimitUpDown.Value)
-        秒 = Convert.ToInt32(WindowUpDown.Value)
+        時 = Convert.ToInt32(NumericUpDown短時音楽_終了時.Value)
+        分 = Convert.ToInt32(NumericUpDown短時音楽_終了分.Value)
+        秒 = Convert.ToInt32(NumericUpDown短時音楽_終了秒.Value)
 
-        ' ReadOnlyCheckBox and ValidateCheckBox uncheck each other, so at most one of the
+        ' CheckBox短時音楽_開始時間 and CheckBox短時音楽_終了時間 uncheck each other, so at most one of the
         ' start and end texts is non-empty.
         If 時 = 0 And 分 = 0 And 秒 = 0 Then
-        ElseIf ValidateCheckBox.Checked Then
+        ElseIf CheckBox短時音楽_終了時間.Checked Then
             If 時 < 0 Then
                 表示文字 &= "xx:"
             ElseIf 時 <> 0 Then
@@ -684,24 +684,24 @@ Partial Public Class MainForm
         End If
 
         If 表示文字 = "" Then
-            PrefixLabel.Text = "－　－　－　－"
+            Label短時音楽_終了時間.Text = "－　－　－　－"
         Else
-            PrefixLabel.Text = "終了 " & 表示文字
+            Label短時音楽_終了時間.Text = "終了 " & 表示文字
         End If
         _musicSettings.Album = 表示文字
 
         表示文字 = ""
-        秒 = Convert.ToInt32(TimeoutUpDown.Value)
+        秒 = Convert.ToInt32(NumericUpDown短時音楽_演奏秒.Value)
         ' A play length of 0 leaves the label empty but is still stored as Duration 0.
         If 秒 >= 1 Then
             表示文字 = "演奏時間 " & 秒 & "秒"
         End If
-        MaximumLabel.Text = 表示文字
+        Label短時音楽_演奏秒.Text = 表示文字
         _musicSettings.Duration = 秒
 
         表示文字 = ""
-        秒 = Convert.ToInt32(BufferUpDown.Value)
-        If RememberCheckBox.Checked Then
+        秒 = Convert.ToInt32(NumericUpDown短時音楽_補正.Value)
+        If CheckBox短時音楽_補正.Checked Then
             ' Zero shows as a slight correction, negatives keep their own minus sign, and
             ' positives get an explicit "+".
             If 秒 = 0 Then
@@ -714,26 +714,26 @@ Partial Public Class MainForm
         Else
             表示文字 = "－　－　－"
         End If
-        WarningLabel.Text = 表示文字
-        _musicSettings.IsEnabled = RememberCheckBox.Checked
+        Label短時音楽_補正.Text = 表示文字
+        _musicSettings.IsEnabled = CheckBox短時音楽_補正.Checked
         _musicSettings.Volume = 秒
 
-        _musicSettings.IsShuffled = WholeSongCheckBox.Checked
-        _musicSettings.Bitrate = Convert.ToInt32(TimeoutInput.Value)
-        _musicSettings.Channels = Convert.ToInt32(PortInput.Value)
+        _musicSettings.IsShuffled = CheckBox短時音楽_一曲全部.Checked
+        _musicSettings.Bitrate = Convert.ToInt32(NumericUpDown短時音楽_開始位置.Value)
+        _musicSettings.Channels = Convert.ToInt32(NumericUpDown短時音楽_終了位置.Value)
         ' These two bounds keep the start second below the end second. Example: start 10 and
-        ' end 30 give TimeoutInput.Maximum 29 and PortInput.Minimum 11.
-        TimeoutInput.Maximum = _musicSettings.Channels - 1
-        PortInput.Minimum = _musicSettings.Bitrate + 1
+        ' end 30 give NumericUpDown短時音楽_開始位置.Maximum 29 and NumericUpDown短時音楽_終了位置.Minimum 11.
+        NumericUpDown短時音楽_開始位置.Maximum = _musicSettings.Channels - 1
+        NumericUpDown短時音楽_終了位置.Minimum = _musicSettings.Bitrate + 1
 
-        _musicSettings.IsLooping = MusicRepeatCheckBox.Checked
-        _musicSettings.TrackNumber = Convert.ToInt32(MusicRepeatBox.Value)
+        _musicSettings.IsLooping = CheckBox短時音楽_繰り返し.Checked
+        _musicSettings.TrackNumber = Convert.ToInt32(NumericUpDown短時音楽_繰り返し.Value)
 
-        _musicSettings.IsMuted = PositionCheckBox.Checked
-        PositionCheckBox.Text = "位置指定 "
+        _musicSettings.IsMuted = CheckBox短時音楽_位置指定.Checked
+        CheckBox短時音楽_位置指定.Text = "位置指定 "
         If _musicSettings.IsMuted Then
             ' Example: start 10 and end 30 give "位置指定 10～30秒".
-            PositionCheckBox.Text &= _musicSettings.Bitrate & "～" & _musicSettings.Channels & "秒"
+            CheckBox短時音楽_位置指定.Text &= _musicSettings.Bitrate & "～" & _musicSettings.Channels & "秒"
         End If
 
         ShowShortMusicCommand()
@@ -743,121 +743,121 @@ Partial Public Class MainForm
     ''' Each of these handlers rebuilds all labels and _musicSettings from every control, not
     ''' only the one that changed.
     ''' </summary>
-    Private Sub OnOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpacityUpDown.ValueChanged
+    Private Sub OnOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始時.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnStartHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScaleUpDown.ValueChanged
+    Private Sub OnStartHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始分.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnStartMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityUpDown.ValueChanged
+    Private Sub OnStartMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始秒.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnStartSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThresholdUpDown.ValueChanged
+    Private Sub OnStartSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了時.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnEndHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimitUpDown.ValueChanged
+    Private Sub OnEndHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了分.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnEndMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles WindowUpDown.ValueChanged
+    Private Sub OnEndMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了秒.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnEndSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimeoutUpDown.ValueChanged
+    Private Sub OnEndSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_演奏秒.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnDurationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimeoutInput.ValueChanged
+    Private Sub OnDurationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始位置.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnFadeInChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MusicRepeatCheckBox.CheckedChanged
+    Private Sub OnFadeInChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_繰り返し.CheckedChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnFadeOutChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PortInput.ValueChanged
+    Private Sub OnFadeOutChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了位置.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnVolumeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PositionCheckBox.CheckedChanged
+    Private Sub OnVolumeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_位置指定.CheckedChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnTempoChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MusicRepeatBox.ValueChanged
+    Private Sub OnTempoChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_繰り返し.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnPitchChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyCheckBox.CheckedChanged
+    Private Sub OnPitchChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_コマンドなし.CheckedChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnLoopChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LoggingCheckBox.CheckedChanged
+    Private Sub OnLoopChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_ファイルなし.CheckedChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnFadeToggleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RememberCheckBox.CheckedChanged
+    Private Sub OnFadeToggleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_補正.CheckedChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnPositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BufferUpDown.ValueChanged
+    Private Sub OnPositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_補正.ValueChanged
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnStartModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox.CheckedChanged
+    Private Sub OnStartModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_開始時間.CheckedChanged
         ' Checking one mode unchecks the other, whose own handler then runs UpdateLabels as
         ' well.
-        If ReadOnlyCheckBox.Checked = True Then
-            ValidateCheckBox.Checked = False
+        If CheckBox短時音楽_開始時間.Checked = True Then
+            CheckBox短時音楽_終了時間.Checked = False
         End If
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnEndModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ValidateCheckBox.CheckedChanged
-        If ValidateCheckBox.Checked = True Then
-            ReadOnlyCheckBox.Checked = False
+    Private Sub OnEndModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_終了時間.CheckedChanged
+        If CheckBox短時音楽_終了時間.Checked = True Then
+            CheckBox短時音楽_開始時間.Checked = False
         End If
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnDisableToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles WholeSongCheckBox.CheckedChanged
+    Private Sub OnDisableToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_一曲全部.CheckedChanged
         ' This only disables the range controls; their values are kept and still written to
         ' _musicSettings.
-        Dim 有効 As Boolean = Not WholeSongCheckBox.Checked
-        TimeoutUpDown.Enabled = 有効
-        TimeoutInput.Enabled = 有効
-        MusicRepeatBox.Enabled = 有効
-        PortInput.Enabled = 有効
-        BufferUpDown.Enabled = 有効
-        PositionCheckBox.Enabled = 有効
-        MusicRepeatCheckBox.Enabled = 有効
-        RememberCheckBox.Enabled = 有効
+        Dim 有効 As Boolean = Not CheckBox短時音楽_一曲全部.Checked
+        NumericUpDown短時音楽_演奏秒.Enabled = 有効
+        NumericUpDown短時音楽_開始位置.Enabled = 有効
+        NumericUpDown短時音楽_繰り返し.Enabled = 有効
+        NumericUpDown短時音楽_終了位置.Enabled = 有効
+        NumericUpDown短時音楽_補正.Enabled = 有効
+        CheckBox短時音楽_位置指定.Enabled = 有効
+        CheckBox短時音楽_繰り返し.Enabled = 有効
+        CheckBox短時音楽_補正.Enabled = 有効
         UpdateLabels()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub PlayExternal(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
+    Private Sub PlayExternal(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時動画実行.Click
         _clickCount = 0
         _conversionSettings.Suffix = ""
         _conversionSettings.Separator = ""
@@ -865,7 +865,7 @@ Partial Public Class MainForm
         Dim ファイル名, オプション, 引数 As String
         Dim 引用符 As String = """"
 
-        ファイル名 = DropLabel.Text
+        ファイル名 = Label挿入File名.Text
         If ファイル名 = "" Or ファイル名 = "なし" Or ファイル名 = "Fileなし" Or ファイル名 = "ファイルなし" Then
             ファイル名 = ""
         Else
@@ -882,13 +882,13 @@ Partial Public Class MainForm
         _conversionSettings.Separator = オプション
 
         ' Unlike PlayMusic, this does not wait for the player or read settings back.
-        ' EnableLoggingCheckBox drops the options and EnableCacheCheckBox drops the file.
-        If EnableLoggingCheckBox.Checked Then
+        ' CheckBox短時動画_コマンドなし drops the options and CheckBox短時動画_ファイルなし drops the file.
+        If CheckBox短時動画_コマンドなし.Checked Then
             オプション = ""
             _conversionSettings.Separator = ""
         End If
 
-        If EnableCacheCheckBox.Checked Then
+        If CheckBox短時動画_ファイルなし.Checked Then
             ファイル名 = ""
             _conversionSettings.Suffix = ""
         End If
@@ -897,15 +897,15 @@ Partial Public Class MainForm
 
         Process.Start(PlayerPath, 引数)
 
-        ClearButton.Enabled = True
-        FlashControl(ClearButton)
+        Button短時動画記憶.Enabled = True
+        FlashControl(Button短時動画記憶)
     End Sub
 
-    Private Sub PaintIcon(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles RefreshButton.Paint
+    Private Sub PaintIcon(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時動画実行.Paint
 
         Dim 左真ん中Height As Integer
-        Dim 左真ん中Width As Integer = RefreshButton.Width
-        左真ん中Height = RefreshButton.Height
+        Dim 左真ん中Width As Integer = Button短時動画実行.Width
+        左真ん中Height = Button短時動画実行.Height
 
         ' Same placement as PaintPlayButton: equal left and top inset, vertically centered for
         ' a 32-pixel image.
@@ -913,7 +913,7 @@ Partial Public Class MainForm
         Dim 左真ん中初期Y As Integer = (左真ん中Height / 2) - 16
         左真ん中初期X = 左真ん中初期Y
 
-        e.Graphics.DrawImage(ThumbnailImage.Image, 左真ん中初期X, 左真ん中初期Y)
+        e.Graphics.DrawImage(PictureBoxIcon_短時動画.Image, 左真ん中初期X, 左真ん中初期Y)
     End Sub
 
 End Class

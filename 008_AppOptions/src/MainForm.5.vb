@@ -17,22 +17,22 @@ Partial Public Class MainForm
     Private Sub UpdateShortVideoSettings()
         Dim str As String = ""
 
-        _conversionSettings.Hours = Convert.ToInt32(ColumnCountInput.Value)
-        _conversionSettings.Minutes = Convert.ToInt32(RowCountInput.Value)
-        _conversionSettings.Seconds = Convert.ToInt32(PageSizeInput.Value)
-        _conversionSettings.IsChecked = CompressPagesCheckBox.Checked
-        _conversionSettings.IsVisible = ShowTitlesCheckBox.Checked
-        _conversionSettings.IsActive = ShowThumbnailsCheckBox.Checked
-        _conversionSettings.IsRepeat = ShowDatesCheckBox.Checked
-        _conversionSettings.Level = Convert.ToInt32(ShortVideoStartSecondsUpDown.Value)
+        _conversionSettings.Hours = Convert.ToInt32(NumericUpDown短時動画_大きさ.Value)
+        _conversionSettings.Minutes = Convert.ToInt32(NumericUpDown短時動画_透明度.Value)
+        _conversionSettings.Seconds = Convert.ToInt32(NumericUpDown短時動画_再生秒.Value)
+        _conversionSettings.IsChecked = CheckBox短時動画_粗く.Checked
+        _conversionSettings.IsVisible = CheckBox短時動画_元型サイズ.Checked
+        _conversionSettings.IsActive = CheckBox短時動画_ミュート.Checked
+        _conversionSettings.IsRepeat = CheckBox短時動画_全体.Checked
+        _conversionSettings.Level = Convert.ToInt32(NumericUpDown短時動画_開始秒.Value)
 
         Dim tempX As Int32
         Dim tempY As Int32
 
         ' The focus point becomes a percentage of the preview size. For example, x=100 on a
         ' 300-pixel-wide preview gives 33.
-        tempX = CInt((Me._baseWidth / PreviewImage.Width) * 100)
-        tempY = CInt((Me._baseHeight / PreviewImage.Height) * 100)
+        tempX = CInt((Me._baseWidth / PictureBox短時動画位置.Width) * 100)
+        tempY = CInt((Me._baseHeight / PictureBox短時動画位置.Height) * 100)
 
         ' When snapping is on, both percentages round down to a multiple of 5. The focus point is
         ' then written back so the drawn box matches the snapped value. For example, 33 becomes
@@ -40,26 +40,26 @@ Partial Public Class MainForm
         If _conversionSettings.IsChecked Then
             tempX = Int(tempX / 5) * 5
             tempY = Int(tempY / 5) * 5
-            Me._baseWidth = (tempX * PreviewImage.Width) / 100
-            Me._baseHeight = (tempY * PreviewImage.Height) / 100
+            Me._baseWidth = (tempX * PictureBox短時動画位置.Width) / 100
+            Me._baseHeight = (tempY * PictureBox短時動画位置.Height) / 100
         End If
 
         _conversionSettings.Count = tempX
         _conversionSettings.Offset = tempY
-        FooterLabel2.Text = "位置(" & _conversionSettings.Count & "," & _conversionSettings.Offset & ")"
+        Label短時動画_座標.Text = "位置(" & _conversionSettings.Count & "," & _conversionSettings.Offset & ")"
         ' The end time is the start (Level) plus the length (Seconds). For example, Level 90 with
         ' Seconds 15 shows the range 90 to 105 through FormatSeconds.
-        VideoSecondsLabel.Text = "始 " & FormatSeconds(_conversionSettings.Level) & " ～ 終 " & FormatSeconds(_conversionSettings.Level + _conversionSettings.Seconds)
-        PreviewImage.Refresh()
+        Label動画秒.Text = "始 " & FormatSeconds(_conversionSettings.Level) & " ～ 終 " & FormatSeconds(_conversionSettings.Level + _conversionSettings.Seconds)
+        PictureBox短時動画位置.Refresh()
 
     End Sub
 
-    Private Sub StripVideoTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox2.MouseLeave
+    Private Sub StripVideoTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時動画Option.MouseLeave
         Dim inp As String
         Dim outp As String
 
         If _cleanupPending = True Then
-            inp = SearchTextBox2.Text
+            inp = TextBox短時動画Option.Text
             outp = ""
             Dim i As Int32
             Dim ch As String
@@ -68,69 +68,69 @@ Partial Public Class MainForm
                 If ch = vbCr Or ch = vbLf Then Continue For
                 outp = outp & ch
             Next
-            SearchTextBox2.Text = outp
+            TextBox短時動画Option.Text = outp
         End If
         ' Cleared after the assignment above, because that assignment raises TextChanged again and
         ' sets the flag back to True.
         _cleanupPending = False
     End Sub
-    Private Sub OnVideoTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox2.TextChanged
+    Private Sub OnVideoTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時動画Option.TextChanged
         ' The comparison stops the stripped text from rebuilding the command twice. Any real edit
         ' marks the text for CR/LF removal when the mouse leaves.
-        If _conversionSettings.Prefix <> SearchTextBox2.Text Then
-            _conversionSettings.Prefix = SearchTextBox2.Text
+        If _conversionSettings.Prefix <> TextBox短時動画Option.Text Then
+            _conversionSettings.Prefix = TextBox短時動画Option.Text
             ShowShortVideoCommand("Text書換から")
             _cleanupPending = True
         End If
     End Sub
 
 
-    Private Sub OnVideoOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortVideoStartSecondsUpDown.ValueChanged
+    Private Sub OnVideoOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時動画_開始秒.ValueChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles PageSizeInput.ValueChanged
+    Private Sub OnVideoOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時動画_再生秒.ValueChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged3(ByVal sender As Object, ByVal e As System.EventArgs) Handles RowCountInput.ValueChanged
+    Private Sub OnVideoOptionChanged3(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時動画_透明度.ValueChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged4(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColumnCountInput.ValueChanged
+    Private Sub OnVideoOptionChanged4(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時動画_大きさ.ValueChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged5(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowThumbnailsCheckBox.CheckedChanged
+    Private Sub OnVideoOptionChanged5(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時動画_ミュート.CheckedChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged6(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowDatesCheckBox.CheckedChanged
+    Private Sub OnVideoOptionChanged6(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時動画_全体.CheckedChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged7(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowTitlesCheckBox.CheckedChanged
+    Private Sub OnVideoOptionChanged7(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時動画_元型サイズ.CheckedChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged8(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnableLoggingCheckBox.CheckedChanged
+    Private Sub OnVideoOptionChanged8(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時動画_コマンドなし.CheckedChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged9(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnableCacheCheckBox.CheckedChanged
+    Private Sub OnVideoOptionChanged9(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時動画_ファイルなし.CheckedChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
-    Private Sub OnVideoOptionChanged10(ByVal sender As Object, ByVal e As System.EventArgs) Handles CompressPagesCheckBox.CheckedChanged
+    Private Sub OnVideoOptionChanged10(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時動画_粗く.CheckedChanged
         UpdateShortVideoSettings()
         ShowShortVideoCommand()
     End Sub
 
-    Private Sub OnPreviewMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewImage.MouseLeave
+    Private Sub OnPreviewMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox短時動画位置.MouseLeave
         _crosshairHidden = True
-        PreviewImage.Refresh()
+        PictureBox短時動画位置.Refresh()
     End Sub
-    Private Sub OnPreviewMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PreviewImage.MouseMove
+    Private Sub OnPreviewMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox短時動画位置.MouseMove
         _crosshairHidden = False
 
         Dim ptx As Int32 = e.X
@@ -141,9 +141,9 @@ Partial Public Class MainForm
         ' While a button is held the preview keeps reporting positions outside itself, so the
         ' point is clamped to the picture bounds.
         If _mouseX < 0 Then _mouseX = 0
-        If _mouseX > PreviewImage.Width Then _mouseX = PreviewImage.Width
+        If _mouseX > PictureBox短時動画位置.Width Then _mouseX = PictureBox短時動画位置.Width
         If _mouseY < 0 Then _mouseY = 0
-        If _mouseY > PreviewImage.Height Then _mouseY = PreviewImage.Height
+        If _mouseY > PictureBox短時動画位置.Height Then _mouseY = PictureBox短時動画位置.Height
         If e.Button = Windows.Forms.MouseButtons.None Then
         ElseIf e.Button = Windows.Forms.MouseButtons.Left Then
             _baseWidth = _mouseX
@@ -152,19 +152,19 @@ Partial Public Class MainForm
             Call ShowShortVideoCommand()
         End If
 
-        PreviewImage.Refresh()
+        PictureBox短時動画位置.Refresh()
     End Sub
-    Private Sub OnPreviewMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PreviewImage.MouseUp
+    Private Sub OnPreviewMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox短時動画位置.MouseUp
 
     End Sub
-    Private Sub DrawPreview(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PreviewImage.Paint
+    Private Sub DrawPreview(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox短時動画位置.Paint
         Call DrawGridLines(e, Color.Gray)
         Dim w As Int32
         ' Half-extent of the box from Hours used as a percentage. For example, Hours 50 on a
         ' 300-pixel width gives w=75, so the box spans 150 pixels, half the width.
-        w = CInt(PreviewImage.Width * (_conversionSettings.Hours / 200))
+        w = CInt(PictureBox短時動画位置.Width * (_conversionSettings.Hours / 200))
         Dim h As Int32
-        h = CInt(PreviewImage.Height * (_conversionSettings.Hours / 200))
+        h = CInt(PictureBox短時動画位置.Height * (_conversionSettings.Hours / 200))
         e.Graphics.FillRectangle( _
                   System.Drawing.Brushes.DarkBlue, _
                   _baseWidth - w, _baseHeight - h, _
@@ -174,24 +174,24 @@ Partial Public Class MainForm
         e.Graphics.DrawLine(Pens.White, _baseWidth - w, _baseHeight - h, _baseWidth + w, _baseHeight + h)
         e.Graphics.DrawLine(Pens.White, _baseWidth + w, _baseHeight - h, _baseWidth - w, _baseHeight + h)
         ' With the check box off, the bottom band is repainted over the box so it stays visible.
-        If ShowDatesCheckBox.Checked = False Then Call DrawGridLines(e, Color.LightGray)
+        If CheckBox短時動画_全体.Checked = False Then Call DrawGridLines(e, Color.LightGray)
         w += 5
         h += 5
         e.Graphics.DrawRectangle(Pens.White, _baseWidth - w, _baseHeight - h, w * 2, h * 2)
         ' The crosshair is drawn only while the mouse is over the preview. MouseLeave sets this
         ' flag.
         If _crosshairHidden = True Then Exit Sub
-        e.Graphics.DrawLine(Pens.White, 0, _mouseY, PreviewImage.Width, _mouseY)
-        e.Graphics.DrawLine(Pens.White, _mouseX, 0, _mouseX, PreviewImage.Height)
+        e.Graphics.DrawLine(Pens.White, 0, _mouseY, PictureBox短時動画位置.Width, _mouseY)
+        e.Graphics.DrawLine(Pens.White, _mouseX, 0, _mouseX, PictureBox短時動画位置.Height)
     End Sub
 
     Private Sub DrawGridLines(ByVal paintArgs As Object, ByVal fillColor As Object)
 
         ' The band starts at 90% of the height. Seven tick lines (0 to 6) split the width into six
         ' equal parts.
-        Dim hy As Int32 = CInt(PreviewImage.Height / 10 * 9)
+        Dim hy As Int32 = CInt(PictureBox短時動画位置.Height / 10 * 9)
         Using fillBrush As New System.Drawing.SolidBrush(fillColor)
-            paintArgs.Graphics.FillRectangle(fillBrush, 0, hy, PreviewImage.Width, hy + 10)
+            paintArgs.Graphics.FillRectangle(fillBrush, 0, hy, PictureBox短時動画位置.Width, hy + 10)
         End Using
 
         Dim ix As Int32
@@ -201,22 +201,22 @@ Partial Public Class MainForm
         ht = 6
 
         For iy = 0 To ht
-            ix = CInt(PreviewImage.Width / ht * iy)
+            ix = CInt(PictureBox短時動画位置.Width / ht * iy)
             paintArgs.Graphics.DrawLine(Pens.White, ix, hy, ix, hy + 10)
         Next
 
-        paintArgs.graphics.drawrectangle(Pens.White, 0, hy, PreviewImage.Width, hy + 10)
+        paintArgs.graphics.drawrectangle(Pens.White, 0, hy, PictureBox短時動画位置.Width, hy + 10)
 
     End Sub
 
-    Private Sub LaunchCommand(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub LaunchCommand(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button簡易タイマー実行.Click
         _clickCount = 0
         _simpleSettings.Source = ""
         _simpleSettings.Target = ""
 
         Dim dqt, sFile, sParam As String
         dqt = """"
-        sFile = DropLabel.Text
+        sFile = Label挿入File名.Text
         ' Any of these placeholder label texts means no file was dropped.
         If sFile = "" Or sFile = "なし" Or sFile = "Fileなし" Or sFile = "ファイルなし" Then
             sFile = ""
@@ -233,11 +233,11 @@ Partial Public Class MainForm
         _simpleSettings.Target = sParam
         ' These check boxes drop the options or the file from the launch. Source and Target are
         ' cleared with them so a later record matches what was actually started.
-        If ReadOnlyCheckBox2.Checked = True Then
+        If CheckBox簡易タイマー_コマンドなし.Checked = True Then
             sParam = ""
             _simpleSettings.Target = ""
         End If
-        If ConfirmCheckBox.Checked = True Then
+        If CheckBox簡易タイマー_ファイルなし.Checked = True Then
             sFile = ""
             _simpleSettings.Source = ""
         End If
@@ -247,82 +247,82 @@ Partial Public Class MainForm
         Process.Start(_playerPath, sTemp)
         ' Recording becomes possible only after a launch. RecordCommand disables this button
         ' again.
-        BrowseButton.Enabled = True
-        Call FlashControl(BrowseButton)
+        Button簡易タイマー記憶.Enabled = True
+        Call FlashControl(Button簡易タイマー記憶)
     End Sub
-    Private Sub DrawLogo(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles SaveButton.Paint
+    Private Sub DrawLogo(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button簡易タイマー実行.Paint
         Dim tw, th As Int32
-        tw = SaveButton.Width
-        th = SaveButton.Height
+        tw = Button簡易タイマー実行.Width
+        th = Button簡易タイマー実行.Height
         ' myheight is overwritten by myWidth below, so the image is drawn at (th/2-16, th/2-16).
         ' For example, a 48-pixel-high button gives (8,8).
         Dim myheight As Int32 = CInt(tw / 2 * 0 + 16 + 4 - 16)
         Dim myWidth As Int32 = CInt(th / 2 - 16)
 
         myheight = myWidth
-        e.Graphics.DrawImage(CloseImage.Image, myheight, myWidth)
+        e.Graphics.DrawImage(PictureBoxIcon_簡易タイマー.Image, myheight, myWidth)
     End Sub
 
-    Private Sub OnDurationHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DelayInput.ValueChanged
-        Dim i As Int32 = Convert.ToInt32(DelayInput.Value)
+    Private Sub OnDurationHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_タイマー時.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー時.Value)
         ' The wrap works only if the control's range admits -1 and 24. Assigning Value raises
         ' ValueChanged once more with the wrapped number.
         If i = -1 Then i = 23
         If i = 24 Then i = 0
-        DelayInput.Value = i
+        NumericUpDown簡易タイマー_タイマー時.Value = i
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnDurationMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RetryCountInput.ValueChanged
-        Dim i As Int32 = Convert.ToInt32(RetryCountInput.Value)
+    Private Sub OnDurationMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_タイマー分.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー分.Value)
         If i = -1 Then i = 59
         If i = 60 Then i = 0
-        RetryCountInput.Value = i
+        NumericUpDown簡易タイマー_タイマー分.Value = i
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnDurationSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThresholdInput.ValueChanged
-        Dim i As Int32 = Convert.ToInt32(ThresholdInput.Value)
+    Private Sub OnDurationSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_タイマー秒.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー秒.Value)
         ' Stepping down from 0 lands on 55 here, while the minute handler lands on 59.
         If i = -1 Then i = 55
         If i = 60 Then i = 0
-        ThresholdInput.Value = i
+        NumericUpDown簡易タイマー_タイマー秒.Value = i
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnClockHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MinEntriesInput.ValueChanged
-        Dim i As Int32 = Convert.ToInt32(MinEntriesInput.Value)
+    Private Sub OnClockHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_終了時.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(NumericUpDown簡易タイマー_終了時.Value)
         If i = -1 Then i = 23
         If i = 24 Then i = 0
-        MinEntriesInput.Value = i
+        NumericUpDown簡易タイマー_終了時.Value = i
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnClockMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxEntriesInput.ValueChanged
-        Dim i As Int32 = Convert.ToInt32(MaxEntriesInput.Value)
+    Private Sub OnClockMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_終了分.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(NumericUpDown簡易タイマー_終了分.Value)
         If i = -1 Then i = 59
         If i = 60 Then i = 0
-        MaxEntriesInput.Value = i
+        NumericUpDown簡易タイマー_終了分.Value = i
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnClockSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpirySecondsInput.ValueChanged
-        Dim i As Int32 = Convert.ToInt32(ExpirySecondsInput.Value)
+    Private Sub OnClockSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_終了秒.ValueChanged
+        Dim i As Int32 = Convert.ToInt32(NumericUpDown簡易タイマー_終了秒.Value)
         If i = -1 Then i = 55
         If i = 60 Then i = 0
-        ExpirySecondsInput.Value = i
+        NumericUpDown簡易タイマー_終了秒.Value = i
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnDurationModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerboseCheckBox.CheckedChanged
+    Private Sub OnDurationModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_タイマー時間.CheckedChanged
         ' The two modes exclude each other. Unchecking the other box runs its handler, which
         ' refreshes the displays as well.
-        If VerboseCheckBox.Checked Then ExpireEntriesCheckBox.Checked = False
+        If CheckBox簡易タイマー_タイマー時間.Checked Then CheckBox簡易タイマー_終了時刻.Checked = False
         Call UpdateTimerDisplays()
         Call ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnClockModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpireEntriesCheckBox.CheckedChanged
-        If ExpireEntriesCheckBox.Checked Then VerboseCheckBox.Checked = False
+    Private Sub OnClockModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_終了時刻.CheckedChanged
+        If CheckBox簡易タイマー_終了時刻.Checked Then CheckBox簡易タイマー_タイマー時間.Checked = False
         Call UpdateTimerDisplays()
         Call ShowSimpleTimerCommand()
     End Sub
@@ -330,13 +330,13 @@ Partial Public Class MainForm
     Private Sub UpdateTimerDisplays()
         Dim sTemp As String = ""
         'タイマー
-        _simpleSettings.IsRequired = VerboseCheckBox.Checked
-        If VerboseCheckBox.Checked = True Then
+        _simpleSettings.IsRequired = CheckBox簡易タイマー_タイマー時間.Checked
+        If CheckBox簡易タイマー_タイマー時間.Checked = True Then
             Dim ih, im, id As Int32
             Dim sth, stm, std As String
-            ih = Convert.ToInt32(DelayInput.Value)
-            im = Convert.ToInt32(RetryCountInput.Value)
-            id = Convert.ToInt32(ThresholdInput.Value)
+            ih = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー時.Value)
+            im = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー分.Value)
+            id = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー秒.Value)
             Dim disp1 As Int32
             ' Total length in seconds. For example, 1:02:05 gives 3725, which is stored as Order.
             disp1 = (ih * 3600) + (im * 60) + id
@@ -364,43 +364,43 @@ Partial Public Class MainForm
                 End If
                 sTemp = sTemp & VB.Right("00" & id.ToString, 2) & "秒間ｶｳﾝﾄ"
             End If
-            ErrorLabel.Text = sTemp
+            Label簡易タイマー_タイマー時間.Text = sTemp
         Else
-            ErrorLabel.Text = "－　－　－　－　－　－"
+            Label簡易タイマー_タイマー時間.Text = "－　－　－　－　－　－"
         End If
 
         sTemp = ""
         '指定時刻
-        _simpleSettings.IsHidden = ExpireEntriesCheckBox.Checked
-        If ExpireEntriesCheckBox.Checked = True Then
+        _simpleSettings.IsHidden = CheckBox簡易タイマー_終了時刻.Checked
+        If CheckBox簡易タイマー_終了時刻.Checked = True Then
             Dim disp2 As String
-            disp2 = VB.Right("00" & MinEntriesInput.Value.ToString, 2) & ":" & VB.Right("00" & MaxEntriesInput.Value.ToString, 2) & ":" & VB.Right("00" & ExpirySecondsInput.Value.ToString, 2)
+            disp2 = VB.Right("00" & NumericUpDown簡易タイマー_終了時.Value.ToString, 2) & ":" & VB.Right("00" & NumericUpDown簡易タイマー_終了分.Value.ToString, 2) & ":" & VB.Right("00" & NumericUpDown簡易タイマー_終了秒.Value.ToString, 2)
             _simpleSettings.Tooltip = disp2
             sTemp = "時刻"
-            sTemp = sTemp & VB.Right("00" & MinEntriesInput.Value.ToString, 2) & ":"
-            sTemp = sTemp & VB.Right("00" & MaxEntriesInput.Value.ToString, 2) & ":"
-            sTemp = sTemp & VB.Right("00" & ExpirySecondsInput.Value.ToString, 2) & "までｶｳﾝﾄ"
-            TimeoutLabel.Text = sTemp
+            sTemp = sTemp & VB.Right("00" & NumericUpDown簡易タイマー_終了時.Value.ToString, 2) & ":"
+            sTemp = sTemp & VB.Right("00" & NumericUpDown簡易タイマー_終了分.Value.ToString, 2) & ":"
+            sTemp = sTemp & VB.Right("00" & NumericUpDown簡易タイマー_終了秒.Value.ToString, 2) & "までｶｳﾝﾄ"
+            Label簡易タイマー_終了時刻.Text = sTemp
         Else
-            TimeoutLabel.Text = "－　－　－　－　－　－"
+            Label簡易タイマー_終了時刻.Text = "－　－　－　－　－　－"
         End If
         ShowSimpleTimerCommand()
     End Sub
 
-    Private Sub OnTimerOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox2.CheckedChanged
+    Private Sub OnTimerOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_コマンドなし.CheckedChanged
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub OnTimerOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles ConfirmCheckBox.CheckedChanged
+    Private Sub OnTimerOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_ファイルなし.CheckedChanged
         UpdateTimerDisplays()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub StripRecordTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox2.MouseLeave
+    Private Sub StripRecordTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.MouseLeave
         If _isLoading = True Then
             Dim inp As String
             Dim outp As String
 
-            inp = PathTextBox2.Text
+            inp = TextBox簡易タイマーOption.Text
             outp = ""
             Dim i As Int32
             Dim ch As String
@@ -409,22 +409,22 @@ Partial Public Class MainForm
                 If ch = vbCr Or ch = vbLf Then Continue For
                 outp = outp & ch
             Next
-            PathTextBox2.Text = outp
+            TextBox簡易タイマーOption.Text = outp
         End If
 
         _isLoading = False
     End Sub
-    Private Sub OnRecordTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox2.TextChanged
-        If _simpleSettings.Group <> PathTextBox2.Text Then
-            _simpleSettings.Group = PathTextBox2.Text
+    Private Sub OnRecordTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.TextChanged
+        If _simpleSettings.Group <> TextBox簡易タイマーOption.Text Then
+            _simpleSettings.Group = TextBox簡易タイマーOption.Text
             ShowSimpleTimerCommand("Text書換から")
             _isLoading = True
         End If
     End Sub
-    Private Sub OnClockLabelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropLabel.Click
+    Private Sub OnClockLabelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label挿入File名.Click
     End Sub
 
-    Private Sub OnFileDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DropLabel.DragDrop, DropTargetLabel.DragDrop
+    Private Sub OnFileDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Label挿入File名.DragDrop, Label挿入File名Label.DragDrop
         Dim TextFile As Boolean
 
         Dim sSetStr() As String
@@ -453,42 +453,42 @@ Partial Public Class MainForm
 
         TextFile = False
         If Not File.Exists(rvA) Then Exit Sub
-        DropLabel.Text = rvA
+        Label挿入File名.Text = rvA
 
     End Sub
-    Private Sub OnFileDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DropLabel.DragEnter, DropTargetLabel.DragEnter
+    Private Sub OnFileDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Label挿入File名.DragEnter, Label挿入File名Label.DragEnter
         e.Effect = DragDropEffects.Copy
     End Sub
 
-    Private Sub SelectOptionsTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintImage.Click
-        MainTabControl.SelectedTab = AboutTab
+    Private Sub SelectOptionsTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxIcon_ファイル読み込み.Click
+        TabControl1.SelectedTab = TabPageファイル読込
     End Sub
 
-    Private Sub SelectShortTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewPictureBox.Click
-        MainTabControl.SelectedTab = GeneralTab2
+    Private Sub SelectShortTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxIcon_短時間タイマー.Click
+        TabControl1.SelectedTab = TabPage短時間タイマー
     End Sub
-    Private Sub SelectShortMusicTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles IconPictureBox.Click
-        MainTabControl.SelectedTab = AdvancedTab2
+    Private Sub SelectShortMusicTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxIcon_短時音楽.Click
+        TabControl1.SelectedTab = TabPage短時音楽
     End Sub
-    Private Sub SelectShortVideoTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThumbnailImage.Click
-        MainTabControl.SelectedTab = NetworkTab
+    Private Sub SelectShortVideoTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxIcon_短時動画.Click
+        TabControl1.SelectedTab = TabPage短時動画
     End Sub
-    Private Sub SelectSimpleTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseImage.Click
-        MainTabControl.SelectedTab = LogTab
+    Private Sub SelectSimpleTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxIcon_簡易タイマー.Click
+        TabControl1.SelectedTab = TabPage簡易タイマー
     End Sub
-    Private Sub OnRecordListMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SortComboBox.MouseDown
+    Private Sub OnRecordListMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox拡張子.MouseDown
     End Sub
-    Private Sub OnRecordListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SortComboBox.MouseMove
+    Private Sub OnRecordListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox拡張子.MouseMove
         ' This only acts with no button held. Hovering over the left quarter sets right-to-left
         ' and the right quarter resets it; the middle keeps the current setting.
         If e.Button <> Windows.Forms.MouseButtons.None Then
-        ElseIf e.X < SortComboBox.Width / 4 Then
-            SortComboBox.RightToLeft = Windows.Forms.RightToLeft.Yes
-        ElseIf e.X > SortComboBox.Width / 4 * 3 Then
-            SortComboBox.RightToLeft = Windows.Forms.RightToLeft.No
+        ElseIf e.X < ComboBox拡張子.Width / 4 Then
+            ComboBox拡張子.RightToLeft = Windows.Forms.RightToLeft.Yes
+        ElseIf e.X > ComboBox拡張子.Width / 4 * 3 Then
+            ComboBox拡張子.RightToLeft = Windows.Forms.RightToLeft.No
         End If
     End Sub
-    Private Sub FlashWarning(ByVal sender As Object, ByVal e As System.EventArgs) Handles SortComboBox.SelectedIndexChanged
+    Private Sub FlashWarning(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox拡張子.SelectedIndexChanged
 
         Call ApplySelectedFileName()
         Dim NowC As Int32
@@ -497,20 +497,20 @@ Partial Public Class MainForm
         ' Three orange flashes of 30 ms each, about 180 ms in all, block the UI thread.
         For i = 1 To 3
 
-            DetailTextBox.BackColor = Color.Orange
-            LogTextBox.BackColor = Color.Orange
-            DetailTextBox.Refresh()
-            LogTextBox.Refresh()
+            RichTextBox_AllFileNameのみ.BackColor = Color.Orange
+            RichTextBox_AllFile.BackColor = Color.Orange
+            RichTextBox_AllFileNameのみ.Refresh()
+            RichTextBox_AllFile.Refresh()
 
 
             System.Threading.Thread.Sleep(NowC)
 
 
-            DetailTextBox.BackColor = Windows.Forms.TextBox.DefaultBackColor
-            LogTextBox.BackColor = Windows.Forms.TextBox.DefaultBackColor
+            RichTextBox_AllFileNameのみ.BackColor = Windows.Forms.TextBox.DefaultBackColor
+            RichTextBox_AllFile.BackColor = Windows.Forms.TextBox.DefaultBackColor
 
-            DetailTextBox.Refresh()
-            LogTextBox.Refresh()
+            RichTextBox_AllFileNameのみ.Refresh()
+            RichTextBox_AllFile.Refresh()
 
 
             System.Threading.Thread.Sleep(NowC)
@@ -522,7 +522,7 @@ Partial Public Class MainForm
     Private Sub ApplySelectedFileName()
 
         Dim sTemp As String
-        sTemp = SortComboBox.SelectedItem
+        sTemp = ComboBox拡張子.SelectedItem
 
         If sTemp = "" Then Exit Sub
 
@@ -531,11 +531,11 @@ Partial Public Class MainForm
 
         ' The order is kept so the flags are set while Text and the check box change. _forceSearch
         ' is True only for the refresh call, and all three flags are cleared afterwards.
-        If sTemp <> PathTextBox.Text Or _isMuted = True Then
+        If sTemp <> TextBox拡張子.Text Or _isMuted = True Then
             _forceSearch = False
             _isSaving = True
-            PathTextBox.Text = sTemp
-            EnableCheckBox.Checked = True
+            TextBox拡張子.Text = sTemp
+            CheckBox拡張子指定.Checked = True
             _forceSearch = True
             RefreshResultsIfNeeded()
             _isMuted = False
@@ -543,19 +543,19 @@ Partial Public Class MainForm
             _forceSearch = False
         End If
 
-        DropLabel.Focus()
+        Label挿入File名.Focus()
 
     End Sub
-    Private Sub OnRecordButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
+    Private Sub OnRecordButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button記憶追加.Click
         RecordCommand(sender, e)
-        MainTabControl.SelectedTab = GeneralTab
+        TabControl1.SelectedTab = TabPage送る
     End Sub
 
     ''' <summary>
     ''' This is shared by four record buttons. It records the current tab's file and option pair and
     ''' disables that tab's button until its next launch.
     ''' </summary>
-    Private Sub RecordCommand(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click, ResetButton.Click, ClearButton.Click, ExportButton.Click
+    Private Sub RecordCommand(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button簡易タイマー記憶.Click, Button短時音楽記憶.Click, Button短時動画記憶.Click, Button短時間タイマー記憶.Click
         Dim st1, st2, st3 As String
         Dim uStr As String
         st1 = ""
@@ -563,28 +563,28 @@ Partial Public Class MainForm
         st3 = ""
 
         ' These tabs have nothing to record.
-        If MainTabControl.SelectedTab.Name = GeneralTab.Name Then Exit Sub
-        If MainTabControl.SelectedTab.Name = AboutTab.Name Then Exit Sub
-        If MainTabControl.SelectedTab.Name = LogTab.Name Then
+        If TabControl1.SelectedTab.Name = TabPage送る.Name Then Exit Sub
+        If TabControl1.SelectedTab.Name = TabPageファイル読込.Name Then Exit Sub
+        If TabControl1.SelectedTab.Name = TabPage簡易タイマー.Name Then
             st1 = "簡易タイマー"
             st2 = _simpleSettings.Source
             st3 = _simpleSettings.Target
-            BrowseButton.Enabled = False
-        ElseIf MainTabControl.SelectedTab.Name = AdvancedTab2.Name Then
+            Button簡易タイマー記憶.Enabled = False
+        ElseIf TabControl1.SelectedTab.Name = TabPage短時音楽.Name Then
             st1 = "短時音楽"
             st2 = _musicSettings.Comment
             st3 = _musicSettings.Path
-            ResetButton.Enabled = False
-        ElseIf MainTabControl.SelectedTab.Name = NetworkTab.Name Then
+            Button短時音楽記憶.Enabled = False
+        ElseIf TabControl1.SelectedTab.Name = TabPage短時動画.Name Then
             st1 = "短時動画"
             st2 = _conversionSettings.Suffix
             st3 = _conversionSettings.Separator
-            ClearButton.Enabled = False
-        ElseIf MainTabControl.SelectedTab.Name = GeneralTab2.Name Then
+            Button短時動画記憶.Enabled = False
+        ElseIf TabControl1.SelectedTab.Name = TabPage短時間タイマー.Name Then
             st1 = "短時間タイマー"
             st2 = _shortTimerOptions.Description
             st3 = _shortTimerOptions.Extension
-            ExportButton.Enabled = False
+            Button短時間タイマー記憶.Enabled = False
         End If
 
 
@@ -639,39 +639,39 @@ Partial Public Class MainForm
         uStr = uStr & vbCrLf & st2
         uStr = uStr & vbCrLf & st3
         uStr = uStr & vbCrLf
-        NameTextBox.Text = NameTextBox.Text & uStr & vbCrLf
+        TextBox記録.Text = TextBox記録.Text & uStr & vbCrLf
 
         Dim Ex1 As String
         Ex1 = "記録しました"
         MsgBox(uStr & vbCrLf & vbCrLf & Ex1)
 
-        If MainTabControl.SelectedTab.Name = GeneralTab.Name Then Exit Sub
-        If MainTabControl.SelectedTab.Name = AboutTab.Name Then Exit Sub
-        If MainTabControl.SelectedTab.Name = LogTab.Name Then
+        If TabControl1.SelectedTab.Name = TabPage送る.Name Then Exit Sub
+        If TabControl1.SelectedTab.Name = TabPageファイル読込.Name Then Exit Sub
+        If TabControl1.SelectedTab.Name = TabPage簡易タイマー.Name Then
             st1 = "簡易タイマー"
             _simpleSettings.Source = ""
             _simpleSettings.Target = ""
-        ElseIf MainTabControl.SelectedTab.Name = AdvancedTab2.Name Then
+        ElseIf TabControl1.SelectedTab.Name = TabPage短時音楽.Name Then
             st1 = "短時音楽"
             _musicSettings.Comment = ""
             _musicSettings.Path = ""
-        ElseIf MainTabControl.SelectedTab.Name = NetworkTab.Name Then
+        ElseIf TabControl1.SelectedTab.Name = TabPage短時動画.Name Then
             st1 = "短時動画"
             _conversionSettings.Suffix = ""
             _conversionSettings.Separator = ""
-        ElseIf MainTabControl.SelectedTab.Name = GeneralTab2.Name Then
+        ElseIf TabControl1.SelectedTab.Name = TabPage短時間タイマー.Name Then
             st1 = "短時間タイマー"
             _shortTimerOptions.Description = ""
             _shortTimerOptions.Extension = ""
         End If
         ' The source and option for the recorded tab are cleared, so pressing the button again
         ' without a new launch records nothing.
-        MainTabControl.SelectedTab = GeneralTab
-        Call FlashControl(DeleteButton)
+        TabControl1.SelectedTab = TabPage送る
+        Call FlashControl(Button送って終了)
 
     End Sub
 
-    Private Sub DrawRecordButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ApplyButton.Paint
+    Private Sub DrawRecordButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button記憶追加.Paint
 
 
         e.Graphics.FillRectangle(System.Drawing.Brushes.White, 0, 0, 32, 32)
@@ -681,18 +681,18 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub ToggleRecordCheckMark(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NameTextBox.MouseUp
+    Private Sub ToggleRecordCheckMark(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox記録.MouseUp
 
 
         ' Text of five characters or fewer holds no complete entry.
-        If NameTextBox.TextLength <= 5 Then Exit Sub
+        If TextBox記録.TextLength <= 5 Then Exit Sub
 
         Dim ptX As Int32
         Dim ptY As Int32
         ptX = e.X
         ptY = e.Y
 
-        With NameTextBox
+        With TextBox記録
             Dim itemInd As Int32 = .GetCharIndexFromPosition(New System.Drawing.Point(ptX, ptY))
             Dim nowIndB As Int32 = .GetFirstCharIndexOfCurrentLine
 
@@ -706,8 +706,8 @@ Partial Public Class MainForm
             Dim nowSectMax As Int32 = nowSect + 3
 
             ' A trailing entry with fewer than four lines is ignored.
-            If nowSectMax >= NameTextBox.Lines.Length Then Exit Sub
-            If nowSect >= NameTextBox.Lines.Length Then Exit Sub
+            If nowSectMax >= TextBox記録.Lines.Length Then Exit Sub
+            If nowSect >= TextBox記録.Lines.Length Then Exit Sub
 
             Dim nowER As Int32 = nowRow + 3
 
@@ -740,25 +740,25 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnRecordListClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles NameTextBox.TextChanged
+    Private Sub OnRecordListClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox記録.TextChanged
     End Sub
 
-    Private Sub ClearRecords(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditButton.Click
-        NameTextBox.Text = ""
+    Private Sub ClearRecords(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button全部削除.Click
+        TextBox記録.Text = ""
         ' The array is reset to one blank element, not to an empty array.
         ReDim _playbackItems(0)
-        DeleteButton.Enabled = False
+        Button送って終了.Enabled = False
     End Sub
-    Private Sub SaveRecordsAndExit(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
+    Private Sub SaveRecordsAndExit(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button送って終了.Click
         Dim df As String
         df = DataFolder & "\CommandData.dat"
         ' The list is saved as UTF-16 text. End then stops the program at once, without the usual
         ' form closing events.
-        File.WriteAllText(df, NameTextBox.Text, Encoding.Unicode)
+        File.WriteAllText(df, TextBox記録.Text, Encoding.Unicode)
         End
     End Sub
 
-    Private Sub ClearRecordsAndExit(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
+    Private Sub ClearRecordsAndExit(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button削除して終了.Click
         Dim df As String
         df = DataFolder & "\CommandData.dat"
         ' The file is left holding a single space rather than nothing.

@@ -101,29 +101,29 @@ Partial Public Class MainForm
     '■変数をセット
 
     '■フォームが表示直前
-    Private Sub PaintPreviewIcon(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DeleteButton.Paint
+    Private Sub PaintPreviewIcon(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button送って終了.Paint
         ' The division yields a Double that is rounded into the Integer, so it centres the
         ' 32-pixel icon. A 40-pixel button gives a top of 4.
-        Dim iconTop As Integer = DeleteButton.Height / 2 - 16
+        Dim iconTop As Integer = Button送って終了.Height / 2 - 16
         ' _iconBitmap must already be set when the button paints, because DrawImage throws on
         ' Nothing.
         e.Graphics.DrawImage(_iconBitmap, 5, iconTop, 32, 32)
-        If DeleteButton.Enabled = False Then
+        If Button送って終了.Enabled = False Then
             Dim gray As Integer = 220
             ' An alpha of 168 of 255 lays a translucent light grey over the icon, so a disabled
             ' button looks dimmed.
             Using brush As New SolidBrush(Color.FromArgb(168, gray, gray, gray))
-                e.Graphics.FillRectangle(brush, 0, 0, DeleteButton.Width, DeleteButton.Height)
+                e.Graphics.FillRectangle(brush, 0, 0, Button送って終了.Width, Button送って終了.Height)
             End Using
         End If
     End Sub
 
     '■エクスプローラで表示する
-    Private Sub OpenFileLocation(ByVal sender As Object, ByVal e As System.EventArgs) Handles UseSslCheckBox.CheckedChanged
+    Private Sub OpenFileLocation(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxフォルダを開く.CheckedChanged
         ' Repaints now so the tick shows before Sleep blocks the UI thread for a second.
-        UseSslCheckBox.Refresh()
-        If UseSslCheckBox.Checked = True Then
-            Dim target As String = DropLabel.Text
+        CheckBoxフォルダを開く.Refresh()
+        If CheckBoxフォルダを開く.Checked = True Then
+            Dim target As String = Label挿入File名.Text
             If File.Exists(target) = True Then
                 ' "/select," opens the containing folder with the file highlighted.
                 System.Diagnostics.Process.Start("explorer.exe", "/select," & target)
@@ -133,46 +133,46 @@ Partial Public Class MainForm
             Thread.Sleep(1000)
             ' Unticking raises CheckedChanged again, but the Checked check above makes that call
             ' do nothing, so the box acts as a button.
-            UseSslCheckBox.Checked = False
+            CheckBoxフォルダを開く.Checked = False
         End If
     End Sub
 
     '■ファイルを実行する
-    Private Sub LaunchSelectedFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles DebugCheckBox.CheckedChanged
-        DebugCheckBox.Refresh()
-        If DebugCheckBox.Checked = True Then
-            Dim target As String = DropLabel.Text
+    Private Sub LaunchSelectedFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxファイルを開く.CheckedChanged
+        CheckBoxファイルを開く.Refresh()
+        If CheckBoxファイルを開く.Checked = True Then
+            Dim target As String = Label挿入File名.Text
             If File.Exists(target) = True Then
                 HostOpen.Start(target)
             End If
             Thread.Sleep(1000)
             ' Unticking re-enters this handler, and the Checked check makes that pass do nothing.
-            DebugCheckBox.Checked = False
+            CheckBoxファイルを開く.Checked = False
         End If
     End Sub
 
     '■各EXEのオプション説明書
-    Private Sub ShowOptionsHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImportButton.Click
+    Private Sub ShowOptionsHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_説明書_オプション本体.Click
         Call ShowHelpDocument("オプション")
     End Sub
 
     '■簡易タイマー_説明書
-    Private Sub ShowQuickTimerHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancelButton.Click
+    Private Sub ShowQuickTimerHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_説明書_簡易タイマー.Click
         Call ShowHelpDocument("簡易タイマー")
     End Sub
 
     '■短時間音楽_説明書
-    Private Sub ShowShortMusicHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
+    Private Sub ShowShortMusicHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_説明書_短時音楽.Click
         Call ShowHelpDocument("短時音楽")
     End Sub
 
     '■短時間動画_説明書
-    Private Sub ShowShortVideoHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpButton.Click
+    Private Sub ShowShortVideoHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_説明書_短時動画.Click
         Call ShowHelpDocument("短時動画")
     End Sub
 
     '■短時間タイマー_説明書
-    Private Sub ShowShortTimerHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
+    Private Sub ShowShortTimerHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_説明書_短時タイマー.Click
         Call ShowHelpDocument("短時タイマー")
     End Sub
 
@@ -269,27 +269,27 @@ L0:
 
     '■操作許可
     Public Sub SetControlsEnabled(ByVal enabled As Boolean)
-        ImportButton.Enabled = enabled
-        Me.CancelButton.Enabled = enabled
-        OkButton.Enabled = enabled
-        Me.HelpButton.Enabled = enabled
-        CloseButton.Enabled = enabled
+        Button_説明書_オプション本体.Enabled = enabled
+        Me.Button_説明書_簡易タイマー.Enabled = enabled
+        Button_説明書_短時音楽.Enabled = enabled
+        Me.Button_説明書_短時動画.Enabled = enabled
+        Button_説明書_短時タイマー.Enabled = enabled
         ' Refresh repaints each button at once, even while the UI thread stays busy.
-        ImportButton.Refresh()
-        Me.CancelButton.Refresh()
-        OkButton.Refresh()
-        Me.HelpButton.Refresh()
-        CloseButton.Refresh()
+        Button_説明書_オプション本体.Refresh()
+        Me.Button_説明書_簡易タイマー.Refresh()
+        Button_説明書_短時音楽.Refresh()
+        Me.Button_説明書_短時動画.Refresh()
+        Button_説明書_短時タイマー.Refresh()
     End Sub
 
     '■ファイル
-    Private Sub UpdateFileNameLabel(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropLabel.TextChanged
+    Private Sub UpdateFileNameLabel(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label挿入File名.TextChanged
         ' An empty path shows the prompt to pick a file on the file tab.
-        If DropLabel.Text = "" Then
-            DropTargetLabel.Text = "＊＊　　ファイルなし　：　「ファイル読込タブ」でファイルを選択して下さい　　＊＊"
+        If Label挿入File名.Text = "" Then
+            Label挿入File名Label.Text = "＊＊　　ファイルなし　：　「ファイル読込タブ」でファイルを選択して下さい　　＊＊"
             Exit Sub
         End If
-        DropTargetLabel.Text = "挿入ファイル名"
+        Label挿入File名Label.Text = "挿入ファイル名"
     End Sub
 
     '■初期設定　オプションからドラッグ&ドロップされた
@@ -306,26 +306,26 @@ L0:
             ' The codes follow the _clickCount declaration: 1 is 簡易タイマー, 2 is 短時タイマー, 3 is 短時音楽
             ' and 4 is 短時動画.
             _clickCount = 3
-            MainTabControl.SelectedTab = AboutTab
-            ProfileComboBox.SelectedItem = "マイミュージック"
+            TabControl1.SelectedTab = TabPageファイル読込
+            ComboBox検索フォルダ.SelectedItem = "マイミュージック"
             RunSearch()
-            EnableCheckBox.Checked = True
-            SortComboBox.SelectedItem = "WMA"
+            CheckBox拡張子指定.Checked = True
+            ComboBox拡張子.SelectedItem = "WMA"
             Call ApplySelectedFileName()
         ElseIf request = "短時動画" Then
             _isAutoStarting = True
             _clickCount = 4
-            MainTabControl.SelectedTab = AboutTab
-            ProfileComboBox.SelectedItem = "マイビデオ"
+            TabControl1.SelectedTab = TabPageファイル読込
+            ComboBox検索フォルダ.SelectedItem = "マイビデオ"
             RunSearch()
         ElseIf request = "短時タイマー" Then
             _isAutoStarting = True
             _clickCount = 2
-            MainTabControl.SelectedTab = AboutTab
+            TabControl1.SelectedTab = TabPageファイル読込
         ElseIf request = "簡易タイマー" Then
             _isAutoStarting = True
             _clickCount = 1
-            MainTabControl.SelectedTab = LogTab
+            TabControl1.SelectedTab = TabPage簡易タイマー
         End If
         ' A failed delete is ignored, so the file stays and the same request is applied again the
         ' next time this runs.

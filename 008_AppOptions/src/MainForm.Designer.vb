@@ -7,2108 +7,2108 @@ Partial Class MainForm
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me._components = New System.ComponentModel.Container
-        Me.MainTabControl = New System.Windows.Forms.TabControl
-        Me.AboutTab = New System.Windows.Forms.TabPage
-        Me.DetailTextBox = New System.Windows.Forms.RichTextBox
-        Me.OutputTextBox = New System.Windows.Forms.TextBox
-        Me.ListContextMenu = New System.Windows.Forms.ContextMenuStrip(Me._components)
-        Me.LogTextBox = New System.Windows.Forms.RichTextBox
-        Me.LayoutPanel = New System.Windows.Forms.Panel
-        Me.UseSslCheckBox = New System.Windows.Forms.CheckBox
-        Me.DebugCheckBox = New System.Windows.Forms.CheckBox
-        Me.ProfileComboBox = New System.Windows.Forms.ComboBox
-        Me.StatusLabel = New System.Windows.Forms.Label
-        Me.ApplyButton2 = New System.Windows.Forms.Button
-        Me.SortComboBox = New System.Windows.Forms.ComboBox
-        Me.PathTextBox = New System.Windows.Forms.TextBox
-        Me.EnableCheckBox = New System.Windows.Forms.CheckBox
-        Me.AutoSaveCheckBox = New System.Windows.Forms.CheckBox
-        Me.LogoPictureBox = New System.Windows.Forms.PictureBox
-        Me.FooterLabel = New System.Windows.Forms.Label
-        Me.DragHintLabel = New System.Windows.Forms.Label
-        Me.InputTextBox = New System.Windows.Forms.TextBox
-        Me.LogTab = New System.Windows.Forms.TabPage
-        Me.CancelButton = New System.Windows.Forms.Button
-        Me.BrowseButton = New System.Windows.Forms.Button
-        Me.CountLabel = New System.Windows.Forms.Label
-        Me.PathTextBox2 = New System.Windows.Forms.TextBox
-        Me.ConfirmCheckBox = New System.Windows.Forms.CheckBox
-        Me.ReadOnlyCheckBox2 = New System.Windows.Forms.CheckBox
-        Me.SaveButton = New System.Windows.Forms.Button
-        Me.StatusLabel2 = New System.Windows.Forms.Label
-        Me.ToolbarPanel = New System.Windows.Forms.Panel
-        Me.ExpireEntriesCheckBox = New System.Windows.Forms.CheckBox
-        Me.ExpirySecondsInput = New System.Windows.Forms.NumericUpDown
-        Me.TimeoutLabel = New System.Windows.Forms.Label
-        Me.MaxEntriesInput = New System.Windows.Forms.NumericUpDown
-        Me.MinEntriesInput = New System.Windows.Forms.NumericUpDown
-        Me.MessageLabel = New System.Windows.Forms.Label
-        Me.DetailLabel = New System.Windows.Forms.Label
-        Me.FilterPanel = New System.Windows.Forms.Panel
-        Me.ThresholdInput = New System.Windows.Forms.NumericUpDown
-        Me.VerboseCheckBox = New System.Windows.Forms.CheckBox
-        Me.ErrorLabel = New System.Windows.Forms.Label
-        Me.RetryCountInput = New System.Windows.Forms.NumericUpDown
-        Me.DelayInput = New System.Windows.Forms.NumericUpDown
-        Me.CaptionLabel2 = New System.Windows.Forms.Label
-        Me.NoteLabel = New System.Windows.Forms.Label
-        Me.AdvancedTab2 = New System.Windows.Forms.TabPage
-        Me.MainTabs = New System.Windows.Forms.TabControl
-        Me.AdvancedTab = New System.Windows.Forms.TabPage
-        Me.FilterPanel2 = New System.Windows.Forms.Panel
-        Me.QualityUpDown = New System.Windows.Forms.NumericUpDown
-        Me.ReadOnlyCheckBox = New System.Windows.Forms.CheckBox
-        Me.SuffixLabel = New System.Windows.Forms.Label
-        Me.ScaleUpDown = New System.Windows.Forms.NumericUpDown
-        Me.OpacityUpDown = New System.Windows.Forms.NumericUpDown
-        Me.PreviewLabel = New System.Windows.Forms.Label
-        Me.TotalLabel = New System.Windows.Forms.Label
-        Me.ListPanel = New System.Windows.Forms.Panel
-        Me.ValidateCheckBox = New System.Windows.Forms.CheckBox
-        Me.WindowUpDown = New System.Windows.Forms.NumericUpDown
-        Me.PrefixLabel = New System.Windows.Forms.Label
-        Me.LimitUpDown = New System.Windows.Forms.NumericUpDown
-        Me.ThresholdUpDown = New System.Windows.Forms.NumericUpDown
-        Me.WidthLabel = New System.Windows.Forms.Label
-        Me.HeightLabel = New System.Windows.Forms.Label
-        Me.LoggingTab = New System.Windows.Forms.TabPage
-        Me.DetailsPanel = New System.Windows.Forms.Panel
-        Me.PositionCheckBox = New System.Windows.Forms.CheckBox
-        Me.WholeSongCheckBox = New System.Windows.Forms.CheckBox
-        Me.ExtensionLabel = New System.Windows.Forms.Label
-        Me.MusicRepeatBox = New System.Windows.Forms.NumericUpDown
-        Me.MusicRepeatCheckBox = New System.Windows.Forms.CheckBox
-        Me.ServerLabel = New System.Windows.Forms.Label
-        Me.PortInput = New System.Windows.Forms.NumericUpDown
-        Me.LocationLabel = New System.Windows.Forms.Label
-        Me.UserLabel = New System.Windows.Forms.Label
-        Me.TimeoutInput = New System.Windows.Forms.NumericUpDown
-        Me.VersionLabel = New System.Windows.Forms.Label
-        Me.BufferUpDown = New System.Windows.Forms.NumericUpDown
-        Me.RememberCheckBox = New System.Windows.Forms.CheckBox
-        Me.TimeLabel = New System.Windows.Forms.Label
-        Me.TimeoutUpDown = New System.Windows.Forms.NumericUpDown
-        Me.DateLabel = New System.Windows.Forms.Label
-        Me.MinimumLabel = New System.Windows.Forms.Label
-        Me.MaximumLabel = New System.Windows.Forms.Label
-        Me.WarningLabel = New System.Windows.Forms.Label
-        Me.OkButton = New System.Windows.Forms.Button
-        Me.ResetButton = New System.Windows.Forms.Button
-        Me.CountLabel2 = New System.Windows.Forms.Label
-        Me.FilterTextBox = New System.Windows.Forms.TextBox
-        Me.ErrorLabel2 = New System.Windows.Forms.Label
-        Me.LoggingCheckBox = New System.Windows.Forms.CheckBox
-        Me.NotifyCheckBox = New System.Windows.Forms.CheckBox
-        Me.BrowseButton2 = New System.Windows.Forms.Button
-        Me.NetworkTab = New System.Windows.Forms.TabPage
-        Me.HelpButton = New System.Windows.Forms.Button
-        Me.ClearButton = New System.Windows.Forms.Button
-        Me.EnableCacheCheckBox = New System.Windows.Forms.CheckBox
-        Me.EnableLoggingCheckBox = New System.Windows.Forms.CheckBox
-        Me.CacheSizeLabel = New System.Windows.Forms.Label
-        Me.SearchTextBox2 = New System.Windows.Forms.TextBox
-        Me.SidebarPanel = New System.Windows.Forms.Panel
-        Me.VideoSecondsLabel = New System.Windows.Forms.Label
-        Me.SecondLabel = New System.Windows.Forms.Label
-        Me.PhoneLabel = New System.Windows.Forms.Label
-        Me.AddressLabel = New System.Windows.Forms.Label
-        Me.StartSecondLabel = New System.Windows.Forms.Label
-        Me.ShortVideoStartSecondsUpDown = New System.Windows.Forms.NumericUpDown
-        Me.NameLabel = New System.Windows.Forms.Label
-        Me.HeaderLabel = New System.Windows.Forms.Label
-        Me.OffsetLabel = New System.Windows.Forms.Label
-        Me.ColumnCountInput = New System.Windows.Forms.NumericUpDown
-        Me.LimitLabel = New System.Windows.Forms.Label
-        Me.RowCountInput = New System.Windows.Forms.NumericUpDown
-        Me.PageSizeInput = New System.Windows.Forms.NumericUpDown
-        Me.ContentPanel = New System.Windows.Forms.Panel
-        Me.CompressPagesCheckBox = New System.Windows.Forms.CheckBox
-        Me.ShowDatesCheckBox = New System.Windows.Forms.CheckBox
-        Me.ShowThumbnailsCheckBox = New System.Windows.Forms.CheckBox
-        Me.ShowTitlesCheckBox = New System.Windows.Forms.CheckBox
-        Me.PreviewImage = New System.Windows.Forms.PictureBox
-        Me.FooterLabel2 = New System.Windows.Forms.Label
-        Me.RefreshButton = New System.Windows.Forms.Button
-        Me.EmailLabel = New System.Windows.Forms.Label
-        Me.GeneralTab2 = New System.Windows.Forms.TabPage
-        Me.CloseButton = New System.Windows.Forms.Button
-        Me.ExportButton = New System.Windows.Forms.Button
-        Me.UnitLabel = New System.Windows.Forms.Label
-        Me.ShowHiddenCheckBox = New System.Windows.Forms.CheckBox
-        Me.CompressCheckBox = New System.Windows.Forms.CheckBox
-        Me.CancelButton2 = New System.Windows.Forms.Button
-        Me.SearchTextBox = New System.Windows.Forms.TextBox
-        Me.GroupPanel = New System.Windows.Forms.Panel
-        Me.CaptionLabel = New System.Windows.Forms.Label
-        Me.DescriptionLabel = New System.Windows.Forms.Label
-        Me.HintLabel = New System.Windows.Forms.Label
-        Me.DelayUpDown = New System.Windows.Forms.NumericUpDown
-        Me.RetryUpDown = New System.Windows.Forms.NumericUpDown
-        Me.ValueLabel = New System.Windows.Forms.Label
-        Me.MainPanel = New System.Windows.Forms.Panel
-        Me.SubtitleLabel = New System.Windows.Forms.Label
-        Me.ScaleRadioOne = New System.Windows.Forms.RadioButton
-        Me.ScaleRadioTwo = New System.Windows.Forms.RadioButton
-        Me.ScaleRadioThree = New System.Windows.Forms.RadioButton
-        Me.ScaleRadioFour = New System.Windows.Forms.RadioButton
-        Me.OptionsPanel = New System.Windows.Forms.Panel
-        Me.NoteLabel2 = New System.Windows.Forms.Label
-        Me.ModeRadioTwo = New System.Windows.Forms.RadioButton
-        Me.ModeRadioOne = New System.Windows.Forms.RadioButton
-        Me.ModeRadioFour = New System.Windows.Forms.RadioButton
-        Me.ModeRadioThree = New System.Windows.Forms.RadioButton
-        Me.HeaderLabel2 = New System.Windows.Forms.Label
-        Me.GeneralTab = New System.Windows.Forms.TabPage
-        Me.EditButton = New System.Windows.Forms.Button
-        Me.AddButton = New System.Windows.Forms.Button
-        Me.DeleteButton = New System.Windows.Forms.Button
-        Me.NameTextBox = New System.Windows.Forms.TextBox
-        Me.PreviewPictureBox = New System.Windows.Forms.PictureBox
-        Me.IconPictureBox = New System.Windows.Forms.PictureBox
-        Me.ThumbnailImage = New System.Windows.Forms.PictureBox
-        Me.CloseImage = New System.Windows.Forms.PictureBox
-        Me.DropLabel = New System.Windows.Forms.Label
-        Me.DropTargetLabel = New System.Windows.Forms.Label
-        Me.GridContextMenu = New System.Windows.Forms.ContextMenuStrip(Me._components)
-        Me.CopyMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.PasteMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.PrintImage = New System.Windows.Forms.PictureBox
-        Me.ApplyButton = New System.Windows.Forms.Button
-        Me.ImportButton = New System.Windows.Forms.Button
-        Me.BlinkLabel = New System.Windows.Forms.Label
-        Me.MainTabControl.SuspendLayout()
-        Me.AboutTab.SuspendLayout()
-        Me.LayoutPanel.SuspendLayout()
-        CType(Me.LogoPictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.LogTab.SuspendLayout()
-        Me.ToolbarPanel.SuspendLayout()
-        CType(Me.ExpirySecondsInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.MaxEntriesInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.MinEntriesInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.FilterPanel.SuspendLayout()
-        CType(Me.ThresholdInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.RetryCountInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.DelayInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.AdvancedTab2.SuspendLayout()
-        Me.MainTabs.SuspendLayout()
-        Me.AdvancedTab.SuspendLayout()
-        Me.FilterPanel2.SuspendLayout()
-        CType(Me.QualityUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.ScaleUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.OpacityUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.ListPanel.SuspendLayout()
-        CType(Me.WindowUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.LimitUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.ThresholdUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.LoggingTab.SuspendLayout()
-        Me.DetailsPanel.SuspendLayout()
-        CType(Me.MusicRepeatBox, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PortInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.TimeoutInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.BufferUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.TimeoutUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.NetworkTab.SuspendLayout()
-        Me.SidebarPanel.SuspendLayout()
-        CType(Me.ShortVideoStartSecondsUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.ColumnCountInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.RowCountInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PageSizeInput, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.ContentPanel.SuspendLayout()
-        CType(Me.PreviewImage, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.GeneralTab2.SuspendLayout()
-        Me.GroupPanel.SuspendLayout()
-        CType(Me.DelayUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.RetryUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.MainPanel.SuspendLayout()
-        Me.OptionsPanel.SuspendLayout()
-        Me.GeneralTab.SuspendLayout()
-        CType(Me.PreviewPictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.IconPictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.ThumbnailImage, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.CloseImage, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.GridContextMenu.SuspendLayout()
-        CType(Me.PrintImage, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabControl1 = New System.Windows.Forms.TabControl
+        Me.TabPageファイル読込 = New System.Windows.Forms.TabPage
+        Me.RichTextBox_AllFileNameのみ = New System.Windows.Forms.RichTextBox
+        Me.TextBoxAllFileNameのみ = New System.Windows.Forms.TextBox
+        Me.ContextMenuStripなし = New System.Windows.Forms.ContextMenuStrip(Me._components)
+        Me.RichTextBox_AllFile = New System.Windows.Forms.RichTextBox
+        Me.Panel検索 = New System.Windows.Forms.Panel
+        Me.CheckBoxフォルダを開く = New System.Windows.Forms.CheckBox
+        Me.CheckBoxファイルを開く = New System.Windows.Forms.CheckBox
+        Me.ComboBox検索フォルダ = New System.Windows.Forms.ComboBox
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.Button検索開始 = New System.Windows.Forms.Button
+        Me.ComboBox拡張子 = New System.Windows.Forms.ComboBox
+        Me.TextBox拡張子 = New System.Windows.Forms.TextBox
+        Me.CheckBox拡張子指定 = New System.Windows.Forms.CheckBox
+        Me.CheckBoxファイル名のみ = New System.Windows.Forms.CheckBox
+        Me.PictureBox画像 = New System.Windows.Forms.PictureBox
+        Me.LabelRootFolda = New System.Windows.Forms.Label
+        Me.Label検索数 = New System.Windows.Forms.Label
+        Me.TextBoxAllFile = New System.Windows.Forms.TextBox
+        Me.TabPage簡易タイマー = New System.Windows.Forms.TabPage
+        Me.Button_説明書_簡易タイマー = New System.Windows.Forms.Button
+        Me.Button簡易タイマー記憶 = New System.Windows.Forms.Button
+        Me.Label簡易タイマー_実行FullString = New System.Windows.Forms.Label
+        Me.TextBox簡易タイマーOption = New System.Windows.Forms.TextBox
+        Me.CheckBox簡易タイマー_ファイルなし = New System.Windows.Forms.CheckBox
+        Me.CheckBox簡易タイマー_コマンドなし = New System.Windows.Forms.CheckBox
+        Me.Button簡易タイマー実行 = New System.Windows.Forms.Button
+        Me.Label簡易タイマーFileName = New System.Windows.Forms.Label
+        Me.Panel11 = New System.Windows.Forms.Panel
+        Me.CheckBox簡易タイマー_終了時刻 = New System.Windows.Forms.CheckBox
+        Me.NumericUpDown簡易タイマー_終了秒 = New System.Windows.Forms.NumericUpDown
+        Me.Label簡易タイマー_終了時刻 = New System.Windows.Forms.Label
+        Me.NumericUpDown簡易タイマー_終了分 = New System.Windows.Forms.NumericUpDown
+        Me.NumericUpDown簡易タイマー_終了時 = New System.Windows.Forms.NumericUpDown
+        Me.Label29 = New System.Windows.Forms.Label
+        Me.Label37 = New System.Windows.Forms.Label
+        Me.Panel10 = New System.Windows.Forms.Panel
+        Me.NumericUpDown簡易タイマー_タイマー秒 = New System.Windows.Forms.NumericUpDown
+        Me.CheckBox簡易タイマー_タイマー時間 = New System.Windows.Forms.CheckBox
+        Me.Label簡易タイマー_タイマー時間 = New System.Windows.Forms.Label
+        Me.NumericUpDown簡易タイマー_タイマー分 = New System.Windows.Forms.NumericUpDown
+        Me.NumericUpDown簡易タイマー_タイマー時 = New System.Windows.Forms.NumericUpDown
+        Me.Label23 = New System.Windows.Forms.Label
+        Me.Label24 = New System.Windows.Forms.Label
+        Me.TabPage短時音楽 = New System.Windows.Forms.TabPage
+        Me.TabControl2 = New System.Windows.Forms.TabControl
+        Me.TabPage開始終了 = New System.Windows.Forms.TabPage
+        Me.Panel5 = New System.Windows.Forms.Panel
+        Me.NumericUpDown短時音楽_開始秒 = New System.Windows.Forms.NumericUpDown
+        Me.CheckBox短時音楽_開始時間 = New System.Windows.Forms.CheckBox
+        Me.Label短時音楽_開始時間 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時音楽_開始分 = New System.Windows.Forms.NumericUpDown
+        Me.NumericUpDown短時音楽_開始時 = New System.Windows.Forms.NumericUpDown
+        Me.Label19 = New System.Windows.Forms.Label
+        Me.Label7 = New System.Windows.Forms.Label
+        Me.Panel6 = New System.Windows.Forms.Panel
+        Me.CheckBox短時音楽_終了時間 = New System.Windows.Forms.CheckBox
+        Me.NumericUpDown短時音楽_終了秒 = New System.Windows.Forms.NumericUpDown
+        Me.Label短時音楽_終了時間 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時音楽_終了分 = New System.Windows.Forms.NumericUpDown
+        Me.NumericUpDown短時音楽_終了時 = New System.Windows.Forms.NumericUpDown
+        Me.Label20 = New System.Windows.Forms.Label
+        Me.Label11 = New System.Windows.Forms.Label
+        Me.TabPage演奏時間 = New System.Windows.Forms.TabPage
+        Me.Panel7 = New System.Windows.Forms.Panel
+        Me.CheckBox短時音楽_位置指定 = New System.Windows.Forms.CheckBox
+        Me.CheckBox短時音楽_一曲全部 = New System.Windows.Forms.CheckBox
+        Me.Label13 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時音楽_繰り返し = New System.Windows.Forms.NumericUpDown
+        Me.CheckBox短時音楽_繰り返し = New System.Windows.Forms.CheckBox
+        Me.Label10 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時音楽_終了位置 = New System.Windows.Forms.NumericUpDown
+        Me.Label12 = New System.Windows.Forms.Label
+        Me.Label8 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時音楽_開始位置 = New System.Windows.Forms.NumericUpDown
+        Me.Label6 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時音楽_補正 = New System.Windows.Forms.NumericUpDown
+        Me.CheckBox短時音楽_補正 = New System.Windows.Forms.CheckBox
+        Me.Label9 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時音楽_演奏秒 = New System.Windows.Forms.NumericUpDown
+        Me.Label15 = New System.Windows.Forms.Label
+        Me.Label16 = New System.Windows.Forms.Label
+        Me.Label短時音楽_演奏秒 = New System.Windows.Forms.Label
+        Me.Label短時音楽_補正 = New System.Windows.Forms.Label
+        Me.Button_説明書_短時音楽 = New System.Windows.Forms.Button
+        Me.Button短時音楽記憶 = New System.Windows.Forms.Button
+        Me.Label短時音楽_実行FullString = New System.Windows.Forms.Label
+        Me.TextBox短時音楽Option = New System.Windows.Forms.TextBox
+        Me.Label短時音楽FileName = New System.Windows.Forms.Label
+        Me.CheckBox短時音楽_ファイルなし = New System.Windows.Forms.CheckBox
+        Me.CheckBox短時音楽_コマンドなし = New System.Windows.Forms.CheckBox
+        Me.Button短時音楽実行 = New System.Windows.Forms.Button
+        Me.TabPage短時動画 = New System.Windows.Forms.TabPage
+        Me.Button_説明書_短時動画 = New System.Windows.Forms.Button
+        Me.Button短時動画記憶 = New System.Windows.Forms.Button
+        Me.CheckBox短時動画_ファイルなし = New System.Windows.Forms.CheckBox
+        Me.CheckBox短時動画_コマンドなし = New System.Windows.Forms.CheckBox
+        Me.Label短時動画_実行FullString = New System.Windows.Forms.Label
+        Me.TextBox短時動画Option = New System.Windows.Forms.TextBox
+        Me.Panel9 = New System.Windows.Forms.Panel
+        Me.Label動画秒 = New System.Windows.Forms.Label
+        Me.Label14 = New System.Windows.Forms.Label
+        Me.Label17 = New System.Windows.Forms.Label
+        Me.Label18 = New System.Windows.Forms.Label
+        Me.Label22 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時動画_開始秒 = New System.Windows.Forms.NumericUpDown
+        Me.Label21 = New System.Windows.Forms.Label
+        Me.Label26 = New System.Windows.Forms.Label
+        Me.Label25 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時動画_大きさ = New System.Windows.Forms.NumericUpDown
+        Me.Label30 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時動画_透明度 = New System.Windows.Forms.NumericUpDown
+        Me.NumericUpDown短時動画_再生秒 = New System.Windows.Forms.NumericUpDown
+        Me.Panel8 = New System.Windows.Forms.Panel
+        Me.CheckBox短時動画_粗く = New System.Windows.Forms.CheckBox
+        Me.CheckBox短時動画_全体 = New System.Windows.Forms.CheckBox
+        Me.CheckBox短時動画_ミュート = New System.Windows.Forms.CheckBox
+        Me.CheckBox短時動画_元型サイズ = New System.Windows.Forms.CheckBox
+        Me.PictureBox短時動画位置 = New System.Windows.Forms.PictureBox
+        Me.Label短時動画_座標 = New System.Windows.Forms.Label
+        Me.Button短時動画実行 = New System.Windows.Forms.Button
+        Me.Label短時動画FileName = New System.Windows.Forms.Label
+        Me.TabPage短時間タイマー = New System.Windows.Forms.TabPage
+        Me.Button_説明書_短時タイマー = New System.Windows.Forms.Button
+        Me.Button短時間タイマー記憶 = New System.Windows.Forms.Button
+        Me.Label短時間タイマ_実行FullString = New System.Windows.Forms.Label
+        Me.CheckBox短時間タイマ_ファイルなし = New System.Windows.Forms.CheckBox
+        Me.CheckBox短時間タイマ_コマンドなし = New System.Windows.Forms.CheckBox
+        Me.Button短時間タイマー実行 = New System.Windows.Forms.Button
+        Me.TextBox短時間タイマーOption = New System.Windows.Forms.TextBox
+        Me.Panel3 = New System.Windows.Forms.Panel
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label短時間タイマー秒 = New System.Windows.Forms.Label
+        Me.Label短時間タイマー時間 = New System.Windows.Forms.Label
+        Me.NumericUpDown短時間タイマー秒 = New System.Windows.Forms.NumericUpDown
+        Me.NumericUpDown短時間タイマー分 = New System.Windows.Forms.NumericUpDown
+        Me.Label4 = New System.Windows.Forms.Label
+        Me.Panel2 = New System.Windows.Forms.Panel
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.RadioButton短時間タイマー大きさ普通 = New System.Windows.Forms.RadioButton
+        Me.RadioButton短時間タイマー大きさ小 = New System.Windows.Forms.RadioButton
+        Me.RadioButton短時間タイマー大きさ特大 = New System.Windows.Forms.RadioButton
+        Me.RadioButton短時間タイマー大きさ大 = New System.Windows.Forms.RadioButton
+        Me.Panel1 = New System.Windows.Forms.Panel
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.RadioButton短時間タイマー普通 = New System.Windows.Forms.RadioButton
+        Me.RadioButton短時間タイマー粗い = New System.Windows.Forms.RadioButton
+        Me.RadioButton短時間タイマー超滑らか = New System.Windows.Forms.RadioButton
+        Me.RadioButton短時間タイマー滑らか = New System.Windows.Forms.RadioButton
+        Me.Label短時間タイマーFileName = New System.Windows.Forms.Label
+        Me.TabPage送る = New System.Windows.Forms.TabPage
+        Me.Button全部削除 = New System.Windows.Forms.Button
+        Me.Button削除して終了 = New System.Windows.Forms.Button
+        Me.Button送って終了 = New System.Windows.Forms.Button
+        Me.TextBox記録 = New System.Windows.Forms.TextBox
+        Me.PictureBoxIcon_短時間タイマー = New System.Windows.Forms.PictureBox
+        Me.PictureBoxIcon_短時音楽 = New System.Windows.Forms.PictureBox
+        Me.PictureBoxIcon_短時動画 = New System.Windows.Forms.PictureBox
+        Me.PictureBoxIcon_簡易タイマー = New System.Windows.Forms.PictureBox
+        Me.Label挿入File名 = New System.Windows.Forms.Label
+        Me.Label挿入File名Label = New System.Windows.Forms.Label
+        Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me._components)
+        Me.ファイルを開くToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ファイル情報ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.PictureBoxIcon_ファイル読み込み = New System.Windows.Forms.PictureBox
+        Me.Button記憶追加 = New System.Windows.Forms.Button
+        Me.Button_説明書_オプション本体 = New System.Windows.Forms.Button
+        Me.LabelCombo点滅用 = New System.Windows.Forms.Label
+        Me.TabControl1.SuspendLayout()
+        Me.TabPageファイル読込.SuspendLayout()
+        Me.Panel検索.SuspendLayout()
+        CType(Me.PictureBox画像, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabPage簡易タイマー.SuspendLayout()
+        Me.Panel11.SuspendLayout()
+        CType(Me.NumericUpDown簡易タイマー_終了秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown簡易タイマー_終了分, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown簡易タイマー_終了時, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Panel10.SuspendLayout()
+        CType(Me.NumericUpDown簡易タイマー_タイマー秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown簡易タイマー_タイマー分, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown簡易タイマー_タイマー時, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabPage短時音楽.SuspendLayout()
+        Me.TabControl2.SuspendLayout()
+        Me.TabPage開始終了.SuspendLayout()
+        Me.Panel5.SuspendLayout()
+        CType(Me.NumericUpDown短時音楽_開始秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_開始分, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_開始時, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Panel6.SuspendLayout()
+        CType(Me.NumericUpDown短時音楽_終了秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_終了分, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_終了時, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabPage演奏時間.SuspendLayout()
+        Me.Panel7.SuspendLayout()
+        CType(Me.NumericUpDown短時音楽_繰り返し, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_終了位置, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_開始位置, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_補正, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時音楽_演奏秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabPage短時動画.SuspendLayout()
+        Me.Panel9.SuspendLayout()
+        CType(Me.NumericUpDown短時動画_開始秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時動画_大きさ, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時動画_透明度, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時動画_再生秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Panel8.SuspendLayout()
+        CType(Me.PictureBox短時動画位置, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabPage短時間タイマー.SuspendLayout()
+        Me.Panel3.SuspendLayout()
+        CType(Me.NumericUpDown短時間タイマー秒, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumericUpDown短時間タイマー分, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Panel2.SuspendLayout()
+        Me.Panel1.SuspendLayout()
+        Me.TabPage送る.SuspendLayout()
+        CType(Me.PictureBoxIcon_短時間タイマー, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBoxIcon_短時音楽, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBoxIcon_短時動画, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBoxIcon_簡易タイマー, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.ContextMenuStrip1.SuspendLayout()
+        CType(Me.PictureBoxIcon_ファイル読み込み, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'TabControl1
         '
-        Me.MainTabControl.Controls.Add(Me.AboutTab)
-        Me.MainTabControl.Controls.Add(Me.LogTab)
-        Me.MainTabControl.Controls.Add(Me.AdvancedTab2)
-        Me.MainTabControl.Controls.Add(Me.NetworkTab)
-        Me.MainTabControl.Controls.Add(Me.GeneralTab2)
-        Me.MainTabControl.Controls.Add(Me.GeneralTab)
-        Me.MainTabControl.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.MainTabControl.Location = New System.Drawing.Point(8, 8)
-        Me.MainTabControl.Name = "TabControl1"
-        Me.MainTabControl.SelectedIndex = 0
-        Me.MainTabControl.Size = New System.Drawing.Size(656, 360)
-        Me.MainTabControl.TabIndex = 0
+        Me.TabControl1.Controls.Add(Me.TabPageファイル読込)
+        Me.TabControl1.Controls.Add(Me.TabPage簡易タイマー)
+        Me.TabControl1.Controls.Add(Me.TabPage短時音楽)
+        Me.TabControl1.Controls.Add(Me.TabPage短時動画)
+        Me.TabControl1.Controls.Add(Me.TabPage短時間タイマー)
+        Me.TabControl1.Controls.Add(Me.TabPage送る)
+        Me.TabControl1.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.TabControl1.Location = New System.Drawing.Point(8, 8)
+        Me.TabControl1.Name = "TabControl1"
+        Me.TabControl1.SelectedIndex = 0
+        Me.TabControl1.Size = New System.Drawing.Size(656, 360)
+        Me.TabControl1.TabIndex = 0
         '
         'TabPageファイル読込
         '
-        Me.AboutTab.Controls.Add(Me.DetailTextBox)
-        Me.AboutTab.Controls.Add(Me.OutputTextBox)
-        Me.AboutTab.Controls.Add(Me.LogTextBox)
-        Me.AboutTab.Controls.Add(Me.LayoutPanel)
-        Me.AboutTab.Controls.Add(Me.InputTextBox)
-        Me.AboutTab.Location = New System.Drawing.Point(4, 30)
-        Me.AboutTab.Name = "TabPageファイル読込"
-        Me.AboutTab.Size = New System.Drawing.Size(648, 326)
-        Me.AboutTab.TabIndex = 4
-        Me.AboutTab.Text = "ﾌｧｲﾙ読込"
-        Me.AboutTab.UseVisualStyleBackColor = True
+        Me.TabPageファイル読込.Controls.Add(Me.RichTextBox_AllFileNameのみ)
+        Me.TabPageファイル読込.Controls.Add(Me.TextBoxAllFileNameのみ)
+        Me.TabPageファイル読込.Controls.Add(Me.RichTextBox_AllFile)
+        Me.TabPageファイル読込.Controls.Add(Me.Panel検索)
+        Me.TabPageファイル読込.Controls.Add(Me.TextBoxAllFile)
+        Me.TabPageファイル読込.Location = New System.Drawing.Point(4, 30)
+        Me.TabPageファイル読込.Name = "TabPageファイル読込"
+        Me.TabPageファイル読込.Size = New System.Drawing.Size(648, 326)
+        Me.TabPageファイル読込.TabIndex = 4
+        Me.TabPageファイル読込.Text = "ﾌｧｲﾙ読込"
+        Me.TabPageファイル読込.UseVisualStyleBackColor = True
         '
         'RichTextBox_AllFileNameのみ
         '
-        Me.DetailTextBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.DetailTextBox.Location = New System.Drawing.Point(392, 168)
-        Me.DetailTextBox.Name = "RichTextBox_AllFileNameのみ"
-        Me.DetailTextBox.ReadOnly = True
-        Me.DetailTextBox.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.ForcedBoth
-        Me.DetailTextBox.Size = New System.Drawing.Size(152, 56)
-        Me.DetailTextBox.TabIndex = 15
-        Me.DetailTextBox.Text = ""
-        Me.DetailTextBox.WordWrap = False
+        Me.RichTextBox_AllFileNameのみ.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.RichTextBox_AllFileNameのみ.Location = New System.Drawing.Point(392, 168)
+        Me.RichTextBox_AllFileNameのみ.Name = "RichTextBox_AllFileNameのみ"
+        Me.RichTextBox_AllFileNameのみ.ReadOnly = True
+        Me.RichTextBox_AllFileNameのみ.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.ForcedBoth
+        Me.RichTextBox_AllFileNameのみ.Size = New System.Drawing.Size(152, 56)
+        Me.RichTextBox_AllFileNameのみ.TabIndex = 15
+        Me.RichTextBox_AllFileNameのみ.Text = ""
+        Me.RichTextBox_AllFileNameのみ.WordWrap = False
         '
         'TextBoxAllFileNameのみ
         '
-        Me.OutputTextBox.ContextMenuStrip = Me.ListContextMenu
-        Me.OutputTextBox.Location = New System.Drawing.Point(424, 184)
-        Me.OutputTextBox.Multiline = True
-        Me.OutputTextBox.Name = "TextBoxAllFileNameのみ"
-        Me.OutputTextBox.ReadOnly = True
-        Me.OutputTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.OutputTextBox.Size = New System.Drawing.Size(156, 57)
-        Me.OutputTextBox.TabIndex = 12
-        Me.OutputTextBox.Visible = False
-        Me.OutputTextBox.WordWrap = False
+        Me.TextBoxAllFileNameのみ.ContextMenuStrip = Me.ContextMenuStripなし
+        Me.TextBoxAllFileNameのみ.Location = New System.Drawing.Point(424, 184)
+        Me.TextBoxAllFileNameのみ.Multiline = True
+        Me.TextBoxAllFileNameのみ.Name = "TextBoxAllFileNameのみ"
+        Me.TextBoxAllFileNameのみ.ReadOnly = True
+        Me.TextBoxAllFileNameのみ.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.TextBoxAllFileNameのみ.Size = New System.Drawing.Size(156, 57)
+        Me.TextBoxAllFileNameのみ.TabIndex = 12
+        Me.TextBoxAllFileNameのみ.Visible = False
+        Me.TextBoxAllFileNameのみ.WordWrap = False
         '
         'ContextMenuStripなし
         '
-        Me.ListContextMenu.Name = "ContextMenuStripなし"
-        Me.ListContextMenu.Size = New System.Drawing.Size(61, 4)
+        Me.ContextMenuStripなし.Name = "ContextMenuStripなし"
+        Me.ContextMenuStripなし.Size = New System.Drawing.Size(61, 4)
         '
         'RichTextBox_AllFile
         '
-        Me.LogTextBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.LogTextBox.Location = New System.Drawing.Point(8, 168)
-        Me.LogTextBox.Name = "RichTextBox_AllFile"
-        Me.LogTextBox.ReadOnly = True
-        Me.LogTextBox.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.ForcedBoth
-        Me.LogTextBox.Size = New System.Drawing.Size(568, 128)
-        Me.LogTextBox.TabIndex = 14
-        Me.LogTextBox.Text = ""
-        Me.LogTextBox.WordWrap = False
+        Me.RichTextBox_AllFile.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.RichTextBox_AllFile.Location = New System.Drawing.Point(8, 168)
+        Me.RichTextBox_AllFile.Name = "RichTextBox_AllFile"
+        Me.RichTextBox_AllFile.ReadOnly = True
+        Me.RichTextBox_AllFile.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.ForcedBoth
+        Me.RichTextBox_AllFile.Size = New System.Drawing.Size(568, 128)
+        Me.RichTextBox_AllFile.TabIndex = 14
+        Me.RichTextBox_AllFile.Text = ""
+        Me.RichTextBox_AllFile.WordWrap = False
         '
         'Panel検索
         '
-        Me.LayoutPanel.Controls.Add(Me.BlinkLabel)
-        Me.LayoutPanel.Controls.Add(Me.UseSslCheckBox)
-        Me.LayoutPanel.Controls.Add(Me.DebugCheckBox)
-        Me.LayoutPanel.Controls.Add(Me.ProfileComboBox)
-        Me.LayoutPanel.Controls.Add(Me.StatusLabel)
-        Me.LayoutPanel.Controls.Add(Me.ApplyButton2)
-        Me.LayoutPanel.Controls.Add(Me.SortComboBox)
-        Me.LayoutPanel.Controls.Add(Me.PathTextBox)
-        Me.LayoutPanel.Controls.Add(Me.EnableCheckBox)
-        Me.LayoutPanel.Controls.Add(Me.AutoSaveCheckBox)
-        Me.LayoutPanel.Controls.Add(Me.LogoPictureBox)
-        Me.LayoutPanel.Controls.Add(Me.FooterLabel)
-        Me.LayoutPanel.Controls.Add(Me.DragHintLabel)
-        Me.LayoutPanel.Location = New System.Drawing.Point(0, 8)
-        Me.LayoutPanel.Name = "Panel検索"
-        Me.LayoutPanel.Size = New System.Drawing.Size(640, 152)
-        Me.LayoutPanel.TabIndex = 9
+        Me.Panel検索.Controls.Add(Me.LabelCombo点滅用)
+        Me.Panel検索.Controls.Add(Me.CheckBoxフォルダを開く)
+        Me.Panel検索.Controls.Add(Me.CheckBoxファイルを開く)
+        Me.Panel検索.Controls.Add(Me.ComboBox検索フォルダ)
+        Me.Panel検索.Controls.Add(Me.Label5)
+        Me.Panel検索.Controls.Add(Me.Button検索開始)
+        Me.Panel検索.Controls.Add(Me.ComboBox拡張子)
+        Me.Panel検索.Controls.Add(Me.TextBox拡張子)
+        Me.Panel検索.Controls.Add(Me.CheckBox拡張子指定)
+        Me.Panel検索.Controls.Add(Me.CheckBoxファイル名のみ)
+        Me.Panel検索.Controls.Add(Me.PictureBox画像)
+        Me.Panel検索.Controls.Add(Me.LabelRootFolda)
+        Me.Panel検索.Controls.Add(Me.Label検索数)
+        Me.Panel検索.Location = New System.Drawing.Point(0, 8)
+        Me.Panel検索.Name = "Panel検索"
+        Me.Panel検索.Size = New System.Drawing.Size(640, 152)
+        Me.Panel検索.TabIndex = 9
         '
         'CheckBoxフォルダを開く
         '
-        Me.UseSslCheckBox.AutoSize = True
-        Me.UseSslCheckBox.Location = New System.Drawing.Point(368, 128)
-        Me.UseSslCheckBox.Name = "CheckBoxフォルダを開く"
-        Me.UseSslCheckBox.Size = New System.Drawing.Size(130, 24)
-        Me.UseSslCheckBox.TabIndex = 17
-        Me.UseSslCheckBox.Text = "フォルダを開く"
-        Me.UseSslCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBoxフォルダを開く.AutoSize = True
+        Me.CheckBoxフォルダを開く.Location = New System.Drawing.Point(368, 128)
+        Me.CheckBoxフォルダを開く.Name = "CheckBoxフォルダを開く"
+        Me.CheckBoxフォルダを開く.Size = New System.Drawing.Size(130, 24)
+        Me.CheckBoxフォルダを開く.TabIndex = 17
+        Me.CheckBoxフォルダを開く.Text = "フォルダを開く"
+        Me.CheckBoxフォルダを開く.UseVisualStyleBackColor = True
         '
         'CheckBoxファイルを開く
         '
-        Me.DebugCheckBox.AutoSize = True
-        Me.DebugCheckBox.Location = New System.Drawing.Point(216, 128)
-        Me.DebugCheckBox.Name = "CheckBoxファイルを開く"
-        Me.DebugCheckBox.Size = New System.Drawing.Size(155, 24)
-        Me.DebugCheckBox.TabIndex = 18
-        Me.DebugCheckBox.Text = "ファイルを開く ／"
-        Me.DebugCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBoxファイルを開く.AutoSize = True
+        Me.CheckBoxファイルを開く.Location = New System.Drawing.Point(216, 128)
+        Me.CheckBoxファイルを開く.Name = "CheckBoxファイルを開く"
+        Me.CheckBoxファイルを開く.Size = New System.Drawing.Size(155, 24)
+        Me.CheckBoxファイルを開く.TabIndex = 18
+        Me.CheckBoxファイルを開く.Text = "ファイルを開く ／"
+        Me.CheckBoxファイルを開く.UseVisualStyleBackColor = True
         '
         'ComboBox検索フォルダ
         '
-        Me.ProfileComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.ProfileComboBox.FormattingEnabled = True
-        Me.ProfileComboBox.Items.AddRange(New Object() {"デスクトップ", "マイドキュメント", "マイピクチャ", "マイミュージック", "マイビデオ", "ダウンロード", "このAppフォルダ", "登録ファイル一覧"})
-        Me.ProfileComboBox.Location = New System.Drawing.Point(120, 8)
-        Me.ProfileComboBox.Name = "ComboBox検索フォルダ"
-        Me.ProfileComboBox.Size = New System.Drawing.Size(160, 28)
-        Me.ProfileComboBox.TabIndex = 0
+        Me.ComboBox検索フォルダ.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ComboBox検索フォルダ.FormattingEnabled = True
+        Me.ComboBox検索フォルダ.Items.AddRange(New Object() {"デスクトップ", "マイドキュメント", "マイピクチャ", "マイミュージック", "マイビデオ", "ダウンロード", "このAppフォルダ", "登録ファイル一覧"})
+        Me.ComboBox検索フォルダ.Location = New System.Drawing.Point(120, 8)
+        Me.ComboBox検索フォルダ.Name = "ComboBox検索フォルダ"
+        Me.ComboBox検索フォルダ.Size = New System.Drawing.Size(160, 28)
+        Me.ComboBox検索フォルダ.TabIndex = 0
         '
         'Label5
         '
-        Me.StatusLabel.Location = New System.Drawing.Point(8, 8)
-        Me.StatusLabel.Name = "Label5"
-        Me.StatusLabel.Size = New System.Drawing.Size(120, 32)
-        Me.StatusLabel.TabIndex = 1
-        Me.StatusLabel.Text = "検索フォルダ"
-        Me.StatusLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label5.Location = New System.Drawing.Point(8, 8)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(120, 32)
+        Me.Label5.TabIndex = 1
+        Me.Label5.Text = "検索フォルダ"
+        Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Button検索開始
         '
-        Me.ApplyButton2.Enabled = False
-        Me.ApplyButton2.Location = New System.Drawing.Point(288, 8)
-        Me.ApplyButton2.Name = "Button検索開始"
-        Me.ApplyButton2.Size = New System.Drawing.Size(80, 32)
-        Me.ApplyButton2.TabIndex = 3
-        Me.ApplyButton2.Text = "検索"
-        Me.ApplyButton2.UseVisualStyleBackColor = True
+        Me.Button検索開始.Enabled = False
+        Me.Button検索開始.Location = New System.Drawing.Point(288, 8)
+        Me.Button検索開始.Name = "Button検索開始"
+        Me.Button検索開始.Size = New System.Drawing.Size(80, 32)
+        Me.Button検索開始.TabIndex = 3
+        Me.Button検索開始.Text = "検索"
+        Me.Button検索開始.UseVisualStyleBackColor = True
         '
         'ComboBox拡張子
         '
-        Me.SortComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.SortComboBox.FormattingEnabled = True
-        Me.SortComboBox.Items.AddRange(New Object() {".JPG"})
-        Me.SortComboBox.Location = New System.Drawing.Point(504, 40)
-        Me.SortComboBox.Name = "ComboBox拡張子"
-        Me.SortComboBox.RightToLeft = System.Windows.Forms.RightToLeft.Yes
-        Me.SortComboBox.Size = New System.Drawing.Size(128, 28)
-        Me.SortComboBox.TabIndex = 16
+        Me.ComboBox拡張子.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ComboBox拡張子.FormattingEnabled = True
+        Me.ComboBox拡張子.Items.AddRange(New Object() {".JPG"})
+        Me.ComboBox拡張子.Location = New System.Drawing.Point(504, 40)
+        Me.ComboBox拡張子.Name = "ComboBox拡張子"
+        Me.ComboBox拡張子.RightToLeft = System.Windows.Forms.RightToLeft.Yes
+        Me.ComboBox拡張子.Size = New System.Drawing.Size(128, 28)
+        Me.ComboBox拡張子.TabIndex = 16
         '
         'TextBox拡張子
         '
-        Me.PathTextBox.Location = New System.Drawing.Point(504, 8)
-        Me.PathTextBox.Name = "TextBox拡張子"
-        Me.PathTextBox.Size = New System.Drawing.Size(128, 27)
-        Me.PathTextBox.TabIndex = 5
-        Me.PathTextBox.Text = "JPG"
-        Me.PathTextBox.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.TextBox拡張子.Location = New System.Drawing.Point(504, 8)
+        Me.TextBox拡張子.Name = "TextBox拡張子"
+        Me.TextBox拡張子.Size = New System.Drawing.Size(128, 27)
+        Me.TextBox拡張子.TabIndex = 5
+        Me.TextBox拡張子.Text = "JPG"
+        Me.TextBox拡張子.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'CheckBox拡張子指定
         '
-        Me.EnableCheckBox.Location = New System.Drawing.Point(376, 8)
-        Me.EnableCheckBox.Name = "CheckBox拡張子指定"
-        Me.EnableCheckBox.Size = New System.Drawing.Size(136, 32)
-        Me.EnableCheckBox.TabIndex = 8
-        Me.EnableCheckBox.Text = "拡張子指定"
-        Me.EnableCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox拡張子指定.Location = New System.Drawing.Point(376, 8)
+        Me.CheckBox拡張子指定.Name = "CheckBox拡張子指定"
+        Me.CheckBox拡張子指定.Size = New System.Drawing.Size(136, 32)
+        Me.CheckBox拡張子指定.TabIndex = 8
+        Me.CheckBox拡張子指定.Text = "拡張子指定"
+        Me.CheckBox拡張子指定.UseVisualStyleBackColor = True
         '
         'CheckBoxファイル名のみ
         '
-        Me.AutoSaveCheckBox.AutoSize = True
-        Me.AutoSaveCheckBox.Location = New System.Drawing.Point(16, 128)
-        Me.AutoSaveCheckBox.Name = "CheckBoxファイル名のみ"
-        Me.AutoSaveCheckBox.Size = New System.Drawing.Size(138, 24)
-        Me.AutoSaveCheckBox.TabIndex = 13
-        Me.AutoSaveCheckBox.Text = "ファイル名のみ"
-        Me.AutoSaveCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBoxファイル名のみ.AutoSize = True
+        Me.CheckBoxファイル名のみ.Location = New System.Drawing.Point(16, 128)
+        Me.CheckBoxファイル名のみ.Name = "CheckBoxファイル名のみ"
+        Me.CheckBoxファイル名のみ.Size = New System.Drawing.Size(138, 24)
+        Me.CheckBoxファイル名のみ.TabIndex = 13
+        Me.CheckBoxファイル名のみ.Text = "ファイル名のみ"
+        Me.CheckBoxファイル名のみ.UseVisualStyleBackColor = True
         '
         'PictureBox画像
         '
-        Me.LogoPictureBox.Location = New System.Drawing.Point(536, 72)
-        Me.LogoPictureBox.Name = "PictureBox画像"
-        Me.LogoPictureBox.Size = New System.Drawing.Size(96, 88)
-        Me.LogoPictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.LogoPictureBox.TabIndex = 11
-        Me.LogoPictureBox.TabStop = False
+        Me.PictureBox画像.Location = New System.Drawing.Point(536, 72)
+        Me.PictureBox画像.Name = "PictureBox画像"
+        Me.PictureBox画像.Size = New System.Drawing.Size(96, 88)
+        Me.PictureBox画像.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.PictureBox画像.TabIndex = 11
+        Me.PictureBox画像.TabStop = False
         '
         'LabelRootFolda
         '
-        Me.FooterLabel.Location = New System.Drawing.Point(8, 48)
-        Me.FooterLabel.Name = "LabelRootFolda"
-        Me.FooterLabel.Size = New System.Drawing.Size(464, 40)
-        Me.FooterLabel.TabIndex = 2
-        Me.FooterLabel.Text = "一度検索して下さい"
+        Me.LabelRootFolda.Location = New System.Drawing.Point(8, 48)
+        Me.LabelRootFolda.Name = "LabelRootFolda"
+        Me.LabelRootFolda.Size = New System.Drawing.Size(464, 40)
+        Me.LabelRootFolda.TabIndex = 2
+        Me.LabelRootFolda.Text = "一度検索して下さい"
         '
         'Label検索数
         '
-        Me.DragHintLabel.AutoSize = True
-        Me.DragHintLabel.Location = New System.Drawing.Point(8, 96)
-        Me.DragHintLabel.Name = "Label検索数"
-        Me.DragHintLabel.Size = New System.Drawing.Size(165, 20)
-        Me.DragHintLabel.TabIndex = 10
-        Me.DragHintLabel.Text = "検索結果　：　未定"
+        Me.Label検索数.AutoSize = True
+        Me.Label検索数.Location = New System.Drawing.Point(8, 96)
+        Me.Label検索数.Name = "Label検索数"
+        Me.Label検索数.Size = New System.Drawing.Size(165, 20)
+        Me.Label検索数.TabIndex = 10
+        Me.Label検索数.Text = "検索結果　：　未定"
         '
         'TextBoxAllFile
         '
-        Me.InputTextBox.ContextMenuStrip = Me.ListContextMenu
-        Me.InputTextBox.Location = New System.Drawing.Point(8, 168)
-        Me.InputTextBox.MaxLength = 99999999
-        Me.InputTextBox.Multiline = True
-        Me.InputTextBox.Name = "TextBoxAllFile"
-        Me.InputTextBox.ReadOnly = True
-        Me.InputTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.InputTextBox.Size = New System.Drawing.Size(632, 152)
-        Me.InputTextBox.TabIndex = 4
-        Me.InputTextBox.WordWrap = False
+        Me.TextBoxAllFile.ContextMenuStrip = Me.ContextMenuStripなし
+        Me.TextBoxAllFile.Location = New System.Drawing.Point(8, 168)
+        Me.TextBoxAllFile.MaxLength = 99999999
+        Me.TextBoxAllFile.Multiline = True
+        Me.TextBoxAllFile.Name = "TextBoxAllFile"
+        Me.TextBoxAllFile.ReadOnly = True
+        Me.TextBoxAllFile.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.TextBoxAllFile.Size = New System.Drawing.Size(632, 152)
+        Me.TextBoxAllFile.TabIndex = 4
+        Me.TextBoxAllFile.WordWrap = False
         '
         'TabPage簡易タイマー
         '
-        Me.LogTab.Controls.Add(Me.CancelButton)
-        Me.LogTab.Controls.Add(Me.BrowseButton)
-        Me.LogTab.Controls.Add(Me.CountLabel)
-        Me.LogTab.Controls.Add(Me.PathTextBox2)
-        Me.LogTab.Controls.Add(Me.ConfirmCheckBox)
-        Me.LogTab.Controls.Add(Me.ReadOnlyCheckBox2)
-        Me.LogTab.Controls.Add(Me.SaveButton)
-        Me.LogTab.Controls.Add(Me.StatusLabel2)
-        Me.LogTab.Controls.Add(Me.ToolbarPanel)
-        Me.LogTab.Controls.Add(Me.FilterPanel)
-        Me.LogTab.Location = New System.Drawing.Point(4, 30)
-        Me.LogTab.Name = "TabPage簡易タイマー"
-        Me.LogTab.Size = New System.Drawing.Size(648, 326)
-        Me.LogTab.TabIndex = 3
-        Me.LogTab.Text = "簡易ﾀｲﾏｰ"
-        Me.LogTab.UseVisualStyleBackColor = True
+        Me.TabPage簡易タイマー.Controls.Add(Me.Button_説明書_簡易タイマー)
+        Me.TabPage簡易タイマー.Controls.Add(Me.Button簡易タイマー記憶)
+        Me.TabPage簡易タイマー.Controls.Add(Me.Label簡易タイマー_実行FullString)
+        Me.TabPage簡易タイマー.Controls.Add(Me.TextBox簡易タイマーOption)
+        Me.TabPage簡易タイマー.Controls.Add(Me.CheckBox簡易タイマー_ファイルなし)
+        Me.TabPage簡易タイマー.Controls.Add(Me.CheckBox簡易タイマー_コマンドなし)
+        Me.TabPage簡易タイマー.Controls.Add(Me.Button簡易タイマー実行)
+        Me.TabPage簡易タイマー.Controls.Add(Me.Label簡易タイマーFileName)
+        Me.TabPage簡易タイマー.Controls.Add(Me.Panel11)
+        Me.TabPage簡易タイマー.Controls.Add(Me.Panel10)
+        Me.TabPage簡易タイマー.Location = New System.Drawing.Point(4, 30)
+        Me.TabPage簡易タイマー.Name = "TabPage簡易タイマー"
+        Me.TabPage簡易タイマー.Size = New System.Drawing.Size(648, 326)
+        Me.TabPage簡易タイマー.TabIndex = 3
+        Me.TabPage簡易タイマー.Text = "簡易ﾀｲﾏｰ"
+        Me.TabPage簡易タイマー.UseVisualStyleBackColor = True
         '
         'Button_説明書_簡易タイマー
         '
-        Me.CancelButton.Location = New System.Drawing.Point(472, 96)
-        Me.CancelButton.Name = "Button_説明書_簡易タイマー"
-        Me.CancelButton.Size = New System.Drawing.Size(104, 32)
-        Me.CancelButton.TabIndex = 39
-        Me.CancelButton.Text = "説明書"
-        Me.CancelButton.UseVisualStyleBackColor = True
+        Me.Button_説明書_簡易タイマー.Location = New System.Drawing.Point(472, 96)
+        Me.Button_説明書_簡易タイマー.Name = "Button_説明書_簡易タイマー"
+        Me.Button_説明書_簡易タイマー.Size = New System.Drawing.Size(104, 32)
+        Me.Button_説明書_簡易タイマー.TabIndex = 39
+        Me.Button_説明書_簡易タイマー.Text = "説明書"
+        Me.Button_説明書_簡易タイマー.UseVisualStyleBackColor = True
         '
         'Button簡易タイマー記憶
         '
-        Me.BrowseButton.Enabled = False
-        Me.BrowseButton.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.BrowseButton.Location = New System.Drawing.Point(584, 40)
-        Me.BrowseButton.Name = "Button簡易タイマー記憶"
-        Me.BrowseButton.Size = New System.Drawing.Size(55, 47)
-        Me.BrowseButton.TabIndex = 36
-        Me.BrowseButton.Text = "記憶"
-        Me.BrowseButton.UseVisualStyleBackColor = True
+        Me.Button簡易タイマー記憶.Enabled = False
+        Me.Button簡易タイマー記憶.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button簡易タイマー記憶.Location = New System.Drawing.Point(584, 40)
+        Me.Button簡易タイマー記憶.Name = "Button簡易タイマー記憶"
+        Me.Button簡易タイマー記憶.Size = New System.Drawing.Size(55, 47)
+        Me.Button簡易タイマー記憶.TabIndex = 36
+        Me.Button簡易タイマー記憶.Text = "記憶"
+        Me.Button簡易タイマー記憶.UseVisualStyleBackColor = True
         '
         'Label簡易タイマー_実行FullString
         '
-        Me.CountLabel.AutoEllipsis = True
-        Me.CountLabel.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CountLabel.Location = New System.Drawing.Point(8, 240)
-        Me.CountLabel.Name = "Label簡易タイマー_実行FullString"
-        Me.CountLabel.Size = New System.Drawing.Size(632, 72)
-        Me.CountLabel.TabIndex = 35
-        Me.CountLabel.Text = "フルパス"
+        Me.Label簡易タイマー_実行FullString.AutoEllipsis = True
+        Me.Label簡易タイマー_実行FullString.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label簡易タイマー_実行FullString.Location = New System.Drawing.Point(8, 240)
+        Me.Label簡易タイマー_実行FullString.Name = "Label簡易タイマー_実行FullString"
+        Me.Label簡易タイマー_実行FullString.Size = New System.Drawing.Size(632, 72)
+        Me.Label簡易タイマー_実行FullString.TabIndex = 35
+        Me.Label簡易タイマー_実行FullString.Text = "フルパス"
         '
         'TextBox簡易タイマーOption
         '
-        Me.PathTextBox2.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.PathTextBox2.Location = New System.Drawing.Point(8, 192)
-        Me.PathTextBox2.Multiline = True
-        Me.PathTextBox2.Name = "TextBox簡易タイマーOption"
-        Me.PathTextBox2.Size = New System.Drawing.Size(632, 40)
-        Me.PathTextBox2.TabIndex = 34
+        Me.TextBox簡易タイマーOption.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.TextBox簡易タイマーOption.Location = New System.Drawing.Point(8, 192)
+        Me.TextBox簡易タイマーOption.Multiline = True
+        Me.TextBox簡易タイマーOption.Name = "TextBox簡易タイマーOption"
+        Me.TextBox簡易タイマーOption.Size = New System.Drawing.Size(632, 40)
+        Me.TextBox簡易タイマーOption.TabIndex = 34
         '
         'CheckBox簡易タイマー_ファイルなし
         '
-        Me.ConfirmCheckBox.AutoSize = True
-        Me.ConfirmCheckBox.Checked = True
-        Me.ConfirmCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.ConfirmCheckBox.Enabled = False
-        Me.ConfirmCheckBox.Location = New System.Drawing.Point(472, 160)
-        Me.ConfirmCheckBox.Name = "CheckBox簡易タイマー_ファイルなし"
-        Me.ConfirmCheckBox.Size = New System.Drawing.Size(115, 24)
-        Me.ConfirmCheckBox.TabIndex = 32
-        Me.ConfirmCheckBox.Text = "ファイルなし"
-        Me.ConfirmCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox簡易タイマー_ファイルなし.AutoSize = True
+        Me.CheckBox簡易タイマー_ファイルなし.Checked = True
+        Me.CheckBox簡易タイマー_ファイルなし.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.CheckBox簡易タイマー_ファイルなし.Enabled = False
+        Me.CheckBox簡易タイマー_ファイルなし.Location = New System.Drawing.Point(472, 160)
+        Me.CheckBox簡易タイマー_ファイルなし.Name = "CheckBox簡易タイマー_ファイルなし"
+        Me.CheckBox簡易タイマー_ファイルなし.Size = New System.Drawing.Size(115, 24)
+        Me.CheckBox簡易タイマー_ファイルなし.TabIndex = 32
+        Me.CheckBox簡易タイマー_ファイルなし.Text = "ファイルなし"
+        Me.CheckBox簡易タイマー_ファイルなし.UseVisualStyleBackColor = True
         '
         'CheckBox簡易タイマー_コマンドなし
         '
-        Me.ReadOnlyCheckBox2.AutoSize = True
-        Me.ReadOnlyCheckBox2.Location = New System.Drawing.Point(472, 136)
-        Me.ReadOnlyCheckBox2.Name = "CheckBox簡易タイマー_コマンドなし"
-        Me.ReadOnlyCheckBox2.Size = New System.Drawing.Size(117, 24)
-        Me.ReadOnlyCheckBox2.TabIndex = 31
-        Me.ReadOnlyCheckBox2.Text = "コマンドなし"
-        Me.ReadOnlyCheckBox2.UseVisualStyleBackColor = True
+        Me.CheckBox簡易タイマー_コマンドなし.AutoSize = True
+        Me.CheckBox簡易タイマー_コマンドなし.Location = New System.Drawing.Point(472, 136)
+        Me.CheckBox簡易タイマー_コマンドなし.Name = "CheckBox簡易タイマー_コマンドなし"
+        Me.CheckBox簡易タイマー_コマンドなし.Size = New System.Drawing.Size(117, 24)
+        Me.CheckBox簡易タイマー_コマンドなし.TabIndex = 31
+        Me.CheckBox簡易タイマー_コマンドなし.Text = "コマンドなし"
+        Me.CheckBox簡易タイマー_コマンドなし.UseVisualStyleBackColor = True
         '
         'Button簡易タイマー実行
         '
-        Me.SaveButton.Location = New System.Drawing.Point(472, 40)
-        Me.SaveButton.Name = "Button簡易タイマー実行"
-        Me.SaveButton.Size = New System.Drawing.Size(104, 48)
-        Me.SaveButton.TabIndex = 30
-        Me.SaveButton.Text = "　　　実行"
-        Me.SaveButton.UseVisualStyleBackColor = True
+        Me.Button簡易タイマー実行.Location = New System.Drawing.Point(472, 40)
+        Me.Button簡易タイマー実行.Name = "Button簡易タイマー実行"
+        Me.Button簡易タイマー実行.Size = New System.Drawing.Size(104, 48)
+        Me.Button簡易タイマー実行.TabIndex = 30
+        Me.Button簡易タイマー実行.Text = "　　　実行"
+        Me.Button簡易タイマー実行.UseVisualStyleBackColor = True
         '
         'Label簡易タイマーFileName
         '
-        Me.StatusLabel2.AutoSize = True
-        Me.StatusLabel2.Location = New System.Drawing.Point(16, 16)
-        Me.StatusLabel2.Name = "Label簡易タイマーFileName"
-        Me.StatusLabel2.Size = New System.Drawing.Size(108, 20)
-        Me.StatusLabel2.TabIndex = 29
-        Me.StatusLabel2.Text = "簡易タイマー"
+        Me.Label簡易タイマーFileName.AutoSize = True
+        Me.Label簡易タイマーFileName.Location = New System.Drawing.Point(16, 16)
+        Me.Label簡易タイマーFileName.Name = "Label簡易タイマーFileName"
+        Me.Label簡易タイマーFileName.Size = New System.Drawing.Size(108, 20)
+        Me.Label簡易タイマーFileName.TabIndex = 29
+        Me.Label簡易タイマーFileName.Text = "簡易タイマー"
         '
         'Panel11
         '
-        Me.ToolbarPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.ToolbarPanel.Controls.Add(Me.ExpireEntriesCheckBox)
-        Me.ToolbarPanel.Controls.Add(Me.ExpirySecondsInput)
-        Me.ToolbarPanel.Controls.Add(Me.TimeoutLabel)
-        Me.ToolbarPanel.Controls.Add(Me.MaxEntriesInput)
-        Me.ToolbarPanel.Controls.Add(Me.MinEntriesInput)
-        Me.ToolbarPanel.Controls.Add(Me.MessageLabel)
-        Me.ToolbarPanel.Controls.Add(Me.DetailLabel)
-        Me.ToolbarPanel.Location = New System.Drawing.Point(240, 40)
-        Me.ToolbarPanel.Name = "Panel11"
-        Me.ToolbarPanel.Size = New System.Drawing.Size(216, 144)
-        Me.ToolbarPanel.TabIndex = 28
+        Me.Panel11.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel11.Controls.Add(Me.CheckBox簡易タイマー_終了時刻)
+        Me.Panel11.Controls.Add(Me.NumericUpDown簡易タイマー_終了秒)
+        Me.Panel11.Controls.Add(Me.Label簡易タイマー_終了時刻)
+        Me.Panel11.Controls.Add(Me.NumericUpDown簡易タイマー_終了分)
+        Me.Panel11.Controls.Add(Me.NumericUpDown簡易タイマー_終了時)
+        Me.Panel11.Controls.Add(Me.Label29)
+        Me.Panel11.Controls.Add(Me.Label37)
+        Me.Panel11.Location = New System.Drawing.Point(240, 40)
+        Me.Panel11.Name = "Panel11"
+        Me.Panel11.Size = New System.Drawing.Size(216, 144)
+        Me.Panel11.TabIndex = 28
         '
         'CheckBox簡易タイマー_終了時刻
         '
-        Me.ExpireEntriesCheckBox.AutoSize = True
-        Me.ExpireEntriesCheckBox.Location = New System.Drawing.Point(16, 16)
-        Me.ExpireEntriesCheckBox.Name = "CheckBox簡易タイマー_終了時刻"
-        Me.ExpireEntriesCheckBox.Size = New System.Drawing.Size(108, 24)
-        Me.ExpireEntriesCheckBox.TabIndex = 25
-        Me.ExpireEntriesCheckBox.Text = "終了時刻"
-        Me.ExpireEntriesCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox簡易タイマー_終了時刻.AutoSize = True
+        Me.CheckBox簡易タイマー_終了時刻.Location = New System.Drawing.Point(16, 16)
+        Me.CheckBox簡易タイマー_終了時刻.Name = "CheckBox簡易タイマー_終了時刻"
+        Me.CheckBox簡易タイマー_終了時刻.Size = New System.Drawing.Size(108, 24)
+        Me.CheckBox簡易タイマー_終了時刻.TabIndex = 25
+        Me.CheckBox簡易タイマー_終了時刻.Text = "終了時刻"
+        Me.CheckBox簡易タイマー_終了時刻.UseVisualStyleBackColor = True
         '
         'NumericUpDown簡易タイマー_終了秒
         '
-        Me.ExpirySecondsInput.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.ExpirySecondsInput.Location = New System.Drawing.Point(144, 56)
-        Me.ExpirySecondsInput.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
-        Me.ExpirySecondsInput.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.ExpirySecondsInput.Name = "NumericUpDown簡易タイマー_終了秒"
-        Me.ExpirySecondsInput.Size = New System.Drawing.Size(40, 27)
-        Me.ExpirySecondsInput.TabIndex = 14
-        Me.ExpirySecondsInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown簡易タイマー_終了秒.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_終了秒.Location = New System.Drawing.Point(144, 56)
+        Me.NumericUpDown簡易タイマー_終了秒.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_終了秒.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown簡易タイマー_終了秒.Name = "NumericUpDown簡易タイマー_終了秒"
+        Me.NumericUpDown簡易タイマー_終了秒.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown簡易タイマー_終了秒.TabIndex = 14
+        Me.NumericUpDown簡易タイマー_終了秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label簡易タイマー_終了時刻
         '
-        Me.TimeoutLabel.Location = New System.Drawing.Point(8, 104)
-        Me.TimeoutLabel.Name = "Label簡易タイマー_終了時刻"
-        Me.TimeoutLabel.Size = New System.Drawing.Size(200, 20)
-        Me.TimeoutLabel.TabIndex = 11
-        Me.TimeoutLabel.Text = "時刻xx:xx:xxまでｶｳﾝﾄ"
+        Me.Label簡易タイマー_終了時刻.Location = New System.Drawing.Point(8, 104)
+        Me.Label簡易タイマー_終了時刻.Name = "Label簡易タイマー_終了時刻"
+        Me.Label簡易タイマー_終了時刻.Size = New System.Drawing.Size(200, 20)
+        Me.Label簡易タイマー_終了時刻.TabIndex = 11
+        Me.Label簡易タイマー_終了時刻.Text = "時刻xx:xx:xxまでｶｳﾝﾄ"
         '
         'NumericUpDown簡易タイマー_終了分
         '
-        Me.MaxEntriesInput.Location = New System.Drawing.Point(80, 56)
-        Me.MaxEntriesInput.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
-        Me.MaxEntriesInput.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.MaxEntriesInput.Name = "NumericUpDown簡易タイマー_終了分"
-        Me.MaxEntriesInput.Size = New System.Drawing.Size(40, 27)
-        Me.MaxEntriesInput.TabIndex = 10
-        Me.MaxEntriesInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.MaxEntriesInput.Value = New Decimal(New Integer() {30, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_終了分.Location = New System.Drawing.Point(80, 56)
+        Me.NumericUpDown簡易タイマー_終了分.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_終了分.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown簡易タイマー_終了分.Name = "NumericUpDown簡易タイマー_終了分"
+        Me.NumericUpDown簡易タイマー_終了分.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown簡易タイマー_終了分.TabIndex = 10
+        Me.NumericUpDown簡易タイマー_終了分.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown簡易タイマー_終了分.Value = New Decimal(New Integer() {30, 0, 0, 0})
         '
         'NumericUpDown簡易タイマー_終了時
         '
-        Me.MinEntriesInput.Location = New System.Drawing.Point(16, 56)
-        Me.MinEntriesInput.Maximum = New Decimal(New Integer() {24, 0, 0, 0})
-        Me.MinEntriesInput.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.MinEntriesInput.Name = "NumericUpDown簡易タイマー_終了時"
-        Me.MinEntriesInput.Size = New System.Drawing.Size(40, 27)
-        Me.MinEntriesInput.TabIndex = 9
-        Me.MinEntriesInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.MinEntriesInput.Value = New Decimal(New Integer() {20, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_終了時.Location = New System.Drawing.Point(16, 56)
+        Me.NumericUpDown簡易タイマー_終了時.Maximum = New Decimal(New Integer() {24, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_終了時.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown簡易タイマー_終了時.Name = "NumericUpDown簡易タイマー_終了時"
+        Me.NumericUpDown簡易タイマー_終了時.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown簡易タイマー_終了時.TabIndex = 9
+        Me.NumericUpDown簡易タイマー_終了時.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown簡易タイマー_終了時.Value = New Decimal(New Integer() {20, 0, 0, 0})
         '
         'Label29
         '
-        Me.MessageLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.MessageLabel.Location = New System.Drawing.Point(120, 56)
-        Me.MessageLabel.Name = "Label29"
-        Me.MessageLabel.Size = New System.Drawing.Size(24, 24)
-        Me.MessageLabel.TabIndex = 15
-        Me.MessageLabel.Text = ":"
-        Me.MessageLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label29.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label29.Location = New System.Drawing.Point(120, 56)
+        Me.Label29.Name = "Label29"
+        Me.Label29.Size = New System.Drawing.Size(24, 24)
+        Me.Label29.TabIndex = 15
+        Me.Label29.Text = ":"
+        Me.Label29.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Label37
         '
-        Me.DetailLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.DetailLabel.Location = New System.Drawing.Point(56, 56)
-        Me.DetailLabel.Name = "Label37"
-        Me.DetailLabel.Size = New System.Drawing.Size(24, 24)
-        Me.DetailLabel.TabIndex = 13
-        Me.DetailLabel.Text = ":"
-        Me.DetailLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label37.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label37.Location = New System.Drawing.Point(56, 56)
+        Me.Label37.Name = "Label37"
+        Me.Label37.Size = New System.Drawing.Size(24, 24)
+        Me.Label37.TabIndex = 13
+        Me.Label37.Text = ":"
+        Me.Label37.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Panel10
         '
-        Me.FilterPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.FilterPanel.Controls.Add(Me.ThresholdInput)
-        Me.FilterPanel.Controls.Add(Me.VerboseCheckBox)
-        Me.FilterPanel.Controls.Add(Me.ErrorLabel)
-        Me.FilterPanel.Controls.Add(Me.RetryCountInput)
-        Me.FilterPanel.Controls.Add(Me.DelayInput)
-        Me.FilterPanel.Controls.Add(Me.CaptionLabel2)
-        Me.FilterPanel.Controls.Add(Me.NoteLabel)
-        Me.FilterPanel.Location = New System.Drawing.Point(8, 40)
-        Me.FilterPanel.Name = "Panel10"
-        Me.FilterPanel.Size = New System.Drawing.Size(224, 144)
-        Me.FilterPanel.TabIndex = 27
+        Me.Panel10.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel10.Controls.Add(Me.NumericUpDown簡易タイマー_タイマー秒)
+        Me.Panel10.Controls.Add(Me.CheckBox簡易タイマー_タイマー時間)
+        Me.Panel10.Controls.Add(Me.Label簡易タイマー_タイマー時間)
+        Me.Panel10.Controls.Add(Me.NumericUpDown簡易タイマー_タイマー分)
+        Me.Panel10.Controls.Add(Me.NumericUpDown簡易タイマー_タイマー時)
+        Me.Panel10.Controls.Add(Me.Label23)
+        Me.Panel10.Controls.Add(Me.Label24)
+        Me.Panel10.Location = New System.Drawing.Point(8, 40)
+        Me.Panel10.Name = "Panel10"
+        Me.Panel10.Size = New System.Drawing.Size(224, 144)
+        Me.Panel10.TabIndex = 27
         '
         'NumericUpDown簡易タイマー_タイマー秒
         '
-        Me.ThresholdInput.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.ThresholdInput.Location = New System.Drawing.Point(144, 56)
-        Me.ThresholdInput.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
-        Me.ThresholdInput.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.ThresholdInput.Name = "NumericUpDown簡易タイマー_タイマー秒"
-        Me.ThresholdInput.Size = New System.Drawing.Size(40, 27)
-        Me.ThresholdInput.TabIndex = 14
-        Me.ThresholdInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown簡易タイマー_タイマー秒.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_タイマー秒.Location = New System.Drawing.Point(144, 56)
+        Me.NumericUpDown簡易タイマー_タイマー秒.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_タイマー秒.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown簡易タイマー_タイマー秒.Name = "NumericUpDown簡易タイマー_タイマー秒"
+        Me.NumericUpDown簡易タイマー_タイマー秒.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown簡易タイマー_タイマー秒.TabIndex = 14
+        Me.NumericUpDown簡易タイマー_タイマー秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'CheckBox簡易タイマー_タイマー時間
         '
-        Me.VerboseCheckBox.AutoSize = True
-        Me.VerboseCheckBox.Checked = True
-        Me.VerboseCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.VerboseCheckBox.Location = New System.Drawing.Point(16, 16)
-        Me.VerboseCheckBox.Name = "CheckBox簡易タイマー_タイマー時間"
-        Me.VerboseCheckBox.Size = New System.Drawing.Size(115, 24)
-        Me.VerboseCheckBox.TabIndex = 24
-        Me.VerboseCheckBox.Text = "ﾀｲﾏｰ時間"
-        Me.VerboseCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox簡易タイマー_タイマー時間.AutoSize = True
+        Me.CheckBox簡易タイマー_タイマー時間.Checked = True
+        Me.CheckBox簡易タイマー_タイマー時間.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.CheckBox簡易タイマー_タイマー時間.Location = New System.Drawing.Point(16, 16)
+        Me.CheckBox簡易タイマー_タイマー時間.Name = "CheckBox簡易タイマー_タイマー時間"
+        Me.CheckBox簡易タイマー_タイマー時間.Size = New System.Drawing.Size(115, 24)
+        Me.CheckBox簡易タイマー_タイマー時間.TabIndex = 24
+        Me.CheckBox簡易タイマー_タイマー時間.Text = "ﾀｲﾏｰ時間"
+        Me.CheckBox簡易タイマー_タイマー時間.UseVisualStyleBackColor = True
         '
         'Label簡易タイマー_タイマー時間
         '
-        Me.ErrorLabel.Location = New System.Drawing.Point(8, 104)
-        Me.ErrorLabel.Name = "Label簡易タイマー_タイマー時間"
-        Me.ErrorLabel.Size = New System.Drawing.Size(232, 20)
-        Me.ErrorLabel.TabIndex = 11
-        Me.ErrorLabel.Text = "xx時間xx分xx秒間ｶｳﾝﾄ"
+        Me.Label簡易タイマー_タイマー時間.Location = New System.Drawing.Point(8, 104)
+        Me.Label簡易タイマー_タイマー時間.Name = "Label簡易タイマー_タイマー時間"
+        Me.Label簡易タイマー_タイマー時間.Size = New System.Drawing.Size(232, 20)
+        Me.Label簡易タイマー_タイマー時間.TabIndex = 11
+        Me.Label簡易タイマー_タイマー時間.Text = "xx時間xx分xx秒間ｶｳﾝﾄ"
         '
         'NumericUpDown簡易タイマー_タイマー分
         '
-        Me.RetryCountInput.Location = New System.Drawing.Point(80, 56)
-        Me.RetryCountInput.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
-        Me.RetryCountInput.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.RetryCountInput.Name = "NumericUpDown簡易タイマー_タイマー分"
-        Me.RetryCountInput.Size = New System.Drawing.Size(40, 27)
-        Me.RetryCountInput.TabIndex = 10
-        Me.RetryCountInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.RetryCountInput.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_タイマー分.Location = New System.Drawing.Point(80, 56)
+        Me.NumericUpDown簡易タイマー_タイマー分.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_タイマー分.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown簡易タイマー_タイマー分.Name = "NumericUpDown簡易タイマー_タイマー分"
+        Me.NumericUpDown簡易タイマー_タイマー分.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown簡易タイマー_タイマー分.TabIndex = 10
+        Me.NumericUpDown簡易タイマー_タイマー分.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown簡易タイマー_タイマー分.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'NumericUpDown簡易タイマー_タイマー時
         '
-        Me.DelayInput.Location = New System.Drawing.Point(16, 56)
-        Me.DelayInput.Maximum = New Decimal(New Integer() {24, 0, 0, 0})
-        Me.DelayInput.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.DelayInput.Name = "NumericUpDown簡易タイマー_タイマー時"
-        Me.DelayInput.Size = New System.Drawing.Size(40, 27)
-        Me.DelayInput.TabIndex = 9
-        Me.DelayInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown簡易タイマー_タイマー時.Location = New System.Drawing.Point(16, 56)
+        Me.NumericUpDown簡易タイマー_タイマー時.Maximum = New Decimal(New Integer() {24, 0, 0, 0})
+        Me.NumericUpDown簡易タイマー_タイマー時.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown簡易タイマー_タイマー時.Name = "NumericUpDown簡易タイマー_タイマー時"
+        Me.NumericUpDown簡易タイマー_タイマー時.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown簡易タイマー_タイマー時.TabIndex = 9
+        Me.NumericUpDown簡易タイマー_タイマー時.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label23
         '
-        Me.CaptionLabel2.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CaptionLabel2.Location = New System.Drawing.Point(120, 56)
-        Me.CaptionLabel2.Name = "Label23"
-        Me.CaptionLabel2.Size = New System.Drawing.Size(24, 24)
-        Me.CaptionLabel2.TabIndex = 15
-        Me.CaptionLabel2.Text = ":"
-        Me.CaptionLabel2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label23.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label23.Location = New System.Drawing.Point(120, 56)
+        Me.Label23.Name = "Label23"
+        Me.Label23.Size = New System.Drawing.Size(24, 24)
+        Me.Label23.TabIndex = 15
+        Me.Label23.Text = ":"
+        Me.Label23.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Label24
         '
-        Me.NoteLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.NoteLabel.Location = New System.Drawing.Point(56, 56)
-        Me.NoteLabel.Name = "Label24"
-        Me.NoteLabel.Size = New System.Drawing.Size(24, 24)
-        Me.NoteLabel.TabIndex = 13
-        Me.NoteLabel.Text = ":"
-        Me.NoteLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label24.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label24.Location = New System.Drawing.Point(56, 56)
+        Me.Label24.Name = "Label24"
+        Me.Label24.Size = New System.Drawing.Size(24, 24)
+        Me.Label24.TabIndex = 13
+        Me.Label24.Text = ":"
+        Me.Label24.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'TabPage短時音楽
         '
-        Me.AdvancedTab2.Controls.Add(Me.MainTabs)
-        Me.AdvancedTab2.Controls.Add(Me.OkButton)
-        Me.AdvancedTab2.Controls.Add(Me.ResetButton)
-        Me.AdvancedTab2.Controls.Add(Me.CountLabel2)
-        Me.AdvancedTab2.Controls.Add(Me.FilterTextBox)
-        Me.AdvancedTab2.Controls.Add(Me.ErrorLabel2)
-        Me.AdvancedTab2.Controls.Add(Me.LoggingCheckBox)
-        Me.AdvancedTab2.Controls.Add(Me.NotifyCheckBox)
-        Me.AdvancedTab2.Controls.Add(Me.BrowseButton2)
-        Me.AdvancedTab2.Location = New System.Drawing.Point(4, 30)
-        Me.AdvancedTab2.Name = "TabPage短時音楽"
-        Me.AdvancedTab2.Padding = New System.Windows.Forms.Padding(3)
-        Me.AdvancedTab2.Size = New System.Drawing.Size(648, 326)
-        Me.AdvancedTab2.TabIndex = 1
-        Me.AdvancedTab2.Text = "短時音楽"
-        Me.AdvancedTab2.UseVisualStyleBackColor = True
+        Me.TabPage短時音楽.Controls.Add(Me.TabControl2)
+        Me.TabPage短時音楽.Controls.Add(Me.Button_説明書_短時音楽)
+        Me.TabPage短時音楽.Controls.Add(Me.Button短時音楽記憶)
+        Me.TabPage短時音楽.Controls.Add(Me.Label短時音楽_実行FullString)
+        Me.TabPage短時音楽.Controls.Add(Me.TextBox短時音楽Option)
+        Me.TabPage短時音楽.Controls.Add(Me.Label短時音楽FileName)
+        Me.TabPage短時音楽.Controls.Add(Me.CheckBox短時音楽_ファイルなし)
+        Me.TabPage短時音楽.Controls.Add(Me.CheckBox短時音楽_コマンドなし)
+        Me.TabPage短時音楽.Controls.Add(Me.Button短時音楽実行)
+        Me.TabPage短時音楽.Location = New System.Drawing.Point(4, 30)
+        Me.TabPage短時音楽.Name = "TabPage短時音楽"
+        Me.TabPage短時音楽.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage短時音楽.Size = New System.Drawing.Size(648, 326)
+        Me.TabPage短時音楽.TabIndex = 1
+        Me.TabPage短時音楽.Text = "短時音楽"
+        Me.TabPage短時音楽.UseVisualStyleBackColor = True
         '
         'TabControl2
         '
-        Me.MainTabs.Controls.Add(Me.AdvancedTab)
-        Me.MainTabs.Controls.Add(Me.LoggingTab)
-        Me.MainTabs.Location = New System.Drawing.Point(0, 40)
-        Me.MainTabs.Name = "TabControl2"
-        Me.MainTabs.SelectedIndex = 0
-        Me.MainTabs.Size = New System.Drawing.Size(472, 152)
-        Me.MainTabs.TabIndex = 40
+        Me.TabControl2.Controls.Add(Me.TabPage開始終了)
+        Me.TabControl2.Controls.Add(Me.TabPage演奏時間)
+        Me.TabControl2.Location = New System.Drawing.Point(0, 40)
+        Me.TabControl2.Name = "TabControl2"
+        Me.TabControl2.SelectedIndex = 0
+        Me.TabControl2.Size = New System.Drawing.Size(472, 152)
+        Me.TabControl2.TabIndex = 40
         '
         'TabPage開始終了
         '
-        Me.AdvancedTab.Controls.Add(Me.FilterPanel2)
-        Me.AdvancedTab.Controls.Add(Me.ListPanel)
-        Me.AdvancedTab.Location = New System.Drawing.Point(4, 30)
-        Me.AdvancedTab.Name = "TabPage開始終了"
-        Me.AdvancedTab.Padding = New System.Windows.Forms.Padding(3)
-        Me.AdvancedTab.Size = New System.Drawing.Size(464, 118)
-        Me.AdvancedTab.TabIndex = 0
-        Me.AdvancedTab.Text = "開始終了時刻"
-        Me.AdvancedTab.UseVisualStyleBackColor = True
+        Me.TabPage開始終了.Controls.Add(Me.Panel5)
+        Me.TabPage開始終了.Controls.Add(Me.Panel6)
+        Me.TabPage開始終了.Location = New System.Drawing.Point(4, 30)
+        Me.TabPage開始終了.Name = "TabPage開始終了"
+        Me.TabPage開始終了.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage開始終了.Size = New System.Drawing.Size(464, 118)
+        Me.TabPage開始終了.TabIndex = 0
+        Me.TabPage開始終了.Text = "開始終了時刻"
+        Me.TabPage開始終了.UseVisualStyleBackColor = True
         '
         'Panel5
         '
-        Me.FilterPanel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.FilterPanel2.Controls.Add(Me.QualityUpDown)
-        Me.FilterPanel2.Controls.Add(Me.ReadOnlyCheckBox)
-        Me.FilterPanel2.Controls.Add(Me.SuffixLabel)
-        Me.FilterPanel2.Controls.Add(Me.ScaleUpDown)
-        Me.FilterPanel2.Controls.Add(Me.OpacityUpDown)
-        Me.FilterPanel2.Controls.Add(Me.PreviewLabel)
-        Me.FilterPanel2.Controls.Add(Me.TotalLabel)
-        Me.FilterPanel2.Location = New System.Drawing.Point(16, 8)
-        Me.FilterPanel2.Name = "Panel5"
-        Me.FilterPanel2.Size = New System.Drawing.Size(216, 106)
-        Me.FilterPanel2.TabIndex = 19
+        Me.Panel5.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel5.Controls.Add(Me.NumericUpDown短時音楽_開始秒)
+        Me.Panel5.Controls.Add(Me.CheckBox短時音楽_開始時間)
+        Me.Panel5.Controls.Add(Me.Label短時音楽_開始時間)
+        Me.Panel5.Controls.Add(Me.NumericUpDown短時音楽_開始分)
+        Me.Panel5.Controls.Add(Me.NumericUpDown短時音楽_開始時)
+        Me.Panel5.Controls.Add(Me.Label19)
+        Me.Panel5.Controls.Add(Me.Label7)
+        Me.Panel5.Location = New System.Drawing.Point(16, 8)
+        Me.Panel5.Name = "Panel5"
+        Me.Panel5.Size = New System.Drawing.Size(216, 106)
+        Me.Panel5.TabIndex = 19
         '
         'NumericUpDown短時音楽_開始秒
         '
-        Me.QualityUpDown.Location = New System.Drawing.Point(120, 40)
-        Me.QualityUpDown.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
-        Me.QualityUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.QualityUpDown.Name = "NumericUpDown短時音楽_開始秒"
-        Me.QualityUpDown.Size = New System.Drawing.Size(40, 27)
-        Me.QualityUpDown.TabIndex = 14
-        Me.QualityUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_開始秒.Location = New System.Drawing.Point(120, 40)
+        Me.NumericUpDown短時音楽_開始秒.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
+        Me.NumericUpDown短時音楽_開始秒.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_開始秒.Name = "NumericUpDown短時音楽_開始秒"
+        Me.NumericUpDown短時音楽_開始秒.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown短時音楽_開始秒.TabIndex = 14
+        Me.NumericUpDown短時音楽_開始秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'CheckBox短時音楽_開始時間
         '
-        Me.ReadOnlyCheckBox.AutoSize = True
-        Me.ReadOnlyCheckBox.Location = New System.Drawing.Point(8, 8)
-        Me.ReadOnlyCheckBox.Name = "CheckBox短時音楽_開始時間"
-        Me.ReadOnlyCheckBox.Size = New System.Drawing.Size(108, 24)
-        Me.ReadOnlyCheckBox.TabIndex = 24
-        Me.ReadOnlyCheckBox.Text = "開始時間"
-        Me.ReadOnlyCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_開始時間.AutoSize = True
+        Me.CheckBox短時音楽_開始時間.Location = New System.Drawing.Point(8, 8)
+        Me.CheckBox短時音楽_開始時間.Name = "CheckBox短時音楽_開始時間"
+        Me.CheckBox短時音楽_開始時間.Size = New System.Drawing.Size(108, 24)
+        Me.CheckBox短時音楽_開始時間.TabIndex = 24
+        Me.CheckBox短時音楽_開始時間.Text = "開始時間"
+        Me.CheckBox短時音楽_開始時間.UseVisualStyleBackColor = True
         '
         'Label短時音楽_開始時間
         '
-        Me.SuffixLabel.Location = New System.Drawing.Point(24, 72)
-        Me.SuffixLabel.Name = "Label短時音楽_開始時間"
-        Me.SuffixLabel.Size = New System.Drawing.Size(136, 20)
-        Me.SuffixLabel.TabIndex = 11
-        Me.SuffixLabel.Text = "時間"
+        Me.Label短時音楽_開始時間.Location = New System.Drawing.Point(24, 72)
+        Me.Label短時音楽_開始時間.Name = "Label短時音楽_開始時間"
+        Me.Label短時音楽_開始時間.Size = New System.Drawing.Size(136, 20)
+        Me.Label短時音楽_開始時間.TabIndex = 11
+        Me.Label短時音楽_開始時間.Text = "時間"
         '
         'NumericUpDown短時音楽_開始分
         '
-        Me.ScaleUpDown.Location = New System.Drawing.Point(72, 40)
-        Me.ScaleUpDown.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
-        Me.ScaleUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.ScaleUpDown.Name = "NumericUpDown短時音楽_開始分"
-        Me.ScaleUpDown.Size = New System.Drawing.Size(40, 27)
-        Me.ScaleUpDown.TabIndex = 10
-        Me.ScaleUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.ScaleUpDown.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_開始分.Location = New System.Drawing.Point(72, 40)
+        Me.NumericUpDown短時音楽_開始分.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
+        Me.NumericUpDown短時音楽_開始分.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_開始分.Name = "NumericUpDown短時音楽_開始分"
+        Me.NumericUpDown短時音楽_開始分.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown短時音楽_開始分.TabIndex = 10
+        Me.NumericUpDown短時音楽_開始分.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_開始分.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
         '
         'NumericUpDown短時音楽_開始時
         '
-        Me.OpacityUpDown.Location = New System.Drawing.Point(24, 40)
-        Me.OpacityUpDown.Maximum = New Decimal(New Integer() {23, 0, 0, 0})
-        Me.OpacityUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.OpacityUpDown.Name = "NumericUpDown短時音楽_開始時"
-        Me.OpacityUpDown.Size = New System.Drawing.Size(40, 27)
-        Me.OpacityUpDown.TabIndex = 9
-        Me.OpacityUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.OpacityUpDown.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_開始時.Location = New System.Drawing.Point(24, 40)
+        Me.NumericUpDown短時音楽_開始時.Maximum = New Decimal(New Integer() {23, 0, 0, 0})
+        Me.NumericUpDown短時音楽_開始時.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_開始時.Name = "NumericUpDown短時音楽_開始時"
+        Me.NumericUpDown短時音楽_開始時.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown短時音楽_開始時.TabIndex = 9
+        Me.NumericUpDown短時音楽_開始時.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_開始時.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
         '
         'Label19
         '
-        Me.PreviewLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.PreviewLabel.Location = New System.Drawing.Point(104, 40)
-        Me.PreviewLabel.Name = "Label19"
-        Me.PreviewLabel.Size = New System.Drawing.Size(24, 24)
-        Me.PreviewLabel.TabIndex = 15
-        Me.PreviewLabel.Text = ":"
-        Me.PreviewLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label19.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label19.Location = New System.Drawing.Point(104, 40)
+        Me.Label19.Name = "Label19"
+        Me.Label19.Size = New System.Drawing.Size(24, 24)
+        Me.Label19.TabIndex = 15
+        Me.Label19.Text = ":"
+        Me.Label19.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Label7
         '
-        Me.TotalLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.TotalLabel.Location = New System.Drawing.Point(56, 40)
-        Me.TotalLabel.Name = "Label7"
-        Me.TotalLabel.Size = New System.Drawing.Size(24, 24)
-        Me.TotalLabel.TabIndex = 13
-        Me.TotalLabel.Text = ":"
-        Me.TotalLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label7.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label7.Location = New System.Drawing.Point(56, 40)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(24, 24)
+        Me.Label7.TabIndex = 13
+        Me.Label7.Text = ":"
+        Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Panel6
         '
-        Me.ListPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.ListPanel.Controls.Add(Me.ValidateCheckBox)
-        Me.ListPanel.Controls.Add(Me.WindowUpDown)
-        Me.ListPanel.Controls.Add(Me.PrefixLabel)
-        Me.ListPanel.Controls.Add(Me.LimitUpDown)
-        Me.ListPanel.Controls.Add(Me.ThresholdUpDown)
-        Me.ListPanel.Controls.Add(Me.WidthLabel)
-        Me.ListPanel.Controls.Add(Me.HeightLabel)
-        Me.ListPanel.Location = New System.Drawing.Point(248, 8)
-        Me.ListPanel.Name = "Panel6"
-        Me.ListPanel.Size = New System.Drawing.Size(208, 104)
-        Me.ListPanel.TabIndex = 20
+        Me.Panel6.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel6.Controls.Add(Me.CheckBox短時音楽_終了時間)
+        Me.Panel6.Controls.Add(Me.NumericUpDown短時音楽_終了秒)
+        Me.Panel6.Controls.Add(Me.Label短時音楽_終了時間)
+        Me.Panel6.Controls.Add(Me.NumericUpDown短時音楽_終了分)
+        Me.Panel6.Controls.Add(Me.NumericUpDown短時音楽_終了時)
+        Me.Panel6.Controls.Add(Me.Label20)
+        Me.Panel6.Controls.Add(Me.Label11)
+        Me.Panel6.Location = New System.Drawing.Point(248, 8)
+        Me.Panel6.Name = "Panel6"
+        Me.Panel6.Size = New System.Drawing.Size(208, 104)
+        Me.Panel6.TabIndex = 20
         '
         'CheckBox短時音楽_終了時間
         '
-        Me.ValidateCheckBox.AutoSize = True
-        Me.ValidateCheckBox.Location = New System.Drawing.Point(8, 8)
-        Me.ValidateCheckBox.Name = "CheckBox短時音楽_終了時間"
-        Me.ValidateCheckBox.Size = New System.Drawing.Size(108, 24)
-        Me.ValidateCheckBox.TabIndex = 25
-        Me.ValidateCheckBox.Text = "終了時間"
-        Me.ValidateCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_終了時間.AutoSize = True
+        Me.CheckBox短時音楽_終了時間.Location = New System.Drawing.Point(8, 8)
+        Me.CheckBox短時音楽_終了時間.Name = "CheckBox短時音楽_終了時間"
+        Me.CheckBox短時音楽_終了時間.Size = New System.Drawing.Size(108, 24)
+        Me.CheckBox短時音楽_終了時間.TabIndex = 25
+        Me.CheckBox短時音楽_終了時間.Text = "終了時間"
+        Me.CheckBox短時音楽_終了時間.UseVisualStyleBackColor = True
         '
         'NumericUpDown短時音楽_終了秒
         '
-        Me.WindowUpDown.Location = New System.Drawing.Point(120, 40)
-        Me.WindowUpDown.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
-        Me.WindowUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.WindowUpDown.Name = "NumericUpDown短時音楽_終了秒"
-        Me.WindowUpDown.Size = New System.Drawing.Size(40, 27)
-        Me.WindowUpDown.TabIndex = 14
-        Me.WindowUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_終了秒.Location = New System.Drawing.Point(120, 40)
+        Me.NumericUpDown短時音楽_終了秒.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
+        Me.NumericUpDown短時音楽_終了秒.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_終了秒.Name = "NumericUpDown短時音楽_終了秒"
+        Me.NumericUpDown短時音楽_終了秒.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown短時音楽_終了秒.TabIndex = 14
+        Me.NumericUpDown短時音楽_終了秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label短時音楽_終了時間
         '
-        Me.PrefixLabel.Location = New System.Drawing.Point(24, 72)
-        Me.PrefixLabel.Name = "Label短時音楽_終了時間"
-        Me.PrefixLabel.Size = New System.Drawing.Size(136, 20)
-        Me.PrefixLabel.TabIndex = 11
-        Me.PrefixLabel.Text = "時間"
+        Me.Label短時音楽_終了時間.Location = New System.Drawing.Point(24, 72)
+        Me.Label短時音楽_終了時間.Name = "Label短時音楽_終了時間"
+        Me.Label短時音楽_終了時間.Size = New System.Drawing.Size(136, 20)
+        Me.Label短時音楽_終了時間.TabIndex = 11
+        Me.Label短時音楽_終了時間.Text = "時間"
         '
         'NumericUpDown短時音楽_終了分
         '
-        Me.LimitUpDown.Location = New System.Drawing.Point(72, 40)
-        Me.LimitUpDown.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
-        Me.LimitUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.LimitUpDown.Name = "NumericUpDown短時音楽_終了分"
-        Me.LimitUpDown.Size = New System.Drawing.Size(40, 27)
-        Me.LimitUpDown.TabIndex = 10
-        Me.LimitUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.LimitUpDown.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_終了分.Location = New System.Drawing.Point(72, 40)
+        Me.NumericUpDown短時音楽_終了分.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
+        Me.NumericUpDown短時音楽_終了分.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_終了分.Name = "NumericUpDown短時音楽_終了分"
+        Me.NumericUpDown短時音楽_終了分.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown短時音楽_終了分.TabIndex = 10
+        Me.NumericUpDown短時音楽_終了分.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_終了分.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
         '
         'NumericUpDown短時音楽_終了時
         '
-        Me.ThresholdUpDown.Location = New System.Drawing.Point(24, 40)
-        Me.ThresholdUpDown.Maximum = New Decimal(New Integer() {23, 0, 0, 0})
-        Me.ThresholdUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.ThresholdUpDown.Name = "NumericUpDown短時音楽_終了時"
-        Me.ThresholdUpDown.Size = New System.Drawing.Size(40, 27)
-        Me.ThresholdUpDown.TabIndex = 9
-        Me.ThresholdUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.ThresholdUpDown.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_終了時.Location = New System.Drawing.Point(24, 40)
+        Me.NumericUpDown短時音楽_終了時.Maximum = New Decimal(New Integer() {23, 0, 0, 0})
+        Me.NumericUpDown短時音楽_終了時.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_終了時.Name = "NumericUpDown短時音楽_終了時"
+        Me.NumericUpDown短時音楽_終了時.Size = New System.Drawing.Size(40, 27)
+        Me.NumericUpDown短時音楽_終了時.TabIndex = 9
+        Me.NumericUpDown短時音楽_終了時.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_終了時.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
         '
         'Label20
         '
-        Me.WidthLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.WidthLabel.Location = New System.Drawing.Point(104, 40)
-        Me.WidthLabel.Name = "Label20"
-        Me.WidthLabel.Size = New System.Drawing.Size(24, 24)
-        Me.WidthLabel.TabIndex = 15
-        Me.WidthLabel.Text = ":"
-        Me.WidthLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label20.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label20.Location = New System.Drawing.Point(104, 40)
+        Me.Label20.Name = "Label20"
+        Me.Label20.Size = New System.Drawing.Size(24, 24)
+        Me.Label20.TabIndex = 15
+        Me.Label20.Text = ":"
+        Me.Label20.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Label11
         '
-        Me.HeightLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.HeightLabel.Location = New System.Drawing.Point(56, 40)
-        Me.HeightLabel.Name = "Label11"
-        Me.HeightLabel.Size = New System.Drawing.Size(24, 24)
-        Me.HeightLabel.TabIndex = 13
-        Me.HeightLabel.Text = ":"
-        Me.HeightLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label11.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label11.Location = New System.Drawing.Point(56, 40)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(24, 24)
+        Me.Label11.TabIndex = 13
+        Me.Label11.Text = ":"
+        Me.Label11.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'TabPage演奏時間
         '
-        Me.LoggingTab.Controls.Add(Me.DetailsPanel)
-        Me.LoggingTab.Location = New System.Drawing.Point(4, 30)
-        Me.LoggingTab.Name = "TabPage演奏時間"
-        Me.LoggingTab.Padding = New System.Windows.Forms.Padding(3)
-        Me.LoggingTab.Size = New System.Drawing.Size(464, 118)
-        Me.LoggingTab.TabIndex = 1
-        Me.LoggingTab.Text = "演奏時間"
-        Me.LoggingTab.UseVisualStyleBackColor = True
+        Me.TabPage演奏時間.Controls.Add(Me.Panel7)
+        Me.TabPage演奏時間.Location = New System.Drawing.Point(4, 30)
+        Me.TabPage演奏時間.Name = "TabPage演奏時間"
+        Me.TabPage演奏時間.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage演奏時間.Size = New System.Drawing.Size(464, 118)
+        Me.TabPage演奏時間.TabIndex = 1
+        Me.TabPage演奏時間.Text = "演奏時間"
+        Me.TabPage演奏時間.UseVisualStyleBackColor = True
         '
         'Panel7
         '
-        Me.DetailsPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.DetailsPanel.Controls.Add(Me.PositionCheckBox)
-        Me.DetailsPanel.Controls.Add(Me.WholeSongCheckBox)
-        Me.DetailsPanel.Controls.Add(Me.ExtensionLabel)
-        Me.DetailsPanel.Controls.Add(Me.MusicRepeatBox)
-        Me.DetailsPanel.Controls.Add(Me.MusicRepeatCheckBox)
-        Me.DetailsPanel.Controls.Add(Me.ServerLabel)
-        Me.DetailsPanel.Controls.Add(Me.PortInput)
-        Me.DetailsPanel.Controls.Add(Me.LocationLabel)
-        Me.DetailsPanel.Controls.Add(Me.UserLabel)
-        Me.DetailsPanel.Controls.Add(Me.TimeoutInput)
-        Me.DetailsPanel.Controls.Add(Me.VersionLabel)
-        Me.DetailsPanel.Controls.Add(Me.BufferUpDown)
-        Me.DetailsPanel.Controls.Add(Me.RememberCheckBox)
-        Me.DetailsPanel.Controls.Add(Me.TimeLabel)
-        Me.DetailsPanel.Controls.Add(Me.TimeoutUpDown)
-        Me.DetailsPanel.Controls.Add(Me.DateLabel)
-        Me.DetailsPanel.Controls.Add(Me.MinimumLabel)
-        Me.DetailsPanel.Controls.Add(Me.MaximumLabel)
-        Me.DetailsPanel.Controls.Add(Me.WarningLabel)
-        Me.DetailsPanel.Location = New System.Drawing.Point(8, 4)
-        Me.DetailsPanel.Name = "Panel7"
-        Me.DetailsPanel.Size = New System.Drawing.Size(448, 116)
-        Me.DetailsPanel.TabIndex = 21
+        Me.Panel7.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel7.Controls.Add(Me.CheckBox短時音楽_位置指定)
+        Me.Panel7.Controls.Add(Me.CheckBox短時音楽_一曲全部)
+        Me.Panel7.Controls.Add(Me.Label13)
+        Me.Panel7.Controls.Add(Me.NumericUpDown短時音楽_繰り返し)
+        Me.Panel7.Controls.Add(Me.CheckBox短時音楽_繰り返し)
+        Me.Panel7.Controls.Add(Me.Label10)
+        Me.Panel7.Controls.Add(Me.NumericUpDown短時音楽_終了位置)
+        Me.Panel7.Controls.Add(Me.Label12)
+        Me.Panel7.Controls.Add(Me.Label8)
+        Me.Panel7.Controls.Add(Me.NumericUpDown短時音楽_開始位置)
+        Me.Panel7.Controls.Add(Me.Label6)
+        Me.Panel7.Controls.Add(Me.NumericUpDown短時音楽_補正)
+        Me.Panel7.Controls.Add(Me.CheckBox短時音楽_補正)
+        Me.Panel7.Controls.Add(Me.Label9)
+        Me.Panel7.Controls.Add(Me.NumericUpDown短時音楽_演奏秒)
+        Me.Panel7.Controls.Add(Me.Label15)
+        Me.Panel7.Controls.Add(Me.Label16)
+        Me.Panel7.Controls.Add(Me.Label短時音楽_演奏秒)
+        Me.Panel7.Controls.Add(Me.Label短時音楽_補正)
+        Me.Panel7.Location = New System.Drawing.Point(8, 4)
+        Me.Panel7.Name = "Panel7"
+        Me.Panel7.Size = New System.Drawing.Size(448, 116)
+        Me.Panel7.TabIndex = 21
         '
         'CheckBox短時音楽_位置指定
         '
-        Me.PositionCheckBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.PositionCheckBox.Location = New System.Drawing.Point(264, 8)
-        Me.PositionCheckBox.Name = "CheckBox短時音楽_位置指定"
-        Me.PositionCheckBox.Size = New System.Drawing.Size(200, 24)
-        Me.PositionCheckBox.TabIndex = 47
-        Me.PositionCheckBox.Text = "位置指定 000～999秒"
-        Me.PositionCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_位置指定.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.CheckBox短時音楽_位置指定.Location = New System.Drawing.Point(264, 8)
+        Me.CheckBox短時音楽_位置指定.Name = "CheckBox短時音楽_位置指定"
+        Me.CheckBox短時音楽_位置指定.Size = New System.Drawing.Size(200, 24)
+        Me.CheckBox短時音楽_位置指定.TabIndex = 47
+        Me.CheckBox短時音楽_位置指定.Text = "位置指定 000～999秒"
+        Me.CheckBox短時音楽_位置指定.UseVisualStyleBackColor = True
         '
         'CheckBox短時音楽_一曲全部
         '
-        Me.WholeSongCheckBox.Checked = True
-        Me.WholeSongCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.WholeSongCheckBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.WholeSongCheckBox.Location = New System.Drawing.Point(168, 8)
-        Me.WholeSongCheckBox.Name = "CheckBox短時音楽_一曲全部"
-        Me.WholeSongCheckBox.Size = New System.Drawing.Size(96, 24)
-        Me.WholeSongCheckBox.TabIndex = 48
-        Me.WholeSongCheckBox.Text = "一曲全部"
-        Me.WholeSongCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_一曲全部.Checked = True
+        Me.CheckBox短時音楽_一曲全部.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.CheckBox短時音楽_一曲全部.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.CheckBox短時音楽_一曲全部.Location = New System.Drawing.Point(168, 8)
+        Me.CheckBox短時音楽_一曲全部.Name = "CheckBox短時音楽_一曲全部"
+        Me.CheckBox短時音楽_一曲全部.Size = New System.Drawing.Size(96, 24)
+        Me.CheckBox短時音楽_一曲全部.TabIndex = 48
+        Me.CheckBox短時音楽_一曲全部.Text = "一曲全部"
+        Me.CheckBox短時音楽_一曲全部.UseVisualStyleBackColor = True
         '
         'Label13
         '
-        Me.ExtensionLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.ExtensionLabel.Location = New System.Drawing.Point(232, 64)
-        Me.ExtensionLabel.Name = "Label13"
-        Me.ExtensionLabel.Size = New System.Drawing.Size(23, 28)
-        Me.ExtensionLabel.TabIndex = 46
-        Me.ExtensionLabel.Text = "回"
-        Me.ExtensionLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label13.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label13.Location = New System.Drawing.Point(232, 64)
+        Me.Label13.Name = "Label13"
+        Me.Label13.Size = New System.Drawing.Size(23, 28)
+        Me.Label13.TabIndex = 46
+        Me.Label13.Text = "回"
+        Me.Label13.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'NumericUpDown短時音楽_繰り返し
         '
-        Me.MusicRepeatBox.Location = New System.Drawing.Point(176, 64)
-        Me.MusicRepeatBox.Maximum = New Decimal(New Integer() {999, 0, 0, 0})
-        Me.MusicRepeatBox.Name = "NumericUpDown短時音楽_繰り返し"
-        Me.MusicRepeatBox.Size = New System.Drawing.Size(56, 27)
-        Me.MusicRepeatBox.TabIndex = 44
-        Me.MusicRepeatBox.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_繰り返し.Location = New System.Drawing.Point(176, 64)
+        Me.NumericUpDown短時音楽_繰り返し.Maximum = New Decimal(New Integer() {999, 0, 0, 0})
+        Me.NumericUpDown短時音楽_繰り返し.Name = "NumericUpDown短時音楽_繰り返し"
+        Me.NumericUpDown短時音楽_繰り返し.Size = New System.Drawing.Size(56, 27)
+        Me.NumericUpDown短時音楽_繰り返し.TabIndex = 44
+        Me.NumericUpDown短時音楽_繰り返し.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'CheckBox短時音楽_繰り返し
         '
-        Me.MusicRepeatCheckBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.MusicRepeatCheckBox.Location = New System.Drawing.Point(168, 40)
-        Me.MusicRepeatCheckBox.Name = "CheckBox短時音楽_繰り返し"
-        Me.MusicRepeatCheckBox.Size = New System.Drawing.Size(88, 24)
-        Me.MusicRepeatCheckBox.TabIndex = 45
-        Me.MusicRepeatCheckBox.Text = "繰り返し"
-        Me.MusicRepeatCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_繰り返し.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.CheckBox短時音楽_繰り返し.Location = New System.Drawing.Point(168, 40)
+        Me.CheckBox短時音楽_繰り返し.Name = "CheckBox短時音楽_繰り返し"
+        Me.CheckBox短時音楽_繰り返し.Size = New System.Drawing.Size(88, 24)
+        Me.CheckBox短時音楽_繰り返し.TabIndex = 45
+        Me.CheckBox短時音楽_繰り返し.Text = "繰り返し"
+        Me.CheckBox短時音楽_繰り返し.UseVisualStyleBackColor = True
         '
         'Label10
         '
-        Me.ServerLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.ServerLabel.Location = New System.Drawing.Point(416, 72)
-        Me.ServerLabel.Name = "Label10"
-        Me.ServerLabel.Size = New System.Drawing.Size(23, 28)
-        Me.ServerLabel.TabIndex = 43
-        Me.ServerLabel.Text = "秒"
-        Me.ServerLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label10.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label10.Location = New System.Drawing.Point(416, 72)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(23, 28)
+        Me.Label10.TabIndex = 43
+        Me.Label10.Text = "秒"
+        Me.Label10.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'NumericUpDown短時音楽_終了位置
         '
-        Me.PortInput.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.PortInput.Location = New System.Drawing.Point(352, 72)
-        Me.PortInput.Maximum = New Decimal(New Integer() {999, 0, 0, 0})
-        Me.PortInput.Name = "NumericUpDown短時音楽_終了位置"
-        Me.PortInput.Size = New System.Drawing.Size(64, 27)
-        Me.PortInput.TabIndex = 41
-        Me.PortInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_終了位置.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時音楽_終了位置.Location = New System.Drawing.Point(352, 72)
+        Me.NumericUpDown短時音楽_終了位置.Maximum = New Decimal(New Integer() {999, 0, 0, 0})
+        Me.NumericUpDown短時音楽_終了位置.Name = "NumericUpDown短時音楽_終了位置"
+        Me.NumericUpDown短時音楽_終了位置.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時音楽_終了位置.TabIndex = 41
+        Me.NumericUpDown短時音楽_終了位置.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label12
         '
-        Me.LocationLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.LocationLabel.Location = New System.Drawing.Point(280, 72)
-        Me.LocationLabel.Name = "Label12"
-        Me.LocationLabel.Size = New System.Drawing.Size(72, 24)
-        Me.LocationLabel.TabIndex = 42
-        Me.LocationLabel.Text = "終了位置"
-        Me.LocationLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label12.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label12.Location = New System.Drawing.Point(280, 72)
+        Me.Label12.Name = "Label12"
+        Me.Label12.Size = New System.Drawing.Size(72, 24)
+        Me.Label12.TabIndex = 42
+        Me.Label12.Text = "終了位置"
+        Me.Label12.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label8
         '
-        Me.UserLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.UserLabel.Location = New System.Drawing.Point(416, 40)
-        Me.UserLabel.Name = "Label8"
-        Me.UserLabel.Size = New System.Drawing.Size(23, 28)
-        Me.UserLabel.TabIndex = 40
-        Me.UserLabel.Text = "秒"
-        Me.UserLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label8.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label8.Location = New System.Drawing.Point(416, 40)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(23, 28)
+        Me.Label8.TabIndex = 40
+        Me.Label8.Text = "秒"
+        Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'NumericUpDown短時音楽_開始位置
         '
-        Me.TimeoutInput.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.TimeoutInput.Location = New System.Drawing.Point(352, 40)
-        Me.TimeoutInput.Maximum = New Decimal(New Integer() {999, 0, 0, 0})
-        Me.TimeoutInput.Name = "NumericUpDown短時音楽_開始位置"
-        Me.TimeoutInput.Size = New System.Drawing.Size(64, 27)
-        Me.TimeoutInput.TabIndex = 27
-        Me.TimeoutInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_開始位置.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時音楽_開始位置.Location = New System.Drawing.Point(352, 40)
+        Me.NumericUpDown短時音楽_開始位置.Maximum = New Decimal(New Integer() {999, 0, 0, 0})
+        Me.NumericUpDown短時音楽_開始位置.Name = "NumericUpDown短時音楽_開始位置"
+        Me.NumericUpDown短時音楽_開始位置.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時音楽_開始位置.TabIndex = 27
+        Me.NumericUpDown短時音楽_開始位置.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label6
         '
-        Me.VersionLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.VersionLabel.Location = New System.Drawing.Point(280, 40)
-        Me.VersionLabel.Name = "Label6"
-        Me.VersionLabel.Size = New System.Drawing.Size(72, 24)
-        Me.VersionLabel.TabIndex = 28
-        Me.VersionLabel.Text = "開始位置"
-        Me.VersionLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label6.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label6.Location = New System.Drawing.Point(280, 40)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(72, 24)
+        Me.Label6.TabIndex = 28
+        Me.Label6.Text = "開始位置"
+        Me.Label6.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'NumericUpDown短時音楽_補正
         '
-        Me.BufferUpDown.Location = New System.Drawing.Point(64, 64)
-        Me.BufferUpDown.Maximum = New Decimal(New Integer() {9, 0, 0, 0})
-        Me.BufferUpDown.Minimum = New Decimal(New Integer() {9, 0, 0, -2147483648})
-        Me.BufferUpDown.Name = "NumericUpDown短時音楽_補正"
-        Me.BufferUpDown.Size = New System.Drawing.Size(64, 27)
-        Me.BufferUpDown.TabIndex = 10
-        Me.BufferUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.BufferUpDown.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_補正.Location = New System.Drawing.Point(64, 64)
+        Me.NumericUpDown短時音楽_補正.Maximum = New Decimal(New Integer() {9, 0, 0, 0})
+        Me.NumericUpDown短時音楽_補正.Minimum = New Decimal(New Integer() {9, 0, 0, -2147483648})
+        Me.NumericUpDown短時音楽_補正.Name = "NumericUpDown短時音楽_補正"
+        Me.NumericUpDown短時音楽_補正.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時音楽_補正.TabIndex = 10
+        Me.NumericUpDown短時音楽_補正.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_補正.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
         '
         'CheckBox短時音楽_補正
         '
-        Me.RememberCheckBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.RememberCheckBox.Location = New System.Drawing.Point(8, 64)
-        Me.RememberCheckBox.Name = "CheckBox短時音楽_補正"
-        Me.RememberCheckBox.Size = New System.Drawing.Size(74, 24)
-        Me.RememberCheckBox.TabIndex = 26
-        Me.RememberCheckBox.Text = "補正"
-        Me.RememberCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_補正.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.CheckBox短時音楽_補正.Location = New System.Drawing.Point(8, 64)
+        Me.CheckBox短時音楽_補正.Name = "CheckBox短時音楽_補正"
+        Me.CheckBox短時音楽_補正.Size = New System.Drawing.Size(74, 24)
+        Me.CheckBox短時音楽_補正.TabIndex = 26
+        Me.CheckBox短時音楽_補正.Text = "補正"
+        Me.CheckBox短時音楽_補正.UseVisualStyleBackColor = True
         '
         'Label9
         '
-        Me.TimeLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.TimeLabel.Location = New System.Drawing.Point(128, 64)
-        Me.TimeLabel.Name = "Label9"
-        Me.TimeLabel.Size = New System.Drawing.Size(24, 24)
-        Me.TimeLabel.TabIndex = 24
-        Me.TimeLabel.Text = "秒"
-        Me.TimeLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label9.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label9.Location = New System.Drawing.Point(128, 64)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(24, 24)
+        Me.Label9.TabIndex = 24
+        Me.Label9.Text = "秒"
+        Me.Label9.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'NumericUpDown短時音楽_演奏秒
         '
-        Me.TimeoutUpDown.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.TimeoutUpDown.Location = New System.Drawing.Point(64, 8)
-        Me.TimeoutUpDown.Maximum = New Decimal(New Integer() {120, 0, 0, 0})
-        Me.TimeoutUpDown.Name = "NumericUpDown短時音楽_演奏秒"
-        Me.TimeoutUpDown.Size = New System.Drawing.Size(64, 27)
-        Me.TimeoutUpDown.TabIndex = 9
-        Me.TimeoutUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.TimeoutUpDown.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時音楽_演奏秒.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時音楽_演奏秒.Location = New System.Drawing.Point(64, 8)
+        Me.NumericUpDown短時音楽_演奏秒.Maximum = New Decimal(New Integer() {120, 0, 0, 0})
+        Me.NumericUpDown短時音楽_演奏秒.Name = "NumericUpDown短時音楽_演奏秒"
+        Me.NumericUpDown短時音楽_演奏秒.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時音楽_演奏秒.TabIndex = 9
+        Me.NumericUpDown短時音楽_演奏秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時音楽_演奏秒.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Label15
         '
-        Me.DateLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.DateLabel.Location = New System.Drawing.Point(128, 8)
-        Me.DateLabel.Name = "Label15"
-        Me.DateLabel.Size = New System.Drawing.Size(24, 24)
-        Me.DateLabel.TabIndex = 13
-        Me.DateLabel.Text = "秒"
-        Me.DateLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label15.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label15.Location = New System.Drawing.Point(128, 8)
+        Me.Label15.Name = "Label15"
+        Me.Label15.Size = New System.Drawing.Size(24, 24)
+        Me.Label15.TabIndex = 13
+        Me.Label15.Text = "秒"
+        Me.Label15.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Label16
         '
-        Me.MinimumLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.MinimumLabel.Location = New System.Drawing.Point(24, 8)
-        Me.MinimumLabel.Name = "Label16"
-        Me.MinimumLabel.Size = New System.Drawing.Size(64, 24)
-        Me.MinimumLabel.TabIndex = 12
-        Me.MinimumLabel.Text = "演奏"
-        Me.MinimumLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label16.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label16.Location = New System.Drawing.Point(24, 8)
+        Me.Label16.Name = "Label16"
+        Me.Label16.Size = New System.Drawing.Size(64, 24)
+        Me.Label16.TabIndex = 12
+        Me.Label16.Text = "演奏"
+        Me.Label16.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label短時音楽_演奏秒
         '
-        Me.MaximumLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.MaximumLabel.Location = New System.Drawing.Point(24, 40)
-        Me.MaximumLabel.Name = "Label短時音楽_演奏秒"
-        Me.MaximumLabel.Size = New System.Drawing.Size(136, 20)
-        Me.MaximumLabel.TabIndex = 11
-        Me.MaximumLabel.Text = "時間"
+        Me.Label短時音楽_演奏秒.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label短時音楽_演奏秒.Location = New System.Drawing.Point(24, 40)
+        Me.Label短時音楽_演奏秒.Name = "Label短時音楽_演奏秒"
+        Me.Label短時音楽_演奏秒.Size = New System.Drawing.Size(136, 20)
+        Me.Label短時音楽_演奏秒.TabIndex = 11
+        Me.Label短時音楽_演奏秒.Text = "時間"
         '
         'Label短時音楽_補正
         '
-        Me.WarningLabel.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.WarningLabel.Location = New System.Drawing.Point(24, 96)
-        Me.WarningLabel.Name = "Label短時音楽_補正"
-        Me.WarningLabel.Size = New System.Drawing.Size(136, 20)
-        Me.WarningLabel.TabIndex = 8
-        Me.WarningLabel.Text = "補正"
+        Me.Label短時音楽_補正.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label短時音楽_補正.Location = New System.Drawing.Point(24, 96)
+        Me.Label短時音楽_補正.Name = "Label短時音楽_補正"
+        Me.Label短時音楽_補正.Size = New System.Drawing.Size(136, 20)
+        Me.Label短時音楽_補正.TabIndex = 8
+        Me.Label短時音楽_補正.Text = "補正"
         '
         'Button_説明書_短時音楽
         '
-        Me.OkButton.Location = New System.Drawing.Point(480, 96)
-        Me.OkButton.Name = "Button_説明書_短時音楽"
-        Me.OkButton.Size = New System.Drawing.Size(104, 32)
-        Me.OkButton.TabIndex = 39
-        Me.OkButton.Text = "説明書"
-        Me.OkButton.UseVisualStyleBackColor = True
+        Me.Button_説明書_短時音楽.Location = New System.Drawing.Point(480, 96)
+        Me.Button_説明書_短時音楽.Name = "Button_説明書_短時音楽"
+        Me.Button_説明書_短時音楽.Size = New System.Drawing.Size(104, 32)
+        Me.Button_説明書_短時音楽.TabIndex = 39
+        Me.Button_説明書_短時音楽.Text = "説明書"
+        Me.Button_説明書_短時音楽.UseVisualStyleBackColor = True
         '
         'Button短時音楽記憶
         '
-        Me.ResetButton.Enabled = False
-        Me.ResetButton.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.ResetButton.Location = New System.Drawing.Point(592, 40)
-        Me.ResetButton.Name = "Button短時音楽記憶"
-        Me.ResetButton.Size = New System.Drawing.Size(47, 47)
-        Me.ResetButton.TabIndex = 37
-        Me.ResetButton.Text = "記憶"
-        Me.ResetButton.UseVisualStyleBackColor = True
+        Me.Button短時音楽記憶.Enabled = False
+        Me.Button短時音楽記憶.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button短時音楽記憶.Location = New System.Drawing.Point(592, 40)
+        Me.Button短時音楽記憶.Name = "Button短時音楽記憶"
+        Me.Button短時音楽記憶.Size = New System.Drawing.Size(47, 47)
+        Me.Button短時音楽記憶.TabIndex = 37
+        Me.Button短時音楽記憶.Text = "記憶"
+        Me.Button短時音楽記憶.UseVisualStyleBackColor = True
         '
         'Label短時音楽_実行FullString
         '
-        Me.CountLabel2.AutoEllipsis = True
-        Me.CountLabel2.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CountLabel2.Location = New System.Drawing.Point(8, 240)
-        Me.CountLabel2.Name = "Label短時音楽_実行FullString"
-        Me.CountLabel2.Size = New System.Drawing.Size(632, 72)
-        Me.CountLabel2.TabIndex = 23
-        Me.CountLabel2.Text = "フルパス"
+        Me.Label短時音楽_実行FullString.AutoEllipsis = True
+        Me.Label短時音楽_実行FullString.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label短時音楽_実行FullString.Location = New System.Drawing.Point(8, 240)
+        Me.Label短時音楽_実行FullString.Name = "Label短時音楽_実行FullString"
+        Me.Label短時音楽_実行FullString.Size = New System.Drawing.Size(632, 72)
+        Me.Label短時音楽_実行FullString.TabIndex = 23
+        Me.Label短時音楽_実行FullString.Text = "フルパス"
         '
         'TextBox短時音楽Option
         '
-        Me.FilterTextBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.FilterTextBox.Location = New System.Drawing.Point(8, 192)
-        Me.FilterTextBox.Multiline = True
-        Me.FilterTextBox.Name = "TextBox短時音楽Option"
-        Me.FilterTextBox.Size = New System.Drawing.Size(632, 40)
-        Me.FilterTextBox.TabIndex = 22
+        Me.TextBox短時音楽Option.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.TextBox短時音楽Option.Location = New System.Drawing.Point(8, 192)
+        Me.TextBox短時音楽Option.Multiline = True
+        Me.TextBox短時音楽Option.Name = "TextBox短時音楽Option"
+        Me.TextBox短時音楽Option.Size = New System.Drawing.Size(632, 40)
+        Me.TextBox短時音楽Option.TabIndex = 22
         '
         'Label短時音楽FileName
         '
-        Me.ErrorLabel2.AutoSize = True
-        Me.ErrorLabel2.Location = New System.Drawing.Point(16, 16)
-        Me.ErrorLabel2.Name = "Label短時音楽FileName"
-        Me.ErrorLabel2.Size = New System.Drawing.Size(89, 20)
-        Me.ErrorLabel2.TabIndex = 17
-        Me.ErrorLabel2.Text = "短時音楽"
+        Me.Label短時音楽FileName.AutoSize = True
+        Me.Label短時音楽FileName.Location = New System.Drawing.Point(16, 16)
+        Me.Label短時音楽FileName.Name = "Label短時音楽FileName"
+        Me.Label短時音楽FileName.Size = New System.Drawing.Size(89, 20)
+        Me.Label短時音楽FileName.TabIndex = 17
+        Me.Label短時音楽FileName.Text = "短時音楽"
         '
         'CheckBox短時音楽_ファイルなし
         '
-        Me.LoggingCheckBox.AutoSize = True
-        Me.LoggingCheckBox.Location = New System.Drawing.Point(480, 160)
-        Me.LoggingCheckBox.Name = "CheckBox短時音楽_ファイルなし"
-        Me.LoggingCheckBox.Size = New System.Drawing.Size(115, 24)
-        Me.LoggingCheckBox.TabIndex = 16
-        Me.LoggingCheckBox.Text = "ファイルなし"
-        Me.LoggingCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_ファイルなし.AutoSize = True
+        Me.CheckBox短時音楽_ファイルなし.Location = New System.Drawing.Point(480, 160)
+        Me.CheckBox短時音楽_ファイルなし.Name = "CheckBox短時音楽_ファイルなし"
+        Me.CheckBox短時音楽_ファイルなし.Size = New System.Drawing.Size(115, 24)
+        Me.CheckBox短時音楽_ファイルなし.TabIndex = 16
+        Me.CheckBox短時音楽_ファイルなし.Text = "ファイルなし"
+        Me.CheckBox短時音楽_ファイルなし.UseVisualStyleBackColor = True
         '
         'CheckBox短時音楽_コマンドなし
         '
-        Me.NotifyCheckBox.AutoSize = True
-        Me.NotifyCheckBox.Location = New System.Drawing.Point(480, 136)
-        Me.NotifyCheckBox.Name = "CheckBox短時音楽_コマンドなし"
-        Me.NotifyCheckBox.Size = New System.Drawing.Size(117, 24)
-        Me.NotifyCheckBox.TabIndex = 15
-        Me.NotifyCheckBox.Text = "コマンドなし"
-        Me.NotifyCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時音楽_コマンドなし.AutoSize = True
+        Me.CheckBox短時音楽_コマンドなし.Location = New System.Drawing.Point(480, 136)
+        Me.CheckBox短時音楽_コマンドなし.Name = "CheckBox短時音楽_コマンドなし"
+        Me.CheckBox短時音楽_コマンドなし.Size = New System.Drawing.Size(117, 24)
+        Me.CheckBox短時音楽_コマンドなし.TabIndex = 15
+        Me.CheckBox短時音楽_コマンドなし.Text = "コマンドなし"
+        Me.CheckBox短時音楽_コマンドなし.UseVisualStyleBackColor = True
         '
         'Button短時音楽実行
         '
-        Me.BrowseButton2.Location = New System.Drawing.Point(480, 40)
-        Me.BrowseButton2.Name = "Button短時音楽実行"
-        Me.BrowseButton2.Size = New System.Drawing.Size(104, 48)
-        Me.BrowseButton2.TabIndex = 14
-        Me.BrowseButton2.Text = "　　　実行"
-        Me.BrowseButton2.UseVisualStyleBackColor = True
+        Me.Button短時音楽実行.Location = New System.Drawing.Point(480, 40)
+        Me.Button短時音楽実行.Name = "Button短時音楽実行"
+        Me.Button短時音楽実行.Size = New System.Drawing.Size(104, 48)
+        Me.Button短時音楽実行.TabIndex = 14
+        Me.Button短時音楽実行.Text = "　　　実行"
+        Me.Button短時音楽実行.UseVisualStyleBackColor = True
         '
         'TabPage短時動画
         '
-        Me.NetworkTab.Controls.Add(Me.HelpButton)
-        Me.NetworkTab.Controls.Add(Me.ClearButton)
-        Me.NetworkTab.Controls.Add(Me.EnableCacheCheckBox)
-        Me.NetworkTab.Controls.Add(Me.EnableLoggingCheckBox)
-        Me.NetworkTab.Controls.Add(Me.CacheSizeLabel)
-        Me.NetworkTab.Controls.Add(Me.SearchTextBox2)
-        Me.NetworkTab.Controls.Add(Me.SidebarPanel)
-        Me.NetworkTab.Controls.Add(Me.ContentPanel)
-        Me.NetworkTab.Controls.Add(Me.RefreshButton)
-        Me.NetworkTab.Controls.Add(Me.EmailLabel)
-        Me.NetworkTab.Location = New System.Drawing.Point(4, 30)
-        Me.NetworkTab.Name = "TabPage短時動画"
-        Me.NetworkTab.Size = New System.Drawing.Size(648, 326)
-        Me.NetworkTab.TabIndex = 2
-        Me.NetworkTab.Text = "短時動画"
-        Me.NetworkTab.UseVisualStyleBackColor = True
+        Me.TabPage短時動画.Controls.Add(Me.Button_説明書_短時動画)
+        Me.TabPage短時動画.Controls.Add(Me.Button短時動画記憶)
+        Me.TabPage短時動画.Controls.Add(Me.CheckBox短時動画_ファイルなし)
+        Me.TabPage短時動画.Controls.Add(Me.CheckBox短時動画_コマンドなし)
+        Me.TabPage短時動画.Controls.Add(Me.Label短時動画_実行FullString)
+        Me.TabPage短時動画.Controls.Add(Me.TextBox短時動画Option)
+        Me.TabPage短時動画.Controls.Add(Me.Panel9)
+        Me.TabPage短時動画.Controls.Add(Me.Panel8)
+        Me.TabPage短時動画.Controls.Add(Me.Button短時動画実行)
+        Me.TabPage短時動画.Controls.Add(Me.Label短時動画FileName)
+        Me.TabPage短時動画.Location = New System.Drawing.Point(4, 30)
+        Me.TabPage短時動画.Name = "TabPage短時動画"
+        Me.TabPage短時動画.Size = New System.Drawing.Size(648, 326)
+        Me.TabPage短時動画.TabIndex = 2
+        Me.TabPage短時動画.Text = "短時動画"
+        Me.TabPage短時動画.UseVisualStyleBackColor = True
         '
         'Button_説明書_短時動画
         '
-        Me.HelpButton.Location = New System.Drawing.Point(472, 96)
-        Me.HelpButton.Name = "Button_説明書_短時動画"
-        Me.HelpButton.Size = New System.Drawing.Size(104, 32)
-        Me.HelpButton.TabIndex = 39
-        Me.HelpButton.Text = "説明書"
-        Me.HelpButton.UseVisualStyleBackColor = True
+        Me.Button_説明書_短時動画.Location = New System.Drawing.Point(472, 96)
+        Me.Button_説明書_短時動画.Name = "Button_説明書_短時動画"
+        Me.Button_説明書_短時動画.Size = New System.Drawing.Size(104, 32)
+        Me.Button_説明書_短時動画.TabIndex = 39
+        Me.Button_説明書_短時動画.Text = "説明書"
+        Me.Button_説明書_短時動画.UseVisualStyleBackColor = True
         '
         'Button短時動画記憶
         '
-        Me.ClearButton.Enabled = False
-        Me.ClearButton.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.ClearButton.Location = New System.Drawing.Point(584, 40)
-        Me.ClearButton.Name = "Button短時動画記憶"
-        Me.ClearButton.Size = New System.Drawing.Size(55, 47)
-        Me.ClearButton.TabIndex = 37
-        Me.ClearButton.Text = "記憶"
-        Me.ClearButton.UseVisualStyleBackColor = True
+        Me.Button短時動画記憶.Enabled = False
+        Me.Button短時動画記憶.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button短時動画記憶.Location = New System.Drawing.Point(584, 40)
+        Me.Button短時動画記憶.Name = "Button短時動画記憶"
+        Me.Button短時動画記憶.Size = New System.Drawing.Size(55, 47)
+        Me.Button短時動画記憶.TabIndex = 37
+        Me.Button短時動画記憶.Text = "記憶"
+        Me.Button短時動画記憶.UseVisualStyleBackColor = True
         '
         'CheckBox短時動画_ファイルなし
         '
-        Me.EnableCacheCheckBox.AutoSize = True
-        Me.EnableCacheCheckBox.Location = New System.Drawing.Point(472, 160)
-        Me.EnableCacheCheckBox.Name = "CheckBox短時動画_ファイルなし"
-        Me.EnableCacheCheckBox.Size = New System.Drawing.Size(115, 24)
-        Me.EnableCacheCheckBox.TabIndex = 34
-        Me.EnableCacheCheckBox.Text = "ファイルなし"
-        Me.EnableCacheCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時動画_ファイルなし.AutoSize = True
+        Me.CheckBox短時動画_ファイルなし.Location = New System.Drawing.Point(472, 160)
+        Me.CheckBox短時動画_ファイルなし.Name = "CheckBox短時動画_ファイルなし"
+        Me.CheckBox短時動画_ファイルなし.Size = New System.Drawing.Size(115, 24)
+        Me.CheckBox短時動画_ファイルなし.TabIndex = 34
+        Me.CheckBox短時動画_ファイルなし.Text = "ファイルなし"
+        Me.CheckBox短時動画_ファイルなし.UseVisualStyleBackColor = True
         '
         'CheckBox短時動画_コマンドなし
         '
-        Me.EnableLoggingCheckBox.AutoSize = True
-        Me.EnableLoggingCheckBox.Location = New System.Drawing.Point(472, 136)
-        Me.EnableLoggingCheckBox.Name = "CheckBox短時動画_コマンドなし"
-        Me.EnableLoggingCheckBox.Size = New System.Drawing.Size(117, 24)
-        Me.EnableLoggingCheckBox.TabIndex = 33
-        Me.EnableLoggingCheckBox.Text = "コマンドなし"
-        Me.EnableLoggingCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時動画_コマンドなし.AutoSize = True
+        Me.CheckBox短時動画_コマンドなし.Location = New System.Drawing.Point(472, 136)
+        Me.CheckBox短時動画_コマンドなし.Name = "CheckBox短時動画_コマンドなし"
+        Me.CheckBox短時動画_コマンドなし.Size = New System.Drawing.Size(117, 24)
+        Me.CheckBox短時動画_コマンドなし.TabIndex = 33
+        Me.CheckBox短時動画_コマンドなし.Text = "コマンドなし"
+        Me.CheckBox短時動画_コマンドなし.UseVisualStyleBackColor = True
         '
         'Label短時動画_実行FullString
         '
-        Me.CacheSizeLabel.AutoEllipsis = True
-        Me.CacheSizeLabel.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CacheSizeLabel.Location = New System.Drawing.Point(8, 240)
-        Me.CacheSizeLabel.Name = "Label短時動画_実行FullString"
-        Me.CacheSizeLabel.Size = New System.Drawing.Size(632, 72)
-        Me.CacheSizeLabel.TabIndex = 32
-        Me.CacheSizeLabel.Text = "フルパス"
+        Me.Label短時動画_実行FullString.AutoEllipsis = True
+        Me.Label短時動画_実行FullString.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label短時動画_実行FullString.Location = New System.Drawing.Point(8, 240)
+        Me.Label短時動画_実行FullString.Name = "Label短時動画_実行FullString"
+        Me.Label短時動画_実行FullString.Size = New System.Drawing.Size(632, 72)
+        Me.Label短時動画_実行FullString.TabIndex = 32
+        Me.Label短時動画_実行FullString.Text = "フルパス"
         '
         'TextBox短時動画Option
         '
-        Me.SearchTextBox2.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.SearchTextBox2.Location = New System.Drawing.Point(8, 192)
-        Me.SearchTextBox2.Multiline = True
-        Me.SearchTextBox2.Name = "TextBox短時動画Option"
-        Me.SearchTextBox2.Size = New System.Drawing.Size(632, 40)
-        Me.SearchTextBox2.TabIndex = 31
+        Me.TextBox短時動画Option.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.TextBox短時動画Option.Location = New System.Drawing.Point(8, 192)
+        Me.TextBox短時動画Option.Multiline = True
+        Me.TextBox短時動画Option.Name = "TextBox短時動画Option"
+        Me.TextBox短時動画Option.Size = New System.Drawing.Size(632, 40)
+        Me.TextBox短時動画Option.TabIndex = 31
         '
         'Panel9
         '
-        Me.SidebarPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.SidebarPanel.Controls.Add(Me.VideoSecondsLabel)
-        Me.SidebarPanel.Controls.Add(Me.SecondLabel)
-        Me.SidebarPanel.Controls.Add(Me.PhoneLabel)
-        Me.SidebarPanel.Controls.Add(Me.AddressLabel)
-        Me.SidebarPanel.Controls.Add(Me.StartSecondLabel)
-        Me.SidebarPanel.Controls.Add(Me.ShortVideoStartSecondsUpDown)
-        Me.SidebarPanel.Controls.Add(Me.NameLabel)
-        Me.SidebarPanel.Controls.Add(Me.HeaderLabel)
-        Me.SidebarPanel.Controls.Add(Me.OffsetLabel)
-        Me.SidebarPanel.Controls.Add(Me.ColumnCountInput)
-        Me.SidebarPanel.Controls.Add(Me.LimitLabel)
-        Me.SidebarPanel.Controls.Add(Me.RowCountInput)
-        Me.SidebarPanel.Controls.Add(Me.PageSizeInput)
-        Me.SidebarPanel.Location = New System.Drawing.Point(8, 40)
-        Me.SidebarPanel.Name = "Panel9"
-        Me.SidebarPanel.Size = New System.Drawing.Size(192, 152)
-        Me.SidebarPanel.TabIndex = 30
+        Me.Panel9.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel9.Controls.Add(Me.Label動画秒)
+        Me.Panel9.Controls.Add(Me.Label14)
+        Me.Panel9.Controls.Add(Me.Label17)
+        Me.Panel9.Controls.Add(Me.Label18)
+        Me.Panel9.Controls.Add(Me.Label22)
+        Me.Panel9.Controls.Add(Me.NumericUpDown短時動画_開始秒)
+        Me.Panel9.Controls.Add(Me.Label21)
+        Me.Panel9.Controls.Add(Me.Label26)
+        Me.Panel9.Controls.Add(Me.Label25)
+        Me.Panel9.Controls.Add(Me.NumericUpDown短時動画_大きさ)
+        Me.Panel9.Controls.Add(Me.Label30)
+        Me.Panel9.Controls.Add(Me.NumericUpDown短時動画_透明度)
+        Me.Panel9.Controls.Add(Me.NumericUpDown短時動画_再生秒)
+        Me.Panel9.Location = New System.Drawing.Point(8, 40)
+        Me.Panel9.Name = "Panel9"
+        Me.Panel9.Size = New System.Drawing.Size(192, 152)
+        Me.Panel9.TabIndex = 30
         '
         'Label動画秒
         '
-        Me.VideoSecondsLabel.AutoSize = True
-        Me.VideoSecondsLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.VideoSecondsLabel.Location = New System.Drawing.Point(8, 136)
-        Me.VideoSecondsLabel.Name = "Label動画秒"
-        Me.VideoSecondsLabel.Size = New System.Drawing.Size(107, 14)
-        Me.VideoSecondsLabel.TabIndex = 26
-        Me.VideoSecondsLabel.Text = "0:00:00～1:00:00"
+        Me.Label動画秒.AutoSize = True
+        Me.Label動画秒.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label動画秒.Location = New System.Drawing.Point(8, 136)
+        Me.Label動画秒.Name = "Label動画秒"
+        Me.Label動画秒.Size = New System.Drawing.Size(107, 14)
+        Me.Label動画秒.TabIndex = 26
+        Me.Label動画秒.Text = "0:00:00～1:00:00"
         '
         'Label14
         '
-        Me.SecondLabel.Location = New System.Drawing.Point(8, 8)
-        Me.SecondLabel.Name = "Label14"
-        Me.SecondLabel.Size = New System.Drawing.Size(69, 24)
-        Me.SecondLabel.TabIndex = 23
-        Me.SecondLabel.Text = "開始秒"
-        Me.SecondLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label14.Location = New System.Drawing.Point(8, 8)
+        Me.Label14.Name = "Label14"
+        Me.Label14.Size = New System.Drawing.Size(69, 24)
+        Me.Label14.TabIndex = 23
+        Me.Label14.Text = "開始秒"
+        Me.Label14.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label17
         '
-        Me.PhoneLabel.Location = New System.Drawing.Point(8, 40)
-        Me.PhoneLabel.Name = "Label17"
-        Me.PhoneLabel.Size = New System.Drawing.Size(69, 24)
-        Me.PhoneLabel.TabIndex = 2
-        Me.PhoneLabel.Text = "再生秒"
-        Me.PhoneLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label17.Location = New System.Drawing.Point(8, 40)
+        Me.Label17.Name = "Label17"
+        Me.Label17.Size = New System.Drawing.Size(69, 24)
+        Me.Label17.TabIndex = 2
+        Me.Label17.Text = "再生秒"
+        Me.Label17.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label18
         '
-        Me.AddressLabel.Location = New System.Drawing.Point(9, 73)
-        Me.AddressLabel.Name = "Label18"
-        Me.AddressLabel.Size = New System.Drawing.Size(69, 23)
-        Me.AddressLabel.TabIndex = 3
-        Me.AddressLabel.Text = "透明度"
-        Me.AddressLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label18.Location = New System.Drawing.Point(9, 73)
+        Me.Label18.Name = "Label18"
+        Me.Label18.Size = New System.Drawing.Size(69, 23)
+        Me.Label18.TabIndex = 3
+        Me.Label18.Text = "透明度"
+        Me.Label18.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label22
         '
-        Me.StartSecondLabel.Location = New System.Drawing.Point(151, 7)
-        Me.StartSecondLabel.Name = "Label22"
-        Me.StartSecondLabel.Size = New System.Drawing.Size(29, 24)
-        Me.StartSecondLabel.TabIndex = 24
-        Me.StartSecondLabel.Text = "秒"
-        Me.StartSecondLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label22.Location = New System.Drawing.Point(151, 7)
+        Me.Label22.Name = "Label22"
+        Me.Label22.Size = New System.Drawing.Size(29, 24)
+        Me.Label22.TabIndex = 24
+        Me.Label22.Text = "秒"
+        Me.Label22.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'NumericUpDown短時動画_開始秒
         '
-        Me.ShortVideoStartSecondsUpDown.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.ShortVideoStartSecondsUpDown.Location = New System.Drawing.Point(79, 7)
-        Me.ShortVideoStartSecondsUpDown.Maximum = New Decimal(New Integer() {7200, 0, 0, 0})
-        Me.ShortVideoStartSecondsUpDown.Name = "NumericUpDown短時動画_開始秒"
-        Me.ShortVideoStartSecondsUpDown.Size = New System.Drawing.Size(64, 27)
-        Me.ShortVideoStartSecondsUpDown.TabIndex = 25
-        Me.ShortVideoStartSecondsUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.ShortVideoStartSecondsUpDown.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時動画_開始秒.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時動画_開始秒.Location = New System.Drawing.Point(79, 7)
+        Me.NumericUpDown短時動画_開始秒.Maximum = New Decimal(New Integer() {7200, 0, 0, 0})
+        Me.NumericUpDown短時動画_開始秒.Name = "NumericUpDown短時動画_開始秒"
+        Me.NumericUpDown短時動画_開始秒.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時動画_開始秒.TabIndex = 25
+        Me.NumericUpDown短時動画_開始秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時動画_開始秒.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Label21
         '
-        Me.NameLabel.Location = New System.Drawing.Point(8, 104)
-        Me.NameLabel.Name = "Label21"
-        Me.NameLabel.Size = New System.Drawing.Size(58, 24)
-        Me.NameLabel.TabIndex = 4
-        Me.NameLabel.Text = "大きさ"
-        Me.NameLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label21.Location = New System.Drawing.Point(8, 104)
+        Me.Label21.Name = "Label21"
+        Me.Label21.Size = New System.Drawing.Size(58, 24)
+        Me.Label21.TabIndex = 4
+        Me.Label21.Text = "大きさ"
+        Me.Label21.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label26
         '
-        Me.HeaderLabel.Location = New System.Drawing.Point(152, 40)
-        Me.HeaderLabel.Name = "Label26"
-        Me.HeaderLabel.Size = New System.Drawing.Size(29, 24)
-        Me.HeaderLabel.TabIndex = 9
-        Me.HeaderLabel.Text = "秒"
-        Me.HeaderLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label26.Location = New System.Drawing.Point(152, 40)
+        Me.Label26.Name = "Label26"
+        Me.Label26.Size = New System.Drawing.Size(29, 24)
+        Me.Label26.TabIndex = 9
+        Me.Label26.Text = "秒"
+        Me.Label26.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label25
         '
-        Me.OffsetLabel.Location = New System.Drawing.Point(153, 73)
-        Me.OffsetLabel.Name = "Label25"
-        Me.OffsetLabel.Size = New System.Drawing.Size(29, 23)
-        Me.OffsetLabel.TabIndex = 10
-        Me.OffsetLabel.Text = "％"
-        Me.OffsetLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label25.Location = New System.Drawing.Point(153, 73)
+        Me.Label25.Name = "Label25"
+        Me.Label25.Size = New System.Drawing.Size(29, 23)
+        Me.Label25.TabIndex = 10
+        Me.Label25.Text = "％"
+        Me.Label25.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'NumericUpDown短時動画_大きさ
         '
-        Me.ColumnCountInput.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.ColumnCountInput.Location = New System.Drawing.Point(80, 104)
-        Me.ColumnCountInput.Name = "NumericUpDown短時動画_大きさ"
-        Me.ColumnCountInput.Size = New System.Drawing.Size(64, 27)
-        Me.ColumnCountInput.TabIndex = 22
-        Me.ColumnCountInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.ColumnCountInput.Value = New Decimal(New Integer() {35, 0, 0, 0})
+        Me.NumericUpDown短時動画_大きさ.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時動画_大きさ.Location = New System.Drawing.Point(80, 104)
+        Me.NumericUpDown短時動画_大きさ.Name = "NumericUpDown短時動画_大きさ"
+        Me.NumericUpDown短時動画_大きさ.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時動画_大きさ.TabIndex = 22
+        Me.NumericUpDown短時動画_大きさ.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時動画_大きさ.Value = New Decimal(New Integer() {35, 0, 0, 0})
         '
         'Label30
         '
-        Me.LimitLabel.Location = New System.Drawing.Point(152, 104)
-        Me.LimitLabel.Name = "Label30"
-        Me.LimitLabel.Size = New System.Drawing.Size(29, 24)
-        Me.LimitLabel.TabIndex = 11
-        Me.LimitLabel.Text = "％"
-        Me.LimitLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label30.Location = New System.Drawing.Point(152, 104)
+        Me.Label30.Name = "Label30"
+        Me.Label30.Size = New System.Drawing.Size(29, 24)
+        Me.Label30.TabIndex = 11
+        Me.Label30.Text = "％"
+        Me.Label30.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'NumericUpDown短時動画_透明度
         '
-        Me.RowCountInput.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.RowCountInput.Location = New System.Drawing.Point(80, 72)
-        Me.RowCountInput.Name = "NumericUpDown短時動画_透明度"
-        Me.RowCountInput.Size = New System.Drawing.Size(64, 27)
-        Me.RowCountInput.TabIndex = 21
-        Me.RowCountInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.RowCountInput.Value = New Decimal(New Integer() {80, 0, 0, 0})
+        Me.NumericUpDown短時動画_透明度.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時動画_透明度.Location = New System.Drawing.Point(80, 72)
+        Me.NumericUpDown短時動画_透明度.Name = "NumericUpDown短時動画_透明度"
+        Me.NumericUpDown短時動画_透明度.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時動画_透明度.TabIndex = 21
+        Me.NumericUpDown短時動画_透明度.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時動画_透明度.Value = New Decimal(New Integer() {80, 0, 0, 0})
         '
         'NumericUpDown短時動画_再生秒
         '
-        Me.PageSizeInput.Increment = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.PageSizeInput.Location = New System.Drawing.Point(80, 40)
-        Me.PageSizeInput.Maximum = New Decimal(New Integer() {600, 0, 0, 0})
-        Me.PageSizeInput.Name = "NumericUpDown短時動画_再生秒"
-        Me.PageSizeInput.Size = New System.Drawing.Size(64, 27)
-        Me.PageSizeInput.TabIndex = 20
-        Me.PageSizeInput.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.PageSizeInput.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時動画_再生秒.Increment = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時動画_再生秒.Location = New System.Drawing.Point(80, 40)
+        Me.NumericUpDown短時動画_再生秒.Maximum = New Decimal(New Integer() {600, 0, 0, 0})
+        Me.NumericUpDown短時動画_再生秒.Name = "NumericUpDown短時動画_再生秒"
+        Me.NumericUpDown短時動画_再生秒.Size = New System.Drawing.Size(64, 27)
+        Me.NumericUpDown短時動画_再生秒.TabIndex = 20
+        Me.NumericUpDown短時動画_再生秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時動画_再生秒.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Panel8
         '
-        Me.ContentPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.ContentPanel.Controls.Add(Me.CompressPagesCheckBox)
-        Me.ContentPanel.Controls.Add(Me.ShowDatesCheckBox)
-        Me.ContentPanel.Controls.Add(Me.ShowThumbnailsCheckBox)
-        Me.ContentPanel.Controls.Add(Me.ShowTitlesCheckBox)
-        Me.ContentPanel.Controls.Add(Me.PreviewImage)
-        Me.ContentPanel.Controls.Add(Me.FooterLabel2)
-        Me.ContentPanel.Location = New System.Drawing.Point(208, 40)
-        Me.ContentPanel.Name = "Panel8"
-        Me.ContentPanel.Size = New System.Drawing.Size(256, 152)
-        Me.ContentPanel.TabIndex = 29
+        Me.Panel8.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel8.Controls.Add(Me.CheckBox短時動画_粗く)
+        Me.Panel8.Controls.Add(Me.CheckBox短時動画_全体)
+        Me.Panel8.Controls.Add(Me.CheckBox短時動画_ミュート)
+        Me.Panel8.Controls.Add(Me.CheckBox短時動画_元型サイズ)
+        Me.Panel8.Controls.Add(Me.PictureBox短時動画位置)
+        Me.Panel8.Controls.Add(Me.Label短時動画_座標)
+        Me.Panel8.Location = New System.Drawing.Point(208, 40)
+        Me.Panel8.Name = "Panel8"
+        Me.Panel8.Size = New System.Drawing.Size(256, 152)
+        Me.Panel8.TabIndex = 29
         '
         'CheckBox短時動画_粗く
         '
-        Me.CompressPagesCheckBox.AutoSize = True
-        Me.CompressPagesCheckBox.Checked = True
-        Me.CompressPagesCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.CompressPagesCheckBox.Location = New System.Drawing.Point(144, 80)
-        Me.CompressPagesCheckBox.Name = "CheckBox短時動画_粗く"
-        Me.CompressPagesCheckBox.Size = New System.Drawing.Size(58, 24)
-        Me.CompressPagesCheckBox.TabIndex = 27
-        Me.CompressPagesCheckBox.Text = "粗く"
-        Me.CompressPagesCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時動画_粗く.AutoSize = True
+        Me.CheckBox短時動画_粗く.Checked = True
+        Me.CheckBox短時動画_粗く.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.CheckBox短時動画_粗く.Location = New System.Drawing.Point(144, 80)
+        Me.CheckBox短時動画_粗く.Name = "CheckBox短時動画_粗く"
+        Me.CheckBox短時動画_粗く.Size = New System.Drawing.Size(58, 24)
+        Me.CheckBox短時動画_粗く.TabIndex = 27
+        Me.CheckBox短時動画_粗く.Text = "粗く"
+        Me.CheckBox短時動画_粗く.UseVisualStyleBackColor = True
         '
         'CheckBox短時動画_全体
         '
-        Me.ShowDatesCheckBox.AutoSize = True
-        Me.ShowDatesCheckBox.Location = New System.Drawing.Point(144, 16)
-        Me.ShowDatesCheckBox.Name = "CheckBox短時動画_全体"
-        Me.ShowDatesCheckBox.Size = New System.Drawing.Size(114, 24)
-        Me.ShowDatesCheckBox.TabIndex = 23
-        Me.ShowDatesCheckBox.Text = "ﾀｽｸﾊﾞｰ含"
-        Me.ShowDatesCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時動画_全体.AutoSize = True
+        Me.CheckBox短時動画_全体.Location = New System.Drawing.Point(144, 16)
+        Me.CheckBox短時動画_全体.Name = "CheckBox短時動画_全体"
+        Me.CheckBox短時動画_全体.Size = New System.Drawing.Size(114, 24)
+        Me.CheckBox短時動画_全体.TabIndex = 23
+        Me.CheckBox短時動画_全体.Text = "ﾀｽｸﾊﾞｰ含"
+        Me.CheckBox短時動画_全体.UseVisualStyleBackColor = True
         '
         'CheckBox短時動画_ミュート
         '
-        Me.ShowThumbnailsCheckBox.AutoSize = True
-        Me.ShowThumbnailsCheckBox.Location = New System.Drawing.Point(144, 112)
-        Me.ShowThumbnailsCheckBox.Name = "CheckBox短時動画_ミュート"
-        Me.ShowThumbnailsCheckBox.Size = New System.Drawing.Size(83, 24)
-        Me.ShowThumbnailsCheckBox.TabIndex = 25
-        Me.ShowThumbnailsCheckBox.Text = "ミュート"
-        Me.ShowThumbnailsCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時動画_ミュート.AutoSize = True
+        Me.CheckBox短時動画_ミュート.Location = New System.Drawing.Point(144, 112)
+        Me.CheckBox短時動画_ミュート.Name = "CheckBox短時動画_ミュート"
+        Me.CheckBox短時動画_ミュート.Size = New System.Drawing.Size(83, 24)
+        Me.CheckBox短時動画_ミュート.TabIndex = 25
+        Me.CheckBox短時動画_ミュート.Text = "ミュート"
+        Me.CheckBox短時動画_ミュート.UseVisualStyleBackColor = True
         '
         'CheckBox短時動画_元型サイズ
         '
-        Me.ShowTitlesCheckBox.AutoSize = True
-        Me.ShowTitlesCheckBox.Location = New System.Drawing.Point(144, 48)
-        Me.ShowTitlesCheckBox.Name = "CheckBox短時動画_元型サイズ"
-        Me.ShowTitlesCheckBox.Size = New System.Drawing.Size(114, 24)
-        Me.ShowTitlesCheckBox.TabIndex = 24
-        Me.ShowTitlesCheckBox.Text = "元型サイズ"
-        Me.ShowTitlesCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時動画_元型サイズ.AutoSize = True
+        Me.CheckBox短時動画_元型サイズ.Location = New System.Drawing.Point(144, 48)
+        Me.CheckBox短時動画_元型サイズ.Name = "CheckBox短時動画_元型サイズ"
+        Me.CheckBox短時動画_元型サイズ.Size = New System.Drawing.Size(114, 24)
+        Me.CheckBox短時動画_元型サイズ.TabIndex = 24
+        Me.CheckBox短時動画_元型サイズ.Text = "元型サイズ"
+        Me.CheckBox短時動画_元型サイズ.UseVisualStyleBackColor = True
         '
         'PictureBox短時動画位置
         '
-        Me.PreviewImage.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.PreviewImage.Location = New System.Drawing.Point(8, 8)
-        Me.PreviewImage.Name = "PictureBox短時動画位置"
-        Me.PreviewImage.Size = New System.Drawing.Size(128, 80)
-        Me.PreviewImage.TabIndex = 26
-        Me.PreviewImage.TabStop = False
+        Me.PictureBox短時動画位置.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.PictureBox短時動画位置.Location = New System.Drawing.Point(8, 8)
+        Me.PictureBox短時動画位置.Name = "PictureBox短時動画位置"
+        Me.PictureBox短時動画位置.Size = New System.Drawing.Size(128, 80)
+        Me.PictureBox短時動画位置.TabIndex = 26
+        Me.PictureBox短時動画位置.TabStop = False
         '
         'Label短時動画_座標
         '
-        Me.FooterLabel2.AutoSize = True
-        Me.FooterLabel2.Location = New System.Drawing.Point(8, 104)
-        Me.FooterLabel2.Name = "Label短時動画_座標"
-        Me.FooterLabel2.Size = New System.Drawing.Size(42, 20)
-        Me.FooterLabel2.TabIndex = 5
-        Me.FooterLabel2.Text = "ｘ、ｙ"
+        Me.Label短時動画_座標.AutoSize = True
+        Me.Label短時動画_座標.Location = New System.Drawing.Point(8, 104)
+        Me.Label短時動画_座標.Name = "Label短時動画_座標"
+        Me.Label短時動画_座標.Size = New System.Drawing.Size(42, 20)
+        Me.Label短時動画_座標.TabIndex = 5
+        Me.Label短時動画_座標.Text = "ｘ、ｙ"
         '
         'Button短時動画実行
         '
-        Me.RefreshButton.Location = New System.Drawing.Point(472, 40)
-        Me.RefreshButton.Name = "Button短時動画実行"
-        Me.RefreshButton.Size = New System.Drawing.Size(104, 48)
-        Me.RefreshButton.TabIndex = 27
-        Me.RefreshButton.Text = "　　　実行"
-        Me.RefreshButton.UseVisualStyleBackColor = True
+        Me.Button短時動画実行.Location = New System.Drawing.Point(472, 40)
+        Me.Button短時動画実行.Name = "Button短時動画実行"
+        Me.Button短時動画実行.Size = New System.Drawing.Size(104, 48)
+        Me.Button短時動画実行.TabIndex = 27
+        Me.Button短時動画実行.Text = "　　　実行"
+        Me.Button短時動画実行.UseVisualStyleBackColor = True
         '
         'Label短時動画FileName
         '
-        Me.EmailLabel.AutoSize = True
-        Me.EmailLabel.Location = New System.Drawing.Point(16, 16)
-        Me.EmailLabel.Name = "Label短時動画FileName"
-        Me.EmailLabel.Size = New System.Drawing.Size(89, 20)
-        Me.EmailLabel.TabIndex = 12
-        Me.EmailLabel.Text = "短時動画"
+        Me.Label短時動画FileName.AutoSize = True
+        Me.Label短時動画FileName.Location = New System.Drawing.Point(16, 16)
+        Me.Label短時動画FileName.Name = "Label短時動画FileName"
+        Me.Label短時動画FileName.Size = New System.Drawing.Size(89, 20)
+        Me.Label短時動画FileName.TabIndex = 12
+        Me.Label短時動画FileName.Text = "短時動画"
         '
         'TabPage短時間タイマー
         '
-        Me.GeneralTab2.Controls.Add(Me.CloseButton)
-        Me.GeneralTab2.Controls.Add(Me.ExportButton)
-        Me.GeneralTab2.Controls.Add(Me.UnitLabel)
-        Me.GeneralTab2.Controls.Add(Me.ShowHiddenCheckBox)
-        Me.GeneralTab2.Controls.Add(Me.CompressCheckBox)
-        Me.GeneralTab2.Controls.Add(Me.CancelButton2)
-        Me.GeneralTab2.Controls.Add(Me.SearchTextBox)
-        Me.GeneralTab2.Controls.Add(Me.GroupPanel)
-        Me.GeneralTab2.Controls.Add(Me.MainPanel)
-        Me.GeneralTab2.Controls.Add(Me.OptionsPanel)
-        Me.GeneralTab2.Controls.Add(Me.HeaderLabel2)
-        Me.GeneralTab2.Location = New System.Drawing.Point(4, 30)
-        Me.GeneralTab2.Name = "TabPage短時間タイマー"
-        Me.GeneralTab2.Padding = New System.Windows.Forms.Padding(3)
-        Me.GeneralTab2.Size = New System.Drawing.Size(648, 326)
-        Me.GeneralTab2.TabIndex = 0
-        Me.GeneralTab2.Text = "短時間ﾀｲﾏｰ"
-        Me.GeneralTab2.UseVisualStyleBackColor = True
+        Me.TabPage短時間タイマー.Controls.Add(Me.Button_説明書_短時タイマー)
+        Me.TabPage短時間タイマー.Controls.Add(Me.Button短時間タイマー記憶)
+        Me.TabPage短時間タイマー.Controls.Add(Me.Label短時間タイマ_実行FullString)
+        Me.TabPage短時間タイマー.Controls.Add(Me.CheckBox短時間タイマ_ファイルなし)
+        Me.TabPage短時間タイマー.Controls.Add(Me.CheckBox短時間タイマ_コマンドなし)
+        Me.TabPage短時間タイマー.Controls.Add(Me.Button短時間タイマー実行)
+        Me.TabPage短時間タイマー.Controls.Add(Me.TextBox短時間タイマーOption)
+        Me.TabPage短時間タイマー.Controls.Add(Me.Panel3)
+        Me.TabPage短時間タイマー.Controls.Add(Me.Panel2)
+        Me.TabPage短時間タイマー.Controls.Add(Me.Panel1)
+        Me.TabPage短時間タイマー.Controls.Add(Me.Label短時間タイマーFileName)
+        Me.TabPage短時間タイマー.Location = New System.Drawing.Point(4, 30)
+        Me.TabPage短時間タイマー.Name = "TabPage短時間タイマー"
+        Me.TabPage短時間タイマー.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage短時間タイマー.Size = New System.Drawing.Size(648, 326)
+        Me.TabPage短時間タイマー.TabIndex = 0
+        Me.TabPage短時間タイマー.Text = "短時間ﾀｲﾏｰ"
+        Me.TabPage短時間タイマー.UseVisualStyleBackColor = True
         '
         'Button_説明書_短時タイマー
         '
-        Me.CloseButton.Location = New System.Drawing.Point(472, 96)
-        Me.CloseButton.Name = "Button_説明書_短時タイマー"
-        Me.CloseButton.Size = New System.Drawing.Size(104, 32)
-        Me.CloseButton.TabIndex = 39
-        Me.CloseButton.Text = "説明書"
-        Me.CloseButton.UseVisualStyleBackColor = True
+        Me.Button_説明書_短時タイマー.Location = New System.Drawing.Point(472, 96)
+        Me.Button_説明書_短時タイマー.Name = "Button_説明書_短時タイマー"
+        Me.Button_説明書_短時タイマー.Size = New System.Drawing.Size(104, 32)
+        Me.Button_説明書_短時タイマー.TabIndex = 39
+        Me.Button_説明書_短時タイマー.Text = "説明書"
+        Me.Button_説明書_短時タイマー.UseVisualStyleBackColor = True
         '
         'Button短時間タイマー記憶
         '
-        Me.ExportButton.Enabled = False
-        Me.ExportButton.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.ExportButton.Location = New System.Drawing.Point(584, 40)
-        Me.ExportButton.Name = "Button短時間タイマー記憶"
-        Me.ExportButton.Size = New System.Drawing.Size(55, 48)
-        Me.ExportButton.TabIndex = 37
-        Me.ExportButton.Text = "記憶"
-        Me.ExportButton.UseVisualStyleBackColor = True
+        Me.Button短時間タイマー記憶.Enabled = False
+        Me.Button短時間タイマー記憶.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button短時間タイマー記憶.Location = New System.Drawing.Point(584, 40)
+        Me.Button短時間タイマー記憶.Name = "Button短時間タイマー記憶"
+        Me.Button短時間タイマー記憶.Size = New System.Drawing.Size(55, 48)
+        Me.Button短時間タイマー記憶.TabIndex = 37
+        Me.Button短時間タイマー記憶.Text = "記憶"
+        Me.Button短時間タイマー記憶.UseVisualStyleBackColor = True
         '
         'Label短時間タイマ_実行FullString
         '
-        Me.UnitLabel.AutoEllipsis = True
-        Me.UnitLabel.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.UnitLabel.Location = New System.Drawing.Point(8, 240)
-        Me.UnitLabel.Name = "Label短時間タイマ_実行FullString"
-        Me.UnitLabel.Size = New System.Drawing.Size(632, 72)
-        Me.UnitLabel.TabIndex = 14
-        Me.UnitLabel.Text = "フルパス"
+        Me.Label短時間タイマ_実行FullString.AutoEllipsis = True
+        Me.Label短時間タイマ_実行FullString.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label短時間タイマ_実行FullString.Location = New System.Drawing.Point(8, 240)
+        Me.Label短時間タイマ_実行FullString.Name = "Label短時間タイマ_実行FullString"
+        Me.Label短時間タイマ_実行FullString.Size = New System.Drawing.Size(632, 72)
+        Me.Label短時間タイマ_実行FullString.TabIndex = 14
+        Me.Label短時間タイマ_実行FullString.Text = "フルパス"
         '
         'CheckBox短時間タイマ_ファイルなし
         '
-        Me.ShowHiddenCheckBox.AutoSize = True
-        Me.ShowHiddenCheckBox.Location = New System.Drawing.Point(472, 160)
-        Me.ShowHiddenCheckBox.Name = "CheckBox短時間タイマ_ファイルなし"
-        Me.ShowHiddenCheckBox.Size = New System.Drawing.Size(115, 24)
-        Me.ShowHiddenCheckBox.TabIndex = 13
-        Me.ShowHiddenCheckBox.Text = "ファイルなし"
-        Me.ShowHiddenCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時間タイマ_ファイルなし.AutoSize = True
+        Me.CheckBox短時間タイマ_ファイルなし.Location = New System.Drawing.Point(472, 160)
+        Me.CheckBox短時間タイマ_ファイルなし.Name = "CheckBox短時間タイマ_ファイルなし"
+        Me.CheckBox短時間タイマ_ファイルなし.Size = New System.Drawing.Size(115, 24)
+        Me.CheckBox短時間タイマ_ファイルなし.TabIndex = 13
+        Me.CheckBox短時間タイマ_ファイルなし.Text = "ファイルなし"
+        Me.CheckBox短時間タイマ_ファイルなし.UseVisualStyleBackColor = True
         '
         'CheckBox短時間タイマ_コマンドなし
         '
-        Me.CompressCheckBox.AutoSize = True
-        Me.CompressCheckBox.Location = New System.Drawing.Point(472, 136)
-        Me.CompressCheckBox.Name = "CheckBox短時間タイマ_コマンドなし"
-        Me.CompressCheckBox.Size = New System.Drawing.Size(117, 24)
-        Me.CompressCheckBox.TabIndex = 12
-        Me.CompressCheckBox.Text = "コマンドなし"
-        Me.CompressCheckBox.UseVisualStyleBackColor = True
+        Me.CheckBox短時間タイマ_コマンドなし.AutoSize = True
+        Me.CheckBox短時間タイマ_コマンドなし.Location = New System.Drawing.Point(472, 136)
+        Me.CheckBox短時間タイマ_コマンドなし.Name = "CheckBox短時間タイマ_コマンドなし"
+        Me.CheckBox短時間タイマ_コマンドなし.Size = New System.Drawing.Size(117, 24)
+        Me.CheckBox短時間タイマ_コマンドなし.TabIndex = 12
+        Me.CheckBox短時間タイマ_コマンドなし.Text = "コマンドなし"
+        Me.CheckBox短時間タイマ_コマンドなし.UseVisualStyleBackColor = True
         '
         'Button短時間タイマー実行
         '
-        Me.CancelButton2.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.CancelButton2.Location = New System.Drawing.Point(472, 40)
-        Me.CancelButton2.Name = "Button短時間タイマー実行"
-        Me.CancelButton2.Size = New System.Drawing.Size(104, 48)
-        Me.CancelButton2.TabIndex = 10
-        Me.CancelButton2.Text = "　　　実行"
-        Me.CancelButton2.UseVisualStyleBackColor = False
+        Me.Button短時間タイマー実行.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.Button短時間タイマー実行.Location = New System.Drawing.Point(472, 40)
+        Me.Button短時間タイマー実行.Name = "Button短時間タイマー実行"
+        Me.Button短時間タイマー実行.Size = New System.Drawing.Size(104, 48)
+        Me.Button短時間タイマー実行.TabIndex = 10
+        Me.Button短時間タイマー実行.Text = "　　　実行"
+        Me.Button短時間タイマー実行.UseVisualStyleBackColor = False
         '
         'TextBox短時間タイマーOption
         '
-        Me.SearchTextBox.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.SearchTextBox.Location = New System.Drawing.Point(8, 192)
-        Me.SearchTextBox.Multiline = True
-        Me.SearchTextBox.Name = "TextBox短時間タイマーOption"
-        Me.SearchTextBox.Size = New System.Drawing.Size(632, 40)
-        Me.SearchTextBox.TabIndex = 9
+        Me.TextBox短時間タイマーOption.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.TextBox短時間タイマーOption.Location = New System.Drawing.Point(8, 192)
+        Me.TextBox短時間タイマーOption.Multiline = True
+        Me.TextBox短時間タイマーOption.Name = "TextBox短時間タイマーOption"
+        Me.TextBox短時間タイマーOption.Size = New System.Drawing.Size(632, 40)
+        Me.TextBox短時間タイマーOption.TabIndex = 9
         '
         'Panel3
         '
-        Me.GroupPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.GroupPanel.Controls.Add(Me.CaptionLabel)
-        Me.GroupPanel.Controls.Add(Me.DescriptionLabel)
-        Me.GroupPanel.Controls.Add(Me.HintLabel)
-        Me.GroupPanel.Controls.Add(Me.DelayUpDown)
-        Me.GroupPanel.Controls.Add(Me.RetryUpDown)
-        Me.GroupPanel.Controls.Add(Me.ValueLabel)
-        Me.GroupPanel.Location = New System.Drawing.Point(304, 40)
-        Me.GroupPanel.Name = "Panel3"
-        Me.GroupPanel.Size = New System.Drawing.Size(159, 144)
-        Me.GroupPanel.TabIndex = 8
+        Me.Panel3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel3.Controls.Add(Me.Label1)
+        Me.Panel3.Controls.Add(Me.Label短時間タイマー秒)
+        Me.Panel3.Controls.Add(Me.Label短時間タイマー時間)
+        Me.Panel3.Controls.Add(Me.NumericUpDown短時間タイマー秒)
+        Me.Panel3.Controls.Add(Me.NumericUpDown短時間タイマー分)
+        Me.Panel3.Controls.Add(Me.Label4)
+        Me.Panel3.Location = New System.Drawing.Point(304, 40)
+        Me.Panel3.Name = "Panel3"
+        Me.Panel3.Size = New System.Drawing.Size(159, 144)
+        Me.Panel3.TabIndex = 8
         '
         'Label1
         '
-        Me.CaptionLabel.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CaptionLabel.Location = New System.Drawing.Point(56, 40)
-        Me.CaptionLabel.Name = "Label1"
-        Me.CaptionLabel.Size = New System.Drawing.Size(24, 24)
-        Me.CaptionLabel.TabIndex = 13
-        Me.CaptionLabel.Text = ":"
-        Me.CaptionLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label1.Font = New System.Drawing.Font("ＭＳ Ｐ明朝", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label1.Location = New System.Drawing.Point(56, 40)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(24, 24)
+        Me.Label1.TabIndex = 13
+        Me.Label1.Text = ":"
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Label短時間タイマー秒
         '
-        Me.DescriptionLabel.Location = New System.Drawing.Point(8, 112)
-        Me.DescriptionLabel.Name = "Label短時間タイマー秒"
-        Me.DescriptionLabel.Size = New System.Drawing.Size(144, 20)
-        Me.DescriptionLabel.TabIndex = 12
-        Me.DescriptionLabel.Text = "時間"
-        Me.DescriptionLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Label短時間タイマー秒.Location = New System.Drawing.Point(8, 112)
+        Me.Label短時間タイマー秒.Name = "Label短時間タイマー秒"
+        Me.Label短時間タイマー秒.Size = New System.Drawing.Size(144, 20)
+        Me.Label短時間タイマー秒.TabIndex = 12
+        Me.Label短時間タイマー秒.Text = "時間"
+        Me.Label短時間タイマー秒.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'Label短時間タイマー時間
         '
-        Me.HintLabel.Location = New System.Drawing.Point(8, 80)
-        Me.HintLabel.Name = "Label短時間タイマー時間"
-        Me.HintLabel.Size = New System.Drawing.Size(160, 20)
-        Me.HintLabel.TabIndex = 11
-        Me.HintLabel.Text = "時間"
+        Me.Label短時間タイマー時間.Location = New System.Drawing.Point(8, 80)
+        Me.Label短時間タイマー時間.Name = "Label短時間タイマー時間"
+        Me.Label短時間タイマー時間.Size = New System.Drawing.Size(160, 20)
+        Me.Label短時間タイマー時間.TabIndex = 11
+        Me.Label短時間タイマー時間.Text = "時間"
         '
         'NumericUpDown短時間タイマー秒
         '
-        Me.DelayUpDown.Increment = New Decimal(New Integer() {10, 0, 0, 0})
-        Me.DelayUpDown.Location = New System.Drawing.Point(80, 40)
-        Me.DelayUpDown.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
-        Me.DelayUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.DelayUpDown.Name = "NumericUpDown短時間タイマー秒"
-        Me.DelayUpDown.Size = New System.Drawing.Size(48, 27)
-        Me.DelayUpDown.TabIndex = 10
-        Me.DelayUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時間タイマー秒.Increment = New Decimal(New Integer() {10, 0, 0, 0})
+        Me.NumericUpDown短時間タイマー秒.Location = New System.Drawing.Point(80, 40)
+        Me.NumericUpDown短時間タイマー秒.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.NumericUpDown短時間タイマー秒.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時間タイマー秒.Name = "NumericUpDown短時間タイマー秒"
+        Me.NumericUpDown短時間タイマー秒.Size = New System.Drawing.Size(48, 27)
+        Me.NumericUpDown短時間タイマー秒.TabIndex = 10
+        Me.NumericUpDown短時間タイマー秒.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'NumericUpDown短時間タイマー分
         '
-        Me.RetryUpDown.Location = New System.Drawing.Point(8, 40)
-        Me.RetryUpDown.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
-        Me.RetryUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
-        Me.RetryUpDown.Name = "NumericUpDown短時間タイマー分"
-        Me.RetryUpDown.Size = New System.Drawing.Size(48, 27)
-        Me.RetryUpDown.TabIndex = 9
-        Me.RetryUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.RetryUpDown.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDown短時間タイマー分.Location = New System.Drawing.Point(8, 40)
+        Me.NumericUpDown短時間タイマー分.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.NumericUpDown短時間タイマー分.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.NumericUpDown短時間タイマー分.Name = "NumericUpDown短時間タイマー分"
+        Me.NumericUpDown短時間タイマー分.Size = New System.Drawing.Size(48, 27)
+        Me.NumericUpDown短時間タイマー分.TabIndex = 9
+        Me.NumericUpDown短時間タイマー分.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericUpDown短時間タイマー分.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Label4
         '
-        Me.ValueLabel.AutoSize = True
-        Me.ValueLabel.Location = New System.Drawing.Point(8, 8)
-        Me.ValueLabel.Name = "Label4"
-        Me.ValueLabel.Size = New System.Drawing.Size(49, 20)
-        Me.ValueLabel.TabIndex = 8
-        Me.ValueLabel.Text = "時間"
+        Me.Label4.AutoSize = True
+        Me.Label4.Location = New System.Drawing.Point(8, 8)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(49, 20)
+        Me.Label4.TabIndex = 8
+        Me.Label4.Text = "時間"
         '
         'Panel2
         '
-        Me.MainPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.MainPanel.Controls.Add(Me.SubtitleLabel)
-        Me.MainPanel.Controls.Add(Me.ScaleRadioOne)
-        Me.MainPanel.Controls.Add(Me.ScaleRadioTwo)
-        Me.MainPanel.Controls.Add(Me.ScaleRadioThree)
-        Me.MainPanel.Controls.Add(Me.ScaleRadioFour)
-        Me.MainPanel.Location = New System.Drawing.Point(7, 39)
-        Me.MainPanel.Name = "Panel2"
-        Me.MainPanel.Size = New System.Drawing.Size(121, 144)
-        Me.MainPanel.TabIndex = 7
+        Me.Panel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel2.Controls.Add(Me.Label2)
+        Me.Panel2.Controls.Add(Me.RadioButton短時間タイマー大きさ普通)
+        Me.Panel2.Controls.Add(Me.RadioButton短時間タイマー大きさ小)
+        Me.Panel2.Controls.Add(Me.RadioButton短時間タイマー大きさ特大)
+        Me.Panel2.Controls.Add(Me.RadioButton短時間タイマー大きさ大)
+        Me.Panel2.Location = New System.Drawing.Point(7, 39)
+        Me.Panel2.Name = "Panel2"
+        Me.Panel2.Size = New System.Drawing.Size(121, 144)
+        Me.Panel2.TabIndex = 7
         '
         'Label2
         '
-        Me.SubtitleLabel.AutoSize = True
-        Me.SubtitleLabel.Location = New System.Drawing.Point(8, 8)
-        Me.SubtitleLabel.Name = "Label2"
-        Me.SubtitleLabel.Size = New System.Drawing.Size(58, 20)
-        Me.SubtitleLabel.TabIndex = 6
-        Me.SubtitleLabel.Text = "大きさ"
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(8, 8)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(58, 20)
+        Me.Label2.TabIndex = 6
+        Me.Label2.Text = "大きさ"
         '
         'RadioButton短時間タイマー大きさ普通
         '
-        Me.ScaleRadioOne.AutoSize = True
-        Me.ScaleRadioOne.Checked = True
-        Me.ScaleRadioOne.Location = New System.Drawing.Point(8, 88)
-        Me.ScaleRadioOne.Name = "RadioButton短時間タイマー大きさ普通"
-        Me.ScaleRadioOne.Size = New System.Drawing.Size(67, 24)
-        Me.ScaleRadioOne.TabIndex = 4
-        Me.ScaleRadioOne.TabStop = True
-        Me.ScaleRadioOne.Text = "普通"
-        Me.ScaleRadioOne.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー大きさ普通.AutoSize = True
+        Me.RadioButton短時間タイマー大きさ普通.Checked = True
+        Me.RadioButton短時間タイマー大きさ普通.Location = New System.Drawing.Point(8, 88)
+        Me.RadioButton短時間タイマー大きさ普通.Name = "RadioButton短時間タイマー大きさ普通"
+        Me.RadioButton短時間タイマー大きさ普通.Size = New System.Drawing.Size(67, 24)
+        Me.RadioButton短時間タイマー大きさ普通.TabIndex = 4
+        Me.RadioButton短時間タイマー大きさ普通.TabStop = True
+        Me.RadioButton短時間タイマー大きさ普通.Text = "普通"
+        Me.RadioButton短時間タイマー大きさ普通.UseVisualStyleBackColor = True
         '
         'RadioButton短時間タイマー大きさ小
         '
-        Me.ScaleRadioTwo.AutoSize = True
-        Me.ScaleRadioTwo.Location = New System.Drawing.Point(8, 112)
-        Me.ScaleRadioTwo.Name = "RadioButton短時間タイマー大きさ小"
-        Me.ScaleRadioTwo.Size = New System.Drawing.Size(47, 24)
-        Me.ScaleRadioTwo.TabIndex = 5
-        Me.ScaleRadioTwo.Text = "小"
-        Me.ScaleRadioTwo.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー大きさ小.AutoSize = True
+        Me.RadioButton短時間タイマー大きさ小.Location = New System.Drawing.Point(8, 112)
+        Me.RadioButton短時間タイマー大きさ小.Name = "RadioButton短時間タイマー大きさ小"
+        Me.RadioButton短時間タイマー大きさ小.Size = New System.Drawing.Size(47, 24)
+        Me.RadioButton短時間タイマー大きさ小.TabIndex = 5
+        Me.RadioButton短時間タイマー大きさ小.Text = "小"
+        Me.RadioButton短時間タイマー大きさ小.UseVisualStyleBackColor = True
         '
         'RadioButton短時間タイマー大きさ特大
         '
-        Me.ScaleRadioThree.AutoSize = True
-        Me.ScaleRadioThree.Location = New System.Drawing.Point(8, 40)
-        Me.ScaleRadioThree.Name = "RadioButton短時間タイマー大きさ特大"
-        Me.ScaleRadioThree.Size = New System.Drawing.Size(67, 24)
-        Me.ScaleRadioThree.TabIndex = 2
-        Me.ScaleRadioThree.Text = "特大"
-        Me.ScaleRadioThree.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー大きさ特大.AutoSize = True
+        Me.RadioButton短時間タイマー大きさ特大.Location = New System.Drawing.Point(8, 40)
+        Me.RadioButton短時間タイマー大きさ特大.Name = "RadioButton短時間タイマー大きさ特大"
+        Me.RadioButton短時間タイマー大きさ特大.Size = New System.Drawing.Size(67, 24)
+        Me.RadioButton短時間タイマー大きさ特大.TabIndex = 2
+        Me.RadioButton短時間タイマー大きさ特大.Text = "特大"
+        Me.RadioButton短時間タイマー大きさ特大.UseVisualStyleBackColor = True
         '
         'RadioButton短時間タイマー大きさ大
         '
-        Me.ScaleRadioFour.AutoSize = True
-        Me.ScaleRadioFour.Location = New System.Drawing.Point(8, 64)
-        Me.ScaleRadioFour.Name = "RadioButton短時間タイマー大きさ大"
-        Me.ScaleRadioFour.Size = New System.Drawing.Size(47, 24)
-        Me.ScaleRadioFour.TabIndex = 3
-        Me.ScaleRadioFour.Text = "大"
-        Me.ScaleRadioFour.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー大きさ大.AutoSize = True
+        Me.RadioButton短時間タイマー大きさ大.Location = New System.Drawing.Point(8, 64)
+        Me.RadioButton短時間タイマー大きさ大.Name = "RadioButton短時間タイマー大きさ大"
+        Me.RadioButton短時間タイマー大きさ大.Size = New System.Drawing.Size(47, 24)
+        Me.RadioButton短時間タイマー大きさ大.TabIndex = 3
+        Me.RadioButton短時間タイマー大きさ大.Text = "大"
+        Me.RadioButton短時間タイマー大きさ大.UseVisualStyleBackColor = True
         '
         'Panel1
         '
-        Me.OptionsPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.OptionsPanel.Controls.Add(Me.NoteLabel2)
-        Me.OptionsPanel.Controls.Add(Me.ModeRadioTwo)
-        Me.OptionsPanel.Controls.Add(Me.ModeRadioOne)
-        Me.OptionsPanel.Controls.Add(Me.ModeRadioFour)
-        Me.OptionsPanel.Controls.Add(Me.ModeRadioThree)
-        Me.OptionsPanel.Location = New System.Drawing.Point(144, 40)
-        Me.OptionsPanel.Name = "Panel1"
-        Me.OptionsPanel.Size = New System.Drawing.Size(144, 144)
-        Me.OptionsPanel.TabIndex = 6
+        Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel1.Controls.Add(Me.Label3)
+        Me.Panel1.Controls.Add(Me.RadioButton短時間タイマー普通)
+        Me.Panel1.Controls.Add(Me.RadioButton短時間タイマー粗い)
+        Me.Panel1.Controls.Add(Me.RadioButton短時間タイマー超滑らか)
+        Me.Panel1.Controls.Add(Me.RadioButton短時間タイマー滑らか)
+        Me.Panel1.Location = New System.Drawing.Point(144, 40)
+        Me.Panel1.Name = "Panel1"
+        Me.Panel1.Size = New System.Drawing.Size(144, 144)
+        Me.Panel1.TabIndex = 6
         '
         'Label3
         '
-        Me.NoteLabel2.AutoSize = True
-        Me.NoteLabel2.Location = New System.Drawing.Point(8, 8)
-        Me.NoteLabel2.Name = "Label3"
-        Me.NoteLabel2.Size = New System.Drawing.Size(44, 20)
-        Me.NoteLabel2.TabIndex = 8
-        Me.NoteLabel2.Text = "動き"
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(8, 8)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(44, 20)
+        Me.Label3.TabIndex = 8
+        Me.Label3.Text = "動き"
         '
         'RadioButton短時間タイマー普通
         '
-        Me.ModeRadioTwo.AutoSize = True
-        Me.ModeRadioTwo.Checked = True
-        Me.ModeRadioTwo.Location = New System.Drawing.Point(8, 88)
-        Me.ModeRadioTwo.Name = "RadioButton短時間タイマー普通"
-        Me.ModeRadioTwo.Size = New System.Drawing.Size(67, 24)
-        Me.ModeRadioTwo.TabIndex = 4
-        Me.ModeRadioTwo.TabStop = True
-        Me.ModeRadioTwo.Text = "普通"
-        Me.ModeRadioTwo.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー普通.AutoSize = True
+        Me.RadioButton短時間タイマー普通.Checked = True
+        Me.RadioButton短時間タイマー普通.Location = New System.Drawing.Point(8, 88)
+        Me.RadioButton短時間タイマー普通.Name = "RadioButton短時間タイマー普通"
+        Me.RadioButton短時間タイマー普通.Size = New System.Drawing.Size(67, 24)
+        Me.RadioButton短時間タイマー普通.TabIndex = 4
+        Me.RadioButton短時間タイマー普通.TabStop = True
+        Me.RadioButton短時間タイマー普通.Text = "普通"
+        Me.RadioButton短時間タイマー普通.UseVisualStyleBackColor = True
         '
         'RadioButton短時間タイマー粗い
         '
-        Me.ModeRadioOne.AutoSize = True
-        Me.ModeRadioOne.Location = New System.Drawing.Point(8, 112)
-        Me.ModeRadioOne.Name = "RadioButton短時間タイマー粗い"
-        Me.ModeRadioOne.Size = New System.Drawing.Size(63, 24)
-        Me.ModeRadioOne.TabIndex = 5
-        Me.ModeRadioOne.Text = "粗い"
-        Me.ModeRadioOne.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー粗い.AutoSize = True
+        Me.RadioButton短時間タイマー粗い.Location = New System.Drawing.Point(8, 112)
+        Me.RadioButton短時間タイマー粗い.Name = "RadioButton短時間タイマー粗い"
+        Me.RadioButton短時間タイマー粗い.Size = New System.Drawing.Size(63, 24)
+        Me.RadioButton短時間タイマー粗い.TabIndex = 5
+        Me.RadioButton短時間タイマー粗い.Text = "粗い"
+        Me.RadioButton短時間タイマー粗い.UseVisualStyleBackColor = True
         '
         'RadioButton短時間タイマー超滑らか
         '
-        Me.ModeRadioFour.AutoSize = True
-        Me.ModeRadioFour.Location = New System.Drawing.Point(8, 40)
-        Me.ModeRadioFour.Name = "RadioButton短時間タイマー超滑らか"
-        Me.ModeRadioFour.Size = New System.Drawing.Size(97, 24)
-        Me.ModeRadioFour.TabIndex = 2
-        Me.ModeRadioFour.Text = "超滑らか"
-        Me.ModeRadioFour.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー超滑らか.AutoSize = True
+        Me.RadioButton短時間タイマー超滑らか.Location = New System.Drawing.Point(8, 40)
+        Me.RadioButton短時間タイマー超滑らか.Name = "RadioButton短時間タイマー超滑らか"
+        Me.RadioButton短時間タイマー超滑らか.Size = New System.Drawing.Size(97, 24)
+        Me.RadioButton短時間タイマー超滑らか.TabIndex = 2
+        Me.RadioButton短時間タイマー超滑らか.Text = "超滑らか"
+        Me.RadioButton短時間タイマー超滑らか.UseVisualStyleBackColor = True
         '
         'RadioButton短時間タイマー滑らか
         '
-        Me.ModeRadioThree.AutoSize = True
-        Me.ModeRadioThree.Location = New System.Drawing.Point(8, 64)
-        Me.ModeRadioThree.Name = "RadioButton短時間タイマー滑らか"
-        Me.ModeRadioThree.Size = New System.Drawing.Size(77, 24)
-        Me.ModeRadioThree.TabIndex = 3
-        Me.ModeRadioThree.Text = "滑らか"
-        Me.ModeRadioThree.UseVisualStyleBackColor = True
+        Me.RadioButton短時間タイマー滑らか.AutoSize = True
+        Me.RadioButton短時間タイマー滑らか.Location = New System.Drawing.Point(8, 64)
+        Me.RadioButton短時間タイマー滑らか.Name = "RadioButton短時間タイマー滑らか"
+        Me.RadioButton短時間タイマー滑らか.Size = New System.Drawing.Size(77, 24)
+        Me.RadioButton短時間タイマー滑らか.TabIndex = 3
+        Me.RadioButton短時間タイマー滑らか.Text = "滑らか"
+        Me.RadioButton短時間タイマー滑らか.UseVisualStyleBackColor = True
         '
         'Label短時間タイマーFileName
         '
-        Me.HeaderLabel2.AutoSize = True
-        Me.HeaderLabel2.Location = New System.Drawing.Point(16, 16)
-        Me.HeaderLabel2.Name = "Label短時間タイマーFileName"
-        Me.HeaderLabel2.Size = New System.Drawing.Size(128, 20)
-        Me.HeaderLabel2.TabIndex = 1
-        Me.HeaderLabel2.Text = "短時間タイマー"
+        Me.Label短時間タイマーFileName.AutoSize = True
+        Me.Label短時間タイマーFileName.Location = New System.Drawing.Point(16, 16)
+        Me.Label短時間タイマーFileName.Name = "Label短時間タイマーFileName"
+        Me.Label短時間タイマーFileName.Size = New System.Drawing.Size(128, 20)
+        Me.Label短時間タイマーFileName.TabIndex = 1
+        Me.Label短時間タイマーFileName.Text = "短時間タイマー"
         '
         'TabPage送る
         '
-        Me.GeneralTab.Controls.Add(Me.EditButton)
-        Me.GeneralTab.Controls.Add(Me.AddButton)
-        Me.GeneralTab.Controls.Add(Me.DeleteButton)
-        Me.GeneralTab.Controls.Add(Me.NameTextBox)
-        Me.GeneralTab.Location = New System.Drawing.Point(4, 30)
-        Me.GeneralTab.Name = "TabPage送る"
-        Me.GeneralTab.Size = New System.Drawing.Size(648, 326)
-        Me.GeneralTab.TabIndex = 5
-        Me.GeneralTab.Text = "記録送る？"
-        Me.GeneralTab.UseVisualStyleBackColor = True
+        Me.TabPage送る.Controls.Add(Me.Button全部削除)
+        Me.TabPage送る.Controls.Add(Me.Button削除して終了)
+        Me.TabPage送る.Controls.Add(Me.Button送って終了)
+        Me.TabPage送る.Controls.Add(Me.TextBox記録)
+        Me.TabPage送る.Location = New System.Drawing.Point(4, 30)
+        Me.TabPage送る.Name = "TabPage送る"
+        Me.TabPage送る.Size = New System.Drawing.Size(648, 326)
+        Me.TabPage送る.TabIndex = 5
+        Me.TabPage送る.Text = "記録送る？"
+        Me.TabPage送る.UseVisualStyleBackColor = True
         '
         'Button全部削除
         '
-        Me.EditButton.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
-        Me.EditButton.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.EditButton.ForeColor = System.Drawing.Color.Green
-        Me.EditButton.Location = New System.Drawing.Point(8, 8)
-        Me.EditButton.Name = "Button全部削除"
-        Me.EditButton.Size = New System.Drawing.Size(136, 48)
-        Me.EditButton.TabIndex = 8
-        Me.EditButton.Text = "全部削除"
-        Me.EditButton.UseVisualStyleBackColor = False
+        Me.Button全部削除.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.Button全部削除.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button全部削除.ForeColor = System.Drawing.Color.Green
+        Me.Button全部削除.Location = New System.Drawing.Point(8, 8)
+        Me.Button全部削除.Name = "Button全部削除"
+        Me.Button全部削除.Size = New System.Drawing.Size(136, 48)
+        Me.Button全部削除.TabIndex = 8
+        Me.Button全部削除.Text = "全部削除"
+        Me.Button全部削除.UseVisualStyleBackColor = False
         '
         'Button削除して終了
         '
-        Me.AddButton.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
-        Me.AddButton.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.AddButton.ForeColor = System.Drawing.Color.Blue
-        Me.AddButton.Location = New System.Drawing.Point(328, 8)
-        Me.AddButton.Name = "Button削除して終了"
-        Me.AddButton.Size = New System.Drawing.Size(136, 48)
-        Me.AddButton.TabIndex = 7
-        Me.AddButton.Text = "削除して終了"
-        Me.AddButton.UseVisualStyleBackColor = False
+        Me.Button削除して終了.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.Button削除して終了.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button削除して終了.ForeColor = System.Drawing.Color.Blue
+        Me.Button削除して終了.Location = New System.Drawing.Point(328, 8)
+        Me.Button削除して終了.Name = "Button削除して終了"
+        Me.Button削除して終了.Size = New System.Drawing.Size(136, 48)
+        Me.Button削除して終了.TabIndex = 7
+        Me.Button削除して終了.Text = "削除して終了"
+        Me.Button削除して終了.UseVisualStyleBackColor = False
         '
         'Button送って終了
         '
-        Me.DeleteButton.Enabled = False
-        Me.DeleteButton.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.DeleteButton.ForeColor = System.Drawing.Color.Red
-        Me.DeleteButton.Location = New System.Drawing.Point(480, 8)
-        Me.DeleteButton.Name = "Button送って終了"
-        Me.DeleteButton.Size = New System.Drawing.Size(152, 48)
-        Me.DeleteButton.TabIndex = 6
-        Me.DeleteButton.Text = "    送って終了"
-        Me.DeleteButton.UseVisualStyleBackColor = False
+        Me.Button送って終了.Enabled = False
+        Me.Button送って終了.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button送って終了.ForeColor = System.Drawing.Color.Red
+        Me.Button送って終了.Location = New System.Drawing.Point(480, 8)
+        Me.Button送って終了.Name = "Button送って終了"
+        Me.Button送って終了.Size = New System.Drawing.Size(152, 48)
+        Me.Button送って終了.TabIndex = 6
+        Me.Button送って終了.Text = "    送って終了"
+        Me.Button送って終了.UseVisualStyleBackColor = False
         '
         'TextBox記録
         '
-        Me.NameTextBox.ContextMenuStrip = Me.ListContextMenu
-        Me.NameTextBox.Location = New System.Drawing.Point(8, 64)
-        Me.NameTextBox.MaxLength = 99999999
-        Me.NameTextBox.Multiline = True
-        Me.NameTextBox.Name = "TextBox記録"
-        Me.NameTextBox.ReadOnly = True
-        Me.NameTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.NameTextBox.Size = New System.Drawing.Size(624, 256)
-        Me.NameTextBox.TabIndex = 5
-        Me.NameTextBox.WordWrap = False
+        Me.TextBox記録.ContextMenuStrip = Me.ContextMenuStripなし
+        Me.TextBox記録.Location = New System.Drawing.Point(8, 64)
+        Me.TextBox記録.MaxLength = 99999999
+        Me.TextBox記録.Multiline = True
+        Me.TextBox記録.Name = "TextBox記録"
+        Me.TextBox記録.ReadOnly = True
+        Me.TextBox記録.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.TextBox記録.Size = New System.Drawing.Size(624, 256)
+        Me.TextBox記録.TabIndex = 5
+        Me.TextBox記録.WordWrap = False
         '
         'PictureBoxIcon_短時間タイマー
         '
-        Me.PreviewPictureBox.Location = New System.Drawing.Point(672, 160)
-        Me.PreviewPictureBox.Name = "PictureBoxIcon_短時間タイマー"
-        Me.PreviewPictureBox.Size = New System.Drawing.Size(32, 32)
-        Me.PreviewPictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.PreviewPictureBox.TabIndex = 11
-        Me.PreviewPictureBox.TabStop = False
+        Me.PictureBoxIcon_短時間タイマー.Location = New System.Drawing.Point(672, 160)
+        Me.PictureBoxIcon_短時間タイマー.Name = "PictureBoxIcon_短時間タイマー"
+        Me.PictureBoxIcon_短時間タイマー.Size = New System.Drawing.Size(32, 32)
+        Me.PictureBoxIcon_短時間タイマー.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.PictureBoxIcon_短時間タイマー.TabIndex = 11
+        Me.PictureBoxIcon_短時間タイマー.TabStop = False
         '
         'PictureBoxIcon_短時音楽
         '
-        Me.IconPictureBox.Location = New System.Drawing.Point(672, 240)
-        Me.IconPictureBox.Name = "PictureBoxIcon_短時音楽"
-        Me.IconPictureBox.Size = New System.Drawing.Size(32, 32)
-        Me.IconPictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.IconPictureBox.TabIndex = 18
-        Me.IconPictureBox.TabStop = False
+        Me.PictureBoxIcon_短時音楽.Location = New System.Drawing.Point(672, 240)
+        Me.PictureBoxIcon_短時音楽.Name = "PictureBoxIcon_短時音楽"
+        Me.PictureBoxIcon_短時音楽.Size = New System.Drawing.Size(32, 32)
+        Me.PictureBoxIcon_短時音楽.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.PictureBoxIcon_短時音楽.TabIndex = 18
+        Me.PictureBoxIcon_短時音楽.TabStop = False
         '
         'PictureBoxIcon_短時動画
         '
-        Me.ThumbnailImage.Location = New System.Drawing.Point(672, 200)
-        Me.ThumbnailImage.Name = "PictureBoxIcon_短時動画"
-        Me.ThumbnailImage.Size = New System.Drawing.Size(32, 32)
-        Me.ThumbnailImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.ThumbnailImage.TabIndex = 28
-        Me.ThumbnailImage.TabStop = False
+        Me.PictureBoxIcon_短時動画.Location = New System.Drawing.Point(672, 200)
+        Me.PictureBoxIcon_短時動画.Name = "PictureBoxIcon_短時動画"
+        Me.PictureBoxIcon_短時動画.Size = New System.Drawing.Size(32, 32)
+        Me.PictureBoxIcon_短時動画.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.PictureBoxIcon_短時動画.TabIndex = 28
+        Me.PictureBoxIcon_短時動画.TabStop = False
         '
         'PictureBoxIcon_簡易タイマー
         '
-        Me.CloseImage.Location = New System.Drawing.Point(672, 280)
-        Me.CloseImage.Name = "PictureBoxIcon_簡易タイマー"
-        Me.CloseImage.Size = New System.Drawing.Size(32, 32)
-        Me.CloseImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.CloseImage.TabIndex = 33
-        Me.CloseImage.TabStop = False
+        Me.PictureBoxIcon_簡易タイマー.Location = New System.Drawing.Point(672, 280)
+        Me.PictureBoxIcon_簡易タイマー.Name = "PictureBoxIcon_簡易タイマー"
+        Me.PictureBoxIcon_簡易タイマー.Size = New System.Drawing.Size(32, 32)
+        Me.PictureBoxIcon_簡易タイマー.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.PictureBoxIcon_簡易タイマー.TabIndex = 33
+        Me.PictureBoxIcon_簡易タイマー.TabStop = False
         '
         'Label挿入File名
         '
-        Me.DropLabel.AllowDrop = True
-        Me.DropLabel.Location = New System.Drawing.Point(16, 400)
-        Me.DropLabel.Name = "Label挿入File名"
-        Me.DropLabel.Size = New System.Drawing.Size(656, 39)
-        Me.DropLabel.TabIndex = 1
-        Me.DropLabel.Text = "File" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "/" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "/"
+        Me.Label挿入File名.AllowDrop = True
+        Me.Label挿入File名.Location = New System.Drawing.Point(16, 400)
+        Me.Label挿入File名.Name = "Label挿入File名"
+        Me.Label挿入File名.Size = New System.Drawing.Size(656, 39)
+        Me.Label挿入File名.TabIndex = 1
+        Me.Label挿入File名.Text = "File" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "/" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "/"
         '
         'Label挿入File名Label
         '
-        Me.DropTargetLabel.AllowDrop = True
-        Me.DropTargetLabel.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.DropTargetLabel.Location = New System.Drawing.Point(16, 376)
-        Me.DropTargetLabel.Name = "Label挿入File名Label"
-        Me.DropTargetLabel.Size = New System.Drawing.Size(648, 20)
-        Me.DropTargetLabel.TabIndex = 11
-        Me.DropTargetLabel.Text = "挿入ファイル名"
+        Me.Label挿入File名Label.AllowDrop = True
+        Me.Label挿入File名Label.Font = New System.Drawing.Font("MS UI Gothic", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label挿入File名Label.Location = New System.Drawing.Point(16, 376)
+        Me.Label挿入File名Label.Name = "Label挿入File名Label"
+        Me.Label挿入File名Label.Size = New System.Drawing.Size(648, 20)
+        Me.Label挿入File名Label.TabIndex = 11
+        Me.Label挿入File名Label.Text = "挿入ファイル名"
         '
         'ContextMenuStrip1
         '
-        Me.GridContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyMenuItem, Me.PasteMenuItem})
-        Me.GridContextMenu.Name = "ContextMenuStrip1"
-        Me.GridContextMenu.Size = New System.Drawing.Size(161, 48)
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ファイルを開くToolStripMenuItem, Me.ファイル情報ToolStripMenuItem})
+        Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
+        Me.ContextMenuStrip1.Size = New System.Drawing.Size(161, 48)
         '
         'ファイルを開くToolStripMenuItem
         '
-        Me.CopyMenuItem.Name = "ファイルを開くToolStripMenuItem"
-        Me.CopyMenuItem.Size = New System.Drawing.Size(160, 22)
-        Me.CopyMenuItem.Text = "ファイルを開く"
+        Me.ファイルを開くToolStripMenuItem.Name = "ファイルを開くToolStripMenuItem"
+        Me.ファイルを開くToolStripMenuItem.Size = New System.Drawing.Size(160, 22)
+        Me.ファイルを開くToolStripMenuItem.Text = "ファイルを開く"
         '
         'ファイル情報ToolStripMenuItem
         '
-        Me.PasteMenuItem.Name = "ファイル情報ToolStripMenuItem"
-        Me.PasteMenuItem.Size = New System.Drawing.Size(160, 22)
-        Me.PasteMenuItem.Text = "ファイル情報"
+        Me.ファイル情報ToolStripMenuItem.Name = "ファイル情報ToolStripMenuItem"
+        Me.ファイル情報ToolStripMenuItem.Size = New System.Drawing.Size(160, 22)
+        Me.ファイル情報ToolStripMenuItem.Text = "ファイル情報"
         '
         'PictureBoxIcon_ファイル読み込み
         '
-        Me.PrintImage.Location = New System.Drawing.Point(672, 328)
-        Me.PrintImage.Name = "PictureBoxIcon_ファイル読み込み"
-        Me.PrintImage.Size = New System.Drawing.Size(32, 32)
-        Me.PrintImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.PrintImage.TabIndex = 34
-        Me.PrintImage.TabStop = False
+        Me.PictureBoxIcon_ファイル読み込み.Location = New System.Drawing.Point(672, 328)
+        Me.PictureBoxIcon_ファイル読み込み.Name = "PictureBoxIcon_ファイル読み込み"
+        Me.PictureBoxIcon_ファイル読み込み.Size = New System.Drawing.Size(32, 32)
+        Me.PictureBoxIcon_ファイル読み込み.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.PictureBoxIcon_ファイル読み込み.TabIndex = 34
+        Me.PictureBoxIcon_ファイル読み込み.TabStop = False
         '
         'Button記憶追加
         '
-        Me.ApplyButton.Location = New System.Drawing.Point(672, 112)
-        Me.ApplyButton.Name = "Button記憶追加"
-        Me.ApplyButton.Size = New System.Drawing.Size(32, 32)
-        Me.ApplyButton.TabIndex = 15
-        Me.ApplyButton.Text = "記憶"
-        Me.ApplyButton.UseVisualStyleBackColor = True
+        Me.Button記憶追加.Location = New System.Drawing.Point(672, 112)
+        Me.Button記憶追加.Name = "Button記憶追加"
+        Me.Button記憶追加.Size = New System.Drawing.Size(32, 32)
+        Me.Button記憶追加.TabIndex = 15
+        Me.Button記憶追加.Text = "記憶"
+        Me.Button記憶追加.UseVisualStyleBackColor = True
         '
         'Button_説明書_オプション本体
         '
-        Me.ImportButton.Location = New System.Drawing.Point(672, 72)
-        Me.ImportButton.Name = "Button_説明書_オプション本体"
-        Me.ImportButton.Size = New System.Drawing.Size(32, 32)
-        Me.ImportButton.TabIndex = 38
-        Me.ImportButton.Text = "説明書"
-        Me.ImportButton.UseVisualStyleBackColor = True
+        Me.Button_説明書_オプション本体.Location = New System.Drawing.Point(672, 72)
+        Me.Button_説明書_オプション本体.Name = "Button_説明書_オプション本体"
+        Me.Button_説明書_オプション本体.Size = New System.Drawing.Size(32, 32)
+        Me.Button_説明書_オプション本体.TabIndex = 38
+        Me.Button_説明書_オプション本体.Text = "説明書"
+        Me.Button_説明書_オプション本体.UseVisualStyleBackColor = True
         '
         'LabelCombo点滅用
         '
-        Me.BlinkLabel.BackColor = System.Drawing.Color.Red
-        Me.BlinkLabel.Location = New System.Drawing.Point(480, 40)
-        Me.BlinkLabel.Name = "LabelCombo点滅用"
-        Me.BlinkLabel.Size = New System.Drawing.Size(16, 16)
-        Me.BlinkLabel.TabIndex = 19
-        Me.BlinkLabel.Visible = False
+        Me.LabelCombo点滅用.BackColor = System.Drawing.Color.Red
+        Me.LabelCombo点滅用.Location = New System.Drawing.Point(480, 40)
+        Me.LabelCombo点滅用.Name = "LabelCombo点滅用"
+        Me.LabelCombo点滅用.Size = New System.Drawing.Size(16, 16)
+        Me.LabelCombo点滅用.TabIndex = 19
+        Me.LabelCombo点滅用.Visible = False
         '
         'FormOpt
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(743, 442)
-        Me.Controls.Add(Me.DropTargetLabel)
-        Me.Controls.Add(Me.MainTabControl)
-        Me.Controls.Add(Me.PrintImage)
-        Me.Controls.Add(Me.DropLabel)
-        Me.Controls.Add(Me.ImportButton)
-        Me.Controls.Add(Me.ApplyButton)
-        Me.Controls.Add(Me.IconPictureBox)
-        Me.Controls.Add(Me.PreviewPictureBox)
-        Me.Controls.Add(Me.CloseImage)
-        Me.Controls.Add(Me.ThumbnailImage)
+        Me.Controls.Add(Me.Label挿入File名Label)
+        Me.Controls.Add(Me.TabControl1)
+        Me.Controls.Add(Me.PictureBoxIcon_ファイル読み込み)
+        Me.Controls.Add(Me.Label挿入File名)
+        Me.Controls.Add(Me.Button_説明書_オプション本体)
+        Me.Controls.Add(Me.Button記憶追加)
+        Me.Controls.Add(Me.PictureBoxIcon_短時音楽)
+        Me.Controls.Add(Me.PictureBoxIcon_短時間タイマー)
+        Me.Controls.Add(Me.PictureBoxIcon_簡易タイマー)
+        Me.Controls.Add(Me.PictureBoxIcon_短時動画)
         Me.MaximizeBox = False
         Me.Name = "FormOpt"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "各オプション作成"
-        Me.MainTabControl.ResumeLayout(False)
-        Me.AboutTab.ResumeLayout(False)
-        Me.AboutTab.PerformLayout()
-        Me.LayoutPanel.ResumeLayout(False)
-        Me.LayoutPanel.PerformLayout()
-        CType(Me.LogoPictureBox, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.LogTab.ResumeLayout(False)
-        Me.LogTab.PerformLayout()
-        Me.ToolbarPanel.ResumeLayout(False)
-        Me.ToolbarPanel.PerformLayout()
-        CType(Me.ExpirySecondsInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.MaxEntriesInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.MinEntriesInput, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.FilterPanel.ResumeLayout(False)
-        Me.FilterPanel.PerformLayout()
-        CType(Me.ThresholdInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.RetryCountInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.DelayInput, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.AdvancedTab2.ResumeLayout(False)
-        Me.AdvancedTab2.PerformLayout()
-        Me.MainTabs.ResumeLayout(False)
-        Me.AdvancedTab.ResumeLayout(False)
-        Me.FilterPanel2.ResumeLayout(False)
-        Me.FilterPanel2.PerformLayout()
-        CType(Me.QualityUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.ScaleUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.OpacityUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.ListPanel.ResumeLayout(False)
-        Me.ListPanel.PerformLayout()
-        CType(Me.WindowUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.LimitUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.ThresholdUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.LoggingTab.ResumeLayout(False)
-        Me.DetailsPanel.ResumeLayout(False)
-        CType(Me.MusicRepeatBox, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PortInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.TimeoutInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.BufferUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.TimeoutUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.NetworkTab.ResumeLayout(False)
-        Me.NetworkTab.PerformLayout()
-        Me.SidebarPanel.ResumeLayout(False)
-        Me.SidebarPanel.PerformLayout()
-        CType(Me.ShortVideoStartSecondsUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.ColumnCountInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.RowCountInput, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PageSizeInput, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.ContentPanel.ResumeLayout(False)
-        Me.ContentPanel.PerformLayout()
-        CType(Me.PreviewImage, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.GeneralTab2.ResumeLayout(False)
-        Me.GeneralTab2.PerformLayout()
-        Me.GroupPanel.ResumeLayout(False)
-        Me.GroupPanel.PerformLayout()
-        CType(Me.DelayUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.RetryUpDown, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.MainPanel.ResumeLayout(False)
-        Me.MainPanel.PerformLayout()
-        Me.OptionsPanel.ResumeLayout(False)
-        Me.OptionsPanel.PerformLayout()
-        Me.GeneralTab.ResumeLayout(False)
-        Me.GeneralTab.PerformLayout()
-        CType(Me.PreviewPictureBox, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.IconPictureBox, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.ThumbnailImage, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.CloseImage, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.GridContextMenu.ResumeLayout(False)
-        CType(Me.PrintImage, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabControl1.ResumeLayout(False)
+        Me.TabPageファイル読込.ResumeLayout(False)
+        Me.TabPageファイル読込.PerformLayout()
+        Me.Panel検索.ResumeLayout(False)
+        Me.Panel検索.PerformLayout()
+        CType(Me.PictureBox画像, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabPage簡易タイマー.ResumeLayout(False)
+        Me.TabPage簡易タイマー.PerformLayout()
+        Me.Panel11.ResumeLayout(False)
+        Me.Panel11.PerformLayout()
+        CType(Me.NumericUpDown簡易タイマー_終了秒, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown簡易タイマー_終了分, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown簡易タイマー_終了時, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel10.ResumeLayout(False)
+        Me.Panel10.PerformLayout()
+        CType(Me.NumericUpDown簡易タイマー_タイマー秒, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown簡易タイマー_タイマー分, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown簡易タイマー_タイマー時, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabPage短時音楽.ResumeLayout(False)
+        Me.TabPage短時音楽.PerformLayout()
+        Me.TabControl2.ResumeLayout(False)
+        Me.TabPage開始終了.ResumeLayout(False)
+        Me.Panel5.ResumeLayout(False)
+        Me.Panel5.PerformLayout()
+        CType(Me.NumericUpDown短時音楽_開始秒, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_開始分, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_開始時, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel6.ResumeLayout(False)
+        Me.Panel6.PerformLayout()
+        CType(Me.NumericUpDown短時音楽_終了秒, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_終了分, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_終了時, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabPage演奏時間.ResumeLayout(False)
+        Me.Panel7.ResumeLayout(False)
+        CType(Me.NumericUpDown短時音楽_繰り返し, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_終了位置, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_開始位置, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_補正, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時音楽_演奏秒, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabPage短時動画.ResumeLayout(False)
+        Me.TabPage短時動画.PerformLayout()
+        Me.Panel9.ResumeLayout(False)
+        Me.Panel9.PerformLayout()
+        CType(Me.NumericUpDown短時動画_開始秒, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時動画_大きさ, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時動画_透明度, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時動画_再生秒, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel8.ResumeLayout(False)
+        Me.Panel8.PerformLayout()
+        CType(Me.PictureBox短時動画位置, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabPage短時間タイマー.ResumeLayout(False)
+        Me.TabPage短時間タイマー.PerformLayout()
+        Me.Panel3.ResumeLayout(False)
+        Me.Panel3.PerformLayout()
+        CType(Me.NumericUpDown短時間タイマー秒, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumericUpDown短時間タイマー分, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel2.ResumeLayout(False)
+        Me.Panel2.PerformLayout()
+        Me.Panel1.ResumeLayout(False)
+        Me.Panel1.PerformLayout()
+        Me.TabPage送る.ResumeLayout(False)
+        Me.TabPage送る.PerformLayout()
+        CType(Me.PictureBoxIcon_短時間タイマー, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBoxIcon_短時音楽, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBoxIcon_短時動画, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBoxIcon_簡易タイマー, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ContextMenuStrip1.ResumeLayout(False)
+        CType(Me.PictureBoxIcon_ファイル読み込み, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
