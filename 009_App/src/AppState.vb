@@ -164,20 +164,20 @@ Module AppState
     Public FileCount As Integer
     Public ExeListPath As String
     Public FileListPath As String
-    Public SearchIndex As Integer
-    Public TempText As String
-    Public ExtraCount As Integer
+    Public CalendarYearOffset As Integer
+    Public MainProgramPath As String
+    Public PcRole As Integer
     Public ThisPc As LinkRecord
     Public SourcePc As LinkRecord
     Public DestinationPc As LinkRecord
     ''' <summary>
     ''' Compared with ExecutionRecord.FolderPath in AssignLinkTargets to find the player
-    ''' program's group; SecondaryTarget does the same for the web program.
+    ''' program's group; InternetExplorerPath does the same for the web program.
     ''' </summary>
-    Public PrimaryTarget As String
-    Public SecondaryTarget As String
-    Public PendingTitle As String
-    Public PendingBody As String
+    Public MediaPlayerPath As String
+    Public InternetExplorerPath As String
+    Public ExplorerPath As String
+    Public TaskManagerPath As String
     Public Catalog As New ExtensionTable()
     Public Instance As New LauncherStore()
     Public CounterA As Integer = 0
@@ -194,7 +194,7 @@ Module AppState
     ''' Joined without a backslash, so "New_" is appended to the last segment of AppRootFolder
     ''' rather than naming a folder inside it.
     ''' </summary>
-    Public NewPrefixFolder As String = AppRootFolder & "New_"
+    Public StagingFolder As String = AppRootFolder & "New_"
     Public ExeFileDataName As String = "保存ExeFile.dat"
     Public NormalFileDataName As String = "保存NormalFile.dat"
     Public SwitchFileDataName As String = "保存SwitchFile.dat"
@@ -236,15 +236,15 @@ Module AppState
     Public BackupExecutionRecords(0) As ExecutionRecord
     Public BackupLinkEntries(0) As LinkEntry
     Public IsBusy As Boolean = False
-    Public SelectedIndex As Integer = -1
-    Public IsReady As Boolean = False
+    Public DriveCount As Integer = -1
+    Public ClearWorkFolderOnClose As Boolean = False
     Public PlaceholderBitmap As New Bitmap(1, 1)
-    Public CountX As Integer = 0
-    Public CountY As Integer = 0
-    Public IsRunning As Boolean = False
-    Public ScanStart As Integer = 0
-    Public ScanEnd As Integer = 0
-    Public IsScanning As Boolean = False
+    Public ExesResolved As Integer = 0
+    Public ExesUnresolved As Integer = 0
+    Public AllExesResolved As Boolean = False
+    Public FilesResolved As Integer = 0
+    Public FilesUnresolved As Integer = 0
+    Public AllFilesResolved As Boolean = False
     Public ExeCategoryName As String = "EXE色々"
     Public FileDetailViewerExe As String = "ファイル詳細情報表示.exe"
     Public ViewerCommandExe As String = "Viewerのコマンド.exe"
@@ -513,12 +513,12 @@ Public Class ExtensionTable
                     End If
                 End If
                 ' The player and web programs are the groups of records whose FolderPath
-                ' equals PrimaryTarget or SecondaryTarget. The last matching record wins, and
+                ' equals MediaPlayerPath or InternetExplorerPath. The last matching record wins, and
                 ' 0 is left if none matches.
                 folderPath = .FolderPath
-                If folderPath = AppState.PrimaryTarget Then
+                If folderPath = AppState.MediaPlayerPath Then
                     playerIndex = groupId
-                ElseIf folderPath = AppState.SecondaryTarget Then
+                ElseIf folderPath = AppState.InternetExplorerPath Then
                     webIndex = groupId
                 End If
             End With

@@ -119,8 +119,8 @@ Partial Public Class MainForm
         ds = VB.Right("0000" & Now.Year, 4) & "_" & VB.Right("0000" & Now.Month, 2) & "_" & VB.Right("0000" & Now.Day, 2) & " " & GetCopySourceLabel()
         p = AppState.AppRootFolder & "\" & "保存設定" & "\" & ds '保存先フォルダ
         If Directory.Exists(p) = False Then Directory.CreateDirectory(p)
-        ' Only the files directly in NewPrefixFolder are copied.
-        pFrom = Directory.GetFiles(AppState.NewPrefixFolder)
+        ' Only the files directly in StagingFolder are copied.
+        pFrom = Directory.GetFiles(AppState.StagingFolder)
         For i = 0 To pFrom.Length - 1
             shiTo = pFrom(i)
             pTo = p & "\" & Path.GetFileName(shiTo)
@@ -163,9 +163,9 @@ Partial Public Class MainForm
             d = CDate(s)
             If d.Year <> YearSave Then
                 ' If the stored year differs from the one CDate parsed, the date is shifted by
-                ' AppState.SearchIndex years. Parsing and this shift both use YearSave, the first
+                ' AppState.CalendarYearOffset years. Parsing and this shift both use YearSave, the first
                 ' four characters of s.
-                d = DateAdd(DateInterval.Year, AppState.SearchIndex, d)
+                d = DateAdd(DateInterval.Year, AppState.CalendarYearOffset, d)
             End If
         Catch ex As Exception
             ' On any parse failure, this returns 2000/01/01 00:00:00, the same value
@@ -322,13 +322,13 @@ Partial Public Class MainForm
                     AppState.ProgramItems(i).Height = 5
                 Case AppState.ShortTimerExe
                     AppState.ProgramItems(i).Height = 6
-                Case AppState.PendingTitle
+                Case AppState.ExplorerPath
                     AppState.ProgramItems(i).Height = 1
-                Case AppState.PendingBody
+                Case AppState.TaskManagerPath
                     AppState.ProgramItems(i).Height = 0
-                Case AppState.PrimaryTarget
+                Case AppState.MediaPlayerPath
                     AppState.ProgramItems(i).Height = 8
-                Case AppState.SecondaryTarget
+                Case AppState.InternetExplorerPath
                     AppState.ProgramItems(i).Height = 11
                 Case Else
                     AppState.ProgramItems(i).Height = 1

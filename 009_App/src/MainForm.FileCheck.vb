@@ -3,7 +3,7 @@ Partial Public Class MainForm
 
     Private Sub CopyScriptFiles()
         Dim 使用Filesフォルダパス As String = AppState.DriveRecordFolder & "\ScriptFiles"
-        Dim 自己起動時刻管理のバックアップフォルダパス = System.IO.Path.GetDirectoryName(AppState.TempText) & "\ScriptFiles"
+        Dim 自己起動時刻管理のバックアップフォルダパス = System.IO.Path.GetDirectoryName(AppState.MainProgramPath) & "\ScriptFiles"
         If System.IO.Directory.Exists(自己起動時刻管理のバックアップフォルダパス) = False Then
             System.IO.Directory.CreateDirectory(自己起動時刻管理のバックアップフォルダパス)
         End If
@@ -209,10 +209,10 @@ Partial Public Class MainForm
         If _canRefresh = False Then Exit Sub
         Dim 作動中のドライブ情報() As Object = HostBridge.GetDrives
         Dim 作動中のドライブ数 As Integer = 作動中のドライブ情報.Length
-        ' AppState.SelectedIndex is compared with the current number of drives. The list is
+        ' AppState.DriveCount is compared with the current number of drives. The list is
         ' reloaded only when the two differ, such as after a USB stick is plugged in or pulled
         ' out.
-        If AppState.SelectedIndex = 作動中のドライブ数 Then
+        If AppState.DriveCount = 作動中のドライブ数 Then
             Exit Sub
         End If
         LoadDriveList()

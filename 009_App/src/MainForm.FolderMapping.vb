@@ -183,12 +183,12 @@ Partial Public Class MainForm
         Dp4 = System.IO.Path.GetDirectoryName(Dp3)
 
         Dim Ft4 As String
-        Ft4 = System.IO.Path.GetFileName(AppState.TempText)
+        Ft4 = System.IO.Path.GetFileName(AppState.MainProgramPath)
         Dim Bk As String
         Dim Bk2 As String
         Bk = Dp3 & "\" & Ft4
         Bk2 = Dp4 & "\" & Ft4
-        ' A file named like AppState.TempText in the parent or grandparent folder marks that
+        ' A file named like AppState.MainProgramPath in the parent or grandparent folder marks that
         ' folder as the startup-time folder. relativePath is measured from that folder. The
         ' grandparent check runs second and overrides the parent result when both files exist.
         If System.IO.File.Exists(Bk) Then

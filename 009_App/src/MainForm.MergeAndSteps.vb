@@ -407,8 +407,8 @@ L02:
         Next
 
 
-        If Not Directory.Exists(AppState.NewPrefixFolder) Then
-            Directory.CreateDirectory(AppState.NewPrefixFolder)
+        If Not Directory.Exists(AppState.StagingFolder) Then
+            Directory.CreateDirectory(AppState.StagingFolder)
         End If
 
         Call SaveExeList()
@@ -422,13 +422,13 @@ L02:
         dataName = AppState.ExeFileDataName
         ' These four data files go into the staging folder. CommitStagedFiles later copies
         ' everything in that folder back to AppRootFolder.
-        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.NewPrefixFolder & "\" & dataName)
+        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.StagingFolder & "\" & dataName)
         dataName = AppState.NormalFileDataName
-        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.NewPrefixFolder & "\" & dataName)
+        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.StagingFolder & "\" & dataName)
         dataName = AppState.SwitchFileDataName
-        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.NewPrefixFolder & "\" & dataName)
+        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.StagingFolder & "\" & dataName)
         dataName = AppState.RecordFileDataName
-        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.NewPrefixFolder & "\" & dataName)
+        FileCopy(AppState.AppRootFolder & "\" & dataName, AppState.StagingFolder & "\" & dataName)
 
     End Sub
 
@@ -443,7 +443,7 @@ L02:
         Call BackupCurrentSettings()
 
         ' The file list is taken once. Both the copy and the later delete use only these names.
-        Dim stagedFiles() As String = Directory.GetFiles(AppState.NewPrefixFolder)
+        Dim stagedFiles() As String = Directory.GetFiles(AppState.StagingFolder)
 
         Dim fileIndex As Integer
         For fileIndex = 0 To stagedFiles.Length - 1 Step 1
@@ -465,7 +465,7 @@ L02:
             ' Directory.Delete without recursion fails if anything else is left in the folder.
             ' That failure is ignored, so the folder may remain.
             Try
-                Directory.Delete(AppState.NewPrefixFolder)
+                Directory.Delete(AppState.StagingFolder)
             Catch ex As Exception
 
             End Try

@@ -24,9 +24,9 @@ Partial Public Class MainForm
 
         ' The ready file is written only when both flags are set. Otherwise the wizard goes back
         ' to the transfer page.
-        If AppState.IsRunning = True And AppState.IsScanning = True Then
+        If AppState.AllExesResolved = True And AppState.AllFilesResolved = True Then
             Microsoft.VisualBasic.MsgBox("File,Exeファイルの繋がり設定は完了しました")
-            If AppState.ExtraCount = 1 Then
+            If AppState.PcRole = 1 Then
                 fileExist = True
             End If
 
@@ -45,7 +45,7 @@ Partial Public Class MainForm
 
             SetStepMessage(13)
 
-            If AppState.ExtraCount = 1 Then
+            If AppState.PcRole = 1 Then
                 RecordAddPage.Enabled = True
             End If
             'タブ選択
@@ -63,7 +63,7 @@ Partial Public Class MainForm
         End If
 
         ' fileExist stays False on failure, so BuildRecordsButton is enabled only after success with
-        ' ExtraCount = 1. FinalSetButton and MergeRecordsButton are always disabled here.
+        ' PcRole = 1. FinalSetButton and MergeRecordsButton are always disabled here.
         BuildRecordsButton.Enabled = fileExist
         FinalSetButton.Enabled = False
         MergeRecordsButton.Enabled = False

@@ -51,9 +51,9 @@ Partial Public Class MainForm
 
     Public Function TryResolveTargetPath(ByVal sourcePath As String, ByRef targetPath As String) As Boolean
         sourcePath = HostBridge.ProfilePath(sourcePath)
-        ' When ExtraCount is 1 and this PC and the source differ in Windows or computer name, no path is mapped
+        ' When PcRole is 1 and this PC and the source differ in Windows or computer name, no path is mapped
         ' and targetPath keeps whatever the caller passed in.
-        If AppState.ExtraCount = 1 Then
+        If AppState.PcRole = 1 Then
             If AppState.ThisPc.WindowsName <> AppState.SourcePc.WindowsName Or _
                AppState.ThisPc.ComputerName <> AppState.SourcePc.ComputerName Then
                 Return False
@@ -446,7 +446,7 @@ Partial Public Class MainForm
         End If
 
         '論理Driveがある場合
-        AppState.SelectedIndex = drives.Length
+        AppState.DriveCount = drives.Length
 
         'EXEのある場所
         programRoot = HostBridge.WindowsFolder(System.Environment.SpecialFolder.ProgramFiles)
@@ -539,8 +539,8 @@ Partial Public Class MainForm
             End If
 
         Else
-            ' With no usable drive, IsReady is set and the application exits after the message.
-            AppState.IsReady = True
+            ' With no usable drive, ClearWorkFolderOnClose is set and the application exits after the message.
+            AppState.ClearWorkFolderOnClose = True
             MsgBox("このコピープログラムを起動させる前にパソコンにUSBメモリを挿入して下さい")
             ExitApplication()
         End If
@@ -615,10 +615,10 @@ Partial Public Class MainForm
             Directory.CreateDirectory(AppState.RecordInfoFolder)
         End If
 
-        ' DestinationPc is used only when ExtraCount is 1 and it has a Windows name. Then SourcePc and
+        ' DestinationPc is used only when PcRole is 1 and it has a Windows name. Then SourcePc and
         ' DestinationPc are written; otherwise ThisPc is written.
         Dim useOwnRecord As Boolean : useOwnRecord = True
-        If AppState.ExtraCount = 1 Then
+        If AppState.PcRole = 1 Then
             If AppState.DestinationPc.WindowsName <> "" Then useOwnRecord = False
         End If
 
@@ -647,7 +647,7 @@ Partial Public Class MainForm
             'Desktopパス
             writer.WriteLine(desktopPath)
 
-        ElseIf AppState.ExtraCount = 1 AndAlso AppState.DestinationPc.WindowsName <> "" Then
+        ElseIf AppState.PcRole = 1 AndAlso AppState.DestinationPc.WindowsName <> "" Then
             writer.WriteLine(AppState.SourcePc.WindowsName)
             writer.WriteLine(AppState.SourcePc.ComputerName)
             writer.WriteLine(AppState.SourcePc.UserName)

@@ -18,9 +18,9 @@ Partial Public Class MainForm
                 End
             End If
 
-            ' IsReady marks a run with no main program; the work folder is cleared rather than
+            ' ClearWorkFolderOnClose marks a run with no main program; the work folder is cleared rather than
             ' backed up.
-            If AppState.IsReady Then
+            If AppState.ClearWorkFolderOnClose Then
                 ClearFolder()
                 End
             End If
@@ -84,9 +84,9 @@ Partial Public Class MainForm
         Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
 
 
-        AppState.PrimaryTarget = FindMediaPlayerPath()
+        AppState.MediaPlayerPath = FindMediaPlayerPath()
 
-        AppState.SecondaryTarget = FindInternetExplorerPath()
+        AppState.InternetExplorerPath = FindInternetExplorerPath()
 
         Dim nowTime, today As DateTime
 
@@ -95,7 +95,7 @@ Partial Public Class MainForm
         ' example 14:30 and 00:00 on the same day cross no year boundary.
         today = CDate(DateAndTime.Now.Year & "/" & DateAndTime.Now.Month & "/" & DateAndTime.Now.Day)
 
-        AppState.SearchIndex = DateDiff(DateInterval.Year, today, nowTime)
+        AppState.CalendarYearOffset = DateDiff(DateInterval.Year, today, nowTime)
 
         ' When the dummy file exists, its text is used as the main program path, and
         ' StartupTimeFolder is later derived from it.
@@ -105,7 +105,7 @@ Partial Public Class MainForm
 
             MsgBox("ダミーメインプログラム代用で動かします" & vbCrLf & vbCrLf & dummyText)
 
-            AppState.TempText = dummyText
+            AppState.MainProgramPath = dummyText
 
         Else
 
@@ -146,9 +146,9 @@ Partial Public Class MainForm
                                     If System.IO.File.Exists(exePath) Then
                                     Else
 
-                                        ' IsReady is set before exiting, so the closing
+                                        ' ClearWorkFolderOnClose is set before exiting, so the closing
                                         ' handler clears the folder instead of backing up.
-                                        AppState.IsReady = True
+                                        AppState.ClearWorkFolderOnClose = True
                                         MsgBox("メインプログラムがありません")
                                         ExitApplication()
 
@@ -167,7 +167,7 @@ Partial Public Class MainForm
 
             End If
 
-            AppState.TempText = exePath
+            AppState.MainProgramPath = exePath
 
         End If
 
@@ -184,7 +184,7 @@ Partial Public Class MainForm
         End With
 
 
-        StartupTimeFolder = System.IO.Path.GetDirectoryName(AppState.TempText)
+        StartupTimeFolder = System.IO.Path.GetDirectoryName(AppState.MainProgramPath)
 
         DetectWindowsVersion()
 
@@ -236,9 +236,9 @@ Partial Public Class MainForm
         ' a drive.
         If DriveComboBox.Items.Count = 1 Then UpdateRecordFolder()
 
-        AppState.PendingBody = GetPendingBody()
+        AppState.TaskManagerPath = GetTaskManagerPath()
 
-        AppState.PendingTitle = GetPendingTitle()
+        AppState.ExplorerPath = GetExplorerPath()
 
     End Sub
 
@@ -334,10 +334,10 @@ Partial Public Class MainForm
 
         Dim filePath As String
 
-        ' No record folder on the drive means a new setup on the source side (ExtraCount 0).
+        ' No record folder on the drive means a new setup on the source side (PcRole 0).
         If System.IO.Directory.Exists(AppState.DriveRecordFolder) = False Then
 
-            AppState.ExtraCount = 0
+            AppState.PcRole = 0
 
             SetStepMessage(1)
 
@@ -376,9 +376,9 @@ Partial Public Class MainForm
         UsbCopySaveButton.Enabled = False
         UsbCopyLoadButton.Enabled = False
 
-        ' ExtraCount 0 is the source computer and any other value the destination, as the
+        ' PcRole 0 is the source computer and any other value the destination, as the
         ' label suffix below shows.
-        If AppState.ExtraCount = 0 Then
+        If AppState.PcRole = 0 Then
 
             If isNewSetup = False And hasRecordFiles = True Then
 
@@ -423,7 +423,7 @@ cr_setup_enabled:
 
         Else
 
-            If AppState.ExtraCount = 1 Then
+            If AppState.PcRole = 1 Then
 
                 CheckPage.Enabled = True
                 UsbCopyLoadButton.Enabled = True
@@ -436,7 +436,7 @@ cr_setup_enabled:
         End If
 
 
-        If AppState.ExtraCount = 0 Then
+        If AppState.PcRole = 0 Then
 
             If hasRecordFiles = True Then
 
@@ -512,7 +512,7 @@ filesFound:
         End If
 
 
-        If AppState.ExtraCount = 0 Then
+        If AppState.PcRole = 0 Then
 
             RecordAddPage.Enabled = False
 
@@ -569,7 +569,7 @@ filesFound:
         usageText = usageText & AppState.ThisPc.WindowsName & " " & AppState.ThisPc.ComputerName & " " & AppState.ThisPc.UserName
         UsageInfoLabel.Text = "使用コンピュータ:　　　" & usageText
 
-        If AppState.ExtraCount = 0 Then
+        If AppState.PcRole = 0 Then
 
             UsageInfoLabel.Text = UsageInfoLabel.Text & "  " & "(コピー元)"
 
@@ -666,7 +666,7 @@ fontFitted:
     End Sub
 
     ''' <summary>
-    ''' Close raises FormClosing, which acts on _isAborted and IsReady; End then stops the
+    ''' Close raises FormClosing, which acts on _isAborted and ClearWorkFolderOnClose; End then stops the
     ''' process even if Close did not.
     ''' </summary>
     Public Sub ExitApplication()
@@ -683,7 +683,7 @@ fontFitted:
     Private Sub CopyDataFile()
         Dim sourcePath, destPath As String
 
-        destPath = AppState.NewPrefixFolder & "\" & _settingsFileName
+        destPath = AppState.StagingFolder & "\" & _settingsFileName
         sourcePath = AppState.RecordInfoFolder & "\" & _settingsFileName
 
         ' A missing source file is skipped silently.

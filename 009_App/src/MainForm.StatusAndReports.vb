@@ -5,7 +5,7 @@ Partial Public Class MainForm
 
     Sub LoadLinkStatus()
 
-        AppState.ScanStart = 0 : AppState.ScanEnd = 0 : AppState.IsScanning = False
+        AppState.FilesResolved = 0 : AppState.FilesUnresolved = 0 : AppState.AllFilesResolved = False
         If Directory.Exists(AppState.RecordFolder) = False Then
             Directory.CreateDirectory(AppState.RecordFolder)
         End If
@@ -51,18 +51,18 @@ Partial Public Class MainForm
                     Next
                 End If
                 If itemIndex = -1 = False Then
-                    ' ScanEnd counts unresolved records, and ScanStart counts resolved plus
+                    ' FilesUnresolved counts unresolved records, and FilesResolved counts resolved plus
                     ' reserved ones. Any other status changes no flags or counters, but Modified
                     ' and Note are still refreshed.
                     If status = "未解決" Then
                         AppState.BackupFileItems(itemIndex).IsSelected = False : AppState.BackupFileItems(itemIndex).IsPinned = False : AppState.BackupFileItems(itemIndex).Description = targetPath
-                        AppState.ScanEnd += 1
+                        AppState.FilesUnresolved += 1
                     ElseIf status = "解決" Then
                         AppState.BackupFileItems(itemIndex).Description = targetPath : AppState.BackupFileItems(itemIndex).IsSelected = True
-                        AppState.ScanStart += 1
+                        AppState.FilesResolved += 1
                     ElseIf status = "予約" Then
                         AppState.BackupFileItems(itemIndex).Description = targetPath : AppState.BackupFileItems(itemIndex).IsPinned = True
-                        AppState.ScanStart += 1
+                        AppState.FilesResolved += 1
                     End If
 
                     File.Exists(targetPath)
@@ -89,13 +89,13 @@ Partial Public Class MainForm
         Next
         reader.Close()
 
-        ' IsScanning becomes true only when no record is unresolved. If the list file is missing,
+        ' AllFilesResolved becomes true only when no record is unresolved. If the list file is missing,
         ' the method exits earlier with the counters at 0 and the button text unchanged.
-        If AppState.ScanEnd = 0 Then
-            AppState.IsScanning = True
-            MissingFilesButton.Text = "無いファイル一覧" & vbCrLf & "全 " & AppState.ScanStart & "個 解決"
+        If AppState.FilesUnresolved = 0 Then
+            AppState.AllFilesResolved = True
+            MissingFilesButton.Text = "無いファイル一覧" & vbCrLf & "全 " & AppState.FilesResolved & "個 解決"
         Else
-            MissingFilesButton.Text = "無いファイル一覧" & vbCrLf & "未解決 " & AppState.ScanEnd & "  解決 " & AppState.ScanStart
+            MissingFilesButton.Text = "無いファイル一覧" & vbCrLf & "未解決 " & AppState.FilesUnresolved & "  解決 " & AppState.FilesResolved
         End If
     End Sub
 
@@ -381,9 +381,9 @@ Partial Public Class MainForm
     Private Sub DeleteAllWorkDataButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteAllWorkDataButton.Click
         ' This flag is set here and not reset by this handler.
         _isRecordMerged = True
-        ' _dataKept is true during ClearMovedData only when ExtraCount is 0, and it is cleared
+        ' _dataKept is true during ClearMovedData only when PcRole is 0, and it is cleared
         ' again afterwards.
-        If AppState.ExtraCount = 0 Then _dataKept = True
+        If AppState.PcRole = 0 Then _dataKept = True
         ClearMovedData()
         _dataKept = False
     End Sub
@@ -402,15 +402,15 @@ Partial Public Class MainForm
         _dataKept = False
         ' Unlike the merge handler, the value set here is left in place after ClearMovedData
         ' returns.
-        If AppState.ExtraCount = 0 Then _dataKept = True
+        If AppState.PcRole = 0 Then _dataKept = True
         ClearMovedData()
 
     End Sub
 
     Private Sub DeleteWorkDataOnlyButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteWorkDataOnlyButton.Click
-        ' _dataKept is always true here, whatever ExtraCount is.
+        ' _dataKept is always true here, whatever PcRole is.
         _dataKept = True
-        If AppState.ExtraCount = 0 Then _dataKept = True
+        If AppState.PcRole = 0 Then _dataKept = True
         ClearMovedData()
 
 

@@ -10,10 +10,10 @@ Partial Public Class MainForm
         End If
         'コピー制御ファイルがなければ作らない(停止する)
         Dim cofi As String = AppState.RecordInfoFolder & "\" & AppState.SavedWindowsInfoName    'コピー制御ファイル名
-        ' With no control file nothing is created. ExtraCount is set to 1 and the method returns
+        ' With no control file nothing is created. PcRole is set to 1 and the method returns
         ' False before any record is read.
         If System.IO.File.Exists(cofi) = False Then
-            AppState.ExtraCount = 1
+            AppState.PcRole = 1
             Return False
         End If
 
@@ -124,7 +124,7 @@ Partial Public Class MainForm
 
                     ' Deleting the USB work data needs two Yes answers. ExitApplication runs
                     ' whether or not anything was deleted.
-                    AppState.IsReady = True
+                    AppState.ClearWorkFolderOnClose = True
                     objReader.Close()
                     Dim ret2 As Integer = MsgBox("USBの作業データを完全消去しますか" & vbCrLf & "他のコンピュータのコピー作業の途中でデータを削除したら" & vbCrLf & "コピー作業を最初からやり直さなければなりません" & vbCrLf & "このコンピュータのCopyFiles設定も消去されます", MsgBoxStyle.YesNo)
                     If ret2 = vbYes Then
@@ -148,9 +148,9 @@ Partial Public Class MainForm
             End If
         End If
 
-        ' ExtraCount of 1 makes the current computer the destination and overrides any recorded
+        ' PcRole of 1 makes the current computer the destination and overrides any recorded
         ' one.
-        If AppState.ExtraCount = 1 Then AppState.DestinationPc = AppState.ThisPc
+        If AppState.PcRole = 1 Then AppState.DestinationPc = AppState.ThisPc
 
         Return True    'コピー元先を読み取った
     End Function
@@ -549,8 +549,8 @@ Partial Public Class MainForm
 
     '無いEXE一覧 読み込み
     Public Sub ResolveExeList()
-        AppState.CountX = 0 : AppState.CountY = 0
-        AppState.IsRunning = False
+        AppState.ExesResolved = 0 : AppState.ExesUnresolved = 0
+        AppState.AllExesResolved = False
         If System.IO.Directory.Exists(AppState.RecordFolder) = False Then
             IO.Directory.CreateDirectory(AppState.RecordFolder)
         End If
@@ -603,15 +603,15 @@ Partial Public Class MainForm
                             AppState.BackupProgramItems(addr).IsSelected = False
                             AppState.BackupProgramItems(addr).IsPinned = False
                             AppState.BackupProgramItems(addr).Description = wf2
-                            AppState.CountY = AppState.CountY + 1    '未解決
+                            AppState.ExesUnresolved = AppState.ExesUnresolved + 1    '未解決
                         ElseIf wtm = "解決" Then
                             AppState.BackupProgramItems(addr).Description = wf2
                             AppState.BackupProgramItems(addr).IsSelected = True
-                            AppState.CountX = AppState.CountX + 1    '解決
+                            AppState.ExesResolved = AppState.ExesResolved + 1    '解決
                         ElseIf wtm = "予約" Then
                             AppState.BackupProgramItems(addr).Description = wf2
                             AppState.BackupProgramItems(addr).IsPinned = True
-                            AppState.CountX = AppState.CountX + 1    '解決
+                            AppState.ExesResolved = AppState.ExesResolved + 1    '解決
                         End If
                         ' When the hint path exists, its last write time and its ClassifyPath
                         ' result are stored on the item.
@@ -631,12 +631,12 @@ Partial Public Class MainForm
             If apt > 100000 Then Exit Do    '規定ファイル数
         Loop
         objReader.Close()
-        ' IsRunning becomes True only when no entry was read as unresolved.
-        If AppState.CountY = 0 Then
-            AppState.IsRunning = True
-            MissingExesButton.Text = "無いEXE一覧" & vbCrLf & "全 " & AppState.CountX & "個 解決"
+        ' AllExesResolved becomes True only when no entry was read as unresolved.
+        If AppState.ExesUnresolved = 0 Then
+            AppState.AllExesResolved = True
+            MissingExesButton.Text = "無いEXE一覧" & vbCrLf & "全 " & AppState.ExesResolved & "個 解決"
         Else
-            MissingExesButton.Text = "無いEXE一覧" & vbCrLf & "未解決 " & AppState.CountY & "  解決 " & AppState.CountX
+            MissingExesButton.Text = "無いEXE一覧" & vbCrLf & "未解決 " & AppState.ExesUnresolved & "  解決 " & AppState.ExesResolved
         End If
     End Sub
 End Class

@@ -4,7 +4,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' explorer.exe のパスを返す (AssignViewerKinds gives it kind 1). An empty string means none exists.
     ''' </summary>
-    Function GetPendingTitle() As String
+    Function GetExplorerPath() As String
         For Each folder As String In {WindowsFolderPath, "C:\Windows"}
             If IO.File.Exists(folder & "\explorer.exe") Then Return folder & "\explorer.exe"
         Next
@@ -14,7 +14,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' taskmgr.exe のパスを返す (AssignViewerKinds gives it kind 0). An empty string means none exists.
     ''' </summary>
-    Function GetPendingBody() As String
+    Function GetTaskManagerPath() As String
         If IO.File.Exists(SystemFolderPath & "\taskmgr.exe") Then Return SystemFolderPath & "\taskmgr.exe"
         Return ""
     End Function

@@ -9,7 +9,7 @@ Partial Public Class MainForm
 
     Private Sub ClearMovedData()
 
-        ' With _deleteRequested set, no question is asked. The NewPrefixFolder delete and the
+        ' With _deleteRequested set, no question is asked. The StagingFolder delete and the
         ' three cleanup calls are skipped. Only the folder deletion loop below runs.
         If _deleteRequested = True Then
             '確認なしで消去の場合 fmであらかじめやってる
@@ -33,7 +33,7 @@ Partial Public Class MainForm
             Try
                 ' A failed delete is ignored after a one second pause. The cleanup calls below run
                 ' either way.
-                My.Computer.FileSystem.DeleteDirectory(AppState.NewPrefixFolder, DeleteDirectoryOption.DeleteAllContents)
+                My.Computer.FileSystem.DeleteDirectory(AppState.StagingFolder, DeleteDirectoryOption.DeleteAllContents)
             Catch ex As Exception
                 Thread.Sleep(1000)
             End Try
@@ -423,8 +423,8 @@ next3:
         CountMatchingEntries()
         If _isDataDeleted = True Then
             MsgBox("「時刻起動管理.exe」を実行して作った保存ファイルがないので読み込みできません", MsgBoxStyle.OkOnly, Nothing)
-            ' IsReady is set only on this exit path.
-            AppState.IsReady = True
+            ' ClearWorkFolderOnClose is set only on this exit path.
+            AppState.ClearWorkFolderOnClose = True
             ExitApplication()
         End If
 
@@ -506,8 +506,8 @@ next3:
         ' Any difference in the five fields gives False. An empty SourcePc.ComputerName or an empty
         ' DestinationPc.WindowsName then forces True, whatever the comparisons found. Example: the
         ' computer names match, the user names differ, and both checked fields are non-empty; the
-        ' result is False and ExtraCount becomes 1. With SourcePc.ComputerName empty, the same
-        ' values give True and ExtraCount 0.
+        ' result is False and PcRole becomes 1. With SourcePc.ComputerName empty, the same
+        ' values give True and PcRole 0.
         Dim g As Boolean = True
         If AppState.SourcePc.ComputerName <> AppState.ThisPc.ComputerName Then g = False
         If AppState.SourcePc.ProgramFilesX86Folder <> AppState.ThisPc.ProgramFilesX86Folder Then g = False
@@ -517,10 +517,10 @@ next3:
         If AppState.SourcePc.ComputerName = "" Then g = True
         If AppState.DestinationPc.WindowsName = "" Then g = True
         If g = True Then
-            AppState.ExtraCount = 0
+            AppState.PcRole = 0
         End If
         If g = False Then
-            AppState.ExtraCount = 1
+            AppState.PcRole = 1
         End If
         If g = False Then Return False
         Return True
@@ -596,7 +596,7 @@ next3:
 
         'コピー元はコンピュータ情報の値をもとにファイル情報修正モジュールを使ってコンピュータを選択した時にCopyFilesフォルダ内にあるファイルに処理してもらいデータ化したもの
         'コンピュータによって[ユーザー]フォルダ及び[ユーティーリティー],[システムイメージ],[仮想コンピュータ]フォルダにファイルが入っている
-        Dim a As String = Path.GetDirectoryName(AppState.TempText) & "\CopyFiles"
+        Dim a As String = Path.GetDirectoryName(AppState.MainProgramPath) & "\CopyFiles"
         If Directory.Exists(a) = False Then
         Else
             'CopyFilesフォルダにあるファイル一覧を取得する
@@ -659,7 +659,7 @@ fin:
 
         'コピー元はコンピュータ情報の値をもとにファイル情報修正モジュールを使ってコンピュータを選択した時にCopyFilesフォルダ内にあるファイルに処理してもらいデータ化したもの
         'コンピュータによって[ユーザー]フォルダ及び[ユーティーリティー],[システムイメージ],[仮想コンピュータ]フォルダにファイルが入っている
-        Dim a As String = Path.GetDirectoryName(AppState.TempText) & "\なんでもFile保存フォルダ"
+        Dim a As String = Path.GetDirectoryName(AppState.MainProgramPath) & "\なんでもFile保存フォルダ"
         If Directory.Exists(a) = False Then
         Else
             'CopyFilesフォルダにあるファイル一覧を取得する
@@ -715,7 +715,7 @@ fin:
 
         'コピー元はコンピュータ情報の値をもとにファイル情報修正モジュールを使ってコンピュータを選択した時にCopyFilesフォルダ内にあるファイルに処理してもらいデータ化したもの
         'コンピュータによって[ユーザー]フォルダ及び[ユーティーリティー],[システムイメージ],[仮想コンピュータ]フォルダにファイルが入っている
-        Dim a As String = Path.GetDirectoryName(AppState.TempText) & "\ScriptFiles"
+        Dim a As String = Path.GetDirectoryName(AppState.MainProgramPath) & "\ScriptFiles"
         If Directory.Exists(a) = False Then
         Else
             'ScriptFilesフォルダにあるファイル一覧を取得する
@@ -764,7 +764,7 @@ fin:
 
         Dim a As String = AppState.DriveRecordFolder & "\CopyFiles"
         'もしないなら作成する
-        Dim b As String = Path.GetDirectoryName(AppState.TempText) & "\CopyFiles"
+        Dim b As String = Path.GetDirectoryName(AppState.MainProgramPath) & "\CopyFiles"
         ' Only the destination folder is created here. The source DriveRecordFolder\CopyFiles must
         ' already exist, because GetFiles below throws when it is missing.
         If System.IO.Directory.Exists(b) = False Then
@@ -814,7 +814,7 @@ fin:
 
         Dim a As String = AppState.DriveRecordFolder & "\なんでもFile保存フォルダ"
         'もしないなら作成する
-        Dim b As String = Path.GetDirectoryName(AppState.TempText) & "\なんでもFile保存フォルダ"
+        Dim b As String = Path.GetDirectoryName(AppState.MainProgramPath) & "\なんでもFile保存フォルダ"
         ' Only the destination is created. The source folder under DriveRecordFolder must already
         ' exist for GetFiles below.
         If System.IO.Directory.Exists(b) = False Then
