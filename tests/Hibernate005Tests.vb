@@ -11,7 +11,7 @@ Public Class Hibernate005Tests
             Dim labels As New List(Of String)
             For i As Integer = 1 To 6
                 SetField(form, "SecOld", -1)   ' a new clock second
-                Invoke(form, "Timer1_Tick", form, EventArgs.Empty)
+                Invoke(form, "CountdownTimer_Tick", form, EventArgs.Empty)
                 labels.Add(form.CountdownLabel.Text)
             Next
             Assert.Equal("あと 40秒で休止予定", labels(0))

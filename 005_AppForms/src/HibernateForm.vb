@@ -41,7 +41,7 @@ Public Class HibernateForm
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
 
     End Sub
-    Private Sub Form3_Closing(ByVal sender As Object, _
+    Private Sub HibernateForm_FormClosing(ByVal sender As Object, _
                                     ByVal e As System.Windows.Forms.FormClosingEventArgs) _
                                     Handles MyBase.FormClosing
 
@@ -49,7 +49,7 @@ Public Class HibernateForm
 
     End Sub
 
-    Private Sub Form3_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub HibernateForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         'フォーム表示
         Me.Show()
 
@@ -82,7 +82,7 @@ Public Class HibernateForm
         End     'ｱﾌﾟﾘｹｰｼｮﾝ終了
     End Sub
 
-    Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles CountdownTimer.Tick
+    Private Sub CountdownTimer_Tick(sender As System.Object, e As System.EventArgs) Handles CountdownTimer.Tick
 
         SecNow = Now.Second    '現在秒取得
 
@@ -166,7 +166,7 @@ Process_End:
 
     End Sub
 
-    Private Sub TextBox1_TextChanged(sender As System.Object, _
+    Private Sub SuspendTextBox_TextChanged(sender As System.Object, _
                                      e As System.EventArgs) Handles SuspendTextBox.TextChanged
 
         'フォーム初期起動時は何もしない(無限ループ防止)

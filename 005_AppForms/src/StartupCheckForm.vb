@@ -4,7 +4,7 @@ Public Class StartupCheckForm
 
     Dim FlagFilePath As String = AppDataPath & "\TestFile.Flag"   '動作確認用フラグファイル
 
-    Private Sub Form3_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub StartupCheckForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         'フラグファイルが無い時は何もせずに閉じる
         If Not System.IO.File.Exists(FlagFilePath) Then
