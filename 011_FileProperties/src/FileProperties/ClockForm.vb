@@ -103,7 +103,6 @@ Partial Public Class ClockForm
     Dim _initialHeight As Integer = 320
 
     Private Sub OnFormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        Dim aaa As Integer = 0
     End Sub
 
     Private Sub OnFormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -1567,8 +1566,6 @@ SaveDown:
             elapsed = DateDiff(DateInterval.Second, _soundStartTime, Now())
             If elapsed >= 15 Then End
 
-            Static waitCount As Integer = 0
-
         End If
 
     End Sub
@@ -2100,7 +2097,6 @@ CopySound:
         Dim referenceWidth, scaledSize As Single
         Dim measureGraphics As Graphics = Graphics.FromImage(measureBitmap)
         markSize = measureGraphics.MeasureString("■", New Font(" ", 80))
-        Dim designWidth As Single = 156.3542
         referenceWidth = 156.35416
         scaledSize = markSize.Width
         _fontScale = referenceWidth / scaledSize

@@ -48,7 +48,6 @@ Public Class CommandLineLoader
         Catch ex As Exception
             argFile = ""
         End Try
-        Dim argFile_ = argFile
         ' This runs only while flag_test is True. The prompt inside can switch it off.
         If flag_test = True Then fn_Test(argFile) 'テスト用のみ有効にする
         Dim flag_readCommand As Boolean = False
@@ -128,7 +127,6 @@ Public Class CommandLineLoader
             End If
         Next
         If pos <> -1 Then
-            Dim euol_Mark As String = "#"
             strOption2 = Mid(argFile, pos, Len(argFile) - pos + 1)
             argFile = Mid(arg_sw, 1, first_Pos)
 
@@ -542,12 +540,8 @@ Public Class CommandLineLoader
 
     'オプションによるサイズの変更
     Private Sub fn_Detect_Option(ByVal strkei As String, ByVal strmei As String, ByVal strchi As String)
-        Dim work2 As Integer
-
         Select Case strmei
             Case "TIMER", "タイマー", "時間"
-                work2 = Val(strchi)
-                Dim ix As Integer = 0
                 If TimeHasColon = False Then
                     Me.intTime = Val(strchi)
                     Me.TotalSeconds = Me.intTime
@@ -592,7 +586,6 @@ Public Class CommandLineLoader
         Dim Out_min As String
         Dim meisho As String
         Dim kazu As Integer = Len(argTime)
-        Dim ix As String = ""
         Dim kei As Integer = 1
         For i = 1 To kazu
             Dim mojimoji As String = Mid(argTime, i, 1)
