@@ -4,91 +4,91 @@ Imports System.IO
 Partial Public Class MainForm
     Inherits Form
 
-    Private Sub CreateShortcut(ByVal baka As String, ByVal binn As String)   'アイコン作り
+    Private Sub CreateShortcut(ByVal shortcutName As String, ByVal picturePath As String)   'アイコン作り
 
-        Dim sarchis As Boolean = False
-        Dim kotonoha_dame As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\半透明ViewerIcons"
-        Dim foder_short As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\短切色々"
-        If Directory.Exists(kotonoha_dame) Then
-            foder_short = kotonoha_dame & "\短切色々"
-            sarchis = True
+        Dim hasIconsFolder As Boolean = False
+        Dim iconsFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\半透明ViewerIcons"
+        Dim shortcutFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\短切色々"
+        If Directory.Exists(iconsFolder) Then
+            shortcutFolder = iconsFolder & "\短切色々"
+            hasIconsFolder = True
         End If
 
-        If Not Directory.Exists(foder_short) Then Directory.CreateDirectory(foder_short)
+        If Not Directory.Exists(shortcutFolder) Then Directory.CreateDirectory(shortcutFolder)
 
         Dim file_name_shortcut As String = _launcherPath   '短切の場所
-        Dim file_name_short2 As String = foder_short & "\半オプション" & baka & "の短切.lnk" '短切の名前
+        Dim linkPath As String = shortcutFolder & "\半オプション" & shortcutName & "の短切.lnk" '短切の名前
 
         ' Must run before _commandArguments is read, so the shortcut matches the current
         ' checkboxes.
         Call BuildCommandOptions()
-        Dim zuzus As String
+        Dim quote As String
         Dim hikisuu As String
-        If binn = "" Then  '画像が指定されていない時
+        If picturePath = "" Then  '画像が指定されていない時
             ' The two drawing modes drop the built options and pass only "/" plus the mode name.
             ' When the icons folder exists, the shortcut goes directly into it.
-            If baka = "落書き作成" Then
-                _commandArguments = "/" & baka
-                If sarchis Then
-                    file_name_short2 = kotonoha_dame & "\" & baka & "の短切.lnk"
-                    CreateShortcutFile(kotonoha_dame, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+            If shortcutName = "落書き作成" Then
+                _commandArguments = "/" & shortcutName
+                If hasIconsFolder Then
+                    linkPath = iconsFolder & "\" & shortcutName & "の短切.lnk"
+                    CreateShortcutFile(iconsFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
                 Else
-                    file_name_short2 = foder_short & "\" & baka & "の短切.lnk"
-                    CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                    linkPath = shortcutFolder & "\" & shortcutName & "の短切.lnk"
+                    CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
                 End If
 
                 ReportShortcutResult(file_name_shortcut, _commandArguments)
-            ElseIf baka = "落書き表示" Then
-                _commandArguments = "/" & baka
-                If sarchis Then
-                    file_name_short2 = kotonoha_dame & "\" & baka & "の短切.lnk"
-                    CreateShortcutFile(kotonoha_dame, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+            ElseIf shortcutName = "落書き表示" Then
+                _commandArguments = "/" & shortcutName
+                If hasIconsFolder Then
+                    linkPath = iconsFolder & "\" & shortcutName & "の短切.lnk"
+                    CreateShortcutFile(iconsFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
                 Else
-                    file_name_short2 = foder_short & "\" & baka & "の短切.lnk"
-                    CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                    linkPath = shortcutFolder & "\" & shortcutName & "の短切.lnk"
+                    CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
                 End If
 
                 ReportShortcutResult(file_name_shortcut, _commandArguments)
             Else
-                CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
                 ReportShortcutResult(file_name_shortcut, _commandArguments)
             End If
         Else
-            If File.Exists(binn) Then
-                Dim aru As Bitmap
+            If File.Exists(picturePath) Then
+                Dim picture As Bitmap
                 Try
                     ' GetFullPath: GDI+ under Mono reads and writes no path written with "\" (MONO_IOMAP maps it here).
-                    aru = Image.FromFile(IO.Path.GetFullPath(binn))
+                    picture = Image.FromFile(IO.Path.GetFullPath(picturePath))
                 Catch ex As Exception
                     ' If the image will not load, a 96x96 blue square stands in, so _outputBitmap
                     ' is still set.
-                    aru = New Bitmap(96, 96)
-                    Dim g As Graphics = Graphics.FromImage(aru)
+                    picture = New Bitmap(96, 96)
+                    Dim g As Graphics = Graphics.FromImage(picture)
                     g.FillRectangle(Brushes.Blue, 0, 0, 96, 96)
                 End Try
-                _outputBitmap = New Bitmap(aru.Width, aru.Height)
+                _outputBitmap = New Bitmap(picture.Width, picture.Height)
                 Dim g2 As Graphics = Graphics.FromImage(_outputBitmap)
-                g2.DrawImage(aru, 0, 0, aru.Width, aru.Height)
-                aru.Dispose()
-                zuzus = """"
-                file_name_short2 = foder_short & "\" & baka & ".lnk"
+                g2.DrawImage(picture, 0, 0, picture.Width, picture.Height)
+                picture.Dispose()
+                quote = """"
+                linkPath = shortcutFolder & "\" & shortcutName & ".lnk"
                 ' The image path is quoted so a path with spaces stays one argument. Example:
                 ' "C:\a b.png" /x.
-                hikisuu = zuzus & binn & zuzus & " " & _commandArguments
-                CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, hikisuu, binn)
+                hikisuu = quote & picturePath & quote & " " & _commandArguments
+                CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, hikisuu, picturePath)
                 ' As in OnCreateShortcutClick, the report is skipped when no icon file was found.
                 If Me.ExportPath <> "iconなし" Then ReportShortcutResult(file_name_shortcut, hikisuu)
             Else
-                CreateShortcutFile(foder_short, file_name_shortcut, file_name_short2, _commandArguments, "画像なし")
+                CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
                 ReportShortcutResult(file_name_shortcut, _commandArguments)
             End If
 
         End If
 
-        Dim file_name_short3 As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存"
-        file_name_short2 = foder_short & "\Viewer保存 の短切.lnk" '短切の名前
+        Dim savedFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存"
+        linkPath = shortcutFolder & "\Viewer保存 の短切.lnk" '短切の名前
         ' This shortcut points to a folder and is made on every call, whichever branch ran above.
-        CreateShortcutFile(foder_short, file_name_short3, file_name_short2, "", file_name_short3)  '短切作る
+        CreateShortcutFile(shortcutFolder, savedFolder, linkPath, "", savedFolder)  '短切作る
 
 
     End Sub
