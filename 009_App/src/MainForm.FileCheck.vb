@@ -81,7 +81,7 @@ Partial Public Class MainForm
                 ' copied as report(2).txt.
                 Do
                     コピー先ファイルパス = AppState.CopyFilesFolder & "\" & 元ファイル名 & ファイル名後ろに追加 & 元ファイルの拡張子
-                    ' IsKnownFile reads _driveNames, so LoadKnownFileNames must have filled it
+                    ' IsKnownFile reads _knownFileNames, so LoadKnownFileNames must have filled it
                     ' before this click, or the call fails on Nothing.
                     If IsKnownFile(コピー先ファイルパス) Then
 
@@ -157,33 +157,33 @@ Partial Public Class MainForm
 
         基準フォルダ = System.Windows.Forms.Application.StartupPath & "\使用Files"
         Dim 使用Filesファイル() As String = System.IO.Directory.GetFiles(基準フォルダ)
-        ReDim _driveNames(項目数 + 使用Filesファイル.Length - 1)
+        ReDim _knownFileNames(項目数 + 使用Filesファイル.Length - 1)
         For i1 As Integer = 0 To 使用Filesファイル.Length - 1
-            _driveNames(i1) = System.IO.Path.GetFileName(使用Filesファイル(i1))
+            _knownFileNames(i1) = System.IO.Path.GetFileName(使用Filesファイル(i1))
         Next
         項目数 += 使用Filesファイル.Length - 1 + 1
         '----------　dataファイル　----------
         基準フォルダ = System.Windows.Forms.Application.StartupPath & "\data"
         Dim dataファイル() As String = System.IO.Directory.GetFiles(基準フォルダ)
-        ReDim Preserve _driveNames(項目数 + dataファイル.Length - 1)
+        ReDim Preserve _knownFileNames(項目数 + dataファイル.Length - 1)
         For i1 As Integer = 0 To dataファイル.Length - 1
-            _driveNames(i1 + 項目数) = System.IO.Path.GetFileName(dataファイル(i1))
+            _knownFileNames(i1 + 項目数) = System.IO.Path.GetFileName(dataファイル(i1))
         Next
         項目数 += dataファイル.Length - 1 + 1
         '----------　説明書フォルダ　----------
         基準フォルダ = System.Windows.Forms.Application.StartupPath & "\説明書"
         Dim 説明書ファイル() As String = System.IO.Directory.GetFiles(基準フォルダ)
-        ReDim Preserve _driveNames(項目数 + 説明書ファイル.Length - 1)
+        ReDim Preserve _knownFileNames(項目数 + 説明書ファイル.Length - 1)
         For i1 As Integer = 0 To 説明書ファイル.Length - 1
-            _driveNames(i1 + 項目数) = System.IO.Path.GetFileName(説明書ファイル(i1))
+            _knownFileNames(i1 + 項目数) = System.IO.Path.GetFileName(説明書ファイル(i1))
         Next
         項目数 += 説明書ファイル.Length - 1 + 1
         '----------　「起動時刻管理」フォルダ直下　----------
         基準フォルダ = System.Windows.Forms.Application.StartupPath
         Dim 起動時刻管理フォルダ直下のファイル() As String = System.IO.Directory.GetFiles(基準フォルダ)
-        ReDim Preserve _driveNames(項目数 + 起動時刻管理フォルダ直下のファイル.Length - 1)
+        ReDim Preserve _knownFileNames(項目数 + 起動時刻管理フォルダ直下のファイル.Length - 1)
         For i1 As Integer = 0 To 起動時刻管理フォルダ直下のファイル.Length - 1
-            _driveNames(i1 + 項目数) = System.IO.Path.GetFileName(起動時刻管理フォルダ直下のファイル(i1))
+            _knownFileNames(i1 + 項目数) = System.IO.Path.GetFileName(起動時刻管理フォルダ直下のファイル(i1))
         Next
         項目数 += 起動時刻管理フォルダ直下のファイル.Length - 1 + 1
     End Sub
@@ -196,8 +196,8 @@ Partial Public Class MainForm
 
         If cv_パス = "" Then Return True
         Dim cv_ファイル名 As String = System.IO.Path.GetFileName(cv_パス).ToLower
-        For i1 As Integer = 0 To _driveNames.Length - 1
-            If _driveNames(i1).ToLower = cv_ファイル名 Then
+        For i1 As Integer = 0 To _knownFileNames.Length - 1
+            If _knownFileNames(i1).ToLower = cv_ファイル名 Then
                 Return True
             End If
         Next
@@ -375,7 +375,7 @@ Partial Public Class MainForm
     End Function
     ''' <summary>
     ''' Looks for a file that was renamed with a "(n)" suffix. CopyFilesFolder is searched before
-    ''' SecondaryFolder, and the first file whose stripped name and checksum both match wins. The
+    ''' AnyFileFolder, and the first file whose stripped name and checksum both match wins. The
     ''' found path is "" whenever the result is False.
     ''' </summary>
     Public Function FindMatchingFile(ByVal 探すファイルパス As String, ByRef 見つかったファイルパス As String, ByVal 比較するＣＲＣ As String) As Boolean
@@ -407,8 +407,8 @@ Partial Public Class MainForm
             End If
         End If
 
-        If System.IO.Directory.Exists(SecondaryFolder) Then
-            Dim DataFilesディレクトリの中 As String() = System.IO.Directory.GetFiles(SecondaryFolder)
+        If System.IO.Directory.Exists(AnyFileFolder) Then
+            Dim DataFilesディレクトリの中 As String() = System.IO.Directory.GetFiles(AnyFileFolder)
             If DataFilesディレクトリの中.Length > 0 Then
                 For i1 As Integer = 0 To DataFilesディレクトリの中.Length - 1
                     Dim DataFilesパス１ As String = DataFilesディレクトリの中(i1)
@@ -495,7 +495,7 @@ Partial Public Class MainForm
         CheckCompletion(送り手, その他のイベント情報)
     End Sub
     Private Sub OnDriveSelected(ByVal 送り手 As Object, ByVal その他のイベント情報 As System.EventArgs) Handles DriveComboBox.SelectedIndexChanged
-        If _isEnabledFlag Then Exit Sub
+        If _isLoading Then Exit Sub
 
         UpdateRecordFolder()
     End Sub
@@ -527,17 +527,17 @@ Partial Public Class MainForm
             Dim 四角の座標Y As Integer
             Dim 四角の横幅 As Integer
             Dim 四角の縦幅 As Integer
-            ' Frames the button for the current step. On this page only _copyMode 1 and 2 have a
+            ' Frames the button for the current step. On this page only _currentStep 1 and 2 have a
             ' button, and any other value draws nothing. The frame is 枠幅 larger on every side.
             ' Example: an 80x25 button at (10,20) gets an 84x29 rectangle at (8,18).
-            If _copyMode = 1 Then
+            If _currentStep = 1 Then
                 sa = RecordLoadButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 2 Then
+            ElseIf _currentStep = 2 Then
                 Dim pb1 As System.Windows.Forms.Button = UsbSaveButton
                 四角の座標X = pb1.Left
                 四角の座標Y = pb1.Top
@@ -584,27 +584,27 @@ Partial Public Class MainForm
             Dim 四角の座標Y As Integer
             Dim 四角の横幅 As Integer
             Dim 四角の縦幅 As Integer
-            ' On this page _copyMode 4 to 7 select a button.
-            If _copyMode = 4 Then
+            ' On this page _currentStep 4 to 7 select a button.
+            If _currentStep = 4 Then
                 sa = UsbLoadButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 5 Then
+            ElseIf _currentStep = 5 Then
                 sa = FileCheckButton
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 6 Then
+            ElseIf _currentStep = 6 Then
                 sa = MissingExesButton
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 7 Then
+            ElseIf _currentStep = 7 Then
                 sa = MissingFilesButton
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
@@ -647,22 +647,22 @@ Partial Public Class MainForm
             Dim 四角の座標Y As Integer
             Dim 四角の横幅 As Integer
             Dim 四角の縦幅 As Integer
-            ' Only _copyMode 9, 11 and 12 frame a button on this page; 10 draws nothing.
-            If _copyMode = 9 Then
+            ' Only _currentStep 9, 11 and 12 frame a button on this page; 10 draws nothing.
+            If _currentStep = 9 Then
                 sa = UsbCopySaveButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 11 Then
+            ElseIf _currentStep = 11 Then
                 sa = UsbCopyLoadButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 12 Then
+            ElseIf _currentStep = 12 Then
                 sa = CheckCompletionButton
 
                 四角の座標X = sa.Left
@@ -711,28 +711,28 @@ Partial Public Class MainForm
             Dim 四角の座標Y As Integer
             Dim 四角の横幅 As Integer
             Dim 四角の縦幅 As Integer
-            ' _copyMode 13 to 16 belong to this page.
-            If _copyMode = 13 Then
+            ' _currentStep 13 to 16 belong to this page.
+            If _currentStep = 13 Then
                 sa = BuildRecordsButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 14 Then
+            ElseIf _currentStep = 14 Then
                 sa = MergeRecordsButton
 
                 四角の座標X = sa.Left
                 四角の座標Y = sa.Top
                 四角の横幅 = sa.Width
                 四角の縦幅 = sa.Height
-            ElseIf _copyMode = 15 Then
+            ElseIf _currentStep = 15 Then
                 Dim r2 As System.Windows.Forms.Button = FinalSetButton
                 四角の座標X = r2.Left
                 四角の座標Y = r2.Top
                 四角の横幅 = r2.Width
                 四角の縦幅 = r2.Height
-            ElseIf _copyMode = 16 Then
+            ElseIf _currentStep = 16 Then
                 Dim 上側 As System.Windows.Forms.Button = DeleteWorkDataOnlyButton
                 四角の座標X = 上側.Left
                 四角の座標Y = 上側.Top

@@ -163,7 +163,7 @@ Partial Public Class MainForm
         Dim g2 As String
         g2 = System.IO.Path.GetFileName(fullPath)
         Dim nn6 As String
-        nn6 = System.IO.Path.GetFileName(SecondaryFolder)
+        nn6 = System.IO.Path.GetFileName(AnyFileFolder)
         nn6 = nn6.ToLower
         Dim ump As Boolean
         ump = False
@@ -215,11 +215,11 @@ Partial Public Class MainForm
                 Return "起動時刻管理のフォルダ内"
             End If
         End If
-        ' AppData paths get the startup-time label too, so ResolvePath rebuilds them under
+        ' Paths in this program's folder get the startup-time label too, so ResolvePath rebuilds them under
         ' StartupTimeFolder.
-        If Len(fullPath) >= Len(AppDataPath) Then
-            If Mid(fullPath, 1, Len(AppDataPath)) = AppDataPath Then
-                relativePath = Strings.Right(fullPath, Len(fullPath) - Len(AppDataPath))
+        If Len(fullPath) >= Len(WizardFolderPath) Then
+            If Mid(fullPath, 1, Len(WizardFolderPath)) = WizardFolderPath Then
+                relativePath = Strings.Right(fullPath, Len(fullPath) - Len(WizardFolderPath))
                 Return "起動時刻管理のフォルダ内"
             End If
         End If

@@ -501,8 +501,8 @@ L02:
         message = ""
         ' Set before Me.Refresh, so the paint handler draws the highlight for the new step, not
         ' the previous one.
-        _copyMode = stepNumber
-        Select Case _copyMode
+        _currentStep = stepNumber
+        Select Case _currentStep
             Case 0 : message = "コピー操作を初めて行います"
             Case 1 : message = "一番最初に起動時刻管理の保存データを読み込みます"
             Case 2 : message = "保存データをUSBメモリに保存します"
@@ -583,7 +583,7 @@ L02:
 
         ' Steps 3, 8, 10 and 17 are the ones that ask the user to quit, so the exit button gets
         ' framed.
-        If _copyMode = 3 Or _copyMode = 8 Or _copyMode = 10 Or _copyMode = 17 Then
+        If _currentStep = 3 Or _currentStep = 8 Or _currentStep = 10 Or _currentStep = 17 Then
             Dim rectLeft, rectTop, rectWidth, rectHeight As Integer
             With QuitButton
                 rectLeft = .Left

@@ -559,7 +559,7 @@ end200:
 #End Region
 
     ''' <summary>
-    ''' CreateDirectory also makes missing parent folders. SecondaryFolder must be set before this
+    ''' CreateDirectory also makes missing parent folders. AnyFileFolder must be set before this
     ''' runs.
     ''' </summary>
     Private Sub EnsureFolders()
@@ -567,8 +567,8 @@ end200:
             System.IO.Directory.CreateDirectory(AppState.CopyFilesFolder)
         End If
 
-        If System.IO.Directory.Exists(SecondaryFolder) = False Then
-            System.IO.Directory.CreateDirectory(SecondaryFolder)
+        If System.IO.Directory.Exists(AnyFileFolder) = False Then
+            System.IO.Directory.CreateDirectory(AnyFileFolder)
         End If
 
     End Sub

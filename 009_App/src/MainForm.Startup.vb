@@ -222,14 +222,14 @@ Partial Public Class MainForm
 
         Dim flag As Boolean
 
-        SecondaryFolder = SecondaryFolder
+        AnyFileFolder = AnyFileFolder
 
 
         LoadKnownFileNames()
 
 
         flag = False
-        _isEnabledFlag = flag
+        _isLoading = flag
 
 
         ' With exactly one drive listed, the record folder is set up without the user choosing

@@ -337,12 +337,12 @@ next2:
 
         Next
 
-        ' Exactly one ending is chosen. An unattended delete shows no message. A _copyMode of 16
+        ' Exactly one ending is chosen. An unattended delete shows no message. A _currentStep of 16
         ' shows the completion message, and _isRecordMerged shows the plain erase message. Any
         ' other case asks the user to run the program again.
         If _deleteRequested = True Then
             GoTo next3
-        ElseIf _copyMode = 16 Then
+        ElseIf _currentStep = 16 Then
             MsgBox("コピーに必要な設定を完了して、移動データを全部消去しました" & vbCrLf & "おつかれさまでした", MsgBoxStyle.OkOnly, Nothing)
             GoTo next3
         ElseIf _isRecordMerged = True Then

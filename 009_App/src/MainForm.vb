@@ -50,7 +50,7 @@ Partial Public Class MainForm
     Public _managerVersionText As String = "起動時刻管理18年03月34日"
     Private _statusValue As Object = 0
     Private _canRefresh As Boolean = False
-    Private AppDataPath As String = Application.StartupPath
+    Private WizardFolderPath As String = Application.StartupPath
     Private ProgramFilesPath As String = HostBridge.WindowsFolder(Environment.SpecialFolder.ProgramFiles)
     ''' <summary>
     ''' This asks the system for the 32-bit Program Files folder, e.g. "C:\Program Files (x86)"
@@ -69,13 +69,13 @@ Partial Public Class MainForm
     Private WindowsFolderPath As String = Path.GetDirectoryName(SystemFolderPath)
     Private FavoritesPath As String = HostBridge.WindowsFolder(Environment.SpecialFolder.Favorites)
     Private StartupTimeFolder As String
-    Public SecondaryFolder As String = Application.StartupPath & "\なんでもFile保存フォルダ"
-    Private _isEnabledFlag As Boolean = True
+    Public AnyFileFolder As String = Application.StartupPath & "\なんでもFile保存フォルダ"
+    Private _isLoading As Boolean = True
     Private _hddDisabled As Boolean = False
     Private _isAborted As Boolean = False
     Private Report As String = ""
     Private PreferProgramFiles As Boolean = False
-    Private _copyMode As Integer = 0
+    Private _currentStep As Integer = 0
     Private _isStarted As Boolean = False
     Private _hasMissingFiles As Boolean = False
     Public _singleInstanceMutex As Mutex
@@ -90,7 +90,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' This array starts with one empty slot at index 0, not zero elements.
     ''' </summary>
-    Private _driveNames(0) As String
+    Private _knownFileNames(0) As String
     Private _isDriveChecked As Boolean = False
     Private ExeMode As Boolean = False
     Private MissingEntryFlag As Boolean = False
