@@ -24,7 +24,7 @@ Public Class HibernateForm
     ''' <summary>
     ''' The first counted second lowers this to 40, which is shown because 40 Mod 5 = 0.
     ''' </summary>
-    Dim SecTime As Integer = 41  'Form内で表示するカウント数
+    Dim SecondsLeft As Integer = 41  'Form内で表示するカウント数
 
     ''' <summary>
     ''' Captured when the form is built, so any movement since then, even during the check dialog,
@@ -71,7 +71,7 @@ Public Class HibernateForm
 
     End Sub
 
-    Private Sub SetStatus()
+    Private Sub HibernateNow()
         '休止コマンド実行
         Me.Hide()   '休止実行時にはForm非表示
 
@@ -94,36 +94,36 @@ Public Class HibernateForm
 
         SecOld = SecNow    '今回秒を前回秒に更新
 
-        SecTime = SecTime - 1    'カウント数(減算)
-        Dim Flg As Boolean = False
+        SecondsLeft = SecondsLeft - 1    'カウント数(減算)
+        Dim showCount As Boolean = False
 
         ' The label shows 40, 35 … 20, then 18, 16 … 10, then every second down to 0.
-        If SecTime >= 20 Then   '残り設定数が20秒以上の時は5秒毎表示
-            If SecTime Mod 5 = 0 Then
-                Flg = True
+        If SecondsLeft >= 20 Then   '残り設定数が20秒以上の時は5秒毎表示
+            If SecondsLeft Mod 5 = 0 Then
+                showCount = True
             End If
-        ElseIf SecTime >= 10 Then  '残り設定数が10秒以上(20未満)の時は2秒毎表示
-            If SecTime Mod 2 = 0 Then
-                Flg = True
+        ElseIf SecondsLeft >= 10 Then  '残り設定数が10秒以上(20未満)の時は2秒毎表示
+            If SecondsLeft Mod 2 = 0 Then
+                showCount = True
             End If
         Else
-            Flg = True
+            showCount = True
         End If
 
         'カーソルが移動した時は休止をキャンセルする
         Dim NewPoint As System.Drawing.Point = System.Windows.Forms.Cursor.Position
         If OldPoint <> NewPoint Then
-            GoTo ProcessEnd
+            GoTo CancelHibernation
         End If
 
         '残り時間表示(rest)
-        If Flg = True Then
-            CountdownLabel.Text = "あと " & CStr(SecTime) & "秒で休止予定"
+        If showCount = True Then
+            CountdownLabel.Text = "あと " & CStr(SecondsLeft) & "秒で休止予定"
             Application.DoEvents()
         End If
 
         '休止処理
-        If SecTime = 0 Then
+        If SecondsLeft = 0 Then
             CountdownTimer.Enabled = False
             CountdownLabel.Text = "休止を実行します"
             CountdownLabel.Refresh()
@@ -133,7 +133,7 @@ Public Class HibernateForm
                 '休止を実行中にマウスカーソルが移った時は休止を中止する
                 Dim NowPoint As System.Drawing.Point = System.Windows.Forms.Cursor.Position
                 If OldPoint <> NowPoint Then
-                    GoTo ProcessEnd
+                    GoTo CancelHibernation
                 End If
 
                 Threading.Thread.Sleep(20)   '待機(ﾒｯｾｰｼﾞ表示用)
@@ -143,15 +143,15 @@ Public Class HibernateForm
             '表示を消してから休止にする
             Me.Hide()
 
-            SetStatus()   '休止処理実行
+            HibernateNow()   '休止処理実行
 
             ExeFlg = True   'フォーム閉じる非表示
         End If
 
-        GoTo Process_End
+        GoTo TickEnd
 
         '休止ｷｬﾝｾﾙの場合、ここに移行
-ProcessEnd:
+CancelHibernation:
         CountdownTimer.Enabled = False
         CountdownLabel.Text = "休止をｷｬﾝｾﾙします"
         CountdownLabel.Refresh()
@@ -162,7 +162,7 @@ ProcessEnd:
 
         End     'ｱﾌﾟﾘｹｰｼｮﾝ終了
 
-Process_End:
+TickEnd:
 
     End Sub
 
