@@ -155,7 +155,7 @@ Public Class Options008Tests
         form.NumericUpDown短時動画_開始秒.Value = 90
         form.NumericUpDown短時動画_再生秒.Value = 15
         Dim picked As New MouseEventArgs(MouseButtons.Left, 1, form.PictureBox短時動画位置.Width \ 2, form.PictureBox短時動画位置.Height \ 4, 0)
-        Invoke(form, "OnPreviewMouseDown", form.PictureBox短時動画位置, picked)
+        Invoke(form, "OnPreviewMouseMove", form.PictureBox短時動画位置, picked)
         Assert.Equal("位置(50,25)", form.Label短時動画_座標.Text)
         Assert.Equal("始 0:01:30 ～ 終 0:01:45", form.Label動画秒.Text)
         Assert.Equal("/専用短時動画/開始秒90/再生秒15/透明度80/位置x50/位置y25/大きさ35", form.TextBox短時動画Option.Text)
@@ -248,7 +248,7 @@ Public Class Options008Tests
     Public Sub PickingALineInEitherListSelectsItsFile()
         Dim form As MainForm = Open()
         SearchDesktop(form)
-        PickLine(form, "HighlightParentheses", form.RichTextBox_AllFileNameのみ, form.RichTextBox_AllFileNameのみ.GetFirstCharIndexFromLine(1))
+        PickLine(form, "SelectFileNameAtPoint", form.RichTextBox_AllFileNameのみ, form.RichTextBox_AllFileNameのみ.GetFirstCharIndexFromLine(1))
         Dim picked As String = form.Label挿入File名.Text
         Assert.Equal(form.FoundFiles(2), picked)
         Assert.Equal("挿入ファイル名", form.Label挿入File名Label.Text)
@@ -327,7 +327,7 @@ Public Class Options008Tests
         Dim form As MainForm = Open()
         Assert.False(File.Exists(request))
         Assert.Equal("「.wma」該当 1 / 総数 2", form.Label検索数.Text)
-        PickLine(form, "HighlightParentheses", form.RichTextBox_AllFileNameのみ, 0)
+        PickLine(form, "SelectFileNameAtPoint", form.RichTextBox_AllFileNameのみ, 0)
         Assert.Equal(Path.Combine(Home, "Music", "a.wma"), form.Label挿入File名.Text)
         Assert.Same(form.TabPage短時音楽, form.TabControl1.SelectedTab)
     End Sub

@@ -23,7 +23,7 @@ Public Class DescriptionForm
     Private Sub DescriptionForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Tells the main window this window is closed and enables its help buttons again.
         My.Forms.MainForm.HelpWindowOpen = False
-        My.Forms.MainForm.SetControlsEnabled(True)
+        My.Forms.MainForm.SetHelpButtonsEnabled(True)
     End Sub
 
 

@@ -111,13 +111,13 @@ Partial Public Class MainForm
         ApplyPendingOption()
         _initialized = False
     End Sub
-    Private Sub EmptyHandlerOne(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時間タイマー.Click
+    Private Sub TabPage短時間タイマー_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時間タイマー.Click
     End Sub
-    Private Sub EmptyHandlerTwo(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時音楽.Click
+    Private Sub TabPage短時音楽_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時音楽.Click
     End Sub
-    Private Sub EmptyHandlerThree(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時動画.Click
+    Private Sub TabPage短時動画_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時動画.Click
     End Sub
-    Private Sub EmptyHandlerFour(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage簡易タイマー.Click
+    Private Sub TabPage簡易タイマー_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage簡易タイマー.Click
     End Sub
 
     ''' <summary>
@@ -129,13 +129,13 @@ Partial Public Class MainForm
         'ファイル読込 タブ展開時削除
         Dim タブ変更時のタブのテキスト As Boolean = False
         If TabControl1.SelectedTab.Name = Me.TabPage短時間タイマー.Name Then   'ファイル読込 タブ展開時削除 
-            UpdateTimerDisplay()
+            UpdateShortTimerDisplay()
 
             ShowShortTimerCommand()  '見た目の設定
 
             タブ変更時のタブのテキスト = True
         ElseIf TabControl1.SelectedTab.Name = Me.TabPage短時音楽.Name Then
-            UpdateLabels()
+            UpdateShortMusicSettings()
 
             ShowShortMusicCommand()  '見た目の設定
 
@@ -619,10 +619,10 @@ Partial Public Class MainForm
         ShowShortTimerCommand()
     End Sub
     '               短時音楽P2再生
-    Private Sub OnSettingsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox短時間タイマ_コマンドなし.CheckedChanged
+    Private Sub CheckBox短時間タイマ_コマンドなし_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox短時間タイマ_コマンドなし.CheckedChanged
         ShowShortTimerCommand()
     End Sub
-    Private Sub OnOptionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox短時間タイマ_ファイルなし.CheckedChanged
+    Private Sub CheckBox短時間タイマ_ファイルなし_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox短時間タイマ_ファイルなし.CheckedChanged
         ShowShortTimerCommand()
     End Sub
 
@@ -636,7 +636,7 @@ Partial Public Class MainForm
 
         NumericUpDown短時間タイマー分.Value = CType(秒設定, Decimal)
 
-        UpdateTimerDisplay()
+        UpdateShortTimerDisplay()
         ShowShortTimerCommand()
     End Sub
     Private Sub OnSecondChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown短時間タイマー秒.ValueChanged
@@ -646,10 +646,10 @@ Partial Public Class MainForm
 
         NumericUpDown短時間タイマー秒.Value = CType(秒設定, Decimal)
 
-        UpdateTimerDisplay()
+        UpdateShortTimerDisplay()
         ShowShortTimerCommand()
     End Sub
-    Private Sub UpdateTimerDisplay()
+    Private Sub UpdateShortTimerDisplay()
         '時と分
         Dim 終了時刻 As String = Strings.Right("00" & NumericUpDown短時間タイマー分.Value.ToString, 2) & ":" & Strings.Right("00" & NumericUpDown短時間タイマー秒.Value.ToString, 2)
         _shortTimerOptions.Category = 終了時刻
@@ -664,7 +664,7 @@ Partial Public Class MainForm
 
     End Sub
     '                                Text書換テキスト欄
-    Private Sub OnTextAreaLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.MouseLeave
+    Private Sub StripShortTimerTextNewlines(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.MouseLeave
         ' Line breaks typed into the option box are removed once the pointer leaves, and only
         ' after an edit, so the command stays on one line.
         If _isDirty Then
@@ -682,7 +682,7 @@ Partial Public Class MainForm
         ' again whenever line breaks were removed.
         _isDirty = False
     End Sub
-    Private Sub OnNoteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.TextChanged
+    Private Sub OnShortTimerTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.TextChanged
 
         ' Programmatic writes from ShowShortTimerCommand arrive here with Author already equal, so
         ' only a user edit gets past this check.
@@ -696,7 +696,7 @@ Partial Public Class MainForm
     End Sub
 
     '                　　ファイA
-    Private Sub OnPreviewPaint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時間タイマー実行.Paint
+    Private Sub PaintShortTimerButton(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時間タイマー実行.Paint
         Dim フレーム幅 As Integer = Button短時間タイマー実行.Width
         Dim フレーム高さ As Integer = Button短時間タイマー実行.Height
 

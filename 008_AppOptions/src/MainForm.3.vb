@@ -464,7 +464,7 @@ GG60:
         If RichTextBox_AllFileNameのみ.Visible Then RichTextBox_AllFileNameのみ.Focus()
     End Sub
 
-    Private Sub OnRefreshTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox拡張子指定.CheckedChanged
+    Private Sub CheckBox拡張子指定_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox拡張子指定.CheckedChanged
         If _isAutoStarting Then Exit Sub
         RefreshResultsIfNeeded()
     End Sub
@@ -604,7 +604,7 @@ HF10:
     End Sub
 
 
-    Private Sub OnResultMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFile.MouseUp
+    Private Sub OnResultMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFile.MouseUp
         SelectResultAtPoint(e.X, e.Y)
     End Sub
 

@@ -129,9 +129,9 @@ Partial Public Class MainForm
         '右クリックでファイル起動
 
         If e.Button = MouseButtons.Right Then
-            ' HighlightParentheses writes the path into Label挿入File名, so it must run before
+            ' SelectFileNameAtPoint writes the path into Label挿入File名, so it must run before
             ' Label挿入File名.Text is read.
-            HighlightParentheses(e.X, e.Y)
+            SelectFileNameAtPoint(e.X, e.Y)
             Dim path_ As String
 
             path_ = Label挿入File名.Text
@@ -152,15 +152,15 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub FocusEditor(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox_AllFileNameのみ.MouseHover
+    Private Sub FocusFileNames(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox_AllFileNameのみ.MouseHover
         RichTextBox_AllFileNameのみ.Focus()
     End Sub
 
-    Private Sub HandleMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFileNameのみ.MouseUp
-        HighlightParentheses(e.X, e.Y)
+    Private Sub OnFileNameMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RichTextBox_AllFileNameのみ.MouseUp
+        SelectFileNameAtPoint(e.X, e.Y)
     End Sub
 
-    Private Sub HighlightParentheses(ByVal x As Integer, ByVal y As Integer)
+    Private Sub SelectFileNameAtPoint(ByVal x As Integer, ByVal y As Integer)
         Dim 開始位置, 終了位置, 番号 As Integer
         Dim 行 As String
         Dim 文字位置, 行番号, 行頭 As Integer
@@ -242,7 +242,7 @@ Partial Public Class MainForm
         End Select
     End Sub
 
-    Private Sub HandleNoOp(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox拡張子.Enter
+    Private Sub TextBox拡張子_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox拡張子.Enter
     End Sub
 
     Private Sub RemoveSpaces(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox拡張子.MouseLeave
@@ -403,7 +403,7 @@ Partial Public Class MainForm
         Shell(コマンド, AppWinStyle.MinimizedNoFocus, True)
         Me.Show()
 
-        LoadSavedSettings()
+        LoadPlayerChanges()
         Me.Show()
 
         Button短時音楽記憶.Enabled = True
@@ -438,7 +438,7 @@ Partial Public Class MainForm
         End With
     End Sub
 
-    Private Sub LoadSavedSettings()
+    Private Sub LoadPlayerChanges()
         Dim 設定ファイル As String
         Dim ファイル番号 As Integer
         Dim フォルダ As String = AppDataFolder & "\Galrero\DragDrop"
@@ -482,7 +482,7 @@ Partial Public Class MainForm
             NumericUpDown短時音楽_演奏秒.Value = 数値
 
             ' Both ranges are opened to 0–999 and the end value is parked at 999 before
-            ' loading. UpdateLabels, fired by ValueChanged, keeps NumericUpDown短時音楽_開始位置.Maximum at
+            ' loading. UpdateShortMusicSettings, fired by ValueChanged, keeps NumericUpDown短時音楽_開始位置.Maximum at
             ' NumericUpDown短時音楽_終了位置−1 and NumericUpDown短時音楽_終了位置.Minimum at NumericUpDown短時音楽_開始位置+1. So a saved start up to 998
             ' always fits, and the saved end must then be greater than the saved start, or the
             ' Catch defaults apply.
@@ -524,12 +524,12 @@ Partial Public Class MainForm
             ' enabled and used.
             CheckBox短時音楽_位置指定.Checked = True
             CheckBox短時音楽_一曲全部.Checked = False
-            UpdateLabels()
+            UpdateShortMusicSettings()
             _musicSettings.Path = _musicSettings.Genre
         Catch ex As Exception
-            ' _initialized makes UpdateLabels return at once, so the defaults below go in
+            ' _initialized makes UpdateShortMusicSettings return at once, so the defaults below go in
             ' without the range ties being re-applied between steps. It is cleared before the
-            ' single UpdateLabels call at the end.
+            ' single UpdateShortMusicSettings call at the end.
             _initialized = True
             NumericUpDown短時音楽_開始位置.Minimum = 0
             NumericUpDown短時音楽_開始位置.Maximum = 999
@@ -541,7 +541,7 @@ Partial Public Class MainForm
             NumericUpDown短時音楽_繰り返し.Value = 2
             NumericUpDown短時音楽_演奏秒.Value = 15
             _initialized = False
-            UpdateLabels()
+            UpdateShortMusicSettings()
         End Try
 
         Try
@@ -567,7 +567,7 @@ Partial Public Class MainForm
         Return text
     End Function
 
-    Private Sub PaintPlayButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時音楽実行.Paint
+    Private Sub PaintShortMusicButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時音楽実行.Paint
 
         Dim 左真ん中Height As Integer
         Dim 左真ん中Width As Integer = Button短時音楽実行.Width
@@ -583,8 +583,8 @@ Partial Public Class MainForm
         e.Graphics.DrawImage(PictureBoxIcon_短時音楽.Image, 左真ん中初期X, 左真ん中初期Y)
     End Sub
 
-    Private Sub CleanLyricsText(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.MouseLeave
-        ' Line breaks are stripped only after an edit flagged by OnTextEdited, not on every
+    Private Sub StripMusicTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.MouseLeave
+        ' Line breaks are stripped only after an edit flagged by OnMusicTextChanged, not on every
         ' mouse leave.
         If _isPaused Then
             Dim 元の文字 As String = TextBox短時音楽Option.Text
@@ -602,12 +602,12 @@ Partial Public Class MainForm
 
             TextBox短時音楽Option.Text = 新しい文字
         End If
-        ' Cleared after the write-back, because the write-back goes through OnTextEdited,
+        ' Cleared after the write-back, because the write-back goes through OnMusicTextChanged,
         ' which can set the flag again.
         _isPaused = False
     End Sub
 
-    Private Sub OnTextEdited(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.TextChanged
+    Private Sub OnMusicTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.TextChanged
         ' Genre holds the option text that PlayMusic appends to the command line.
         If _musicSettings.Genre <> TextBox短時音楽Option.Text Then
             _musicSettings.Genre = TextBox短時音楽Option.Text
@@ -616,7 +616,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub UpdateLabels()
+    Private Sub UpdateShortMusicSettings()
         If _initialized Then
             Exit Sub
         End If
@@ -743,93 +743,93 @@ Partial Public Class MainForm
     ''' Each of these handlers rebuilds all labels and _musicSettings from every control, not
     ''' only the one that changed.
     ''' </summary>
-    Private Sub OnOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始時.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_開始時_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始時.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnStartHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始分.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_開始分_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始分.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnStartMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始秒.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_開始秒_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始秒.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnStartSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了時.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_終了時_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了時.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnEndHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了分.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_終了分_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了分.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnEndMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了秒.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_終了秒_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了秒.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnEndSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_演奏秒.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_演奏秒_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_演奏秒.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnDurationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始位置.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_開始位置_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_開始位置.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnFadeInChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_繰り返し.CheckedChanged
-        UpdateLabels()
+    Private Sub CheckBox短時音楽_繰り返し_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_繰り返し.CheckedChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnFadeOutChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了位置.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_終了位置_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_終了位置.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnVolumeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_位置指定.CheckedChanged
-        UpdateLabels()
+    Private Sub CheckBox短時音楽_位置指定_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_位置指定.CheckedChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnTempoChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_繰り返し.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_繰り返し_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_繰り返し.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnPitchChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_コマンドなし.CheckedChanged
-        UpdateLabels()
+    Private Sub CheckBox短時音楽_コマンドなし_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_コマンドなし.CheckedChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnLoopChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_ファイルなし.CheckedChanged
-        UpdateLabels()
+    Private Sub CheckBox短時音楽_ファイルなし_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_ファイルなし.CheckedChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnFadeToggleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_補正.CheckedChanged
-        UpdateLabels()
+    Private Sub CheckBox短時音楽_補正_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_補正.CheckedChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnPositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_補正.ValueChanged
-        UpdateLabels()
+    Private Sub NumericUpDown短時音楽_補正_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown短時音楽_補正.ValueChanged
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
     Private Sub OnStartModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_開始時間.CheckedChanged
-        ' Checking one mode unchecks the other, whose own handler then runs UpdateLabels as
+        ' Checking one mode unchecks the other, whose own handler then runs UpdateShortMusicSettings as
         ' well.
         If CheckBox短時音楽_開始時間.Checked = True Then
             CheckBox短時音楽_終了時間.Checked = False
         End If
-        UpdateLabels()
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
@@ -837,11 +837,11 @@ Partial Public Class MainForm
         If CheckBox短時音楽_終了時間.Checked = True Then
             CheckBox短時音楽_開始時間.Checked = False
         End If
-        UpdateLabels()
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub OnDisableToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_一曲全部.CheckedChanged
+    Private Sub OnWholeSongChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox短時音楽_一曲全部.CheckedChanged
         ' This only disables the range controls; their values are kept and still written to
         ' _musicSettings.
         Dim 有効 As Boolean = Not CheckBox短時音楽_一曲全部.Checked
@@ -853,11 +853,11 @@ Partial Public Class MainForm
         CheckBox短時音楽_位置指定.Enabled = 有効
         CheckBox短時音楽_繰り返し.Enabled = 有効
         CheckBox短時音楽_補正.Enabled = 有効
-        UpdateLabels()
+        UpdateShortMusicSettings()
         ShowShortMusicCommand()
     End Sub
 
-    Private Sub PlayExternal(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時動画実行.Click
+    Private Sub PlayVideo(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時動画実行.Click
         _clickCount = 0
         _conversionSettings.Suffix = ""
         _conversionSettings.Separator = ""
@@ -901,13 +901,13 @@ Partial Public Class MainForm
         FlashControl(Button短時動画記憶)
     End Sub
 
-    Private Sub PaintIcon(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時動画実行.Paint
+    Private Sub PaintShortVideoButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button短時動画実行.Paint
 
         Dim 左真ん中Height As Integer
         Dim 左真ん中Width As Integer = Button短時動画実行.Width
         左真ん中Height = Button短時動画実行.Height
 
-        ' Same placement as PaintPlayButton: equal left and top inset, vertically centered for
+        ' Same placement as PaintShortMusicButton: equal left and top inset, vertically centered for
         ' a 32-pixel image.
         Dim 左真ん中初期X As Integer = 左真ん中Width / 2 * (0) + 16 + 4 - 16
         Dim 左真ん中初期Y As Integer = (左真ん中Height / 2) - 16

@@ -126,11 +126,11 @@ Partial Public Class MainForm
         ShowShortVideoCommand()
     End Sub
 
-    Private Sub OnPreviewMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox短時動画位置.MouseLeave
+    Private Sub OnPreviewMouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox短時動画位置.MouseLeave
         _crosshairHidden = True
         PictureBox短時動画位置.Refresh()
     End Sub
-    Private Sub OnPreviewMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox短時動画位置.MouseMove
+    Private Sub OnPreviewMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox短時動画位置.MouseMove
         _crosshairHidden = False
 
         Dim ptx As Int32 = e.X
@@ -158,7 +158,7 @@ Partial Public Class MainForm
 
     End Sub
     Private Sub DrawPreview(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox短時動画位置.Paint
-        Call DrawGridLines(e, Color.Gray)
+        Call DrawTaskbar(e, Color.Gray)
         Dim w As Int32
         ' Half-extent of the box from Hours used as a percentage. For example, Hours 50 on a
         ' 300-pixel width gives w=75, so the box spans 150 pixels, half the width.
@@ -174,7 +174,7 @@ Partial Public Class MainForm
         e.Graphics.DrawLine(Pens.White, _baseWidth - w, _baseHeight - h, _baseWidth + w, _baseHeight + h)
         e.Graphics.DrawLine(Pens.White, _baseWidth + w, _baseHeight - h, _baseWidth - w, _baseHeight + h)
         ' With the check box off, the bottom band is repainted over the box so it stays visible.
-        If CheckBox短時動画_全体.Checked = False Then Call DrawGridLines(e, Color.LightGray)
+        If CheckBox短時動画_全体.Checked = False Then Call DrawTaskbar(e, Color.LightGray)
         w += 5
         h += 5
         e.Graphics.DrawRectangle(Pens.White, _baseWidth - w, _baseHeight - h, w * 2, h * 2)
@@ -185,7 +185,7 @@ Partial Public Class MainForm
         e.Graphics.DrawLine(Pens.White, _mouseX, 0, _mouseX, PictureBox短時動画位置.Height)
     End Sub
 
-    Private Sub DrawGridLines(ByVal paintArgs As Object, ByVal fillColor As Object)
+    Private Sub DrawTaskbar(ByVal paintArgs As Object, ByVal fillColor As Object)
 
         ' The band starts at 90% of the height. Seven tick lines (0 to 6) split the width into six
         ' equal parts.
@@ -209,7 +209,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub LaunchCommand(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button簡易タイマー実行.Click
+    Private Sub LaunchSimpleTimer(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button簡易タイマー実行.Click
         _clickCount = 0
         _simpleSettings.Source = ""
         _simpleSettings.Target = ""
@@ -250,7 +250,7 @@ Partial Public Class MainForm
         Button簡易タイマー記憶.Enabled = True
         Call FlashControl(Button簡易タイマー記憶)
     End Sub
-    Private Sub DrawLogo(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button簡易タイマー実行.Paint
+    Private Sub PaintSimpleTimerButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button簡易タイマー実行.Paint
         Dim tw, th As Int32
         tw = Button簡易タイマー実行.Width
         th = Button簡易タイマー実行.Height
@@ -270,7 +270,7 @@ Partial Public Class MainForm
         If i = -1 Then i = 23
         If i = 24 Then i = 0
         NumericUpDown簡易タイマー_タイマー時.Value = i
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
     Private Sub OnDurationMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_タイマー分.ValueChanged
@@ -278,7 +278,7 @@ Partial Public Class MainForm
         If i = -1 Then i = 59
         If i = 60 Then i = 0
         NumericUpDown簡易タイマー_タイマー分.Value = i
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
     Private Sub OnDurationSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_タイマー秒.ValueChanged
@@ -287,7 +287,7 @@ Partial Public Class MainForm
         If i = -1 Then i = 55
         If i = 60 Then i = 0
         NumericUpDown簡易タイマー_タイマー秒.Value = i
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_終了時.ValueChanged
@@ -295,7 +295,7 @@ Partial Public Class MainForm
         If i = -1 Then i = 23
         If i = 24 Then i = 0
         NumericUpDown簡易タイマー_終了時.Value = i
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockMinuteChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_終了分.ValueChanged
@@ -303,7 +303,7 @@ Partial Public Class MainForm
         If i = -1 Then i = 59
         If i = 60 Then i = 0
         NumericUpDown簡易タイマー_終了分.Value = i
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockSecondChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_終了秒.ValueChanged
@@ -311,23 +311,23 @@ Partial Public Class MainForm
         If i = -1 Then i = 55
         If i = 60 Then i = 0
         NumericUpDown簡易タイマー_終了秒.Value = i
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
     Private Sub OnDurationModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_タイマー時間.CheckedChanged
         ' The two modes exclude each other. Unchecking the other box runs its handler, which
         ' refreshes the displays as well.
         If CheckBox簡易タイマー_タイマー時間.Checked Then CheckBox簡易タイマー_終了時刻.Checked = False
-        Call UpdateTimerDisplays()
+        Call UpdateSimpleTimerDisplay()
         Call ShowSimpleTimerCommand()
     End Sub
     Private Sub OnClockModeChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_終了時刻.CheckedChanged
         If CheckBox簡易タイマー_終了時刻.Checked Then CheckBox簡易タイマー_タイマー時間.Checked = False
-        Call UpdateTimerDisplays()
+        Call UpdateSimpleTimerDisplay()
         Call ShowSimpleTimerCommand()
     End Sub
 
-    Private Sub UpdateTimerDisplays()
+    Private Sub UpdateSimpleTimerDisplay()
         Dim sTemp As String = ""
         'タイマー
         _simpleSettings.IsRequired = CheckBox簡易タイマー_タイマー時間.Checked
@@ -388,14 +388,14 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnTimerOptionChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_コマンドなし.CheckedChanged
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
     Private Sub OnTimerOptionChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox簡易タイマー_ファイルなし.CheckedChanged
-        UpdateTimerDisplays()
+        UpdateSimpleTimerDisplay()
         ShowSimpleTimerCommand()
     End Sub
-    Private Sub StripRecordTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.MouseLeave
+    Private Sub StripSimpleTimerTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.MouseLeave
         If _isLoading = True Then
             Dim inp As String
             Dim outp As String
@@ -414,14 +414,14 @@ Partial Public Class MainForm
 
         _isLoading = False
     End Sub
-    Private Sub OnRecordTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.TextChanged
+    Private Sub OnSimpleTimerTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.TextChanged
         If _simpleSettings.Group <> TextBox簡易タイマーOption.Text Then
             _simpleSettings.Group = TextBox簡易タイマーOption.Text
             ShowSimpleTimerCommand("Text書換から")
             _isLoading = True
         End If
     End Sub
-    Private Sub OnClockLabelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label挿入File名.Click
+    Private Sub Label挿入File名_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label挿入File名.Click
     End Sub
 
     Private Sub OnFileDropped(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Label挿入File名.DragDrop, Label挿入File名Label.DragDrop
@@ -476,9 +476,9 @@ Partial Public Class MainForm
     Private Sub SelectSimpleTimerTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxIcon_簡易タイマー.Click
         TabControl1.SelectedTab = TabPage簡易タイマー
     End Sub
-    Private Sub OnRecordListMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox拡張子.MouseDown
+    Private Sub ComboBox拡張子_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox拡張子.MouseDown
     End Sub
-    Private Sub OnRecordListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox拡張子.MouseMove
+    Private Sub OnExtensionListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox拡張子.MouseMove
         ' This only acts with no button held. Hovering over the left quarter sets right-to-left
         ' and the right quarter resets it; the middle keeps the current setting.
         If e.Button <> Windows.Forms.MouseButtons.None Then
@@ -488,9 +488,9 @@ Partial Public Class MainForm
             ComboBox拡張子.RightToLeft = Windows.Forms.RightToLeft.No
         End If
     End Sub
-    Private Sub FlashWarning(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox拡張子.SelectedIndexChanged
+    Private Sub OnExtensionSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox拡張子.SelectedIndexChanged
 
-        Call ApplySelectedFileName()
+        Call ApplySelectedExtension()
         Dim NowC As Int32
         Dim i As Int32
         NowC = 30
@@ -519,7 +519,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub ApplySelectedFileName()
+    Private Sub ApplySelectedExtension()
 
         Dim sTemp As String
         sTemp = ComboBox拡張子.SelectedItem
@@ -740,7 +740,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnRecordListClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox記録.TextChanged
+    Private Sub TextBox記録_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox記録.TextChanged
     End Sub
 
     Private Sub ClearRecords(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button全部削除.Click

@@ -101,7 +101,7 @@ Partial Public Class MainForm
     '■変数をセット
 
     '■フォームが表示直前
-    Private Sub PaintPreviewIcon(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button送って終了.Paint
+    Private Sub PaintSendAndExitButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button送って終了.Paint
         ' The division yields a Double that is rounded into the Integer, so it centres the
         ' 32-pixel icon. A 40-pixel button gives a top of 4.
         Dim iconTop As Integer = Button送って終了.Height / 2 - 16
@@ -157,7 +157,7 @@ Partial Public Class MainForm
     End Sub
 
     '■簡易タイマー_説明書
-    Private Sub ShowQuickTimerHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_説明書_簡易タイマー.Click
+    Private Sub ShowSimpleTimerHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_説明書_簡易タイマー.Click
         Call ShowHelpDocument("簡易タイマー")
     End Sub
 
@@ -249,7 +249,7 @@ L0:
             .DescriptionBox.Font = New Font(Control.DefaultFont.Name, 12)
             .Show()
             ' The help buttons stay disabled while the help window is open.
-            Call SetControlsEnabled(False)
+            Call SetHelpButtonsEnabled(False)
             .Text = fileName
             ' Sets the slider to the lowest value the track bar accepts, stepping upward past any
             ' value whose assignment throws.
@@ -268,7 +268,7 @@ L0:
     End Sub
 
     '■操作許可
-    Public Sub SetControlsEnabled(ByVal enabled As Boolean)
+    Public Sub SetHelpButtonsEnabled(ByVal enabled As Boolean)
         Button_説明書_オプション本体.Enabled = enabled
         Me.Button_説明書_簡易タイマー.Enabled = enabled
         Button_説明書_短時音楽.Enabled = enabled
@@ -311,7 +311,7 @@ L0:
             RunSearch()
             CheckBox拡張子指定.Checked = True
             ComboBox拡張子.SelectedItem = "WMA"
-            Call ApplySelectedFileName()
+            Call ApplySelectedExtension()
         ElseIf request = "短時動画" Then
             _isAutoStarting = True
             _clickCount = 4
