@@ -95,20 +95,20 @@ Partial Public Class MainForm
 
     Private Sub SelectLargestImages()
         Dim pictures_folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
-        Dim bilder() As String = Directory.GetFiles(pictures_folder) 'ファイル名一覧
+        Dim pictureFiles() As String = Directory.GetFiles(pictures_folder) 'ファイル名一覧
 
         ' Index codes match the Select below. tif and tiff share code 2, and anything else is -1.
-        Dim imgexcel() As Integer '0=jpg 1=png 2=tiff 3=gif 4=bmp
-        Dim imgdate() As Integer
-        ReDim imgexcel(bilder.Length - 1)
-        ReDim imgdate(bilder.Length - 1)
-        Dim setumei_nariyome(5) As Integer
-        Dim nariyomi_canT As Integer = 0
+        Dim formatCodes() As Integer '0=jpg 1=png 2=tiff 3=gif 4=bmp
+        Dim fileSizes() As Integer
+        ReDim formatCodes(pictureFiles.Length - 1)
+        ReDim fileSizes(pictureFiles.Length - 1)
+        Dim formatCounts(5) As Integer
+        Dim candidateCount As Integer = 0
         Dim file_na As String
         Dim ext_na As String
 
-        For hyaaaaa = 0 To bilder.Length - 1
-            file_na = bilder(hyaaaaa)
+        For fileIndex = 0 To pictureFiles.Length - 1
+            file_na = pictureFiles(fileIndex)
             ext_na = Path.GetExtension(file_na)
             Dim ext_rui As String = ""
             Dim ext_no As Integer = -1
@@ -116,43 +116,43 @@ Partial Public Class MainForm
             Select Case ext_na
                 Case ".JPG", ".jpg", ".Jpg", ".JPEG", ".jpeg", ".Jpeg"
                     ext_rui = "JPG"
-                    setumei_nariyome(0) += 1
+                    formatCounts(0) += 1
                     ext_no = 0
                 Case ".PNG", ".png", ".Png"
                     ext_rui = "PNG"
-                    setumei_nariyome(1) += 1
+                    formatCounts(1) += 1
                     ext_no = 1
                 Case ".TIFF", ".tiff", ".Tiff"
                     ext_rui = "TIFF"
-                    setumei_nariyome(2) += 1
+                    formatCounts(2) += 1
                     ext_no = 2
                 Case ".TIF", ".tif", ".Tif"
                     ext_rui = "TIF"
-                    setumei_nariyome(2) += 1
+                    formatCounts(2) += 1
                     ext_no = 2
                 Case ".GIF", ".gif", ".Gif"
                     ext_rui = "GIF"
-                    setumei_nariyome(3) += 1
+                    formatCounts(3) += 1
                     ext_no = 3
                 Case ".BMP", ".bmp", ".Bmp"
                     ext_rui = "BMP"
-                    setumei_nariyome(4) += 1
+                    formatCounts(4) += 1
                     ext_no = 4
                 Case Else
                     ext_rui = ""
             End Select
 
             If ext_rui = "" Then
-                imgexcel(hyaaaaa) = -1  '対象外
+                formatCodes(fileIndex) = -1  '対象外
             Else
-                nariyomi_canT += 1  '対象
-                imgexcel(hyaaaaa) = ext_no
-                imgdate(hyaaaaa) = FileLen(file_na)
+                candidateCount += 1  '対象
+                formatCodes(fileIndex) = ext_no
+                fileSizes(fileIndex) = FileLen(file_na)
             End If
         Next
 
         ' Five or fewer candidate images means sample images are generated.
-        If nariyomi_canT <= 5 Then
+        If candidateCount <= 5 Then
 
             Call GenerateSampleImages() '画像なし
 
@@ -160,44 +160,44 @@ Partial Public Class MainForm
 
         End If
 
-        Dim hosyu_no(5) As Integer
-        Dim hosyu_filesize(5) As Integer
+        Dim keptIndexes(5) As Integer
+        Dim keptSizes(5) As Integer
 
-        For hosyu = 0 To 5
-            hosyu_no(hosyu) = -1
+        For slot = 0 To 5
+            keptIndexes(slot) = -1
         Next
-        Dim filesize_driver As Integer = 0
+        Dim minKeptSize As Integer = 0
 
 
         ' Formats are tried in the order jpg, png, tiff/tif, gif, bmp, and the size threshold
         ' carries across formats. A later format is only used when the earlier ones gave fewer
         ' than five files.
-        For subarashi = 0 To 4
-            For horo = 0 To bilder.Length - 1
-                If imgexcel(horo) = subarashi Then
+        For formatCode = 0 To 4
+            For fileIndex = 0 To pictureFiles.Length - 1
+                If formatCodes(fileIndex) = formatCode Then
                     '上位5位まで
-                    If imgdate(horo) >= filesize_driver Then
-                        Dim kin_hin_i As Integer = -1 '挿入位置
+                    If fileSizes(fileIndex) >= minKeptSize Then
+                        Dim insertSlot As Integer = -1 '挿入位置
                         ' Slots 1 to 5 are kept in ascending size, so slot 1 is the smallest. The
                         ' new file goes into the highest slot whose size is not larger than it,
                         ' and everything below that slot moves down one place, dropping slot 1.
                         ' Example: with sizes 0,0,0,10,20, a file of 15 lands in slot 4 and the
                         ' slots become 0,0,10,15,20.
-                        For hinso = 1 To 5  '比較　サイズが下位のものに置き換える
-                            If hosyu_no(hinso) <> horo AndAlso hosyu_filesize(hinso) <= imgdate(horo) Then
-                                kin_hin_i = hinso
+                        For slot = 1 To 5  '比較　サイズが下位のものに置き換える
+                            If keptIndexes(slot) <> fileIndex AndAlso keptSizes(slot) <= fileSizes(fileIndex) Then
+                                insertSlot = slot
                             End If
                         Next
-                        If kin_hin_i >= 1 Then
-                            For kunoichi = 1 To kin_hin_i - 1  '下位を詰める
-                                hosyu_filesize(kunoichi) = hosyu_filesize(kunoichi + 1)
-                                hosyu_no(kunoichi) = hosyu_no(kunoichi + 1)
+                        If insertSlot >= 1 Then
+                            For slot = 1 To insertSlot - 1  '下位を詰める
+                                keptSizes(slot) = keptSizes(slot + 1)
+                                keptIndexes(slot) = keptIndexes(slot + 1)
                             Next
-                            hosyu_filesize(kin_hin_i) = imgdate(horo)
-                            hosyu_no(kin_hin_i) = horo
+                            keptSizes(insertSlot) = fileSizes(fileIndex)
+                            keptIndexes(insertSlot) = fileIndex
                             ' Files smaller than the smallest kept size are skipped from now on.
-                            filesize_driver = hosyu_filesize(1)
-                            kin_hin_i = 100
+                            minKeptSize = keptSizes(1)
+                            insertSlot = 100
                         End If
                     End If
 
@@ -205,24 +205,24 @@ Partial Public Class MainForm
             Next
             ' Slot 1 only fills after five insertions, so this stops the format loop once five
             ' files are held.
-            If hosyu_no(1) <> -1 Then subarashi = 100
+            If keptIndexes(1) <> -1 Then formatCode = 100
         Next
 
-        Dim pack As Integer = 0
-        For kimeru = 1 To 5
-            Dim nado As String = bilder(hosyu_no(kimeru))
+        Dim unreadableCount As Integer = 0
+        For slot = 1 To 5
+            Dim candidatePath As String = pictureFiles(keptIndexes(slot))
             Try
-                Dim utyu As Bitmap = Image.FromFile(IO.Path.GetFullPath(nado)) 'Bitmapの作成
-                Dim w As Integer = utyu.Width
-                Dim h As Integer = utyu.Height
-                utyu.Dispose()
+                Dim picture As Bitmap = Image.FromFile(IO.Path.GetFullPath(candidatePath)) 'Bitmapの作成
+                Dim w As Integer = picture.Width
+                Dim h As Integer = picture.Height
+                picture.Dispose()
             Catch ex As Exception
                 '読めない画像
-                hosyu_no(kimeru) = -1
-                pack += 1
+                keptIndexes(slot) = -1
+                unreadableCount += 1
                 ' With four or more unreadable picks, the real images are abandoned and sample
                 ' images are drawn instead.
-                If pack >= 4 Then
+                If unreadableCount >= 4 Then
                     Call GenerateSampleImages()
                     Exit Sub
                 End If
@@ -233,51 +233,51 @@ Partial Public Class MainForm
         ' Cycles through the surviving slots until indexes 1 to 5 of _presetImages are filled. At
         ' least two slots survive, so the loop ends. Example: with only slots 2 and 5 left, the
         ' result is s2,s5,s2,s5,s2.
-        Dim hikaku As Integer = 0
-        Dim binn As Integer = 1
+        Dim cycleSlot As Integer = 0
+        Dim presetIndex As Integer = 1
         Do
-            hikaku += 1
-            If hikaku > 5 Then hikaku = 1 'ループ
-            If hosyu_no(hikaku) <> -1 Then
-                _presetImages(binn) = bilder(hosyu_no(hikaku))
-                binn += 1
-                If binn > 5 Then Exit Do
+            cycleSlot += 1
+            If cycleSlot > 5 Then cycleSlot = 1 'ループ
+            If keptIndexes(cycleSlot) <> -1 Then
+                _presetImages(presetIndex) = pictureFiles(keptIndexes(cycleSlot))
+                presetIndex += 1
+                If presetIndex > 5 Then Exit Do
             End If
         Loop
 
     End Sub
     Private Sub GenerateSampleImages()
-        Dim kaize As Bitmap
-        Dim file_sanpuru As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\Sample"
-        If Not Directory.Exists(file_sanpuru) Then
-            Directory.CreateDirectory(file_sanpuru)
+        Dim canvas As Bitmap
+        Dim sampleFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\Sample"
+        If Not Directory.Exists(sampleFolder) Then
+            Directory.CreateDirectory(sampleFolder)
         End If
-        kaize = New Bitmap(800, 600)
+        canvas = New Bitmap(800, 600)
         Dim g As Graphics
         ' The same bitmap is reused, so each sample is drawn on top of the previous one.
         For i As Integer = 1 To 5
-            g = Graphics.FromImage(kaize)
+            g = Graphics.FromImage(canvas)
 
             For j As Integer = 1 To 200
                 ' Centres lie between 50 and 750 on x and 50 and 550 on y, so circles can run past
                 ' the edges. Colour channels stay between 100 and 250.
                 Dim x As Integer = Rnd() * 700 + 50
                 Dim y As Integer = Rnd() * 500 + 50
-                Dim kankaku_d As Integer = Rnd() * 150 + 30
+                Dim radius As Integer = Rnd() * 150 + 30
                 ' The last 20 circles use a radius of 50 to 90 instead of 30 to 180.
-                If j > 180 Then kankaku_d = Rnd() * 40 + 50
-                Dim keredo_R As Integer = Rnd() * 150 + 100
-                Dim keredo_g As Integer = Rnd() * 150 + 100
-                Dim keredo_b As Integer = Rnd() * 150 + 100
-                Dim brush1 = New SolidBrush(Color.FromArgb(255, keredo_R, keredo_g, keredo_b))
-                g.FillEllipse(brush1, x - kankaku_d, y - kankaku_d, kankaku_d + kankaku_d, kankaku_d + kankaku_d)
+                If j > 180 Then radius = Rnd() * 40 + 50
+                Dim red As Integer = Rnd() * 150 + 100
+                Dim green As Integer = Rnd() * 150 + 100
+                Dim blue As Integer = Rnd() * 150 + 100
+                Dim brush1 = New SolidBrush(Color.FromArgb(255, red, green, blue))
+                g.FillEllipse(brush1, x - radius, y - radius, radius + radius, radius + radius)
                 brush1.Dispose()
             Next j
             g.Dispose()
-            PreviewPictureBox.Image = kaize.Clone
+            PreviewPictureBox.Image = canvas.Clone
 
-            Dim file_sample As String = file_sanpuru & "\Sample" & CStr(i) & ".png"
-            kaize.Save(IO.Path.GetFullPath(file_sample))
+            Dim file_sample As String = sampleFolder & "\Sample" & CStr(i) & ".png"
+            canvas.Save(IO.Path.GetFullPath(file_sample))
             _presetImages(i) = file_sample
         Next i
     End Sub
