@@ -172,11 +172,8 @@ Partial Public Class MainForm
         End If
 
 
-        Dim overlay As Label
-
-        overlay = OverlayLabel
         ' The overlay takes the exact bounds of the tab control, so it covers it fully.
-        With overlay
+        With OverlayLabel
             .Width = WizardTabs.Width
             .Height = WizardTabs.Height
             .Top = WizardTabs.Top
@@ -220,16 +217,10 @@ Partial Public Class MainForm
         WizardTabs.Enabled = False
 
 
-        Dim flag As Boolean
-
-        AnyFileFolder = AnyFileFolder
-
-
         LoadKnownFileNames()
 
 
-        flag = False
-        _isLoading = flag
+        _isLoading = False
 
 
         ' With exactly one drive listed, the record folder is set up without the user choosing
