@@ -25,12 +25,12 @@ Public Class ResetForm
         InitializeComponent()
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
     End Sub
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub ResetForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Shows the form before the modal notice so the form is visible behind it. The
         ' running-program check waits until the notice is closed.
         Me.Show()
-        Dim ss As New NoticeDialog
-        ss.ShowDialog()
+        Dim notice As New NoticeDialog
+        notice.ShowDialog()
         InstanceMutex = New Threading.Mutex(False, MutexName)
         ' WaitOne with a zero timeout tries the named mutex without blocking, and False means
         ' another process holds it. When it succeeds, this process keeps the mutex until it ends.
@@ -45,7 +45,7 @@ Public Class ResetForm
         End If
         Func_SearchDriveRecord()
     End Sub
-    Private Sub TimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CleanupTimer.Tick
+    Private Sub CleanupTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CleanupTimer.Tick
         End
     End Sub
     ''' <summary>
