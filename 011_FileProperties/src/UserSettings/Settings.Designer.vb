@@ -1,11 +1,11 @@
-Namespace UserSettings
+Namespace My
 
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "10.0.0.0"), _
      Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
-    Partial Friend NotInheritable Class UserSettings2
+    Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
 
-        Private Shared defaultInstance As UserSettings2 = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New UserSettings2), UserSettings2)
+        Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings), MySettings)
 
         Private Shared addedHandler As Boolean
 
@@ -14,11 +14,11 @@ Namespace UserSettings
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Private Shared Sub AutoSaveSettings(ByVal sender As Global.System.Object, ByVal e As Global.System.EventArgs)
             If My.Application.SaveMySettingsOnExit Then
-                SettingsAccess.Settings.Save()
+                My.Settings.Save()
             End If
         End Sub
 
-        Public Shared ReadOnly Property [Default]() As UserSettings2
+        Public Shared ReadOnly Property [Default]() As MySettings
             Get
                 If Not addedHandler Then
                     SyncLock addedHandlerLockObject
@@ -35,12 +35,12 @@ Namespace UserSettings
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
-    Friend Module SettingsAccess
+    Friend Module MySettingsProperty
 
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
-        Friend ReadOnly Property Settings() As UserSettings2
+        Friend ReadOnly Property Settings() As MySettings
             Get
-                Return UserSettings2.Default
+                Return MySettings.Default
             End Get
         End Property
     End Module
