@@ -109,7 +109,7 @@ Partial Public Class MainForm
         CheckBoxファイル名のみ.Checked = True  '簡易画面フォルダ表示
 
         ApplyPendingOption()
-        _initialized = False
+        _suppressMusicUpdate = False
     End Sub
     Private Sub TabPage短時間タイマー_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage短時間タイマー.Click
     End Sub
@@ -198,7 +198,7 @@ Partial Public Class MainForm
             localfile = Application.StartupPath & "\短切\" & 拡張子 & 配列(i) & ".exe - ショートカット.lnk"
             If File.Exists(localfile) Then
                 ' localfile is passed as both the shortcut and the ByRef target, so it is replaced
-                ' by the shortcut's target path. This call also overwrites SearchText with the
+                ' by the shortcut's target path. This call also overwrites ShortcutArguments with the
                 ' shortcut's arguments.
                 ReadShortcutTarget(localfile, localfile, Nothing, Nothing)
 
@@ -226,7 +226,7 @@ Partial Public Class MainForm
         popfile = ショートカットアドレス
         shortcut = wsh.createshortcut(popfile)
         targetpath = shortcut.targetpath
-        SearchText = shortcut.arguments    '数字
+        ShortcutArguments = shortcut.arguments    '数字
         folderFile存在Or不在 = False
         If File.Exists(targetpath) Then
             folderFile存在Or不在 = True
@@ -254,8 +254,8 @@ Partial Public Class MainForm
      
     Private Sub LoadTimerSettings()
 
-        _shortTimerOptions.FileName = Path.GetFileName(_shortTimerTitle)
-        _shortTimerOptions.Title = _shortTimerTitle
+        _shortTimerOptions.FileName = Path.GetFileName(_shortTimerPath)
+        _shortTimerOptions.Title = _shortTimerPath
         ' Height 1 and Index 2 are the cases that ShowShortTimerCommand leaves out of the command.
         _shortTimerOptions.Height = 1
         _shortTimerOptions.Index = 2
@@ -263,13 +263,13 @@ Partial Public Class MainForm
         _shortTimerOptions.Width = 180
 
         Label短時間タイマーFileName.Text = _shortTimerOptions.FileName
-        PictureBoxIcon_短時間タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerTitle).ToBitmap, Image)
+        PictureBoxIcon_短時間タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerPath).ToBitmap, Image)
 
     End Sub
     Private Sub LoadMusicSettings()
 
-        _musicSettings.TrackTitle = Path.GetFileName(ProgramPath)
-        _musicSettings.Subtitle = ProgramPath
+        _musicSettings.TrackTitle = Path.GetFileName(_shortMusicPath)
+        _musicSettings.Subtitle = _shortMusicPath
         _musicSettings.Position = 0
         _musicSettings.Artist = "xx:00"
         _musicSettings.Album = "xx:00"
@@ -277,7 +277,7 @@ Partial Public Class MainForm
         _musicSettings.Channels = 15
 
         Label短時音楽FileName.Text = _musicSettings.TrackTitle
-        PictureBoxIcon_短時音楽.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(ProgramPath).ToBitmap, Image)
+        PictureBoxIcon_短時音楽.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortMusicPath).ToBitmap, Image)
 
         '　表示 秒時間の制御
 
@@ -289,27 +289,27 @@ Partial Public Class MainForm
         NumericUpDown短時音楽_終了位置.Maximum = 600   '初期化時自動入力を制限
     End Sub
     Private Sub LoadVideoSettings()
-        _conversionSettings.Caption = Path.GetFileName(PlayerPath)
-        _conversionSettings.Footer = PlayerPath
+        _videoSettings.Caption = Path.GetFileName(_shortVideoPath)
+        _videoSettings.Footer = _shortVideoPath
 
-        _conversionSettings.Seconds = 15
-        _conversionSettings.Minutes = 30
-        _conversionSettings.Hours = 10
-        _conversionSettings.Count = 50
-        _conversionSettings.Offset = 50
-        _conversionSettings.IsRepeat = False
-        _conversionSettings.IsVisible = False
-        _conversionSettings.IsActive = False
-        Label短時動画FileName.Text = _conversionSettings.Caption
-        PictureBoxIcon_短時動画.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(PlayerPath).ToBitmap, Image)
+        _videoSettings.Seconds = 15
+        _videoSettings.Minutes = 30
+        _videoSettings.Hours = 10
+        _videoSettings.Count = 50
+        _videoSettings.Offset = 50
+        _videoSettings.IsRepeat = False
+        _videoSettings.IsVisible = False
+        _videoSettings.IsActive = False
+        Label短時動画FileName.Text = _videoSettings.Caption
+        PictureBoxIcon_短時動画.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortVideoPath).ToBitmap, Image)
     End Sub
     Private Sub LoadSimpleSettings()
 
-        _simpleSettings.Key = Path.GetFileName(_playerPath)
-        _simpleSettings.Value = _playerPath
+        _simpleSettings.Key = Path.GetFileName(_simpleTimerPath)
+        _simpleSettings.Value = _simpleTimerPath
 
         Label簡易タイマーFileName.Text = _simpleSettings.Key
-        PictureBoxIcon_簡易タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_playerPath).ToBitmap, Image)
+        PictureBoxIcon_簡易タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_simpleTimerPath).ToBitmap, Image)
 
     End Sub
 
@@ -378,7 +378,7 @@ Partial Public Class MainForm
         ' The double quote wraps each path so that spaces in it survive. For example, "C:\a
         ' b\t.exe".
         Dim 引数 As String = """"
-        Text = 引数 & _shortTimerTitle & 引数
+        Text = 引数 & _shortTimerPath & 引数
 
         ' The preview lines are the program, the quoted file, then the options. The same two
         ' checkboxes drop the file and the options at launch.
@@ -448,7 +448,7 @@ Partial Public Class MainForm
         Dim Text As String = ""
 
         Dim 引数 As String = """"
-        Text = 引数 & ProgramPath & 引数
+        Text = 引数 & _shortMusicPath & 引数
 
         If CheckBox短時音楽_ファイルなし.Checked = False Then
             If Label挿入File名.Text <> "" Then
@@ -477,39 +477,39 @@ Partial Public Class MainForm
         End If
         
         '=====動画引数
-        If _conversionSettings.Level > 0 Then
-            実行テキスト欄 = 実行テキスト欄 & "/開始秒" & _conversionSettings.Level
+        If _videoSettings.Level > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/開始秒" & _videoSettings.Level
         End If
 
-        If _conversionSettings.Seconds > 0 Then
-            実行テキスト欄 = 実行テキスト欄 & "/再生秒" & _conversionSettings.Seconds
+        If _videoSettings.Seconds > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/再生秒" & _videoSettings.Seconds
         End If
 
-        If _conversionSettings.Minutes > 0 Then
-            実行テキスト欄 = 実行テキスト欄 & "/透明度" & _conversionSettings.Minutes
+        If _videoSettings.Minutes > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/透明度" & _videoSettings.Minutes
         End If
 
-        実行テキスト欄 = 実行テキスト欄 & "/位置x" & _conversionSettings.Count & "/位置y" & _conversionSettings.Offset
+        実行テキスト欄 = 実行テキスト欄 & "/位置x" & _videoSettings.Count & "/位置y" & _videoSettings.Offset
 
         ' Size is left out when original size is chosen, so the two switches never appear
         ' together.
-        If _conversionSettings.Hours > 0 And _conversionSettings.IsVisible = False Then
-            実行テキスト欄 = 実行テキスト欄 & "/大きさ" & _conversionSettings.Hours
+        If _videoSettings.Hours > 0 And _videoSettings.IsVisible = False Then
+            実行テキスト欄 = 実行テキスト欄 & "/大きさ" & _videoSettings.Hours
         End If
 
-        If _conversionSettings.IsRepeat Then
+        If _videoSettings.IsRepeat Then
             実行テキスト欄 = 実行テキスト欄 & "/範囲全体"
         End If
 
-        If _conversionSettings.IsVisible Then
+        If _videoSettings.IsVisible Then
             実行テキスト欄 = 実行テキスト欄 & "/元型サイズ"
         End If
 
-        If _conversionSettings.IsActive Then
+        If _videoSettings.IsActive Then
             実行テキスト欄 = 実行テキスト欄 & "/ミュート"
         End If
 
-        _conversionSettings.Prefix = 実行テキスト欄
+        _videoSettings.Prefix = 実行テキスト欄
 
         TextBox短時動画Option.Text = 実行テキスト欄   '画面隠し
 
@@ -518,7 +518,7 @@ Partial Public Class MainForm
         Dim Text As String = ""
 
         Dim 引数 As String = """"
-        Text = 引数 & PlayerPath & 引数
+        Text = 引数 & _shortVideoPath & 引数
 
         If CheckBox短時動画_ファイルなし.Checked = False Then
             If Label挿入File名.Text <> "" Then
@@ -567,7 +567,7 @@ Partial Public Class MainForm
         Dim Text As String = ""
 
         Dim 引数 As String = """"
-        Text = 引数 & _playerPath & 引数
+        Text = 引数 & _simpleTimerPath & 引数
 
         If CheckBox簡易タイマー_ファイルなし.Checked = False Then
             If Label挿入File名.Text <> "" Then
@@ -667,7 +667,7 @@ Partial Public Class MainForm
     Private Sub StripShortTimerTextNewlines(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.MouseLeave
         ' Line breaks typed into the option box are removed once the pointer leaves, and only
         ' after an edit, so the command stays on one line.
-        If _isDirty Then
+        If _shortTimerTextEdited Then
             Dim 文字列 As String = TextBox短時間タイマーOption.Text
             Dim 結果 As String = ""
 
@@ -680,7 +680,7 @@ Partial Public Class MainForm
         End If
         ' Reset after the write above, because that write raises TextChanged, which sets the flag
         ' again whenever line breaks were removed.
-        _isDirty = False
+        _shortTimerTextEdited = False
     End Sub
     Private Sub OnShortTimerTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.TextChanged
 
@@ -692,7 +692,7 @@ Partial Public Class MainForm
         ' The user's text is used as the command as it stands, so later option changes replace it
         ' only when the preview is rebuilt.
         ShowShortTimerCommand("Text書換から")
-        _isDirty = True
+        _shortTimerTextEdited = True
     End Sub
 
     '                　　ファイA
@@ -711,7 +711,7 @@ Partial Public Class MainForm
     End Sub
     '                　　起動ボタン
     Private Sub OnLaunchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時間タイマー実行.Click
-        _clickCount = 0
+        _requestedProgram = 0
 
         _shortTimerOptions.Description = ""     '　通信表示用
         _shortTimerOptions.Extension = ""  '　通信実行用
@@ -747,7 +747,7 @@ Partial Public Class MainForm
         Dim 送信 As String = f & t
 
         ' Description and Extension keep exactly what was sent, after the checkbox removals above.
-        Process.Start(_shortTimerTitle, 送信)
+        Process.Start(_shortTimerPath, 送信)
 
         Button短時間タイマー記憶.Enabled = True
         FlashControl(Button短時間タイマー記憶)

@@ -158,7 +158,7 @@ HH10:
 HH20:
         BuildExtensionList() '整理
         ShowSearchResults()
-        _isMuted = True
+        _isNewSearch = True
 
         RichTextBox_AllFile.Refresh()
         RichTextBox_AllFileNameのみ.Refresh()
@@ -470,10 +470,10 @@ GG60:
     End Sub
     Private Sub RefreshResultsIfNeeded()
 
-        ' _forceSearch overrides both _isSaving and the pending-check flag. When the box is
+        ' _forceSearch overrides both _isApplyingExtension and the pending-check flag. When the box is
         ' cleared, a pending check is consumed once and nothing is redrawn.
         If _forceSearch Then
-        ElseIf _isSaving Then
+        ElseIf _isApplyingExtension Then
             Exit Sub
         Else
             If CheckBox拡張子指定.Checked = False Then

@@ -217,13 +217,13 @@ Partial Public Class MainForm
         Label挿入File名.Text = 行
         LoadPreview(行)
 
-        ' _clickCount 0 and 1 only select and preview, while 2 to 4 also switch tabs. DoEvents
+        ' _requestedProgram 0 and 1 only select and preview, while 2 to 4 also switch tabs. DoEvents
         ' lets the new tab paint before FlashControl blocks the UI thread.
-        If _clickCount = 0 Then
+        If _requestedProgram = 0 Then
             Exit Sub
         End If
 
-        Select Case _clickCount
+        Select Case _requestedProgram
             Case 1
             Case 2
                 TabControl1.SelectedTab = TabPage短時間タイマー
@@ -271,7 +271,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub MarkCheckSuppressed(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox拡張子.TextChanged
-        If _isSaving Then
+        If _isApplyingExtension Then
             Exit Sub
         End If
         _hasPendingCheck = True
@@ -356,7 +356,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub PlayMusic(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時音楽実行.Click
-        _clickCount = 0
+        _requestedProgram = 0
         _musicSettings.Comment = ""
         _musicSettings.Path = ""
 
@@ -396,7 +396,7 @@ Partial Public Class MainForm
         引数 = ファイル名 & オプション
 
         Me.Hide()
-        Dim コマンド As String = ProgramPath & " " & 引数
+        Dim コマンド As String = _shortMusicPath & " " & 引数
         ' Shell waits until the launched program exits, with the form hidden meanwhile. Only
         ' then are settings changed during playback read back. Example: Label挿入File名 C:\a.mp3 and
         ' Genre -x give the arguments "C:\a.mp3" -x, with the path in quotes.
@@ -527,10 +527,10 @@ Partial Public Class MainForm
             UpdateShortMusicSettings()
             _musicSettings.Path = _musicSettings.Genre
         Catch ex As Exception
-            ' _initialized makes UpdateShortMusicSettings return at once, so the defaults below go in
+            ' _suppressMusicUpdate makes UpdateShortMusicSettings return at once, so the defaults below go in
             ' without the range ties being re-applied between steps. It is cleared before the
             ' single UpdateShortMusicSettings call at the end.
-            _initialized = True
+            _suppressMusicUpdate = True
             NumericUpDown短時音楽_開始位置.Minimum = 0
             NumericUpDown短時音楽_開始位置.Maximum = 999
             NumericUpDown短時音楽_終了位置.Minimum = 0
@@ -540,7 +540,7 @@ Partial Public Class MainForm
             NumericUpDown短時音楽_終了位置.Value = 15
             NumericUpDown短時音楽_繰り返し.Value = 2
             NumericUpDown短時音楽_演奏秒.Value = 15
-            _initialized = False
+            _suppressMusicUpdate = False
             UpdateShortMusicSettings()
         End Try
 
@@ -586,7 +586,7 @@ Partial Public Class MainForm
     Private Sub StripMusicTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.MouseLeave
         ' Line breaks are stripped only after an edit flagged by OnMusicTextChanged, not on every
         ' mouse leave.
-        If _isPaused Then
+        If _musicTextEdited Then
             Dim 元の文字 As String = TextBox短時音楽Option.Text
             Dim 新しい文字 As String = ""
             Dim i As Integer
@@ -604,7 +604,7 @@ Partial Public Class MainForm
         End If
         ' Cleared after the write-back, because the write-back goes through OnMusicTextChanged,
         ' which can set the flag again.
-        _isPaused = False
+        _musicTextEdited = False
     End Sub
 
     Private Sub OnMusicTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.TextChanged
@@ -612,12 +612,12 @@ Partial Public Class MainForm
         If _musicSettings.Genre <> TextBox短時音楽Option.Text Then
             _musicSettings.Genre = TextBox短時音楽Option.Text
             ShowShortMusicCommand("Text書換から")
-            _isPaused = True
+            _musicTextEdited = True
         End If
     End Sub
 
     Private Sub UpdateShortMusicSettings()
-        If _initialized Then
+        If _suppressMusicUpdate Then
             Exit Sub
         End If
 
@@ -858,9 +858,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub PlayVideo(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時動画実行.Click
-        _clickCount = 0
-        _conversionSettings.Suffix = ""
-        _conversionSettings.Separator = ""
+        _requestedProgram = 0
+        _videoSettings.Suffix = ""
+        _videoSettings.Separator = ""
 
         Dim ファイル名, オプション, 引数 As String
         Dim 引用符 As String = """"
@@ -869,33 +869,33 @@ Partial Public Class MainForm
         If ファイル名 = "" Or ファイル名 = "なし" Or ファイル名 = "Fileなし" Or ファイル名 = "ファイルなし" Then
             ファイル名 = ""
         Else
-            _conversionSettings.Suffix = ファイル名
+            _videoSettings.Suffix = ファイル名
             ファイル名 = 引用符 & ファイル名 & 引用符
         End If
 
-        オプション = _conversionSettings.Prefix
+        オプション = _videoSettings.Prefix
         If オプション = "" Or オプション = "なし" Then
             オプション = ""
         Else
             オプション = " " & オプション
         End If
-        _conversionSettings.Separator = オプション
+        _videoSettings.Separator = オプション
 
         ' Unlike PlayMusic, this does not wait for the player or read settings back.
         ' CheckBox短時動画_コマンドなし drops the options and CheckBox短時動画_ファイルなし drops the file.
         If CheckBox短時動画_コマンドなし.Checked Then
             オプション = ""
-            _conversionSettings.Separator = ""
+            _videoSettings.Separator = ""
         End If
 
         If CheckBox短時動画_ファイルなし.Checked Then
             ファイル名 = ""
-            _conversionSettings.Suffix = ""
+            _videoSettings.Suffix = ""
         End If
 
         引数 = ファイル名 & オプション
 
-        Process.Start(PlayerPath, 引数)
+        Process.Start(_shortVideoPath, 引数)
 
         Button短時動画記憶.Enabled = True
         FlashControl(Button短時動画記憶)

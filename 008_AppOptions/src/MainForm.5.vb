@@ -17,39 +17,39 @@ Partial Public Class MainForm
     Private Sub UpdateShortVideoSettings()
         Dim str As String = ""
 
-        _conversionSettings.Hours = Convert.ToInt32(NumericUpDown短時動画_大きさ.Value)
-        _conversionSettings.Minutes = Convert.ToInt32(NumericUpDown短時動画_透明度.Value)
-        _conversionSettings.Seconds = Convert.ToInt32(NumericUpDown短時動画_再生秒.Value)
-        _conversionSettings.IsChecked = CheckBox短時動画_粗く.Checked
-        _conversionSettings.IsVisible = CheckBox短時動画_元型サイズ.Checked
-        _conversionSettings.IsActive = CheckBox短時動画_ミュート.Checked
-        _conversionSettings.IsRepeat = CheckBox短時動画_全体.Checked
-        _conversionSettings.Level = Convert.ToInt32(NumericUpDown短時動画_開始秒.Value)
+        _videoSettings.Hours = Convert.ToInt32(NumericUpDown短時動画_大きさ.Value)
+        _videoSettings.Minutes = Convert.ToInt32(NumericUpDown短時動画_透明度.Value)
+        _videoSettings.Seconds = Convert.ToInt32(NumericUpDown短時動画_再生秒.Value)
+        _videoSettings.IsChecked = CheckBox短時動画_粗く.Checked
+        _videoSettings.IsVisible = CheckBox短時動画_元型サイズ.Checked
+        _videoSettings.IsActive = CheckBox短時動画_ミュート.Checked
+        _videoSettings.IsRepeat = CheckBox短時動画_全体.Checked
+        _videoSettings.Level = Convert.ToInt32(NumericUpDown短時動画_開始秒.Value)
 
         Dim tempX As Int32
         Dim tempY As Int32
 
         ' The focus point becomes a percentage of the preview size. For example, x=100 on a
         ' 300-pixel-wide preview gives 33.
-        tempX = CInt((Me._baseWidth / PictureBox短時動画位置.Width) * 100)
-        tempY = CInt((Me._baseHeight / PictureBox短時動画位置.Height) * 100)
+        tempX = CInt((Me._positionX / PictureBox短時動画位置.Width) * 100)
+        tempY = CInt((Me._positionY / PictureBox短時動画位置.Height) * 100)
 
         ' When snapping is on, both percentages round down to a multiple of 5. The focus point is
         ' then written back so the drawn box matches the snapped value. For example, 33 becomes
         ' 30, and 30*300/100 moves the point to x=90.
-        If _conversionSettings.IsChecked Then
+        If _videoSettings.IsChecked Then
             tempX = Int(tempX / 5) * 5
             tempY = Int(tempY / 5) * 5
-            Me._baseWidth = (tempX * PictureBox短時動画位置.Width) / 100
-            Me._baseHeight = (tempY * PictureBox短時動画位置.Height) / 100
+            Me._positionX = (tempX * PictureBox短時動画位置.Width) / 100
+            Me._positionY = (tempY * PictureBox短時動画位置.Height) / 100
         End If
 
-        _conversionSettings.Count = tempX
-        _conversionSettings.Offset = tempY
-        Label短時動画_座標.Text = "位置(" & _conversionSettings.Count & "," & _conversionSettings.Offset & ")"
+        _videoSettings.Count = tempX
+        _videoSettings.Offset = tempY
+        Label短時動画_座標.Text = "位置(" & _videoSettings.Count & "," & _videoSettings.Offset & ")"
         ' The end time is the start (Level) plus the length (Seconds). For example, Level 90 with
         ' Seconds 15 shows the range 90 to 105 through FormatSeconds.
-        Label動画秒.Text = "始 " & FormatSeconds(_conversionSettings.Level) & " ～ 終 " & FormatSeconds(_conversionSettings.Level + _conversionSettings.Seconds)
+        Label動画秒.Text = "始 " & FormatSeconds(_videoSettings.Level) & " ～ 終 " & FormatSeconds(_videoSettings.Level + _videoSettings.Seconds)
         PictureBox短時動画位置.Refresh()
 
     End Sub
@@ -58,7 +58,7 @@ Partial Public Class MainForm
         Dim inp As String
         Dim outp As String
 
-        If _cleanupPending = True Then
+        If _videoTextEdited = True Then
             inp = TextBox短時動画Option.Text
             outp = ""
             Dim i As Int32
@@ -72,15 +72,15 @@ Partial Public Class MainForm
         End If
         ' Cleared after the assignment above, because that assignment raises TextChanged again and
         ' sets the flag back to True.
-        _cleanupPending = False
+        _videoTextEdited = False
     End Sub
     Private Sub OnVideoTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時動画Option.TextChanged
         ' The comparison stops the stripped text from rebuilding the command twice. Any real edit
         ' marks the text for CR/LF removal when the mouse leaves.
-        If _conversionSettings.Prefix <> TextBox短時動画Option.Text Then
-            _conversionSettings.Prefix = TextBox短時動画Option.Text
+        If _videoSettings.Prefix <> TextBox短時動画Option.Text Then
+            _videoSettings.Prefix = TextBox短時動画Option.Text
             ShowShortVideoCommand("Text書換から")
-            _cleanupPending = True
+            _videoTextEdited = True
         End If
     End Sub
 
@@ -146,8 +146,8 @@ Partial Public Class MainForm
         If _mouseY > PictureBox短時動画位置.Height Then _mouseY = PictureBox短時動画位置.Height
         If e.Button = Windows.Forms.MouseButtons.None Then
         ElseIf e.Button = Windows.Forms.MouseButtons.Left Then
-            _baseWidth = _mouseX
-            _baseHeight = _mouseY
+            _positionX = _mouseX
+            _positionY = _mouseY
             Call UpdateShortVideoSettings()
             Call ShowShortVideoCommand()
         End If
@@ -162,22 +162,22 @@ Partial Public Class MainForm
         Dim w As Int32
         ' Half-extent of the box from Hours used as a percentage. For example, Hours 50 on a
         ' 300-pixel width gives w=75, so the box spans 150 pixels, half the width.
-        w = CInt(PictureBox短時動画位置.Width * (_conversionSettings.Hours / 200))
+        w = CInt(PictureBox短時動画位置.Width * (_videoSettings.Hours / 200))
         Dim h As Int32
-        h = CInt(PictureBox短時動画位置.Height * (_conversionSettings.Hours / 200))
+        h = CInt(PictureBox短時動画位置.Height * (_videoSettings.Hours / 200))
         e.Graphics.FillRectangle( _
                   System.Drawing.Brushes.DarkBlue, _
-                  _baseWidth - w, _baseHeight - h, _
+                  _positionX - w, _positionY - h, _
                   w * 2, h * 2 _
         )
-        e.Graphics.DrawRectangle(Pens.White, _baseWidth - w, _baseHeight - h, w * 2, h * 2)
-        e.Graphics.DrawLine(Pens.White, _baseWidth - w, _baseHeight - h, _baseWidth + w, _baseHeight + h)
-        e.Graphics.DrawLine(Pens.White, _baseWidth + w, _baseHeight - h, _baseWidth - w, _baseHeight + h)
+        e.Graphics.DrawRectangle(Pens.White, _positionX - w, _positionY - h, w * 2, h * 2)
+        e.Graphics.DrawLine(Pens.White, _positionX - w, _positionY - h, _positionX + w, _positionY + h)
+        e.Graphics.DrawLine(Pens.White, _positionX + w, _positionY - h, _positionX - w, _positionY + h)
         ' With the check box off, the bottom band is repainted over the box so it stays visible.
         If CheckBox短時動画_全体.Checked = False Then Call DrawTaskbar(e, Color.LightGray)
         w += 5
         h += 5
-        e.Graphics.DrawRectangle(Pens.White, _baseWidth - w, _baseHeight - h, w * 2, h * 2)
+        e.Graphics.DrawRectangle(Pens.White, _positionX - w, _positionY - h, w * 2, h * 2)
         ' The crosshair is drawn only while the mouse is over the preview. MouseLeave sets this
         ' flag.
         If _crosshairHidden = True Then Exit Sub
@@ -210,7 +210,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub LaunchSimpleTimer(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button簡易タイマー実行.Click
-        _clickCount = 0
+        _requestedProgram = 0
         _simpleSettings.Source = ""
         _simpleSettings.Target = ""
 
@@ -244,7 +244,7 @@ Partial Public Class MainForm
         ' The result is the quoted file, then the options with their leading space. Either part
         ' may be empty.
         Dim sTemp As String = sFile & sParam
-        Process.Start(_playerPath, sTemp)
+        Process.Start(_simpleTimerPath, sTemp)
         ' Recording becomes possible only after a launch. RecordCommand disables this button
         ' again.
         Button簡易タイマー記憶.Enabled = True
@@ -396,7 +396,7 @@ Partial Public Class MainForm
         ShowSimpleTimerCommand()
     End Sub
     Private Sub StripSimpleTimerTextNewlines(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.MouseLeave
-        If _isLoading = True Then
+        If _simpleTimerTextEdited = True Then
             Dim inp As String
             Dim outp As String
 
@@ -412,13 +412,13 @@ Partial Public Class MainForm
             TextBox簡易タイマーOption.Text = outp
         End If
 
-        _isLoading = False
+        _simpleTimerTextEdited = False
     End Sub
     Private Sub OnSimpleTimerTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.TextChanged
         If _simpleSettings.Group <> TextBox簡易タイマーOption.Text Then
             _simpleSettings.Group = TextBox簡易タイマーOption.Text
             ShowSimpleTimerCommand("Text書換から")
-            _isLoading = True
+            _simpleTimerTextEdited = True
         End If
     End Sub
     Private Sub Label挿入File名_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label挿入File名.Click
@@ -531,15 +531,15 @@ Partial Public Class MainForm
 
         ' The order is kept so the flags are set while Text and the check box change. _forceSearch
         ' is True only for the refresh call, and all three flags are cleared afterwards.
-        If sTemp <> TextBox拡張子.Text Or _isMuted = True Then
+        If sTemp <> TextBox拡張子.Text Or _isNewSearch = True Then
             _forceSearch = False
-            _isSaving = True
+            _isApplyingExtension = True
             TextBox拡張子.Text = sTemp
             CheckBox拡張子指定.Checked = True
             _forceSearch = True
             RefreshResultsIfNeeded()
-            _isMuted = False
-            _isSaving = False
+            _isNewSearch = False
+            _isApplyingExtension = False
             _forceSearch = False
         End If
 
@@ -577,8 +577,8 @@ Partial Public Class MainForm
             Button短時音楽記憶.Enabled = False
         ElseIf TabControl1.SelectedTab.Name = TabPage短時動画.Name Then
             st1 = "短時動画"
-            st2 = _conversionSettings.Suffix
-            st3 = _conversionSettings.Separator
+            st2 = _videoSettings.Suffix
+            st3 = _videoSettings.Separator
             Button短時動画記憶.Enabled = False
         ElseIf TabControl1.SelectedTab.Name = TabPage短時間タイマー.Name Then
             st1 = "短時間タイマー"
@@ -599,8 +599,8 @@ Partial Public Class MainForm
         found = False
         ' Duplicates must match on all three fields. Setting i past the bound ends the loop at the
         ' first match.
-        For i = 0 To _playbackItems.Length - 1 Step 1
-            With _playbackItems(i)
+        For i = 0 To _commandRecords.Length - 1 Step 1
+            With _commandRecords(i)
                 ar1 = .Label
                 ar2 = .OptionValue
                 ar3 = .Tip
@@ -617,11 +617,11 @@ Partial Public Class MainForm
 
         ' This grows the array by one. After ClearRecords, index 0 is a blank element, so it stays
         ' ahead of the new entries.
-        arCnt = _playbackItems.Length - 1 + 1
-        ReDim Preserve _playbackItems(arCnt)
+        arCnt = _commandRecords.Length - 1 + 1
+        ReDim Preserve _commandRecords(arCnt)
 
 
-        With _playbackItems(arCnt)
+        With _commandRecords(arCnt)
             .Label = st1
             .OptionValue = st2
             .Tip = st3
@@ -657,8 +657,8 @@ Partial Public Class MainForm
             _musicSettings.Path = ""
         ElseIf TabControl1.SelectedTab.Name = TabPage短時動画.Name Then
             st1 = "短時動画"
-            _conversionSettings.Suffix = ""
-            _conversionSettings.Separator = ""
+            _videoSettings.Suffix = ""
+            _videoSettings.Separator = ""
         ElseIf TabControl1.SelectedTab.Name = TabPage短時間タイマー.Name Then
             st1 = "短時間タイマー"
             _shortTimerOptions.Description = ""
@@ -746,7 +746,7 @@ Partial Public Class MainForm
     Private Sub ClearRecords(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button全部削除.Click
         TextBox記録.Text = ""
         ' The array is reset to one blank element, not to an empty array.
-        ReDim _playbackItems(0)
+        ReDim _commandRecords(0)
         Button送って終了.Enabled = False
     End Sub
     Private Sub SaveRecordsAndExit(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button送って終了.Click

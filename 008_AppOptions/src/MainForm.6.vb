@@ -303,9 +303,9 @@ L0:
         Dim request As String = File.ReadAllText(optionFile)
         If request = "短時音楽" Then
             _isAutoStarting = True
-            ' The codes follow the _clickCount declaration: 1 is 簡易タイマー, 2 is 短時タイマー, 3 is 短時音楽
-            ' and 4 is 短時動画.
-            _clickCount = 3
+            ' The codes of _requestedProgram: 1 is 簡易タイマー, 2 is 短時タイマー, 3 is 短時音楽 and 4 is
+            ' 短時動画; 0, set by each launch, is none.
+            _requestedProgram = 3
             TabControl1.SelectedTab = TabPageファイル読込
             ComboBox検索フォルダ.SelectedItem = "マイミュージック"
             RunSearch()
@@ -314,17 +314,17 @@ L0:
             Call ApplySelectedExtension()
         ElseIf request = "短時動画" Then
             _isAutoStarting = True
-            _clickCount = 4
+            _requestedProgram = 4
             TabControl1.SelectedTab = TabPageファイル読込
             ComboBox検索フォルダ.SelectedItem = "マイビデオ"
             RunSearch()
         ElseIf request = "短時タイマー" Then
             _isAutoStarting = True
-            _clickCount = 2
+            _requestedProgram = 2
             TabControl1.SelectedTab = TabPageファイル読込
         ElseIf request = "簡易タイマー" Then
             _isAutoStarting = True
-            _clickCount = 1
+            _requestedProgram = 1
             TabControl1.SelectedTab = TabPage簡易タイマー
         End If
         ' A failed delete is ignored, so the file stays and the same request is applied again the

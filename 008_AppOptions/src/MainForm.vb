@@ -108,23 +108,22 @@ Partial Public Class MainForm
     ''' <summary>
     ''' These initializers run after the base Form constructor but before the body of New, so
     ''' FindLauncher is called before InitializeComponent. None of the controls exist yet at that
-    ''' point. Each field holds the lookup for the helper named in its argument, not for the helper
-    ''' its field name suggests.
+    ''' point.
     ''' </summary>
-    Private _shortTimerTitle As String = FindLauncher("短時間タイマー")
-    Private _playerPath As String = FindLauncher("簡易タイマー")
-    Private ProgramPath As String = FindLauncher("短時音楽再生")
-    Private PlayerPath As String = FindLauncher("短時動画再生")
+    Private _shortTimerPath As String = FindLauncher("短時間タイマー")
+    Private _simpleTimerPath As String = FindLauncher("簡易タイマー")
+    Private _shortMusicPath As String = FindLauncher("短時音楽再生")
+    Private _shortVideoPath As String = FindLauncher("短時動画再生")
 
     ''' <summary>
     ''' In VB the bound (0) is the upper index, so this array holds one element set to Nothing, not
     ''' zero elements. Code that walks it must expect that empty slot at index 0.
     ''' </summary>
-    Dim _playbackItems(0) As CommandRecord
+    Dim _commandRecords(0) As CommandRecord
 
     Dim _shortTimerOptions As ItemInfo
     Dim _musicSettings As PlaybackSettings
-    Dim _conversionSettings As ConversionSettings
+    Dim _videoSettings As ConversionSettings
     Dim _simpleSettings As SimpleTimerSettings
     Public CurrentFolder As String = ""
 
@@ -147,11 +146,11 @@ Partial Public Class MainForm
     Private _iconBitmap As New Drawing.Bitmap(32, 32)
     Public HelpWindowOpen As Boolean = False
 
-    Private _initialized As Boolean = True
-    Private _clickCount As Integer = 0
-    Public SearchText As String = ""
+    Private _suppressMusicUpdate As Boolean = True
+    Private _requestedProgram As Integer = 0
+    Public ShortcutArguments As String = ""
 
-    Private _isDirty As Boolean = False
+    Private _shortTimerTextEdited As Boolean = False
     ''' <summary>
     ''' Like the array above, this starts with Length 1 and a Nothing entry, not as an empty array.
     ''' A count taken from Length reads 1 before any search has run.
@@ -164,26 +163,26 @@ Partial Public Class MainForm
     Private _currentLine As Integer = 0
 
     Private _hasPendingCheck As Boolean = False
-    Private _isPaused As Boolean = False
-    Private _cleanupPending As Boolean = False
-    Private _baseWidth As Single = 67
-    Private _baseHeight As Single = 40
+    Private _musicTextEdited As Boolean = False
+    Private _videoTextEdited As Boolean = False
+    Private _positionX As Single = 67
+    Private _positionY As Single = 40
     ''' <summary>
     ''' The starting mouse position copies 67 and 40 from the two fields above. Declaration order
-    ''' makes that copy work; if these lines moved above _baseWidth and _baseHeight, both would
+    ''' makes that copy work; if these lines moved above _positionX and _positionY, both would
     ''' start at 0.
     ''' </summary>
-    Private _mouseX As Single = _baseWidth
-    Private _mouseY As Single = _baseHeight
+    Private _mouseX As Single = _positionX
+    Private _mouseY As Single = _positionY
 
     Private _isLayoutDirty As Boolean = False
     Private _crosshairHidden As Boolean = True
 
 
-    Private _isLoading As Boolean = False
-    Private _isSaving As Boolean = False
+    Private _simpleTimerTextEdited As Boolean = False
+    Private _isApplyingExtension As Boolean = False
     Private _forceSearch As Boolean = False
-    Private _isMuted As Boolean = False
+    Private _isNewSearch As Boolean = False
     Private _isAutoStarting As Boolean = False
 #End Region
 
