@@ -309,58 +309,58 @@ Partial Public Class MainForm
         If OpenDialog.ShowDialog() = DialogResult.Cancel Then Exit Sub
 
         Dim Filename As String = OpenDialog.FileName
-        Dim neko As Bitmap = LoadPreviewImage(Filename)
-        PreviewPictureBox.Image = neko.Clone
+        Dim picture As Bitmap = LoadPreviewImage(Filename)
+        PreviewPictureBox.Image = picture.Clone
 
     End Sub
-    Private Function LoadPreviewImage(ByVal binnza As String) As Bitmap
+    Private Function LoadPreviewImage(ByVal picturePath As String) As Bitmap
 
         ' Static, so Swapper runs only on the first call in this process.
-        Static _chimeSounded As Boolean = True
-        If _chimeSounded Then
+        Static _isFirstCall As Boolean = True
+        If _isFirstCall Then
             ViewerOptions.Preferences.Swapper(Application.ExecutablePath)
-            _chimeSounded = False
+            _isFirstCall = False
         End If
 
-        If Not File.Exists(binnza) Then
+        If Not File.Exists(picturePath) Then
         Else
-            Dim kumasan As Bitmap
+            Dim loaded As Bitmap
             Try   'とりあえずBitmapに
-                kumasan = Image.FromFile(binnza) 'Bitmapの作成
+                loaded = Image.FromFile(picturePath) 'Bitmapの作成
             Catch ex As Exception
                 GoTo non_bitmap
             End Try
-            Dim puusan As New Bitmap(kumasan.Width, kumasan.Height)
-            Dim tora_san As Graphics = Graphics.FromImage(puusan)
-            tora_san.DrawImage(kumasan, 0, 0, kumasan.Width, kumasan.Height)
-            tora_san.Dispose()
+            Dim copy As New Bitmap(loaded.Width, loaded.Height)
+            Dim copyGraphics As Graphics = Graphics.FromImage(copy)
+            copyGraphics.DrawImage(loaded, 0, 0, loaded.Width, loaded.Height)
+            copyGraphics.Dispose()
             ' Disposing the loaded image releases its file. The copy is what is returned.
-            kumasan.Dispose()
+            loaded.Dispose()
 
-            Dim lion As Integer
+            Dim rotation As Integer
             Try
-                lion = ViewerOptions.Preferences.IfD0_kaiten_jyoho_kensaku(binnza)
+                rotation = ViewerOptions.Preferences.IfD0_kaiten_jyoho_kensaku(picturePath)
                 ' A rotation value of 0 means no rotation is applied. A failure while rotating
                 ' gives the placeholder.
-                If lion <> 0 Then
-                    ViewerOptions.Preferences.Imgrote(puusan, CStr(lion))
+                If rotation <> 0 Then
+                    ViewerOptions.Preferences.Imgrote(copy, CStr(rotation))
                 End If
             Catch ex As Exception
-                puusan.Dispose()
+                copy.Dispose()
                 GoTo non_bitmap
             End Try
-            Return puusan
+            Return copy
         End If
 ' Both a missing file and a load failure return a 50x50 red crossed box.
 non_bitmap:
-        Dim aka As New Bitmap(50, 50)
-        Dim g3 As Graphics = Graphics.FromImage(aka)
-        g3.DrawRectangle(New Pen(Color.Red, 8), 0, 0, aka.Width, aka.Height)
-        g3.DrawLine(New Pen(Color.Red, 4), 0, 0, aka.Width, aka.Height)
-        g3.DrawLine(New Pen(Color.Red, 4), aka.Width, 0, 0, aka.Height)
+        Dim placeholder As New Bitmap(50, 50)
+        Dim g3 As Graphics = Graphics.FromImage(placeholder)
+        g3.DrawRectangle(New Pen(Color.Red, 8), 0, 0, placeholder.Width, placeholder.Height)
+        g3.DrawLine(New Pen(Color.Red, 4), 0, 0, placeholder.Width, placeholder.Height)
+        g3.DrawLine(New Pen(Color.Red, 4), placeholder.Width, 0, 0, placeholder.Height)
         g3.Dispose()
 
-        Return aka
+        Return placeholder
     End Function
     Private Sub LoadSettings()
         Dim strAppDir As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
