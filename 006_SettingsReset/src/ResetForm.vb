@@ -114,14 +114,14 @@ Delete_Directory:
         ' The 保存設定 folders are removed only with BackupAllCheckBox.
         If BackupAllCheckBox.Checked = True Then
             fp_path = app & "\Galrero\起動時刻管理_\保存設定"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
             fp_path = app & "\Galrero\起動時刻管理2\保存設定"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
         End If
         fp_path = app & "\Galrero\透け紙Changer"
         Func_KyoutuuFolder_delete(fp_path)
         fp_path = app & "\Galrero\起動時刻管理"
-        Fanc_force_Directory_delete(fp_path)
+        Func_force_Directory_delete(fp_path)
         If StartupTimeCheckBox.Checked Then
             fp_path = app & "\Galrero\起動時刻管理_"
             ' Files here are removed before the 予備 and 保存設定 subfolders, so this folder itself
@@ -131,11 +131,11 @@ Delete_Directory:
             fp_path = app & "\Galrero\起動時刻管理2"
             Func_KyoutuuFolder_delete(fp_path)
             fp_path = app & "\Galrero\起動時刻管理_\予備"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
             fp_path = app & "\Galrero\起動時刻管理2\予備"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
             fp_path = Application.StartupPath & "\ScreenSaver"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
         End If
         'Icon localを消去
         If TranslucentViewerCheckBox.Checked _
@@ -144,23 +144,23 @@ Delete_Directory:
                Environment.SpecialFolder.Desktop)
             Dim fp_path_icons As String = fp_deskTop _
              & "\半透明ViewerIcons"
-            Fanc_force_Directory_delete(fp_path_icons)
+            Func_force_Directory_delete(fp_path_icons)
         End If
         fp_path = app & "\Galrero\起動時刻管理_new_"
-        Fanc_force_Directory_delete(fp_path)
+        Func_force_Directory_delete(fp_path)
         fp_path = app & "\Galrero\起動時刻管理2_new_"
-        Fanc_force_Directory_delete(fp_path)
+        Func_force_Directory_delete(fp_path)
         If CopyFilesCheckBox.Checked Then
             fp_path = Application.StartupPath & "\CopyFiles"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
         End If
         If AnythingSaveCheckBox.Checked Then
             fp_path = Application.StartupPath & "\なんでもFile保存フォルダ"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
         End If
         If ScriptFilesCheckBox.Checked Then
             fp_path = Application.StartupPath & "\ScriptFiles"
-            Fanc_force_Directory_delete(fp_path)
+            Func_force_Directory_delete(fp_path)
             ' Deleting ScriptFiles and then calling this leaves the folder holding fresh copies
             ' from 使用Files.
             Func_ScriptFile_clear()
@@ -211,7 +211,7 @@ File_Del_retry:
     ''' <summary>
     ''' Directory強制消去をトライする
     ''' </summary>
-    Private Sub Fanc_force_Directory_delete(ByVal fp_path As String)
+    Private Sub Func_force_Directory_delete(ByVal fp_path As String)
         If Directory.Exists(fp_path) = False Then Exit Sub
         Dim ck As Integer = 0
 ForceDelete:
@@ -283,9 +283,9 @@ ForceDelete:
     Private Sub Func_Shortcut_Delete(ByVal f_name As String)
         Dim fp_path As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\"
         Dim chStr_ext As String = "ステンドグラス8.lnk"
-        Dim del_kakuchoshi As String = fp_path & f_name & ".lnk"
-        If System.IO.File.Exists(del_kakuchoshi) Then
-            System.IO.File.Delete(del_kakuchoshi)
+        Dim linkPath As String = fp_path & f_name & ".lnk"
+        If System.IO.File.Exists(linkPath) Then
+            System.IO.File.Delete(linkPath)
         End If
         Dim i As Integer
         For i = 1 To 9
@@ -293,19 +293,19 @@ ForceDelete:
             ' For f_name "X" this checks "X - ショートカット.lnk", then "X - ショートカット (2).lnk" through
             ' "(9)", with matching " - コピー" variants.
             If i >= 2 Then del &= " (" & i & ")"
-            del_kakuchoshi = del & ".lnk"
-            If System.IO.File.Exists(del_kakuchoshi) Then
-                System.IO.File.Delete(del_kakuchoshi)
+            linkPath = del & ".lnk"
+            If System.IO.File.Exists(linkPath) Then
+                System.IO.File.Delete(linkPath)
             End If
-            del_kakuchoshi = del & " - コピー.lnk"
-            If System.IO.File.Exists(del_kakuchoshi) Then
-                System.IO.File.Delete(del_kakuchoshi)
+            linkPath = del & " - コピー.lnk"
+            If System.IO.File.Exists(linkPath) Then
+                System.IO.File.Delete(linkPath)
             End If
             del = fp_path & f_name & " - コピー"
             If i >= 2 Then del &= " (" & i & ")"
-            del_kakuchoshi = del & ".lnk"
-            If System.IO.File.Exists(del_kakuchoshi) Then
-                System.IO.File.Delete(del_kakuchoshi)
+            linkPath = del & ".lnk"
+            If System.IO.File.Exists(linkPath) Then
+                System.IO.File.Delete(linkPath)
             End If
         Next
     End Sub
@@ -461,11 +461,11 @@ ForceDelete:
         Dim tmp_str As String = fp_deskTop & "\半透明Viewer2の短切.lnk"
         Dim c As Integer
         For c = 1 To 2
-            Dim DeskTopIcon_rusult As String = fp_deskTop & "\半透明ViewerIcons"
-            If c = 1 Then DeskTopIcon_rusult &= "\短切色々"
+            Dim iconFolder As String = fp_deskTop & "\半透明ViewerIcons"
+            If c = 1 Then iconFolder &= "\短切色々"
             Dim max As Integer = 5
-            If System.IO.Directory.Exists(DeskTopIcon_rusult) Then
-                Dim files As String() = Directory.GetFiles(DeskTopIcon_rusult)
+            If System.IO.Directory.Exists(iconFolder) Then
+                Dim files As String() = Directory.GetFiles(iconFolder)
                 Dim i As Integer
                 For i = 0 To files.Length - 1
                     tmp_str = files(i)
@@ -475,7 +475,7 @@ ForceDelete:
                 Next
                 Threading.Thread.Sleep(1000)
                 Try
-                    Directory.Delete(DeskTopIcon_rusult)
+                    Directory.Delete(iconFolder)
                 Catch ex As Exception
                     MsgBox("半透明ViewerIcons フォルダを閉じてから再実行して下さい。")
                     Threading.Thread.Sleep(3000)
@@ -677,7 +677,7 @@ ForceDelete:
         If CrossWinCopyCheckBox.Checked Then
             ' CrossWinCopyCheckBox can only be checked when Func_SearchDriveRecord found at least
             ' one record folder, so D_Record_info then holds real paths.
-            Reset_StartupTangire()
+            Reset_CrossWinRecords()
         End If
         ' Runs last so it can remove folders left empty by the steps above, such as 起動時刻管理_ after
         ' its 予備 subfolder is gone.
@@ -690,14 +690,14 @@ ForceDelete:
         End
     End Sub
     Private Sub KidouKannri_Main_Reset_half_start()
-        Dim fp_Kaoming_path As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & _
+        Dim fp_Viewer_path As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & _
             "\Galrero\半透明Viewer_"
         Try
-            If System.IO.Directory.Exists(fp_Kaoming_path) Then
+            If System.IO.Directory.Exists(fp_Viewer_path) Then
                 ' Deletes permanently, not to the Recycle Bin. Only error dialogs are shown, and
                 ' exceptions are swallowed.
                 My.Computer.FileSystem.DeleteDirectory( _
-                fp_Kaoming_path, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
+                fp_Viewer_path, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
                 Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
             End If
         Catch ex As Exception
@@ -710,17 +710,17 @@ ForceDelete:
         DriveInfo = System.IO.DriveInfo.GetDrives()
         If DriveInfo.Length = 0 Then Exit Sub
         Drive_Count = DriveInfo.Length
-        Dim buf As Integer = -1
+        Dim lastRecord As Integer = -1
         Dim fp_Win2 As String = Application.StartupPath & "\Record情報"
         Dim fpFolder() As String = Directory.GetDirectories(Application.StartupPath)
         Dim fpFiles() As String = Directory.GetFiles(Application.StartupPath)
         If Directory.Exists(fp_Win2) Then
-            buf += 1
-            ' buf starts at -1, so the first hit overwrites the initial empty element at index 0
+            lastRecord += 1
+            ' lastRecord starts at -1, so the first hit overwrites the initial empty element at index 0
             ' instead of adding after it. If nothing is found, the array keeps that single empty
             ' string.
-            ReDim Preserve D_Record_info(buf)
-            D_Record_info(buf) = fp_Win2
+            ReDim Preserve D_Record_info(lastRecord)
+            D_Record_info(lastRecord) = fp_Win2
         End If
         For i = 0 To DriveInfo.Length - 1
             ' DriveInfo.ToString gives the drive name such as "C:\", so fpStart becomes
@@ -728,30 +728,30 @@ ForceDelete:
             Dim DriveName As String = DriveInfo(i).ToString()
             Dim fpStart As String = DriveName & "異Win間Copy起時管"
             If System.IO.Directory.Exists(fpStart) Then
-                buf += 1
-                ReDim Preserve D_Record_info(buf)
-                D_Record_info(buf) = fpStart
+                lastRecord += 1
+                ReDim Preserve D_Record_info(lastRecord)
+                D_Record_info(lastRecord) = fpStart
             End If
         Next
-        If buf <> -1 Then
+        If lastRecord <> -1 Then
             CrossWinCopyCheckBox.Enabled = True
-            Dim buf_dame As String = ""
-            For i = 0 To buf
+            Dim driveLetters As String = ""
+            For i = 0 To lastRecord
                 Dim rec As String = D_Record_info(i)
                 ' Takes the first two characters, the drive letter and colon. "D:\異Win間Copy起時管"
                 ' adds " D:", giving a label such as "異Windows間Copyフォルダ C: D:".
-                If rec <> "" Then buf_dame &= " " & Mid(D_Record_info(i), 1, 2)
+                If rec <> "" Then driveLetters &= " " & Mid(D_Record_info(i), 1, 2)
             Next
-            CrossWinCopyCheckBox.Text &= buf_dame
+            CrossWinCopyCheckBox.Text &= driveLetters
         Else
             CrossWinCopyCheckBox.Text &= " なし"
         End If
     End Sub
-    Private Sub Reset_StartupTangire()
+    Private Sub Reset_CrossWinRecords()
         Dim fp_Startup_DragDrop As String = app & "\Galrero\起動時刻管理_New_"
-        Fanc_force_Directory_delete(fp_Startup_DragDrop)
+        Func_force_Directory_delete(fp_Startup_DragDrop)
         fp_Startup_DragDrop = app & "\Galrero\起動時刻管理2New_"
-        Fanc_force_Directory_delete(fp_Startup_DragDrop)
+        Func_force_Directory_delete(fp_Startup_DragDrop)
         Dim i As Integer
         For i = 0 To D_Record_info.Length - 1
             Dim fp_drive As String = D_Record_info(i)
@@ -786,18 +786,18 @@ ForceDelete:
         ' Subfolders are left for the caller's DeleteDirectory.
         Dim fpFiles() As String = Directory.GetFiles(Record情報)
         Dim f As String
-        Dim Number_dei As Integer
+        Dim retryCount As Integer
         Dim i As Integer
         For i = 0 To fpFiles.Length - 1
             f = fpFiles(i)
-            Number_dei = 0
+            retryCount = 0
 File_Del_retry:
             Try
                 File.Delete(f)
             Catch ex As Exception
-                Number_dei += 1
+                retryCount += 1
                 Threading.Thread.Sleep(100)
-                If Number_dei <= 5 Then GoTo File_Del_retry
+                If retryCount <= 5 Then GoTo File_Del_retry
             End Try
         Next
     End Sub
