@@ -366,15 +366,15 @@ non_bitmap:
         Dim strAppDir As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         ' Search order is the startup folder, then startup\Data, then the parent's Data, then the
         ' grandparent's Data.
-        Dim file1 As String = Application.StartupPath & "\" & SettingsFileName
-        If Not File.Exists(file1) Then
-            file1 = Application.StartupPath & "\Data\" & SettingsFileName
-            If Not File.Exists(file1) Then
-                file1 = Path.GetDirectoryName(Application.StartupPath) & "\Data\" & SettingsFileName
-                If Not File.Exists(file1) Then
-                    file1 = Path.GetDirectoryName(Application.StartupPath) '2つ上にも
-                    file1 = Path.GetDirectoryName(file1) & "\Data\" & SettingsFileName
-                    If Not File.Exists(file1) Then
+        Dim settingsPath As String = Application.StartupPath & "\" & SettingsFileName
+        If Not File.Exists(settingsPath) Then
+            settingsPath = Application.StartupPath & "\Data\" & SettingsFileName
+            If Not File.Exists(settingsPath) Then
+                settingsPath = Path.GetDirectoryName(Application.StartupPath) & "\Data\" & SettingsFileName
+                If Not File.Exists(settingsPath) Then
+                    settingsPath = Path.GetDirectoryName(Application.StartupPath) '2つ上にも
+                    settingsPath = Path.GetDirectoryName(settingsPath) & "\Data\" & SettingsFileName
+                    If Not File.Exists(settingsPath) Then
                         MsgBox(SettingsFileName & " が見つかりません")
                         ' End stops the process, so nothing below runs when the file is missing.
                         Call ExitApplication()
@@ -383,49 +383,49 @@ non_bitmap:
             End If
         End If
 
-        Dim du_setting As String = file1
-        Dim FnA As Integer = FreeFile()
+        Dim du_setting As String = settingsPath
+        Dim fileNumber As Integer = FreeFile()
 
         Try
-            FileOpen(FnA, du_setting, OpenMode.Input)
+            FileOpen(fileNumber, du_setting, OpenMode.Input)
         Catch ex As Exception
             Exit Sub
         End Try
-        Dim tunnne_daisuki(50) As String
-        Dim gyou_kazu As Integer = 0
+        Dim lines(50) As String
+        Dim lineCount As Integer = 0
         ' Reads at most 50 lines. An exception at end of file stops the loop early.
-        For tunn = 1 To 50
+        For lineIndex = 1 To 50
             Try
-                tunnne_daisuki(tunn) = LineInput(FnA)
-                gyou_kazu += 1
+                lines(lineIndex) = LineInput(fileNumber)
+                lineCount += 1
             Catch ex As Exception
-                tunn = 10000
+                lineIndex = 10000
             End Try
         Next
-        FileClose(FnA)
+        FileClose(fileNumber)
 
-        For mrcenn = 1 To gyou_kazu
-            Dim chika As String = tunnne_daisuki(mrcenn) ' 1行ずつ読み込み
+        For lineIndex = 1 To lineCount
+            Dim line As String = lines(lineIndex) ' 1行ずつ読み込み
 
 
-            If chika <> "" Then
+            If line <> "" Then
 
-                Dim kokepos As Integer = 0
-                For tera = 1 To Len(chika)
-                    Dim futen As String = Mid(chika, tera, 1)
-                    If futen = "=" Then
-                        kokepos = tera
-                        tera = 10000
+                Dim equalsPos As Integer = 0
+                For charIndex = 1 To Len(line)
+                    Dim ch As String = Mid(line, charIndex, 1)
+                    If ch = "=" Then
+                        equalsPos = charIndex
+                        charIndex = 10000
                     End If
                 Next
 
-                If kokepos = 0 Then Continue For
-                Dim nomo1 As String = Mid(chika, 1, kokepos - 1)
-                ' The value is everything after the first "=". Example: "a=bc" gives kokepos 2 and
+                If equalsPos = 0 Then Continue For
+                Dim key As String = Mid(line, 1, equalsPos - 1)
+                ' The value is everything after the first "=". Example: "a=bc" gives equalsPos 2 and
                 ' a value of "bc".
-                Dim hay2 As String = Mid(chika, kokepos + 1, Len(chika) - kokepos + 1 - 1)
+                Dim value As String = Mid(line, equalsPos + 1, Len(line) - equalsPos + 1 - 1)
 
-                Select Case nomo1
+                Select Case key
                     Case "拡大限界サイズX"
                     Case "拡大限界サイズY"
                     Case "保存限界サイズX"
@@ -434,7 +434,7 @@ non_bitmap:
                     ' Only the extension key is acted on. The other keys are accepted and ignored.
                     Case "認識拡張子"
 
-                        ParseExtensionFilter(hay2)
+                        ParseExtensionFilter(value)
 
                 End Select
 
@@ -447,54 +447,54 @@ non_bitmap:
         End If
 
     End Sub
-    Private Sub ParseExtensionFilter(ByVal hay As String)
+    Private Sub ParseExtensionFilter(ByVal extensionList As String)
         ' Values of three characters or fewer are ignored, leaving the previous list.
-        If Len(hay) <= 3 Then Exit Sub
-        Dim unn As Integer = 0
-        For tyt = 1 To Len(hay)
-            Dim biiku As String = Mid(hay, tyt, 1)
-            If biiku = "*" Then
-                unn += 1
+        If Len(extensionList) <= 3 Then Exit Sub
+        Dim starCount As Integer = 0
+        For charIndex = 1 To Len(extensionList)
+            Dim ch As String = Mid(extensionList, charIndex, 1)
+            If ch = "*" Then
+                starCount += 1
             End If
         Next
-        If unn = 0 Then Exit Sub
-        Dim sttr_songwriter As Integer = 0
+        If starCount = 0 Then Exit Sub
+        Dim entryCount As Integer = 0
         ' Sized by the count of "*". Index 0 stays unused. Example: "*.png;*.jpg;" gives
         ' ColorNames(1)=".png" and ColorNames(2)=".jpg".
-        ColorNames = New String(unn) {}
-        Dim ippai As String = ""
-        For tyt = 1 To Len(hay)
-            Dim biiku As String = Mid(hay, tyt, 1)
-            If biiku = "*" Then
-                sttr_songwriter += 1
-                ippai = ""
-            ElseIf biiku = ";" Then
-                ColorNames(sttr_songwriter) = ippai
+        ColorNames = New String(starCount) {}
+        Dim entry As String = ""
+        For charIndex = 1 To Len(extensionList)
+            Dim ch As String = Mid(extensionList, charIndex, 1)
+            If ch = "*" Then
+                entryCount += 1
+                entry = ""
+            ElseIf ch = ";" Then
+                ColorNames(entryCount) = entry
             Else
-                ippai = ippai & biiku
+                entry = entry & ch
             End If
         Next
-        If sttr_songwriter > 0 AndAlso ColorNames(sttr_songwriter) Is Nothing Then ColorNames(sttr_songwriter) = ippai
+        If entryCount > 0 AndAlso ColorNames(entryCount) Is Nothing Then ColorNames(entryCount) = entry
 
         ' AppTitle is rebuilt in normalised "*ext;" form and also marks that a list was loaded.
         AppTitle = ""
-        For tyt = 1 To sttr_songwriter
-            AppTitle = AppTitle & "*" & ColorNames(tyt) & ";"
+        For i = 1 To entryCount
+            AppTitle = AppTitle & "*" & ColorNames(i) & ";"
         Next
-        ippai = AppTitle & vbCrLf
-        For tyt = 1 To sttr_songwriter
-            ippai = ippai & ColorNames(tyt) & vbCrLf
+        entry = AppTitle & vbCrLf
+        For i = 1 To entryCount
+            entry = entry & ColorNames(i) & vbCrLf
         Next
 
     End Sub
-    Public Function IsExtensionAllowed(ByVal shuuki) As Boolean
+    Public Function IsExtensionAllowed(ByVal pathOrExtension) As Boolean
         ' Only a path with a drive letter, such as "C:\x\y.PNG", is reduced to its extension, and
         ' under Mono a path from the root ("/x/y.PNG"). Other input is compared as given, ignoring case.
-        If Mid(shuuki, 1, 1) <> "." AndAlso (Mid(shuuki, 2, 2) = ":\" OrElse Mid(shuuki, 1, 1) = "/") Then
-            shuuki = Path.GetExtension(shuuki)
+        If Mid(pathOrExtension, 1, 1) <> "." AndAlso (Mid(pathOrExtension, 2, 2) = ":\" OrElse Mid(pathOrExtension, 1, 1) = "/") Then
+            pathOrExtension = Path.GetExtension(pathOrExtension)
         End If
-        For rop = 1 To ColorNames.Length - 1
-            If ColorNames(rop).ToLower = shuuki.tolower Then
+        For i = 1 To ColorNames.Length - 1
+            If ColorNames(i).ToLower = pathOrExtension.tolower Then
                 Return True
             End If
         Next
