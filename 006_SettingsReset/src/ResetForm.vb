@@ -219,7 +219,6 @@ ForceDelete:
             My.Computer.FileSystem.DeleteDirectory( _
                  fp_path, FileIO.DeleteDirectoryOption.DeleteAllContents)
         Catch ex As Exception
-            Dim Number_dei As Integer = 0
             System.Threading.Thread.Sleep(500)
             ck = ck + 1
             ' Six attempts 500 ms apart, about 3 seconds. After that the program ends, so every
@@ -282,7 +281,6 @@ ForceDelete:
     ''' </summary>
     Private Sub Func_Shortcut_Delete(ByVal f_name As String)
         Dim fp_path As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\"
-        Dim chStr_ext As String = "ステンドグラス8.lnk"
         Dim linkPath As String = fp_path & f_name & ".lnk"
         If System.IO.File.Exists(linkPath) Then
             System.IO.File.Delete(linkPath)
@@ -463,7 +461,6 @@ ForceDelete:
         For c = 1 To 2
             Dim iconFolder As String = fp_deskTop & "\半透明ViewerIcons"
             If c = 1 Then iconFolder &= "\短切色々"
-            Dim max As Integer = 5
             If System.IO.Directory.Exists(iconFolder) Then
                 Dim files As String() = Directory.GetFiles(iconFolder)
                 Dim i As Integer
@@ -504,12 +501,9 @@ ForceDelete:
         ' binding.
         Dim wsh As Object = CreateObject("WScript.Shell")
         Dim sc As Object
-        Dim sc_target As Object
-        Dim Target2 As String = Target
         Dim i As Integer
-        sc = wsh.createshortcut(Target2)
-        sc_target = sc.targetpath
-        Shortcuts_path = sc_target
+        sc = wsh.createshortcut(Target)
+        Shortcuts_path = sc.targetpath
         count = False
         ' count is True when the target exists as either a file or a folder.
         If System.IO.File.Exists(Shortcuts_path) = True Then
@@ -701,7 +695,6 @@ ForceDelete:
                 Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
             End If
         Catch ex As Exception
-            Dim err As Integer = 0
         End Try
     End Sub
     Private Sub Func_SearchDriveRecord()
@@ -766,17 +759,14 @@ ForceDelete:
                     My.Computer.FileSystem.DeleteDirectory( _
                     fp_Record, FileIO.DeleteDirectoryOption.DeleteAllContents)
                 Catch ex As Exception
-                    Dim Number_dei As Integer = 0
                 End Try
             End If
-            Dim WinDriveName As String = Path.GetFileName(fp_drive)
             If System.IO.Directory.Exists(fp_drive) Then
                 Record情報Lock_CLS_DEL(fp_drive)
                 Try
                     My.Computer.FileSystem.DeleteDirectory( _
                     fp_drive, FileIO.DeleteDirectoryOption.DeleteAllContents)
                 Catch ex As Exception
-                    Dim Number_dei As Integer = 0
                 End Try
             End If
         Next
