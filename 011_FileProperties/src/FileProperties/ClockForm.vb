@@ -194,10 +194,10 @@ Partial Public Class ClockForm
         Me.Show()
         Me.Show()
 
-        Dim smallDisplay As New MiniClockForm
+        Dim startupCheck As New MiniClockForm
 
         ' ShowDialog is modal, so ClockForm_Load does not return until MiniClockForm closes.
-        smallDisplay.ShowDialog()
+        startupCheck.ShowDialog()
 
     End Sub
 
