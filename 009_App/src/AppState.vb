@@ -42,53 +42,53 @@ Module AppState
     End Structure
 
     Public Structure ExecutionRecord
+        Dim ExeName As String
+        Dim FileDisplayName As String
         Dim ExePath As String
-        Dim WindowTitle As String
-        Dim FolderPath As String
-        Dim ParentFolder As String
-        Dim TargetFile As String
-        Dim Parameters As String
+        Dim FilePath As String
+        Dim FrontSwitch As String
+        Dim BackSwitch As String
         Dim Category As String
         Dim Suffix As String
         Dim Extension As String
         Dim Label As String
         Dim IsFolder As Boolean
         Dim IsTemporary As Boolean
-        Dim GroupId As Integer
-        Dim Priority As Integer
-        Dim LinkIndex As Integer
-        Dim TargetIndex As Integer
+        Dim ExeIndex As Integer
+        Dim FileIndex As Integer
+        Dim FrontSwitchIndex As Integer
+        Dim BackSwitchIndex As Integer
         Dim Key As String
-        Dim Flags As Byte
-        Dim IsActiveRecord As Boolean
+        Dim Second As Byte
+        Dim IsPinned As Boolean
         Dim StartDelay As Integer
         Dim EndDelay As Integer
         Dim Repeat As Integer
         Dim IsLooping As Boolean
-        Dim IsMuted As Boolean
+        Dim IsEnabled As Boolean
         Dim StartTime As DateTime
         Dim EndTime As DateTime
         Dim IsPaused As Boolean
-        Dim IsStopped As Boolean
+        Dim IsStartup As Boolean
         Dim IsQueued As Boolean
         Dim IsRunningRecord As Boolean
         Dim IsDisabled As Boolean
-        Dim Rank As Integer
-        Dim Depth As Integer
+        Dim Hour As Integer
+        Dim Minute As Integer
         Dim Caption As String
         Dim Source As String
         Dim Count As Integer
         Dim IsSaved As Boolean
         Dim IsChecked As Boolean
-        Dim Comment As String
-        Dim Remark As String
+        Dim FrontLabel As String
+        Dim BackLabel As String
         Dim Size As Long
         Dim Thumbnail As Bitmap
         Dim ThumbnailLarge As Bitmap
-        Dim Tooltip As String
-        Dim Footer As String
-        Dim IconKey As String
-        Dim Hint As String
+        Dim MappedExePath As String
+        Dim MappedFilePath As String
+        Dim MappedFrontSwitch As String
+        Dim MappedBackSwitch As String
         Dim IsFavorite As Boolean
     End Structure
 
@@ -171,7 +171,7 @@ Module AppState
     Public SourcePc As LinkRecord
     Public DestinationPc As LinkRecord
     ''' <summary>
-    ''' Compared with ExecutionRecord.FolderPath in AssignLinkTargets to find the player
+    ''' Compared with ExecutionRecord.ExePath in AssignLinkTargets to find the player
     ''' program's group; InternetExplorerPath does the same for the web program.
     ''' </summary>
     Public MediaPlayerPath As String
@@ -486,14 +486,14 @@ Public Class ExtensionTable
             End If
         Next
 
-        ' Each execution record votes its GroupId onto the entries at its LinkIndex and
-        ' TargetIndex. The first vote sets TypeIndex, and a differing later vote turns it to
+        ' Each execution record votes its ExeIndex onto the entries at its FrontSwitchIndex and
+        ' BackSwitchIndex. The first vote sets TypeIndex, and a differing later vote turns it to
         ' -1, which no later vote clears. Both indexes must lie within LinkEntries.
         For i As Integer = 0 To AppState.ExecutionRecords.Length - 1
             With AppState.ExecutionRecords(i)
-                groupId = .GroupId
-                linkIndex = .LinkIndex
-                targetIndex = .TargetIndex
+                groupId = .ExeIndex
+                linkIndex = .FrontSwitchIndex
+                targetIndex = .BackSwitchIndex
                 linkedPath = AppState.LinkEntries(linkIndex).SourcePath
                 If linkedPath <> "" Then
                     currentType = AppState.LinkEntries(linkIndex).TypeIndex
@@ -512,10 +512,10 @@ Public Class ExtensionTable
                         AppState.LinkEntries(targetIndex).TypeIndex = -1
                     End If
                 End If
-                ' The player and web programs are the groups of records whose FolderPath
+                ' The player and web programs are the groups of records whose ExePath
                 ' equals MediaPlayerPath or InternetExplorerPath. The last matching record wins, and
                 ' 0 is left if none matches.
-                folderPath = .FolderPath
+                folderPath = .ExePath
                 If folderPath = AppState.MediaPlayerPath Then
                     playerIndex = groupId
                 ElseIf folderPath = AppState.InternetExplorerPath Then

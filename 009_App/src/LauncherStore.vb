@@ -812,22 +812,22 @@ j:
                 ' keeps its earlier contents.
                 ReDim Preserve ExecutionRecords(myCount)
                 With ExecutionRecords(myCount)
-                    .IsMuted = recordMode
-                    .GroupId = exeFile
-                    .Priority = wKBN
-                    .LinkIndex = subFolder
-                    .TargetIndex = recordFolder
+                    .IsEnabled = recordMode
+                    .ExeIndex = exeFile
+                    .FileIndex = wKBN
+                    .FrontSwitchIndex = subFolder
+                    .BackSwitchIndex = recordFolder
                     ' CByte throws for values above 255 or below 0, which ends loading through the
                     ' Catch with IsBusy set.
-                    .Flags = CByte(mySecond)
+                    .Second = CByte(mySecond)
                     .StartDelay = myLoop
                     .EndDelay = serial
                     .Repeat = mySize
                     .Key = myNow
-                    .IsActiveRecord = addLoop0
-                    .IsStopped = addLoop1
-                    .Rank = myHour
-                    .Depth = myMinute
+                    .IsPinned = addLoop0
+                    .IsStartup = addLoop1
+                    .Hour = myHour
+                    .Minute = myMinute
                 End With
 
                 CounterA = exeFile
@@ -836,40 +836,40 @@ j:
                 FileCount = recordFolder
 
                 With ExecutionRecords(recordIndex)
-                    .FolderPath = ProgramItems(CounterA).FileName
-                    .ExePath = ProgramItems(CounterA).DisplayName
-                    .ParentFolder = FileItems(CounterB).FileName
-                    .WindowTitle = FileItems(CounterB).DisplayName
-                    .LinkIndex = ExeCount
-                    .TargetFile = LinkEntries(ExeCount).SourcePath
-                    .TargetIndex = FileCount
-                    .Parameters = LinkEntries(FileCount).SourcePath
-                    .Comment = LinkEntries(ExeCount).ArgumentText
-                    .Remark = LinkEntries(FileCount).ArgumentText
+                    .ExePath = ProgramItems(CounterA).FileName
+                    .ExeName = ProgramItems(CounterA).DisplayName
+                    .FilePath = FileItems(CounterB).FileName
+                    .FileDisplayName = FileItems(CounterB).DisplayName
+                    .FrontSwitchIndex = ExeCount
+                    .FrontSwitch = LinkEntries(ExeCount).SourcePath
+                    .BackSwitchIndex = FileCount
+                    .BackSwitch = LinkEntries(FileCount).SourcePath
+                    .FrontLabel = LinkEntries(ExeCount).ArgumentText
+                    .BackLabel = LinkEntries(FileCount).ArgumentText
 
                     ' IsLooping stays True unless three things hold: the program file is missing,
                     ' the parent is neither a file nor a folder, and both names are non-empty. In
-                    ' that case IsMuted is also cleared.
+                    ' that case IsEnabled is also cleared.
                     .IsLooping = True
 
-                    Dim mdn1 As String = .FolderPath
-                    Dim mdn2 As String = .ParentFolder
-                    If IO.File.Exists(.FolderPath) = False Then
-                        If IO.File.Exists(.ParentFolder) = False And IO.Directory.Exists(.ParentFolder) = False Then
+                    Dim mdn1 As String = .ExePath
+                    Dim mdn2 As String = .FilePath
+                    If IO.File.Exists(.ExePath) = False Then
+                        If IO.File.Exists(.FilePath) = False And IO.Directory.Exists(.FilePath) = False Then
                             If mdn1 <> "" And mdn2 <> "" Then
                                 .IsLooping = False
-                                .IsMuted = False
+                                .IsEnabled = False
                             End If
                         End If
 
                     End If
 
-                    If .TargetFile = "" And .Parameters = "" Then
+                    If .FrontSwitch = "" And .BackSwitch = "" Then
                     ElseIf mdn1 = "" And mdn2 = "" Then
                         .IsLooping = True
                     End If
 
-                    ' True only when ParentFolder is an existing folder, not a file.
+                    ' True only when FilePath is an existing folder, not a file.
                     If System.IO.Directory.Exists(mdn2) Then
                         .IsQueued = True
                     Else
@@ -913,22 +913,22 @@ j:
                 Dim ssa As String
                 With ExecutionRecords(i)
                     ' A label line only; the loader reads it just to test for END.
-                    ssa = i & "  " & .ExePath
+                    ssa = i & "  " & .ExeName
                     sw.WriteLine(ssa)
-                    Dim b As Boolean = .IsMuted
+                    Dim b As Boolean = .IsEnabled
                     sw.WriteLine(b)
-                    Dim c As Integer = .GroupId
+                    Dim c As Integer = .ExeIndex
                     sw.WriteLine(c)
-                    Dim d As Integer = .Priority
+                    Dim d As Integer = .FileIndex
                     sw.WriteLine(d)
-                    Dim wKBNType As Integer = .LinkIndex
+                    Dim wKBNType As Integer = .FrontSwitchIndex
                     sw.WriteLine(wKBNType)
-                    Dim wKBNGO As Integer = .TargetIndex
+                    Dim wKBNGO As Integer = .BackSwitchIndex
                     sw.WriteLine(wKBNGO)
 
-                    Dim second As Integer = .Flags
-                    Dim hour As Integer = .Rank
-                    Dim minute As Integer = .Depth
+                    Dim second As Integer = .Second
+                    Dim hour As Integer = .Hour
+                    Dim minute As Integer = .Minute
                     ' Each part is padded to two digits and cut to its last two, so 5 gives "05"
                     ' and 123 gives "23".
                     Dim ss As String = Right("00" & CStr(hour), 2) & "/" & Right("00" & CStr(minute), 2) & "/" & Right("00" & CStr(second), 2)
@@ -945,10 +945,10 @@ j:
                     Dim aa As String = .Key
                     sw.WriteLine(aa)
 
-                    Dim g As Boolean = .IsActiveRecord
+                    Dim g As Boolean = .IsPinned
                     sw.WriteLine(g)
 
-                    Dim h As Boolean = .IsStopped
+                    Dim h As Boolean = .IsStartup
                     sw.WriteLine(h)
 
                 End With

@@ -31,15 +31,15 @@ Partial Public Class MainForm
 
             writer.WriteLine(CountS)
 
-            writer.WriteLine(AppState.ExecutionRecords(k).ExePath)
+            writer.WriteLine(AppState.ExecutionRecords(k).ExeName)
 
             Dim enabledFlag As Boolean
 
-            enabledFlag = AppState.ExecutionRecords(k).IsMuted
+            enabledFlag = AppState.ExecutionRecords(k).IsEnabled
             writer.WriteLine(enabledFlag)
 
             Dim wb As Integer
-            wb = AppState.ExecutionRecords(k).GroupId
+            wb = AppState.ExecutionRecords(k).ExeIndex
             Dim wa As Integer = 0
             ' Any failed lookup, such as an index outside ProgramItems, writes number 0.
             Try
@@ -49,32 +49,31 @@ Partial Public Class MainForm
             End Try
 
             Dim groupName As String
-            groupName = AppState.ExecutionRecords(k).FolderPath
+            groupName = AppState.ExecutionRecords(k).ExePath
 
             writer.WriteLine(groupName & "/" & wa)
 
             Dim title As String
-            title = AppState.ExecutionRecords(k).ParentFolder
+            title = AppState.ExecutionRecords(k).FilePath
 
             writer.WriteLine(title)
 
             Dim folderType As String
             Dim relativePath As String
 
-            folderType = AppState.ExecutionRecords(k).TargetFile
+            folderType = AppState.ExecutionRecords(k).FrontSwitch
             writer.WriteLine(folderType)
 
-            relativePath = AppState.ExecutionRecords(k).Parameters
+            relativePath = AppState.ExecutionRecords(k).BackSwitch
             writer.WriteLine(relativePath)
 
             Dim wTime As String
             Dim wDay As String
             Dim wn As Integer
             Dim wd As Integer
-            wn = AppState.ExecutionRecords(k).Flags
-            ' Each part keeps its last two digits: month 3 gives "03", and a four-digit year keeps
-            ' only its last two.
-            wDay = Strings.Right("00" & AppState.ExecutionRecords(k).Rank, 2) & "/" & Strings.Right("00" & AppState.ExecutionRecords(k).Depth, 2) & "/" & Strings.Right("00" & wn, 2)
+            wn = AppState.ExecutionRecords(k).Second
+            ' Each part keeps its last two digits: hour 3 gives "03", and 123 keeps only "23".
+            wDay = Strings.Right("00" & AppState.ExecutionRecords(k).Hour, 2) & "/" & Strings.Right("00" & AppState.ExecutionRecords(k).Minute, 2) & "/" & Strings.Right("00" & wn, 2)
             writer.WriteLine(wDay)
 
             Dim wq As Integer
@@ -83,11 +82,11 @@ Partial Public Class MainForm
             writer.WriteLine(wTime)
 
             Dim finishedFlag As Boolean
-            finishedFlag = AppState.ExecutionRecords(k).IsStopped
+            finishedFlag = AppState.ExecutionRecords(k).IsStartup
             writer.WriteLine(finishedFlag)
             '起動年、月の作成
 
-            If AppState.ExecutionRecords(k).Rank <> 0 Or AppState.ExecutionRecords(k).Depth <> 0 Then
+            If AppState.ExecutionRecords(k).Hour <> 0 Or AppState.ExecutionRecords(k).Minute <> 0 Then
                 wd = 0
             End If
 

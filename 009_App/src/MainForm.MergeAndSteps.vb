@@ -23,10 +23,10 @@ Partial Public Class MainForm
         End If
 
         Dim recordIndex As Integer
-        ' All current records start unmuted, so any record left unmatched by the loop below ends
-        ' up unmuted.
+        ' All current records start disabled, so any record left unmatched by the loop below ends
+        ' up disabled.
         For recordIndex = 0 To AppState.ExecutionRecords.Length - 1
-            AppState.ExecutionRecords(recordIndex).IsMuted = False
+            AppState.ExecutionRecords(recordIndex).IsEnabled = False
         Next
         Report = ""
         AddExeEntries()
@@ -45,20 +45,20 @@ Partial Public Class MainForm
         keptCount = 0
 
         Dim backupIndex As Integer
-        Dim exePath, folderPath, targetFile, parameters As String
-        Dim flagsText As String
+        Dim exePath, filePath, frontSwitch, backSwitch As String
+        Dim secondText As String
         Dim extension As String
-        Dim startDelayText, endDelayText, repeatText, rankText, depthText As String
-        Dim isMuted As Boolean
+        Dim startDelayText, endDelayText, repeatText, hourText, minuteText As String
+        Dim isEnabled As Boolean
         For backupIndex = 0 To AppState.BackupExecutionRecords.Length - 1
-            exePath = AppState.BackupExecutionRecords(backupIndex).Tooltip
-            folderPath = AppState.BackupExecutionRecords(backupIndex).Footer
-            targetFile = AppState.BackupExecutionRecords(backupIndex).IconKey
-            parameters = AppState.BackupExecutionRecords(backupIndex).Hint
-            extension = Path.GetExtension(folderPath)
+            exePath = AppState.BackupExecutionRecords(backupIndex).MappedExePath
+            filePath = AppState.BackupExecutionRecords(backupIndex).MappedFilePath
+            frontSwitch = AppState.BackupExecutionRecords(backupIndex).MappedFrontSwitch
+            backSwitch = AppState.BackupExecutionRecords(backupIndex).MappedBackSwitch
+            extension = Path.GetExtension(filePath)
 
             ' A backup record with all four path fields empty is skipped rather than copied.
-            If exePath = "" And folderPath = "" And targetFile = "" And parameters = "" Then
+            If exePath = "" And filePath = "" And frontSwitch = "" And backSwitch = "" Then
                 Continue For
             End If
 
@@ -70,35 +70,35 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If folderPath <> "" Then
-                If File.Exists(folderPath) = False Then
-                    If Directory.Exists(folderPath) = False Then
+            If filePath <> "" Then
+                If File.Exists(filePath) = False Then
+                    If Directory.Exists(filePath) = False Then
                         GoTo L04
                     End If
                 End If
             End If
 
-            flagsText = AppState.BackupExecutionRecords(backupIndex).Flags
+            secondText = AppState.BackupExecutionRecords(backupIndex).Second
             startDelayText = AppState.BackupExecutionRecords(backupIndex).StartDelay
             endDelayText = AppState.BackupExecutionRecords(backupIndex).EndDelay
             repeatText = AppState.BackupExecutionRecords(backupIndex).Repeat
-            rankText = AppState.BackupExecutionRecords(backupIndex).Rank
-            depthText = AppState.BackupExecutionRecords(backupIndex).Depth
-            isMuted = AppState.BackupExecutionRecords(backupIndex).IsMuted
+            hourText = AppState.BackupExecutionRecords(backupIndex).Hour
+            minuteText = AppState.BackupExecutionRecords(backupIndex).Minute
+            isEnabled = AppState.BackupExecutionRecords(backupIndex).IsEnabled
 
             Dim baseName As String
             baseName = Path.GetFileNameWithoutExtension(exePath)
-            ' A record whose exe or folder base name is "dummy" (any case) is always added
-            ' unmuted.
+            ' A record whose exe or file base name is "dummy" (any case) is always added
+            ' disabled.
             If baseName <> "" Then
                 If baseName.ToLower() = "dummy" Then
-                    isMuted = False
+                    isEnabled = False
                 End If
             End If
-            baseName = Path.GetFileNameWithoutExtension(folderPath)
+            baseName = Path.GetFileNameWithoutExtension(filePath)
             If baseName <> "" Then
                 If baseName.ToLower() = "dummy" Then
-                    isMuted = False
+                    isEnabled = False
                 End If
             End If
 
@@ -132,24 +132,24 @@ Partial Public Class MainForm
             For candidateIndex = 0 To AppState.ExecutionRecords.Length - 1
 
                 pathMatches = False
-                If AppState.ExecutionRecords(candidateIndex).FolderPath = exePath Then pathMatches = True
-                If mappedExePath <> "" AndAlso AppState.ExecutionRecords(candidateIndex).FolderPath = mappedExePath Then pathMatches = True
+                If AppState.ExecutionRecords(candidateIndex).ExePath = exePath Then pathMatches = True
+                If mappedExePath <> "" AndAlso AppState.ExecutionRecords(candidateIndex).ExePath = mappedExePath Then pathMatches = True
                 With AppState.ExecutionRecords(candidateIndex)
                     If pathMatches = True Then
                         ' Appending a space before lowercasing lets a Nothing field compare equal
                         ' to an empty one, and keeps ToLower from being called on Nothing.
-                        If (.ParentFolder & " ").ToLower() = (folderPath & " ").ToLower() Then
-                            If (.TargetFile & " ").ToLower() = (targetFile & " ").ToLower() Then
-                                If (.Parameters & " ").ToLower() = (parameters & " ").ToLower() Then
+                        If (.FilePath & " ").ToLower() = (filePath & " ").ToLower() Then
+                            If (.FrontSwitch & " ").ToLower() = (frontSwitch & " ").ToLower() Then
+                                If (.BackSwitch & " ").ToLower() = (backSwitch & " ").ToLower() Then
 
                                     ' Besides the paths, a record counts as the same only when all
                                     ' six timing and ordering fields are equal.
-                                    If .Flags = flagsText Then
+                                    If .Second = secondText Then
                                         If .StartDelay = startDelayText Then
                                             If .EndDelay = endDelayText Then
                                                 If .Repeat = repeatText Then
-                                                    If .Rank = rankText Then
-                                                        If .Depth = depthText Then
+                                                    If .Hour = hourText Then
+                                                        If .Minute = minuteText Then
                                                             matched = True
                                                             matchIndex = candidateIndex
                                                         End If
@@ -170,29 +170,29 @@ Partial Public Class MainForm
                 Dim lastIndex As Integer
                 lastIndex = AppState.ExecutionRecords.Length - 1
                 ' An unmatched record is appended as a favourite. Key takes the extension of
-                ' folderPath, not of the exe.
+                ' filePath, not of the exe.
                 ReDim Preserve AppState.ExecutionRecords(lastIndex + 1)
                 With AppState.ExecutionRecords(lastIndex + 1)
-                    .FolderPath = exePath
-                    .ParentFolder = folderPath
+                    .ExePath = exePath
+                    .FilePath = filePath
                     .Key = extension
-                    .TargetFile = targetFile
-                    .Parameters = parameters
-                    .Flags = flagsText
+                    .FrontSwitch = frontSwitch
+                    .BackSwitch = backSwitch
+                    .Second = secondText
                     .StartDelay = startDelayText
                     .EndDelay = endDelayText
                     .Repeat = repeatText
-                    .Rank = rankText
-                    .Depth = depthText
+                    .Hour = hourText
+                    .Minute = minuteText
                     .IsFavorite = True
-                    .IsMuted = isMuted
-                    .IsStopped = AppState.BackupExecutionRecords(backupIndex).IsStopped
+                    .IsEnabled = isEnabled
+                    .IsStartup = AppState.BackupExecutionRecords(backupIndex).IsStartup
                 End With
                 addedCount += 1
             Else
-                ' A matching record keeps all its fields except IsMuted, which takes the backup's
+                ' A matching record keeps all its fields except IsEnabled, which takes the backup's
                 ' value.
-                AppState.ExecutionRecords(matchIndex).IsMuted = isMuted
+                AppState.ExecutionRecords(matchIndex).IsEnabled = isEnabled
                 keptCount += 1
             End If
 
@@ -339,16 +339,16 @@ L02:
         ' afterwards would make them point at the wrong entries.
         For itemIndex = 0 To AppState.ExecutionRecords.Length - 1 Step 1
             checkExe = False
-            searchName = AppState.ExecutionRecords(itemIndex).FolderPath
+            searchName = AppState.ExecutionRecords(itemIndex).ExePath
             checkExe = True
             If checkExe = True Then
                 For entryIndex = 0 To AppState.ProgramItems.Length - 1 Step 1
                     itemName = AppState.ProgramItems(entryIndex).FileName
                     If searchName = itemName Then
-                        AppState.ExecutionRecords(itemIndex).GroupId = entryIndex
+                        AppState.ExecutionRecords(itemIndex).ExeIndex = entryIndex
                         ' Setting the loop variable past the end stops the search at the first
                         ' match. This works only while the list has at most 10001 entries. A
-                        ' record with no match keeps whatever GroupId it already had.
+                        ' record with no match keeps whatever ExeIndex it already had.
                         entryIndex = 10000
                     End If
                 Next
@@ -357,13 +357,13 @@ L02:
 
         For recordIndex = 0 To AppState.ExecutionRecords.Length - 1 Step 1
             checkItem = False
-            searchName = AppState.ExecutionRecords(recordIndex).ParentFolder
+            searchName = AppState.ExecutionRecords(recordIndex).FilePath
             checkItem = True
             If checkItem = True Then
                 For entryIndex = 0 To AppState.FileItems.Length - 1 Step 1
                     itemName = AppState.FileItems(entryIndex).FileName
                     If searchName = itemName Then
-                        AppState.ExecutionRecords(recordIndex).Priority = entryIndex
+                        AppState.ExecutionRecords(recordIndex).FileIndex = entryIndex
                         entryIndex = 10000
                     End If
                 Next
@@ -371,18 +371,18 @@ L02:
         Next
         For recordIndex = 0 To AppState.ExecutionRecords.Length - 1 Step 1
             checkItem = False
-            searchName = AppState.ExecutionRecords(recordIndex).TargetFile
+            searchName = AppState.ExecutionRecords(recordIndex).FrontSwitch
             checkItem = True
             If checkItem = True Then
-                ' LinkIndex takes only entries whose qb is True, and TargetIndex below only those
-                ' whose qb is False.
+                ' FrontSwitchIndex takes only front (前) entries, and BackSwitchIndex below only
+                ' back (後) ones.
                 For itemIndex = 0 To AppState.LinkEntries.Length - 1 Step 1
                     Dim linkName As String
                     Dim isExeLink As Boolean
                     linkName = AppState.LinkEntries(itemIndex).SourcePath
                     isExeLink = AppState.LinkEntries(itemIndex).IsResolved
                     If searchName = linkName And isExeLink = True Then
-                        AppState.ExecutionRecords(recordIndex).LinkIndex = itemIndex
+                        AppState.ExecutionRecords(recordIndex).FrontSwitchIndex = itemIndex
                         itemIndex = 10000
                     End If
                 Next
@@ -390,7 +390,7 @@ L02:
         Next
         For recordIndex = 0 To AppState.ExecutionRecords.Length - 1 Step 1
             checkItem = False
-            searchName = AppState.ExecutionRecords(recordIndex).Parameters
+            searchName = AppState.ExecutionRecords(recordIndex).BackSwitch
             checkItem = True
             If checkItem = True Then
                 For itemIndex = 0 To AppState.LinkEntries.Length - 1 Step 1
@@ -399,7 +399,7 @@ L02:
                     linkName = AppState.LinkEntries(itemIndex).SourcePath
                     isExeLink = AppState.LinkEntries(itemIndex).IsResolved
                     If searchName = linkName And isExeLink = False Then
-                        AppState.ExecutionRecords(recordIndex).TargetIndex = itemIndex
+                        AppState.ExecutionRecords(recordIndex).BackSwitchIndex = itemIndex
                         itemIndex = 10000
                     End If
                 Next
@@ -696,13 +696,13 @@ L02:
 
     Private Sub ResetRecordFlags()
 
-        ' Marks every current record muted and every backup record unmuted.
+        ' Marks every current record enabled and every backup record disabled.
         Dim recordIndex, backupIndex As Integer
         For recordIndex = 0 To AppState.ExecutionRecords.Length - 1 Step 1
-            AppState.ExecutionRecords(recordIndex).IsMuted = True
+            AppState.ExecutionRecords(recordIndex).IsEnabled = True
         Next
         For backupIndex = 0 To AppState.BackupExecutionRecords.Length - 1 Step 1
-            AppState.BackupExecutionRecords(backupIndex).IsMuted = False
+            AppState.BackupExecutionRecords(backupIndex).IsEnabled = False
         Next
 
     End Sub

@@ -137,10 +137,10 @@ Partial Public Class MainForm
 
             ' VB's = treats Nothing as "", so a record with no exe name follows the empty-name
             ' branches below.
-            targetExe = AppState.BackupExecutionRecords(i).FolderPath
-            targetFile = AppState.BackupExecutionRecords(i).ParentFolder
-            optLabel = AppState.BackupExecutionRecords(i).TargetFile
-            optLabelQ = AppState.BackupExecutionRecords(i).Parameters
+            targetExe = AppState.BackupExecutionRecords(i).ExePath
+            targetFile = AppState.BackupExecutionRecords(i).FilePath
+            optLabel = AppState.BackupExecutionRecords(i).FrontSwitch
+            optLabelQ = AppState.BackupExecutionRecords(i).BackSwitch
 
             exePath = ""
             filePath = ""
@@ -530,10 +530,10 @@ Partial Public Class MainForm
 
 
             '設定への書き込み
-            AppState.BackupExecutionRecords(i).Tooltip = exePath
-            AppState.BackupExecutionRecords(i).Footer = filePath
-            AppState.BackupExecutionRecords(i).IconKey = optPath
-            AppState.BackupExecutionRecords(i).Hint = optPathQ
+            AppState.BackupExecutionRecords(i).MappedExePath = exePath
+            AppState.BackupExecutionRecords(i).MappedFilePath = filePath
+            AppState.BackupExecutionRecords(i).MappedFrontSwitch = optPath
+            AppState.BackupExecutionRecords(i).MappedBackSwitch = optPathQ
 
 
         Next

@@ -559,7 +559,7 @@ Partial Public Class MainForm
         Dim isFront As Boolean, entryKey As String
         For i = 0 To AppState.ExecutionRecords.Length - 1
             'EXEファイル
-            recordPath = AppState.ExecutionRecords(i).FolderPath
+            recordPath = AppState.ExecutionRecords(i).ExePath
             If recordPath <> "" Then
                 For j = 0 To AppState.ProgramItems.Length - 1 Step 1
                     itemPath = AppState.ProgramItems(j).FileName
@@ -571,7 +571,7 @@ Partial Public Class MainForm
                 Next
             End If
             '通常ファイル
-            recordPath = AppState.ExecutionRecords(i).ParentFolder
+            recordPath = AppState.ExecutionRecords(i).FilePath
             If recordPath <> "" Then
                 For k = 0 To AppState.FileItems.Length - 1 Step 1
                     filePath = AppState.FileItems(k).FileName
@@ -584,8 +584,8 @@ Partial Public Class MainForm
             End If
 
             'Switch
-            frontKey = AppState.ExecutionRecords(i).TargetFile
-            backKey = AppState.ExecutionRecords(i).Parameters
+            frontKey = AppState.ExecutionRecords(i).FrontSwitch
+            backKey = AppState.ExecutionRecords(i).BackSwitch
             For o = 0 To AppState.LinkEntries.Length - 1 Step 1
                 isFront = AppState.LinkEntries(o).IsResolved
                 entryKey = AppState.LinkEntries(o).SourcePath

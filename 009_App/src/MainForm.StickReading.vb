@@ -396,9 +396,9 @@ Partial Public Class MainForm
             If Line Is Nothing Then Exit Do
             ReDim Preserve AppState.BackupExecutionRecords(addr)  '読み込み場所番号までの配列の数をリサイズする
             Line = objReader.ReadLine
-            AppState.BackupExecutionRecords(apt).ExePath = Line
+            AppState.BackupExecutionRecords(apt).ExeName = Line
             Dim us As Boolean = CBool(objReader.ReadLine)
-            AppState.BackupExecutionRecords(apt).IsMuted = us
+            AppState.BackupExecutionRecords(apt).IsEnabled = us
             Dim dt As Integer = 0
             Line = objReader.ReadLine
             Dim rr As String
@@ -422,21 +422,21 @@ Partial Public Class MainForm
                 Next
             End If
             Dim ky As String = Line
-            AppState.BackupExecutionRecords(apt).FolderPath = ky
+            AppState.BackupExecutionRecords(apt).ExePath = ky
 
             Line = objReader.ReadLine
-            AppState.BackupExecutionRecords(apt).ParentFolder = Line
+            AppState.BackupExecutionRecords(apt).FilePath = Line
             Dim y As String
             y = objReader.ReadLine
-            AppState.BackupExecutionRecords(apt).TargetFile = y
+            AppState.BackupExecutionRecords(apt).FrontSwitch = y
             Line = objReader.ReadLine
-            AppState.BackupExecutionRecords(apt).Parameters = Line
+            AppState.BackupExecutionRecords(apt).BackSwitch = Line
             Dim u As String
             u = objReader.ReadLine
             Dim o As Integer = 0, h As Integer = 0, m As Integer
             ' A value longer than 4 characters is read at fixed positions 1-2, 4-5 and 7-8 into
-            ' Rank, Depth and Flags, so "01:02:03" gives 1, 2 and 3. A shorter value goes wholly
-            ' into Flags, with Rank and Depth left at 0.
+            ' Hour, Minute and Second, so "01:02:03" gives 1, 2 and 3. A shorter value goes wholly
+            ' into Second, with Hour and Minute left at 0.
             If Len(u) > 4 Then
                 o = Val(Mid(u, 1, 2))
                 h = Val(Mid(u, 4, 2))
@@ -446,10 +446,10 @@ Partial Public Class MainForm
             End If
 
             '秒のみの場合
-            AppState.BackupExecutionRecords(apt).Flags = m
+            AppState.BackupExecutionRecords(apt).Second = m
 
-            AppState.BackupExecutionRecords(apt).Rank = o
-            AppState.BackupExecutionRecords(apt).Depth = h
+            AppState.BackupExecutionRecords(apt).Hour = o
+            AppState.BackupExecutionRecords(apt).Minute = h
             Dim ss As String
             ss = objReader.ReadLine
             Dim o3, h3, m3 As Integer
@@ -463,7 +463,7 @@ Partial Public Class MainForm
             AppState.BackupExecutionRecords(apt).Repeat = m3
             Line = objReader.ReadLine
             Dim bk As Boolean = CBool(Line)      'exeが構成ファイルなら真 ( または例外ファイル)
-            AppState.BackupExecutionRecords(apt).IsStopped = bk
+            AppState.BackupExecutionRecords(apt).IsStartup = bk
             apt = apt + 1
             If apt > 10000 Then Exit Do    '規定ファイル数
         Loop
