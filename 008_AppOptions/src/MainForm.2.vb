@@ -255,12 +255,12 @@ Partial Public Class MainForm
     Private Sub LoadTimerSettings()
 
         _shortTimerOptions.FileName = Path.GetFileName(_shortTimerPath)
-        _shortTimerOptions.Title = _shortTimerPath
-        ' Height 1 and Index 2 are the cases that ShowShortTimerCommand leaves out of the command.
-        _shortTimerOptions.Height = 1
-        _shortTimerOptions.Index = 2
-        _shortTimerOptions.Category = "05:00"
-        _shortTimerOptions.Width = 180
+        _shortTimerOptions.ExePath = _shortTimerPath
+        ' SizeIndex 1 and SmoothnessIndex 2 are the cases that ShowShortTimerCommand leaves out of the command.
+        _shortTimerOptions.SizeIndex = 1
+        _shortTimerOptions.SmoothnessIndex = 2
+        _shortTimerOptions.TimeText = "05:00"
+        _shortTimerOptions.Seconds = 180
 
         Label短時間タイマーFileName.Text = _shortTimerOptions.FileName
         PictureBoxIcon_短時間タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerPath).ToBitmap, Image)
@@ -268,47 +268,47 @@ Partial Public Class MainForm
     End Sub
     Private Sub LoadMusicSettings()
 
-        _musicSettings.TrackTitle = Path.GetFileName(_shortMusicPath)
-        _musicSettings.Subtitle = _shortMusicPath
+        _musicSettings.FileName = Path.GetFileName(_shortMusicPath)
+        _musicSettings.ExePath = _shortMusicPath
         _musicSettings.Position = 0
-        _musicSettings.Artist = "xx:00"
-        _musicSettings.Album = "xx:00"
-        _musicSettings.Bitrate = 0
-        _musicSettings.Channels = 15
+        _musicSettings.StartTimeText = "xx:00"
+        _musicSettings.EndTimeText = "xx:00"
+        _musicSettings.StartPosition = 0
+        _musicSettings.EndPosition = 15
 
-        Label短時音楽FileName.Text = _musicSettings.TrackTitle
+        Label短時音楽FileName.Text = _musicSettings.FileName
         PictureBoxIcon_短時音楽.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortMusicPath).ToBitmap, Image)
 
         '　表示 秒時間の制御
 
-        NumericUpDown短時音楽_終了位置.Value = _musicSettings.Channels
-        NumericUpDown短時音楽_開始位置.Value = _musicSettings.Bitrate
+        NumericUpDown短時音楽_終了位置.Value = _musicSettings.EndPosition
+        NumericUpDown短時音楽_開始位置.Value = _musicSettings.StartPosition
         NumericUpDown短時音楽_開始位置.Minimum = 0
-        NumericUpDown短時音楽_開始位置.Maximum = _musicSettings.Channels - 1
-        NumericUpDown短時音楽_終了位置.Minimum = _musicSettings.Bitrate + 1
+        NumericUpDown短時音楽_開始位置.Maximum = _musicSettings.EndPosition - 1
+        NumericUpDown短時音楽_終了位置.Minimum = _musicSettings.StartPosition + 1
         NumericUpDown短時音楽_終了位置.Maximum = 600   '初期化時自動入力を制限
     End Sub
     Private Sub LoadVideoSettings()
-        _videoSettings.Caption = Path.GetFileName(_shortVideoPath)
-        _videoSettings.Footer = _shortVideoPath
+        _videoSettings.FileName = Path.GetFileName(_shortVideoPath)
+        _videoSettings.ExePath = _shortVideoPath
 
-        _videoSettings.Seconds = 15
-        _videoSettings.Minutes = 30
-        _videoSettings.Hours = 10
-        _videoSettings.Count = 50
-        _videoSettings.Offset = 50
-        _videoSettings.IsRepeat = False
-        _videoSettings.IsVisible = False
-        _videoSettings.IsActive = False
-        Label短時動画FileName.Text = _videoSettings.Caption
+        _videoSettings.PlaySeconds = 15
+        _videoSettings.Opacity = 30
+        _videoSettings.SizePercent = 10
+        _videoSettings.PositionX = 50
+        _videoSettings.PositionY = 50
+        _videoSettings.IsWholeScreen = False
+        _videoSettings.IsOriginalSize = False
+        _videoSettings.IsMuted = False
+        Label短時動画FileName.Text = _videoSettings.FileName
         PictureBoxIcon_短時動画.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortVideoPath).ToBitmap, Image)
     End Sub
     Private Sub LoadSimpleSettings()
 
-        _simpleSettings.Key = Path.GetFileName(_simpleTimerPath)
-        _simpleSettings.Value = _simpleTimerPath
+        _simpleSettings.FileName = Path.GetFileName(_simpleTimerPath)
+        _simpleSettings.ExePath = _simpleTimerPath
 
-        Label簡易タイマーFileName.Text = _simpleSettings.Key
+        Label簡易タイマーFileName.Text = _simpleSettings.FileName
         PictureBoxIcon_簡易タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_simpleTimerPath).ToBitmap, Image)
 
     End Sub
@@ -320,32 +320,32 @@ Partial Public Class MainForm
         Dim 実行テキスト欄 As String = "/専用短時間タイマー"   '一般
 
         ' In hand-edit mode the box text is shown as it stands, and no option is rebuilt from the
-        ' settings. The caller has already stored it in Author.
+        ' settings. The caller has already stored it in OptionText.
         If タブ文字変更 = "Text書換から" Then
             実行テキスト欄 = TextBox短時間タイマーOption.Text
 
             GoTo 表示
         End If
 
-        ' Width is the total in seconds. Below 59 it goes out as seconds; otherwise the mm:ss text
+        ' Seconds is the total in seconds. Below 59 it goes out as seconds; otherwise the mm:ss text
         ' is used. For example, 45 gives "/秒45" and 150 gives "/時間02:30". Zero or a negative value
         ' adds neither.
-        Select Case _shortTimerOptions.Width
+        Select Case _shortTimerOptions.Seconds
 
             Case Is > 0
-                If _shortTimerOptions.Width < 59 Then
-                    実行テキスト欄 = 実行テキスト欄 & "/秒" & _shortTimerOptions.Width
+                If _shortTimerOptions.Seconds < 59 Then
+                    実行テキスト欄 = 実行テキスト欄 & "/秒" & _shortTimerOptions.Seconds
                 Else
-                    Dim 時刻指定テキスト As String = _shortTimerOptions.Category      '"08:15"
+                    Dim 時刻指定テキスト As String = _shortTimerOptions.TimeText      '"08:15"
                     If 時刻指定テキスト <> "00:00" Then
                         実行テキスト欄 = 実行テキスト欄 & "/時間" & 時刻指定テキスト
                     End If
                 End If
         End Select
 
-        ' Index 2 and Height 1 add no switch. These are the defaults set in LoadTimerSettings, so
+        ' SmoothnessIndex 2 and SizeIndex 1 add no switch. These are the defaults set in LoadTimerSettings, so
         ' a fresh command carries no smoothness or size option.
-        Select Case _shortTimerOptions.Index
+        Select Case _shortTimerOptions.SmoothnessIndex
             Case 1
                 実行テキスト欄 = 実行テキスト欄 & "/超滑らか"
             Case 0
@@ -354,7 +354,7 @@ Partial Public Class MainForm
             Case 3
                 実行テキスト欄 = 実行テキスト欄 & "/粗い"
         End Select
-        Select Case _shortTimerOptions.Height
+        Select Case _shortTimerOptions.SizeIndex
             Case 3
                 実行テキスト欄 = 実行テキスト欄 & "/特大"
             Case 2
@@ -366,9 +366,9 @@ Partial Public Class MainForm
 
         'この時点で短時間未完成のラベルテキスト　一段目の確定　
 
-        _shortTimerOptions.Author = 実行テキスト欄
+        _shortTimerOptions.OptionText = 実行テキスト欄
 
-        ' Author is assigned just before this write, so the TextChanged handler finds the same
+        ' OptionText is assigned just before this write, so the TextChanged handler finds the same
         ' text and exits instead of re-entering with the hand-edit mode.
         TextBox短時間タイマーOption.Text = 実行テキスト欄   '画面隠し
 
@@ -409,38 +409,38 @@ Partial Public Class MainForm
             GoTo 表示
         End If
 
-        Dim b As String = _musicSettings.Artist        ', 終了時刻
-        Dim e As String = _musicSettings.Album
+        Dim b As String = _musicSettings.StartTimeText        ', 終了時刻
+        Dim e As String = _musicSettings.EndTimeText
         If b <> "" Then 実行テキスト欄 = 実行テキスト欄 & "/開始時刻" & b
         If e <> "" Then 実行テキスト欄 = 実行テキスト欄 & "/終了時刻" & e
 
         ' "Play to end" replaces the duration, range, repeat and added-seconds switches, which are
         ' emitted only when it is off.
-        If _musicSettings.IsShuffled Then
+        If _musicSettings.PlaysToEnd Then
             実行テキスト欄 = 実行テキスト欄 & "/終了まで"
         Else
-            If _musicSettings.Duration <> 0 Then 実行テキスト欄 = 実行テキスト欄 & "/演奏秒" & _musicSettings.Duration.ToString
+            If _musicSettings.PlaySeconds <> 0 Then 実行テキスト欄 = 実行テキスト欄 & "/演奏秒" & _musicSettings.PlaySeconds.ToString
 
 
-            If _musicSettings.IsMuted Then
-                実行テキスト欄 = 実行テキスト欄 & "/開始位置" & _musicSettings.Bitrate
-                実行テキスト欄 = 実行テキスト欄 & "/終了位置" & _musicSettings.Channels
+            If _musicSettings.UsesPosition Then
+                実行テキスト欄 = 実行テキスト欄 & "/開始位置" & _musicSettings.StartPosition
+                実行テキスト欄 = 実行テキスト欄 & "/終了位置" & _musicSettings.EndPosition
             End If
 
-            If _musicSettings.IsLooping Then
+            If _musicSettings.IsRepeating Then
                 ' A count of 1 or more is written out. Otherwise a bare repeat switch is sent.
-                If _musicSettings.TrackNumber >= 1 Then         '全曲繰り返し数
-                    実行テキスト欄 = 実行テキスト欄 & "/繰り返し" & _musicSettings.TrackNumber
+                If _musicSettings.RepeatCount >= 1 Then         '全曲繰り返し数
+                    実行テキスト欄 = 実行テキスト欄 & "/繰り返し" & _musicSettings.RepeatCount
                 Else
                     実行テキスト欄 = 実行テキスト欄 & "/繰り返し"
                 End If
             End If
 
-            If _musicSettings.IsEnabled Then 実行テキスト欄 = 実行テキスト欄 & "/開始秒加算" & _musicSettings.Volume
+            If _musicSettings.AddsStartSeconds Then 実行テキスト欄 = 実行テキスト欄 & "/開始秒加算" & _musicSettings.AddedSeconds
         End If
 
 
-        _musicSettings.Genre = 実行テキスト欄
+        _musicSettings.OptionText = 実行テキスト欄
 
         TextBox短時音楽Option.Text = 実行テキスト欄   '画面隠し
 
@@ -477,39 +477,39 @@ Partial Public Class MainForm
         End If
         
         '=====動画引数
-        If _videoSettings.Level > 0 Then
-            実行テキスト欄 = 実行テキスト欄 & "/開始秒" & _videoSettings.Level
+        If _videoSettings.StartSeconds > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/開始秒" & _videoSettings.StartSeconds
         End If
 
-        If _videoSettings.Seconds > 0 Then
-            実行テキスト欄 = 実行テキスト欄 & "/再生秒" & _videoSettings.Seconds
+        If _videoSettings.PlaySeconds > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/再生秒" & _videoSettings.PlaySeconds
         End If
 
-        If _videoSettings.Minutes > 0 Then
-            実行テキスト欄 = 実行テキスト欄 & "/透明度" & _videoSettings.Minutes
+        If _videoSettings.Opacity > 0 Then
+            実行テキスト欄 = 実行テキスト欄 & "/透明度" & _videoSettings.Opacity
         End If
 
-        実行テキスト欄 = 実行テキスト欄 & "/位置x" & _videoSettings.Count & "/位置y" & _videoSettings.Offset
+        実行テキスト欄 = 実行テキスト欄 & "/位置x" & _videoSettings.PositionX & "/位置y" & _videoSettings.PositionY
 
         ' Size is left out when original size is chosen, so the two switches never appear
         ' together.
-        If _videoSettings.Hours > 0 And _videoSettings.IsVisible = False Then
-            実行テキスト欄 = 実行テキスト欄 & "/大きさ" & _videoSettings.Hours
+        If _videoSettings.SizePercent > 0 And _videoSettings.IsOriginalSize = False Then
+            実行テキスト欄 = 実行テキスト欄 & "/大きさ" & _videoSettings.SizePercent
         End If
 
-        If _videoSettings.IsRepeat Then
+        If _videoSettings.IsWholeScreen Then
             実行テキスト欄 = 実行テキスト欄 & "/範囲全体"
         End If
 
-        If _videoSettings.IsVisible Then
+        If _videoSettings.IsOriginalSize Then
             実行テキスト欄 = 実行テキスト欄 & "/元型サイズ"
         End If
 
-        If _videoSettings.IsActive Then
+        If _videoSettings.IsMuted Then
             実行テキスト欄 = 実行テキスト欄 & "/ミュート"
         End If
 
-        _videoSettings.Prefix = 実行テキスト欄
+        _videoSettings.OptionText = 実行テキスト欄
 
         TextBox短時動画Option.Text = 実行テキスト欄   '画面隠し
 
@@ -547,20 +547,20 @@ Partial Public Class MainForm
             GoTo 表示
         End If
        
-        Dim 時刻指定テキスト As String = _simpleSettings.Hint        '"08:15"
-        Dim 時刻クロック As String = _simpleSettings.Tooltip        '"08:15"
+        Dim 時刻指定テキスト As String = _simpleSettings.TimerText        '"08:15"
+        Dim 時刻クロック As String = _simpleSettings.ClockText        '"08:15"
 
-        ' TIMER needs both IsRequired and an Order above zero.
-        If _simpleSettings.IsRequired = True Then
-            If _simpleSettings.Order > 0 Then  '簡易タイマー　追加09-22
+        ' TIMER needs both IsTimer and TimerSeconds above zero.
+        If _simpleSettings.IsTimer = True Then
+            If _simpleSettings.TimerSeconds > 0 Then  '簡易タイマー　追加09-22
                 実行テキスト欄 = 実行テキスト欄 & "/TIMER" & 時刻指定テキスト
             End If
         End If
-        If _simpleSettings.IsHidden = True Then
+        If _simpleSettings.IsClock = True Then
             実行テキスト欄 = 実行テキスト欄 & "/CLOCK" & 時刻クロック
         End If
 
-        _simpleSettings.Group = 実行テキスト欄
+        _simpleSettings.OptionText = 実行テキスト欄
         TextBox簡易タイマーOption.Text = 実行テキスト欄
 
 表示:
@@ -586,36 +586,36 @@ Partial Public Class MainForm
     End Sub
     '                短時間P3RadioButtonサイズ
     Private Sub OnTimerSizeHuge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ特大.CheckedChanged
-        _shortTimerOptions.Height = 3
+        _shortTimerOptions.SizeIndex = 3
         ShowShortTimerCommand()
     End Sub
     Private Sub OnTimerSizeLarge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ大.CheckedChanged
-        _shortTimerOptions.Height = 2
+        _shortTimerOptions.SizeIndex = 2
         ShowShortTimerCommand()
     End Sub
     Private Sub OnTimerSizeMedium(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ普通.CheckedChanged
-        _shortTimerOptions.Height = 1
+        _shortTimerOptions.SizeIndex = 1
         ShowShortTimerCommand()
     End Sub
     Private Sub OnTimerSizeSmall(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー大きさ小.CheckedChanged
-        _shortTimerOptions.Height = 0
+        _shortTimerOptions.SizeIndex = 0
         ShowShortTimerCommand()
     End Sub
     '          短時間 OR 短時間P4'時間
     Private Sub OnUltraSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー超滑らか.CheckedChanged
-        _shortTimerOptions.Index = 1
+        _shortTimerOptions.SmoothnessIndex = 1
         ShowShortTimerCommand()
     End Sub
     Private Sub OnSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー滑らか.CheckedChanged
-        _shortTimerOptions.Index = 0
+        _shortTimerOptions.SmoothnessIndex = 0
         ShowShortTimerCommand()
     End Sub
     Private Sub OnNormalSmoothClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー普通.CheckedChanged
-        _shortTimerOptions.Index = 2
+        _shortTimerOptions.SmoothnessIndex = 2
         ShowShortTimerCommand()
     End Sub
     Private Sub OnRoughClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton短時間タイマー粗い.CheckedChanged
-        _shortTimerOptions.Index = 3
+        _shortTimerOptions.SmoothnessIndex = 3
         ShowShortTimerCommand()
     End Sub
     '               短時音楽P2再生
@@ -652,13 +652,13 @@ Partial Public Class MainForm
     Private Sub UpdateShortTimerDisplay()
         '時と分
         Dim 終了時刻 As String = Strings.Right("00" & NumericUpDown短時間タイマー分.Value.ToString, 2) & ":" & Strings.Right("00" & NumericUpDown短時間タイマー秒.Value.ToString, 2)
-        _shortTimerOptions.Category = 終了時刻
+        _shortTimerOptions.TimeText = 終了時刻
         Label短時間タイマー時間.Text = "ﾀｲﾏｰ時間 " & 終了時刻
 
         'タイマー秒へ書き込み
         Dim タイマー秒 As Integer = System.Convert.ToInt32(NumericUpDown短時間タイマー分.Value * 60 + NumericUpDown短時間タイマー秒.Value)
         Label短時間タイマー秒.Text = "( " & タイマー秒 & " 秒 )"
-        _shortTimerOptions.Width = タイマー秒
+        _shortTimerOptions.Seconds = タイマー秒
 
         ShowShortTimerCommand()
 
@@ -684,11 +684,11 @@ Partial Public Class MainForm
     End Sub
     Private Sub OnShortTimerTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox短時間タイマーOption.TextChanged
 
-        ' Programmatic writes from ShowShortTimerCommand arrive here with Author already equal, so
+        ' Programmatic writes from ShowShortTimerCommand arrive here with OptionText already equal, so
         ' only a user edit gets past this check.
-        If _shortTimerOptions.Author = TextBox短時間タイマーOption.Text Then Exit Sub
+        If _shortTimerOptions.OptionText = TextBox短時間タイマーOption.Text Then Exit Sub
 
-        _shortTimerOptions.Author = TextBox短時間タイマーOption.Text
+        _shortTimerOptions.OptionText = TextBox短時間タイマーOption.Text
         ' The user's text is used as the command as it stands, so later option changes replace it
         ' only when the preview is rebuilt.
         ShowShortTimerCommand("Text書換から")
@@ -713,19 +713,19 @@ Partial Public Class MainForm
     Private Sub OnLaunchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時間タイマー実行.Click
         _requestedProgram = 0
 
-        _shortTimerOptions.Description = ""     '　通信表示用
-        _shortTimerOptions.Extension = ""  '　通信実行用
+        _shortTimerOptions.SentFile = ""     '　通信表示用
+        _shortTimerOptions.SentOptions = ""  '　通信実行用
         Dim 引用符 As String = """"              '"F:\File"
         Dim f As String = Label挿入File名.Text
         ' These placeholder texts count as no file.
         If f = "" Or f = "なし" Or f = "Fileなし" Or f = "ファイルなし" Then
             f = ""
         Else
-            _shortTimerOptions.Description = f      '　通信表示用
+            _shortTimerOptions.SentFile = f      '　通信表示用
             f = 引用符 & f & 引用符     '"F:\File"
         End If
 
-        Dim t As String = _shortTimerOptions.Author
+        Dim t As String = _shortTimerOptions.OptionText
         If t = "" Or t = "なし" Then
             t = ""
         Else
@@ -733,20 +733,20 @@ Partial Public Class MainForm
             ' "C:\a.mp3" /専用短時間タイマー/秒45.
             t = " " & t
         End If
-        _shortTimerOptions.Extension = t      '　通信実行用
+        _shortTimerOptions.SentOptions = t      '　通信実行用
 
         If CheckBox短時間タイマ_コマンドなし.Checked = True Then
             t = ""
-            _shortTimerOptions.Extension = ""
+            _shortTimerOptions.SentOptions = ""
         End If
         If CheckBox短時間タイマ_ファイルなし.Checked = True Then
             f = ""
-            _shortTimerOptions.Description = ""
+            _shortTimerOptions.SentFile = ""
         End If
 
         Dim 送信 As String = f & t
 
-        ' Description and Extension keep exactly what was sent, after the checkbox removals above.
+        ' SentFile and SentOptions keep exactly what was sent, after the checkbox removals above.
         Process.Start(_shortTimerPath, 送信)
 
         Button短時間タイマー記憶.Enabled = True

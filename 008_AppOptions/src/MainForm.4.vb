@@ -357,40 +357,40 @@ Partial Public Class MainForm
 
     Private Sub PlayMusic(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時音楽実行.Click
         _requestedProgram = 0
-        _musicSettings.Comment = ""
-        _musicSettings.Path = ""
+        _musicSettings.SentFile = ""
+        _musicSettings.SentOptions = ""
 
         Dim ファイル名, オプション, 引数 As String
         Dim 引用符 As String = """"
 
         ファイル名 = Label挿入File名.Text
-        ' These four texts mean no file. Comment and Path record the file and options actually
+        ' These four texts mean no file. SentFile and SentOptions record the file and options actually
         ' sent, and are cleared again when a check box drops them.
         If ファイル名 = "" Or ファイル名 = "なし" Or ファイル名 = "Fileなし" Or ファイル名 = "ファイルなし" Then
             ファイル名 = ""
         Else
-            _musicSettings.Comment = ファイル名
+            _musicSettings.SentFile = ファイル名
             ファイル名 = 引用符 & ファイル名 & 引用符
         End If
 
-        オプション = _musicSettings.Genre
+        オプション = _musicSettings.OptionText
         If オプション = "" Or オプション = "なし" Then
             オプション = ""
         Else
             オプション = " " & オプション
         End If
-        _musicSettings.Path = オプション
+        _musicSettings.SentOptions = オプション
 
         ' CheckBox短時音楽_コマンドなし drops the options and CheckBox短時音楽_ファイルなし drops the file, so with both
         ' checked the program runs with no arguments.
         If CheckBox短時音楽_コマンドなし.Checked Then
             オプション = ""
-            _musicSettings.Path = ""
+            _musicSettings.SentOptions = ""
         End If
 
         If CheckBox短時音楽_ファイルなし.Checked Then
             ファイル名 = ""
-            _musicSettings.Comment = ""
+            _musicSettings.SentFile = ""
         End If
 
         引数 = ファイル名 & オプション
@@ -399,7 +399,7 @@ Partial Public Class MainForm
         Dim コマンド As String = _shortMusicPath & " " & 引数
         ' Shell waits until the launched program exits, with the form hidden meanwhile. Only
         ' then are settings changed during playback read back. Example: Label挿入File名 C:\a.mp3 and
-        ' Genre -x give the arguments "C:\a.mp3" -x, with the path in quotes.
+        ' OptionText -x give the arguments "C:\a.mp3" -x, with the path in quotes.
         Shell(コマンド, AppWinStyle.MinimizedNoFocus, True)
         Me.Show()
 
@@ -525,7 +525,7 @@ Partial Public Class MainForm
             CheckBox短時音楽_位置指定.Checked = True
             CheckBox短時音楽_一曲全部.Checked = False
             UpdateShortMusicSettings()
-            _musicSettings.Path = _musicSettings.Genre
+            _musicSettings.SentOptions = _musicSettings.OptionText
         Catch ex As Exception
             ' _suppressMusicUpdate makes UpdateShortMusicSettings return at once, so the defaults below go in
             ' without the range ties being re-applied between steps. It is cleared before the
@@ -608,9 +608,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnMusicTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時音楽Option.TextChanged
-        ' Genre holds the option text that PlayMusic appends to the command line.
-        If _musicSettings.Genre <> TextBox短時音楽Option.Text Then
-            _musicSettings.Genre = TextBox短時音楽Option.Text
+        ' OptionText holds the option text that PlayMusic appends to the command line.
+        If _musicSettings.OptionText <> TextBox短時音楽Option.Text Then
+            _musicSettings.OptionText = TextBox短時音楽Option.Text
             ShowShortMusicCommand("Text書換から")
             _musicTextEdited = True
         End If
@@ -654,7 +654,7 @@ Partial Public Class MainForm
         Else
             Label短時音楽_開始時間.Text = "開始 " & 表示文字
         End If
-        _musicSettings.Artist = 表示文字
+        _musicSettings.StartTimeText = 表示文字
 
         表示文字 = ""
         時 = Convert.ToInt32(NumericUpDown短時音楽_終了時.Value)
@@ -688,16 +688,16 @@ Partial Public Class MainForm
         Else
             Label短時音楽_終了時間.Text = "終了 " & 表示文字
         End If
-        _musicSettings.Album = 表示文字
+        _musicSettings.EndTimeText = 表示文字
 
         表示文字 = ""
         秒 = Convert.ToInt32(NumericUpDown短時音楽_演奏秒.Value)
-        ' A play length of 0 leaves the label empty but is still stored as Duration 0.
+        ' A play length of 0 leaves the label empty but is still stored as PlaySeconds 0.
         If 秒 >= 1 Then
             表示文字 = "演奏時間 " & 秒 & "秒"
         End If
         Label短時音楽_演奏秒.Text = 表示文字
-        _musicSettings.Duration = 秒
+        _musicSettings.PlaySeconds = 秒
 
         表示文字 = ""
         秒 = Convert.ToInt32(NumericUpDown短時音楽_補正.Value)
@@ -715,25 +715,25 @@ Partial Public Class MainForm
             表示文字 = "－　－　－"
         End If
         Label短時音楽_補正.Text = 表示文字
-        _musicSettings.IsEnabled = CheckBox短時音楽_補正.Checked
-        _musicSettings.Volume = 秒
+        _musicSettings.AddsStartSeconds = CheckBox短時音楽_補正.Checked
+        _musicSettings.AddedSeconds = 秒
 
-        _musicSettings.IsShuffled = CheckBox短時音楽_一曲全部.Checked
-        _musicSettings.Bitrate = Convert.ToInt32(NumericUpDown短時音楽_開始位置.Value)
-        _musicSettings.Channels = Convert.ToInt32(NumericUpDown短時音楽_終了位置.Value)
+        _musicSettings.PlaysToEnd = CheckBox短時音楽_一曲全部.Checked
+        _musicSettings.StartPosition = Convert.ToInt32(NumericUpDown短時音楽_開始位置.Value)
+        _musicSettings.EndPosition = Convert.ToInt32(NumericUpDown短時音楽_終了位置.Value)
         ' These two bounds keep the start second below the end second. Example: start 10 and
         ' end 30 give NumericUpDown短時音楽_開始位置.Maximum 29 and NumericUpDown短時音楽_終了位置.Minimum 11.
-        NumericUpDown短時音楽_開始位置.Maximum = _musicSettings.Channels - 1
-        NumericUpDown短時音楽_終了位置.Minimum = _musicSettings.Bitrate + 1
+        NumericUpDown短時音楽_開始位置.Maximum = _musicSettings.EndPosition - 1
+        NumericUpDown短時音楽_終了位置.Minimum = _musicSettings.StartPosition + 1
 
-        _musicSettings.IsLooping = CheckBox短時音楽_繰り返し.Checked
-        _musicSettings.TrackNumber = Convert.ToInt32(NumericUpDown短時音楽_繰り返し.Value)
+        _musicSettings.IsRepeating = CheckBox短時音楽_繰り返し.Checked
+        _musicSettings.RepeatCount = Convert.ToInt32(NumericUpDown短時音楽_繰り返し.Value)
 
-        _musicSettings.IsMuted = CheckBox短時音楽_位置指定.Checked
+        _musicSettings.UsesPosition = CheckBox短時音楽_位置指定.Checked
         CheckBox短時音楽_位置指定.Text = "位置指定 "
-        If _musicSettings.IsMuted Then
+        If _musicSettings.UsesPosition Then
             ' Example: start 10 and end 30 give "位置指定 10～30秒".
-            CheckBox短時音楽_位置指定.Text &= _musicSettings.Bitrate & "～" & _musicSettings.Channels & "秒"
+            CheckBox短時音楽_位置指定.Text &= _musicSettings.StartPosition & "～" & _musicSettings.EndPosition & "秒"
         End If
 
         ShowShortMusicCommand()
@@ -859,8 +859,8 @@ Partial Public Class MainForm
 
     Private Sub PlayVideo(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button短時動画実行.Click
         _requestedProgram = 0
-        _videoSettings.Suffix = ""
-        _videoSettings.Separator = ""
+        _videoSettings.SentFile = ""
+        _videoSettings.SentOptions = ""
 
         Dim ファイル名, オプション, 引数 As String
         Dim 引用符 As String = """"
@@ -869,28 +869,28 @@ Partial Public Class MainForm
         If ファイル名 = "" Or ファイル名 = "なし" Or ファイル名 = "Fileなし" Or ファイル名 = "ファイルなし" Then
             ファイル名 = ""
         Else
-            _videoSettings.Suffix = ファイル名
+            _videoSettings.SentFile = ファイル名
             ファイル名 = 引用符 & ファイル名 & 引用符
         End If
 
-        オプション = _videoSettings.Prefix
+        オプション = _videoSettings.OptionText
         If オプション = "" Or オプション = "なし" Then
             オプション = ""
         Else
             オプション = " " & オプション
         End If
-        _videoSettings.Separator = オプション
+        _videoSettings.SentOptions = オプション
 
         ' Unlike PlayMusic, this does not wait for the player or read settings back.
         ' CheckBox短時動画_コマンドなし drops the options and CheckBox短時動画_ファイルなし drops the file.
         If CheckBox短時動画_コマンドなし.Checked Then
             オプション = ""
-            _videoSettings.Separator = ""
+            _videoSettings.SentOptions = ""
         End If
 
         If CheckBox短時動画_ファイルなし.Checked Then
             ファイル名 = ""
-            _videoSettings.Suffix = ""
+            _videoSettings.SentFile = ""
         End If
 
         引数 = ファイル名 & オプション

@@ -17,14 +17,14 @@ Partial Public Class MainForm
     Private Sub UpdateShortVideoSettings()
         Dim str As String = ""
 
-        _videoSettings.Hours = Convert.ToInt32(NumericUpDown短時動画_大きさ.Value)
-        _videoSettings.Minutes = Convert.ToInt32(NumericUpDown短時動画_透明度.Value)
-        _videoSettings.Seconds = Convert.ToInt32(NumericUpDown短時動画_再生秒.Value)
-        _videoSettings.IsChecked = CheckBox短時動画_粗く.Checked
-        _videoSettings.IsVisible = CheckBox短時動画_元型サイズ.Checked
-        _videoSettings.IsActive = CheckBox短時動画_ミュート.Checked
-        _videoSettings.IsRepeat = CheckBox短時動画_全体.Checked
-        _videoSettings.Level = Convert.ToInt32(NumericUpDown短時動画_開始秒.Value)
+        _videoSettings.SizePercent = Convert.ToInt32(NumericUpDown短時動画_大きさ.Value)
+        _videoSettings.Opacity = Convert.ToInt32(NumericUpDown短時動画_透明度.Value)
+        _videoSettings.PlaySeconds = Convert.ToInt32(NumericUpDown短時動画_再生秒.Value)
+        _videoSettings.IsCoarse = CheckBox短時動画_粗く.Checked
+        _videoSettings.IsOriginalSize = CheckBox短時動画_元型サイズ.Checked
+        _videoSettings.IsMuted = CheckBox短時動画_ミュート.Checked
+        _videoSettings.IsWholeScreen = CheckBox短時動画_全体.Checked
+        _videoSettings.StartSeconds = Convert.ToInt32(NumericUpDown短時動画_開始秒.Value)
 
         Dim tempX As Int32
         Dim tempY As Int32
@@ -37,19 +37,19 @@ Partial Public Class MainForm
         ' When snapping is on, both percentages round down to a multiple of 5. The focus point is
         ' then written back so the drawn box matches the snapped value. For example, 33 becomes
         ' 30, and 30*300/100 moves the point to x=90.
-        If _videoSettings.IsChecked Then
+        If _videoSettings.IsCoarse Then
             tempX = Int(tempX / 5) * 5
             tempY = Int(tempY / 5) * 5
             Me._positionX = (tempX * PictureBox短時動画位置.Width) / 100
             Me._positionY = (tempY * PictureBox短時動画位置.Height) / 100
         End If
 
-        _videoSettings.Count = tempX
-        _videoSettings.Offset = tempY
-        Label短時動画_座標.Text = "位置(" & _videoSettings.Count & "," & _videoSettings.Offset & ")"
-        ' The end time is the start (Level) plus the length (Seconds). For example, Level 90 with
-        ' Seconds 15 shows the range 90 to 105 through FormatSeconds.
-        Label動画秒.Text = "始 " & FormatSeconds(_videoSettings.Level) & " ～ 終 " & FormatSeconds(_videoSettings.Level + _videoSettings.Seconds)
+        _videoSettings.PositionX = tempX
+        _videoSettings.PositionY = tempY
+        Label短時動画_座標.Text = "位置(" & _videoSettings.PositionX & "," & _videoSettings.PositionY & ")"
+        ' The end time is the start (StartSeconds) plus the length (PlaySeconds). For example, StartSeconds 90 with
+        ' PlaySeconds 15 shows the range 90 to 105 through FormatSeconds.
+        Label動画秒.Text = "始 " & FormatSeconds(_videoSettings.StartSeconds) & " ～ 終 " & FormatSeconds(_videoSettings.StartSeconds + _videoSettings.PlaySeconds)
         PictureBox短時動画位置.Refresh()
 
     End Sub
@@ -77,8 +77,8 @@ Partial Public Class MainForm
     Private Sub OnVideoTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox短時動画Option.TextChanged
         ' The comparison stops the stripped text from rebuilding the command twice. Any real edit
         ' marks the text for CR/LF removal when the mouse leaves.
-        If _videoSettings.Prefix <> TextBox短時動画Option.Text Then
-            _videoSettings.Prefix = TextBox短時動画Option.Text
+        If _videoSettings.OptionText <> TextBox短時動画Option.Text Then
+            _videoSettings.OptionText = TextBox短時動画Option.Text
             ShowShortVideoCommand("Text書換から")
             _videoTextEdited = True
         End If
@@ -160,11 +160,11 @@ Partial Public Class MainForm
     Private Sub DrawPreview(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox短時動画位置.Paint
         Call DrawTaskbar(e, Color.Gray)
         Dim w As Int32
-        ' Half-extent of the box from Hours used as a percentage. For example, Hours 50 on a
+        ' Half-extent of the box from SizePercent. For example, SizePercent 50 on a
         ' 300-pixel width gives w=75, so the box spans 150 pixels, half the width.
-        w = CInt(PictureBox短時動画位置.Width * (_videoSettings.Hours / 200))
+        w = CInt(PictureBox短時動画位置.Width * (_videoSettings.SizePercent / 200))
         Dim h As Int32
-        h = CInt(PictureBox短時動画位置.Height * (_videoSettings.Hours / 200))
+        h = CInt(PictureBox短時動画位置.Height * (_videoSettings.SizePercent / 200))
         e.Graphics.FillRectangle( _
                   System.Drawing.Brushes.DarkBlue, _
                   _positionX - w, _positionY - h, _
@@ -211,8 +211,8 @@ Partial Public Class MainForm
 
     Private Sub LaunchSimpleTimer(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button簡易タイマー実行.Click
         _requestedProgram = 0
-        _simpleSettings.Source = ""
-        _simpleSettings.Target = ""
+        _simpleSettings.SentFile = ""
+        _simpleSettings.SentOptions = ""
 
         Dim dqt, sFile, sParam As String
         dqt = """"
@@ -221,25 +221,25 @@ Partial Public Class MainForm
         If sFile = "" Or sFile = "なし" Or sFile = "Fileなし" Or sFile = "ファイルなし" Then
             sFile = ""
         Else
-            _simpleSettings.Source = sFile
+            _simpleSettings.SentFile = sFile
             sFile = dqt & sFile & dqt
         End If
-        sParam = _simpleSettings.Group
+        sParam = _simpleSettings.OptionText
         If sParam = "" Or sParam = "なし" Then
             sParam = ""
         Else
             sParam = " " & sParam
         End If
-        _simpleSettings.Target = sParam
-        ' These check boxes drop the options or the file from the launch. Source and Target are
+        _simpleSettings.SentOptions = sParam
+        ' These check boxes drop the options or the file from the launch. SentFile and SentOptions are
         ' cleared with them so a later record matches what was actually started.
         If CheckBox簡易タイマー_コマンドなし.Checked = True Then
             sParam = ""
-            _simpleSettings.Target = ""
+            _simpleSettings.SentOptions = ""
         End If
         If CheckBox簡易タイマー_ファイルなし.Checked = True Then
             sFile = ""
-            _simpleSettings.Source = ""
+            _simpleSettings.SentFile = ""
         End If
         ' The result is the quoted file, then the options with their leading space. Either part
         ' may be empty.
@@ -330,7 +330,7 @@ Partial Public Class MainForm
     Private Sub UpdateSimpleTimerDisplay()
         Dim sTemp As String = ""
         'タイマー
-        _simpleSettings.IsRequired = CheckBox簡易タイマー_タイマー時間.Checked
+        _simpleSettings.IsTimer = CheckBox簡易タイマー_タイマー時間.Checked
         If CheckBox簡易タイマー_タイマー時間.Checked = True Then
             Dim ih, im, id As Int32
             Dim sth, stm, std As String
@@ -338,15 +338,15 @@ Partial Public Class MainForm
             im = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー分.Value)
             id = Convert.ToInt32(NumericUpDown簡易タイマー_タイマー秒.Value)
             Dim disp1 As Int32
-            ' Total length in seconds. For example, 1:02:05 gives 3725, which is stored as Order.
+            ' Total length in seconds. For example, 1:02:05 gives 3725, which is stored as TimerSeconds.
             disp1 = (ih * 3600) + (im * 60) + id
             sth = VB.Right("00" & CStr(ih), 2)
             stm = VB.Right("00" & CStr(im), 2)
             std = VB.Right("00" & CStr(id), 2)
             Dim disp2 As String
             disp2 = sth & ":" & stm & ":" & std
-            _simpleSettings.Hint = disp2
-            _simpleSettings.Order = disp1
+            _simpleSettings.TimerText = disp2
+            _simpleSettings.TimerSeconds = disp1
             If disp1 = 0 Then
                 sTemp = ""
                 sTemp = "－　－　－　－　－　－"
@@ -371,11 +371,11 @@ Partial Public Class MainForm
 
         sTemp = ""
         '指定時刻
-        _simpleSettings.IsHidden = CheckBox簡易タイマー_終了時刻.Checked
+        _simpleSettings.IsClock = CheckBox簡易タイマー_終了時刻.Checked
         If CheckBox簡易タイマー_終了時刻.Checked = True Then
             Dim disp2 As String
             disp2 = VB.Right("00" & NumericUpDown簡易タイマー_終了時.Value.ToString, 2) & ":" & VB.Right("00" & NumericUpDown簡易タイマー_終了分.Value.ToString, 2) & ":" & VB.Right("00" & NumericUpDown簡易タイマー_終了秒.Value.ToString, 2)
-            _simpleSettings.Tooltip = disp2
+            _simpleSettings.ClockText = disp2
             sTemp = "時刻"
             sTemp = sTemp & VB.Right("00" & NumericUpDown簡易タイマー_終了時.Value.ToString, 2) & ":"
             sTemp = sTemp & VB.Right("00" & NumericUpDown簡易タイマー_終了分.Value.ToString, 2) & ":"
@@ -415,8 +415,8 @@ Partial Public Class MainForm
         _simpleTimerTextEdited = False
     End Sub
     Private Sub OnSimpleTimerTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox簡易タイマーOption.TextChanged
-        If _simpleSettings.Group <> TextBox簡易タイマーOption.Text Then
-            _simpleSettings.Group = TextBox簡易タイマーOption.Text
+        If _simpleSettings.OptionText <> TextBox簡易タイマーOption.Text Then
+            _simpleSettings.OptionText = TextBox簡易タイマーOption.Text
             ShowSimpleTimerCommand("Text書換から")
             _simpleTimerTextEdited = True
         End If
@@ -567,23 +567,23 @@ Partial Public Class MainForm
         If TabControl1.SelectedTab.Name = TabPageファイル読込.Name Then Exit Sub
         If TabControl1.SelectedTab.Name = TabPage簡易タイマー.Name Then
             st1 = "簡易タイマー"
-            st2 = _simpleSettings.Source
-            st3 = _simpleSettings.Target
+            st2 = _simpleSettings.SentFile
+            st3 = _simpleSettings.SentOptions
             Button簡易タイマー記憶.Enabled = False
         ElseIf TabControl1.SelectedTab.Name = TabPage短時音楽.Name Then
             st1 = "短時音楽"
-            st2 = _musicSettings.Comment
-            st3 = _musicSettings.Path
+            st2 = _musicSettings.SentFile
+            st3 = _musicSettings.SentOptions
             Button短時音楽記憶.Enabled = False
         ElseIf TabControl1.SelectedTab.Name = TabPage短時動画.Name Then
             st1 = "短時動画"
-            st2 = _videoSettings.Suffix
-            st3 = _videoSettings.Separator
+            st2 = _videoSettings.SentFile
+            st3 = _videoSettings.SentOptions
             Button短時動画記憶.Enabled = False
         ElseIf TabControl1.SelectedTab.Name = TabPage短時間タイマー.Name Then
             st1 = "短時間タイマー"
-            st2 = _shortTimerOptions.Description
-            st3 = _shortTimerOptions.Extension
+            st2 = _shortTimerOptions.SentFile
+            st3 = _shortTimerOptions.SentOptions
             Button短時間タイマー記憶.Enabled = False
         End If
 
@@ -601,9 +601,9 @@ Partial Public Class MainForm
         ' first match.
         For i = 0 To _commandRecords.Length - 1 Step 1
             With _commandRecords(i)
-                ar1 = .Label
-                ar2 = .OptionValue
-                ar3 = .Tip
+                ar1 = .ProgramName
+                ar2 = .FileName
+                ar3 = .Options
             End With
             If st1 = ar1 And st2 = ar2 And st3 = ar3 Then
                 found = True
@@ -622,9 +622,9 @@ Partial Public Class MainForm
 
 
         With _commandRecords(arCnt)
-            .Label = st1
-            .OptionValue = st2
-            .Tip = st3
+            .ProgramName = st1
+            .FileName = st2
+            .Options = st3
             .IsDefault = True
         End With
 
@@ -649,20 +649,20 @@ Partial Public Class MainForm
         If TabControl1.SelectedTab.Name = TabPageファイル読込.Name Then Exit Sub
         If TabControl1.SelectedTab.Name = TabPage簡易タイマー.Name Then
             st1 = "簡易タイマー"
-            _simpleSettings.Source = ""
-            _simpleSettings.Target = ""
+            _simpleSettings.SentFile = ""
+            _simpleSettings.SentOptions = ""
         ElseIf TabControl1.SelectedTab.Name = TabPage短時音楽.Name Then
             st1 = "短時音楽"
-            _musicSettings.Comment = ""
-            _musicSettings.Path = ""
+            _musicSettings.SentFile = ""
+            _musicSettings.SentOptions = ""
         ElseIf TabControl1.SelectedTab.Name = TabPage短時動画.Name Then
             st1 = "短時動画"
-            _videoSettings.Suffix = ""
-            _videoSettings.Separator = ""
+            _videoSettings.SentFile = ""
+            _videoSettings.SentOptions = ""
         ElseIf TabControl1.SelectedTab.Name = TabPage短時間タイマー.Name Then
             st1 = "短時間タイマー"
-            _shortTimerOptions.Description = ""
-            _shortTimerOptions.Extension = ""
+            _shortTimerOptions.SentFile = ""
+            _shortTimerOptions.SentOptions = ""
         End If
         ' The source and option for the recorded tab are cleared, so pressing the button again
         ' without a new launch records nothing.

@@ -10,72 +10,72 @@ Partial Public Class MainForm
 
     Public Structure ItemInfo
         Public FileName As String
-        Public Title As String
-        Public Width As Integer
-        Public Height As Integer
-        Public Index As Integer
-        Public Category As String
-        Public Author As String
-        Public Description As String
-        Public Extension As String
+        Public ExePath As String
+        Public Seconds As Integer
+        Public SizeIndex As Integer
+        Public SmoothnessIndex As Integer
+        Public TimeText As String
+        Public OptionText As String
+        Public SentFile As String
+        Public SentOptions As String
     End Structure
 
     Public Structure PlaybackSettings
-        Public TrackTitle As String
-        Public Subtitle As String
-        Public Duration As Integer
+        Public FileName As String
+        Public ExePath As String
+        Public PlaySeconds As Integer
         Public Position As Integer
-        Public Artist As String
-        Public Album As String
-        Public IsEnabled As Boolean
-        Public Volume As Integer
-        Public Bitrate As Integer
-        Public Channels As Integer
-        Public TrackNumber As Integer
-        Public IsLooping As Boolean
-        Public IsMuted As Boolean
-        Public IsShuffled As Boolean
-        Public Genre As String
-        Public Comment As String
-        Public Path As String
+        Public StartTimeText As String
+        Public EndTimeText As String
+        Public AddsStartSeconds As Boolean
+        Public AddedSeconds As Integer
+        Public StartPosition As Integer
+        Public EndPosition As Integer
+        Public RepeatCount As Integer
+        Public IsRepeating As Boolean
+        Public UsesPosition As Boolean
+        Public PlaysToEnd As Boolean
+        Public OptionText As String
+        Public SentFile As String
+        Public SentOptions As String
     End Structure
 
     Public Structure ConversionSettings
-        Public Caption As String
-        Public Footer As String
-        Public Seconds As Integer
-        Public Minutes As Integer
-        Public Hours As Integer
-        Public Count As Integer
-        Public Offset As Integer
-        Public IsRepeat As Boolean
-        Public IsVisible As Boolean
-        Public IsActive As Boolean
-        Public IsChecked As Boolean
-        Public Level As Integer
-        Public Prefix As String
-        Public Suffix As String
-        Public Separator As String
+        Public FileName As String
+        Public ExePath As String
+        Public PlaySeconds As Integer
+        Public Opacity As Integer
+        Public SizePercent As Integer
+        Public PositionX As Integer
+        Public PositionY As Integer
+        Public IsWholeScreen As Boolean
+        Public IsOriginalSize As Boolean
+        Public IsMuted As Boolean
+        Public IsCoarse As Boolean
+        Public StartSeconds As Integer
+        Public OptionText As String
+        Public SentFile As String
+        Public SentOptions As String
     End Structure
 
     Public Structure SimpleTimerSettings
-        Public Key As String
-        Public Value As String
-        Public IsRequired As Boolean
-        Public Order As Integer
-        Public Hint As String
-        Public IsHidden As Boolean
-        Public Tooltip As String
-        Public Group As String
-        Public Source As String
-        Public Target As String
+        Public FileName As String
+        Public ExePath As String
+        Public IsTimer As Boolean
+        Public TimerSeconds As Integer
+        Public TimerText As String
+        Public IsClock As Boolean
+        Public ClockText As String
+        Public OptionText As String
+        Public SentFile As String
+        Public SentOptions As String
     End Structure
 
     Public Structure CommandRecord
         Public IsDefault As Boolean
-        Public Label As String
-        Public OptionValue As String
-        Public Tip As String
+        Public ProgramName As String
+        Public FileName As String
+        Public Options As String
     End Structure
     Public Enum StartupOption
         Unspecified = 0
