@@ -206,13 +206,13 @@ Public Class ExeStartupCheck007Tests
             Assert.False(tester._isReady, "the tester waits while the notice shows")
             Dim notice As NotificationForm = Application.OpenForms.OfType(Of NotificationForm)().Single()
             Assert.Equal("起動試験", notice.Text)
-            Assert.Equal(2500, notice.Timer1.Interval)
-            Invoke(notice, "Timer1_Tick", notice, EventArgs.Empty)
+            Assert.Equal(2500, notice.CloseTimer.Interval)
+            Invoke(notice, "CloseTimer_Tick", notice, EventArgs.Empty)
             Assert.True(tester._isReady)
             Assert.True(notice.IsDisposed)
             tester.ShowMessage("問題なし", "全EXEファイルが正常に起動できました")
             notice = Application.OpenForms.OfType(Of NotificationForm)().Single()
-            Assert.Equal(7500, notice.Timer1.Interval)
+            Assert.Equal(7500, notice.CloseTimer.Interval)
             notice.Dispose()
         End Using
     End Sub

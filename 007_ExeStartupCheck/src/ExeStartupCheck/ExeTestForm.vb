@@ -38,7 +38,7 @@ Public Class ExeTestForm
     ''' Always ends the whole process via End. The abort flag marks a run that did not reach the END
     ''' line.
     ''' </summary>
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub ExeTestForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Tフ削除()
         If EndF = False Then
             Me.中断Flag作成()
@@ -46,7 +46,7 @@ Public Class ExeTestForm
         End
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ExeTestForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '起動okFlagがあると終了
         If System.IO.File.Exists(起動OKFlag) Then
             ' Close raises FormClosing with EndF still False, so the abort flag is written before
@@ -431,16 +431,16 @@ SkipDelete:
         ' Tick does no further work while _isReady is False.
         _isReady = False
         Dim frm As New NotificationForm      '動作試験を報告する為の画面
-        frm.Timer1.Interval = 2000       '2秒表示
+        frm.CloseTimer.Interval = 2000       '2秒表示
         If title = "問題なし" Then
-            frm.Timer1.Interval = 7000   '7秒表示
+            frm.CloseTimer.Interval = 7000   '7秒表示
         End If
         frm.ControlBox = False
-        frm.Label1.Text = message
-        frm.Label1.Refresh()
+        frm.MessageLabel.Text = message
+        frm.MessageLabel.Refresh()
         frm.Text = title
         frm.Show()
-        frm.Label1.Refresh()
+        frm.MessageLabel.Refresh()
     End Sub
 
     Private Sub ErrorTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ErrorTextBox.TextChanged

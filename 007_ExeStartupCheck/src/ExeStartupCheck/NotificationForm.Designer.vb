@@ -24,39 +24,39 @@ Partial Class NotificationForm
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.Label1 = New System.Windows.Forms.Label()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
-        Me.Label2 = New System.Windows.Forms.Label()
+        Me.MessageLabel = New System.Windows.Forms.Label()
+        Me.CloseTimer = New System.Windows.Forms.Timer(Me.components)
+        Me.LowerLabel = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '
-        'Label1
+        'MessageLabel
         '
-        Me.Label1.Location = New System.Drawing.Point(16, 8)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(312, 56)
-        Me.Label1.TabIndex = 0
-        Me.Label1.Text = "インターネットエクスプローラ" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "を実行します"
+        Me.MessageLabel.Location = New System.Drawing.Point(16, 8)
+        Me.MessageLabel.Name = "Label1"
+        Me.MessageLabel.Size = New System.Drawing.Size(312, 56)
+        Me.MessageLabel.TabIndex = 0
+        Me.MessageLabel.Text = "インターネットエクスプローラ" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "を実行します"
         '
-        'Timer1
+        'CloseTimer
         '
-        Me.Timer1.Enabled = True
-        Me.Timer1.Interval = 6000
+        Me.CloseTimer.Enabled = True
+        Me.CloseTimer.Interval = 6000
         '
-        'Label2
+        'LowerLabel
         '
-        Me.Label2.Location = New System.Drawing.Point(16, 88)
-        Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(312, 16)
-        Me.Label2.TabIndex = 1
-        Me.Label2.Text = "を実行します"
+        Me.LowerLabel.Location = New System.Drawing.Point(16, 88)
+        Me.LowerLabel.Name = "Label2"
+        Me.LowerLabel.Size = New System.Drawing.Size(312, 16)
+        Me.LowerLabel.TabIndex = 1
+        Me.LowerLabel.Text = "を実行します"
         '
         'NotificationForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(344, 67)
-        Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.MessageLabel)
+        Me.Controls.Add(Me.LowerLabel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -70,9 +70,9 @@ Partial Class NotificationForm
 
     End Sub
 
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
-    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents MessageLabel As System.Windows.Forms.Label
+    Friend WithEvents CloseTimer As System.Windows.Forms.Timer
+    Friend WithEvents LowerLabel As System.Windows.Forms.Label
 
 End Class
 End Namespace

@@ -50,7 +50,7 @@ Public Class NotificationForm
     ''' <summary>
     ''' 閉じるタイミング
     ''' </summary>
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub NotificationForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Undo the offset added in Load, so the running total shrinks by one step as each notice
         ' closes.
         _積算 -= _メッセージの行数
@@ -58,7 +58,7 @@ Public Class NotificationForm
     ''' <summary>
     ''' 表示するタイミング
     ''' </summary>
-    Private Sub Form1_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub NotificationForm_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         '作業領域を取得する()
         Dim モニタの作業領域 As Rectangle = Screen.PrimaryScreen.WorkingArea
         '作業領域の横幅を取得する()
@@ -87,20 +87,20 @@ Public Class NotificationForm
         '加算()
         _積算 += _メッセージの行数
         '表示時間を延ばす()
-        Me.Timer1.Interval = CInt(Me.Timer1.Interval + _積算 / _メッセージの行数 * 500)
+        Me.CloseTimer.Interval = CInt(Me.CloseTimer.Interval + _積算 / _メッセージの行数 * 500)
         '一番前面に表示する
-        Me.Label1.Refresh()
+        Me.MessageLabel.Refresh()
         Me.TopMost = True
         Me.Refresh()
         'タイマー開始
-        Me.Timer1.Enabled = True
-        Dim A As Integer = Me.Timer1.Interval
+        Me.CloseTimer.Enabled = True
+        Dim A As Integer = Me.CloseTimer.Interval
     End Sub
     ''' <summary>
     ''' ラベルのオートサイズを設定する
     ''' </summary>
     Private Sub ラベルのオートサイズを設定する()
-        Dim msg As String = Me.Label1.Text
+        Dim msg As String = Me.MessageLabel.Text
         Dim ZenozenoMozi As String
         Dim go行数 As Integer = 0
         For I As Integer = 1 To Len(msg)
@@ -112,7 +112,7 @@ Public Class NotificationForm
         ' Only text with four or more carriage returns makes the form taller. Each line past two
         ' adds one character height, so five lines add three.
         If go行数 >= 4 Then
-            'Label1のサイズを取得()
+            'MessageLabelのサイズを取得()
             Dim aFont As New Font(System.Windows.Forms.Control.DefaultFont.Name, 9.0F * _フォント縮小率 * 透明度)
             ' Measure with the same font the labels get, so the added height matches the rendered
             ' lines.
@@ -124,16 +124,16 @@ Public Class NotificationForm
             aFont.Dispose()
             'フォームの高さを設定する()
             Me.Height = Me.Height + CInt(Int(文字サイズ.Height * (go行数 - 2)))
-            'Label1の高さを設定する()
-            Me.Label1.Height = Me.Label1.Height + CInt(Int(文字サイズ.Height * (go行数 - 2)))
-            'Label2を見えなくする()
-            Me.Label2.Visible = False
+            'MessageLabelの高さを設定する()
+            Me.MessageLabel.Height = Me.MessageLabel.Height + CInt(Int(文字サイズ.Height * (go行数 - 2)))
+            'LowerLabelを見えなくする()
+            Me.LowerLabel.Visible = False
         End If
     End Sub
     ''' <summary>
-    ''' Timer1タイマー
+    ''' CloseTimerタイマー
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As System.EventArgs) Handles Timer1.Tick
+    Private Sub CloseTimer_Tick(sender As Object, e As System.EventArgs) Handles CloseTimer.Tick
         '共有情報に終了の合図を送る()
         クラス共有情報.終了の合図 = True
         '閉じる()
@@ -152,12 +152,12 @@ Public Class NotificationForm
         'フォームの幅と高さを倍率に合わせて変更する()
         Me.ClientSize = New Size(CInt(344.0F * 透明度), CInt(67.0F * 透明度))
         Dim 新しいフォントサイズ As New Font(System.Windows.Forms.Control.DefaultFont.Name, 9.0F * _フォント縮小率 * 透明度)
-        Me.Label1.Location = New Point(CInt(16.0F * 透明度), CInt(8.0F * 透明度))
-        Me.Label1.Size = New Size(CInt(312.0F * 透明度), CInt(56.0F * 透明度))
-        Me.Label1.Font = 新しいフォントサイズ
-        Me.Label2.Location = New Point(CInt(16.0F * 透明度), CInt(88.0F * 透明度))
-        Me.Label2.Size = New Size(CInt(312.0F * 透明度), CInt(16.0F * 透明度))
-        Me.Label2.Font = 新しいフォントサイズ
+        Me.MessageLabel.Location = New Point(CInt(16.0F * 透明度), CInt(8.0F * 透明度))
+        Me.MessageLabel.Size = New Size(CInt(312.0F * 透明度), CInt(56.0F * 透明度))
+        Me.MessageLabel.Font = 新しいフォントサイズ
+        Me.LowerLabel.Location = New Point(CInt(16.0F * 透明度), CInt(88.0F * 透明度))
+        Me.LowerLabel.Size = New Size(CInt(312.0F * 透明度), CInt(16.0F * 透明度))
+        Me.LowerLabel.Font = 新しいフォントサイズ
         _フォームサイズを設定 = False
     End Sub
 

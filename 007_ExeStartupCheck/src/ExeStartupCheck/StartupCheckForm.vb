@@ -26,7 +26,7 @@ Public Class StartupCheckForm
     ''' <summary>
     ''' ロード処理
     ''' </summary>
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub StartupCheckForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '存在しないなら終了する()
         If System.IO.File.Exists(_supportFile) = False Then
             ' Without the marker file the form closes during Load and keeps its designer opacity

@@ -1,6 +1,6 @@
 Namespace ExeStartupCheck
 ''' <summary>
-''' What the forms share: a notice's end signal (NotificationForm.Timer1_Tick) lets the start test,
+''' What the forms share: a notice's end signal (NotificationForm.CloseTimer_Tick) lets the start test,
 ''' which waits while each notice shows, go on with the next file.
 ''' </summary>
 Module クラス共有情報
