@@ -102,14 +102,14 @@ Module AppState
     End Structure
 
     Public Structure LinkEntry
-        Dim SourcePath As String
-        Dim IsResolved As Boolean
+        Dim SwitchText As String
+        Dim IsFront As Boolean
         Dim TargetPath As String
         Dim Scale As Single
-        Dim HasIcon As Boolean
+        Dim IsUsed As Boolean
         Dim Ordinal As Integer
         Dim IsBroken As Boolean
-        Dim ArgumentText As String
+        Dim Label As String
         Dim IsSelectedEntry As Boolean
         Dim TypeIndex As Integer
         Dim DisplayName As String
@@ -494,7 +494,7 @@ Public Class ExtensionTable
                 groupId = .ExeIndex
                 linkIndex = .FrontSwitchIndex
                 targetIndex = .BackSwitchIndex
-                linkedPath = AppState.LinkEntries(linkIndex).SourcePath
+                linkedPath = AppState.LinkEntries(linkIndex).SwitchText
                 If linkedPath <> "" Then
                     currentType = AppState.LinkEntries(linkIndex).TypeIndex
                     If currentType = 0 Then
@@ -503,7 +503,7 @@ Public Class ExtensionTable
                         AppState.LinkEntries(linkIndex).TypeIndex = -1
                     End If
                 End If
-                linkedPath = AppState.LinkEntries(targetIndex).SourcePath
+                linkedPath = AppState.LinkEntries(targetIndex).SwitchText
                 If linkedPath <> "" Then
                     currentType = AppState.LinkEntries(targetIndex).TypeIndex
                     If currentType = 0 Then
@@ -527,7 +527,7 @@ Public Class ExtensionTable
         ' Each entry is tested in this order: dedicated /専 name, then player command text,
         ' then an http prefix, then the 不定 marker, then a display-name lookup.
         For i As Integer = 0 To AppState.LinkEntries.Length - 1
-            sourcePath = AppState.LinkEntries(i).SourcePath
+            sourcePath = AppState.LinkEntries(i).SwitchText
             If sourcePath <> "" Then
                 ' A recognised dedicated name overrides any vote from the records. An
                 ' unrecognised /専 name falls through to the later tests.

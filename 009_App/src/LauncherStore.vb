@@ -559,13 +559,13 @@ j:
             ' Slots 0 and 1 are fixed empty "before" and "after" entries. Loaded entries start at
             ' 2, and SaveSwitchList skips both fixed slots.
             ReDim LinkEntries(1)
-            LinkEntries(0).SourcePath = ""
-            LinkEntries(0).IsResolved = True
-            LinkEntries(1).SourcePath = ""
-            LinkEntries(1).IsResolved = False
+            LinkEntries(0).SwitchText = ""
+            LinkEntries(0).IsFront = True
+            LinkEntries(1).SwitchText = ""
+            LinkEntries(1).IsFront = False
             LinkEntries(1).TypeIndex = 0
             LinkEntries(1).DisplayName = ""
-            LinkEntries(1).ArgumentText = ""
+            LinkEntries(1).Label = ""
 
             Do
 
@@ -580,7 +580,7 @@ j:
                     If Mid(s, 1, 6) = "LABEL=" Then
                         Dim s4 As String = Mid(s, 7, Len(s) - 6)
                         If Len(s4) >= 10 Then s4 = Mid(s4, 1, 10)
-                        LinkEntries(myCount).ArgumentText = s4
+                        LinkEntries(myCount).Label = s4
                         GoTo j
                     End If
 
@@ -594,8 +594,8 @@ j:
                 For n As Integer = 1 To LinkEntries.Length - 1
                     ' And binds tighter than Or, so a duplicate is the same path with the same
                     ' before/after flag.
-                    If str2 = "前" And LinkEntries(n).IsResolved Or str2 = "後" And LinkEntries(n).IsResolved = False Then
-                        If str3 = LinkEntries(n).SourcePath Then
+                    If str2 = "前" And LinkEntries(n).IsFront Or str2 = "後" And LinkEntries(n).IsFront = False Then
+                        If str3 = LinkEntries(n).SwitchText Then
                             s_1 = True
                         End If
                     End If
@@ -607,16 +607,16 @@ j:
                 If s_1 = False Then
                     myCount = myCount + 1
                     ReDim Preserve LinkEntries(myCount)
-                    LinkEntries(myCount).SourcePath = str3
+                    LinkEntries(myCount).SwitchText = str3
                     If str2 = "前" Then
-                        LinkEntries(myCount).IsResolved = True
+                        LinkEntries(myCount).IsFront = True
                     Else
-                        LinkEntries(myCount).IsResolved = False
+                        LinkEntries(myCount).IsFront = False
                     End If
 
                     LinkEntries(myCount).TypeIndex = 0
                     LinkEntries(myCount).DisplayName = ""
-                    LinkEntries(myCount).ArgumentText = ""
+                    LinkEntries(myCount).Label = ""
 
                 End If
 j:
@@ -654,16 +654,16 @@ j:
             ' entry, as the loader expects.
             For i As Integer = 2 To LinkEntries.Length - 1
 
-                Dim b As String = LinkEntries(i).SourcePath
+                Dim b As String = LinkEntries(i).SwitchText
                 Dim c2 As String
-                If LinkEntries(i).IsResolved Then
+                If LinkEntries(i).IsFront Then
                     c2 = "前 "
                 Else
                     c2 = "後 "
                 End If
                 sw.WriteLine(c2 & b)
 
-                Dim NewLabel As String = LinkEntries(i).ArgumentText
+                Dim NewLabel As String = LinkEntries(i).Label
                 If NewLabel <> "" Then
                     sw.WriteLine("LABEL=" & NewLabel)
                 End If
@@ -685,8 +685,8 @@ j:
 
         For i As Integer = 1 To LinkEntries.Length - 1
             For j As Integer = 1 To LinkEntries.Length - 1 - 1
-                Dim bordorType As String = LinkEntries(j).SourcePath
-                Dim bordorType2 As String = LinkEntries(j + 1).SourcePath
+                Dim bordorType As String = LinkEntries(j).SwitchText
+                Dim bordorType2 As String = LinkEntries(j + 1).SwitchText
                 If bordorType.ToLower <= bordorType2.ToLower Then
                 Else
                     Dim cw As LinkEntry = LinkEntries(j + 1)
@@ -696,7 +696,7 @@ j:
                 End If
 
                 If bordorType.ToLower = bordorType2.ToLower Then
-                    If LinkEntries(j + 1).IsResolved And LinkEntries(j).IsResolved = False Then
+                    If LinkEntries(j + 1).IsFront And LinkEntries(j).IsFront = False Then
                         Dim cw As LinkEntry = LinkEntries(j + 1)
                         LinkEntries(j + 1) = LinkEntries(j)
                         LinkEntries(j) = cw
@@ -841,11 +841,11 @@ j:
                     .FilePath = FileItems(CounterB).FileName
                     .FileDisplayName = FileItems(CounterB).DisplayName
                     .FrontSwitchIndex = ExeCount
-                    .FrontSwitch = LinkEntries(ExeCount).SourcePath
+                    .FrontSwitch = LinkEntries(ExeCount).SwitchText
                     .BackSwitchIndex = FileCount
-                    .BackSwitch = LinkEntries(FileCount).SourcePath
-                    .FrontLabel = LinkEntries(ExeCount).ArgumentText
-                    .BackLabel = LinkEntries(FileCount).ArgumentText
+                    .BackSwitch = LinkEntries(FileCount).SwitchText
+                    .FrontLabel = LinkEntries(ExeCount).Label
+                    .BackLabel = LinkEntries(FileCount).Label
 
                     ' IsLooping stays True unless three things hold: the program file is missing,
                     ' the parent is neither a file nor a folder, and both names are non-empty. In

@@ -379,8 +379,8 @@ L02:
                 For itemIndex = 0 To AppState.LinkEntries.Length - 1 Step 1
                     Dim linkName As String
                     Dim isExeLink As Boolean
-                    linkName = AppState.LinkEntries(itemIndex).SourcePath
-                    isExeLink = AppState.LinkEntries(itemIndex).IsResolved
+                    linkName = AppState.LinkEntries(itemIndex).SwitchText
+                    isExeLink = AppState.LinkEntries(itemIndex).IsFront
                     If searchName = linkName And isExeLink = True Then
                         AppState.ExecutionRecords(recordIndex).FrontSwitchIndex = itemIndex
                         itemIndex = 10000
@@ -396,8 +396,8 @@ L02:
                 For itemIndex = 0 To AppState.LinkEntries.Length - 1 Step 1
                     Dim linkName As String
                     Dim isExeLink As Boolean
-                    linkName = AppState.LinkEntries(itemIndex).SourcePath
-                    isExeLink = AppState.LinkEntries(itemIndex).IsResolved
+                    linkName = AppState.LinkEntries(itemIndex).SwitchText
+                    isExeLink = AppState.LinkEntries(itemIndex).IsFront
                     If searchName = linkName And isExeLink = False Then
                         AppState.ExecutionRecords(recordIndex).BackSwitchIndex = itemIndex
                         itemIndex = 10000

@@ -459,17 +459,17 @@ Partial Public Class MainForm
 
             fileExist = True
 
-            ' The main option label matches only entries with IsResolved True, and the sub label
-            ' only entries with IsResolved False. There is no early exit, so the last match wins.
-            ' The stored path is the SourcePath, which equals the label.
+            ' The main option label matches only entries with IsFront True, and the sub label
+            ' only entries with IsFront False. There is no early exit, so the last match wins.
+            ' The stored path is the SwitchText, which equals the label.
             For k = 0 To AppState.BackupLinkEntries.Length - 1
-                ps2 = AppState.BackupLinkEntries(k).SourcePath
-                optFlag = AppState.BackupLinkEntries(k).IsResolved
+                ps2 = AppState.BackupLinkEntries(k).SwitchText
+                optFlag = AppState.BackupLinkEntries(k).IsFront
                 If optFlag = True Then
-                    ' An empty label passes only if an entry with an empty SourcePath and the same
+                    ' An empty label passes only if an entry with an empty SwitchText and the same
                     ' flag exists.
                     If optLabel = ps2 Then
-                        optPath = AppState.BackupLinkEntries(k).SourcePath    'Normal OPT パス
+                        optPath = AppState.BackupLinkEntries(k).SwitchText    'Normal OPT パス
                         fileExist = False
                     End If
                 End If
@@ -477,11 +477,11 @@ Partial Public Class MainForm
 
             If fileExist = True Then
                 For k = 0 To AppState.LinkEntries.Length - 1
-                    ps2 = AppState.LinkEntries(k).SourcePath
-                    optFlag = AppState.LinkEntries(k).IsResolved
+                    ps2 = AppState.LinkEntries(k).SwitchText
+                    optFlag = AppState.LinkEntries(k).IsFront
                     If optFlag = True Then
                         If optLabel = ps2 Then
-                            optPath = AppState.LinkEntries(k).SourcePath    'FILE OPT パス
+                            optPath = AppState.LinkEntries(k).SwitchText    'FILE OPT パス
                             fileExist = False
                         End If
                     End If
@@ -498,11 +498,11 @@ Partial Public Class MainForm
             fileExist = True
 
             For k = 0 To AppState.BackupLinkEntries.Length - 1
-                ps2 = AppState.BackupLinkEntries(k).SourcePath
-                optFlag = AppState.BackupLinkEntries(k).IsResolved
+                ps2 = AppState.BackupLinkEntries(k).SwitchText
+                optFlag = AppState.BackupLinkEntries(k).IsFront
                 If optFlag = False Then
                     If optLabelQ = ps2 Then
-                        optPathQ = AppState.BackupLinkEntries(k).SourcePath    'Normal OPT パス
+                        optPathQ = AppState.BackupLinkEntries(k).SwitchText    'Normal OPT パス
                         fileExist = False
                     End If
                 End If
@@ -510,11 +510,11 @@ Partial Public Class MainForm
 
             If fileExist = True Then
                 For k = 0 To AppState.LinkEntries.Length - 1
-                    ps2 = AppState.LinkEntries(k).SourcePath
-                    optFlag = AppState.LinkEntries(k).IsResolved
+                    ps2 = AppState.LinkEntries(k).SwitchText
+                    optFlag = AppState.LinkEntries(k).IsFront
                     If optFlag = False Then
                         If optLabelQ = ps2 Then
-                            optPathQ = AppState.LinkEntries(k).SourcePath    'FILE OPT パス
+                            optPathQ = AppState.LinkEntries(k).SwitchText    'FILE OPT パス
                             fileExist = False
                         End If
                     End If
@@ -754,17 +754,17 @@ erl400:
         Dim bufInt As Integer
 
         For i = 0 To AppState.BackupLinkEntries.Length - 1
-            bufStr = AppState.BackupLinkEntries(i).SourcePath
-            bufBl = AppState.BackupLinkEntries(i).IsResolved
-            bufStrD = AppState.BackupLinkEntries(i).ArgumentText
+            bufStr = AppState.BackupLinkEntries(i).SwitchText
+            bufBl = AppState.BackupLinkEntries(i).IsFront
+            bufStrD = AppState.BackupLinkEntries(i).Label
             bufBool = False
             bufStrE = ""
 
             For i2 = 0 To AppState.LinkEntries.Length - 1
-                ' An entry matches only on both SourcePath and IsResolved, so the same label as
+                ' An entry matches only on both SwitchText and IsFront, so the same label as
                 ' main and as sub option are separate entries.
-                If AppState.LinkEntries(i2).SourcePath = bufStr AndAlso AppState.LinkEntries(i2).IsResolved = bufBl Then
-                    bufStrE = AppState.LinkEntries(i2).ArgumentText
+                If AppState.LinkEntries(i2).SwitchText = bufStr AndAlso AppState.LinkEntries(i2).IsFront = bufBl Then
+                    bufStrE = AppState.LinkEntries(i2).Label
                     bufBool = True
                     ' Label merge rules: both empty, nothing; both set and different, ask the
                     ' user; only the backup set, copy it; only the default set, keep it.
@@ -773,13 +773,13 @@ erl400:
                     ElseIf bufStrD <> "" And bufStrE <> "" And bufStrD <> bufStrE Then
                         'コマンドがあって違う場合
                         If Microsoft.VisualBasic.MsgBox("オプション" & vbCrLf & "「" & bufStr & "」" & vbCrLf & "にはラベル「" & bufStrE & "」 がすでについていますが" & vbCrLf & "ラベル 「" & bufStrD & "」を上書きしてもいいですか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                            AppState.LinkEntries(i2).ArgumentText = bufStrD
+                            AppState.LinkEntries(i2).Label = bufStrD
 
                         End If
 
                     ElseIf bufStrD <> "" And bufStrE = "" Then
                         '上書き決定
-                        AppState.LinkEntries(i2).ArgumentText = bufStrD
+                        AppState.LinkEntries(i2).Label = bufStrD
 
                     End If
 
@@ -793,9 +793,9 @@ erl400:
                 bufInt = AppState.LinkEntries.Length - 1
                 ReDim Preserve AppState.LinkEntries(bufInt + 1)
                 With AppState.LinkEntries(bufInt + 1)
-                    .SourcePath = bufStr
-                    .IsResolved = bufBl
-                    .ArgumentText = bufStrD
+                    .SwitchText = bufStr
+                    .IsFront = bufBl
+                    .Label = bufStrD
 
                 End With
                 fileCount += 1

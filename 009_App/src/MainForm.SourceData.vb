@@ -587,20 +587,20 @@ Partial Public Class MainForm
             frontKey = AppState.ExecutionRecords(i).FrontSwitch
             backKey = AppState.ExecutionRecords(i).BackSwitch
             For o = 0 To AppState.LinkEntries.Length - 1 Step 1
-                isFront = AppState.LinkEntries(o).IsResolved
-                entryKey = AppState.LinkEntries(o).SourcePath
-                ' IsResolved decides whether the record's front or back key is compared.
+                isFront = AppState.LinkEntries(o).IsFront
+                entryKey = AppState.LinkEntries(o).SwitchText
+                ' IsFront decides whether the record's front or back key is compared.
                 If isFront = True Then
                     If entryKey <> "" Then
                         If entryKey = frontKey Then
-                            AppState.LinkEntries(o).HasIcon = True
+                            AppState.LinkEntries(o).IsUsed = True
                             AppState.LinkEntries(o).Index += 1
                         End If
                     End If
                 Else
                     If entryKey <> "" Then
                         If entryKey = backKey Then
-                            AppState.LinkEntries(o).HasIcon = True
+                            AppState.LinkEntries(o).IsUsed = True
                             AppState.LinkEntries(o).Index += 1
                         End If
                     End If
@@ -764,20 +764,20 @@ Partial Public Class MainForm
             lineNo = Strings.Right(lineNo, 4)
             writer.WriteLine(lineNo)
             positionText = "後"
-            If AppState.LinkEntries(i).IsResolved = True Then
+            If AppState.LinkEntries(i).IsFront = True Then
                 positionText = "前"
             End If
             usageText = "未使用"
-            If AppState.LinkEntries(i).HasIcon = True Then
+            If AppState.LinkEntries(i).IsUsed = True Then
                 usageText = "使用"
             End If
             'LABEL情報 (無い場合は "" が入る)
             labelText = ""
-            If AppState.LinkEntries(i).ArgumentText <> "" Then
-                labelText = "LABEL=" & AppState.LinkEntries(i).ArgumentText
+            If AppState.LinkEntries(i).Label <> "" Then
+                labelText = "LABEL=" & AppState.LinkEntries(i).Label
             End If
 
-            writer.WriteLine(AppState.LinkEntries(i).SourcePath)
+            writer.WriteLine(AppState.LinkEntries(i).SwitchText)
             ' With no label, the line is the position text followed by one trailing space.
             writer.WriteLine(positionText & " " & labelText)
             writer.WriteLine(usageText)

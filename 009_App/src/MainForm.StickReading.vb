@@ -317,7 +317,7 @@ Partial Public Class MainForm
                 addr = Val(num)
             End If
             ReDim Preserve AppState.BackupLinkEntries(addr)  '読み込み場所番号までの配列の数をリサイズする
-            AppState.BackupLinkEntries(apt).SourcePath = objReader.ReadLine
+            AppState.BackupLinkEntries(apt).SwitchText = objReader.ReadLine
             Dim lbl As String = ""      'Label
             Dim lenfi As String = objReader.ReadLine
             ' sIt is declared outside the loop, so an empty label line keeps the previous entry's
@@ -337,17 +337,17 @@ Partial Public Class MainForm
             ' A leading "前" means the entry is not swapped. Any other first character means it is
             ' swapped.
             If sIt = "前" Then
-                AppState.BackupLinkEntries(apt).IsResolved = True     '交換しない
+                AppState.BackupLinkEntries(apt).IsFront = True     '交換しない
             Else
-                AppState.BackupLinkEntries(apt).IsResolved = False      ' 交換する
+                AppState.BackupLinkEntries(apt).IsFront = False      ' 交換する
             End If
             ' Only the exact text "使用" marks the entry active.
             If ss = "使用" Then
-                AppState.BackupLinkEntries(apt).HasIcon = True    'アクティブ
+                AppState.BackupLinkEntries(apt).IsUsed = True    'アクティブ
             Else
-                AppState.BackupLinkEntries(apt).HasIcon = False
+                AppState.BackupLinkEntries(apt).IsUsed = False
             End If
-            AppState.BackupLinkEntries(apt).ArgumentText = lbl
+            AppState.BackupLinkEntries(apt).Label = lbl
             apt = apt + 1
             If apt > 10000 Then Exit Do    '規定ファイル数
         Loop
