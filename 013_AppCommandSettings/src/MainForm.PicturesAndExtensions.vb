@@ -507,27 +507,27 @@ non_bitmap:
     End Sub
     Private Sub RegisterStartup(ByVal sender As Object, ByVal e As System.EventArgs) Handles LaunchButton.Click
 
-        Dim kaji As String = "この画像とオプションでスタートアップ登録しますか" & vbCrLf & vbCrLf & _
+        Dim question As String = "この画像とオプションでスタートアップ登録しますか" & vbCrLf & vbCrLf & _
     "登録するとWindowsを起動してこのユーザーアカウント起動時に" & vbCrLf & _
     "自動でViewerが実行されて画像が表示されます" & vbCrLf & vbCrLf & _
     "起動時に画像を数秒間表示したり" & vbCrLf & _
     "時計として表示したり" & vbCrLf & _
     "透け紙として薄く透過表示させ続けたりできます"
-        Dim skipboku = MsgBox(kaji, MsgBoxStyle.YesNo)
-        If skipboku = MsgBoxResult.No Then Exit Sub
+        Dim answer = MsgBox(question, MsgBoxStyle.YesNo)
+        If answer = MsgBoxResult.No Then Exit Sub
 
         _currentText = "あべし"
         OnCreateImageShortcutClick(sender, e)
 
-        Dim file_name_flapture = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\半透明Viewerの短切.lnk"
+        Dim startupLink = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\半透明Viewerの短切.lnk"
         ' File.Move throws if the destination exists, so any old startup shortcut is removed
         ' first.
-        If File.Exists(file_name_flapture) Then File.Delete(file_name_flapture)
+        If File.Exists(startupLink) Then File.Delete(startupLink)
         ' _currentText must hold the created shortcut's path by this point.
-        File.Move(_currentText, file_name_flapture)  'ショートカットの移動
+        File.Move(_currentText, startupLink)  'ショートカットの移動
         _currentText = ""
-        Dim foderpass As String = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
-        Process.Start(foderpass)
+        Dim startupFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
+        Process.Start(startupFolder)
     End Sub
 
     Private Sub OnEnableChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TypeCheck.CheckedChanged
@@ -563,34 +563,34 @@ non_bitmap:
         Call BuildCommandOptions()
     End Sub
     Private Sub BuildThumbnailSheet()
-        Dim hanisuu As Integer = 64 '64x64で5枚ずつ並べる
+        Dim tileSize As Integer = 64 '64x64で5枚ずつ並べる
         ' The top 128 rows hold two rows of five 64x64 tiles, cg000 to cg009. A missing file
         ' leaves its tile blank.
         _maskBitmap = New Bitmap(320, 256) 'アイコン画像を書き込むビットマップ
-        Dim syousyou As Graphics = Graphics.FromImage(_maskBitmap)
-        Dim huruu As String = ViewerOptions.StoragePrefix
-        For ko = 0 To 9
-            Dim zuzus As String = huruu + "\cg00" + ko.ToString + ".png"
-            Dim zieg As Integer = ko Mod 5
-            Dim franki As Integer = Int(ko / 5)
+        Dim sheetGraphics As Graphics = Graphics.FromImage(_maskBitmap)
+        Dim maskFolder As String = ViewerOptions.StoragePrefix
+        For maskIndex = 0 To 9
+            Dim maskFile As String = maskFolder + "\cg00" + maskIndex.ToString + ".png"
+            Dim column As Integer = maskIndex Mod 5
+            Dim row As Integer = Int(maskIndex / 5)
             Try
-                Dim hospital_canT As Bitmap = Bitmap.FromFile(IO.Path.GetFullPath(zuzus))
-                Dim coil = zieg * hanisuu
-                Dim casted = franki * hanisuu
-                syousyou.DrawImage(hospital_canT, coil, casted, hanisuu, hanisuu)
-                hospital_canT.Dispose()
+                Dim mask As Bitmap = Bitmap.FromFile(IO.Path.GetFullPath(maskFile))
+                Dim tileX = column * tileSize
+                Dim tileY = row * tileSize
+                sheetGraphics.DrawImage(mask, tileX, tileY, tileSize, tileSize)
+                mask.Dispose()
             Catch ex As Exception
             End Try
         Next
 
         For x As Integer = 0 To 319
             For y As Integer = 0 To 127
-                Dim s_masakari As Color = _maskBitmap.GetPixel(x, y)
+                Dim pixel As Color = _maskBitmap.GetPixel(x, y)
                 ' The bottom half repeats the top half as grey made from the inverted red channel.
                 ' Example: red 200 becomes grey 55.
-                Dim hanten As Integer = 255 - s_masakari.R '白黒反転
-                s_masakari = Color.FromArgb(255, hanten, hanten, hanten)
-                _maskBitmap.SetPixel(x, y + 128, s_masakari)
+                Dim hanten As Integer = 255 - pixel.R '白黒反転
+                pixel = Color.FromArgb(255, hanten, hanten, hanten)
+                _maskBitmap.SetPixel(x, y + 128, pixel)
             Next
         Next
 
@@ -598,13 +598,13 @@ non_bitmap:
     End Sub
 
     Private Sub OnThumbnailClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PreviewPicture.MouseDown
-        Dim gobo As Integer = CInt(PreviewPicture.Width / 5)
+        Dim tileSize As Integer = CInt(PreviewPicture.Width / 5)
         Dim x As Integer = e.X
         Dim y As Integer = e.Y
         ' Example: at a width of 320 the tile size is 64, so a click at (130,200) gives x=2 and
         ' y=3, z=7, and the outline turns on.
-        x = Int(x / gobo)  '0-4
-        y = Int(y / gobo)  '0-2
+        x = Int(x / tileSize)  '0-4
+        y = Int(y / tileSize)  '0-2
         Dim z As Integer
         ' Rows 2 and 3 are the inverted half, so they select the same ten indexes with the outline
         ' on.
