@@ -29,7 +29,7 @@ Public Class NotificationForm
     ''' <summary>
     ''' フォームとフォントの倍率
     ''' </summary>
-    Private 透明度 As Single = 1.0F
+    Private _倍率 As Single = 1.0F
     ''' <summary>
     ''' フォントの縮小率
     ''' </summary>
@@ -101,19 +101,19 @@ Public Class NotificationForm
     ''' </summary>
     Private Sub ラベルのオートサイズを設定する()
         Dim msg As String = Me.MessageLabel.Text
-        Dim ZenozenoMozi As String
-        Dim go行数 As Integer = 0
+        Dim 一字 As String
+        Dim 改行数 As Integer = 0
         For I As Integer = 1 To Len(msg)
-            ZenozenoMozi = Mid(msg, I, 1)
-            If ZenozenoMozi = ControlChars.Cr Then
-                go行数 += 1
+            一字 = Mid(msg, I, 1)
+            If 一字 = ControlChars.Cr Then
+                改行数 += 1
             End If
         Next I
         ' Only text with four or more carriage returns makes the form taller. Each line past two
         ' adds one character height, so five lines add three.
-        If go行数 >= 4 Then
+        If 改行数 >= 4 Then
             'MessageLabelのサイズを取得()
-            Dim aFont As New Font(System.Windows.Forms.Control.DefaultFont.Name, 9.0F * _フォント縮小率 * 透明度)
+            Dim aFont As New Font(System.Windows.Forms.Control.DefaultFont.Name, 9.0F * _フォント縮小率 * _倍率)
             ' Measure with the same font the labels get, so the added height matches the rendered
             ' lines.
             Dim bp As New Bitmap(100, 100)
@@ -123,9 +123,9 @@ Public Class NotificationForm
             bp.Dispose()
             aFont.Dispose()
             'フォームの高さを設定する()
-            Me.Height = Me.Height + CInt(Int(文字サイズ.Height * (go行数 - 2)))
+            Me.Height = Me.Height + CInt(Int(文字サイズ.Height * (改行数 - 2)))
             'MessageLabelの高さを設定する()
-            Me.MessageLabel.Height = Me.MessageLabel.Height + CInt(Int(文字サイズ.Height * (go行数 - 2)))
+            Me.MessageLabel.Height = Me.MessageLabel.Height + CInt(Int(文字サイズ.Height * (改行数 - 2)))
             'LowerLabelを見えなくする()
             Me.LowerLabel.Visible = False
         End If
@@ -150,14 +150,14 @@ Public Class NotificationForm
         End If
         _フォームサイズを設定 = True
         'フォームの幅と高さを倍率に合わせて変更する()
-        Me.ClientSize = New Size(CInt(344.0F * 透明度), CInt(67.0F * 透明度))
-        Dim 新しいフォントサイズ As New Font(System.Windows.Forms.Control.DefaultFont.Name, 9.0F * _フォント縮小率 * 透明度)
-        Me.MessageLabel.Location = New Point(CInt(16.0F * 透明度), CInt(8.0F * 透明度))
-        Me.MessageLabel.Size = New Size(CInt(312.0F * 透明度), CInt(56.0F * 透明度))
-        Me.MessageLabel.Font = 新しいフォントサイズ
-        Me.LowerLabel.Location = New Point(CInt(16.0F * 透明度), CInt(88.0F * 透明度))
-        Me.LowerLabel.Size = New Size(CInt(312.0F * 透明度), CInt(16.0F * 透明度))
-        Me.LowerLabel.Font = 新しいフォントサイズ
+        Me.ClientSize = New Size(CInt(344.0F * _倍率), CInt(67.0F * _倍率))
+        Dim 新しいフォント As New Font(System.Windows.Forms.Control.DefaultFont.Name, 9.0F * _フォント縮小率 * _倍率)
+        Me.MessageLabel.Location = New Point(CInt(16.0F * _倍率), CInt(8.0F * _倍率))
+        Me.MessageLabel.Size = New Size(CInt(312.0F * _倍率), CInt(56.0F * _倍率))
+        Me.MessageLabel.Font = 新しいフォント
+        Me.LowerLabel.Location = New Point(CInt(16.0F * _倍率), CInt(88.0F * _倍率))
+        Me.LowerLabel.Size = New Size(CInt(312.0F * _倍率), CInt(16.0F * _倍率))
+        Me.LowerLabel.Font = 新しいフォント
         _フォームサイズを設定 = False
     End Sub
 

@@ -9,11 +9,11 @@ Public Class StartupCheckForm
     ''' <summary>
     ''' アプリケーションデータのパス
     ''' </summary>
-    Private _appPath As String = Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
+    Private _appDataPath As String = Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
     ''' <summary>
-    ''' サポートファイル
+    ''' 動作確認用フラグファイル
     ''' </summary>
-    Private _supportFile As String = _appPath + "\TestFile.Flag"
+    Private _flagFile As String = _appDataPath + "\TestFile.Flag"
 
     ''' <summary>
     ''' コンストラクタ再定義
@@ -28,7 +28,7 @@ Public Class StartupCheckForm
     ''' </summary>
     Private Sub StartupCheckForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '存在しないなら終了する()
-        If System.IO.File.Exists(_supportFile) = False Then
+        If System.IO.File.Exists(_flagFile) = False Then
             ' Without the marker file the form closes during Load and keeps its designer opacity
             ' of 0.01, so nothing visible appears.
             Me.Close()
@@ -52,7 +52,7 @@ Public Class StartupCheckForm
         'ちょっと待つ()
         System.Threading.Thread.Sleep(2000)
         'ファイルに書き込む()
-        System.IO.File.WriteAllText(_supportFile, sName)
+        System.IO.File.WriteAllText(_flagFile, sName)
         'ビープを鳴らす()
         My.Computer.Audio.PlaySystemSound( _
             System.Media.SystemSounds.Asterisk)
