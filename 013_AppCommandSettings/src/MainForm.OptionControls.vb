@@ -627,7 +627,7 @@ con1:
         Static _defaultFileName As String = "読み込み画像.png"
         OpenDialog.InitialDirectory = _defaultPictureFolder
         OpenDialog.FileName = _defaultFileName
-        OpenDialog.Filter = "イメージ|" & AppTitle & _
+        OpenDialog.Filter = "イメージ|" & ExtensionFilter & _
                             "|JPEG形式|*.jpg;*.jpeg;*.jpe;*.jfif;" & _
                             "|PNG形式|*.png;" & _
                             "|BMP形式|*.bmp;*.dib;" & _

@@ -441,8 +441,8 @@ non_bitmap:
             End If
 
         Next
-        ' AppTitle stays empty when no extension list was parsed, so the default list is used.
-        If AppTitle = "" Then
+        ' ExtensionFilter stays empty when no extension list was parsed, so the default list is used.
+        If ExtensionFilter = "" Then
             ParseExtensionFilter("*.png;*.jpg;*.jpeg;*.bmp;*.tif;*.tiff;*.gif;")
         End If
 
@@ -460,8 +460,8 @@ non_bitmap:
         If starCount = 0 Then Exit Sub
         Dim entryCount As Integer = 0
         ' Sized by the count of "*". Index 0 stays unused. Example: "*.png;*.jpg;" gives
-        ' ColorNames(1)=".png" and ColorNames(2)=".jpg".
-        ColorNames = New String(starCount) {}
+        ' Extensions(1)=".png" and Extensions(2)=".jpg".
+        Extensions = New String(starCount) {}
         Dim entry As String = ""
         For charIndex = 1 To Len(extensionList)
             Dim ch As String = Mid(extensionList, charIndex, 1)
@@ -469,21 +469,21 @@ non_bitmap:
                 entryCount += 1
                 entry = ""
             ElseIf ch = ";" Then
-                ColorNames(entryCount) = entry
+                Extensions(entryCount) = entry
             Else
                 entry = entry & ch
             End If
         Next
-        If entryCount > 0 AndAlso ColorNames(entryCount) Is Nothing Then ColorNames(entryCount) = entry
+        If entryCount > 0 AndAlso Extensions(entryCount) Is Nothing Then Extensions(entryCount) = entry
 
-        ' AppTitle is rebuilt in normalised "*ext;" form and also marks that a list was loaded.
-        AppTitle = ""
+        ' ExtensionFilter is rebuilt in normalised "*ext;" form and also marks that a list was loaded.
+        ExtensionFilter = ""
         For i = 1 To entryCount
-            AppTitle = AppTitle & "*" & ColorNames(i) & ";"
+            ExtensionFilter = ExtensionFilter & "*" & Extensions(i) & ";"
         Next
-        entry = AppTitle & vbCrLf
+        entry = ExtensionFilter & vbCrLf
         For i = 1 To entryCount
-            entry = entry & ColorNames(i) & vbCrLf
+            entry = entry & Extensions(i) & vbCrLf
         Next
 
     End Sub
@@ -493,8 +493,8 @@ non_bitmap:
         If Mid(pathOrExtension, 1, 1) <> "." AndAlso (Mid(pathOrExtension, 2, 2) = ":\" OrElse Mid(pathOrExtension, 1, 1) = "/") Then
             pathOrExtension = Path.GetExtension(pathOrExtension)
         End If
-        For i = 1 To ColorNames.Length - 1
-            If ColorNames(i).ToLower = pathOrExtension.tolower Then
+        For i = 1 To Extensions.Length - 1
+            If Extensions(i).ToLower = pathOrExtension.tolower Then
                 Return True
             End If
         Next

@@ -157,8 +157,8 @@ Partial Public Class MainForm
     ''' <summary>
     ''' This also has six entries, indices 0 through 5, the same count as _presetImages.
     ''' </summary>
-    Public ColorNames(5) As String
-    Public AppTitle As String
+    Public Extensions(5) As String
+    Public ExtensionFilter As String
 
     ''' <summary>
     ''' InitializeComponent must run first: it creates every control, and assigning each WithEvents
