@@ -1,16 +1,16 @@
 Namespace ExeStartupCheck
 Public Class ExeTestForm
     Dim 動作中フォルダ As String '起動exeのある場所
-    Dim TestFlag As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+    Dim AppDataFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     ''' <summary>
     ''' Both flags sit in the parent of the program's folder, not beside the executable.
     ''' </summary>
     Dim 起動OKFlag As String = IO.Path.GetDirectoryName(Application.StartupPath) + "\起動OK.Flag"
     Dim 中断Flag As String = IO.Path.GetDirectoryName(Application.StartupPath) + "\調査中断.Flag"
-    Dim Tフ名 As String = TestFlag + "\TestFile.Flag"
-    Dim Noofa異常 As Integer = 0
-    Dim Noofa正常 As Integer = 0
-    Dim TimerF As Boolean = False
+    Dim Tフ名 As String = AppDataFolder + "\TestFile.Flag"
+    Dim 異常数 As Integer = 0
+    Dim 正常数 As Integer = 0
+    Dim なし計上済 As Boolean = False
     ''' <summary>
     ''' Field initializers run before InitializeComponent, so this is the default form height. Load
     ''' reads it again after Show.
@@ -20,11 +20,11 @@ Public Class ExeTestForm
     Dim ALLLine() As String
     Dim EXEPath As String
     Dim 強制終了 As Boolean = False
-    Dim Noof As Integer = 0
-    Dim HFile As String
+    Dim 行番号 As Integer = 0
+    Dim 現在行 As String
     Dim EXEName As String
-    Dim SF As Boolean = False
-    Dim EndF As Boolean = False
+    Dim 項目完了 As Boolean = False
+    Dim END到達 As Boolean = False
     Public _isReady As Boolean = False
     Dim 作業中 As Boolean = False
     Dim Tout As Date = Now
@@ -40,7 +40,7 @@ Public Class ExeTestForm
     ''' </summary>
     Private Sub ExeTestForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Tフ削除()
-        If EndF = False Then
+        If END到達 = False Then
             Me.中断Flag作成()
         End If
         End
@@ -49,7 +49,7 @@ Public Class ExeTestForm
     Private Sub ExeTestForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '起動okFlagがあると終了
         If System.IO.File.Exists(起動OKFlag) Then
-            ' Close raises FormClosing with EndF still False, so the abort flag is written before
+            ' Close raises FormClosing with END到達 still False, so the abort flag is written before
             ' End.
             Me.Close()
             End
@@ -117,7 +117,7 @@ Public Class ExeTestForm
         ' These are set last because the timer is already enabled and ticks during the DoEvents
         ' above. Until then each Tick returns early.
         _isReady = True
-        SF = True
+        項目完了 = True
 
     End Sub
     Public Sub ResolveShortcut(ByVal PathT As String, ByRef ExePath As String, ByRef IconPath As String, ByRef ExeEX As Boolean)
@@ -181,45 +181,45 @@ Public Class ExeTestForm
     Private Sub TestC起動()
         Do
             強制終了 = False
-            NormalLabel.Text = "正常起動ファイル : " & Noofa正常
-            ErrorLabel.Text = "問題のあるファイル : " & Noofa異常
+            NormalLabel.Text = "正常起動ファイル : " & 正常数
+            ErrorLabel.Text = "問題のあるファイル : " & 異常数
             NormalLabel.Refresh()
             ErrorLabel.Refresh()
             NormalTextBox.Refresh()
             ErrorTextBox.Refresh()
-            HFile = ALLLine(Noof)
-            If HFile = "END" Then
+            現在行 = ALLLine(行番号)
+            If 現在行 = "END" Then
                 Exit Do
             End If
-            If HFile = "" Then
-                Noof = Noof + 1
+            If 現在行 = "" Then
+                行番号 = 行番号 + 1
                 Continue Do
             End If
-            If Mid(HFile, 1, 1) = "×" Then
-                Noof = Noof + 1
+            If Mid(現在行, 1, 1) = "×" Then
+                行番号 = 行番号 + 1
                 Continue Do
             End If
 
-            If Mid(HFile, 1, 2) = ".." Then
-                EXEName = Microsoft.VisualBasic.Right(HFile, Len(HFile) - 2)
+            If Mid(現在行, 1, 2) = ".." Then
+                EXEName = Microsoft.VisualBasic.Right(現在行, Len(現在行) - 2)
                 EXEPath = 動作中フォルダ & "\" & EXEName
             Else
-                EXEPath = 動作中フォルダ & "\EXE色々\" & HFile
-                EXEName = HFile
+                EXEPath = 動作中フォルダ & "\EXE色々\" & 現在行
+                EXEName = 現在行
             End If
             If Not System.IO.File.Exists(EXEPath) Then
-                Me.ShowMessage("起動試験", "「" & HFile & "」がありません")
-                Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & HFile & vbCrLf
-                Noofa異常 = Noofa異常 + 1
-                Noof = Noof + 1
+                Me.ShowMessage("起動試験", "「" & 現在行 & "」がありません")
+                Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & 現在行 & vbCrLf
+                異常数 = 異常数 + 1
+                行番号 = 行番号 + 1
                 Continue Do
             End If
-            Select Case Microsoft.VisualBasic.Right(HFile, 3).ToUpper
+            Select Case Microsoft.VisualBasic.Right(現在行, 3).ToUpper
                 Case "DLL"
-                    Me.ShowMessage("起動試験", "「" & HFile & "」は存在します")
-                    Me.NormalTextBox.Text = Me.NormalTextBox.Text & HFile & vbCrLf
-                    Noofa正常 = Noofa正常 + 1
-                    Noof = Noof + 1
+                    Me.ShowMessage("起動試験", "「" & 現在行 & "」は存在します")
+                    Me.NormalTextBox.Text = Me.NormalTextBox.Text & 現在行 & vbCrLf
+                    正常数 = 正常数 + 1
+                    行番号 = 行番号 + 1
                     Continue Do
             End Select
             Application.DoEvents()
@@ -239,96 +239,96 @@ Public Class ExeTestForm
             Loop Until 作業中
             StartupWorker.CancelAsync()
             If Not System.IO.File.Exists(EXEPath) Then
-                Me.ShowMessage("起動試験", "「" & HFile & "」が起動中に削除されました")
-                Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & HFile & "    強制削除" & vbCrLf
-                Noofa異常 = Noofa異常 + 1
-                GoTo SkipDelete
+                Me.ShowMessage("起動試験", "「" & 現在行 & "」が起動中に削除されました")
+                Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & 現在行 & "    強制削除" & vbCrLf
+                異常数 = 異常数 + 1
+                GoTo NextLine
             End If
             If System.IO.File.Exists(Tフ名) Then
                 Dim CFile As String = System.IO.File.ReadAllText(Tフ名)
                 If Not CFile = EXEName Then
-                    GoTo BFolder
+                    GoTo AbnormalEnd
                 End If
             End If
             If 強制終了 = True Then
-BFolder:
-                Me.ShowMessage("起動試験", "「" & HFile & "」は異常終了されました")
-                Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & HFile & "    異常終了" & vbCrLf
-                Noofa異常 = Noofa異常 + 1
-                Noof = Noof + 1
+AbnormalEnd:
+                Me.ShowMessage("起動試験", "「" & 現在行 & "」は異常終了されました")
+                Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & 現在行 & "    異常終了" & vbCrLf
+                異常数 = 異常数 + 1
+                行番号 = 行番号 + 1
                 Continue Do
             End If
-            Me.ShowMessage("起動試験", "「" & HFile & "」は正常起動します")
-            Me.NormalTextBox.Text = Me.NormalTextBox.Text & HFile & vbCrLf
-            Noofa正常 = Noofa正常 + 1
-SkipDelete:
-            Noof = Noof + 1
+            Me.ShowMessage("起動試験", "「" & 現在行 & "」は正常起動します")
+            Me.NormalTextBox.Text = Me.NormalTextBox.Text & 現在行 & vbCrLf
+            正常数 = 正常数 + 1
+NextLine:
+            行番号 = 行番号 + 1
         Loop
     End Sub
     '初期値
     Private Sub PollTimer_初期値()
-        SF = False
-        TimerF = False
+        項目完了 = False
+        なし計上済 = False
         強制終了 = False
-        NormalLabel.Text = "正常起動ファイル : " & Noofa正常
-        ErrorLabel.Text = "問題のあるファイル : " & Noofa異常
+        NormalLabel.Text = "正常起動ファイル : " & 正常数
+        ErrorLabel.Text = "問題のあるファイル : " & 異常数
         NormalLabel.Refresh()
         ErrorLabel.Refresh()
         NormalTextBox.Refresh()
         ErrorTextBox.Refresh()
-        ' The list must contain an "END" line. Without one, Noof runs past the array and indexing
+        ' The list must contain an "END" line. Without one, 行番号 runs past the array and indexing
         ' throws.
-        HFile = ALLLine(Noof)
-        If HFile = "END" Then
-            EndF = True
+        現在行 = ALLLine(行番号)
+        If 現在行 = "END" Then
+            END到達 = True
             Exit Sub
         End If
-        If HFile = "" Then
-            Noof = Noof + 1
-            SF = True
+        If 現在行 = "" Then
+            行番号 = 行番号 + 1
+            項目完了 = True
             Exit Sub
         End If
-        If Mid(HFile, 1, 1) = "×" Then
-            Noof = Noof + 1
-            SF = True
-            HFile = "" ' a line left out is not judged at the next tick
+        If Mid(現在行, 1, 1) = "×" Then
+            行番号 = 行番号 + 1
+            項目完了 = True
+            現在行 = "" ' a line left out is not judged at the next tick
             Exit Sub
         End If
-        FileNameLabel.Text = HFile & vbCrLf & vbCrLf & "動作確認中"
+        FileNameLabel.Text = 現在行 & vbCrLf & vbCrLf & "動作確認中"
         FileNameLabel.Refresh()
         FileNameLabel.Visible = True     '動作中だと分かり易いよに
 
         ' A ".." prefix means the file sits directly in the base folder. Other names are looked up
         ' in its EXE色々 subfolder.
-        If Mid(HFile, 1, 2) = ".." Then
-            EXEName = Microsoft.VisualBasic.Right(HFile, Len(HFile) - 2)
+        If Mid(現在行, 1, 2) = ".." Then
+            EXEName = Microsoft.VisualBasic.Right(現在行, Len(現在行) - 2)
             EXEPath = 動作中フォルダ & "\" & EXEName
         Else
-            EXEPath = 動作中フォルダ & "\EXE色々\" & HFile
-            EXEName = HFile
+            EXEPath = 動作中フォルダ & "\EXE色々\" & 現在行
+            EXEName = 現在行
         End If
         If Not System.IO.File.Exists(EXEPath) Then
             FileNameLabel.Visible = False     '動作中だと分かり易いよに
-            Me.ShowMessage("起動試験", "「" & HFile & "」がありません")
-            Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & HFile & "　なし" & vbCrLf
+            Me.ShowMessage("起動試験", "「" & 現在行 & "」がありません")
+            Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & 現在行 & "　なし" & vbCrLf
             ' Marks the file as already counted missing, so PollTimer_処理 exits without counting it
             ' a second time.
-            Me.TimerF = True
-            Noofa異常 = Noofa異常 + 1
-            Noof = Noof + 1
-            SF = True
+            Me.なし計上済 = True
+            異常数 = 異常数 + 1
+            行番号 = 行番号 + 1
+            項目完了 = True
             Exit Sub
         End If
-        Me.TimerF = False
+        Me.なし計上済 = False
         ' Only the last three characters decide. A DLL is only checked for existence and is never
         ' started.
-        Select Case Microsoft.VisualBasic.Right(HFile, 3).ToUpper
+        Select Case Microsoft.VisualBasic.Right(現在行, 3).ToUpper
             Case "DLL"
-                Me.ShowMessage("起動試験", "「" & HFile & "」は存在します")
-                Me.NormalTextBox.Text = Me.NormalTextBox.Text & HFile & vbCrLf
-                Noofa正常 = Noofa正常 + 1
-                Noof = Noof + 1
-                SF = True
+                Me.ShowMessage("起動試験", "「" & 現在行 & "」は存在します")
+                Me.NormalTextBox.Text = Me.NormalTextBox.Text & 現在行 & vbCrLf
+                正常数 = 正常数 + 1
+                行番号 = 行番号 + 1
+                項目完了 = True
                 Exit Sub
         End Select
         Application.DoEvents()
@@ -349,22 +349,22 @@ SkipDelete:
 
     End Sub
     Private Sub PollTimer_処理()
-        Select Case Microsoft.VisualBasic.Right(HFile, 3).ToUpper
+        Select Case Microsoft.VisualBasic.Right(現在行, 3).ToUpper
             Case "DLL"
-                SF = True
+                項目完了 = True
                 Exit Sub   'もう試験済み
         End Select
         ' Deletion is checked before the flag file and 強制終了, so a removed file is reported as 強制削除
         ' rather than 異常終了.
         If Not System.IO.File.Exists(EXEPath) Then
             FileNameLabel.Visible = False     '動作中だと分かり易いよに
-            If Me.TimerF = True Then
+            If Me.なし計上済 = True Then
                 Exit Sub
             End If
-            Me.ShowMessage("起動試験", "「" & HFile & "」が起動中に削除されました")
-            Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & HFile & "    強制削除" & vbCrLf
-            Noofa異常 = Noofa異常 + 1
-            GoTo SkipDelete
+            Me.ShowMessage("起動試験", "「" & 現在行 & "」が起動中に削除されました")
+            Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & 現在行 & "    強制削除" & vbCrLf
+            異常数 = 異常数 + 1
+            GoTo NextLine
         End If
         ' The flag file starts as "試験". A run passes only if the file is gone or holds exactly
         ' EXEName; any other text counts as an abnormal end.
@@ -372,35 +372,35 @@ SkipDelete:
             Dim b As String
             b = System.IO.File.ReadAllText(Tフ名)
             If Not b = EXEName Then
-                GoTo BFolder
+                GoTo AbnormalEnd
             End If
         End If
         If 強制終了 = True Then
-BFolder:
+AbnormalEnd:
             FileNameLabel.Visible = False     '動作中だと分かり易いよに
 
-            Me.ShowMessage("起動試験", "「" & HFile & "」は異常終了されました")
-            Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & HFile & "    異常終了" & vbCrLf
-            Noofa異常 = Noofa異常 + 1
-            GoTo SkipDelete
+            Me.ShowMessage("起動試験", "「" & 現在行 & "」は異常終了されました")
+            Me.ErrorTextBox.Text = Me.ErrorTextBox.Text & 現在行 & "    異常終了" & vbCrLf
+            異常数 = 異常数 + 1
+            GoTo NextLine
         End If
         FileNameLabel.Visible = False     '動作中だと分かり易いよに
-        Me.ShowMessage("起動試験", "「" & HFile & "」は正常起動します")
-        Me.NormalTextBox.Text = Me.NormalTextBox.Text & HFile & vbCrLf
+        Me.ShowMessage("起動試験", "「" & 現在行 & "」は正常起動します")
+        Me.NormalTextBox.Text = Me.NormalTextBox.Text & 現在行 & vbCrLf
         ' Hides the warning after a success. WarningLabel is 120 high and PositionLabel 48, so the
         ' form shrinks by 72 pixels until the mouse enters a panel.
         Me.Height = 最初の高さ - WarningLabel.Height + PositionLabel.Height
-        Noofa正常 = Noofa正常 + 1
-SkipDelete:
-        Noof = Noof + 1
-        SF = True
+        正常数 = 正常数 + 1
+NextLine:
+        行番号 = 行番号 + 1
+        項目完了 = True
     End Sub
     Private Sub 完了終了処理()
         WindowState = FormWindowState.Normal
         FileNameLabel.Visible = False
         ' The OK flag is written only when nothing failed, so any failure makes the check run
         ' again at the next start.
-        If Noofa異常 = 0 Then
+        If 異常数 = 0 Then
             Me.ShowMessage("問題なし", "全EXEファイルが正常に起動できました" & vbCrLf & vbCrLf & "以降は動作試験EXEは実行されないので" & vbCrLf & vbCrLf & "起動が 「時間短縮」 されます")
             ' Lets the notice paint before the 5-second pause, which blocks the UI thread.
             Application.DoEvents()
@@ -417,7 +417,7 @@ SkipDelete:
             ReportFile = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\修正・復元の必要なファイル.txt"
             System.IO.File.WriteAllText(ReportFile, ReportText)
             System.Threading.Thread.Sleep(1000)
-            Dim Msg As String = Noofa異常 & "個のファイルに問題が見つかりました" & vbCrLf & "削除されたファイルを復元するなどして実行できるようにして下さい" & vbCrLf & vbCrLf
+            Dim Msg As String = 異常数 & "個のファイルに問題が見つかりました" & vbCrLf & "削除されたファイルを復元するなどして実行できるようにして下さい" & vbCrLf & vbCrLf
             Result = MsgBox(Msg)
             ' Opens the report with the program associated with .txt files.
             HostOpen.Start(ReportFile)
@@ -488,7 +488,7 @@ SkipDelete:
         ' Every exit path must reset flag, or the timer stops doing any work.
         If flag Then Return             'タイマーイベントが1度に二つは起きない様にする
         flag = True
-        If EndF = True Then
+        If END到達 = True Then
             完了終了処理()
         End If
         If 作業中 = False Then
@@ -503,12 +503,12 @@ SkipDelete:
             Return
         End If
         ' Every item, missing files and DLLs included, passes through PollTimer_処理 once after
-        ' PollTimer_初期値. Clearing HFile here makes sure its result is counted only once.
-        If Not HFile = "" And _isReady = True Then
+        ' PollTimer_初期値. Clearing 現在行 here makes sure its result is counted only once.
+        If Not 現在行 = "" And _isReady = True Then
             Me.PollTimer_処理()
             ErrorTextBox.SelectionLength = 0
             NormalTextBox.SelectionLength = 0
-            HFile = ""
+            現在行 = ""
             flag = False
             Return
         End If
@@ -516,8 +516,8 @@ SkipDelete:
             flag = False
             Return
         End If
-        ' SF is set once the current item is finished, which lets the next list line start.
-        If SF = True Then
+        ' 項目完了 is set once the current item is finished, which lets the next list line start.
+        If 項目完了 = True Then
             ErrorTextBox.SelectionLength = 0
             NormalTextBox.SelectionLength = 0
             Tout = Now
