@@ -20,17 +20,17 @@ Module AppState
         Dim IsHidden As Boolean
         Dim Order As Integer
         Dim IsPinned As Boolean
-        Dim IsEnabled As Boolean
+        Dim IsFolder As Boolean
         Dim Opacity As Single
         Dim Width As Integer
         Dim Title As String
         Dim Height As Integer
         Dim IsVisible As Boolean
-        Dim Arguments As String
-        Dim WorkingFolder As String
-        Dim Created As DateTime
+        Dim Checksum As String
+        Dim FileVersion As String
+        Dim LastWrite As DateTime
         Dim Index As Integer
-        Dim Category As String
+        Dim FolderType As String
         Dim Name As String
         Dim Description As String
         Dim Tag As String

@@ -332,7 +332,7 @@ Public Class FormExe
             Label予定FileName.Text &= "後 " & .Description
 
             If .IsActive = True Then
-                Label前Version.Text = "前Ver " & .WorkingFolder
+                Label前Version.Text = "前Ver " & .FileVersion
             Else
                 Label前Version.Text = "前Ver 存在なし"
             End If
@@ -341,11 +341,11 @@ Public Class FormExe
 
             If System.IO.File.Exists(後ファイル) Then
                 Label後Version.Text = "後Ver " & .Extra
-                Label前更新日時.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(.Created)
+                Label前更新日時.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(.LastWrite)
                 Label後更新日時.Text = "予更新日時 " & My.Forms.MainForm.FormatTimestamp(.Modified)
             Else
                 Label後Version.Text = "予Ver 存在なし"
-                Label前更新日時.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(.Created)
+                Label前更新日時.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(.LastWrite)
                 Label後更新日時.Text = "予更新日時 ----"
             End If
 
@@ -377,7 +377,7 @@ Public Class FormExe
 
             ButtonFile選択.Enabled = True
 
-            Label前Folda位置.Text = .Category
+            Label前Folda位置.Text = .FolderType
             Label後Folda位置.Text = .Note
 
             Select Case .Index
@@ -492,7 +492,7 @@ Public Class FormExe
         Dim 新ファイル As String = AppState.BackupProgramItems(選択No).Description
         Dim vA As String = A
         vA = IO.Path.GetFileName(vA)
-        C = "以前のバージョン　" & AppState.BackupProgramItems(選択No).WorkingFolder & vbNewLine
+        C = "以前のバージョン　" & AppState.BackupProgramItems(選択No).FileVersion & vbNewLine
         C &= A & vbNewLine
         C &= "予定のバージョン　" & AppState.BackupProgramItems(選択No).Extra & vbNewLine
         C &= 新ファイル & vbNewLine

@@ -380,7 +380,7 @@ j:
                         End If
                     End If
 
-                    ' Existing files get an icon and IsEnabled False. Folders get IsEnabled True
+                    ' Existing files get an icon and IsFolder False. Folders get IsFolder True
                     ' and an empty Path. Anything else stays listed with IsActive False and no
                     ' icon.
                     If System.IO.File.Exists(s) = True Then
@@ -394,7 +394,7 @@ j:
 
                             .Icon = System.Drawing.Icon.ExtractAssociatedIcon(s).ToBitmap
                             .IsActive = True
-                            .IsEnabled = False
+                            .IsFolder = False
                         End With
                     ElseIf System.IO.Directory.Exists(s) Then
                         myCount = myCount + 1
@@ -404,7 +404,7 @@ j:
                             .DisplayName = System.IO.Path.GetFileNameWithoutExtension(s)
                             .Path = ""
                             .IsActive = True
-                            .IsEnabled = True
+                            .IsFolder = True
                         End With
                     Else
                         myCount = myCount + 1

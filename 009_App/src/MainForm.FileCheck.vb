@@ -234,7 +234,7 @@ Partial Public Class MainForm
             _isDriveChecked = False
             With AppState.BackupProgramItems(i1)
                 Dim 全ブロックグループ1標準元パス As String = .FileName
-                Dim 全ブロックグループ1標準元ブロック名 As String = .Category
+                Dim 全ブロックグループ1標準元ブロック名 As String = .FolderType
                 Dim 全ブロックグループ1標準元フォルダ名 As String = .Name
                 ' PreferProgramFiles is taken from the item only around this ResolvePath call and
                 ' cleared right after, so it never carries over to the next item.
@@ -259,7 +259,7 @@ Partial Public Class MainForm
                     AppState.BackupProgramItems(i1).Extra = GetFileVersion(bh1_TitleOfFilesOrDirectoryActuallyExistingDest)
                     AppState.BackupProgramItems(i1).Modified = System.IO.File.GetLastWriteTime(bh1_TitleOfFilesOrDirectoryActuallyExistingDest)
                     AppState.BackupProgramItems(i1).Note = 全ブロックグループ1標準元ブロック名
-                    Dim 記録済みの値 As String = AppState.BackupProgramItems(i1).WorkingFolder
+                    Dim 記録済みの値 As String = AppState.BackupProgramItems(i1).FileVersion
                     Dim 現在の値 As String = AppState.BackupProgramItems(i1).Extra
                     ' The version recorded in WorkingFolder must equal the version just read into
                     ' Extra. For non-exe files GetFileVersion returns "- - - -", so those match
@@ -286,7 +286,7 @@ Partial Public Class MainForm
             _isDriveChecked = False
             With AppState.BackupFileItems(i1)
                 Dim destTitle As String = .FileName
-                Dim フォルダ起動か否か As String = .Category
+                Dim フォルダ起動か否か As String = .FolderType
                 Dim 全ブロック1標準名 As String = .Name
                 Dim bh1_TitleOfFilesOrDirectoryActuallyExistingDest As String = ResolvePath(フォルダ起動か否か, 全ブロック1標準名)
                 Dim 全ブロック1pptype As Boolean = False
@@ -318,7 +318,7 @@ Partial Public Class MainForm
                     Dim 全ブロック1標準元ファイルハンドルコード As String = ComputeFileHash(bh1_TitleOfFilesOrDirectoryActuallyExistingDest, "", うんこ1)
                     ' Otherwise the file counts as present only if its checksum equals the one
                     ' stored in Arguments.
-                    If 起動時刻管理のデバックフォルダ OrElse 全ブロック1pptype OrElse .Arguments = 全ブロック1標準元ファイルハンドルコード Then
+                    If 起動時刻管理のデバックフォルダ OrElse 全ブロック1pptype OrElse .Checksum = 全ブロック1標準元ファイルハンドルコード Then
                         .Description = bh1_TitleOfFilesOrDirectoryActuallyExistingDest
                         .IsSelected = True
                         .Modified = System.IO.File.GetLastWriteTime(bh1_TitleOfFilesOrDirectoryActuallyExistingDest)
@@ -333,7 +333,7 @@ Partial Public Class MainForm
                     Dim 実際にある標準名 As String = ""
                     ' When the expected path is gone, a file under a "(n)" name with the same
                     ' checksum is accepted, and its path replaces the description.
-                    If FindMatchingFile(bh1_TitleOfFilesOrDirectoryActuallyExistingDest, 実際にある標準名, .Arguments) Then
+                    If FindMatchingFile(bh1_TitleOfFilesOrDirectoryActuallyExistingDest, 実際にある標準名, .Checksum) Then
                         .Description = 実際にある標準名
                         .IsSelected = True
                         .Modified = System.IO.File.GetLastWriteTime(実際にある標準名)

@@ -145,17 +145,17 @@ Partial Public Class MainForm
             If File.Exists(filePath) Then
 
                 hashText = ComputeFileHash(filePath, "", header)
-                AppState.ProgramItems(i).Arguments = hashText
+                AppState.ProgramItems(i).Checksum = hashText
                 AppState.ProgramItems(i).IsActive = True
 
                 versionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(filePath)
-                AppState.ProgramItems(i).WorkingFolder = GetFileVersion(filePath)
+                AppState.ProgramItems(i).FileVersion = GetFileVersion(filePath)
 
                 Dim resolved As String = ""
                 lastWrite = File.GetLastWriteTime(filePath)
                 category = ClassifyPath(filePath, resolved)
-                AppState.ProgramItems(i).Created = lastWrite
-                AppState.ProgramItems(i).Category = category
+                AppState.ProgramItems(i).LastWrite = lastWrite
+                AppState.ProgramItems(i).FolderType = category
 
                 '------------------------------------
 
@@ -181,7 +181,7 @@ Partial Public Class MainForm
 
                 Dim missingResolved As String = ""
                 category = ClassifyPath(filePath, missingResolved)
-                AppState.ProgramItems(i).Category = category
+                AppState.ProgramItems(i).FolderType = category
 
                 If TryResolveTargetPath(filePath, missingResolved) = True Then
                     AppState.ProgramItems(i).IsActive = False
@@ -305,15 +305,15 @@ Partial Public Class MainForm
 
             ' lastWrite falls back to the current time when the path is neither a file nor a
             ' folder.
-            AppState.FileItems(i).Arguments = hashText : lastWrite = Now
+            AppState.FileItems(i).Checksum = hashText : lastWrite = Now
             If File.Exists(filePath) Then
                 lastWrite = System.IO.File.GetLastWriteTime(filePath)
             ElseIf Directory.Exists(filePath) = True Then
                 lastWrite = System.IO.Directory.GetLastWriteTime(filePath)
             End If
 
-            AppState.FileItems(i).Created = lastWrite
-            AppState.FileItems(i).Category = ClassifyPath(filePath, resolved)
+            AppState.FileItems(i).LastWrite = lastWrite
+            AppState.FileItems(i).FolderType = ClassifyPath(filePath, resolved)
             AppState.FileItems(i).Name = resolved
 
             ' On a successful mapping, Name is replaced by the mapped path. On failure the
@@ -683,16 +683,16 @@ Partial Public Class MainForm
             writer.WriteLine(lineNo)
             writer.WriteLine(AppState.ProgramItems(i).DisplayName)
             writer.WriteLine(AppState.ProgramItems(i).FileName)
-            writer.WriteLine(AppState.ProgramItems(i).Category)
+            writer.WriteLine(AppState.ProgramItems(i).FolderType)
             writer.WriteLine(AppState.ProgramItems(i).Name)
             writer.WriteLine(AppState.ProgramItems(i).Width)
-            writer.WriteLine(AppState.ProgramItems(i).WorkingFolder)
+            writer.WriteLine(AppState.ProgramItems(i).FileVersion)
             writer.WriteLine(AppState.ProgramItems(i).Index)
             '------------------------------------------------------------
-            writer.WriteLine(FormatTimestamp(AppState.ProgramItems(i).Created))
+            writer.WriteLine(FormatTimestamp(AppState.ProgramItems(i).LastWrite))
             '------------------------------------------------------------
             writer.WriteLine(AppState.ProgramItems(i).IsActive)
-            writer.WriteLine(AppState.ProgramItems(i).Arguments)
+            writer.WriteLine(AppState.ProgramItems(i).Checksum)
         Next
         writer.WriteLine("END")
         writer.Close()
@@ -714,9 +714,9 @@ Partial Public Class MainForm
         For h1 = 0 To AppState.FileItems.Length - 1 Step 1
             ' File出力
             itemPath = AppState.FileItems(h1).Path
-            ' IsEnabled is read as the folder flag. itemPath is replaced by "フォルダ" only when that
+            ' IsFolder is read as the folder flag. itemPath is replaced by "フォルダ" only when that
             ' folder exists.
-            isFolder = AppState.FileItems(h1).IsEnabled
+            isFolder = AppState.FileItems(h1).IsFolder
             existsText = "存在しない"
 
             If isFolder = True Then
@@ -734,14 +734,14 @@ Partial Public Class MainForm
             writer.WriteLine(AppState.FileItems(h1).DisplayName)
             writer.WriteLine(itemPath)
             writer.WriteLine(AppState.FileItems(h1).FileName)
-            writer.WriteLine(AppState.FileItems(h1).Category)
+            writer.WriteLine(AppState.FileItems(h1).FolderType)
             writer.WriteLine(AppState.FileItems(h1).Name)
             writer.WriteLine(AppState.FileItems(h1).Index)
             writer.WriteLine(existsText)
             '---------------------------------------
-            writer.WriteLine(FormatTimestamp(AppState.FileItems(h1).Created))
+            writer.WriteLine(FormatTimestamp(AppState.FileItems(h1).LastWrite))
             '---------------------------------------
-            writer.WriteLine(AppState.FileItems(h1).Arguments)
+            writer.WriteLine(AppState.FileItems(h1).Checksum)
         Next
         'END行
         writer.WriteLine("END")

@@ -186,17 +186,17 @@ Partial Public Class MainForm
             ReDim Preserve AppState.BackupProgramItems(addr)  '読み込み場所番号までの配列の数をリサイズする
             AppState.BackupProgramItems(addr).DisplayName = objReader.ReadLine
             AppState.BackupProgramItems(addr).FileName = objReader.ReadLine      'パス
-            AppState.BackupProgramItems(addr).Category = objReader.ReadLine     '動作コメント
+            AppState.BackupProgramItems(addr).FolderType = objReader.ReadLine     '動作コメント
             AppState.BackupProgramItems(addr).Name = objReader.ReadLine
             AppState.BackupProgramItems(addr).Width = CInt(objReader.ReadLine)
-            AppState.BackupProgramItems(addr).WorkingFolder = (objReader.ReadLine)
+            AppState.BackupProgramItems(addr).FileVersion = (objReader.ReadLine)
             AppState.BackupProgramItems(addr).Index = (CInt(objReader.ReadLine))   'サイズ
-            AppState.BackupProgramItems(addr).Created = ParseTimestamp(objReader.ReadLine)
+            AppState.BackupProgramItems(addr).LastWrite = ParseTimestamp(objReader.ReadLine)
             AppState.BackupProgramItems(addr).IsActive = CBool(objReader.ReadLine)
-            AppState.BackupProgramItems(addr).Arguments = objReader.ReadLine
+            AppState.BackupProgramItems(addr).Checksum = objReader.ReadLine
             ' Excluded system files are marked both pinned and hidden. An entry with Index above 0
             ' is also hidden even when it is not excluded.
-            cnt = IsExcludedSystemFile(AppState.BackupProgramItems(addr).FileName, AppState.BackupProgramItems(addr).Category)
+            cnt = IsExcludedSystemFile(AppState.BackupProgramItems(addr).FileName, AppState.BackupProgramItems(addr).FolderType)
             AppState.BackupProgramItems(addr).IsPinned = cnt
             AppState.BackupProgramItems(addr).IsHidden = cnt
             If AppState.BackupProgramItems(addr).Index > 0 Then AppState.BackupProgramItems(addr).IsHidden = True    'ファイルがあって未解決なら、解決している様に表示
@@ -253,16 +253,16 @@ Partial Public Class MainForm
             ' "フォルダ" marks a folder. Any other text is kept as Path for a file entry.
             st = objReader.ReadLine      'ファイル/フォルダ
             AppState.BackupFileItems(addr).FileName = objReader.ReadLine      'パス
-            AppState.BackupFileItems(addr).Category = objReader.ReadLine     '動作コメント
+            AppState.BackupFileItems(addr).FolderType = objReader.ReadLine     '動作コメント
             AppState.BackupFileItems(addr).Name = objReader.ReadLine
             AppState.BackupFileItems(addr).Index = objReader.ReadLine      'サイズ
             Dim st2 As String = objReader.ReadLine      '中にファイルやフォルダがあるか
-            AppState.BackupFileItems(addr).Created = ParseTimestamp(objReader.ReadLine)
-            AppState.BackupFileItems(addr).Arguments = objReader.ReadLine
-            ' IsEnabled marks folders. IsActive is True only when the contents line reads "フォルダあり"
+            AppState.BackupFileItems(addr).LastWrite = ParseTimestamp(objReader.ReadLine)
+            AppState.BackupFileItems(addr).Checksum = objReader.ReadLine
+            ' IsFolder marks folders. IsActive is True only when the contents line reads "フォルダあり"
             ' for a folder or "ファイルあり" for a file.
             If st = "フォルダ" Then
-                AppState.BackupFileItems(addr).IsEnabled = True    'フォルダを登録
+                AppState.BackupFileItems(addr).IsFolder = True    'フォルダを登録
                 If st2 = "フォルダあり" Then
                     AppState.BackupFileItems(addr).Path = ("フォルダ")
                     AppState.BackupFileItems(addr).IsActive = True
@@ -271,7 +271,7 @@ Partial Public Class MainForm
                     AppState.BackupFileItems(addr).IsActive = False
                 End If
             Else    'ファイルを登録
-                AppState.BackupFileItems(addr).IsEnabled = False    'フォルダではない
+                AppState.BackupFileItems(addr).IsFolder = False    'フォルダではない
                 If st2 = "ファイルあり" Then
                     AppState.BackupFileItems(addr).Path = (st)
                     AppState.BackupFileItems(addr).IsActive = True

@@ -226,7 +226,7 @@ Public Class MainForm2
                 BrY = Brushes.Gray
                 TextYN = "予約"
             End If
-            If AppState.BackupFileItems(NoH).IsEnabled = True Then
+            If AppState.BackupFileItems(NoH).IsFolder = True Then
                 TextM = TextM & "  (フォルダ)"
             End If
 
@@ -394,10 +394,10 @@ Public Class MainForm2
         ' Only the 予 timestamp depends on the planned path existing. The 前 timestamp is always
         ' shown.
         If FileExists = True Or DirExists = True Then
-            BeforeUpdateTimeLabel.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(AppState.BackupFileItems(N).Created)
+            BeforeUpdateTimeLabel.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(AppState.BackupFileItems(N).LastWrite)
             AfterUpdateTimeLabel.Text = "予更新日時 " & My.Forms.MainForm.FormatTimestamp(AppState.BackupFileItems(N).Modified)
         Else
-            BeforeUpdateTimeLabel.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(AppState.BackupFileItems(N).Created)
+            BeforeUpdateTimeLabel.Text = "前更新日時 " & My.Forms.MainForm.FormatTimestamp(AppState.BackupFileItems(N).LastWrite)
             AfterUpdateTimeLabel.Text = "予更新日時 " & "----"
         End If
         '解決
@@ -410,10 +410,10 @@ Public Class MainForm2
         Else
             ResolvedLabel.Text = "未解決"
             TemporaryButton.Enabled = True
-            ' IsEnabled marks a folder entry. DecideHereButton ends up enabled only when the
+            ' IsFolder marks a folder entry. DecideHereButton ends up enabled only when the
             ' planned path exists as the same kind: a file for file entries, a directory for
             ' folder entries.
-            If AppState.BackupFileItems(N).IsEnabled = False Then  'ファイルが相手isFolderか
+            If AppState.BackupFileItems(N).IsFolder = False Then  'ファイルが相手isFolderか
                 DecideHereButton.Enabled = True
 
                 SelectFileButton.Text = "ﾌｧｲﾙ選択"         '前追加
@@ -437,7 +437,7 @@ Public Class MainForm2
 
         '予定ファイル名
         Dim TextFileNameG As String = AppState.BackupFileItems(N).DisplayName
-        If AppState.BackupFileItems(N).IsEnabled = True Then
+        If AppState.BackupFileItems(N).IsFolder = True Then
             TextFileNameG = TextFileNameG & "  (フォルダ)"
         Else
             TextFileNameG = System.IO.Path.GetFileName(AppState.BackupFileItems(N).FileName)
@@ -445,7 +445,7 @@ Public Class MainForm2
         FileNameLabel.Text = "前　" & TextFileNameG
 
         TextFileNameG = System.IO.Path.GetFileName(AppState.BackupFileItems(N).Description)
-        If AppState.BackupFileItems(N).IsEnabled = True Then
+        If AppState.BackupFileItems(N).IsFolder = True Then
             TextFileNameG = TextFileNameG & "  (フォルダ)"
         End If
         FileNameLabel.Text = FileNameLabel.Text & _
@@ -457,7 +457,7 @@ Public Class MainForm2
         ' Note is rewritten from Tag every time a row is selected.
         AppState.BackupFileItems(N).Note = TextFileName
 
-        BeforeFolderLabel.Text = AppState.BackupFileItems(N).Category
+        BeforeFolderLabel.Text = AppState.BackupFileItems(N).FolderType
         AfterFolderLabel.Text = AppState.BackupFileItems(N).Note
         Dim I As Integer = AppState.BackupFileItems(N).Index
         If I = 0 Then
@@ -525,7 +525,7 @@ Public Class MainForm2
         Dim FolderU As String = IO.Path.GetDirectoryName(TextFileName_copy)
         Dim TextFileName As String = IO.Path.GetFileName(TextFileName_copy)     'コピー先
         Dim FileName2 As String         'コピー元
-        If AppState.BackupFileItems(NoH).IsEnabled = False Then   'フォルダではない
+        If AppState.BackupFileItems(NoH).IsFolder = False Then   'フォルダではない
             ' The dialog opens at the planned path, so a nearby replacement is easy to pick.
             FileOpenDialog.InitialDirectory = FolderU
             FileOpenDialog.FileName = TextFileName
@@ -607,7 +607,7 @@ Public Class MainForm2
         Dim TextBigNoP As String = TextBig
         TextBigNoP = System.IO.Path.GetFileName(TextBigNoP)
 
-        TextMessage = "以前　" & AppState.BackupFileItems(NoH).WorkingFolder & vbCrLf & TextBig & vbCrLf & _
+        TextMessage = "以前　" & AppState.BackupFileItems(NoH).FileVersion & vbCrLf & TextBig & vbCrLf & _
             "予定　" & AppState.BackupFileItems(NoH).Extra & vbCrLf & TextSmall & vbCrLf
 
         Dim Kind = "なし"
@@ -681,7 +681,7 @@ Public Class MainForm2
         ' The timer watches LinkTracker until the worker reports IsWaiting.
         PollTimer.Enabled = True              '監視開始 スレッドから終了を伝える
         'スレッドに値を渡す
-        LinkTracker.IsEnabled = AppState.BackupFileItems(NoH).IsEnabled
+        LinkTracker.IsEnabled = AppState.BackupFileItems(NoH).IsFolder
         ' The search looks for the selected row's FileName (前), captured in SelectNoH.
         LinkTracker.NoneLabel = TempFileNameStock             '前.ファイル名
         ' A disabled SearchButton also blocks the double-click path, so only one search runs at a
@@ -882,7 +882,7 @@ Public Class MainForm2
 
         '前コピー先、後コピー元
         Dim TextBig = AppState.BackupFileItems(NoH).FileName
-        Dim Folder As Boolean = AppState.BackupFileItems(NoH).IsEnabled
+        Dim Folder As Boolean = AppState.BackupFileItems(NoH).IsFolder
         If Folder = True Then
             ViewState.LastName = "フォルダ"
         Else
@@ -990,7 +990,7 @@ Public Class MainForm2
         'コピー元
         FolderD = ""
         ' Folder entries get the folder that holds Dummy.txt; file entries get Dummy.txt itself.
-        If AppState.BackupFileItems(NoH).IsEnabled = True Then    'フォルダの時
+        If AppState.BackupFileItems(NoH).IsFolder = True Then    'フォルダの時
             FolderD = FolderU             'コピー元
         Else
             FolderD = FileName2
