@@ -126,9 +126,7 @@ Public Class ExeTestForm
         wsh = CreateObject("WScript.Shell")
         Dim lnk
         lnk = wsh.createshortcut(PathT)
-        Dim tpa
-        tpa = lnk.targetpath
-        ExePath = tpa
+        ExePath = lnk.targetpath
 
         ExeEX = False
         If System.IO.File.Exists(ExePath) Then

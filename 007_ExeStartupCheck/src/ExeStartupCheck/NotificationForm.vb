@@ -94,7 +94,6 @@ Public Class NotificationForm
         Me.Refresh()
         'タイマー開始
         Me.CloseTimer.Enabled = True
-        Dim A As Integer = Me.CloseTimer.Interval
     End Sub
     ''' <summary>
     ''' ラベルのオートサイズを設定する
