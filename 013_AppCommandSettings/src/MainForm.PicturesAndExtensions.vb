@@ -16,7 +16,6 @@ Partial Public Class MainForm
 
         If Not Directory.Exists(shortcutFolder) Then Directory.CreateDirectory(shortcutFolder)
 
-        Dim file_name_shortcut As String = _launcherPath   '短切の場所
         Dim linkPath As String = shortcutFolder & "\半オプション" & shortcutName & "の短切.lnk" '短切の名前
 
         ' Must run before _commandArguments is read, so the shortcut matches the current
@@ -31,27 +30,27 @@ Partial Public Class MainForm
                 _commandArguments = "/" & shortcutName
                 If hasIconsFolder Then
                     linkPath = iconsFolder & "\" & shortcutName & "の短切.lnk"
-                    CreateShortcutFile(iconsFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
+                    CreateShortcutFile(iconsFolder, _launcherPath, linkPath, _commandArguments, "画像なし")
                 Else
                     linkPath = shortcutFolder & "\" & shortcutName & "の短切.lnk"
-                    CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
+                    CreateShortcutFile(shortcutFolder, _launcherPath, linkPath, _commandArguments, "画像なし")
                 End If
 
-                ReportShortcutResult(file_name_shortcut, _commandArguments)
+                ReportShortcutResult(_launcherPath, _commandArguments)
             ElseIf shortcutName = "落書き表示" Then
                 _commandArguments = "/" & shortcutName
                 If hasIconsFolder Then
                     linkPath = iconsFolder & "\" & shortcutName & "の短切.lnk"
-                    CreateShortcutFile(iconsFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
+                    CreateShortcutFile(iconsFolder, _launcherPath, linkPath, _commandArguments, "画像なし")
                 Else
                     linkPath = shortcutFolder & "\" & shortcutName & "の短切.lnk"
-                    CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
+                    CreateShortcutFile(shortcutFolder, _launcherPath, linkPath, _commandArguments, "画像なし")
                 End If
 
-                ReportShortcutResult(file_name_shortcut, _commandArguments)
+                ReportShortcutResult(_launcherPath, _commandArguments)
             Else
-                CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
-                ReportShortcutResult(file_name_shortcut, _commandArguments)
+                CreateShortcutFile(shortcutFolder, _launcherPath, linkPath, _commandArguments, "画像なし")
+                ReportShortcutResult(_launcherPath, _commandArguments)
             End If
         Else
             If File.Exists(picturePath) Then
@@ -75,12 +74,12 @@ Partial Public Class MainForm
                 ' The image path is quoted so a path with spaces stays one argument. Example:
                 ' "C:\a b.png" /x.
                 hikisuu = quote & picturePath & quote & " " & _commandArguments
-                CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, hikisuu, picturePath)
+                CreateShortcutFile(shortcutFolder, _launcherPath, linkPath, hikisuu, picturePath)
                 ' As in OnCreateShortcutClick, the report is skipped when no icon file was found.
-                If Me.ExportPath <> "iconなし" Then ReportShortcutResult(file_name_shortcut, hikisuu)
+                If Me.ExportPath <> "iconなし" Then ReportShortcutResult(_launcherPath, hikisuu)
             Else
-                CreateShortcutFile(shortcutFolder, file_name_shortcut, linkPath, _commandArguments, "画像なし")
-                ReportShortcutResult(file_name_shortcut, _commandArguments)
+                CreateShortcutFile(shortcutFolder, _launcherPath, linkPath, _commandArguments, "画像なし")
+                ReportShortcutResult(_launcherPath, _commandArguments)
             End If
 
         End If
@@ -363,7 +362,6 @@ non_bitmap:
         Return placeholder
     End Function
     Private Sub LoadSettings()
-        Dim strAppDir As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         ' Search order is the startup folder, then startup\Data, then the parent's Data, then the
         ' grandparent's Data.
         Dim settingsPath As String = Application.StartupPath & "\" & SettingsFileName
@@ -383,11 +381,10 @@ non_bitmap:
             End If
         End If
 
-        Dim du_setting As String = settingsPath
         Dim fileNumber As Integer = FreeFile()
 
         Try
-            FileOpen(fileNumber, du_setting, OpenMode.Input)
+            FileOpen(fileNumber, settingsPath, OpenMode.Input)
         Catch ex As Exception
             Exit Sub
         End Try
