@@ -303,35 +303,35 @@ Partial Public Class MainForm
             ' kind is used. Any path not listed gets kind 1.
             Select Case fp
                 Case AppState.TranslucentViewerExe
-                    AppState.ProgramItems(i).Height = 3
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.Viewer
                 Case AppState.FileDetailViewerExe
-                    AppState.ProgramItems(i).Height = 1
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.Undetermined
                 Case AppState.ViewerCommandExe
-                    AppState.ProgramItems(i).Height = 3
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.Viewer
                 Case AppState.SimpleTimerExe
-                    AppState.ProgramItems(i).Height = 0
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.None
                 Case AppState.SeeThroughChangerExe
-                    AppState.ProgramItems(i).Height = 7
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.GeneralImage
                 Case AppState.GridPaperViewerExe
-                    AppState.ProgramItems(i).Height = 0
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.None
                 Case AppState.ExecuteOnlyExe
-                    AppState.ProgramItems(i).Height = 0
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.None
                 Case AppState.ShortMusicPlayerExe
-                    AppState.ProgramItems(i).Height = 4
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.ShortMusic
                 Case AppState.ShortVideoPlayerExe
-                    AppState.ProgramItems(i).Height = 5
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.ShortVideo
                 Case AppState.ShortTimerExe
-                    AppState.ProgramItems(i).Height = 6
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.ShortTimer
                 Case AppState.ExplorerPath
-                    AppState.ProgramItems(i).Height = 1
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.Undetermined
                 Case AppState.TaskManagerPath
-                    AppState.ProgramItems(i).Height = 0
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.None
                 Case AppState.MediaPlayerPath
-                    AppState.ProgramItems(i).Height = 8
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.GeneralMusic
                 Case AppState.InternetExplorerPath
-                    AppState.ProgramItems(i).Height = 11
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.Web
                 Case Else
-                    AppState.ProgramItems(i).Height = 1
+                    AppState.ProgramItems(i).Height = AppState.ContentKind.Undetermined
             End Select
         Next
     End Sub
