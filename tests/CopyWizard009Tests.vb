@@ -595,7 +595,7 @@ Public Class CopyWizard009Tests
         Quit(SourceFirstStep())
         Dim rows As String() = File.ReadAllLines(Path.Combine(StickRecords, "保存File情報.dat"), Encoding.Unicode)
         Dim at As Integer = Array.IndexOf(rows, gone)
-        ' After the path: kind, mapped path, number, 存在しない, time, then the checksum (memo.txt's before the mend).
+        ' After the path: kind, mapped path, number, 存在しない, time, then the checksum, empty (not memo.txt's, the row before).
         Assert.Equal({"存在しない", ""}, {rows(at + 4), rows(at + 6)})
     End Sub
 
