@@ -278,27 +278,27 @@ Public Class KitchenTimerForm
                 ' Walks palette indices 0 to 255 as r_今 + iu*16, four bytes per entry.
                 Dim 開始番地 As Integer = ((r_今 + (iu * 16)) * 4) + 62
                 Dim フ As Boolean = True
-                Dim 緑 As Integer = アイコンデータ(開始番地 + 2)
-                Dim 青 As Integer = アイコンデータ(開始番地 + 1)
-                Dim 赤 As Integer = アイコンデータ(開始番地 + 0)
+                Dim 赤 As Integer = アイコンデータ(開始番地 + 2)
+                Dim 緑 As Integer = アイコンデータ(開始番地 + 1)
+                Dim 青 As Integer = アイコンデータ(開始番地 + 0)
 
                 ' Only entries whose channels all sit on the 0, 51, ..., 255 grid enter the cube.
                 ' CInt(v / 51) then gives a level from 0 to 5, e.g. 153 becomes 3.
+                If 赤 <> 0 And 赤 <> 51 And 赤 <> 102 And 赤 <> 153 And 赤 <> 204 And 赤 <> 255 Then フ = False
                 If 緑 <> 0 And 緑 <> 51 And 緑 <> 102 And 緑 <> 153 And 緑 <> 204 And 緑 <> 255 Then フ = False
                 If 青 <> 0 And 青 <> 51 And 青 <> 102 And 青 <> 153 And 青 <> 204 And 青 <> 255 Then フ = False
-                If 赤 <> 0 And 赤 <> 51 And 赤 <> 102 And 赤 <> 153 And 赤 <> 204 And 赤 <> 255 Then フ = False
 
                 If フ = True Then
+                    赤 = CInt(赤 / 51)
                     緑 = CInt(緑 / 51)
                     青 = CInt(青 / 51)
-                    赤 = CInt(赤 / 51)
 
-                    パレット(緑, 青, 赤) = r_今 + (iu * 16)
+                    パレット(赤, 緑, 青) = r_今 + (iu * 16)
 
                     ' Black is stored as 256 rather than its index, so it is not taken for an
                     ' empty cell, whose value is 0.
-                    If 緑 = 0 And 青 = 0 And 赤 = 0 Then
-                        パレット(緑, 青, 赤) = 256
+                    If 赤 = 0 And 緑 = 0 And 青 = 0 Then
+                        パレット(赤, 緑, 青) = 256
                     End If
                 End If
 
