@@ -263,7 +263,7 @@ Partial Public Class MainForm
         _shortTimerOptions.Seconds = 180
 
         Label短時間タイマーFileName.Text = _shortTimerOptions.FileName
-        PictureBoxIcon_短時間タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerPath).ToBitmap, Image)
+        PictureBoxIcon_短時間タイマー.Image = System.Drawing.Icon.ExtractAssociatedIcon(_shortTimerPath).ToBitmap
 
     End Sub
     Private Sub LoadMusicSettings()
@@ -277,7 +277,7 @@ Partial Public Class MainForm
         _musicSettings.EndPosition = 15
 
         Label短時音楽FileName.Text = _musicSettings.FileName
-        PictureBoxIcon_短時音楽.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortMusicPath).ToBitmap, Image)
+        PictureBoxIcon_短時音楽.Image = System.Drawing.Icon.ExtractAssociatedIcon(_shortMusicPath).ToBitmap
 
         '　表示 秒時間の制御
 
@@ -301,7 +301,7 @@ Partial Public Class MainForm
         _videoSettings.IsOriginalSize = False
         _videoSettings.IsMuted = False
         Label短時動画FileName.Text = _videoSettings.FileName
-        PictureBoxIcon_短時動画.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_shortVideoPath).ToBitmap, Image)
+        PictureBoxIcon_短時動画.Image = System.Drawing.Icon.ExtractAssociatedIcon(_shortVideoPath).ToBitmap
     End Sub
     Private Sub LoadSimpleSettings()
 
@@ -309,7 +309,7 @@ Partial Public Class MainForm
         _simpleSettings.ExePath = _simpleTimerPath
 
         Label簡易タイマーFileName.Text = _simpleSettings.FileName
-        PictureBoxIcon_簡易タイマー.Image = CType(System.Drawing.Icon.ExtractAssociatedIcon(_simpleTimerPath).ToBitmap, Image)
+        PictureBoxIcon_簡易タイマー.Image = System.Drawing.Icon.ExtractAssociatedIcon(_simpleTimerPath).ToBitmap
 
     End Sub
 
@@ -634,7 +634,7 @@ Partial Public Class MainForm
         If 秒設定 = -1 Then 秒設定 = 59
         If 秒設定 = 60 Then 秒設定 = 0
 
-        NumericUpDown短時間タイマー分.Value = CType(秒設定, Decimal)
+        NumericUpDown短時間タイマー分.Value = 秒設定
 
         UpdateShortTimerDisplay()
         ShowShortTimerCommand()
@@ -644,7 +644,7 @@ Partial Public Class MainForm
         If 秒設定 = -1 Then 秒設定 = 50
         If 秒設定 = 60 Then 秒設定 = 0
 
-        NumericUpDown短時間タイマー秒.Value = CType(秒設定, Decimal)
+        NumericUpDown短時間タイマー秒.Value = 秒設定
 
         UpdateShortTimerDisplay()
         ShowShortTimerCommand()
