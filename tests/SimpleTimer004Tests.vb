@@ -113,11 +113,11 @@ Public Class SimpleTimer004Tests
                 Assert.Equal(Color.Gold, form.BackColor)
                 Assert.Equal(Color.Yellow, form.StopButton.BackColor)
                 Using reminder As New ReminderForm()
-                    Invoke(reminder, "Timer1_Tick", reminder, EventArgs.Empty)
+                    Invoke(reminder, "ReminderTimer_Tick", reminder, EventArgs.Empty)
                     Assert.Equal(Color.Gold, reminder.BackColor)
                     SetField(form, "秒進め", -2)
                     Invoke(form, "終了表示点滅")
-                    Invoke(reminder, "Timer1_Tick", reminder, EventArgs.Empty)
+                    Invoke(reminder, "ReminderTimer_Tick", reminder, EventArgs.Empty)
                     Assert.Equal(Color.Yellow, reminder.BackColor)
                     Assert.Equal(Color.Red, form.StopButton.BackColor)
                 End Using

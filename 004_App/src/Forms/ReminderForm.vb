@@ -4,11 +4,11 @@ Public Class ReminderForm
     ''' <summary>
     ''' End stops the process at once, so closing this notice by any means quits the whole app.
     ''' </summary>
-    Private Sub FormLimit_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub ReminderForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         End
     End Sub
 
-    Private Sub FormLimit_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ReminderForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'Screen座標[そのモニタのスクリーン範囲]（タスクバー除く）
         Dim x As Rectangle = My.Computer.Screen.WorkingArea
 
@@ -25,7 +25,7 @@ Public Class ReminderForm
         KitchenTimerForm.Refresh()
     End Sub
 
-    Private Sub FormLimit_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown, TimeLabel.MouseDown
+    Private Sub ReminderForm_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown, TimeLabel.MouseDown
         Me.Close()
         KitchenTimerForm.Close()
         End
@@ -35,7 +35,7 @@ Public Class ReminderForm
     ''' Copies EndingLabel's colour every tick (default 100 ms), so the flashing follows the main
     ''' window.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles ReminderTimer.Tick
+    Private Sub ReminderTimer_Tick(sender As Object, e As EventArgs) Handles ReminderTimer.Tick
         'TIMERからの点滅
         Me.BackColor = KitchenTimerForm.EndingLabel.BackColor
     End Sub
