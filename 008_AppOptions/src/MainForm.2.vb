@@ -221,9 +221,7 @@ Partial Public Class MainForm
         'iconファイル 　: ショートカットに設定    並列コピー.exe.ico    を返す
 
         Dim wsh, shortcut As Object
-        Dim ショートカットアドレス As String = popfile
         wsh = CreateObject("WScript.Shell")
-        popfile = ショートカットアドレス
         shortcut = wsh.createshortcut(popfile)
         targetpath = shortcut.targetpath
         ShortcutArguments = shortcut.arguments    '数字
