@@ -10,11 +10,11 @@ Public Class ReminderForm
 
     Private Sub ReminderForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'Screen座標[そのモニタのスクリーン範囲]（タスクバー除く）
-        Dim x As Rectangle = My.Computer.Screen.WorkingArea
+        Dim workingArea As Rectangle = My.Computer.Screen.WorkingArea
 
         '開始位置
-        Dim X_Point As Integer = x.Width - KitchenTimerForm.Width
-        Dim Y_Point As Integer = x.Height - KitchenTimerForm.Height
+        Dim X_Point As Integer = workingArea.Width - KitchenTimerForm.Width
+        Dim Y_Point As Integer = workingArea.Height - KitchenTimerForm.Height
 
         ' CInt rounds halves to even: 761/2 gives 380, 763/2 gives 382.
         X_Point = CInt(X_Point / 2)

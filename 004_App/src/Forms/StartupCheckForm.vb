@@ -5,9 +5,9 @@ Imports System.Threading
 Namespace Forms
 Public Class StartupCheckForm
 
-    Private fSettingPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+    Private appDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     '正規「ApplicationData」
-    Private TestFile_Path As String = CStr(fSettingPath & "\TestFile.Flag")
+    Private TestFile_Path As String = CStr(appDataPath & "\TestFile.Flag")
 
     ''' <summary>
     ''' Acts only if the flag file exists; otherwise the 1%-opacity form closes unseen. On success
@@ -24,8 +24,8 @@ Public Class StartupCheckForm
             Me.Opacity = 1
 
             'メッセージ表示
-            Dim TestMessage As String = Path.GetFileName(Application.ExecutablePath)
-            Me.Text = TestMessage
+            Dim exeName As String = Path.GetFileName(Application.ExecutablePath)
+            Me.Text = exeName
             Me.Show()
 
             ' Paints the window before Sleep blocks the UI thread for two seconds.
@@ -36,7 +36,7 @@ Public Class StartupCheckForm
             Thread.Sleep(2000)
 
             '正常起動を通知
-            File.WriteAllText(TestFile_Path, TestMessage)
+            File.WriteAllText(TestFile_Path, exeName)
 
             'もう一度音鳴らす
             My.Computer.Audio.PlaySystemSound(SystemSounds.Asterisk)
