@@ -7,7 +7,7 @@ Public Class StartupCheckForm
 
     Private appDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     '正規「ApplicationData」
-    Private TestFile_Path As String = CStr(appDataPath & "\TestFile.Flag")
+    Private TestFile_Path As String = appDataPath & "\TestFile.Flag"
 
     ''' <summary>
     ''' Acts only if the flag file exists; otherwise the 1%-opacity form closes unseen. On success
