@@ -178,14 +178,14 @@ Partial Public Class MainForm
     ''' Candidates are tried in array order, and the first existing file wins. Entries after "end"
     ''' are never tried.
     ''' </summary>
-    Private Function FindLauncher(ByVal 拡張子 As String) As String
+    Private Function FindLauncher(ByVal プログラム名 As String) As String
         Dim 配列() As String = {"", "_", "1", "1_", "2", "2_", "3", "3_", "4", "4_", "5", "5_", "6", "6_", "7", "7_", "8", "8_", "9", "9_", "10", "10_", "end", "", "", ""}
         Dim localfile As String
 
         Dim i As Integer
         For i = 0 To 配列.Length - 1
             If 配列(i) = "end" Then Exit For
-            localfile = Application.StartupPath & "\" & 拡張子 & 配列(i) & ".exe"
+            localfile = Application.StartupPath & "\" & プログラム名 & 配列(i) & ".exe"
             If File.Exists(localfile) Then
                 Return localfile
             End If
@@ -195,7 +195,7 @@ Partial Public Class MainForm
             If 配列(i) = "end" Then Exit For
 
             ' If no plain exe exists, a shortcut in the 短切 folder is accepted instead.
-            localfile = Application.StartupPath & "\短切\" & 拡張子 & 配列(i) & ".exe - ショートカット.lnk"
+            localfile = Application.StartupPath & "\短切\" & プログラム名 & 配列(i) & ".exe - ショートカット.lnk"
             If File.Exists(localfile) Then
                 ' localfile is passed as both the shortcut and the ByRef target, so it is replaced
                 ' by the shortcut's target path. This call also overwrites ShortcutArguments with the
@@ -207,7 +207,7 @@ Partial Public Class MainForm
         Next
 
         ' End stops the whole application here, so callers never receive the empty return value.
-        MsgBox(拡張子 & ".exe" & " が見つからないので実行できません")
+        MsgBox(プログラム名 & ".exe" & " が見つからないので実行できません")
         End
         Return ""
     End Function
@@ -628,11 +628,11 @@ Partial Public Class MainForm
     Private Sub OnMinuteChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown短時間タイマー分.ValueChanged
         ' -1 wraps to 59 and 60 to 0. Writing Value back raises ValueChanged again, and that
         ' second pass leaves the value unchanged.
-        Dim 秒設定 As Integer = System.Convert.ToInt32(NumericUpDown短時間タイマー分.Value)
-        If 秒設定 = -1 Then 秒設定 = 59
-        If 秒設定 = 60 Then 秒設定 = 0
+        Dim 分設定 As Integer = System.Convert.ToInt32(NumericUpDown短時間タイマー分.Value)
+        If 分設定 = -1 Then 分設定 = 59
+        If 分設定 = 60 Then 分設定 = 0
 
-        NumericUpDown短時間タイマー分.Value = 秒設定
+        NumericUpDown短時間タイマー分.Value = 分設定
 
         UpdateShortTimerDisplay()
         ShowShortTimerCommand()

@@ -254,13 +254,13 @@ Partial Public Class MainForm
         Dim tw, th As Int32
         tw = Button簡易タイマー実行.Width
         th = Button簡易タイマー実行.Height
-        ' myheight is overwritten by myWidth below, so the image is drawn at (th/2-16, th/2-16).
+        ' imageX is overwritten by imageY below, so the image is drawn at (th/2-16, th/2-16).
         ' For example, a 48-pixel-high button gives (8,8).
-        Dim myheight As Int32 = CInt(tw / 2 * 0 + 16 + 4 - 16)
-        Dim myWidth As Int32 = CInt(th / 2 - 16)
+        Dim imageX As Int32 = CInt(tw / 2 * 0 + 16 + 4 - 16)
+        Dim imageY As Int32 = CInt(th / 2 - 16)
 
-        myheight = myWidth
-        e.Graphics.DrawImage(PictureBoxIcon_簡易タイマー.Image, myheight, myWidth)
+        imageX = imageY
+        e.Graphics.DrawImage(PictureBoxIcon_簡易タイマー.Image, imageX, imageY)
     End Sub
 
     Private Sub OnDurationHourChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown簡易タイマー_タイマー時.ValueChanged
