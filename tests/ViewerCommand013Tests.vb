@@ -177,12 +177,12 @@ Public Class ViewerCommand013Tests
         Dim settings As New App.CommandSettings.SettingsFile()
         settings.Initialize()
         App.CommandSettings.ViewerOptions.WatermarkText = "半透明, Viewer"
-        App.CommandSettings.ViewerOptions.IsBold = True   ' the option saved after the text
+        App.CommandSettings.ViewerOptions.IsHourlyChime = True   ' the option saved after the text
         settings.SaveToFile()
         settings.ResetToDefaults()
         settings.LoadSettings()
         Assert.Equal("半透明, Viewer", App.CommandSettings.ViewerOptions.WatermarkText)
-        Assert.True(App.CommandSettings.ViewerOptions.IsBold)
+        Assert.True(App.CommandSettings.ViewerOptions.IsHourlyChime)
     End Sub
 
     <Fact>

@@ -3,7 +3,7 @@ Partial Public Class MainForm
 
 
     Private Sub OnFirstOptionChecked(sender As System.Object, e As System.EventArgs) Handles ArchiveCheckBox.CheckedChanged
-        ViewerOptions.IsTransparentBackground = ArchiveCheckBox.Checked
+        ViewerOptions.IsSaveAndExit = ArchiveCheckBox.Checked
         BuildCommandOptions()
     End Sub
     Private Sub OnBlinkTimerTick(sender As System.Object, e As System.EventArgs) Handles AutoRefreshTimer.Tick
@@ -31,7 +31,7 @@ Partial Public Class MainForm
     Private Sub OnTimingCheckTick(sender As System.Object, e As System.EventArgs) Handles StatusTimer.Tick
         ' Runs only while a measurement started from NotifyCheckBox is pending and the option is
         ' still on.
-        If IsRunning AndAlso ViewerOptions.IsPinned Then
+        If IsRunning AndAlso ViewerOptions.IsTimingOn Then
             Dim dir As String
             Dim 結果ファイル As String
             dir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
@@ -130,29 +130,29 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnBoldChanged(sender As System.Object, e As System.EventArgs) Handles ItalicCheckBox.CheckedChanged
-        ' ItalicCheckBox drives IsAutoSave, which ApplyFont turns into Bold.
-        ViewerOptions.IsAutoSave = Me.ItalicCheckBox.Checked
+        ' ItalicCheckBox drives IsFontBold, which ApplyFont turns into Bold.
+        ViewerOptions.IsFontBold = Me.ItalicCheckBox.Checked
         BuildCommandOptions()
         ApplyFont()
     End Sub
 
     Private Sub OnItalicChanged(sender As System.Object, e As System.EventArgs) Handles BoldCheckBox.CheckedChanged
-        ' BoldCheckBox drives IsLocked, which ApplyFont turns into Italic.
-        ViewerOptions.IsLocked = Me.BoldCheckBox.Checked
+        ' BoldCheckBox drives IsFontItalic, which ApplyFont turns into Italic.
+        ViewerOptions.IsFontItalic = Me.BoldCheckBox.Checked
         BuildCommandOptions()
         ApplyFont()
     End Sub
 
     Private Sub OnUnderlineChanged(sender As System.Object, e As System.EventArgs) Handles UnderlineCheckBox.CheckedChanged
-        ViewerOptions.IsHidden = Me.UnderlineCheckBox.Checked
+        ViewerOptions.IsFontUnderlined = Me.UnderlineCheckBox.Checked
         BuildCommandOptions()
         ApplyFont()
     End Sub
     Private Sub OnFontEnabledChanged(sender As System.Object, e As System.EventArgs) Handles ShowGridCheckBox.CheckedChanged
         'この画面が文字表示かどうか
-        ViewerOptions.IsCompact = Me.ShowGridCheckBox.Checked
+        ViewerOptions.IsFontOn = Me.ShowGridCheckBox.Checked
         ' The style checkboxes and the font label work only while text display is on.
-        If ViewerOptions.IsCompact Then
+        If ViewerOptions.IsFontOn Then
             ItalicCheckBox.Enabled = True
             BoldCheckBox.Enabled = True
             UnderlineCheckBox.Enabled = True
@@ -176,15 +176,15 @@ Partial Public Class MainForm
         If e.Button = Windows.Forms.MouseButtons.Left Then
             ' Cancel leaves the chosen font unchanged.
             If FontDialog.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
-            ViewerOptions.LastPresetName = FontDialog.Font.Name
-            DetailLabel.Text = ViewerOptions.LastPresetName
+            ViewerOptions.FontName = FontDialog.Font.Name
+            DetailLabel.Text = ViewerOptions.FontName
             BuildCommandOptions()
             ApplyFont()
         ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
             If MsgBox("フォントを初期設定値にリセットしますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
-                ViewerOptions.LastPresetName = ViewerOptions.PresetName
-                DetailLabel.Text = ViewerOptions.LastPresetName
+                ViewerOptions.FontName = ViewerOptions.DefaultFontName
+                DetailLabel.Text = ViewerOptions.FontName
                 BuildCommandOptions()
                 ApplyFont()
             End If
@@ -223,22 +223,22 @@ Partial Public Class MainForm
         ' Nothing is FontStyle.Regular, so each flag below only adds its style.
         Dim t As Drawing.FontStyle = Nothing
 
-        If ViewerOptions.IsAutoSave Then
+        If ViewerOptions.IsFontBold Then
             t = t Or FontStyle.Bold
         End If
 
-        If ViewerOptions.IsLocked Then
+        If ViewerOptions.IsFontItalic Then
             t = t Or FontStyle.Italic
         End If
 
-        If ViewerOptions.IsHidden Then
+        If ViewerOptions.IsFontUnderlined Then
             t = t Or FontStyle.Underline
         End If
-        Dim ccc As New Font(ViewerOptions.LastPresetName, 12, t)
+        Dim ccc As New Font(ViewerOptions.FontName, 12, t)
         ' When text display is off, the preset font is used with no style, whatever the checkboxes
         ' say.
-        If ViewerOptions.IsCompact = False Then
-            ccc = New Font(ViewerOptions.PresetName, 12)
+        If ViewerOptions.IsFontOn = False Then
+            ccc = New Font(ViewerOptions.DefaultFontName, 12)
         End If
         FilterTextBox.Font = ccc
         FilterTextBox.Refresh()
@@ -431,25 +431,25 @@ Partial Public Class MainForm
 
 
     Private Sub OnTimingChecked(sender As System.Object, e As System.EventArgs) Handles NotifyCheckBox.CheckedChanged
-        ViewerOptions.IsPinned = CBool(Me.NotifyCheckBox.Checked)
+        ViewerOptions.IsTimingOn = CBool(Me.NotifyCheckBox.Checked)
         BuildCommandOptions()
         ' This time is the start point for the timing result shown by OnTimingCheckTick.
-        If ViewerOptions.IsPinned Then
+        If ViewerOptions.IsTimingOn Then
             StartTime = Now
         End If
     End Sub
 
     Private Sub OnModeNChecked(sender As System.Object, e As System.EventArgs) Handles EnabledCheckBox.CheckedChanged
         ' _isLoaded guards against re-entry. Unchecking the other box raises its handler, which
-        ' returns at once, so the Rotation set here is kept. The boxes exclude each other: 2 here,
+        ' returns at once, so the TintMode set here is kept. The boxes exclude each other: 2 here,
         ' 1 for PreviewCheckBox, 0 when neither is checked.
         If _isLoaded Then Exit Sub
         _isLoaded = True
         If EnabledCheckBox.Checked Then
             PreviewCheckBox.Checked = False
-            ViewerOptions.Rotation = 2
+            ViewerOptions.TintMode = 2
         Else
-            ViewerOptions.Rotation = 0
+            ViewerOptions.TintMode = 0
         End If
         BuildCommandOptions()
         _isLoaded = False
@@ -460,9 +460,9 @@ Partial Public Class MainForm
         _isLoaded = True
         If PreviewCheckBox.Checked = True Then
             EnabledCheckBox.Checked = False
-            ViewerOptions.Rotation = 1
+            ViewerOptions.TintMode = 1
         Else
-            ViewerOptions.Rotation = 0
+            ViewerOptions.TintMode = 0
         End If
         BuildCommandOptions()
         _isLoaded = False
@@ -537,79 +537,79 @@ Partial Public Class MainForm
         Dim lnk保存場所 As String = 生成主下書き主フォルダ & "\半オプション通常の短切.lnk"
         ' Settings build up from here. Each preset inherits every value set for earlier ones
         ' unless it is set again, so reordering the blocks changes the shortcuts. For example,
-        ' IsInverted stays True from 円ぼかし透過時計 until 文字合成 is done.
+        ' IsSeeThrough stays True from 円ぼかし透過時計 until 文字合成 is done.
         _layerBuilder.ResetToDefaults()
-        ViewerOptions.IsDouble = False
-        ViewerOptions.IsFrameVisible = False
-        ViewerOptions.IsPreviewEnabled = False
+        ViewerOptions.IsTintOn = False
+        ViewerOptions.IsTransparencyOn = False
+        ViewerOptions.IsShapeOn = False
         CreateShortcut("通常", "")
         ' _presetImages entries 1 to 5 are used below.
         CreateShortcut("通常", _presetImages(2))
         CreateShortcut("落書き作成", "")
         CreateShortcut("落書き表示", "")
 
-        ViewerOptions.IsFrameVisible = True
-        ViewerOptions.IsPreviewEnabled = True
-        ViewerOptions.EdgeEffect = "フチぼかし"
+        ViewerOptions.IsTransparencyOn = True
+        ViewerOptions.IsShapeOn = True
+        ViewerOptions.Shape = "フチぼかし"
         CreateShortcut("フチぼかし", "")
         CreateShortcut("フチぼかし", _presetImages(1))
 
-        ViewerOptions.IsFrameVisible = True
-        ViewerOptions.IsPreviewEnabled = True
-        ViewerOptions.EdgeEffect = "円ぼかし"
+        ViewerOptions.IsTransparencyOn = True
+        ViewerOptions.IsShapeOn = True
+        ViewerOptions.Shape = "円ぼかし"
         CreateShortcut("円ぼかし", "")
         CreateShortcut("円ぼかし", _presetImages(3))
 
-        ViewerOptions.IsFrameVisible = True
-        ViewerOptions.IsPreviewEnabled = True
-        ViewerOptions.EdgeEffect = "楕円"
-        ViewerOptions.IsWrapping = True
-        ViewerOptions.IsAnimated = True
-        ViewerOptions.IsAntiAliased = True
-        ViewerOptions.IsMirrored = True
-        ViewerOptions.IsGlowing = True
-        ViewerOptions.Thickness = 15
+        ViewerOptions.IsTransparencyOn = True
+        ViewerOptions.IsShapeOn = True
+        ViewerOptions.Shape = "楕円"
+        ViewerOptions.IsClockTicks = True
+        ViewerOptions.IsClockDigits = True
+        ViewerOptions.IsClockSeconds = True
+        ViewerOptions.IsClockOn = True
+        ViewerOptions.IsDisplayTimeOn = True
+        ViewerOptions.DisplaySeconds = 15
         CreateShortcut("楕円時計", "")
         CreateShortcut("楕円時計", _presetImages(4))
 
-        ViewerOptions.IsInverted = True
-        ViewerOptions.IsFrameVisible = True
-        ViewerOptions.IsPreviewEnabled = True
-        ViewerOptions.EdgeEffect = "円ぼかし"
-        ViewerOptions.Strength = 100
-        ViewerOptions.IsHalfTone = True
+        ViewerOptions.IsSeeThrough = True
+        ViewerOptions.IsTransparencyOn = True
+        ViewerOptions.IsShapeOn = True
+        ViewerOptions.Shape = "円ぼかし"
+        ViewerOptions.SizePercent = 100
+        ViewerOptions.IsSizeOn = True
 
-        ViewerOptions.IsWrapping = True
-        ViewerOptions.IsAnimated = True
-        ViewerOptions.IsAntiAliased = True
-        ViewerOptions.IsMirrored = True
-        ViewerOptions.IsGlowing = False
-        ViewerOptions.Thickness = 15
+        ViewerOptions.IsClockTicks = True
+        ViewerOptions.IsClockDigits = True
+        ViewerOptions.IsClockSeconds = True
+        ViewerOptions.IsClockOn = True
+        ViewerOptions.IsDisplayTimeOn = False
+        ViewerOptions.DisplaySeconds = 15
 
         CreateShortcut("円ぼかし透過時計", "")
         CreateShortcut("円ぼかし透過時計", _presetImages(5))
 
 
 
-        ViewerOptions.IsInverted = True
-        ViewerOptions.IsFrameVisible = True
-        ViewerOptions.IsPreviewEnabled = True
-        ViewerOptions.EdgeEffect = "フチぼかし"
+        ViewerOptions.IsSeeThrough = True
+        ViewerOptions.IsTransparencyOn = True
+        ViewerOptions.IsShapeOn = True
+        ViewerOptions.Shape = "フチぼかし"
 
 
-        ViewerOptions.Strength = 30
-        ViewerOptions.IsHalfTone = True
+        ViewerOptions.SizePercent = 30
+        ViewerOptions.IsSizeOn = True
 
-        ViewerOptions.IsWrapping = True
-        ViewerOptions.IsAnimated = True
-        ViewerOptions.IsAntiAliased = True
-        ViewerOptions.IsMirrored = True
-        ViewerOptions.IsGlowing = True
-        ViewerOptions.Thickness = 15
+        ViewerOptions.IsClockTicks = True
+        ViewerOptions.IsClockDigits = True
+        ViewerOptions.IsClockSeconds = True
+        ViewerOptions.IsClockOn = True
+        ViewerOptions.IsDisplayTimeOn = True
+        ViewerOptions.DisplaySeconds = 15
 
-        ViewerOptions.IsDithered = True
-        ViewerOptions.Radius = 20
-        ViewerOptions.Softness = 20
+        ViewerOptions.IsCenterPositionOn = True
+        ViewerOptions.CenterX = 20
+        ViewerOptions.CenterY = 20
 
 
 
@@ -617,77 +617,77 @@ Partial Public Class MainForm
         CreateShortcut("フチぼかし透過時計", _presetImages(1))
 
 
-        ViewerOptions.IsInverted = True
-        ViewerOptions.IsFrameVisible = True
-        ViewerOptions.Brightness = 75
-        ViewerOptions.IsPreviewEnabled = True
-        ViewerOptions.EdgeEffect = "フチぼかし"
+        ViewerOptions.IsSeeThrough = True
+        ViewerOptions.IsTransparencyOn = True
+        ViewerOptions.Transparency = 75
+        ViewerOptions.IsShapeOn = True
+        ViewerOptions.Shape = "フチぼかし"
 
-        ViewerOptions.IsDouble = True
-        ViewerOptions.Rotation = 2
+        ViewerOptions.IsTintOn = True
+        ViewerOptions.TintMode = 2
 
-        ViewerOptions.IsHalfTone = False
-        ViewerOptions.IsWrapping = True
-        ViewerOptions.IsAnimated = True
-        ViewerOptions.IsAntiAliased = True
-        ViewerOptions.IsMirrored = True
-        ViewerOptions.IsGlowing = True
-        ViewerOptions.Thickness = 20
+        ViewerOptions.IsSizeOn = False
+        ViewerOptions.IsClockTicks = True
+        ViewerOptions.IsClockDigits = True
+        ViewerOptions.IsClockSeconds = True
+        ViewerOptions.IsClockOn = True
+        ViewerOptions.IsDisplayTimeOn = True
+        ViewerOptions.DisplaySeconds = 20
 
-        ViewerOptions.IsDithered = False
-        ViewerOptions.Radius = 20
-        ViewerOptions.Softness = 20
-        ViewerOptions.IsOutlined = True
+        ViewerOptions.IsCenterPositionOn = False
+        ViewerOptions.CenterX = 20
+        ViewerOptions.CenterY = 20
+        ViewerOptions.IsFullScreen = True
 
         CreateShortcut("セピア透過時計", "")
         CreateShortcut("セピア透過時計", _presetImages(2))
 
 
-        ViewerOptions.Rotation = 0
-        ViewerOptions.IsMirrored = False
+        ViewerOptions.TintMode = 0
+        ViewerOptions.IsClockOn = False
 
-        ViewerOptions.IsSmoothed = True
+        ViewerOptions.IsTextOn = True
         ViewerOptions.WatermarkText = "@sViewer@\n文字合成"
-        ViewerOptions.IsOutlined = False
+        ViewerOptions.IsFullScreen = False
 
         CreateShortcut("文字合成", "")
         CreateShortcut("文字合成", _presetImages(3))
 
-        ViewerOptions.IsInverted = False
+        ViewerOptions.IsSeeThrough = False
 
-        ViewerOptions.IsSmoothed = False
+        ViewerOptions.IsTextOn = False
 
-        ViewerOptions.Strength = 80
-        ViewerOptions.IsHalfTone = True
+        ViewerOptions.SizePercent = 80
+        ViewerOptions.IsSizeOn = True
 
-        ViewerOptions.IsHorizontal = True
-        ViewerOptions.Padding = 6
+        ViewerOptions.IsMaskOn = True
+        ViewerOptions.MaskNumber = 6
 
-        ViewerOptions.IsReversed = True
-        ViewerOptions.Gap = 40
+        ViewerOptions.IsMaskMinOpacityOn = True
+        ViewerOptions.MaskMinOpacity = 40
 
         CreateShortcut("型抜き", "")
         CreateShortcut("型抜き", _presetImages(2))
 
-        ViewerOptions.IsInverted = True
-        ViewerOptions.IsSmoothed = False
+        ViewerOptions.IsSeeThrough = True
+        ViewerOptions.IsTextOn = False
 
-        ViewerOptions.Strength = 30
-        ViewerOptions.IsHalfTone = True
+        ViewerOptions.SizePercent = 30
+        ViewerOptions.IsSizeOn = True
 
-        ViewerOptions.IsHorizontal = True
-        ViewerOptions.Padding = 8
+        ViewerOptions.IsMaskOn = True
+        ViewerOptions.MaskNumber = 8
 
-        ViewerOptions.IsReversed = True
-        ViewerOptions.Gap = 40
+        ViewerOptions.IsMaskMinOpacityOn = True
+        ViewerOptions.MaskMinOpacity = 40
 
-        ViewerOptions.IsUnderlined = True
-        ViewerOptions.Anchor = "左上"
+        ViewerOptions.IsEdgePositionOn = True
+        ViewerOptions.EdgePosition = "左上"
 
-        ViewerOptions.IsMirrored = True
-        ViewerOptions.IsWrapping = True
-        ViewerOptions.IsAnimated = True
-        ViewerOptions.IsAntiAliased = True
+        ViewerOptions.IsClockOn = True
+        ViewerOptions.IsClockTicks = True
+        ViewerOptions.IsClockDigits = True
+        ViewerOptions.IsClockSeconds = True
 
 
 

@@ -36,7 +36,7 @@ Partial Public Class MainForm
     Private Sub MainFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load 'Form1初期設定----------------
         Call CheckRequiredFiles()
         LoadSettings()
-        ViewerOptions.IsExtraEnabled = IsLaunchedFromValidFolder()
+        ViewerOptions.IsLaunchedFromViewerFolder = IsLaunchedFromValidFolder()
         Dim Built As New FlagCheckForm
         ' Shown modally, so the rest of the setup waits until this dialog closes.
         Built.ShowDialog()
@@ -53,7 +53,7 @@ Partial Public Class MainForm
         ' The clipboard is cleared so a leftover start marker cannot trigger the started mode on a
         ' later launch.
         My.Computer.Clipboard.Clear()
-        ViewerOptions.PresetName = DefaultFont.Name
+        ViewerOptions.DefaultFontName = DefaultFont.Name
 
         My.Computer.Clipboard.Clear()
 
@@ -220,70 +220,70 @@ AAAAA:
     End Sub
 
     Private Sub LoadSettingsToControls()
-        RecursiveCheckBox.Checked = ViewerOptions.IsEnabled
+        RecursiveCheckBox.Checked = ViewerOptions.IsJapanese
 
         TopMostCheckBox.Checked = False
 
         ' An empty anchor is shown as "なし", which is also written back to the settings.
-        If ViewerOptions.Anchor = "" Then ViewerOptions.Anchor = "なし"
-        ModeComboBox.Text = ViewerOptions.Anchor
+        If ViewerOptions.EdgePosition = "" Then ViewerOptions.EdgePosition = "なし"
+        ModeComboBox.Text = ViewerOptions.EdgePosition
         ' NumericUpDown.Value throws if a saved value lies outside the control's Minimum and
         ' Maximum.
-        WidthNumeric.Value = ViewerOptions.Opacity
-        HeightNumeric.Value = ViewerOptions.Thickness
-        MarginNumeric.Value = ViewerOptions.Brightness
-        FormatComboBox.Text = ViewerOptions.EdgeEffect
-        QualityNumeric.Value = ViewerOptions.Strength
-        TimeoutNumeric.Value = ViewerOptions.Radius
-        ThreadsNumeric.Value = ViewerOptions.Softness
-        OpacityBox.Value = ViewerOptions.Alpha
+        WidthNumeric.Value = ViewerOptions.Zoom
+        HeightNumeric.Value = ViewerOptions.DisplaySeconds
+        MarginNumeric.Value = ViewerOptions.Transparency
+        FormatComboBox.Text = ViewerOptions.Shape
+        QualityNumeric.Value = ViewerOptions.SizePercent
+        TimeoutNumeric.Value = ViewerOptions.CenterX
+        ThreadsNumeric.Value = ViewerOptions.CenterY
+        OpacityBox.Value = ViewerOptions.TextTransparency
         SortComboBox.Text = ViewerOptions.TextColor
 
 
-        ShowBorderCheckBox.Checked = ViewerOptions.IsInverted
-        EnableCacheCheckBox.Checked = ViewerOptions.IsOutlined
-        AutoSaveCheckBox.Checked = ViewerOptions.IsBold
-        ShowHiddenCheckBox.Checked = ViewerOptions.IsItalic
-        ReadOnlyCheckBox.Checked = ViewerOptions.IsUnderlined
-        CompressCheckBox.Checked = ViewerOptions.IsShadowed
-        LogCheckBox.Checked = ViewerOptions.IsGlowing
-        DebugCheckBox.Checked = ViewerOptions.IsFrameVisible
-        TrimCheckBox.Checked = ViewerOptions.IsPreviewEnabled
-        FlattenCheckBox.Checked = ViewerOptions.IsHalfTone
-        ExpandCheckBox.Checked = ViewerOptions.IsDithered
-        ConfirmCheckBox.Checked = ViewerOptions.IsSmoothed
-        ShowGridCheckBox.Checked = ViewerOptions.IsCompact
-        ItalicCheckBox.Checked = ViewerOptions.IsAutoSave
-        BoldCheckBox.Checked = ViewerOptions.IsLocked
-        UnderlineCheckBox.Checked = ViewerOptions.IsHidden
-        DetailLabel.Text = ViewerOptions.LastPresetName
-        ShowToolbarCheckBox.Checked = ViewerOptions.IsMirrored
-        WordWrapCheckBox.Checked = ViewerOptions.IsAntiAliased
-        ShowStatusCheckBox.Checked = ViewerOptions.IsWrapping
-        ShowRulerCheckBox.Checked = ViewerOptions.IsAnimated
-        ArchiveCheckBox.Checked = ViewerOptions.IsTransparentBackground
-        PaletteCheck.Checked = ViewerOptions.IsDouble
+        ShowBorderCheckBox.Checked = ViewerOptions.IsSeeThrough
+        EnableCacheCheckBox.Checked = ViewerOptions.IsFullScreen
+        AutoSaveCheckBox.Checked = ViewerOptions.IsHourlyChime
+        ShowHiddenCheckBox.Checked = ViewerOptions.IsFadeInOut
+        ReadOnlyCheckBox.Checked = ViewerOptions.IsEdgePositionOn
+        CompressCheckBox.Checked = ViewerOptions.IsZoomOn
+        LogCheckBox.Checked = ViewerOptions.IsDisplayTimeOn
+        DebugCheckBox.Checked = ViewerOptions.IsTransparencyOn
+        TrimCheckBox.Checked = ViewerOptions.IsShapeOn
+        FlattenCheckBox.Checked = ViewerOptions.IsSizeOn
+        ExpandCheckBox.Checked = ViewerOptions.IsCenterPositionOn
+        ConfirmCheckBox.Checked = ViewerOptions.IsTextOn
+        ShowGridCheckBox.Checked = ViewerOptions.IsFontOn
+        ItalicCheckBox.Checked = ViewerOptions.IsFontBold
+        BoldCheckBox.Checked = ViewerOptions.IsFontItalic
+        UnderlineCheckBox.Checked = ViewerOptions.IsFontUnderlined
+        DetailLabel.Text = ViewerOptions.FontName
+        ShowToolbarCheckBox.Checked = ViewerOptions.IsClockOn
+        WordWrapCheckBox.Checked = ViewerOptions.IsClockSeconds
+        ShowStatusCheckBox.Checked = ViewerOptions.IsClockTicks
+        ShowRulerCheckBox.Checked = ViewerOptions.IsClockDigits
+        ArchiveCheckBox.Checked = ViewerOptions.IsSaveAndExit
+        PaletteCheck.Checked = ViewerOptions.IsTintOn
 
-        ' SelectedIndex throws if Rotation is not a valid item index.
-        ColorModeBox.SelectedIndex = ViewerOptions.Rotation
+        ' SelectedIndex throws if TintMode is not a valid item index.
+        ColorModeBox.SelectedIndex = ViewerOptions.TintMode
 
-        ' Only Rotation 1 or 2 sets a check box. Other values leave both boxes unchanged.
-        If ViewerOptions.Rotation = 2 Then
+        ' Only TintMode 1 or 2 sets a check box. Other values leave both boxes unchanged.
+        If ViewerOptions.TintMode = 2 Then
             EnabledCheckBox.Checked = True
-        ElseIf ViewerOptions.Rotation = 1 Then
+        ElseIf ViewerOptions.TintMode = 1 Then
             PreviewCheckBox.Checked = True
         End If
 
-        TypeCheck.Checked = ViewerOptions.IsHorizontal
-        OutlineCheck.Checked = ViewerOptions.IsVertical
+        TypeCheck.Checked = ViewerOptions.IsMaskOn
+        OutlineCheck.Checked = ViewerOptions.IsMaskInverted
 
-        TypeValueBox.Value = ViewerOptions.Padding
+        TypeValueBox.Value = ViewerOptions.MaskNumber
 
-        FullScreenCheck.Checked = ViewerOptions.IsReversed
+        FullScreenCheck.Checked = ViewerOptions.IsMaskMinOpacityOn
 
-        TextOpacityBox.Value = ViewerOptions.Gap
+        TextOpacityBox.Value = ViewerOptions.MaskMinOpacity
 
-        OpacityLabel.Text = "低透 " & CStr(ViewerOptions.Gap) & "%"
+        OpacityLabel.Text = "低透 " & CStr(ViewerOptions.MaskMinOpacity) & "%"
 
         DecodeText()
 
@@ -515,7 +515,7 @@ AAAAA:
 
     Private Sub BuildCommandOptions()
         UpdateCaptions()
-        If ViewerOptions.IsEnabled = False Then
+        If ViewerOptions.IsJapanese = False Then
             BuildOptionString()
             Exit Sub
         End If
@@ -524,31 +524,31 @@ AAAAA:
         ' both inside one pair of quotes.
         _commandArguments = " "
 
-        If ViewerOptions.IsUnderlined Then
-            If ViewerOptions.Anchor <> "" Then
-                _commandArguments = _commandArguments & "/" & ViewerOptions.Anchor
+        If ViewerOptions.IsEdgePositionOn Then
+            If ViewerOptions.EdgePosition <> "" Then
+                _commandArguments = _commandArguments & "/" & ViewerOptions.EdgePosition
             End If
         End If
-        If ViewerOptions.IsPinned Then
+        If ViewerOptions.IsTimingOn Then
             _commandArguments = _commandArguments & "/時間計測"
         End If
-        If ViewerOptions.IsShadowed Then
-            If ViewerOptions.Opacity > 0 Then _commandArguments = _commandArguments & "/拡大率=" & ViewerOptions.Opacity
+        If ViewerOptions.IsZoomOn Then
+            If ViewerOptions.Zoom > 0 Then _commandArguments = _commandArguments & "/拡大率=" & ViewerOptions.Zoom
 
         End If
-        If ViewerOptions.IsGlowing Then
-            If ViewerOptions.Thickness > 0 Then _commandArguments = _commandArguments & "/表示時間=" & ViewerOptions.Thickness
+        If ViewerOptions.IsDisplayTimeOn Then
+            If ViewerOptions.DisplaySeconds > 0 Then _commandArguments = _commandArguments & "/表示時間=" & ViewerOptions.DisplaySeconds
         End If
-        If ViewerOptions.IsFrameVisible Then
-            If ViewerOptions.Brightness > 0 Then _commandArguments = _commandArguments & "/透明度=" & ViewerOptions.Brightness
+        If ViewerOptions.IsTransparencyOn Then
+            If ViewerOptions.Transparency > 0 Then _commandArguments = _commandArguments & "/透明度=" & ViewerOptions.Transparency
         End If
-        If ViewerOptions.IsInverted Then
+        If ViewerOptions.IsSeeThrough Then
             _commandArguments = _commandArguments & "/透過"
         End If
 
-        If ViewerOptions.IsPreviewEnabled Then
-            If ViewerOptions.EdgeEffect <> "なし" Then
-                Select Case ViewerOptions.EdgeEffect
+        If ViewerOptions.IsShapeOn Then
+            If ViewerOptions.Shape <> "なし" Then
+                Select Case ViewerOptions.Shape
                     Case "楕円"
                         _commandArguments = _commandArguments & "/円切抜"
                     Case "フチぼかし"
@@ -559,30 +559,30 @@ AAAAA:
             End If
         End If
 
-        If ViewerOptions.IsOutlined Then
+        If ViewerOptions.IsFullScreen Then
             _commandArguments = _commandArguments & "/画面全体"
         End If
 
-        If ViewerOptions.IsHalfTone Then
-            If ViewerOptions.Strength > 0 Then
-                _commandArguments = _commandArguments & "/大きさ=" & ViewerOptions.Strength
+        If ViewerOptions.IsSizeOn Then
+            If ViewerOptions.SizePercent > 0 Then
+                _commandArguments = _commandArguments & "/大きさ=" & ViewerOptions.SizePercent
             End If
         End If
 
-        If ViewerOptions.IsBold Then
+        If ViewerOptions.IsHourlyChime Then
             _commandArguments = _commandArguments & "/時報"
         End If
-        If ViewerOptions.IsItalic Then
+        If ViewerOptions.IsFadeInOut Then
             _commandArguments = _commandArguments & "/フェードインアウト"
         End If
 
 
-        If ViewerOptions.IsDithered Then
-            _commandArguments = _commandArguments & "/X=" & CStr(ViewerOptions.Radius) & "/Y=" & CStr(ViewerOptions.Softness)
+        If ViewerOptions.IsCenterPositionOn Then
+            _commandArguments = _commandArguments & "/X=" & CStr(ViewerOptions.CenterX) & "/Y=" & CStr(ViewerOptions.CenterY)
         End If
 
-        If ViewerOptions.IsDouble Then
-            Select Case ViewerOptions.Rotation
+        If ViewerOptions.IsTintOn Then
+            Select Case ViewerOptions.TintMode
                 Case 0
 
                 Case 1
@@ -592,9 +592,9 @@ AAAAA:
                     _commandArguments = _commandArguments & "/セピア"
                 Case Else
                     Dim B5 As Integer
-                    ' Rotation 0 adds nothing, 1 is mono, 2 is sepia, and 3 to 7 map to palettes 1
+                    ' TintMode 0 adds nothing, 1 is mono, 2 is sepia, and 3 to 7 map to palettes 1
                     ' to 5. For example, 4 gives "/パレット2". Values above 7 add nothing.
-                    B5 = ViewerOptions.Rotation - 2
+                    B5 = ViewerOptions.TintMode - 2
                     If B5 >= 1 And B5 <= 5 Then
                         _commandArguments = _commandArguments & "/パレット" & B5
                     End If
@@ -602,19 +602,19 @@ AAAAA:
         End If
 
 
-        If ViewerOptions.IsSmoothed Then
-            If ViewerOptions.IsCompact = True Then
+        If ViewerOptions.IsTextOn Then
+            If ViewerOptions.IsFontOn = True Then
 
-                If ViewerOptions.IsAutoSave Then _commandArguments = _commandArguments & "/太字"
-                If ViewerOptions.IsLocked Then _commandArguments = _commandArguments & "/斜体"
-                If ViewerOptions.IsHidden Then _commandArguments = _commandArguments & "/下線"
+                If ViewerOptions.IsFontBold Then _commandArguments = _commandArguments & "/太字"
+                If ViewerOptions.IsFontItalic Then _commandArguments = _commandArguments & "/斜体"
+                If ViewerOptions.IsFontUnderlined Then _commandArguments = _commandArguments & "/下線"
 
-                _commandArguments = _commandArguments & "/MF" & """" & EncodeSpaces(ViewerOptions.LastPresetName) & """"
+                _commandArguments = _commandArguments & "/MF" & """" & EncodeSpaces(ViewerOptions.FontName) & """"
             End If
 
             ' 100 is treated as the default text opacity and is not written.
-            If ViewerOptions.Alpha <> 100 Then
-                _commandArguments = _commandArguments & "/文字透明度=" & ViewerOptions.Alpha
+            If ViewerOptions.TextTransparency <> 100 Then
+                _commandArguments = _commandArguments & "/文字透明度=" & ViewerOptions.TextTransparency
             End If
 
             If ViewerOptions.TextColor = "" Or ViewerOptions.TextColor = "黒" Then
@@ -647,34 +647,34 @@ AAAAA:
 
         End If
 
-        If ViewerOptions.IsHorizontal Then
-            If ViewerOptions.IsReversed Then _commandArguments = _commandArguments & "/型低=" & ViewerOptions.Gap
+        If ViewerOptions.IsMaskOn Then
+            If ViewerOptions.IsMaskMinOpacityOn Then _commandArguments = _commandArguments & "/型低=" & ViewerOptions.MaskMinOpacity
             Dim C As Integer
-            C = ViewerOptions.Padding
-            ' Vertical adds 10 to the type number. Padding 3 with IsVertical gives "/型=13".
-            If ViewerOptions.IsVertical Then C = C + 10
+            C = ViewerOptions.MaskNumber
+            ' The inverted flag adds 10 to the mask number. MaskNumber 3 with IsMaskInverted gives "/型=13".
+            If ViewerOptions.IsMaskInverted Then C = C + 10
             _commandArguments = _commandArguments & "/型=" & C
         End If
 
 
-        If ViewerOptions.IsMirrored Then
+        If ViewerOptions.IsClockOn Then
             Dim B As String
             B = ""
             ' If no clock part is chosen, the result is plain "/時計". If all three are chosen, it
             ' is "/時計標準". Otherwise each chosen part is appended on its own.
-            If (ViewerOptions.IsWrapping = False) And (ViewerOptions.IsAnimated = False) And (ViewerOptions.IsAntiAliased = False) Then
+            If (ViewerOptions.IsClockTicks = False) And (ViewerOptions.IsClockDigits = False) And (ViewerOptions.IsClockSeconds = False) Then
                 B = "/時計"
-            ElseIf (ViewerOptions.IsWrapping = True) And (ViewerOptions.IsAnimated = True) And (ViewerOptions.IsAntiAliased = True) Then
+            ElseIf (ViewerOptions.IsClockTicks = True) And (ViewerOptions.IsClockDigits = True) And (ViewerOptions.IsClockSeconds = True) Then
                 B = "/時計標準"
             Else
-                If ViewerOptions.IsWrapping Then B = B & "/時計目盛り"
-                If ViewerOptions.IsAnimated Then B = B & "/時計デジタル"
-                If ViewerOptions.IsAntiAliased Then B = B & "/時計秒針"
+                If ViewerOptions.IsClockTicks Then B = B & "/時計目盛り"
+                If ViewerOptions.IsClockDigits Then B = B & "/時計デジタル"
+                If ViewerOptions.IsClockSeconds Then B = B & "/時計秒針"
             End If
             _commandArguments = _commandArguments & B
 
         End If
-        If ViewerOptions.IsTransparentBackground Then
+        If ViewerOptions.IsSaveAndExit Then
             _commandArguments = _commandArguments & "/保存"
         End If
 

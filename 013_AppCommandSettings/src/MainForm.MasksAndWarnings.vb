@@ -7,18 +7,18 @@ Partial Public Class MainForm
 
 #Region "フレームマスク"
     ''' <summary>
-    ''' Cell is picked from Padding on a five-column grid. Padding 7 gives column 2, row 1.
-    ''' IsVertical moves it two rows down, to row 3. With a 200-pixel-wide picture each cell is 40,
+    ''' Cell is picked from MaskNumber on a five-column grid. MaskNumber 7 gives column 2, row 1.
+    ''' IsMaskInverted moves it two rows down, to row 3. With a 200-pixel-wide picture each cell is 40,
     ''' so x is 80.
     ''' </summary>
     Private Sub OnPaintGrid(ByVal 送り手 As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PreviewPicture.Paint
-        If ViewerOptions.IsHorizontal = False Then Exit Sub
+        If ViewerOptions.IsMaskOn = False Then Exit Sub
 
         Const 長辺の数 = 5
         Dim 幅コマ数, 高さコマ数 As Integer
-        幅コマ数 = ViewerOptions.Padding Mod 長辺の数
-        高さコマ数 = Int(ViewerOptions.Padding / 長辺の数)
-        If ViewerOptions.IsVertical Then
+        幅コマ数 = ViewerOptions.MaskNumber Mod 長辺の数
+        高さコマ数 = Int(ViewerOptions.MaskNumber / 長辺の数)
+        If ViewerOptions.IsMaskInverted Then
             高さコマ数 = 高さコマ数 + 2
         End If
         Dim 矩形の1辺の長さ As Single = PreviewPicture.Width / 長辺の数
@@ -118,22 +118,22 @@ Partial Public Class MainForm
     ''' BuildCommandOptions runs twice. Equal values raise no further events.
     ''' </summary>
     Private Sub OnOpacityScrolled(ByVal 送り手 As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScaleScrollBar.Scroll
-        ViewerOptions.Gap = ScaleScrollBar.Value
-        TextOpacityBox.Value = ViewerOptions.Gap
+        ViewerOptions.MaskMinOpacity = ScaleScrollBar.Value
+        TextOpacityBox.Value = ViewerOptions.MaskMinOpacity
         BuildCommandOptions()
     End Sub
 
     Private Sub OnOpacityChanged(ByVal 送り手 As System.Object, ByVal e As System.EventArgs) Handles TextOpacityBox.ValueChanged
-        ViewerOptions.Gap = Convert.ToInt32(TextOpacityBox.Value)
+        ViewerOptions.MaskMinOpacity = Convert.ToInt32(TextOpacityBox.Value)
         ' Both controls must share the same range, or this assignment throws.
-        ScaleScrollBar.Value = ViewerOptions.Gap
-        OpacityLabel.Text = "低透 " & ViewerOptions.Gap & "%"
+        ScaleScrollBar.Value = ViewerOptions.MaskMinOpacity
+        OpacityLabel.Text = "低透 " & ViewerOptions.MaskMinOpacity & "%"
         BuildCommandOptions()
     End Sub
 
     Private Sub OnEnableToggled(ByVal 送り手 As System.Object, ByVal e As System.EventArgs) Handles FullScreenCheck.CheckedChanged
-        ViewerOptions.IsReversed = FullScreenCheck.Checked
-        If ViewerOptions.IsHorizontal And ViewerOptions.IsReversed Then
+        ViewerOptions.IsMaskMinOpacityOn = FullScreenCheck.Checked
+        If ViewerOptions.IsMaskOn And ViewerOptions.IsMaskMinOpacityOn Then
             OpacityLabel.ForeColor = Color.Black
             ScaleScrollBar.Enabled = True
             TextOpacityBox.Enabled = True
@@ -177,7 +177,7 @@ Partial Public Class MainForm
             TimerLabel.Refresh()
 
 
-            If Not _isFirstRun AndAlso Not ViewerOptions.IsExtraEnabled Then
+            If Not _isFirstRun AndAlso Not ViewerOptions.IsLaunchedFromViewerFolder Then
                 Dim mousepos As Drawing.Point
                 mousepos = System.Windows.Forms.Cursor.Position
                 ValueLabel.Visible = True

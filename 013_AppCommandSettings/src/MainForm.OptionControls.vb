@@ -11,10 +11,10 @@ Partial Public Class MainForm
     Private Sub BuildOptionString()
 
         _commandArguments = ""
-        If ViewerOptions.IsUnderlined AndAlso ViewerOptions.Anchor <> "" Then
+        If ViewerOptions.IsEdgePositionOn AndAlso ViewerOptions.EdgePosition <> "" Then
             Dim s As String = ""
             ' sw and so are parallel: the label at sw(I) maps to the code at so(I), so both must
-            ' keep the same order and length. With Anchor "右下" (index 1) the switch is "/DR".
+            ' keep the same order and length. With EdgePosition "右下" (index 1) the switch is "/DR".
             Dim sw(7) As String
             sw(0) = "右上"
             sw(1) = "右下"
@@ -35,32 +35,32 @@ Partial Public Class MainForm
             so(7) = "RR"
             Dim I As Integer
             For I = 0 To so.Length - 1
-                If ViewerOptions.Anchor = sw(I) Then
+                If ViewerOptions.EdgePosition = sw(I) Then
                     s = so(I)
                 End If
             Next
             _commandArguments &= "/" & s
         End If
 
-        If ViewerOptions.IsPinned Then _commandArguments &= "/MJ"
-        If ViewerOptions.IsShadowed Then
+        If ViewerOptions.IsTimingOn Then _commandArguments &= "/MJ"
+        If ViewerOptions.IsZoomOn Then
             ' A zero value leaves the switch out entirely even when the option is on. The same
             ' holds for /J, /H and /S=.
-            If ViewerOptions.Opacity > 0 Then _commandArguments &= "/K" & CType(ViewerOptions.Opacity, String)
+            If ViewerOptions.Zoom > 0 Then _commandArguments &= "/K" & CType(ViewerOptions.Zoom, String)
         End If
-        If ViewerOptions.IsGlowing Then
-            If ViewerOptions.Thickness > 0 Then _commandArguments &= "/J" & CType(ViewerOptions.Thickness, String)
+        If ViewerOptions.IsDisplayTimeOn Then
+            If ViewerOptions.DisplaySeconds > 0 Then _commandArguments &= "/J" & CType(ViewerOptions.DisplaySeconds, String)
         End If
-        If ViewerOptions.IsFrameVisible Then
-            If ViewerOptions.Brightness > 0 Then _commandArguments &= "/H" & CType(ViewerOptions.Brightness, String)
+        If ViewerOptions.IsTransparencyOn Then
+            If ViewerOptions.Transparency > 0 Then _commandArguments &= "/H" & CType(ViewerOptions.Transparency, String)
         End If
-        If ViewerOptions.IsInverted Then
+        If ViewerOptions.IsSeeThrough Then
             _commandArguments &= "/T"
         End If
-        If ViewerOptions.IsPreviewEnabled Then
+        If ViewerOptions.IsShapeOn Then
             ' Only the three listed shapes add a switch; "なし" and any other item add nothing.
-            If ViewerOptions.EdgeEffect <> "なし" Then
-                Select Case ViewerOptions.EdgeEffect
+            If ViewerOptions.Shape <> "なし" Then
+                Select Case ViewerOptions.Shape
                     Case "楕円" : _commandArguments &= "/E"
                     Case "フチぼかし" : _commandArguments &= "/HUTI"
                     Case "円ぼかし" : _commandArguments &= "/B"
@@ -68,28 +68,28 @@ Partial Public Class MainForm
             End If
         End If
 
-        If ViewerOptions.IsOutlined Then _commandArguments &= "/Z"
+        If ViewerOptions.IsFullScreen Then _commandArguments &= "/Z"
 
-        If ViewerOptions.IsHalfTone Then
-            If ViewerOptions.Strength > 0 Then _commandArguments &= "/S=" & CType(ViewerOptions.Strength, String)
+        If ViewerOptions.IsSizeOn Then
+            If ViewerOptions.SizePercent > 0 Then _commandArguments &= "/S=" & CType(ViewerOptions.SizePercent, String)
         End If
 
-        If ViewerOptions.IsBold Then _commandArguments &= "/A"
-        If ViewerOptions.IsItalic Then _commandArguments &= "/F"
-        If ViewerOptions.IsDithered Then
+        If ViewerOptions.IsHourlyChime Then _commandArguments &= "/A"
+        If ViewerOptions.IsFadeInOut Then _commandArguments &= "/F"
+        If ViewerOptions.IsCenterPositionOn Then
             ' X and Y are always emitted together, zero values included.
-            _commandArguments &= "/X" & CType(ViewerOptions.Radius, String) & "/Y" & CType(ViewerOptions.Softness, String)
+            _commandArguments &= "/X" & CType(ViewerOptions.CenterX, String) & "/Y" & CType(ViewerOptions.CenterY, String)
         End If
 
-        If ViewerOptions.IsDouble Then
-            ' Rotation 0 adds nothing, 1 adds /GR, 2 adds /SEP, 3 to 7 add /PAL1 to /PAL5, and
-            ' higher values add nothing. Example: Rotation 4 gives J = 2 and "/PAL2".
-            Select Case ViewerOptions.Rotation
+        If ViewerOptions.IsTintOn Then
+            ' TintMode 0 adds nothing, 1 adds /GR, 2 adds /SEP, 3 to 7 add /PAL1 to /PAL5, and
+            ' higher values add nothing. Example: TintMode 4 gives J = 2 and "/PAL2".
+            Select Case ViewerOptions.TintMode
                 Case 0 'なし
                 Case 2 : _commandArguments &= "/SEP" '２値化
                 Case 1 : _commandArguments &= "/GR" '白黒
                 Case Else
-                    Dim J As Integer = ViewerOptions.Rotation - 2
+                    Dim J As Integer = ViewerOptions.TintMode - 2
                     If J >= 1 And J <= 5 Then
                         _commandArguments &= "/PAL" & CType(J, String)
                     End If
@@ -97,50 +97,50 @@ Partial Public Class MainForm
         End If
 
         '文字合成部分
-        If ViewerOptions.IsSmoothed Then
-            If ViewerOptions.IsCompact Then
-                If ViewerOptions.IsAutoSave Then _commandArguments &= "/MB"
-                If ViewerOptions.IsLocked Then _commandArguments &= "/MI"
-                If ViewerOptions.IsHidden Then _commandArguments &= "/MU"
+        If ViewerOptions.IsTextOn Then
+            If ViewerOptions.IsFontOn Then
+                If ViewerOptions.IsFontBold Then _commandArguments &= "/MB"
+                If ViewerOptions.IsFontItalic Then _commandArguments &= "/MI"
+                If ViewerOptions.IsFontUnderlined Then _commandArguments &= "/MU"
                 ' The preset name is wrapped in double quotes after EncodeSpaces.
-                _commandArguments &= "/MF" & Chr(34) & EncodeSpaces(ViewerOptions.LastPresetName) & Chr(34)
+                _commandArguments &= "/MF" & Chr(34) & EncodeSpaces(ViewerOptions.FontName) & Chr(34)
             End If
             ' /MH is omitted only at exactly 100.
-            If ViewerOptions.Alpha <> 100 Then _commandArguments &= "/MH" & CType(ViewerOptions.Alpha, String)
+            If ViewerOptions.TextTransparency <> 100 Then _commandArguments &= "/MH" & CType(ViewerOptions.TextTransparency, String)
             If ViewerOptions.TextColor = "" Or ViewerOptions.TextColor = "黒" Then
                 _commandArguments &= "/MSG" & Chr(34) & ViewerOptions.WatermarkText & Chr(34)
             Else
-                ' Angle holds the colour combo's SelectedIndex, written in hex after "@". Index 11
+                ' TextColorIndex holds the colour combo's SelectedIndex, written in hex after "@". Index 11
                 ' gives "@B" before the text. Black or no selection adds no prefix.
-                _commandArguments &= "/MSG" & Chr(34) & "@" & Hex(ViewerOptions.Angle) & ViewerOptions.WatermarkText & Chr(34)
+                _commandArguments &= "/MSG" & Chr(34) & "@" & Hex(ViewerOptions.TextColorIndex) & ViewerOptions.WatermarkText & Chr(34)
             End If
         End If
         '最小化インターバル
-        If ViewerOptions.IsHorizontal Then
-            If ViewerOptions.IsReversed Then _commandArguments &= "/FMIN" & CType(ViewerOptions.Gap, String)
-            Dim fo As Integer = ViewerOptions.Padding
-            ' One number carries both settings, with the vertical flag adding 10. Padding 3 with
-            ' IsVertical gives "/FORM13".
-            If ViewerOptions.IsVertical Then fo += 10
+        If ViewerOptions.IsMaskOn Then
+            If ViewerOptions.IsMaskMinOpacityOn Then _commandArguments &= "/FMIN" & CType(ViewerOptions.MaskMinOpacity, String)
+            Dim fo As Integer = ViewerOptions.MaskNumber
+            ' One number carries both settings, with the inverted flag adding 10. MaskNumber 3 with
+            ' IsMaskInverted gives "/FORM13".
+            If ViewerOptions.IsMaskInverted Then fo += 10
             _commandArguments &= "/FORM" & CType(fo, String)
         End If
         'クロック表示
-        If ViewerOptions.IsMirrored Then
+        If ViewerOptions.IsClockOn Then
             Dim s As String = ""
             ' None of the three clock parts gives "/C", and all three give "/CLOCK". Any other mix
             ' lists its parts in the order /CM, /CD, /CB.
-            If Not ViewerOptions.IsWrapping And Not ViewerOptions.IsAnimated And Not ViewerOptions.IsAntiAliased Then
+            If Not ViewerOptions.IsClockTicks And Not ViewerOptions.IsClockDigits And Not ViewerOptions.IsClockSeconds Then
                 s = "/C"
-            ElseIf ViewerOptions.IsWrapping And ViewerOptions.IsAnimated And ViewerOptions.IsAntiAliased Then
+            ElseIf ViewerOptions.IsClockTicks And ViewerOptions.IsClockDigits And ViewerOptions.IsClockSeconds Then
                 s = "/CLOCK"
             Else
-                If ViewerOptions.IsWrapping Then s &= "/CM"
-                If ViewerOptions.IsAnimated Then s &= "/CD"
-                If ViewerOptions.IsAntiAliased Then s &= "/CB"
+                If ViewerOptions.IsClockTicks Then s &= "/CM"
+                If ViewerOptions.IsClockDigits Then s &= "/CD"
+                If ViewerOptions.IsClockSeconds Then s &= "/CB"
             End If
             _commandArguments &= s
         End If
-        If ViewerOptions.IsTransparentBackground Then _commandArguments &= "/SV"
+        If ViewerOptions.IsSaveAndExit Then _commandArguments &= "/SV"
 
         If _commandArguments = " " Then _commandArguments = ""
 
@@ -160,41 +160,41 @@ Partial Public Class MainForm
         TimeoutLabel.Text = "" : ThreadsLabel.Text = ""
         FilterLabel.Text = ""
         Dim r As Rectangle = My.Computer.Screen.WorkingArea '作業領域（タスクバーを除いた領域）を取得する
-        If ViewerOptions.IsGlowing Then
-            WidthLabel.Text = "表示時間" & CType(ViewerOptions.Thickness, String) & "秒"
+        If ViewerOptions.IsDisplayTimeOn Then
+            WidthLabel.Text = "表示時間" & CType(ViewerOptions.DisplaySeconds, String) & "秒"
         End If
-        If ViewerOptions.IsFrameVisible Then
-            MarginLabel.Text = "透明度" & CType(ViewerOptions.Brightness, String) & "%"
+        If ViewerOptions.IsTransparencyOn Then
+            MarginLabel.Text = "透明度" & CType(ViewerOptions.Transparency, String) & "%"
         End If
-        If ViewerOptions.IsShadowed Then
-            StatusLabel.Text = "拡大率" & "　" & CType(ViewerOptions.Opacity, String) & "%"
+        If ViewerOptions.IsZoomOn Then
+            StatusLabel.Text = "拡大率" & "　" & CType(ViewerOptions.Zoom, String) & "%"
         End If
-        If ViewerOptions.IsHalfTone Then
-            QualityLabel.Text = "大きさ " & CType(ViewerOptions.Strength, String) & "%"
+        If ViewerOptions.IsSizeOn Then
+            QualityLabel.Text = "大きさ " & CType(ViewerOptions.SizePercent, String) & "%"
         End If
-        If ViewerOptions.IsDithered Then
-            TimeoutLabel.Text = "X " & CType(ViewerOptions.Radius, String) & "%"
-            ThreadsLabel.Text = "Y " & CType(ViewerOptions.Softness, String) & "%"
+        If ViewerOptions.IsCenterPositionOn Then
+            TimeoutLabel.Text = "X " & CType(ViewerOptions.CenterX, String) & "%"
+            ThreadsLabel.Text = "Y " & CType(ViewerOptions.CenterY, String) & "%"
             ' This is a percentage of the working area in pixels. "/" gives a Double and CType
-            ' rounds to the nearest integer, halves to even. With a width of 1920 and Radius 25
+            ' rounds to the nearest integer, halves to even. With a width of 1920 and CenterX 25
             ' this is 480.
-            Dim w As Integer = CType(r.Width * ViewerOptions.Radius / 100, Integer)
-            Dim h As Integer = CType(r.Height * ViewerOptions.Softness / 100, Integer)
+            Dim w As Integer = CType(r.Width * ViewerOptions.CenterX / 100, Integer)
+            Dim h As Integer = CType(r.Height * ViewerOptions.CenterY / 100, Integer)
             TimeoutLabel.Text &= " (" & CType(w, String) & "/" & CType(r.Width, String) & ")"
             ThreadsLabel.Text &= " (" & CType(h, String) & "/" & CType(r.Height, String) & ")"
         End If
-        If ViewerOptions.IsSmoothed Then
-            FilterLabel.Text = "透明度" & CType(ViewerOptions.Alpha, String) & "%"
+        If ViewerOptions.IsTextOn Then
+            FilterLabel.Text = "透明度" & CType(ViewerOptions.TextTransparency, String) & "%"
         End If
 
         ' Launch is allowed when display time is on at 20 seconds or less, or when transparency is
         ' on at 75 percent or less together with fade. In either case Status must hold a file
         ' name.
         Dim b As Boolean = False
-        If ViewerOptions.IsGlowing = True And ViewerOptions.Thickness <= 20 Then
+        If ViewerOptions.IsDisplayTimeOn = True And ViewerOptions.DisplaySeconds <= 20 Then
             b = True
         End If
-        If ViewerOptions.IsFrameVisible = True And ViewerOptions.Brightness <= 75 And ViewerOptions.IsInverted = True Then
+        If ViewerOptions.IsTransparencyOn = True And ViewerOptions.Transparency <= 75 And ViewerOptions.IsSeeThrough = True Then
             b = True
         End If
         If Status = "" Then b = False
@@ -202,10 +202,10 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDirectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeComboBox.SelectedIndexChanged
-        ViewerOptions.Anchor = ModeComboBox.SelectedItem
+        ViewerOptions.EdgePosition = ModeComboBox.SelectedItem
         ' "なし" is stored as empty so no position switch is written.
-        If ViewerOptions.Anchor = "なし" Then
-            ViewerOptions.Anchor = ""
+        If ViewerOptions.EdgePosition = "なし" Then
+            ViewerOptions.EdgePosition = ""
         End If
         BuildCommandOptions()
     End Sub
@@ -216,8 +216,8 @@ Partial Public Class MainForm
     ''' CheckedChanged, so that handler also runs.
     ''' </summary>
     Private Sub OnDirectionCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReadOnlyCheckBox.CheckedChanged
-        ViewerOptions.IsUnderlined = ReadOnlyCheckBox.Checked
-        If ViewerOptions.IsUnderlined Then
+        ViewerOptions.IsEdgePositionOn = ReadOnlyCheckBox.Checked
+        If ViewerOptions.IsEdgePositionOn Then
             ModeComboBox.Enabled = True
             ExpandCheckBox.Checked = False
             EnableCacheCheckBox.Checked = False
@@ -228,18 +228,18 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnZoomValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WidthNumeric.ValueChanged
-        ViewerOptions.Opacity = Convert.ToInt32(WidthNumeric.Value)
-        StatusLabel.Text = "拡大率" & "　" & CType(ViewerOptions.Opacity, String) & "%"
+        ViewerOptions.Zoom = Convert.ToInt32(WidthNumeric.Value)
+        StatusLabel.Text = "拡大率" & "　" & CType(ViewerOptions.Zoom, String) & "%"
         ' ScrollBar.Value throws ArgumentOutOfRangeException outside its Minimum to Maximum range,
         ' so the scroll bar's range must cover the numeric's range. Setting Value in code raises
         ' no Scroll event, so the Scroll handler does not loop back here.
-        ZoomScrollBar.Value = ViewerOptions.Opacity
+        ZoomScrollBar.Value = ViewerOptions.Zoom
         BuildCommandOptions()
     End Sub
 
     Private Sub OnZoomCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompressCheckBox.CheckedChanged
-        ViewerOptions.IsShadowed = CompressCheckBox.Checked
-        If ViewerOptions.IsShadowed Then
+        ViewerOptions.IsZoomOn = CompressCheckBox.Checked
+        If ViewerOptions.IsZoomOn Then
             WidthNumeric.Enabled = True
             ZoomScrollBar.Enabled = True
             FlattenCheckBox.Checked = False
@@ -252,15 +252,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDisplaySecondsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HeightNumeric.ValueChanged
-        ViewerOptions.Thickness = Convert.ToInt32(HeightNumeric.Value)
-        WidthLabel.Text = "表示時間" & CType(ViewerOptions.Thickness, String) & "秒"
-        SaturationScrollBar.Value = ViewerOptions.Thickness
+        ViewerOptions.DisplaySeconds = Convert.ToInt32(HeightNumeric.Value)
+        WidthLabel.Text = "表示時間" & CType(ViewerOptions.DisplaySeconds, String) & "秒"
+        SaturationScrollBar.Value = ViewerOptions.DisplaySeconds
         BuildCommandOptions()
     End Sub
 
     Private Sub OnDisplayTimeCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LogCheckBox.CheckedChanged
-        ViewerOptions.IsGlowing = LogCheckBox.Checked
-        If ViewerOptions.IsGlowing Then
+        ViewerOptions.IsDisplayTimeOn = LogCheckBox.Checked
+        If ViewerOptions.IsDisplayTimeOn Then
             HeightNumeric.Enabled = True
             SaturationScrollBar.Enabled = True
             AutoSaveCheckBox.Checked = False
@@ -272,15 +272,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnTransparencyValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarginNumeric.ValueChanged
-        ViewerOptions.Brightness = Convert.ToInt32(MarginNumeric.Value)
-        MarginLabel.Text = "透明度" & CType(ViewerOptions.Brightness, String) & "%"
-        HueScrollBar.Value = ViewerOptions.Brightness
+        ViewerOptions.Transparency = Convert.ToInt32(MarginNumeric.Value)
+        MarginLabel.Text = "透明度" & CType(ViewerOptions.Transparency, String) & "%"
+        HueScrollBar.Value = ViewerOptions.Transparency
         BuildCommandOptions()
     End Sub
 
     Private Sub OnTransparencyCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DebugCheckBox.CheckedChanged
-        ViewerOptions.IsFrameVisible = DebugCheckBox.Checked
-        If ViewerOptions.IsFrameVisible Then
+        ViewerOptions.IsTransparencyOn = DebugCheckBox.Checked
+        If ViewerOptions.IsTransparencyOn Then
             MarginNumeric.Enabled = True
             HueScrollBar.Enabled = True
             AutoSaveCheckBox.Checked = False
@@ -292,15 +292,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnFadeCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowBorderCheckBox.CheckedChanged
-        ViewerOptions.IsInverted = ShowBorderCheckBox.Checked
-        If ViewerOptions.IsInverted Then
+        ViewerOptions.IsSeeThrough = ShowBorderCheckBox.Checked
+        If ViewerOptions.IsSeeThrough Then
             AutoSaveCheckBox.Checked = False
             ' Fade caps transparency at 65 and turns transparency on, which keeps it within the 75
             ' limit checked in UpdateCaptions. Setting MarginNumeric.Value raises its
             ' ValueChanged, which updates the label and scroll bar.
-            If ViewerOptions.Brightness > 65 Then
-                ViewerOptions.Brightness = 65
-                MarginNumeric.Value = ViewerOptions.Brightness
+            If ViewerOptions.Transparency > 65 Then
+                ViewerOptions.Transparency = 65
+                MarginNumeric.Value = ViewerOptions.Transparency
             End If
             DebugCheckBox.Checked = True
         End If
@@ -308,13 +308,13 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnShapeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FormatComboBox.SelectedIndexChanged
-        ViewerOptions.EdgeEffect = FormatComboBox.SelectedItem
+        ViewerOptions.Shape = FormatComboBox.SelectedItem
         BuildCommandOptions()
     End Sub
 
     Private Sub OnShapeCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrimCheckBox.CheckedChanged
-        ViewerOptions.IsPreviewEnabled = TrimCheckBox.Checked
-        If ViewerOptions.IsPreviewEnabled Then
+        ViewerOptions.IsShapeOn = TrimCheckBox.Checked
+        If ViewerOptions.IsShapeOn Then
             FormatComboBox.Enabled = True
         Else
             FormatComboBox.Enabled = False
@@ -323,8 +323,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnOptionZCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnableCacheCheckBox.CheckedChanged
-        ViewerOptions.IsOutlined = EnableCacheCheckBox.Checked
-        If ViewerOptions.IsOutlined Then
+        ViewerOptions.IsFullScreen = EnableCacheCheckBox.Checked
+        If ViewerOptions.IsFullScreen Then
             ReadOnlyCheckBox.Checked = False
             CompressCheckBox.Checked = False
             FlattenCheckBox.Checked = False
@@ -334,15 +334,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnSizeValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles QualityNumeric.ValueChanged
-        ViewerOptions.Strength = Convert.ToInt32(QualityNumeric.Value)
-        QualityLabel.Text = "大きさ " & CType(ViewerOptions.Strength, String) & "%"
-        PanScrollBar.Value = ViewerOptions.Strength
+        ViewerOptions.SizePercent = Convert.ToInt32(QualityNumeric.Value)
+        QualityLabel.Text = "大きさ " & CType(ViewerOptions.SizePercent, String) & "%"
+        PanScrollBar.Value = ViewerOptions.SizePercent
         BuildCommandOptions()
     End Sub
 
     Private Sub OnSizeCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlattenCheckBox.CheckedChanged
-        ViewerOptions.IsHalfTone = FlattenCheckBox.Checked
-        If ViewerOptions.IsHalfTone Then
+        ViewerOptions.IsSizeOn = FlattenCheckBox.Checked
+        If ViewerOptions.IsSizeOn Then
             QualityNumeric.Enabled = True
             PanScrollBar.Enabled = True
             CompressCheckBox.Checked = False
@@ -355,10 +355,10 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnOptionXCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoSaveCheckBox.CheckedChanged
-        ViewerOptions.IsBold = AutoSaveCheckBox.Checked
+        ViewerOptions.IsHourlyChime = AutoSaveCheckBox.Checked
         ' Option X clears display time, transparency, fade, option F and text overlay. Each of
         ' those clears AutoSaveCheckBox in turn, so they never stay checked together.
-        If ViewerOptions.IsBold Then
+        If ViewerOptions.IsHourlyChime Then
             LogCheckBox.Checked = False
             DebugCheckBox.Checked = False
             ShowBorderCheckBox.Checked = False
@@ -368,30 +368,30 @@ Partial Public Class MainForm
         BuildCommandOptions()
     End Sub
     Private Sub OnOptionFCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowHiddenCheckBox.CheckedChanged
-        ViewerOptions.IsItalic = ShowHiddenCheckBox.Checked
-        If ViewerOptions.IsItalic Then
+        ViewerOptions.IsFadeInOut = ShowHiddenCheckBox.Checked
+        If ViewerOptions.IsFadeInOut Then
             AutoSaveCheckBox.Checked = False
         End If
         BuildCommandOptions()
     End Sub
 
     Private Sub OnOffsetXValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimeoutNumeric.ValueChanged
-        ViewerOptions.Radius = Convert.ToInt32(TimeoutNumeric.Value)
-        TimeoutLabel.Text = CType(ViewerOptions.Radius, String) & "%"
-        OpacityScrollBar.Value = ViewerOptions.Radius
+        ViewerOptions.CenterX = Convert.ToInt32(TimeoutNumeric.Value)
+        TimeoutLabel.Text = CType(ViewerOptions.CenterX, String) & "%"
+        OpacityScrollBar.Value = ViewerOptions.CenterX
         BuildCommandOptions()
     End Sub
 
     Private Sub OnOffsetYValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ThreadsNumeric.ValueChanged
-        ViewerOptions.Softness = Convert.ToInt32(ThreadsNumeric.Value)
-        ThreadsLabel.Text = CType(ViewerOptions.Softness, String) & "%"
-        BrightnessScrollBar.Value = ViewerOptions.Softness
+        ViewerOptions.CenterY = Convert.ToInt32(ThreadsNumeric.Value)
+        ThreadsLabel.Text = CType(ViewerOptions.CenterY, String) & "%"
+        BrightnessScrollBar.Value = ViewerOptions.CenterY
         BuildCommandOptions()
     End Sub
 
     Private Sub OnOffsetCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExpandCheckBox.CheckedChanged
-        ViewerOptions.IsDithered = ExpandCheckBox.Checked
-        If ViewerOptions.IsDithered Then
+        ViewerOptions.IsCenterPositionOn = ExpandCheckBox.Checked
+        If ViewerOptions.IsCenterPositionOn Then
             TimeoutNumeric.Enabled = True
             ThreadsNumeric.Enabled = True
             OpacityScrollBar.Enabled = True
@@ -408,9 +408,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnStyleCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RecursiveCheckBox.CheckedChanged
-        ViewerOptions.IsEnabled = RecursiveCheckBox.Checked
+        ViewerOptions.IsJapanese = RecursiveCheckBox.Checked
         BuildCommandOptions()
-        If ViewerOptions.IsEnabled Then
+        If ViewerOptions.IsJapanese Then
             ItalicCheckBox.Text = "太"
             BoldCheckBox.Text = "斜"
             UnderlineCheckBox.Text = "線"
@@ -422,8 +422,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnBorderCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfirmCheckBox.CheckedChanged
-        ViewerOptions.IsSmoothed = ConfirmCheckBox.Checked
-        If ViewerOptions.IsSmoothed Then
+        ViewerOptions.IsTextOn = ConfirmCheckBox.Checked
+        If ViewerOptions.IsTextOn Then
             AutoSaveCheckBox.Checked = False
             FilterTextBox.Enabled = True
             OpacityBox.Enabled = True
@@ -521,16 +521,16 @@ con1:
     End Sub
 
     Private Sub OnBorderValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpacityBox.ValueChanged
-        ViewerOptions.Alpha = Convert.ToInt32(OpacityBox.Value)
-        FilterLabel.Text = "透明度" & CType(ViewerOptions.Alpha, String) & "%"
-        ContrastScrollBar.Value = ViewerOptions.Alpha
+        ViewerOptions.TextTransparency = Convert.ToInt32(OpacityBox.Value)
+        FilterLabel.Text = "透明度" & CType(ViewerOptions.TextTransparency, String) & "%"
+        ContrastScrollBar.Value = ViewerOptions.TextTransparency
         BuildCommandOptions()
     End Sub
 
     Private Sub OnColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SortComboBox.SelectedIndexChanged
         ViewerOptions.TextColor = SortComboBox.SelectedItem
         ' The item order of SortComboBox fixes the hex code written after "@" in /MSG.
-        ViewerOptions.Angle = SortComboBox.SelectedIndex
+        ViewerOptions.TextColorIndex = SortComboBox.SelectedIndex
         BuildCommandOptions()
     End Sub
 
@@ -717,24 +717,24 @@ con1:
         OpacityBox.Value = ContrastScrollBar.Value
     End Sub
     Private Sub OnCustomOptionsToggled(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowToolbarCheckBox.CheckedChanged
-        ViewerOptions.IsMirrored = ShowToolbarCheckBox.Checked
+        ViewerOptions.IsClockOn = ShowToolbarCheckBox.Checked
         ' Clock parts are enabled only with the clock. Their checked state stays when disabled but
-        ' is ignored by BuildOptionString while IsMirrored is off.
-        ShowStatusCheckBox.Enabled = ViewerOptions.IsMirrored
-        ShowRulerCheckBox.Enabled = ViewerOptions.IsMirrored
-        WordWrapCheckBox.Enabled = ViewerOptions.IsMirrored
+        ' is ignored by BuildOptionString while IsClockOn is off.
+        ShowStatusCheckBox.Enabled = ViewerOptions.IsClockOn
+        ShowRulerCheckBox.Enabled = ViewerOptions.IsClockOn
+        WordWrapCheckBox.Enabled = ViewerOptions.IsClockOn
         BuildCommandOptions()
     End Sub
     Private Sub OnOptionSubToggled(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowStatusCheckBox.CheckedChanged
-        ViewerOptions.IsWrapping = ShowStatusCheckBox.Checked
+        ViewerOptions.IsClockTicks = ShowStatusCheckBox.Checked
         BuildCommandOptions()
     End Sub
     Private Sub OnOptionGToggled(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowRulerCheckBox.CheckedChanged
-        ViewerOptions.IsAnimated = ShowRulerCheckBox.Checked
+        ViewerOptions.IsClockDigits = ShowRulerCheckBox.Checked
         BuildCommandOptions()
     End Sub
     Private Sub OnOptionBToggled(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WordWrapCheckBox.CheckedChanged
-        ViewerOptions.IsAntiAliased = WordWrapCheckBox.Checked
+        ViewerOptions.IsClockSeconds = WordWrapCheckBox.Checked
         BuildCommandOptions()
     End Sub
 End Class

@@ -282,9 +282,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnAutoStartChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PaletteCheck.CheckedChanged
-        ViewerOptions.IsDouble = PaletteCheck.Checked  '短切のチェックボタン
+        ViewerOptions.IsTintOn = PaletteCheck.Checked  '短切のチェックボタン
         ' The mode box can be used only while this option is checked.
-        If ViewerOptions.IsDouble Then
+        If ViewerOptions.IsTintOn Then
             ColorModeBox.Enabled = True
         Else
             ColorModeBox.Enabled = False
@@ -292,7 +292,7 @@ Partial Public Class MainForm
         Call BuildCommandOptions()
     End Sub
     Private Sub OnModeIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorModeBox.SelectedIndexChanged
-        ViewerOptions.Rotation = ColorModeBox.SelectedIndex
+        ViewerOptions.TintMode = ColorModeBox.SelectedIndex
         Call BuildCommandOptions()
     End Sub
 
@@ -528,15 +528,15 @@ non_bitmap:
     End Sub
 
     Private Sub OnEnableChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TypeCheck.CheckedChanged
-        ViewerOptions.IsHorizontal = TypeCheck.Checked
-        OutlineCheck.Enabled = ViewerOptions.IsHorizontal
-        TypeValueBox.Enabled = ViewerOptions.IsHorizontal
-        ClockCheck.Enabled = ViewerOptions.IsHorizontal 'ボタンも
-        TextOpacityBox.Enabled = ViewerOptions.IsHorizontal 'ボタンも
-        FullScreenCheck.Enabled = ViewerOptions.IsHorizontal
+        ViewerOptions.IsMaskOn = TypeCheck.Checked
+        OutlineCheck.Enabled = ViewerOptions.IsMaskOn
+        TypeValueBox.Enabled = ViewerOptions.IsMaskOn
+        ClockCheck.Enabled = ViewerOptions.IsMaskOn 'ボタンも
+        TextOpacityBox.Enabled = ViewerOptions.IsMaskOn 'ボタンも
+        FullScreenCheck.Enabled = ViewerOptions.IsMaskOn
         ' The scale bar and text opacity box need both flags set. This overrides the enabling just
         ' above.
-        If ViewerOptions.IsHorizontal And ViewerOptions.IsReversed Then
+        If ViewerOptions.IsMaskOn And ViewerOptions.IsMaskMinOpacityOn Then
             OpacityLabel.ForeColor = Color.Black
             ScaleScrollBar.Enabled = True
             TextOpacityBox.Enabled = True
@@ -550,12 +550,12 @@ non_bitmap:
         Call BuildCommandOptions()
     End Sub
     Private Sub OnOptionToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles OutlineCheck.CheckedChanged
-        ViewerOptions.IsVertical = OutlineCheck.Checked 'on/off
+        ViewerOptions.IsMaskInverted = OutlineCheck.Checked 'on/off
         PreviewPicture.Refresh()
         Call BuildCommandOptions()
     End Sub
     Private Sub OnValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TypeValueBox.ValueChanged
-        ViewerOptions.Padding = Convert.ToInt32(TypeValueBox.Value)
+        ViewerOptions.MaskNumber = Convert.ToInt32(TypeValueBox.Value)
         PreviewPicture.Refresh()
         Call BuildCommandOptions()
     End Sub

@@ -27,21 +27,21 @@ Public Class SettingsFile
     Public ExecutableName As String, NeedsDefaults As Boolean = True
     Public TestIntOne As Integer, TestIntTwo As Integer, TestIntFour As Integer, TestIntNegEight As Integer, TestText As String, TestLabel As String, TestFlagOff As Boolean, TestFlagOn As Boolean, TestFloatPi As Single, TestFloatNegative As Single
     Private loadedIntOne As Integer, loadedIntTwo As Integer, loadedIntFour As Integer, loadedIntNegEight As Integer, loadedText As String, loadedLabel As String, loadedFlagOff As Boolean, loadedFlagOn As Boolean, loadedFloatPi As Single, loadedFloatNegative As Single
-    Public SavedIsEnabled As Boolean, SavedAnchor As String, SavedOpacity As Integer, SavedThickness As Integer, SavedBrightness As Integer, SavedIsInverted As Boolean, SavedEdgeEffect As String, SavedIsOutlined As Boolean, SavedStrength As Integer, SavedRadius As Integer, SavedSoftness As Integer, SavedWatermarkText As String
-    Public SavedIsBold As Boolean, SavedIsItalic As Boolean, SavedIsUnderlined As Boolean, SavedIsShadowed As Boolean, SavedIsGlowing As Boolean, SavedIsFrameVisible As Boolean, SavedIsPreviewEnabled As Boolean, SavedIsHalfTone As Boolean, SavedIsDithered As Boolean, SavedIsSmoothed As Boolean
-    Public SavedAlpha As Integer
+    Public SavedIsJapanese As Boolean, SavedEdgePosition As String, SavedZoom As Integer, SavedDisplaySeconds As Integer, SavedTransparency As Integer, SavedIsSeeThrough As Boolean, SavedShape As String, SavedIsFullScreen As Boolean, SavedSizePercent As Integer, SavedCenterX As Integer, SavedCenterY As Integer, SavedWatermarkText As String
+    Public SavedIsHourlyChime As Boolean, SavedIsFadeInOut As Boolean, SavedIsEdgePositionOn As Boolean, SavedIsZoomOn As Boolean, SavedIsDisplayTimeOn As Boolean, SavedIsTransparencyOn As Boolean, SavedIsShapeOn As Boolean, SavedIsSizeOn As Boolean, SavedIsCenterPositionOn As Boolean, SavedIsTextOn As Boolean
+    Public SavedTextTransparency As Integer
     Public SavedTextColor As String
-    Public SavedAngle As Integer
-    Public SavedIsCompact As Boolean
-    Public SavedPresetName As String
+    Public SavedTextColorIndex As Integer
+    Public SavedIsFontOn As Boolean
+    Public SavedFontName As String
 
-    Public SavedIsAutoSave As Boolean
-    Public SavedIsLocked As Boolean
-    Public SavedIsHidden As Boolean, SavedIsMirrored As Boolean = False, SavedIsWrapping As Boolean = True
-    Public SavedIsAnimated As Boolean = True, SavedIsAntiAliased As Boolean = True, SavedIsTransparentBackground As Boolean
-    Public SavedIsRotated As Boolean, SavedIsDouble As Boolean
-    Public SavedIsHorizontal As Boolean, SavedPadding As Integer, SavedIsReversed As Boolean, SavedGap As Integer
-    Public SavedIsVertical As Boolean
+    Public SavedIsFontBold As Boolean
+    Public SavedIsFontItalic As Boolean
+    Public SavedIsFontUnderlined As Boolean, SavedIsClockOn As Boolean = False, SavedIsClockTicks As Boolean = True
+    Public SavedIsClockDigits As Boolean = True, SavedIsClockSeconds As Boolean = True, SavedIsSaveAndExit As Boolean
+    Public SavedHasTintMode As Boolean, SavedIsTintOn As Boolean
+    Public SavedIsMaskOn As Boolean, SavedMaskNumber As Integer, SavedIsMaskMinOpacityOn As Boolean, SavedMaskMinOpacity As Integer
+    Public SavedIsMaskInverted As Boolean
     Public Sub Initialize()
         ' CreateDirectory also creates any missing parent folders.
         If Not System.IO.Directory.Exists(settingsDirectory) Then System.IO.Directory.CreateDirectory(settingsDirectory)
@@ -77,18 +77,18 @@ Public Class SettingsFile
         TestFloatPi = 3.1415
         TestFloatNegative = -9650.777
         '設定初期値
-        ViewerOptions.IsEnabled = True : ViewerOptions.Anchor = "左上" : ViewerOptions.Opacity = 100 : ViewerOptions.Thickness = 5 : ViewerOptions.Brightness = 50
-        ViewerOptions.IsInverted = False : ViewerOptions.EdgeEffect = "フチぼかし" : ViewerOptions.Strength = 70 : ViewerOptions.Radius = 50 : ViewerOptions.Softness = 50 : ViewerOptions.Alpha = 100
-        ViewerOptions.IsOutlined = False : ViewerOptions.IsBold = False : ViewerOptions.IsItalic = True : ViewerOptions.IsUnderlined = False : ViewerOptions.IsShadowed = False : ViewerOptions.IsGlowing = False : ViewerOptions.IsFrameVisible = True : ViewerOptions.IsPreviewEnabled = True
-        ' LastPresetName takes PresetName, which this class never loads, so it comes from whatever
+        ViewerOptions.IsJapanese = True : ViewerOptions.EdgePosition = "左上" : ViewerOptions.Zoom = 100 : ViewerOptions.DisplaySeconds = 5 : ViewerOptions.Transparency = 50
+        ViewerOptions.IsSeeThrough = False : ViewerOptions.Shape = "フチぼかし" : ViewerOptions.SizePercent = 70 : ViewerOptions.CenterX = 50 : ViewerOptions.CenterY = 50 : ViewerOptions.TextTransparency = 100
+        ViewerOptions.IsFullScreen = False : ViewerOptions.IsHourlyChime = False : ViewerOptions.IsFadeInOut = True : ViewerOptions.IsEdgePositionOn = False : ViewerOptions.IsZoomOn = False : ViewerOptions.IsDisplayTimeOn = False : ViewerOptions.IsTransparencyOn = True : ViewerOptions.IsShapeOn = True
+        ' FontName takes DefaultFontName, which this class never loads, so it comes from whatever
         ' the module holds.
-        ViewerOptions.IsHalfTone = True : ViewerOptions.IsDithered = False : ViewerOptions.IsSmoothed = False : ViewerOptions.WatermarkText = "半透明@\nViewer" : ViewerOptions.TextColor = "赤" : ViewerOptions.IsCompact = False : ViewerOptions.IsAutoSave = False : ViewerOptions.IsLocked = False : ViewerOptions.IsHidden = False : ViewerOptions.LastPresetName = ViewerOptions.PresetName
-        ViewerOptions.IsMirrored = False : ViewerOptions.IsWrapping = True : ViewerOptions.IsAnimated = True : ViewerOptions.IsAntiAliased = True
-        ViewerOptions.Rotation = 0 : ViewerOptions.IsDouble = False : ViewerOptions.IsHorizontal = False : ViewerOptions.Padding = 0 : ViewerOptions.IsReversed = False : ViewerOptions.Gap = 0
-        ' 2 is the index of 赤 (TextColor above) in the colour combo, whose index Angle holds.
-        ViewerOptions.Angle = 2
-        ViewerOptions.IsVertical = False
-        ViewerOptions.IsTransparentBackground = False
+        ViewerOptions.IsSizeOn = True : ViewerOptions.IsCenterPositionOn = False : ViewerOptions.IsTextOn = False : ViewerOptions.WatermarkText = "半透明@\nViewer" : ViewerOptions.TextColor = "赤" : ViewerOptions.IsFontOn = False : ViewerOptions.IsFontBold = False : ViewerOptions.IsFontItalic = False : ViewerOptions.IsFontUnderlined = False : ViewerOptions.FontName = ViewerOptions.DefaultFontName
+        ViewerOptions.IsClockOn = False : ViewerOptions.IsClockTicks = True : ViewerOptions.IsClockDigits = True : ViewerOptions.IsClockSeconds = True
+        ViewerOptions.TintMode = 0 : ViewerOptions.IsTintOn = False : ViewerOptions.IsMaskOn = False : ViewerOptions.MaskNumber = 0 : ViewerOptions.IsMaskMinOpacityOn = False : ViewerOptions.MaskMinOpacity = 0
+        ' 2 is the index of 赤 (TextColor above) in the colour combo, whose index TextColorIndex holds.
+        ViewerOptions.TextColorIndex = 2
+        ViewerOptions.IsMaskInverted = False
+        ViewerOptions.IsSaveAndExit = False
     End Sub
     Public Sub PrepareLoad()
     End Sub
@@ -139,50 +139,50 @@ Public Class SettingsFile
 
         ' Only this method sets the Saved* fields, so they hold the values as of the last save,
         ' not the last load.
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsEnabled) : SavedIsEnabled = ViewerOptions.IsEnabled
-        lineCount += 1 : dataLines(lineCount) = ViewerOptions.Anchor : SavedAnchor = ViewerOptions.Anchor
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Opacity) : SavedOpacity = ViewerOptions.Opacity
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Thickness) : SavedThickness = ViewerOptions.Thickness
-        lineCount += 1 : dataLines(lineCount) = ViewerOptions.Brightness : SavedBrightness = ViewerOptions.Brightness
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsInverted) : SavedIsInverted = ViewerOptions.IsInverted
-        lineCount += 1 : dataLines(lineCount) = ViewerOptions.EdgeEffect : SavedEdgeEffect = ViewerOptions.EdgeEffect
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsOutlined) : SavedIsOutlined = ViewerOptions.IsOutlined
-        lineCount += 1 : dataLines(lineCount) = ViewerOptions.Strength : SavedStrength = ViewerOptions.Strength
-        lineCount += 1 : dataLines(lineCount) = ViewerOptions.Radius : SavedRadius = ViewerOptions.Radius
-        lineCount += 1 : dataLines(lineCount) = ViewerOptions.Softness : SavedSoftness = ViewerOptions.Softness
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsJapanese) : SavedIsJapanese = ViewerOptions.IsJapanese
+        lineCount += 1 : dataLines(lineCount) = ViewerOptions.EdgePosition : SavedEdgePosition = ViewerOptions.EdgePosition
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Zoom) : SavedZoom = ViewerOptions.Zoom
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.DisplaySeconds) : SavedDisplaySeconds = ViewerOptions.DisplaySeconds
+        lineCount += 1 : dataLines(lineCount) = ViewerOptions.Transparency : SavedTransparency = ViewerOptions.Transparency
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsSeeThrough) : SavedIsSeeThrough = ViewerOptions.IsSeeThrough
+        lineCount += 1 : dataLines(lineCount) = ViewerOptions.Shape : SavedShape = ViewerOptions.Shape
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsFullScreen) : SavedIsFullScreen = ViewerOptions.IsFullScreen
+        lineCount += 1 : dataLines(lineCount) = ViewerOptions.SizePercent : SavedSizePercent = ViewerOptions.SizePercent
+        lineCount += 1 : dataLines(lineCount) = ViewerOptions.CenterX : SavedCenterX = ViewerOptions.CenterX
+        lineCount += 1 : dataLines(lineCount) = ViewerOptions.CenterY : SavedCenterY = ViewerOptions.CenterY
         lineCount += 1 : dataLines(lineCount) = ViewerOptions.WatermarkText : SavedWatermarkText = ViewerOptions.WatermarkText
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsBold) : SavedIsBold = ViewerOptions.IsBold
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsItalic) : SavedIsItalic = ViewerOptions.IsItalic
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsUnderlined) : SavedIsUnderlined = ViewerOptions.IsUnderlined
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsShadowed) : SavedIsShadowed = ViewerOptions.IsShadowed
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsGlowing) : SavedIsGlowing = ViewerOptions.IsGlowing
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsFrameVisible) : SavedIsFrameVisible = ViewerOptions.IsFrameVisible
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsPreviewEnabled) : SavedIsPreviewEnabled = ViewerOptions.IsPreviewEnabled
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsHalfTone) : SavedIsHalfTone = ViewerOptions.IsHalfTone
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsDithered) : SavedIsDithered = ViewerOptions.IsDithered
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsSmoothed) : SavedIsSmoothed = ViewerOptions.IsSmoothed
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Alpha) : SavedAlpha = ViewerOptions.Alpha
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsHourlyChime) : SavedIsHourlyChime = ViewerOptions.IsHourlyChime
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsFadeInOut) : SavedIsFadeInOut = ViewerOptions.IsFadeInOut
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsEdgePositionOn) : SavedIsEdgePositionOn = ViewerOptions.IsEdgePositionOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsZoomOn) : SavedIsZoomOn = ViewerOptions.IsZoomOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsDisplayTimeOn) : SavedIsDisplayTimeOn = ViewerOptions.IsDisplayTimeOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsTransparencyOn) : SavedIsTransparencyOn = ViewerOptions.IsTransparencyOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsShapeOn) : SavedIsShapeOn = ViewerOptions.IsShapeOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsSizeOn) : SavedIsSizeOn = ViewerOptions.IsSizeOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsCenterPositionOn) : SavedIsCenterPositionOn = ViewerOptions.IsCenterPositionOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsTextOn) : SavedIsTextOn = ViewerOptions.IsTextOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.TextTransparency) : SavedTextTransparency = ViewerOptions.TextTransparency
         lineCount += 1 : dataLines(lineCount) = ViewerOptions.TextColor : SavedTextColor = ViewerOptions.TextColor
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Angle) : SavedAngle = ViewerOptions.Angle
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsCompact) : SavedIsCompact = ViewerOptions.IsCompact
-        lineCount += 1 : dataLines(lineCount) = ViewerOptions.LastPresetName : SavedPresetName = ViewerOptions.LastPresetName
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsAutoSave) : SavedIsAutoSave = ViewerOptions.IsAutoSave
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsLocked) : SavedIsLocked = ViewerOptions.IsLocked
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsHidden) : SavedIsHidden = ViewerOptions.IsHidden
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsMirrored) : SavedIsMirrored = ViewerOptions.IsMirrored
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsWrapping) : SavedIsWrapping = ViewerOptions.IsWrapping
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsAnimated) : SavedIsAnimated = ViewerOptions.IsAnimated
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsAntiAliased) : SavedIsAntiAliased = ViewerOptions.IsAntiAliased
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsTransparentBackground) : SavedIsTransparentBackground = ViewerOptions.IsTransparentBackground
-        ' The file keeps the rotation number, but SavedIsRotated only records whether it is
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.TextColorIndex) : SavedTextColorIndex = ViewerOptions.TextColorIndex
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsFontOn) : SavedIsFontOn = ViewerOptions.IsFontOn
+        lineCount += 1 : dataLines(lineCount) = ViewerOptions.FontName : SavedFontName = ViewerOptions.FontName
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsFontBold) : SavedIsFontBold = ViewerOptions.IsFontBold
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsFontItalic) : SavedIsFontItalic = ViewerOptions.IsFontItalic
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsFontUnderlined) : SavedIsFontUnderlined = ViewerOptions.IsFontUnderlined
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsClockOn) : SavedIsClockOn = ViewerOptions.IsClockOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsClockTicks) : SavedIsClockTicks = ViewerOptions.IsClockTicks
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsClockDigits) : SavedIsClockDigits = ViewerOptions.IsClockDigits
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsClockSeconds) : SavedIsClockSeconds = ViewerOptions.IsClockSeconds
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsSaveAndExit) : SavedIsSaveAndExit = ViewerOptions.IsSaveAndExit
+        ' The file keeps the tint mode number, but SavedHasTintMode only records whether it is
         ' nonzero.
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Rotation) : SavedIsRotated = (ViewerOptions.Rotation <> 0)
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsDouble) : SavedIsDouble = ViewerOptions.IsDouble
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsHorizontal) : SavedIsHorizontal = ViewerOptions.IsHorizontal
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Padding) : SavedPadding = ViewerOptions.Padding
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsReversed) : SavedIsReversed = ViewerOptions.IsReversed
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.Gap) : SavedGap = ViewerOptions.Gap
-        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsVertical) : SavedIsVertical = ViewerOptions.IsVertical
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.TintMode) : SavedHasTintMode = (ViewerOptions.TintMode <> 0)
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsTintOn) : SavedIsTintOn = ViewerOptions.IsTintOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsMaskOn) : SavedIsMaskOn = ViewerOptions.IsMaskOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.MaskNumber) : SavedMaskNumber = ViewerOptions.MaskNumber
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsMaskMinOpacityOn) : SavedIsMaskMinOpacityOn = ViewerOptions.IsMaskMinOpacityOn
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.MaskMinOpacity) : SavedMaskMinOpacity = ViewerOptions.MaskMinOpacity
+        lineCount += 1 : dataLines(lineCount) = CStr(ViewerOptions.IsMaskInverted) : SavedIsMaskInverted = ViewerOptions.IsMaskInverted
     End Sub
     Private Sub ApplyValues()
 
@@ -192,48 +192,48 @@ Public Class SettingsFile
         ' Slot order must match CollectValues line for line. Moving or inserting an entry in only
         ' one of them shifts every later value. A shorter file leaves the remaining options at
         ' their current values.
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsEnabled = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Anchor = h
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Opacity = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Thickness = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Brightness = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsInverted = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.EdgeEffect = h
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsOutlined = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Strength = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Radius = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Softness = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsJapanese = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.EdgePosition = h
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Zoom = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.DisplaySeconds = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Transparency = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsSeeThrough = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Shape = h
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsFullScreen = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.SizePercent = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.CenterX = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.CenterY = ParseNumber(h)
         i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.WatermarkText = h
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsBold = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsItalic = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsUnderlined = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsShadowed = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsGlowing = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsFrameVisible = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsPreviewEnabled = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsHalfTone = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsDithered = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsSmoothed = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Alpha = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsHourlyChime = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsFadeInOut = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsEdgePositionOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsZoomOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsDisplayTimeOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsTransparencyOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsShapeOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsSizeOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsCenterPositionOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsTextOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.TextTransparency = ParseNumber(h)
         i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.TextColor = h
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Angle = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsCompact = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.LastPresetName = h
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsAutoSave = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsLocked = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsHidden = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsMirrored = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsWrapping = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsAnimated = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsAntiAliased = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsTransparentBackground = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Rotation = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsDouble = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsHorizontal = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Padding = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsReversed = ParseBool(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.Gap = ParseNumber(h)
-        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsVertical = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.TextColorIndex = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsFontOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.FontName = h
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsFontBold = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsFontItalic = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsFontUnderlined = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsClockOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsClockTicks = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsClockDigits = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsClockSeconds = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsSaveAndExit = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.TintMode = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsTintOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsMaskOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.MaskNumber = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsMaskMinOpacityOn = ParseBool(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.MaskMinOpacity = ParseNumber(h)
+        i += 1 : If i <= lineCount Then h = dataLines(i) : ViewerOptions.IsMaskInverted = ParseBool(h)
 
     End Sub
     ''' <summary>

@@ -6,45 +6,45 @@ Module ViewerOptions
     ''' These initial values hold until SettingsFile.Initialize loads the file or applies
     ''' ResetToDefaults.
     ''' </summary>
-    Public IsEnabled As Boolean = True
-    Public Anchor As String = ""
-    Public Opacity As Integer = 0
-    Public Thickness As Integer = 0
-    Public Brightness As Integer = 100
-    Public IsInverted As Boolean = False
-    Public IsOutlined As Boolean = False
-    Public Strength As Integer = 100
-    Public Radius As Integer = 0
-    Public Softness As Integer = 0
+    Public IsJapanese As Boolean = True
+    Public EdgePosition As String = ""
+    Public Zoom As Integer = 0
+    Public DisplaySeconds As Integer = 0
+    Public Transparency As Integer = 100
+    Public IsSeeThrough As Boolean = False
+    Public IsFullScreen As Boolean = False
+    Public SizePercent As Integer = 100
+    Public CenterX As Integer = 0
+    Public CenterY As Integer = 0
     Public WatermarkText As String = ""
-    Public IsBold As Boolean = False
-    Public IsItalic As Boolean = False
-    Public IsUnderlined As Boolean = False
-    Public IsShadowed As Boolean = False
-    Public IsGlowing As Boolean = False
-    Public IsFrameVisible As Boolean = False
-    Public IsPreviewEnabled As Boolean = False
-    Public IsHalfTone As Boolean = False
-    Public IsDithered As Boolean = False
-    Public IsSmoothed As Boolean = False
-    Public Alpha As Integer = 100
+    Public IsHourlyChime As Boolean = False
+    Public IsFadeInOut As Boolean = False
+    Public IsEdgePositionOn As Boolean = False
+    Public IsZoomOn As Boolean = False
+    Public IsDisplayTimeOn As Boolean = False
+    Public IsTransparencyOn As Boolean = False
+    Public IsShapeOn As Boolean = False
+    Public IsSizeOn As Boolean = False
+    Public IsCenterPositionOn As Boolean = False
+    Public IsTextOn As Boolean = False
+    Public TextTransparency As Integer = 100
     Public TextColor As String = "黒"
-    Public Angle As Integer = 0
-    Public IsCompact As Boolean = False
-    Public IsAutoSave As Boolean = False
-    Public IsLocked As Boolean = False
-    Public IsHidden As Boolean = False
-    Public LastPresetName As String
-    Public IsMirrored As Boolean = False
-    Public IsWrapping As Boolean = True
-    Public IsAnimated As Boolean = True
-    Public IsAntiAliased As Boolean = True
-    Public IsTransparentBackground As Boolean = False
+    Public TextColorIndex As Integer = 0
+    Public IsFontOn As Boolean = False
+    Public IsFontBold As Boolean = False
+    Public IsFontItalic As Boolean = False
+    Public IsFontUnderlined As Boolean = False
+    Public FontName As String
+    Public IsClockOn As Boolean = False
+    Public IsClockTicks As Boolean = True
+    Public IsClockDigits As Boolean = True
+    Public IsClockSeconds As Boolean = True
+    Public IsSaveAndExit As Boolean = False
     ''' <summary>
-    ''' SettingsFile neither saves nor loads IsExtraEnabled, IsPinned or PresetName, so they start
+    ''' SettingsFile neither saves nor loads IsLaunchedFromViewerFolder, IsTimingOn or DefaultFontName, so they start
     ''' from these values each run.
     ''' </summary>
-    Public IsExtraEnabled As Boolean = False
+    Public IsLaunchedFromViewerFolder As Boolean = False
 
 
     Enum ColorChannel
@@ -58,18 +58,18 @@ Module ViewerOptions
         Octonary
     End Enum
     ''' <summary>
-    ''' EdgeEffect and PresetName start as Nothing and Rotation as 0 until loaded or reset.
+    ''' Shape and DefaultFontName start as Nothing and TintMode as 0 until loaded or reset.
     ''' </summary>
-    Public EdgeEffect As String
-    Public Rotation As Integer
-    Public PresetName As String
-    Public IsPinned As Boolean = False
-    Public IsDouble As Boolean = False
-    Public IsHorizontal As Boolean = False
-    Public Padding As Integer = 0
-    Public IsVertical As Boolean = False
-    Public IsReversed As Boolean = False
-    Public Gap As Integer = 0
+    Public Shape As String
+    Public TintMode As Integer
+    Public DefaultFontName As String
+    Public IsTimingOn As Boolean = False
+    Public IsTintOn As Boolean = False
+    Public IsMaskOn As Boolean = False
+    Public MaskNumber As Integer = 0
+    Public IsMaskInverted As Boolean = False
+    Public IsMaskMinOpacityOn As Boolean = False
+    Public MaskMinOpacity As Integer = 0
     ''' <summary>
     ''' Under the roaming application-data folder. The trailing underscore is part of the folder
     ''' name, and SettingsFile keeps its .dat file inside it.
