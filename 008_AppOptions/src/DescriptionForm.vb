@@ -147,11 +147,11 @@ Public Class DescriptionForm
         TopMost = TopMostCheckBox.Checked
     End Sub
 
-    Private Sub Form_Styled(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.StyleChanged
+    Private Sub DescriptionForm_StyleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.StyleChanged
 
     End Sub
 
-    Private Sub Form1_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
+    Private Sub DescriptionForm_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
 
 
         ' Maximize and restore do not raise ResizeEnd, so size changes reuse that layout here.
