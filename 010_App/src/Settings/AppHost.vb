@@ -1,14 +1,5 @@
-' The player's names (App.Settings) for My.Computer and for what MainForm parses from the command line.
+' The player's names (App.Settings) for what MainForm parses from the command line.
 Namespace Settings
-    Friend Module AppHost
-        ''' <summary>My.Computer (Screen, Info) under the name that VideoPlayerForm uses.</summary>
-        Friend ReadOnly Property AudioService As My.MyComputer
-            Get
-                Return My.Computer
-            End Get
-        End Property
-    End Module
-
     ''' <summary>What to play and how, set by MainForm from the command line before the player shows.</summary>
     Friend Module Settings2
         Public 保存括弧 As String

@@ -98,7 +98,7 @@ Partial Public Class VideoPlayerForm
             ' 1 is AC_SRC_ALPHA, so the bitmap's per-pixel alpha is used and is expected to be
             ' premultiplied.
             blend.AlphaFormat = 1
-            Dim workArea As Rectangle = AudioService.Screen.WorkingArea
+            Dim workArea As Rectangle = My.Computer.Screen.WorkingArea
             Dim topPos, srcPos As Point
             Dim blendSize As Size
             Dim bmpWidth As Integer = bmp.Width
@@ -477,7 +477,7 @@ Partial Public Class VideoPlayerForm
         Dim メジャー As Integer
         Dim マイナー As Integer
         Dim os名 As String = ""
-        Dim os名2 As String = AudioService.Info.OSVersion
+        Dim os名2 As String = My.Computer.Info.OSVersion
         メジャー = CInt(os名2.Split("."c)(0))
         マイナー = CInt(os名2.Split("."c)(1))
 
@@ -494,12 +494,12 @@ Partial Public Class VideoPlayerForm
         End If
         If メジャー = 6 And マイナー = 2 Then
             os名 = "Windows8"
-            If AudioService.Info.OSFullName = "" Then
+            If My.Computer.Info.OSFullName = "" Then
             End If
         End If
 
         Dim 一時 As String = ""
-        Dim os名2full As String = AudioService.Info.OSFullName
+        Dim os名2full As String = My.Computer.Info.OSFullName
         os名 = "不明"
         Dim v1, v2 As Integer
         v1 = -1
@@ -909,12 +909,12 @@ Partial Public Class VideoPlayerForm
         PositionTimer.Interval = 250
 
 
-        Dim rc As Rectangle = AudioService.Screen.WorkingArea
+        Dim rc As Rectangle = My.Computer.Screen.WorkingArea
 
         ' Unless 全体の固定なら is set, the full screen bounds are used, taskbar included.
         If Not Settings2.全体の固定なら Then
 
-            rc = AudioService.Screen.Bounds
+            rc = My.Computer.Screen.Bounds
 
         End If
 
@@ -1177,7 +1177,7 @@ Partial Public Class VideoPlayerForm
 
         Dim frameHeight As Integer
 
-        Dim rc As Rectangle = AudioService.Screen.WorkingArea
+        Dim rc As Rectangle = My.Computer.Screen.WorkingArea
 
         If rc.Width / rc.Height <= (movieHeight - 0) / movieHeight Then
 
