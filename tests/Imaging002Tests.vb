@@ -28,7 +28,7 @@ Public Class Imaging002Tests
     Private Shared Function StartImaging() As MainForm
         AppState.UserDataFolder = AppData()
         AppState.Settings = New SettingsFile()
-        AppState.EnableBlink = True : AppState.AutoHide = True : AppState.IsBusy = False : AppState.ShowDebug = False
+        AppState.IsLoading = True : AppState.ShowOverlay = True : AppState.IsBusy = False : AppState.RefreshOnStart = False
         Dim form As MainForm = Global.Imaging.My.MyProject.Forms.MainForm
         ' Load reads the command line, here the test host's, which is no picture: the program says
         ' so in a message box, and ends 3 s later as it does for any such file, unless that is stopped.
@@ -71,7 +71,7 @@ Public Class Imaging002Tests
             Assert.True(File.Exists(Path.Combine(AppData(), "Galrero", "DragDrop", "透け紙ChangerF.dat")))
             Assert.Equal(80, form.PreviewBox.Image.Width)
             Assert.Equal(My.Computer.Screen.WorkingArea.Width, AppState.CurrentBitmap.Width)
-            Assert.Equal(100, AppState.DefaultAlpha)   ' an opaque picture at the bar's 100 %, capped at 100
+            Assert.Equal(100, AppState.OverlayAlpha)   ' an opaque picture at the bar's 100 %, capped at 100
         Finally
             Finish(form)
         End Try
@@ -82,10 +82,10 @@ Public Class Imaging002Tests
         NewHomeWithPictures()
         Dim form As MainForm = StartImaging()
         Try
-            Dim colour As Integer = AppState.SpareBitmap.GetPixel(0, 0).ToArgb()
+            Dim colour As Integer = AppState.ImageBitmap.GetPixel(0, 0).ToArgb()
             ' 80x60 on 1280x1024
             form.FitWidthRadio.Checked = True        ' 1280x960, a see-through strip above and below
-            Assert.Equal(1, AppState.IntervalSeconds)
+            Assert.Equal(1, AppState.FitMode)
             Assert.Equal(0, AppState.CurrentBitmap.GetPixel(320, 10).A)
             Assert.Equal(colour, Overlay(320, 512))
             form.FitHeightRadio.Checked = True       ' 1365x1024, cut at the sides
@@ -103,7 +103,7 @@ Public Class Imaging002Tests
             Assert.Equal(White, Overlay(660, 500))
             Assert.Equal(0, AppState.CurrentBitmap.GetPixel(10, 10).A)
             form.FillRadio.Checked = True            ' the whole picture, as large as fits
-            Assert.Equal(6, AppState.IntervalSeconds)
+            Assert.Equal(6, AppState.FitMode)
             Assert.Equal(0, AppState.CurrentBitmap.GetPixel(320, 10).A)
             Assert.Equal(colour, Overlay(12, 512))
             Assert.Equal(White, Overlay(1267, 512))
@@ -119,7 +119,7 @@ Public Class Imaging002Tests
         Try
             form.TransparencyBar.Value = 20
             Invoke(form, "OnTransparencyScroll", form.TransparencyBar, New ScrollEventArgs(ScrollEventType.ThumbPosition, 20))
-            Assert.Equal(51, AppState.DefaultAlpha)     ' 255 * 20 %
+            Assert.Equal(51, AppState.OverlayAlpha)     ' 255 * 20 %
             Assert.Equal("20", Settings()(6))
         Finally
             Finish(form)
@@ -149,18 +149,18 @@ Public Class Imaging002Tests
         Dim form As MainForm = StartImaging()
         Try
             form.IntervalCombo.SelectedItem = "１０秒"
-            Assert.Equal(10, AppState.FrameRate)
+            Assert.Equal(10, AppState.ChangeInterval)
             Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
             Assert.Matches("あと(10|9)秒$", form.CountdownLabel.Text)
-            Dim before As Integer = AppState.SnapDistance
-            AppState.Iteration = AppState.Phase               ' the deadline is reached
+            Dim before As Integer = AppState.ImageIndex
+            AppState.ChangeDeadline = AppState.CurrentSecond               ' the deadline is reached
             Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
-            Assert.Equal((before + 1) Mod 3, AppState.SnapDistance)
+            Assert.Equal((before + 1) Mod 3, AppState.ImageIndex)
             form.AutoChangeCheck.Checked = False              ' the countdown holds
-            Dim deadline As Integer = AppState.Iteration
+            Dim deadline As Integer = AppState.ChangeDeadline
             Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
-            Assert.Equal(deadline + 1, AppState.Iteration)
-            Assert.Equal((before + 1) Mod 3, AppState.SnapDistance)
+            Assert.Equal(deadline + 1, AppState.ChangeDeadline)
+            Assert.Equal((before + 1) Mod 3, AppState.ImageIndex)
         Finally
             Finish(form)
         End Try
@@ -171,10 +171,10 @@ Public Class Imaging002Tests
         NewHomeWithPictures()
         Dim form As MainForm = StartImaging()
         Try
-            Dim shown As Integer = AppState.SpareBitmap.GetPixel(0, 0).ToArgb()
+            Dim shown As Integer = AppState.ImageBitmap.GetPixel(0, 0).ToArgb()
             form.NextButton.PerformClick()
-            Assert.NotEqual(shown, AppState.SpareBitmap.GetPixel(0, 0).ToArgb())
-            Assert.Equal(AppState.SpareBitmap.GetPixel(0, 0).ToArgb(), CType(form.PreviewBox.Image, Bitmap).GetPixel(0, 0).ToArgb())
+            Assert.NotEqual(shown, AppState.ImageBitmap.GetPixel(0, 0).ToArgb())
+            Assert.Equal(AppState.ImageBitmap.GetPixel(0, 0).ToArgb(), CType(form.PreviewBox.Image, Bitmap).GetPixel(0, 0).ToArgb())
         Finally
             Finish(form)
         End Try
@@ -187,11 +187,11 @@ Public Class Imaging002Tests
         Try
             form.RandomCheck.Checked = False
             Invoke(form, "OnNextClick", form, EventArgs.Empty)
-            Assert.Contains("count =" & AppState.SnapDistance & "  c1=" & AppState.SnapDistance & " ", form.StatusLabel.Text)
+            Assert.Contains("count =" & AppState.ImageIndex & "  c1=" & AppState.ImageIndex & " ", form.StatusLabel.Text)
             form.RandomCheck.Checked = True
-            AppState.SnapDistance = 2                          ' the last of three
+            AppState.ImageIndex = 2                          ' the last of three
             Invoke(form, "OnNextClick", form, EventArgs.Empty)
-            Assert.Equal(0, AppState.SnapDistance)
+            Assert.Equal(0, AppState.ImageIndex)
             Assert.Equal(Color.Yellow, form.FolderButton.BackColor)
             Dim order() As Integer = CType(GetField(form, "_playOrder"), Integer())
             Assert.Contains("c1=" & order(0) & " ", form.StatusLabel.Text)
@@ -206,13 +206,13 @@ Public Class Imaging002Tests
         Dim form As MainForm = StartImaging()
         form.RefreshOnStartCheck.Checked = True
         Assert.False(form.AutoChangeCheck.Checked)
-        Dim stored As Integer = AppState.SnapDistance
+        Dim stored As Integer = AppState.ImageIndex
         Settings()
         Finish(form)
         form = StartImaging()
         Try
             Assert.True(form.RefreshOnStartCheck.Checked)
-            Assert.Equal((stored + 2) Mod 3, AppState.SnapDistance)   ' each start takes the next picture, and 2 s later one more
+            Assert.Equal((stored + 2) Mod 3, AppState.ImageIndex)   ' each start takes the next picture, and 2 s later one more
         Finally
             Finish(form)
         End Try
@@ -231,7 +231,7 @@ Public Class Imaging002Tests
             AnswerSoon(DialogResult.OK)
             form.FolderButton.PerformClick()
             Assert.Equal(other, form.FolderLabel.Text)
-            Assert.Equal(Color.Black.ToArgb(), AppState.SpareBitmap.GetPixel(0, 0).ToArgb())
+            Assert.Equal(Color.Black.ToArgb(), AppState.ImageBitmap.GetPixel(0, 0).ToArgb())
             form.FolderDialog.SelectedPath = empty            ' no pictures: the program says so and asks again
             AnswerSoon(DialogResult.OK, DialogResult.OK, DialogResult.Cancel)
             form.FolderButton.PerformClick()
@@ -260,13 +260,13 @@ Public Class Imaging002Tests
         Try
             Drop(form, black)
             Assert.Equal(black, form.FolderLabel.Text)
-            Assert.Equal(Color.Black.ToArgb(), AppState.SpareBitmap.GetPixel(0, 0).ToArgb())
+            Assert.Equal(Color.Black.ToArgb(), AppState.ImageBitmap.GetPixel(0, 0).ToArgb())
             Drop(form, Path.Combine(two, "p1.png"))        ' the image itself is shown
-            Assert.Equal(two, AppState.SaveFolder)
-            Assert.Equal(Color.Cyan.ToArgb(), AppState.SpareBitmap.GetPixel(0, 0).ToArgb())
+            Assert.Equal(two, AppState.ImageFolder)
+            Assert.Equal(Color.Cyan.ToArgb(), AppState.ImageBitmap.GetPixel(0, 0).ToArgb())
             Drop(form, link)
             Assert.Equal(linked, form.FolderLabel.Text)
-            Assert.Equal(Color.Magenta.ToArgb(), AppState.SpareBitmap.GetPixel(0, 0).ToArgb())
+            Assert.Equal(Color.Magenta.ToArgb(), AppState.ImageBitmap.GetPixel(0, 0).ToArgb())
         Finally
             Finish(form)
         End Try
@@ -279,7 +279,7 @@ Public Class Imaging002Tests
         Try
             Assert.True(form.SoundCheck.Checked)
             form.SoundCheck.Checked = False
-            Assert.False(AppState.ShowTimer)
+            Assert.False(AppState.SoundOn)
             Assert.Equal("False", Settings()(8))
         Finally
             Finish(form)
@@ -309,13 +309,13 @@ Public Class Imaging002Tests
         Dim empty As String = Path.Combine(NewHomeWithPictures(), "Empty")
         Directory.CreateDirectory(empty)
         Dim form As MainForm = StartImaging()
-        AppState.SaveFolder = empty
+        AppState.ImageFolder = empty
         Settings()
         Finish(form)
         form = StartImaging()
         Try
-            Assert.Equal(800, AppState.SpareBitmap.Width)
-            Assert.Equal(Color.Red.ToArgb(), AppState.SpareBitmap.GetPixel(400, 300).ToArgb())
+            Assert.Equal(800, AppState.ImageBitmap.Width)
+            Assert.Equal(Color.Red.ToArgb(), AppState.ImageBitmap.GetPixel(400, 300).ToArgb())
             Assert.Equal(Color.Yellow, form.FolderButton.BackColor)
         Finally
             Finish(form)
@@ -326,7 +326,7 @@ Public Class Imaging002Tests
     Public Sub FolderWithACommaIsKeptForTheNextStart()
         Dim folder As String = MakePictures(Path.Combine(NewHomeWithPictures(), "a,b"), Color.Black)
         Dim form As MainForm = StartImaging()
-        AppState.SaveFolder = folder
+        AppState.ImageFolder = folder
         Settings()
         Finish(form)
         form = StartImaging()
@@ -371,16 +371,16 @@ Public Class Imaging002Tests
                 WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Normal)
                 Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
                 Assert.Equal(FormWindowState.Normal, form.WindowState)
-                AppState.StartTime = Now.AddSeconds(-16)
+                AppState.IdleSince = Now.AddSeconds(-16)
                 Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
                 Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Minimized))
                 form.WindowState = FormWindowState.Normal         ' after that, a minute without the mouse
                 WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Normal)
                 Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
-                AppState.StartTime = Now.AddSeconds(-30)
+                AppState.IdleSince = Now.AddSeconds(-30)
                 Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
                 Assert.Equal(FormWindowState.Normal, form.WindowState)
-                AppState.StartTime = Now.AddSeconds(-61)
+                AppState.IdleSince = Now.AddSeconds(-61)
                 Invoke(form, "OnSlideTimerTick", form, EventArgs.Empty)
                 Assert.True(WindowManager.WaitFor(Function() form.WindowState = FormWindowState.Minimized))
             Finally

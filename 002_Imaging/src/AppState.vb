@@ -3,16 +3,16 @@
 ''' Settings.
 ''' </summary>
 Module AppState
-    Public _frameCounter As Integer
-    Public _clickCount As Integer
-    Public PositionX As Integer
-    Public PositionY As Integer
+    Public WorkAreaWidth As Integer
+    Public WorkAreaHeight As Integer
+    Public WorkAreaLeft As Integer
+    Public WorkAreaTop As Integer
     Public CurrentBitmap As System.Drawing.Bitmap
-    Public SpareBitmap As System.Drawing.Bitmap
-    Public IntervalSeconds As Integer
-    Public ElapsedCounter As Integer
-    Public LastFolder As String
-    Public SaveFolder As String
+    Public ImageBitmap As System.Drawing.Bitmap
+    Public FitMode As Integer
+    Public ImageAlpha As Integer
+    Public OsName As String
+    Public ImageFolder As String
     Public IntervalText As String
     ''' <summary>
     ''' Its Load draws CurrentBitmap, so CurrentBitmap must be set before this window is first
@@ -22,36 +22,36 @@ Module AppState
     ''' <summary>
     ''' Must stay within 0 to 255 because SetBitmap converts it with CByte.
     ''' </summary>
-    Public DefaultAlpha As Integer = 128
-    Public FrameRate As Integer = 30
-    Public AutoHide As Boolean = True
-    Public EnableBlink As Boolean = True
+    Public OverlayAlpha As Integer = 128
+    Public ChangeInterval As Integer = 30
+    Public ShowOverlay As Boolean = True
+    Public IsLoading As Boolean = True
     Public LeftOffset As Integer = 0
-    Public TopOffset As Integer = 0
-    Public Iteration As Integer = 0
-    Public Phase As Integer = 0
-    Public TransparencyPercent As Integer = 100
-    Public StartTime As Date = Now
+    Public CountdownStart As Integer = 0
+    Public ChangeDeadline As Integer = 0
+    Public CurrentSecond As Integer = 0
+    Public MaxAlpha As Integer = 100
+    Public IdleSince As Date = Now
     Public IsBusy As Boolean = False
     Public ViewerSettingsPath As String = Application.StartupPath & "\Viewer初期設定.dat"
-    Public ShowBorder As Boolean = False
+    Public AutoStart As Boolean = False
     ''' <summary>
     ''' Holds the ApplicationData root until SettingsFile.LoadOrCreate appends the program's
     ''' subfolder.
     ''' </summary>
     Public UserDataFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     Public IsDirty As Boolean = False
-    Public SnapDistance As Integer = 0
-    Public MarginTop As Integer = 0
+    Public ImageIndex As Integer = 0
+    Public ShuffleSeed As Integer = 0
     ''' <summary>
     ''' ApplyDefaults replaces 50 with 100, and reading the settings file replaces it with the
     ''' stored value.
     ''' </summary>
-    Public DefaultOpacity As Integer = 50
-    Public KeepOnTop As Boolean = True
-    Public ShowTimer As Boolean = False
-    Public ShowCursor As Boolean = True
-    Public ShowDebug As Boolean = False
+    Public OpacityPercent As Integer = 50
+    Public AutoChange As Boolean = True
+    Public SoundOn As Boolean = False
+    Public RandomOrder As Boolean = True
+    Public RefreshOnStart As Boolean = False
     Public Settings As New SettingsFile
 
     Public Enum SlotKind As Integer

@@ -13,7 +13,7 @@ Public Class MainForm
     Public _overlayForm As New PhotoMetadata
     Public _singleInstanceMutex As System.Threading.Mutex
     ''' <summary>
-    ''' This is the epoch for TopOffset, Iteration and Phase. Seconds since 2000 fit an Integer
+    ''' This is the epoch for CountdownStart, ChangeDeadline and CurrentSecond. Seconds since 2000 fit an Integer
     ''' for about 68 years (2^31 s).
     ''' </summary>
     Private _baseTime As DateTime = CDate("2000/01/01 00:00:00")
@@ -38,18 +38,18 @@ Public Class MainForm
         ' The ステンドグラス subfolder of My Pictures is tried first. It is kept only when it exists
         ' and holds three or more pictures, and ResolveStartFolder below keeps it only when
         ' the settings file exists.
-        AppState.SaveFolder = _picturesFolder
-        AppState.SaveFolder = AppState.SaveFolder & "\ステンドグラス"
-        CountImages(AppState.SaveFolder)
-        If Not (System.IO.Directory.Exists(AppState.SaveFolder)) Or _imageCount <= 2 Then
-            AppState.SaveFolder = _picturesFolder
+        AppState.ImageFolder = _picturesFolder
+        AppState.ImageFolder = AppState.ImageFolder & "\ステンドグラス"
+        CountImages(AppState.ImageFolder)
+        If Not (System.IO.Directory.Exists(AppState.ImageFolder)) Or _imageCount <= 2 Then
+            AppState.ImageFolder = _picturesFolder
         End If
-        AppState.SaveFolder = ResolveStartFolder()
-        If AppState.SaveFolder = "" Then
-            AppState.SaveFolder = _picturesFolder
-            If Not (System.IO.Directory.Exists(AppState.SaveFolder)) Then FindFallbackFolder()
+        AppState.ImageFolder = ResolveStartFolder()
+        If AppState.ImageFolder = "" Then
+            AppState.ImageFolder = _picturesFolder
+            If Not (System.IO.Directory.Exists(AppState.ImageFolder)) Then FindFallbackFolder()
         End If
-        CountImages(AppState.SaveFolder)
+        CountImages(AppState.ImageFolder)
         ' Fewer than three pictures ends the program.
         If _imageCount <= 2 Then
             MsgBox("マイピクチャフォルダ直下に画像ファイルがないので実行できません" & ControlChars.NewLine & "マイピクチャ内に3枚以上の画像ファイルを保存して再実行して下さい")
@@ -62,7 +62,7 @@ Public Class MainForm
         AppState.Settings.LoadOrCreate()
         AppState.Settings.RecoverFromFile()
         AppState.Settings.FixEmptyDefaults()
-        Me.FolderDialog.SelectedPath = AppState.SaveFolder
+        Me.FolderDialog.SelectedPath = AppState.ImageFolder
         ' LoadFileList must run before ShufflePlayOrder, which sizes _playOrder from
         ' _imageFiles.
         LoadFileList()
@@ -78,11 +78,11 @@ Public Class MainForm
         ' against these four values each tick and rebuilds CurrentBitmap when any of them
         ' differs.
         rect1 = My.Computer.Screen.WorkingArea
-        AppState._frameCounter = rect1.Width
-        AppState._clickCount = rect1.Height
-        AppState.PositionX = rect1.Left
-        AppState.PositionY = rect1.Top
-        AppState.CurrentBitmap = New Bitmap(AppState._frameCounter, AppState._clickCount)
+        AppState.WorkAreaWidth = rect1.Width
+        AppState.WorkAreaHeight = rect1.Height
+        AppState.WorkAreaLeft = rect1.Left
+        AppState.WorkAreaTop = rect1.Top
+        AppState.CurrentBitmap = New Bitmap(AppState.WorkAreaWidth, AppState.WorkAreaHeight)
 
         ' A picture saved by an earlier launch with an image argument pins the first display.
         LoadSavedImage()
@@ -103,31 +103,31 @@ Public Class MainForm
         End Try
 
         ' MeasureImageAlpha must run before RefreshDisplay, which scales opacity by
-        ' ElapsedCounter.
+        ' ImageAlpha.
         MeasureImageAlpha()
         RefreshDisplay()
 
-        TransparencyBar.Value = AppState.DefaultOpacity
-        ShowCheck.Checked = AppState.AutoHide
-        RandomCheck.Checked = AppState.ShowCursor
+        TransparencyBar.Value = AppState.OpacityPercent
+        ShowCheck.Checked = AppState.ShowOverlay
+        RandomCheck.Checked = AppState.RandomOrder
         ' Setting True and then False makes CheckedChanged fire at least once, so the interval
-        ' controls' Enabled state follows AppState.KeepOnTop. The handler writes KeepOnTop
-        ' back from the box only when EnableBlink is clear.
+        ' controls' Enabled state follows AppState.AutoChange. The handler writes AutoChange
+        ' back from the box only when IsLoading is clear.
         AutoChangeCheck.Checked = True
         AutoChangeCheck.Checked = False
-        AutoChangeCheck.Checked = AppState.KeepOnTop
+        AutoChangeCheck.Checked = AppState.AutoChange
 
-        RefreshOnStartCheck.Checked = AppState.ShowDebug
-        ' Handlers that test EnableBlink skip their sounds or side effects while it is set.
+        RefreshOnStartCheck.Checked = AppState.RefreshOnStart
+        ' Handlers that test IsLoading skip their sounds or side effects while it is set.
         ' Clearing it here lets later user changes take effect.
-        AppState.EnableBlink = False
+        AppState.IsLoading = False
 
         AppState.TransparentWindow.Show()
         AppState.TransparentWindow.SetBitmap(AppState.CurrentBitmap)
 
-        ' IntervalSeconds holds the fit-mode code 1 to 6 used by RenderToScreen, not a time.
+        ' FitMode holds the fit-mode code 1 to 6 used by RenderToScreen.
         ' Checking a radio fires its handler, which re-renders.
-        Select Case AppState.IntervalSeconds
+        Select Case AppState.FitMode
             Case 6
                 Me.FillRadio.Checked = True
             Case 1
@@ -143,28 +143,28 @@ Public Class MainForm
         End Select
 
         PreviewBox.AllowDrop = True
-        ' Iteration is the deadline for the next change. With TopOffset 1000 and FrameRate 300
+        ' ChangeDeadline is the deadline for the next change. With CountdownStart 1000 and ChangeInterval 300
         ' the change is due at 1300.
-        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
-        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
-        ' Selecting the saved text fires OnIntervalChanged, which sets FrameRate and the first
+        AppState.CountdownStart = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.ChangeDeadline = AppState.CountdownStart + AppState.ChangeInterval
+        ' Selecting the saved text fires OnIntervalChanged, which sets ChangeInterval and the first
         ' deadline.
         IntervalCombo.SelectedItem = AppState.IntervalText
         SlideTimer.Enabled = True
-        SoundCheck.Checked = AppState.ShowTimer
+        SoundCheck.Checked = AppState.SoundOn
         'スタートアップに登録してあれば　CheckBox スタートアップ自動起動をオンにする
         If HasStartupShortcut() Then
-            AppState.ShowBorder = True
+            AppState.AutoStart = True
         Else
-            AppState.ShowBorder = False
+            AppState.AutoStart = False
         End If
 
-        StartupCheck.Checked = AppState.ShowBorder
+        StartupCheck.Checked = AppState.AutoStart
 
 
         ' Refresh-on-start moves to a new picture 2 s after load, unless a picture came from
         ' the command line. The sleep blocks the UI thread for those 2 s.
-        If AppState.ShowDebug Then
+        If AppState.RefreshOnStart Then
             If _commandLineImage = False Then
                 System.Threading.Thread.Sleep(2000) 'フォルダ選択のない場合は　実行後２秒で画像を初期化する
                 OnNextClick(sender, e) 'これを起動時に実行する）
@@ -237,14 +237,14 @@ Public Class MainForm
     Private _imageFiles() As String = New String(1) {}
 
     Private Sub LoadFileList()
-        If Not (Directory.Exists(AppState.SaveFolder)) Then
+        If Not (Directory.Exists(AppState.ImageFolder)) Then
             CreatePlaceholderImage()
             Exit Sub
         End If
 
-        FolderLabel.Text = AppState.SaveFolder
+        FolderLabel.Text = AppState.ImageFolder
         Dim Delta As String
-        Dim str() As String = System.IO.Directory.GetFiles(AppState.SaveFolder)
+        Dim str() As String = System.IO.Directory.GetFiles(AppState.ImageFolder)
         If str.Length = 0 Then
             CreatePlaceholderImage()
             Exit Sub
@@ -300,17 +300,17 @@ Public Class MainForm
     Private Sub CreatePlaceholderImage()
         _usingPlaceholder = True
 
-        AppState.SpareBitmap = New Bitmap(800, 600)
+        AppState.ImageBitmap = New Bitmap(800, 600)
 
-        Dim g As Graphics = Graphics.FromImage(AppState.SpareBitmap)
+        Dim g As Graphics = Graphics.FromImage(AppState.ImageBitmap)
 
         g.FillRectangle(Brushes.White, 0, 0, 800, 600)
 
         Dim kk As Integer = 180
         g.FillEllipse(Brushes.Red, 400 - kk, 300 - kk, kk + kk, kk + kk)
 
-        AppState.ElapsedCounter = 255
-        PreviewBox.Image = CType(AppState.SpareBitmap.Clone(), Image)
+        AppState.ImageAlpha = 255
+        PreviewBox.Image = CType(AppState.ImageBitmap.Clone(), Image)
 
     End Sub
     Private _usingPlaceholder As Boolean = False
@@ -327,25 +327,25 @@ Public Class MainForm
         CheckScreenChange()
         ' While the overlay is hidden or auto-change is off, the deadline moves one second per
         ' tick, so the countdown holds still instead of running out.
-        If AppState.AutoHide = False Or AppState.KeepOnTop = False Then
-            AppState.Iteration += 1
+        If AppState.ShowOverlay = False Or AppState.AutoChange = False Then
+            AppState.ChangeDeadline += 1
         End If
 
-        AppState.Phase = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
-        CountdownLabel.Text = CType(AppState.TopOffset, String) & ControlChars.NewLine & CType(AppState.Iteration, String) & ControlChars.NewLine & CType(AppState.Phase, String)
+        AppState.CurrentSecond = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        CountdownLabel.Text = CType(AppState.CountdownStart, String) & ControlChars.NewLine & CType(AppState.ChangeDeadline, String) & ControlChars.NewLine & CType(AppState.CurrentSecond, String)
         Dim tt As Integer
-        ' tt is the seconds left until the next change. Iteration is the deadline and Phase is
+        ' tt is the seconds left until the next change. ChangeDeadline is the deadline and CurrentSecond is
         ' the current time, both counted in seconds since _baseTime.
-        tt = AppState.Iteration - AppState.Phase
+        tt = AppState.ChangeDeadline - AppState.CurrentSecond
         CountdownLabel.Text += ControlChars.NewLine & "あと" & tt & "秒"
 
         If tt > 0 Then Exit Sub
 
         ' Each change advances the deadline by one interval. After a gap of several intervals,
         ' for example 10 minutes at a 60 s interval, tt stays at or below 0 and the picture
-        ' changes on each following tick until the deadline passes Phase again.
-        AppState.Iteration += AppState.FrameRate
-        If AppState.AutoHide = False Or AppState.KeepOnTop = False Then
+        ' changes on each following tick until the deadline passes CurrentSecond again.
+        AppState.ChangeDeadline += AppState.ChangeInterval
+        If AppState.ShowOverlay = False Or AppState.AutoChange = False Then
             Exit Sub
         End If
 
@@ -353,7 +353,7 @@ Public Class MainForm
 
         MeasureImageAlpha()
         RefreshDisplay()
-        If AppState.ShowTimer Then
+        If AppState.SoundOn Then
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
         End If
 
@@ -363,15 +363,15 @@ Public Class MainForm
     ''' <summary>透け紙の表示と計測し直し</summary>
     Private Sub RefreshDisplay()
         RenderToScreen()
-        PreviewBox.Image = CType(AppState.SpareBitmap.Clone(), Image)
-        ' ElapsedCounter is the picture's measured peak alpha, scaled by the bar percentage,
+        PreviewBox.Image = CType(AppState.ImageBitmap.Clone(), Image)
+        ' ImageAlpha is the picture's measured peak alpha, scaled by the bar percentage,
         ' so 200 at 50 gives 100. The bar's Maximum is 109, but with the default LargeChange
         ' of 10 the user can scroll only to 100. Higher values set in code are capped at 255
         ' below.
-        AppState.DefaultAlpha = CType((AppState.ElapsedCounter * TransparencyBar.Value / 100), Integer)
-        If AppState.DefaultAlpha > 255 Then AppState.DefaultAlpha = 255
-        If AppState.DefaultAlpha > AppState.TransparencyPercent Then
-            AppState.DefaultAlpha = AppState.TransparencyPercent
+        AppState.OverlayAlpha = CType((AppState.ImageAlpha * TransparencyBar.Value / 100), Integer)
+        If AppState.OverlayAlpha > 255 Then AppState.OverlayAlpha = 255
+        If AppState.OverlayAlpha > AppState.MaxAlpha Then
+            AppState.OverlayAlpha = AppState.MaxAlpha
         End If
         AppState.TransparentWindow.SetBitmap(AppState.CurrentBitmap)
     End Sub
@@ -390,9 +390,9 @@ Public Class MainForm
 
             lastState = Me.WindowState
 
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
-            AppState.StartTime = Now
+            AppState.IdleSince = Now
             firstCheck = False
             Exit Sub
         End If
@@ -402,26 +402,26 @@ Public Class MainForm
             If lastState <> FormWindowState.Normal Then
 
                 lastState = Me.WindowState
-                If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
-                AppState.StartTime = Now
+                If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+                AppState.IdleSince = Now
             End If
         End If
 
         If Me.WindowState <> FormWindowState.Normal Then Exit Sub
 
         Dim tn As Date = Now
-        Dim te As Integer = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, AppState.StartTime, tn), Integer)
+        Dim te As Integer = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, AppState.IdleSince, tn), Integer)
 
         ' Restarting the idle clock while IsBusy is set keeps the form from minimizing under
         ' the folder dialog.
         If AppState.IsBusy Then
-            AppState.StartTime = Now
+            AppState.IdleSince = Now
             Exit Sub
         End If
 
         '1分毎に繰り返し実行
         If te > 60 Then
-            If AppState.AutoHide Then Me.WindowState = FormWindowState.Minimized
+            If AppState.ShowOverlay Then Me.WindowState = FormWindowState.Minimized
         End If
         ' Only the first showing uses the shorter 15 s limit. firstCheck is cleared when the
         ' form first minimizes by any route.
@@ -455,16 +455,16 @@ Public Class MainForm
         If firstCall Then
             firstCall = False
         Else
-            AppState.SnapDistance += 1
+            AppState.ImageIndex += 1
         End If
 
 
-        ' SnapDistance advances on every call that passes the guards above and wraps to 0 at
+        ' ImageIndex advances on every call that passes the guards above and wraps to 0 at
         ' the end of the list. The clock seed here ranges from 0 to 141 and is reduced mod 10
         ' in ShufflePlayOrder.
-        If AppState.SnapDistance >= _imageFiles.Length Then
-            AppState.SnapDistance = 0
-            AppState.MarginTop = Now.Second + Now.Minute + Now.Hour
+        If AppState.ImageIndex >= _imageFiles.Length Then
+            AppState.ImageIndex = 0
+            AppState.ShuffleSeed = Now.Second + Now.Minute + Now.Hour
 
             ShufflePlayOrder()
             FolderButton.BackColor = Color.Yellow
@@ -472,15 +472,15 @@ Public Class MainForm
 
         ' _playOrder must have the same length as _imageFiles. ShufflePlayOrder rebuilds it
         ' from that length on every wrap.
-        If AppState.ShowCursor Then
-            pickedIndex = _playOrder(AppState.SnapDistance)
+        If AppState.RandomOrder Then
+            pickedIndex = _playOrder(AppState.ImageIndex)
         Else
-            pickedIndex = AppState.SnapDistance
+            pickedIndex = AppState.ImageIndex
         End If
 
-        AppState.SpareBitmap = _overlayForm.LoadThumbnail(_imageFiles(pickedIndex))
+        AppState.ImageBitmap = _overlayForm.LoadThumbnail(_imageFiles(pickedIndex))
 
-        StatusLabel.Text = "Random番号 =" & AppState.MarginTop & "  count =" & AppState.SnapDistance & "  c1=" & pickedIndex & " " & System.IO.Path.GetFileName(_imageFiles(pickedIndex))
+        StatusLabel.Text = "Random番号 =" & AppState.ShuffleSeed & "  count =" & AppState.ImageIndex & "  c1=" & pickedIndex & " " & System.IO.Path.GetFileName(_imageFiles(pickedIndex))
 
     End Sub
 
@@ -488,7 +488,7 @@ Public Class MainForm
         Dim savedPath As String = AppState.UserDataFolder & "\SaveCG.png"
         If Not (File.Exists(savedPath)) Then Exit Sub
         _savedImageLocked = True
-        AppState.SpareBitmap = _overlayForm.LoadThumbnail(savedPath)
+        AppState.ImageBitmap = _overlayForm.LoadThumbnail(savedPath)
     End Sub
 
     Private Sub RenderToScreen()
@@ -498,8 +498,8 @@ Public Class MainForm
         ClearBitmap(AppState.CurrentBitmap)
         Dim g As Graphics = Graphics.FromImage(AppState.CurrentBitmap)
 
-        Dim sw1 As Integer = AppState.SpareBitmap.Width
-        Dim sh1 As Integer = AppState.SpareBitmap.Height
+        Dim sw1 As Integer = AppState.ImageBitmap.Width
+        Dim sh1 As Integer = AppState.ImageBitmap.Height
         Dim dw1 As Integer = AppState.CurrentBitmap.Width
         Dim dh1 As Integer = AppState.CurrentBitmap.Height
         Dim w2 As Integer
@@ -508,7 +508,7 @@ Public Class MainForm
         Dim yb As Integer
 
 
-        Select Case AppState.IntervalSeconds
+        Select Case AppState.FitMode
             Case 1 '横幅に合わせる
                 ' The scale is dw1/sw1, so the width fills the screen and the height follows
                 ' the aspect. 800x600 on 1920x1040 gives 1920x1440 at yb = -200, cropping 200
@@ -517,7 +517,7 @@ Public Class MainForm
                 h2 = CType(dw1 / sw1 * sh1, Integer)
                 yb = CType((dh1 - h2) / 2, Integer)
                 xb = 0
-                g.DrawImage(AppState.SpareBitmap, xb, yb, w2, h2)
+                g.DrawImage(AppState.ImageBitmap, xb, yb, w2, h2)
 
 
             Case 2 '縦幅に合わせる
@@ -527,10 +527,10 @@ Public Class MainForm
                 h2 = CType(dh1 / sh1 * sh1, Integer)
                 xb = CType((dw1 - w2) / 2, Integer)
                 yb = 0
-                g.DrawImage(AppState.SpareBitmap, xb, yb, w2, h2)
+                g.DrawImage(AppState.ImageBitmap, xb, yb, w2, h2)
 
             Case 3 ' 画面に合わせて伸縮
-                g.DrawImage(AppState.SpareBitmap, 0, 0, AppState.CurrentBitmap.Width, AppState.CurrentBitmap.Height)
+                g.DrawImage(AppState.ImageBitmap, 0, 0, AppState.CurrentBitmap.Width, AppState.CurrentBitmap.Height)
 
             Case 5 '中央に表示
                 ' Native size, centered, with w2 and h2 reused as the offsets. 800x600 on
@@ -538,7 +538,7 @@ Public Class MainForm
                 ' cropped.
                 w2 = CType((dw1 - sw1) / 2, Integer)
                 h2 = CType((dh1 - sh1) / 2, Integer)
-                g.DrawImage(AppState.SpareBitmap, w2, h2, sw1, sh1)
+                g.DrawImage(AppState.ImageBitmap, w2, h2, sw1, sh1)
 
 
             Case 4 ' 全面に敷き詰める
@@ -562,14 +562,14 @@ Public Class MainForm
 
                 For wz As Integer = w2 To dw1 Step sw1
                     For hz As Integer = h2 To dh1 Step sh1
-                        g.DrawImage(AppState.SpareBitmap, wz, hz, sw1, sh1)
+                        g.DrawImage(AppState.ImageBitmap, wz, hz, sw1, sh1)
                     Next
                 Next
 
             Case 6
                 Dim TDF, PDF As Single
                 TDF = CType(AppState.CurrentBitmap.Width / AppState.CurrentBitmap.Height, Single)
-                PDF = CType(AppState.SpareBitmap.Width / AppState.SpareBitmap.Height, Single)
+                PDF = CType(AppState.ImageBitmap.Width / AppState.ImageBitmap.Height, Single)
 
                 ' The picture's corners (0,0) and (sw1,sh1) are mapped to screen points and
                 ' drawn between them. The Single results are rounded into the Integer
@@ -577,7 +577,7 @@ Public Class MainForm
                 ' 0 to 1041.
                 Call ComputeScaledPosition(0, 0, w2, h2, dw1, dh1, sw1, sh1)
                 Call ComputeScaledPosition(sw1, sh1, xb, yb, dw1, dh1, sw1, sh1)
-                g.DrawImage(AppState.SpareBitmap, w2, h2, xb - w2, yb - h2)
+                g.DrawImage(AppState.ImageBitmap, w2, h2, xb - w2, yb - h2)
         End Select
         g.Dispose()
     End Sub
@@ -617,22 +617,22 @@ Public Class MainForm
         areaLeft = rect1.Left
         areaTop = rect1.Top
         changed = False
-        If w <> AppState._frameCounter Then changed = True
-        If h <> AppState._clickCount Then changed = True
-        If areaLeft <> AppState.PositionX Then changed = True
-        If areaTop <> AppState.PositionY Then changed = True
+        If w <> AppState.WorkAreaWidth Then changed = True
+        If h <> AppState.WorkAreaHeight Then changed = True
+        If areaLeft <> AppState.WorkAreaLeft Then changed = True
+        If areaTop <> AppState.WorkAreaTop Then changed = True
         If changed Then
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
-            AppState._frameCounter = w
-            AppState._clickCount = h
-            AppState.PositionX = areaLeft
-            AppState.PositionY = areaTop
-            AppState.CurrentBitmap = New Bitmap(AppState._frameCounter, AppState._clickCount)
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+            AppState.WorkAreaWidth = w
+            AppState.WorkAreaHeight = h
+            AppState.WorkAreaLeft = areaLeft
+            AppState.WorkAreaTop = areaTop
+            AppState.CurrentBitmap = New Bitmap(AppState.WorkAreaWidth, AppState.WorkAreaHeight)
             RenderToScreen()
-            AppState.TransparentWindow.Width = AppState._frameCounter
-            AppState.TransparentWindow.Height = AppState._clickCount
-            AppState.TransparentWindow.Left = AppState.PositionX
-            AppState.TransparentWindow.Top = AppState.PositionY
+            AppState.TransparentWindow.Width = AppState.WorkAreaWidth
+            AppState.TransparentWindow.Height = AppState.WorkAreaHeight
+            AppState.TransparentWindow.Left = AppState.WorkAreaLeft
+            AppState.TransparentWindow.Top = AppState.WorkAreaTop
             AppState.TransparentWindow.SetBitmap(AppState.CurrentBitmap)
 
         End If
@@ -643,43 +643,43 @@ Public Class MainForm
     ''' The mode handlers do not test Checked, so they also run for the button being unchecked.
     ''' </summary>
     Private Sub OnFitWidthChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitWidthRadio.CheckedChanged
-        AppState.IntervalSeconds = 1
+        AppState.FitMode = 1
         RefreshDisplay()
         PlayConfirmSound()
     End Sub
 
     Private Sub OnFitHeightChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitHeightRadio.CheckedChanged
-        AppState.IntervalSeconds = 2
+        AppState.FitMode = 2
         RefreshDisplay()
         PlayConfirmSound()
     End Sub
 
     Private Sub OnStretchChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StretchRadio.CheckedChanged
-        AppState.IntervalSeconds = 3
+        AppState.FitMode = 3
         RefreshDisplay()
         PlayConfirmSound()
     End Sub
 
     Private Sub OnTileChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TileRadio.CheckedChanged
-        AppState.IntervalSeconds = 4
+        AppState.FitMode = 4
         RefreshDisplay()
         PlayConfirmSound()
     End Sub
 
     Private Sub OnCenterChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CenterRadio.CheckedChanged
-        AppState.IntervalSeconds = 5
+        AppState.FitMode = 5
         RefreshDisplay()
         PlayConfirmSound()
     End Sub
 
     Private Sub OnFillChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FillRadio.CheckedChanged
-        AppState.IntervalSeconds = 6
+        AppState.FitMode = 6
         RefreshDisplay()
         PlayConfirmSound()
     End Sub
 
     Private Sub PlayConfirmSound()
-        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
     End Sub
 
     Private Sub OnIntervalChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IntervalCombo.SelectedIndexChanged
@@ -705,27 +705,27 @@ Public Class MainForm
 
             End If
         Next
-        ' An unknown unit leaves FrameRate as it was.
-        If s2 = "秒" Then AppState.FrameRate = kC
-        If s2 = "分" Then AppState.FrameRate = kC * 60
-        If s2 = "間" Then AppState.FrameRate = kC * 3600
+        ' An unknown unit leaves ChangeInterval as it was.
+        If s2 = "秒" Then AppState.ChangeInterval = kC
+        If s2 = "分" Then AppState.ChangeInterval = kC * 60
+        If s2 = "間" Then AppState.ChangeInterval = kC * 3600
 
         ' Restarts the countdown so the new interval counts from now.
-        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
-        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
-        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        AppState.CountdownStart = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.ChangeDeadline = AppState.CountdownStart + AppState.ChangeInterval
+        If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
         AppState.IntervalText = sc
     End Sub
     Private Sub OnShowChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowCheck.CheckedChanged
-        AppState.AutoHide = ShowCheck.Checked
-        If AppState.AutoHide Then
+        AppState.ShowOverlay = ShowCheck.Checked
+        If AppState.ShowOverlay Then
             AppState.TransparentWindow.Show()
             Me.Show()
             TopMost = True
             OptionsPanel.Enabled = True
-            If AppState.EnableBlink Then Exit Sub
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+            If AppState.IsLoading Then Exit Sub
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
         Else
             AppState.TransparentWindow.Hide()
@@ -737,43 +737,43 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The first two lines sync the interval controls even while EnableBlink is set, which
+    ''' The first two lines sync the interval controls even while IsLoading is set, which
     ''' OnFormLoad relies on.
     ''' </summary>
     Private Sub OnAutoChangeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoChangeCheck.CheckedChanged
-        IntervalCombo.Enabled = AppState.KeepOnTop
-        IntervalLabel.Enabled = AppState.KeepOnTop
-        If AppState.EnableBlink Then Exit Sub
-        AppState.KeepOnTop = AutoChangeCheck.Checked
-        IntervalCombo.Enabled = AppState.KeepOnTop
-        IntervalLabel.Enabled = AppState.KeepOnTop
+        IntervalCombo.Enabled = AppState.AutoChange
+        IntervalLabel.Enabled = AppState.AutoChange
+        If AppState.IsLoading Then Exit Sub
+        AppState.AutoChange = AutoChangeCheck.Checked
+        IntervalCombo.Enabled = AppState.AutoChange
+        IntervalLabel.Enabled = AppState.AutoChange
         ' Auto-change and refresh-on-start exclude each other; OnRefreshOnStartChanged clears
         ' this box in turn.
-        If AppState.KeepOnTop Then
+        If AppState.AutoChange Then
             RefreshOnStartCheck.Checked = False
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
         End If
     End Sub
 
 
     Private Sub OnRefreshOnStartChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshOnStartCheck.CheckedChanged
-        AppState.ShowDebug = RefreshOnStartCheck.Checked
-        If AppState.ShowDebug Then
+        AppState.RefreshOnStart = RefreshOnStartCheck.Checked
+        If AppState.RefreshOnStart Then
             AutoChangeCheck.Checked = False
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
         End If
     End Sub
 
     ''' <summary>
-    ''' Estimates the picture's peak alpha into ElapsedCounter without scanning every pixel. An
+    ''' Estimates the picture's peak alpha into ImageAlpha without scanning every pixel. An
     ''' opaque top-left pixel settles it at 255.
     ''' </summary>
     Private Sub MeasureImageAlpha()
         Dim kt As Integer
         Dim cz As Color
-        cz = AppState.SpareBitmap.GetPixel(0, 0)
-        If cz.A = 255 Then AppState.ElapsedCounter = 255 : Exit Sub
+        cz = AppState.ImageBitmap.GetPixel(0, 0)
+        If cz.A = 255 Then AppState.ImageAlpha = 255 : Exit Sub
         kt = 0
         ' When the corner is partly transparent black, only the first 31 pixels of the top row
         ' are sampled, so the picture must be at least 31 pixels wide or GetPixel throws.
@@ -782,47 +782,47 @@ Public Class MainForm
             kt = 0
             For ix As Integer = 0 To 30
 
-                cz = AppState.SpareBitmap.GetPixel(ix, 0)
+                cz = AppState.ImageBitmap.GetPixel(ix, 0)
                 If cz.A > kt Then kt = cz.A
 
             Next
 
-            AppState.ElapsedCounter = kt
+            AppState.ImageAlpha = kt
 
             Exit Sub
         End If
 
         Dim kw, kh As Integer
-        kw = AppState.SpareBitmap.Width
-        kh = AppState.SpareBitmap.Height
+        kw = AppState.ImageBitmap.Width
+        kh = AppState.ImageBitmap.Height
 
         ' Otherwise one pixel per column is read along the main diagonal, so on 800x600 column
         ' 400 reads row 300. The clamp keeps the row in range. A fully transparent sample
-        ' leaves 0, which makes DefaultAlpha 0.
+        ' leaves 0, which makes OverlayAlpha 0.
         For wx As Integer = 0 To kw - 1
             Dim en As Integer = wx
             Dim hn As Integer = CType(kh * wx / kw, Integer)
             If hn >= kh Then hn = kh - 1
 
-            cz = AppState.SpareBitmap.GetPixel(en, hn)
+            cz = AppState.ImageBitmap.GetPixel(en, hn)
             If cz.A > kt Then kt = cz.A
 
         Next
-        AppState.ElapsedCounter = kt
+        AppState.ImageAlpha = kt
 
     End Sub
 
     Private Sub DrawDebugValues()
-        Dim g As Graphics = Graphics.FromImage(AppState.SpareBitmap)
+        Dim g As Graphics = Graphics.FromImage(AppState.ImageBitmap)
 
         g.FillRectangle(Brushes.Black, 0, 0, 300, 300)
 
-        g.DrawString(CType(AppState.ElapsedCounter, String), New Font("", 100), Brushes.Yellow, 0, 0)
-        g.DrawString(CType(AppState.DefaultAlpha, String), New Font("", 100), Brushes.Yellow, 0, 100)
+        g.DrawString(CType(AppState.ImageAlpha, String), New Font("", 100), Brushes.Yellow, 0, 0)
+        g.DrawString(CType(AppState.OverlayAlpha, String), New Font("", 100), Brushes.Yellow, 0, 100)
     End Sub
     Private Sub OnTransparencyScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles TransparencyBar.Scroll
-        If AppState.EnableBlink Then Exit Sub
-        AppState.DefaultOpacity = TransparencyBar.Value
+        If AppState.IsLoading Then Exit Sub
+        AppState.OpacityPercent = TransparencyBar.Value
 
         RefreshDisplay()
 
@@ -830,7 +830,7 @@ Public Class MainForm
     End Sub
 
     Private Sub OnFormMouseMove(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MouseMove
-        AppState.StartTime = Now
+        AppState.IdleSince = Now
     End Sub
 
     Private Sub OnFolderButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FolderButton.Click
@@ -884,24 +884,24 @@ A0:
 
         _usingPlaceholder = False
         AppState.IsBusy = False
-        AppState.SaveFolder = str2
+        AppState.ImageFolder = str2
         LoadFileList()
         ' Set one short of the end so that SelectNextImage wraps to 0 and reshuffles for the
         ' new list.
-        AppState.SnapDistance = _imageFiles.Length - 1
+        AppState.ImageIndex = _imageFiles.Length - 1
         SelectNextImage()
 
         MeasureImageAlpha()
         RefreshDisplay()
-        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
-        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
-        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        AppState.CountdownStart = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.ChangeDeadline = AppState.CountdownStart + AppState.ChangeInterval
+        If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
     End Sub
 
     ''' <summary>
     ''' Returns the start folder, or "" after setting IsDirty when the viewer settings file or
-    ''' the folder it names is missing. A current AppState.SaveFolder with at least three
+    ''' the folder it names is missing. A current AppState.ImageFolder with at least three
     ''' pictures takes priority over the file.
     ''' </summary>
     Public Function ResolveStartFolder() As String
@@ -915,10 +915,10 @@ A0:
         Dim baseName As String
         Dim subPath As String
         Dim baseFolder As String
-        If Directory.Exists(AppState.SaveFolder) Then
-            fileNumber = CountImages(AppState.SaveFolder)
+        If Directory.Exists(AppState.ImageFolder) Then
+            fileNumber = CountImages(AppState.ImageFolder)
             If fileNumber >= 3 Then
-                Return AppState.SaveFolder
+                Return AppState.ImageFolder
             End If
 
         End If
@@ -981,10 +981,10 @@ A0:
 
         ' The seed, 0 to 9, picks two table entries as starting positions. The same seed with
         ' the same table repeats the same order.
-        AppState.MarginTop = AppState.MarginTop Mod 10
+        AppState.ShuffleSeed = AppState.ShuffleSeed Mod 10
 
-        Dim x1 As Integer = _randomTable(AppState.MarginTop)
-        Dim x2 As Integer = _randomTable(AppState.MarginTop + 1)
+        Dim x1 As Integer = _randomTable(AppState.ShuffleSeed)
+        Dim x2 As Integer = _randomTable(AppState.ShuffleSeed + 1)
         Dim lastIndex As Integer = _imageFiles.Length - 1
         Dim w3, w4 As Integer
         Dim w1, w2 As Integer
@@ -1111,22 +1111,22 @@ A0:
 
     Private Sub OnSoundChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SoundCheck.CheckedChanged
 
-        AppState.ShowTimer = SoundCheck.Checked
-        If AppState.EnableBlink Then Exit Sub
-        If AppState.ShowTimer Then
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        AppState.SoundOn = SoundCheck.Checked
+        If AppState.IsLoading Then Exit Sub
+        If AppState.SoundOn Then
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
         End If
     End Sub
 
     Private Sub OnStartupChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartupCheck.CheckedChanged
 
-        If AppState.EnableBlink Then Exit Sub
+        If AppState.IsLoading Then Exit Sub
 
 
-        AppState.ShowBorder = StartupCheck.Checked
-        If AppState.ShowBorder Then
+        AppState.AutoStart = StartupCheck.Checked
+        If AppState.AutoStart Then
             CreateStartupShortcut()
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
         Else
             DeleteStartupShortcut()
         End If
@@ -1238,9 +1238,9 @@ A0:
         MeasureImageAlpha()
         RefreshDisplay()
 
-        AppState.TopOffset = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
-        AppState.Iteration = AppState.TopOffset + AppState.FrameRate
-        If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        AppState.CountdownStart = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
+        AppState.ChangeDeadline = AppState.CountdownStart + AppState.ChangeInterval
+        If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
     End Sub
 
@@ -1287,7 +1287,7 @@ A0:
         If str = ".jpg" Or str = ".png" Or str = ".bmp" Or str = ".tif" Or str = ".tiff" Or str = ".gif" Then
 
 
-            AppState.SpareBitmap = _overlayForm.LoadThumbnail(sh1)
+            AppState.ImageBitmap = _overlayForm.LoadThumbnail(sh1)
             RefreshDisplay()
         End If
 
@@ -1298,10 +1298,10 @@ A0:
     End Sub
 
     Private Sub OnRandomChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RandomCheck.CheckedChanged
-        AppState.ShowCursor = Me.RandomCheck.Checked
-        If AppState.EnableBlink Then Exit Sub
-        If AppState.ShowCursor Then
-            If AppState.ShowTimer Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        AppState.RandomOrder = Me.RandomCheck.Checked
+        If AppState.IsLoading Then Exit Sub
+        If AppState.RandomOrder Then
+            If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
         End If
     End Sub
 
@@ -1351,9 +1351,9 @@ A0:
                 MsgBox("フォルダ内に画像を見つけられませんでした")
                 End
             End If
-            AppState.SaveFolder = cg
+            AppState.ImageFolder = cg
             cg = firstImage
-            FolderLabel.Text = AppState.SaveFolder
+            FolderLabel.Text = AppState.ImageFolder
         End If
 
         Dim kv As String = Strings.Right(cg, 4)
@@ -1394,15 +1394,15 @@ A0:
         End Select
 
         If isImage Then
-            AppState.SaveFolder = System.IO.Path.GetDirectoryName(cg)
+            AppState.ImageFolder = System.IO.Path.GetDirectoryName(cg)
             ' ChangeFolder loads the list and selects a picture first, so the argument's
             ' picture set next is not replaced.
-            ChangeFolder("DragDrop", AppState.SaveFolder)
+            ChangeFolder("DragDrop", AppState.ImageFolder)
             ' _commandLineImage keeps refresh-on-start from replacing this picture.
             _commandLineImage = True
             Dim cC As String
             cC = cg
-            AppState.SpareBitmap = _overlayForm.LoadThumbnail(cC)
+            AppState.ImageBitmap = _overlayForm.LoadThumbnail(cC)
             Dim cD As String
             cD = cg
             Dim sp As String
@@ -1410,10 +1410,10 @@ A0:
             sp = AppState.UserDataFolder & "\SaveCG.png"
             ' Bridge (README): GDI+ takes the path as it is, so "\" must be this system's separator.
             sp = sp.Replace("\", System.IO.Path.DirectorySeparatorChar)
-            AppState.SpareBitmap.Save(sp, System.Drawing.Imaging.ImageFormat.Png)
+            AppState.ImageBitmap.Save(sp, System.Drawing.Imaging.ImageFormat.Png)
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
 
-            If AppState.LastFolder = "XP" Then
+            If AppState.OsName = "XP" Then
 
                 MsgBox("このソフトはXPには対応していません")
                 End
@@ -1475,7 +1475,7 @@ A0:
     ''' <summary>
     ''' Reads the major digit and the minor digit from OSVersion; 6.1.7601 gives 6 and 1, which
     ''' is Windows7. A two-digit major reads only its first digit and stays 不明. The label goes
-    ''' into AppState.LastFolder, and XP ends the program.
+    ''' into AppState.OsName, and XP ends the program.
     ''' </summary>
     Private Sub CheckOsVersion()
         Dim w1, w2 As Integer
@@ -1498,8 +1498,8 @@ A0:
             gW = "Windows8"
         End If
 
-        AppState.LastFolder = gW
-        If AppState.LastFolder = "XP" Then
+        AppState.OsName = gW
+        If AppState.OsName = "XP" Then
 
             SlideshowTimer.Enabled = True
             MsgBox("このソフトはXPには対応していません")
@@ -1613,7 +1613,7 @@ A0:
             If countdown = 0 Then
                 RefreshDisplay()
                 AppState.TransparentWindow.Show()
-                If AppState.AutoHide Then Exit Sub
+                If AppState.ShowOverlay Then Exit Sub
                 AppState.TransparentWindow.Hide()
             End If
         End If

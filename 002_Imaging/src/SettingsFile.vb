@@ -91,19 +91,19 @@ Public Class SettingsFile
     End Sub
 
     ''' <summary>
-    ''' ShowDebug is not reset here and keeps its current value. My.Forms.MainForm supplies the
+    ''' RefreshOnStart is not reset here and keeps its current value. My.Forms.MainForm supplies the
     ''' default folder.
     ''' </summary>
     Public Sub ApplyDefaults()
-        AppState.SaveFolder = My.Forms.MainForm.GetDefaultFolder()
+        AppState.ImageFolder = My.Forms.MainForm.GetDefaultFolder()
         AppState.IntervalText = "５秒"
-        AppState.IntervalSeconds = 6
-        AppState.DefaultOpacity = 100
-        AppState.MarginTop = 0
-        AppState.SnapDistance = 0
-        AppState.KeepOnTop = True
-        AppState.ShowTimer = True
-        AppState.ShowCursor = True
+        AppState.FitMode = 6
+        AppState.OpacityPercent = 100
+        AppState.ShuffleSeed = 0
+        AppState.ImageIndex = 0
+        AppState.AutoChange = True
+        AppState.SoundOn = True
+        AppState.RandomOrder = True
     End Sub
 
     Public Sub ValidateFile()
@@ -174,7 +174,7 @@ Public Class SettingsFile
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
-            AppState.SaveFolder = 入力時の文字
+            AppState.ImageFolder = 入力時の文字
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
@@ -186,43 +186,43 @@ Public Class SettingsFile
             入力時の文字 = 全文字データ(カウンタ)
             ' CInt throws InvalidCastException on non-numeric text. The other numeric fields
             ' go through ParseNumber instead.
-            AppState.IntervalSeconds = CInt(入力時の文字)
+            AppState.FitMode = CInt(入力時の文字)
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
             ' CInt rounds half to even, so a stored "2.5" becomes 2.
-            AppState.SnapDistance = CInt(ParseNumber(入力時の文字))
+            AppState.ImageIndex = CInt(ParseNumber(入力時の文字))
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
-            AppState.MarginTop = CInt(ParseNumber(入力時の文字))
+            AppState.ShuffleSeed = CInt(ParseNumber(入力時の文字))
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
-            AppState.DefaultOpacity = CInt(ParseNumber(入力時の文字))
+            AppState.OpacityPercent = CInt(ParseNumber(入力時の文字))
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
-            AppState.KeepOnTop = ParseBool(入力時の文字)
+            AppState.AutoChange = ParseBool(入力時の文字)
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
-            AppState.ShowTimer = ParseBool(入力時の文字)
+            AppState.SoundOn = ParseBool(入力時の文字)
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
-            AppState.ShowCursor = ParseBool(入力時の文字)
+            AppState.RandomOrder = ParseBool(入力時の文字)
         End If
         カウンタ = カウンタ + 1
         If カウンタ <= 全文字データ個数 Then
             入力時の文字 = 全文字データ(カウンタ)
-            AppState.ShowDebug = ParseBool(入力時の文字)
+            AppState.RefreshOnStart = ParseBool(入力時の文字)
         End If
 
     End Sub
@@ -283,44 +283,44 @@ Public Class SettingsFile
         全文字データ個数 = 0
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = AppState.SaveFolder
-        前回保存フォルダ = AppState.SaveFolder
+        全文字データ(全文字データ個数) = AppState.ImageFolder
+        前回保存フォルダ = AppState.ImageFolder
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = AppState.IntervalText
         前回間隔文字 = AppState.IntervalText
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.IntervalSeconds)
-        前回間隔秒 = AppState.IntervalSeconds
+        全文字データ(全文字データ個数) = CStr(AppState.FitMode)
+        前回間隔秒 = AppState.FitMode
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.SnapDistance)
-        前回吸着距離 = AppState.SnapDistance
+        全文字データ(全文字データ個数) = CStr(AppState.ImageIndex)
+        前回吸着距離 = AppState.ImageIndex
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.MarginTop)
-        前回上余白 = AppState.MarginTop
+        全文字データ(全文字データ個数) = CStr(AppState.ShuffleSeed)
+        前回上余白 = AppState.ShuffleSeed
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.DefaultOpacity)
-        前回既定不透明度 = AppState.DefaultOpacity
+        全文字データ(全文字データ個数) = CStr(AppState.OpacityPercent)
+        前回既定不透明度 = AppState.OpacityPercent
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.KeepOnTop)
-        前回最前面 = AppState.KeepOnTop
+        全文字データ(全文字データ個数) = CStr(AppState.AutoChange)
+        前回最前面 = AppState.AutoChange
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.ShowTimer)
-        前回タイマ表示 = AppState.ShowTimer
+        全文字データ(全文字データ個数) = CStr(AppState.SoundOn)
+        前回タイマ表示 = AppState.SoundOn
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.ShowCursor)
-        前回カーソル表示 = AppState.ShowCursor
+        全文字データ(全文字データ個数) = CStr(AppState.RandomOrder)
+        前回カーソル表示 = AppState.RandomOrder
 
         全文字データ個数 = 全文字データ個数 + 1
-        全文字データ(全文字データ個数) = CStr(AppState.ShowDebug)
-        前回デバッグ表示 = AppState.ShowDebug
+        全文字データ(全文字データ個数) = CStr(AppState.RefreshOnStart)
+        前回デバッグ表示 = AppState.RefreshOnStart
     End Sub
 
 #Region "文字列からの値抽出"
@@ -414,12 +414,12 @@ Public Class SettingsFile
 
         ' Directory.Exists is False for an empty or Nothing path, so an unset folder also
         ' falls back to the default.
-        If Not System.IO.Directory.Exists(AppState.SaveFolder) Then
-            AppState.SaveFolder = My.Forms.MainForm.GetDefaultFolder()
+        If Not System.IO.Directory.Exists(AppState.ImageFolder) Then
+            AppState.ImageFolder = My.Forms.MainForm.GetDefaultFolder()
         End If
 
         If AppState.IntervalText = "" Then AppState.IntervalText = "５秒"
-        If AppState.IntervalSeconds = 0 Then AppState.IntervalSeconds = 6
+        If AppState.FitMode = 0 Then AppState.FitMode = 6
 
     End Sub
 

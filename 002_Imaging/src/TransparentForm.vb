@@ -59,18 +59,18 @@ Public Class TransparentForm
             '元のビットマに透明度も指定
             a.BlendOp = 0 'AC_SRC_OVER
             a.BlendFlags = 0
-            ' DefaultAlpha must be 0 to 255 or CByte throws OverflowException. It scales each
+            ' OverlayAlpha must be 0 to 255 or CByte throws OverflowException. It scales each
             ' pixel's own alpha, so 128 gives about 50% (128/255).
-            a.SourceConstantAlpha = CByte(AppState.DefaultAlpha)
+            a.SourceConstantAlpha = CByte(AppState.OverlayAlpha)
             a.AlphaFormat = 1   'AC_SRC_ALPHA
             ' Resize to the bitmap first so the size passed below equals the bitmap's. For
             ' example, an 800×600 bitmap gives an 800×600 window.
             Me.Size = New Size(bmp.Width, bmp.Height)
             Location = New Point(0, 0)
             Location = New Point(Me.Left, Me.Top)
-            ' The screen position comes from AppState.PositionX/PositionY, not from the form's
+            ' The screen position comes from AppState.WorkAreaLeft/WorkAreaTop, not from the form's
             ' own Left/Top.
-            Location = New Point(AppState.PositionX, AppState.PositionY)
+            Location = New Point(AppState.WorkAreaLeft, AppState.WorkAreaTop)
             Size = New Size(Me.Width, Me.Height)
             Dim b As Point
             b = New Point(0, 0)
@@ -105,7 +105,7 @@ Public Class TransparentForm
     End Sub
 
     ''' <summary>
-    ''' Call this after changing CurrentBitmap, DefaultAlpha or PositionX/Y. The window is
+    ''' Call this after changing CurrentBitmap, OverlayAlpha or WorkAreaLeft/WorkAreaTop. The window is
     ''' redrawn only through SetBitmap.
     ''' </summary>
     Public Sub RedrawFromImage()
