@@ -1,8 +1,5 @@
 Namespace Startup
 Public Class StartupForm
-    ''' <summary>
-    ''' #015
-    ''' </summary>
     Dim strLocalfolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
     Dim strFilename As String = strLocalfolder & "\TestFile.Flag"
     Public Sub New()
