@@ -35,16 +35,16 @@ Public Class SettingsFile
 #End Region
 
     '書き込み時点の値
-    Dim 前回保存フォルダ As String
+    Dim 前回画像フォルダ As String
     Dim 前回間隔文字 As String
-    Dim 前回間隔秒 As Integer
-    Dim 前回吸着距離 As Integer
-    Dim 前回上余白 As Integer
-    Dim 前回既定不透明度 As Integer
-    Dim 前回最前面 As Boolean
-    Dim 前回タイマ表示 As Boolean
-    Dim 前回カーソル表示 As Boolean
-    Dim 前回デバッグ表示 As Boolean
+    Dim 前回合わせ方 As Integer
+    Dim 前回画像番号 As Integer
+    Dim 前回乱数種 As Integer
+    Dim 前回不透明度 As Integer
+    Dim 前回自動切替 As Boolean
+    Dim 前回効果音 As Boolean
+    Dim 前回ランダム順 As Boolean
+    Dim 前回起動時更新 As Boolean
 
     Public Enum StoreMode As Integer
         Idle = 0
@@ -284,7 +284,7 @@ Public Class SettingsFile
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = AppState.ImageFolder
-        前回保存フォルダ = AppState.ImageFolder
+        前回画像フォルダ = AppState.ImageFolder
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = AppState.IntervalText
@@ -292,35 +292,35 @@ Public Class SettingsFile
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.FitMode)
-        前回間隔秒 = AppState.FitMode
+        前回合わせ方 = AppState.FitMode
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.ImageIndex)
-        前回吸着距離 = AppState.ImageIndex
+        前回画像番号 = AppState.ImageIndex
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.ShuffleSeed)
-        前回上余白 = AppState.ShuffleSeed
+        前回乱数種 = AppState.ShuffleSeed
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.OpacityPercent)
-        前回既定不透明度 = AppState.OpacityPercent
+        前回不透明度 = AppState.OpacityPercent
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.AutoChange)
-        前回最前面 = AppState.AutoChange
+        前回自動切替 = AppState.AutoChange
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.SoundOn)
-        前回タイマ表示 = AppState.SoundOn
+        前回効果音 = AppState.SoundOn
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.RandomOrder)
-        前回カーソル表示 = AppState.RandomOrder
+        前回ランダム順 = AppState.RandomOrder
 
         全文字データ個数 = 全文字データ個数 + 1
         全文字データ(全文字データ個数) = CStr(AppState.RefreshOnStart)
-        前回デバッグ表示 = AppState.RefreshOnStart
+        前回起動時更新 = AppState.RefreshOnStart
     End Sub
 
 #Region "文字列からの値抽出"
