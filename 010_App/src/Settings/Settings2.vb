@@ -7,7 +7,7 @@ Namespace Settings
         Public 最初秒 As Double
         Public 全体の固定なら As Boolean
         Public ratio幅percent As Integer
-        Public 倍精度なら As Boolean
+        Public 元型サイズなら As Boolean
         Public rateX_XY_percent As Integer
         Public rateY_XY_percent As Integer
         Public 固定透過率 As Integer

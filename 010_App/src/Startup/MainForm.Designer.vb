@@ -29,7 +29,7 @@ Partial Class MainForm
         Me.SoundCheckBox = New System.Windows.Forms.CheckBox()
         Me.VolumeTrackBar = New System.Windows.Forms.TrackBar()
         Me.BalanceTrackBar = New System.Windows.Forms.TrackBar()
-        Me.PlayTimer = New System.Windows.Forms.Timer(Me.components)
+        Me.ExitTimer = New System.Windows.Forms.Timer(Me.components)
         CType(Me.VolumeTrackBar, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.BalanceTrackBar, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -86,9 +86,9 @@ Partial Class MainForm
         Me.BalanceTrackBar.TickFrequency = 20
         Me.BalanceTrackBar.Value = 50
         '
-        'PlayTimer
+        'ExitTimer
         '
-        Me.PlayTimer.Interval = 3000
+        Me.ExitTimer.Interval = 3000
         '
         'MainForm
         '
@@ -116,6 +116,6 @@ Partial Class MainForm
     Friend WithEvents SoundCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents VolumeTrackBar As System.Windows.Forms.TrackBar
     Friend WithEvents BalanceTrackBar As System.Windows.Forms.TrackBar
-    Friend WithEvents PlayTimer As System.Windows.Forms.Timer
+    Friend WithEvents ExitTimer As System.Windows.Forms.Timer
 End Class
 End Namespace

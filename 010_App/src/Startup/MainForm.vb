@@ -31,7 +31,7 @@ Public Class MainForm
     Public _startSeconds As Double = 0
     Dim テスト画像にするためのキー As Boolean = False
 
-    Dim 最後のフォルダタイプ As String
+    Dim オプション文字列 As String
     Dim 最後に修正したファイル名 As String = ""
     Dim 最終拡張子 As String = ""
     Dim 引用符 As String = """"
@@ -68,7 +68,7 @@ Public Class MainForm
         Settings.Settings2.最初秒 = _startSeconds
         Settings.Settings2.全体の固定なら = _excludeTaskbar
         Settings.Settings2.ratio幅percent = _sizePercent
-        Settings.Settings2.倍精度なら = _normalSize
+        Settings.Settings2.元型サイズなら = _normalSize
         Settings.Settings2.rateX_XY_percent = _positionXPercent
         Settings.Settings2.rateY_XY_percent = _positionYPercent
         Settings.Settings2.固定透過率 = _opacityPercent
@@ -117,10 +117,10 @@ Public Class MainForm
         Dim 続行する As Boolean = False
 
         If _sourcePath = "" Then Exit Sub
-        Dim 複数曲 As Boolean = ContainsSlash(_sourcePath)
+        Dim スラッシュ有り As Boolean = ContainsSlash(_sourcePath)
         ' Without a slash, only one ASCII space and one quote are removed from each end: leading
         ' space before leading quote, trailing quote before trailing space.
-        If 複数曲 = False Then
+        If スラッシュ有り = False Then
             'スペースを詰める
 
             Dim 整理中 As String
@@ -148,7 +148,7 @@ Public Class MainForm
         Else
             ' Run before and after removing the quote, so leading spaces both outside and inside
             ' the opening quote are removed.
-            TrimMiddleMain(_sourcePath)
+            TrimLeadingSpaces(_sourcePath)
             Dim 整理中 As String
             整理中 = Mid(_sourcePath, 1, 1)
             If 整理中 = ControlChars.Quote Then
@@ -159,20 +159,20 @@ Public Class MainForm
             If 整理中 = ControlChars.Quote Then
                 _sourcePath = Microsoft.VisualBasic.Left(_sourcePath, Len(_sourcePath) - 1)
             End If
-            TrimMiddleMain(_sourcePath)
+            TrimLeadingSpaces(_sourcePath)
 
             ' Options placed before the path are swapped behind it, so the slash scan below still
             ' finds the path first.
             If Mid(_sourcePath, 1, 1) = "/" Then
-                Dim 一枚 As Boolean = False
+                Dim 移動済み As Boolean = False
                 セパレータ有り = True
 
-                ShearEndSpace(_sourcePath, 一枚)
+                MoveOptionsBehindPath(_sourcePath, 移動済み)
 
                 If _sourcePath = "" Then
                     続行する = True
                 End If
-                If 一枚 = False Then
+                If 移動済み = False Then
                     続行する = True
                 End If
             End If
@@ -207,7 +207,7 @@ Public Class MainForm
         Next
         If p開始位置 <> -1 Then
             Dim コマンドらしき As String = "#"
-            最後のフォルダタイプ = Mid(_sourcePath, p開始位置, Len(_sourcePath) - p開始位置 + 1)
+            オプション文字列 = Mid(_sourcePath, p開始位置, Len(_sourcePath) - p開始位置 + 1)
             _sourcePath = Mid(New最後に指定したファイル名, 1, d終了位置)
 
             '始めと終わりの調整------------------------------------------------------------------
@@ -226,8 +226,8 @@ Public Class MainForm
             If System.IO.File.Exists(_sourcePath) = False Then
                 ' The timer calls ExitApplication, so the program ends after the interval even if
                 ' the message box is left open.
-                PlayTimer.Interval = 5000
-                PlayTimer.Enabled = True
+                ExitTimer.Interval = 5000
+                ExitTimer.Enabled = True
                 MsgBox("ファイルを指定して使用して下さい")
                 End
             End If
@@ -254,7 +254,7 @@ Public Class MainForm
         If _sourcePath = "/" Then
             ' With the designer interval of 3000 ms, the timer ends the program three seconds
             ' after this point.
-            PlayTimer.Enabled = True
+            ExitTimer.Enabled = True
             Dim メッセージ As String
             メッセージ = "コマンドはファイルの後ろに置いて下さい"
             MsgBox(メッセージ)
@@ -276,7 +276,7 @@ Public Class MainForm
         Dim 再生可能 As Boolean = ProgramState.Controller.IsPlayableFile(_sourcePath)
 
         If 再生可能 = False Then
-            PlayTimer.Enabled = True
+            ExitTimer.Enabled = True
 
             Dim ファイルだけ As String = System.IO.Path.GetFileName(_sourcePath)
             Dim フォルダだけ As String = System.IO.Path.GetDirectoryName(_sourcePath)
@@ -287,17 +287,17 @@ Public Class MainForm
 
 
         ' A Nothing string equals "" in VB, so this also covers a path with no slash, where
-        ' 最後のフォルダタイプ was never set.
-        If 最後のフォルダタイプ = "" Then
+        ' オプション文字列 was never set.
+        If オプション文字列 = "" Then
 
         Else
             最後に修正したファイル名 = _sourcePath
-            整理_再生指定(最後のフォルダタイプ)
+            整理_再生指定(オプション文字列)
 
         End If
 
         If System.IO.File.Exists(_sourcePath) = False Then
-            PlayTimer.Enabled = True
+            ExitTimer.Enabled = True
             Dim ファイルだけ As String = System.IO.Path.GetFileName(_sourcePath)
             Dim フォルダだけ As String = System.IO.Path.GetDirectoryName(_sourcePath)
             Dim Mes As String = "指定したファイル " + vbCrLf + フォルダだけ + "\" + vbCrLf + ファイルだけ + vbCrLf + "が見つかりません"
@@ -338,7 +338,7 @@ Public Class MainForm
     ''' Removes every leading ASCII and full-width space; an empty string stops the loop because Mid
     ''' then returns "".
     ''' </summary>
-    Private Sub TrimMiddleMain(ByRef s字 As Object)
+    Private Sub TrimLeadingSpaces(ByRef s字 As Object)
 1:      Dim s As String = Microsoft.VisualBasic.Mid(s字, 1, 1)
         If s = " " Or s = "　" Then
             s字 = Microsoft.VisualBasic.Mid(s字, 2, Microsoft.VisualBasic.Len(s字) - 1)
@@ -349,29 +349,29 @@ Public Class MainForm
     ''' <summary>
     ''' Moves a leading option block behind the drive path. Example: "/S50 C:\a.avi" finds ":\" at
     ''' 7, so the drive letter is at 6 and the result is "C:\a.avi /S50 ". If ":\" does not occur
-    ''' from the second character on, the string is left as is and ffff is False.
+    ''' from the second character on, the string is left as is and 移動済み is False.
     ''' </summary>
-    Private Sub ShearEndSpace(ByRef s字 As String, ByRef ffff As Boolean)
+    Private Sub MoveOptionsBehindPath(ByRef s字 As String, ByRef 移動済み As Boolean)
         Dim i As Integer
         Dim ss As String
-        Dim SpaceConuniuar As Integer = -1
+        Dim driveStart As Integer = -1
         For i = 2 To Len(s字) - 1
             ss = Mid(s字, i, 2)
             If ss = ":\" Then
-                SpaceConuniuar = i - 1
+                driveStart = i - 1
                 i = 10000
             End If
         Next
-        If SpaceConuniuar = -1 Then
+        If driveStart = -1 Then
 
-            ffff = False
+            移動済み = False
             Exit Sub
 
         End If
 
-        Dim 前部 As String = Microsoft.VisualBasic.Mid(s字, 1, SpaceConuniuar - 1)
-        Dim 後部 As String = Microsoft.VisualBasic.Mid(s字, SpaceConuniuar, Len(s字) - SpaceConuniuar + 1)
-        ffff = True
+        Dim 前部 As String = Microsoft.VisualBasic.Mid(s字, 1, driveStart - 1)
+        Dim 後部 As String = Microsoft.VisualBasic.Mid(s字, driveStart, Len(s字) - driveStart + 1)
+        移動済み = True
         s字 = 後部 + " " + 前部
     End Sub
     ''' <summary>
@@ -568,8 +568,8 @@ Public Class MainForm
                 Case Else
                     Dim 実行ファイル名 As String = IO.Path.GetFileName(Application.ExecutablePath)
 
-                    PlayTimer.Interval = 5000
-                    PlayTimer.Enabled = True
+                    ExitTimer.Interval = 5000
+                    ExitTimer.Enabled = True
                     MsgBox(ss1 + vbCrLf + "このコマンドラインオプションは" + vbCrLf + _
                            "「" + 実行ファイル名 + "」専用でないのが明白なので使用できません")
                     End
@@ -595,7 +595,7 @@ Public Class MainForm
 
 
     Private Sub PlayTimer_Tick(ByVal sender As System.Object,
-               ByVal e As System.EventArgs) Handles PlayTimer.Tick
+               ByVal e As System.EventArgs) Handles ExitTimer.Tick
         ExitApplication()
     End Sub
 

@@ -46,13 +46,13 @@ Partial Public Class VideoPlayerForm
         Public AlphaFormat As Byte
     End Structure
 
-    Private WithmovieTitleLen As Integer = 128
+    Private _layeredOpacityPercent As Integer = 128
 
     Public _isInitialized As Boolean = True
     Public Const StatusIdle As Byte = 0
     Public Const StatusBusy As Byte = 1
     Public Const DefaultLimit = 2
-    Dim mcasボリューム As String
+    Dim windows名 As String
     ''' <summary>
     ''' These stay 0 until calcTotalPlayTime finishes, and PositionTimer_Tick uses them to switch
     ''' phase.
@@ -94,7 +94,7 @@ Partial Public Class VideoPlayerForm
             ' 0 is AC_SRC_OVER.
             blend.BlendOp = 0
             blend.BlendFlags = 0
-            blend.SourceConstantAlpha = CByte(Math.Min(255, WithmovieTitleLen / 100 * 255))
+            blend.SourceConstantAlpha = CByte(Math.Min(255, _layeredOpacityPercent / 100 * 255))
             ' 1 is AC_SRC_ALPHA, so the bitmap's per-pixel alpha is used and is expected to be
             ' premultiplied.
             blend.AlphaFormat = 1
@@ -176,7 +176,7 @@ Partial Public Class VideoPlayerForm
         '画面外へ移動する
         Me.Location = New Point(0 - Me.retPlayerWidth, 0 - Me.retPlayerHeight)
 
-        ' Must run before 開く始め, because it stores the OS name in mcasボリューム, which the .mp4 check
+        ' Must run before 開く始め, because it stores the OS name in windows名, which the .mp4 check
         ' reads.
         GetWindowsVersionName()
         Me.Show()
@@ -222,7 +222,7 @@ Partial Public Class VideoPlayerForm
 
             If IsPlayableFile(FileDialog.FileName) = False Then
 
-                UndoPictureMiss()
+                ArmExitTimer()
 
                 MsgBox("このファイルは使用できません")
 
@@ -235,11 +235,11 @@ Partial Public Class VideoPlayerForm
             If extension = ".mp4" Then
 
                 ' .mp4 is refused on systems that GetWindowsVersionName names XP or Vista.
-                If mcasボリューム = "Vista" Or mcasボリューム = "XP" Then
+                If windows名 = "Vista" Or windows名 = "XP" Then
 
                     Dim i As Integer = 0
 
-                    UndoPictureMiss()
+                    ArmExitTimer()
 
                     MsgBox("このバージョンのWindowsでは" & extension & "ファイルは再生できません")
 
@@ -255,7 +255,7 @@ Partial Public Class VideoPlayerForm
 
             Catch Err As Exception
 
-                UndoPictureMiss()
+                ArmExitTimer()
 
                 MsgBox("再生時に問題が発生したので強制終了します")
 
@@ -270,7 +270,7 @@ Partial Public Class VideoPlayerForm
 
             Catch Err As Exception
 
-                UndoPictureMiss()
+                ArmExitTimer()
 
                 MsgBox("再生時に問題が発生したので強制終了します")
 
@@ -283,7 +283,7 @@ Partial Public Class VideoPlayerForm
 
             Catch Err As Exception
 
-                UndoPictureMiss()
+                ArmExitTimer()
 
                 MsgBox("再生時に問題が発生したので強制終了します")
 
@@ -430,7 +430,7 @@ Partial Public Class VideoPlayerForm
         gif全体再生時間 = totalTime
         bmp.Dispose()
         ' The GIF is accepted only when the total is positive; gif全体再生時間 keeps that total in
-        ' milliseconds for EnumValueSec.
+        ' milliseconds for DurationToSeconds.
         If gif全体再生時間 <= 0 Then
             Return False
         End If
@@ -463,7 +463,7 @@ Partial Public Class VideoPlayerForm
     ''' <summary>
     ''' Arms a 3-second exit so the process ends even if the message box that follows is left open.
     ''' </summary>
-    Private Sub UndoPictureMiss()
+    Private Sub ArmExitTimer()
         ExitTimer.Enabled = True
         ExitTimer.Interval = 3000
     End Sub
@@ -592,7 +592,7 @@ Partial Public Class VideoPlayerForm
         End If
 
         ' Kept for the .mp4 check in 開く始め.
-        mcasボリューム = os名
+        windows名 = os名
 
         Return os名
 
@@ -604,7 +604,7 @@ Partial Public Class VideoPlayerForm
     ''' </summary>
     Private Sub MediaPlayer_CdromBurnError(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_CdromBurnErrorEvent) Handles MediaPlayer.CdromBurnError
 
-        UndoPictureMiss()
+        ArmExitTimer()
         MsgBox("再生時に問題が発生したので強制終了します")
         '強制終了
         強制終了()
@@ -613,7 +613,7 @@ Partial Public Class VideoPlayerForm
 
     Private Sub MediaPlayer_CdromBurnMediaError(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_CdromBurnMediaErrorEvent) Handles MediaPlayer.CdromBurnMediaError
 
-        UndoPictureMiss()
+        ArmExitTimer()
         MsgBox("再生時に問題が発生したので強制終了します")
         '強制終了
         強制終了()
@@ -622,7 +622,7 @@ Partial Public Class VideoPlayerForm
 
     Private Sub MediaPlayer_CdromRipMediaError(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_CdromRipMediaErrorEvent) Handles MediaPlayer.CdromRipMediaError
 
-        UndoPictureMiss()
+        ArmExitTimer()
         MsgBox("再生時に問題が発生したので強制終了します")
         '強制終了
         強制終了()
@@ -631,7 +631,7 @@ Partial Public Class VideoPlayerForm
 
     Private Sub MediaPlayer_DeviceSyncError(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_DeviceSyncErrorEvent) Handles MediaPlayer.DeviceSyncError
 
-        UndoPictureMiss()
+        ArmExitTimer()
         MsgBox("再生時に問題が発生したので強制終了します")
         '強制終了
         強制終了()
@@ -640,7 +640,7 @@ Partial Public Class VideoPlayerForm
 
     Private Sub MediaPlayer_MediaError(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_MediaErrorEvent) Handles MediaPlayer.MediaError
 
-        UndoPictureMiss()
+        ArmExitTimer()
         MsgBox("再生時に問題が発生したので強制終了します")
         '強制終了
         強制終了()
@@ -660,7 +660,7 @@ Partial Public Class VideoPlayerForm
     Private Sub MediaPlayer_ErrorEvent(ByVal sender As Object, _
     ByVal e As System.EventArgs) Handles MediaPlayer.ErrorEvent
 
-        UndoPictureMiss()
+        ArmExitTimer()
         MsgBox("再生時に問題が発生したので強制終了します")
         '強制終了
         強制終了()
@@ -668,7 +668,7 @@ Partial Public Class VideoPlayerForm
     End Sub
 
     Private Sub MediaPlayer_Warning(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_WarningEvent) Handles MediaPlayer.Warning
-        UndoPictureMiss()
+        ArmExitTimer()
         MsgBox("再生時に問題が発生したので強制終了します")
         '強制終了
         強制終了()
@@ -684,16 +684,16 @@ Partial Public Class VideoPlayerForm
      ByVal e As System.EventArgs) Handles PositionTimer.Tick
         ' Works in two phases kept by the Static flag. Until the media size is known, each tick
         ' retries calcTotalPlayTime; after that, each tick shows progress and ends the segment.
-        Static endServiceFrag As Boolean = False
+        Static sizeKnown As Boolean = False
 
-        If endServiceFrag = False Then
+        If sizeKnown = False Then
             calcTotalPlayTime()
             If _videoWidth > 0 And _videoHeight > 0 Then
-                endServiceFrag = True
+                sizeKnown = True
             End If
             ' Only files with unlisted extensions get this timeout: more than 10 s after Load
             ' finished without a size ends the process. DateDiff counts second boundaries crossed.
-            If _isVideoFile And endServiceFrag = False Then
+            If _isVideoFile And sizeKnown = False Then
                 Dim diff As Long = DateDiff(DateInterval.Second, _lastEventTime, Now)
                 If diff > 10 Then
 
@@ -746,19 +746,19 @@ Partial Public Class VideoPlayerForm
 
             End If
 
-            Dim hoge As String
+            Dim positionText As String
 
-            ' currentPosition is rounded to whole seconds when passed to Enumvalue, so 59.6 gives
+            ' currentPosition is rounded to whole seconds when passed to SecondsToTime, so 59.6 gives
             ' 01:00.
-            hoge = Enumvalue(currentPosition)
+            positionText = SecondsToTime(currentPosition)
 
             ' "00:00" is skipped so the label keeps the start time while the position still reads
             ' zero.
-            If hoge <> "00:00" Then
+            If positionText <> "00:00" Then
 
-                holdPos時間 = hoge
+                holdPos時間 = positionText
 
-                TimeLabel.Text = " " & hoge & " ( " & 動画開始時刻ベース & " ～ " & 動画終了時刻ベース & " )"
+                TimeLabel.Text = " " & positionText & " ( " & 動画開始時刻ベース & " ～ " & 動画終了時刻ベース & " )"
 
             End If
 
@@ -814,7 +814,7 @@ Partial Public Class VideoPlayerForm
         MediaPlayer.Ctlcontrols.stop()
 
         ' durationString is parsed and one second is added, so "01:05" gives 66.
-        _durationSeconds = EnumValueSec(movieDurationString) + 1
+        _durationSeconds = DurationToSeconds(movieDurationString) + 1
 
         Dim 固定秒 As Integer
         固定秒 = Settings2.固定幅秒
@@ -900,9 +900,9 @@ Partial Public Class VideoPlayerForm
 
         End If
 
-        動画開始時刻ベース = Enumvalue(_startPosition)
+        動画開始時刻ベース = SecondsToTime(_startPosition)
 
-        動画終了時刻ベース = Enumvalue(_startPosition + _durationSeconds)
+        動画終了時刻ベース = SecondsToTime(_startPosition + _durationSeconds)
 
         TimeLabel.Text = " " & 動画開始時刻ベース & " ( " & 動画開始時刻ベース & " ～ " & 動画終了時刻ベース & " )"
 
@@ -925,9 +925,9 @@ Partial Public Class VideoPlayerForm
 
         Dim ret_width_ratio As Integer = Settings2.ratio幅percent
 
-        ' 倍精度なら keeps the native video size. Otherwise the video is fitted by aspect to
+        ' 元型サイズなら keeps the native video size. Otherwise the video is fitted by aspect to
         ' ratio幅percent of the limiting screen side.
-        If Settings2.倍精度なら Then
+        If Settings2.元型サイズなら Then
 
             動画幅 = movieWidth
 
@@ -1099,7 +1099,7 @@ Partial Public Class VideoPlayerForm
     End Sub
 
     'この関数は再生時間の文字列を秒に変換する
-    Private Function EnumValueSec(ByVal 元値 As String) As Integer
+    Private Function DurationToSeconds(ByVal 元値 As String) As Integer
 
         ' For an animated GIF, the GIF total is used. Milliseconds become seconds rounded to the
         ' nearest whole, even on a half, so 2500 ms gives 2.
@@ -1113,9 +1113,9 @@ Partial Public Class VideoPlayerForm
 
         End If
 
-        Dim undoValue As Integer = 0
+        Dim fieldValue As Integer = 0
 
-        Dim sankaku As Integer = 0
+        Dim totalSeconds As Integer = 0
 
         元値 = 元値 & "/"
 
@@ -1129,27 +1129,27 @@ Partial Public Class VideoPlayerForm
 
             If s = ":" Then
 
-                sankaku = sankaku * 60 + undoValue
+                totalSeconds = totalSeconds * 60 + fieldValue
 
-                undoValue = 0
+                fieldValue = 0
 
             ElseIf s = "." Or s = "/" Then
 
-                sankaku = sankaku * 60 + undoValue
+                totalSeconds = totalSeconds * 60 + fieldValue
 
-                undoValue = 0
+                fieldValue = 0
 
                 i = 10000
 
             ElseIf "0" <= s And s <= "9" Then
 
-                undoValue = undoValue * 10 + Val(s)
+                fieldValue = fieldValue * 10 + Val(s)
 
             End If
 
         Next i
 
-        Return sankaku
+        Return totalSeconds
 
     End Function
 
@@ -1287,7 +1287,7 @@ Partial Public Class VideoPlayerForm
     ''' Converts whole seconds to [h:]mm:ss, with hours shown only from 3600 up. For example, 65
     ''' gives 01:05 and 3723 gives 1:02:03.
     ''' </summary>
-    Private Function Enumvalue(ByVal 再生秒 As Integer) As String
+    Private Function SecondsToTime(ByVal 再生秒 As Integer) As String
         'この関数は再生時間を時分秒に分解する
         Dim chan As String = ""
 
