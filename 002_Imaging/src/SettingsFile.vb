@@ -248,26 +248,26 @@ Public Class SettingsFile
         StatusCode = 0
         ReDim 全文字データ(100)
         Dim file As Integer
-        Dim ウィンPTの値 As String = ""
+        Dim 行の値 As String = ""
         file = FreeFile()
         FileOpen(file, SettingsFileName, OpenMode.Input)
         ' LineInput reads whole lines, so a value may contain ','.
-        ウィンPTの値 = LineInput(file)
+        行の値 = LineInput(file)
         '先頭行が一致しない場合は異常
-        If ウィンPTの値 <> 開始行 Then
+        If 行の値 <> 開始行 Then
             StatusCode = 1
         End If
         全文字データ個数 = -1
         ' Starting at -1 puts the start line in index 0 and leaves the count equal to the
         ' number of data lines, e.g. 10.
-        Do Until ウィンPTの値 = 終了行
+        Do Until 行の値 = 終了行
             全文字データ個数 = 全文字データ個数 + 1
             If 全文字データ.Length - 1 < 全文字データ個数 Then
                 ReDim Preserve 全文字データ(全文字データ個数 + 100)
             End If
-            全文字データ(全文字データ個数) = ウィンPTの値
+            全文字データ(全文字データ個数) = 行の値
 
-            ウィンPTの値 = LineInput(file)
+            行の値 = LineInput(file)
         Loop
 
         FileClose(file)
@@ -330,8 +330,8 @@ Public Class SettingsFile
         ' Takes every digit anywhere in the text. The last '+' or '-' sets the sign, and each
         ' digit after the first '.' adds a factor of 10 to the divisor. "-12.5" gives 125/10
         ' negated = -12.5, "1.2.3" gives 1.23, and empty text gives 0.
-        Dim 検査の結果少数 As Boolean = False
-        Dim 検査の結果秒数 As Boolean = False
+        Dim 負数 As Boolean = False
+        Dim 小数点あり As Boolean = False
         Dim b As Double = 1
         Dim c As Double = 0
         For a As Integer = 1 To Len(数値)
@@ -340,30 +340,30 @@ Public Class SettingsFile
             '０～９までの間にあるかチェックすればよい
             If "0" <= 一字 And 一字 <= "9" Then
                 c = c * 10 + Val(一字)
-                If 検査の結果秒数 = True Then b = b * 10
+                If 小数点あり = True Then b = b * 10
             End If
-            If 一字 = "+" Then 検査の結果少数 = False
-            If 一字 = "-" Then 検査の結果少数 = True
-            If 一字 = "." Then 検査の結果秒数 = True
+            If 一字 = "+" Then 負数 = False
+            If 一字 = "-" Then 負数 = True
+            If 一字 = "." Then 小数点あり = True
         Next a
-        If 検査の結果少数 = True Then c = -c
-        If 検査の結果秒数 = True Then c = c / b
+        If 負数 = True Then c = -c
+        If 小数点あり = True Then c = c / b
         Return c
 
     End Function
 
     '文字列（TRUE/FALSE）を論理値にしたもの
-    Public Function ParseBool(ByVal 真味 As String) As Boolean
+    Public Function ParseBool(ByVal 真偽文字列 As String) As Boolean
         ' Case-insensitive prefix match. Text starting with neither "t" nor "f", including
         ' empty text, gives False.
         Dim c As Boolean = False
-        真味 = 真味.ToLower
-        If Mid(真味, 1, 4) = "true" Then
+        真偽文字列 = 真偽文字列.ToLower
+        If Mid(真偽文字列, 1, 4) = "true" Then
             c = True
-        ElseIf Mid(真味, 1, 5) = "false" Then
+        ElseIf Mid(真偽文字列, 1, 5) = "false" Then
             c = False
         Else
-            Dim t As String = Mid(真味, 1, 1)
+            Dim t As String = Mid(真偽文字列, 1, 1)
             If t = "t" Then c = True
             If t = "f" Then c = False
         End If
