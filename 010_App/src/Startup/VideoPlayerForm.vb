@@ -404,9 +404,8 @@ Partial Public Class VideoPlayerForm
             Return False
         End If
 
-        Dim frames As Integer = frameCount
         Dim totalTime As Integer = 0
-        For i As Integer = 0 To frames - 1
+        For i As Integer = 0 To frameCount - 1
             Try
                 Dim index As Integer = i * 4
                 ' libgdiplus holds only the active frame's delay: that frame is selected and its delay read.
