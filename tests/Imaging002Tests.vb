@@ -34,7 +34,7 @@ Public Class Imaging002Tests
         ' so in a message box, and ends 3 s later as it does for any such file, unless that is stopped.
         AnswerSoon(DialogResult.OK)
         form.Show()
-        form.SlideshowTimer.Enabled = False
+        form.ExitTimer.Enabled = False
         Return form
     End Function
 

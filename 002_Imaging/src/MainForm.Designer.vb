@@ -49,7 +49,7 @@ Partial Class MainForm
         Me.ResetButton = New System.Windows.Forms.Button()
         Me.NextButton = New System.Windows.Forms.Button()
         Me.RandomCheck = New System.Windows.Forms.CheckBox()
-        Me.SlideshowTimer = New System.Windows.Forms.Timer(Me.components)
+        Me.ExitTimer = New System.Windows.Forms.Timer(Me.components)
         Me.RefreshOnStartCheck = New System.Windows.Forms.CheckBox()
         Me.PauseTimer = New System.Windows.Forms.Timer(Me.components)
         CType(Me.PreviewBox, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -307,9 +307,9 @@ Partial Class MainForm
         Me.RandomCheck.Text = "表示順番ランダム"
         Me.RandomCheck.UseVisualStyleBackColor = True
         '
-        'SlideshowTimer
+        'ExitTimer
         '
-        Me.SlideshowTimer.Interval = 3000
+        Me.ExitTimer.Interval = 3000
         '
         'RefreshOnStartCheck
         '
@@ -389,7 +389,7 @@ Partial Class MainForm
     Friend WithEvents ResetButton As System.Windows.Forms.Button
     Friend WithEvents NextButton As System.Windows.Forms.Button
     Friend WithEvents RandomCheck As System.Windows.Forms.CheckBox
-    Friend WithEvents SlideshowTimer As System.Windows.Forms.Timer
+    Friend WithEvents ExitTimer As System.Windows.Forms.Timer
     Friend WithEvents RefreshOnStartCheck As System.Windows.Forms.CheckBox
     Friend WithEvents PauseTimer As System.Windows.Forms.Timer
 End Class

@@ -10,7 +10,7 @@ Imports System.Drawing.Imaging
 ''' AppState.TransparentWindow.
 ''' </summary>
 Public Class MainForm
-    Public _overlayForm As New PhotoMetadata
+    Public _imageLoader As New PhotoMetadata
     Public _singleInstanceMutex As System.Threading.Mutex
     ''' <summary>
     ''' This is the epoch for CountdownStart, ChangeDeadline and CurrentSecond. Seconds since 2000 fit an Integer
@@ -33,8 +33,8 @@ Public Class MainForm
         CheckOsVersion()
 
         Me.Show()
-        Dim na As New StartupCheckForm
-        na.ShowDialog()
+        Dim checkForm As New StartupCheckForm
+        checkForm.ShowDialog()
         ' The ステンドグラス subfolder of My Pictures is tried first. It is kept only when it exists
         ' and holds three or more pictures, and ResolveStartFolder below keeps it only when
         ' the settings file exists.
@@ -478,7 +478,7 @@ Public Class MainForm
             pickedIndex = AppState.ImageIndex
         End If
 
-        AppState.ImageBitmap = _overlayForm.LoadThumbnail(_imageFiles(pickedIndex))
+        AppState.ImageBitmap = _imageLoader.LoadThumbnail(_imageFiles(pickedIndex))
 
         StatusLabel.Text = "Random番号 =" & AppState.ShuffleSeed & "  count =" & AppState.ImageIndex & "  c1=" & pickedIndex & " " & System.IO.Path.GetFileName(_imageFiles(pickedIndex))
 
@@ -488,7 +488,7 @@ Public Class MainForm
         Dim savedPath As String = AppState.UserDataFolder & "\SaveCG.png"
         If Not (File.Exists(savedPath)) Then Exit Sub
         _savedImageLocked = True
-        AppState.ImageBitmap = _overlayForm.LoadThumbnail(savedPath)
+        AppState.ImageBitmap = _imageLoader.LoadThumbnail(savedPath)
     End Sub
 
     Private Sub RenderToScreen()
@@ -1287,7 +1287,7 @@ A0:
         If str = ".jpg" Or str = ".png" Or str = ".bmp" Or str = ".tif" Or str = ".tiff" Or str = ".gif" Then
 
 
-            AppState.ImageBitmap = _overlayForm.LoadThumbnail(sh1)
+            AppState.ImageBitmap = _imageLoader.LoadThumbnail(sh1)
             RefreshDisplay()
         End If
 
@@ -1344,10 +1344,10 @@ A0:
             Dim firstImage As String
             firstImage = FindFirstImage(cg)
             If firstImage = "×" Then
-                ' SlideshowTimer ends the process 3 s after it is enabled, which closes the
+                ' ExitTimer ends the process 3 s after it is enabled, which closes the
                 ' message unattended. The End below runs if the user dismisses the message
                 ' first.
-                SlideshowTimer.Enabled = True
+                ExitTimer.Enabled = True
                 MsgBox("フォルダ内に画像を見つけられませんでした")
                 End
             End If
@@ -1386,8 +1386,8 @@ A0:
             Case Else
 
                 ' For a file that is not an image, the message is shown and the enabled
-                ' SlideshowTimer ends the program about 3 s later.
-                SlideshowTimer.Enabled = True
+                ' ExitTimer ends the program about 3 s later.
+                ExitTimer.Enabled = True
                 MsgBox("このﾌｧｲﾙは画像として認識できませんでした")
 
 
@@ -1402,7 +1402,7 @@ A0:
             _commandLineImage = True
             Dim cC As String
             cC = cg
-            AppState.ImageBitmap = _overlayForm.LoadThumbnail(cC)
+            AppState.ImageBitmap = _imageLoader.LoadThumbnail(cC)
             Dim cD As String
             cD = cg
             Dim sp As String
@@ -1501,16 +1501,16 @@ A0:
         AppState.OsName = gW
         If AppState.OsName = "XP" Then
 
-            SlideshowTimer.Enabled = True
+            ExitTimer.Enabled = True
             MsgBox("このソフトはXPには対応していません")
             End
         End If
     End Sub
 
     ''' <summary>
-    ''' Acts as a delayed exit: enabling SlideshowTimer ends the process on its first tick.
+    ''' Acts as a delayed exit: enabling ExitTimer ends the process on its first tick.
     ''' </summary>
-    Private Sub OnSlideshowTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlideshowTimer.Tick
+    Private Sub OnExitTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitTimer.Tick
 
         End
 

@@ -6,8 +6,8 @@ Imports System.Media
 ''' Load.
 ''' </summary>
 Public Class StartupCheckForm
-    Dim songPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-    Dim songName As String = songPath + "\" + "TestFile.Flag"
+    Dim appDataPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+    Dim flagFilePath As String = appDataPath + "\" + "TestFile.Flag"
 
     Public Sub New()
         MyBase.New()
@@ -18,7 +18,7 @@ Public Class StartupCheckForm
 
     Private Sub Form起動動作確認各EXE用_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         '確認用ファイルがない場合は何もせずに閉じる
-        If Not File.Exists(songName) Then
+        If Not File.Exists(flagFilePath) Then
             Me.Close()
             Exit Sub
         End If
@@ -35,7 +35,7 @@ Public Class StartupCheckForm
         System.Threading.Thread.Sleep(2000)
         ' Replaces the flag file's contents with the executable's file name, without its
         ' directory.
-        System.IO.File.WriteAllText(songName, exeName)
+        System.IO.File.WriteAllText(flagFilePath, exeName)
         My.Computer.Audio.PlaySystemSound(SystemSounds.Asterisk)
 
         ' The End that follows terminates the whole process, so nothing runs after this form
@@ -48,16 +48,16 @@ Public Class StartupCheckForm
     '単純動作確認のためのファイルがあるかないか関連ルーチン
     Private Sub ファイル作成()
         Dim moji As String
-        If Not File.Exists(songName) Then
+        If Not File.Exists(flagFilePath) Then
             moji = "試験"
-            System.IO.File.WriteAllText(songName, moji)
+            System.IO.File.WriteAllText(flagFilePath, moji)
         End If
 
     End Sub
     Private Sub ファイル削除()
         'ファイル削除
-        If File.Exists(songName) Then
-            File.Delete(songName)
+        If File.Exists(flagFilePath) Then
+            File.Delete(flagFilePath)
         End If
     End Sub
 
