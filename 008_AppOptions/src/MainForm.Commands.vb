@@ -41,10 +41,10 @@ Partial Public Class MainForm
 
         ' Each loader takes the icon of its program path, so these paths must name existing files
         ' before the form loads.
-        LoadTimerSettings()
+        LoadShortTimerSettings()
         LoadMusicSettings()
         LoadVideoSettings()
-        LoadSimpleSettings()
+        LoadSimpleTimerSettings()
 
         TabControl2.SelectedTab = TabPage演奏時間   '　初期タブ 
 
@@ -250,7 +250,7 @@ Partial Public Class MainForm
         iconに使われるファイル = ファイル
     End Sub
      
-    Private Sub LoadTimerSettings()
+    Private Sub LoadShortTimerSettings()
 
         _shortTimerOptions.FileName = Path.GetFileName(_shortTimerPath)
         _shortTimerOptions.ExePath = _shortTimerPath
@@ -301,7 +301,7 @@ Partial Public Class MainForm
         Label短時動画FileName.Text = _videoSettings.FileName
         PictureBoxIcon_短時動画.Image = System.Drawing.Icon.ExtractAssociatedIcon(_shortVideoPath).ToBitmap
     End Sub
-    Private Sub LoadSimpleSettings()
+    Private Sub LoadSimpleTimerSettings()
 
         _simpleSettings.FileName = Path.GetFileName(_simpleTimerPath)
         _simpleSettings.ExePath = _simpleTimerPath
@@ -341,7 +341,7 @@ Partial Public Class MainForm
                 End If
         End Select
 
-        ' SmoothnessIndex 2 and SizeIndex 1 add no switch. These are the defaults set in LoadTimerSettings, so
+        ' SmoothnessIndex 2 and SizeIndex 1 add no switch. These are the defaults set in LoadShortTimerSettings, so
         ' a fresh command carries no smoothness or size option.
         Select Case _shortTimerOptions.SmoothnessIndex
             Case 1
