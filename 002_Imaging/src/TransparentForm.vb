@@ -74,9 +74,9 @@ Public Class TransparentForm
             Size = New Size(Me.Width, Me.Height)
             Dim b As Point
             b = New Point(0, 0)
-            ' Flag &H2 (the UlwAlpha value) makes Windows use the blend structure instead of
-            ' color key 0. It works only because CreateParams adds the layered style.
-            UpdateLayeredWindow(Me.Handle, hDC, Location, Size, mDC, b, 0, a, &H2)
+            ' UlwAlpha makes Windows use the blend structure instead of color key 0. It works
+            ' only because CreateParams adds the layered style.
+            UpdateLayeredWindow(Me.Handle, hDC, Location, Size, mDC, b, 0, a, UlwAlpha)
         Catch ex As TypeLoadException
             ' Bridge (README): no user32/gdi32 off Windows; the overlay stays blank here.
 
