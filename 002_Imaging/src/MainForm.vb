@@ -24,7 +24,7 @@ Public Class MainForm
         ' once and that process ends.
         _singleInstanceMutex = New System.Threading.Mutex(False, "透け紙Changer140601")
 
-        If Not _singleInstanceMutex.WaitOne(CType(0, Integer), False) Then
+        If Not _singleInstanceMutex.WaitOne(0, False) Then
             _singleInstanceMutex.Close()
 
             End
@@ -585,7 +585,7 @@ Public Class MainForm
     '全画面黒の画像を作る　2013/03/15
     Private Sub ClearBitmap(ByRef bmp As System.Drawing.Bitmap)
 
-        Dim data As BitmapData = bmp.LockBits(New Rectangle(0, 0, CInt(bmp.Width), CInt(bmp.Height)), ImageLockMode.ReadWrite, bmp.PixelFormat)
+        Dim data As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, bmp.PixelFormat)
 
         Dim scan0 As IntPtr = data.Scan0
         ' This assumes 4 bytes per pixel and no row padding. New Bitmap(width, height) gives
@@ -846,7 +846,7 @@ Public Class MainForm
         Dim str2 As String
         If mode = "DragDrop" Then
             AppState.IsBusy = True
-            str2 = CType(folderPath, String)
+            str2 = folderPath
             ' A dropped or command-line path skips the dialog, and after a failed check it
             ' returns without asking again.
             GoTo A0
@@ -1255,7 +1255,7 @@ A0:
         ' Only the first dropped item is used, and st ends up equal to that path.
         Dim FileList() As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
         If FileList Is Nothing OrElse FileList.Length = 0 Then Exit Sub
-        st2 = CType(FileList(0), String) & ControlChars.NewLine
+        st2 = FileList(0) & ControlChars.NewLine
         st = Mid(st2, 1, Len(st2) - 2)
 
         Dim sh1 As String = st
@@ -1277,7 +1277,7 @@ A0:
             sh1 = System.IO.Path.GetDirectoryName(sh1)
         End If
 
-        ChangeFolder("DragDrop", CType(sh1, String))
+        ChangeFolder("DragDrop", sh1)
         ' Back to the dropped path itself: a dropped image, but not a shortcut to one, is
         ' shown at once in place of the folder's first picture.
         sh1 = st
