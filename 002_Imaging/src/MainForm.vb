@@ -567,10 +567,6 @@ Public Class MainForm
                 Next
 
             Case 6
-                Dim TDF, PDF As Single
-                TDF = CType(AppState.CurrentBitmap.Width / AppState.CurrentBitmap.Height, Single)
-                PDF = CType(AppState.ImageBitmap.Width / AppState.ImageBitmap.Height, Single)
-
                 ' The picture's corners (0,0) and (sw1,sh1) are mapped to screen points and
                 ' drawn between them. The Single results are rounded into the Integer
                 ' variables on copy-back. 800x600 on 1920x1040 spans about x 267 to 1654 and y
@@ -595,7 +591,6 @@ Public Class MainForm
         Dim buffer(length - 1) As Byte
 
         System.Runtime.InteropServices.Marshal.Copy(scan0, buffer, 0, length)
-        Dim count As Integer = length - 1
 
         For i As Integer = 0 To buffer.Length - 1
             buffer(i) = 0
@@ -1055,9 +1050,6 @@ A0:
         Dim PDF As Single = imageWidth / imageHeight
         Dim cT, cU As Single
         If TDF <= PDF Then
-            Dim GDf As Single = displayHeight / displayWidth * imageWidth
-            Dim GDg As Single = (displayHeight / displayWidth * imageWidth - imageHeight) / 2
-
             cT = (srcX) / displayWidth * imageWidth
             cU = (srcY) / displayWidth * imageWidth
             cU -= (displayHeight / displayWidth * imageWidth - imageHeight) / 2
@@ -1130,8 +1122,6 @@ A0:
         Else
             DeleteStartupShortcut()
         End If
-        Dim str As String
-        str = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
 
     End Sub
 
@@ -1160,17 +1150,13 @@ A0:
             Exit Sub
         End If
         Dim shortcut As Object = shell.createshortcut(linkPath)
-        Dim link As Object
-        link = shortcut
-        link.targetpath = exePath
+        shortcut.targetpath = exePath
 
         ' Window style 1 opens a normal window.
-        link.windowstyle = 1
-        link.description = shortcutName & " ShortCut"
-        link.WorkingDirectory = startupFolder
-        link.save()
-
-        link = Nothing
+        shortcut.windowstyle = 1
+        shortcut.description = shortcutName & " ShortCut"
+        shortcut.WorkingDirectory = startupFolder
+        shortcut.save()
 
 
     End Sub
@@ -1308,17 +1294,14 @@ A0:
     '起動時オプションで渡されたファイルやフォルダを表示する
     '2013/05/27改造
     Private Sub ProcessCommandLine(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim nt As Integer
         Dim isImage As Boolean
 
-        Dim it As String
         '2013/05/22追加
         Dim cg As String
 
         ' Command() returns the raw argument text, and one pair of surrounding quotes is
         ' stripped.
         cg = Command()
-        nt = 0
         If cg = "" Then Return
 
 
@@ -1357,7 +1340,6 @@ A0:
         End If
 
         Dim kv As String = Strings.Right(cg, 4)
-        it = System.IO.Path.GetFileName(cg)
 
         ' Matching is on the last four characters, so jpeg and tiff appear without the dot.
         ' Only the listed letter cases are recognized.
@@ -1400,11 +1382,7 @@ A0:
             ChangeFolder("DragDrop", AppState.ImageFolder)
             ' _commandLineImage keeps refresh-on-start from replacing this picture.
             _commandLineImage = True
-            Dim cC As String
-            cC = cg
-            AppState.ImageBitmap = _imageLoader.LoadThumbnail(cC)
-            Dim cD As String
-            cD = cg
+            AppState.ImageBitmap = _imageLoader.LoadThumbnail(cg)
             Dim sp As String
             ' Saved so the next launch shows it first through LoadSavedImage.
             sp = AppState.UserDataFolder & "\SaveCG.png"
@@ -1522,13 +1500,9 @@ A0:
     Public Sub ResolveShortcutTarget(ByVal shortcutPath As String, ByRef targetPath As String, ByRef iconPath As String, ByRef targetExists As Boolean)
         Dim sh As Object = CreateObject("WScript.Shell")
 
-        Dim gp As String
-        gp = shortcutPath
-        Dim it As Object
         Dim sh2 As Object
-        it = sh
 
-        sh2 = it.createshortcut(gp)
+        sh2 = sh.createshortcut(shortcutPath)
         targetPath = CType(sh2.targetpath, String)
         targetExists = False
         If System.IO.File.Exists(targetPath) Then
@@ -1559,7 +1533,6 @@ A0:
 
     Private Sub FindFallbackFolder()
 
-        Dim no As String = ""
     End Sub
 
     ''' <summary>

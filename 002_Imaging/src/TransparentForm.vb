@@ -66,8 +66,6 @@ Public Class TransparentForm
             ' Resize to the bitmap first so the size passed below equals the bitmap's. For
             ' example, an 800×600 bitmap gives an 800×600 window.
             Me.Size = New Size(bmp.Width, bmp.Height)
-            Location = New Point(0, 0)
-            Location = New Point(Me.Left, Me.Top)
             ' The screen position comes from AppState.WorkAreaLeft/WorkAreaTop, not from the form's
             ' own Left/Top.
             Location = New Point(AppState.WorkAreaLeft, AppState.WorkAreaTop)
@@ -109,7 +107,6 @@ Public Class TransparentForm
     ''' redrawn only through SetBitmap.
     ''' </summary>
     Public Sub RedrawFromImage()
-        Dim a As CreateParams = Me.CreateParams
         SetBitmap(AppState.CurrentBitmap)
     End Sub
 
