@@ -243,29 +243,29 @@ Public Class MainForm
         End If
 
         FolderLabel.Text = AppState.ImageFolder
-        Dim Delta As String
-        Dim str() As String = System.IO.Directory.GetFiles(AppState.ImageFolder)
-        If str.Length = 0 Then
+        Dim extension As String
+        Dim files() As String = System.IO.Directory.GetFiles(AppState.ImageFolder)
+        If files.Length = 0 Then
             CreatePlaceholderImage()
             Exit Sub
         End If
 
         ' The array is sized for every file, filled with the matching ones, then trimmed to
-        ' the count. With no matches cr stays -1 and the array becomes empty.
-        ReDim _imageFiles(str.Length - 1)
-        Dim cr As Integer = -1
+        ' the count. With no matches lastIndex stays -1 and the array becomes empty.
+        ReDim _imageFiles(files.Length - 1)
+        Dim lastIndex As Integer = -1
         'フォルダを開く　2013/02/17
-        For Each file As String In str
-            Delta = System.IO.Path.GetExtension(file).ToLower()
+        For Each file As String In files
+            extension = System.IO.Path.GetExtension(file).ToLower()
             ' The compare is lower-cased. Keep these six extensions in step with ChangeFolder
             ' and CountImages.
-            If Delta = ".jpg" Or Delta = ".png" Or Delta = ".bmp" Or Delta = ".tif" Or Delta = ".tiff" Or Delta = ".gif" Then
-                cr += 1
-                _imageFiles(cr) = file
+            If extension = ".jpg" Or extension = ".png" Or extension = ".bmp" Or extension = ".tif" Or extension = ".tiff" Or extension = ".gif" Then
+                lastIndex += 1
+                _imageFiles(lastIndex) = file
             End If
         Next
 
-        ReDim Preserve _imageFiles(cr)
+        ReDim Preserve _imageFiles(lastIndex)
 
     End Sub
 
@@ -679,38 +679,38 @@ Public Class MainForm
 
     Private Sub OnIntervalChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IntervalCombo.SelectedIndexChanged
 
-        Dim sc As String
-        sc = CType(IntervalCombo.SelectedItem, String)
-        Dim s2 As String = Mid(sc, Len(sc), 1)
-        Dim kC As Integer
-        kC = 0
+        Dim itemText As String
+        itemText = CType(IntervalCombo.SelectedItem, String)
+        Dim unit As String = Mid(itemText, Len(itemText), 1)
+        Dim number As Integer
+        number = 0
 
         ' The last character is the unit and is skipped here. Full-width digits are narrowed
         ' before Val. For １２時間 the loop reads 1 and 2, skips 時, and 間 selects hours: 12 * 3600
         ' = 43200 s.
-        For Ic As Integer = 1 To Len(sc) - 1
+        For position As Integer = 1 To Len(itemText) - 1
 
-            Dim ci As String = Mid(sc, Ic, 1)
+            Dim digit As String = Mid(itemText, position, 1)
 
-            If "０" <= ci And ci <= "９" Then
-                ci = StrConv(ci, VbStrConv.Narrow)
-                kC = CType(kC * 10 + Val(ci), Integer)
-            ElseIf "0" <= ci And ci <= "9" Then
-                kC = CType(kC * 10 + Val(ci), Integer)
+            If "０" <= digit And digit <= "９" Then
+                digit = StrConv(digit, VbStrConv.Narrow)
+                number = CType(number * 10 + Val(digit), Integer)
+            ElseIf "0" <= digit And digit <= "9" Then
+                number = CType(number * 10 + Val(digit), Integer)
 
             End If
         Next
         ' An unknown unit leaves ChangeInterval as it was.
-        If s2 = "秒" Then AppState.ChangeInterval = kC
-        If s2 = "分" Then AppState.ChangeInterval = kC * 60
-        If s2 = "間" Then AppState.ChangeInterval = kC * 3600
+        If unit = "秒" Then AppState.ChangeInterval = number
+        If unit = "分" Then AppState.ChangeInterval = number * 60
+        If unit = "間" Then AppState.ChangeInterval = number * 3600
 
         ' Restarts the countdown so the new interval counts from now.
         AppState.CountdownStart = CType(DateDiff(Microsoft.VisualBasic.DateInterval.Second, _baseTime, Now), Integer)
         AppState.ChangeDeadline = AppState.CountdownStart + AppState.ChangeInterval
         If AppState.SoundOn Then My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
-        AppState.IntervalText = sc
+        AppState.IntervalText = itemText
     End Sub
     Private Sub OnShowChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowCheck.CheckedChanged
         AppState.ShowOverlay = ShowCheck.Checked
@@ -765,45 +765,45 @@ Public Class MainForm
     ''' opaque top-left pixel settles it at 255.
     ''' </summary>
     Private Sub MeasureImageAlpha()
-        Dim kt As Integer
-        Dim cz As Color
-        cz = AppState.ImageBitmap.GetPixel(0, 0)
-        If cz.A = 255 Then AppState.ImageAlpha = 255 : Exit Sub
-        kt = 0
+        Dim peak As Integer
+        Dim pixel As Color
+        pixel = AppState.ImageBitmap.GetPixel(0, 0)
+        If pixel.A = 255 Then AppState.ImageAlpha = 255 : Exit Sub
+        peak = 0
         ' When the corner is partly transparent black, only the first 31 pixels of the top row
         ' are sampled, so the picture must be at least 31 pixels wide or GetPixel throws.
-        If cz.R = 0 And cz.G = 0 And cz.B = 0 And cz.A <> 0 Then
+        If pixel.R = 0 And pixel.G = 0 And pixel.B = 0 And pixel.A <> 0 Then
 
-            kt = 0
+            peak = 0
             For ix As Integer = 0 To 30
 
-                cz = AppState.ImageBitmap.GetPixel(ix, 0)
-                If cz.A > kt Then kt = cz.A
+                pixel = AppState.ImageBitmap.GetPixel(ix, 0)
+                If pixel.A > peak Then peak = pixel.A
 
             Next
 
-            AppState.ImageAlpha = kt
+            AppState.ImageAlpha = peak
 
             Exit Sub
         End If
 
-        Dim kw, kh As Integer
-        kw = AppState.ImageBitmap.Width
-        kh = AppState.ImageBitmap.Height
+        Dim imageWidth, imageHeight As Integer
+        imageWidth = AppState.ImageBitmap.Width
+        imageHeight = AppState.ImageBitmap.Height
 
         ' Otherwise one pixel per column is read along the main diagonal, so on 800x600 column
         ' 400 reads row 300. The clamp keeps the row in range. A fully transparent sample
         ' leaves 0, which makes OverlayAlpha 0.
-        For wx As Integer = 0 To kw - 1
-            Dim en As Integer = wx
-            Dim hn As Integer = CType(kh * wx / kw, Integer)
-            If hn >= kh Then hn = kh - 1
+        For column As Integer = 0 To imageWidth - 1
+            Dim x As Integer = column
+            Dim y As Integer = CType(imageHeight * column / imageWidth, Integer)
+            If y >= imageHeight Then y = imageHeight - 1
 
-            cz = AppState.ImageBitmap.GetPixel(en, hn)
-            If cz.A > kt Then kt = cz.A
+            pixel = AppState.ImageBitmap.GetPixel(x, y)
+            If pixel.A > peak Then peak = pixel.A
 
         Next
-        AppState.ImageAlpha = kt
+        AppState.ImageAlpha = peak
 
     End Sub
 
@@ -837,32 +837,32 @@ Public Class MainForm
     Private Sub ChangeFolder(ByVal mode As String, ByVal folderPath As String)
 
         Dim found As Boolean
-        Dim str As String()
-        Dim str2 As String
+        Dim files As String()
+        Dim folder As String
         If mode = "DragDrop" Then
             AppState.IsBusy = True
-            str2 = folderPath
+            folder = folderPath
             ' A dropped or command-line path skips the dialog, and after a failed check it
             ' returns without asking again.
-            GoTo A0
+            GoTo CheckFolder
         End If
-A1:
+AskFolder:
         ' IsBusy keeps CheckWindowState from minimizing the form while the dialog is open.
         AppState.IsBusy = True
         If FolderDialog.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
             AppState.IsBusy = False
             Exit Sub
         End If
-        str2 = Me.FolderDialog.SelectedPath
+        folder = Me.FolderDialog.SelectedPath
 
-A0:
+CheckFolder:
         found = False
-        str = System.IO.Directory.GetFiles(str2)
-        If str.Length <> 0 Then
-            Dim Delta As String
-            For Each file As String In str
-                Delta = System.IO.Path.GetExtension(file).ToLower()
-                If Delta = ".jpg" Or Delta = ".png" Or Delta = ".bmp" Or Delta = ".tif" Or Delta = ".tiff" Or Delta = ".gif" Then found = True
+        files = System.IO.Directory.GetFiles(folder)
+        If files.Length <> 0 Then
+            Dim extension As String
+            For Each file As String In files
+                extension = System.IO.Path.GetExtension(file).ToLower()
+                If extension = ".jpg" Or extension = ".png" Or extension = ".bmp" Or extension = ".tif" Or extension = ".tiff" Or extension = ".gif" Then found = True
             Next
 
         End If
@@ -871,7 +871,7 @@ A0:
             ' From the dialog, a folder without images reopens the dialog until the user picks
             ' one with images or cancels. One image is enough here, unlike the three required
             ' at startup.
-            If mode <> "DragDrop" Then GoTo A1
+            If mode <> "DragDrop" Then GoTo AskFolder
             AppState.IsBusy = False
             Exit Sub
 
@@ -879,7 +879,7 @@ A0:
 
         _usingPlaceholder = False
         AppState.IsBusy = False
-        AppState.ImageFolder = str2
+        AppState.ImageFolder = folder
         LoadFileList()
         ' Set one short of the end so that SelectNextImage wraps to 0 and reshuffles for the
         ' new list.
@@ -1233,47 +1233,47 @@ A0:
     Private Sub OnImageDragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PreviewBox.DragDrop, FolderButton.DragDrop
 
 
-        Dim str As String
-        Dim st, st2 As String
-        Dim sh3, sh4 As String
-        Dim mj1 As Boolean
-        sh3 = ""
-        ' Only the first dropped item is used, and st ends up equal to that path.
+        Dim extension As String
+        Dim droppedPath, droppedLine As String
+        Dim linkTarget, iconPath As String
+        Dim targetExists As Boolean
+        linkTarget = ""
+        ' Only the first dropped item is used, and droppedPath ends up equal to that path.
         Dim FileList() As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
         If FileList Is Nothing OrElse FileList.Length = 0 Then Exit Sub
-        st2 = FileList(0) & ControlChars.NewLine
-        st = Mid(st2, 1, Len(st2) - 2)
+        droppedLine = FileList(0) & ControlChars.NewLine
+        droppedPath = Mid(droppedLine, 1, Len(droppedLine) - 2)
 
-        Dim sh1 As String = st
-        If System.IO.Path.GetExtension(sh1).ToLower() = ".lnk" Then
+        Dim target As String = droppedPath
+        If System.IO.Path.GetExtension(target).ToLower() = ".lnk" Then
             ' A shortcut is followed to its target. A file, whether dropped directly or
             ' reached through a shortcut, contributes its folder.
-            ResolveShortcutTarget(sh1, sh3, sh4, mj1)
+            ResolveShortcutTarget(target, linkTarget, iconPath, targetExists)
 
-            If System.IO.File.Exists(sh3) Then
-                sh1 = sh3
+            If System.IO.File.Exists(linkTarget) Then
+                target = linkTarget
 
-            ElseIf System.IO.Directory.Exists(sh3) Then
-                sh1 = sh3
+            ElseIf System.IO.Directory.Exists(linkTarget) Then
+                target = linkTarget
 
             End If
         End If
 
-        If System.IO.File.Exists(sh1) Then
-            sh1 = System.IO.Path.GetDirectoryName(sh1)
+        If System.IO.File.Exists(target) Then
+            target = System.IO.Path.GetDirectoryName(target)
         End If
 
-        ChangeFolder("DragDrop", sh1)
+        ChangeFolder("DragDrop", target)
         ' Back to the dropped path itself: a dropped image, but not a shortcut to one, is
         ' shown at once in place of the folder's first picture.
-        sh1 = st
+        target = droppedPath
 
-        If System.IO.Directory.Exists(sh1) Then Exit Sub
-        str = System.IO.Path.GetExtension(sh1).ToLower()
-        If str = ".jpg" Or str = ".png" Or str = ".bmp" Or str = ".tif" Or str = ".tiff" Or str = ".gif" Then
+        If System.IO.Directory.Exists(target) Then Exit Sub
+        extension = System.IO.Path.GetExtension(target).ToLower()
+        If extension = ".jpg" Or extension = ".png" Or extension = ".bmp" Or extension = ".tif" Or extension = ".tiff" Or extension = ".gif" Then
 
 
-            AppState.ImageBitmap = _imageLoader.LoadThumbnail(sh1)
+            AppState.ImageBitmap = _imageLoader.LoadThumbnail(target)
             RefreshDisplay()
         End If
 
@@ -1297,35 +1297,35 @@ A0:
         Dim isImage As Boolean
 
         '2013/05/22追加
-        Dim cg As String
+        Dim argument As String
 
         ' Command() returns the raw argument text, and one pair of surrounding quotes is
         ' stripped.
-        cg = Command()
-        If cg = "" Then Return
+        argument = Command()
+        If argument = "" Then Return
 
 
-        Dim gN As String = Mid(cg, 1, 1)
+        Dim edgeChar As String = Mid(argument, 1, 1)
 
-        If gN = Chr(34) Then cg = Mid(cg, 2, Len(cg) - 1)
-        gN = Strings.Right(cg, 1)
+        If edgeChar = Chr(34) Then argument = Mid(argument, 2, Len(argument) - 1)
+        edgeChar = Strings.Right(argument, 1)
 
-        If gN = Chr(34) Then cg = Strings.Left(cg, Len(cg) - 1)
+        If edgeChar = Chr(34) Then argument = Strings.Left(argument, Len(argument) - 1)
 
-        If System.IO.Path.GetExtension(cg).ToLower() = ".lnk" Then
-            Dim sh3, sh4 As String
-            Dim mj1 As Boolean
-            sh3 = ""
-            sh4 = ""
-            ResolveShortcutTarget(cg, sh3, sh4, mj1)
-            cg = sh3
+        If System.IO.Path.GetExtension(argument).ToLower() = ".lnk" Then
+            Dim linkTarget, iconPath As String
+            Dim targetExists As Boolean
+            linkTarget = ""
+            iconPath = ""
+            ResolveShortcutTarget(argument, linkTarget, iconPath, targetExists)
+            argument = linkTarget
         End If
 
-        If System.IO.Directory.Exists(cg) Then
+        If System.IO.Directory.Exists(argument) Then
 
 
             Dim firstImage As String
-            firstImage = FindFirstImage(cg)
+            firstImage = FindFirstImage(argument)
             If firstImage = "×" Then
                 ' ExitTimer ends the process 3 s after it is enabled, which closes the
                 ' message unattended. The End below runs if the user dismisses the message
@@ -1334,16 +1334,16 @@ A0:
                 MsgBox("フォルダ内に画像を見つけられませんでした")
                 End
             End If
-            AppState.ImageFolder = cg
-            cg = firstImage
+            AppState.ImageFolder = argument
+            argument = firstImage
             FolderLabel.Text = AppState.ImageFolder
         End If
 
-        Dim kv As String = Strings.Right(cg, 4)
+        Dim lastFour As String = Strings.Right(argument, 4)
 
         ' Matching is on the last four characters, so jpeg and tiff appear without the dot.
         ' Only the listed letter cases are recognized.
-        Select Case kv
+        Select Case lastFour
             Case ".bmp", ".Bmp", ".BMP"
 
                 isImage = True
@@ -1376,13 +1376,13 @@ A0:
         End Select
 
         If isImage Then
-            AppState.ImageFolder = System.IO.Path.GetDirectoryName(cg)
+            AppState.ImageFolder = System.IO.Path.GetDirectoryName(argument)
             ' ChangeFolder loads the list and selects a picture first, so the argument's
             ' picture set next is not replaced.
             ChangeFolder("DragDrop", AppState.ImageFolder)
             ' _commandLineImage keeps refresh-on-start from replacing this picture.
             _commandLineImage = True
-            AppState.ImageBitmap = _imageLoader.LoadThumbnail(cg)
+            AppState.ImageBitmap = _imageLoader.LoadThumbnail(argument)
             Dim sp As String
             ' Saved so the next launch shows it first through LoadSavedImage.
             sp = AppState.UserDataFolder & "\SaveCG.png"
@@ -1456,27 +1456,27 @@ A0:
     ''' into AppState.OsName, and XP ends the program.
     ''' </summary>
     Private Sub CheckOsVersion()
-        Dim w1, w2 As Integer
-        Dim gW As String
+        Dim major, minor As Integer
+        Dim versionName As String
 
-        gW = My.Computer.Info.OSVersion
-        w1 = CType(Mid(gW, 1, 1), Integer)
-        w2 = CInt(Val(Mid(gW, 3, 1)))
-        gW = "不明"
-        If w1 = 5 Then
-            gW = "XP"
+        versionName = My.Computer.Info.OSVersion
+        major = CType(Mid(versionName, 1, 1), Integer)
+        minor = CInt(Val(Mid(versionName, 3, 1)))
+        versionName = "不明"
+        If major = 5 Then
+            versionName = "XP"
         End If
-        If w1 = 6 And w2 = 0 Then
-            gW = "Vista"
+        If major = 6 And minor = 0 Then
+            versionName = "Vista"
         End If
-        If w1 = 6 And w2 = 1 Then
-            gW = "Windows7"
+        If major = 6 And minor = 1 Then
+            versionName = "Windows7"
         End If
-        If w1 = 6 And w2 = 2 Then
-            gW = "Windows8"
+        If major = 6 And minor = 2 Then
+            versionName = "Windows8"
         End If
 
-        AppState.OsName = gW
+        AppState.OsName = versionName
         If AppState.OsName = "XP" Then
 
             ExitTimer.Enabled = True
@@ -1498,12 +1498,12 @@ A0:
     ''' whether the target is an existing file or folder.
     ''' </summary>
     Public Sub ResolveShortcutTarget(ByVal shortcutPath As String, ByRef targetPath As String, ByRef iconPath As String, ByRef targetExists As Boolean)
-        Dim sh As Object = CreateObject("WScript.Shell")
+        Dim shell As Object = CreateObject("WScript.Shell")
 
-        Dim sh2 As Object
+        Dim shortcut As Object
 
-        sh2 = sh.createshortcut(shortcutPath)
-        targetPath = CType(sh2.targetpath, String)
+        shortcut = shell.createshortcut(shortcutPath)
+        targetPath = CType(shortcut.targetpath, String)
         targetExists = False
         If System.IO.File.Exists(targetPath) Then
             targetExists = True
@@ -1513,21 +1513,21 @@ A0:
         End If
 
 
-        iconPath = sh2.Iconlocation.ToString
-        Dim gO As String
-        gO = sh2.Iconlocation.ToString()
-        Dim cX As Integer
-        cX = Len(gO)
+        iconPath = shortcut.Iconlocation.ToString
+        Dim iconText As String
+        iconText = shortcut.Iconlocation.ToString()
+        Dim nameLength As Integer
+        nameLength = Len(iconText)
         ' Cuts the icon index after the last comma, so C:\x\app.exe,0 gives C:\x\app.exe. With
-        ' no comma the string is kept whole. Setting eval to 1 ends the backward scan.
-        For eval As Integer = Len(gO) To 1 Step -1
-            If Mid(gO, eval, 1) = "," Then
-                cX = eval - 1
-                eval = 1
+        ' no comma the string is kept whole. Setting position to 1 ends the backward scan.
+        For position As Integer = Len(iconText) To 1 Step -1
+            If Mid(iconText, position, 1) = "," Then
+                nameLength = position - 1
+                position = 1
             End If
         Next
-        gO = Mid(gO, 1, cX)
-        iconPath = gO
+        iconText = Mid(iconText, 1, nameLength)
+        iconPath = iconText
 
     End Sub
 
@@ -1540,7 +1540,7 @@ A0:
     ''' missing or empty folder.
     ''' </summary>
     Private Function CountImages(ByVal folder As String) As Integer
-        Dim gO As String
+        Dim extension As String
         _imageCount = 0
         If Not (System.IO.Directory.Exists(folder)) Then
             _imageCount = 0
@@ -1554,8 +1554,8 @@ A0:
         End If
         For Each file As String In files
 
-            gO = System.IO.Path.GetExtension(file).ToLower()
-            If gO = ".jpg" Or gO = ".png" Or gO = ".bmp" Or gO = ".gif" Or gO = ".tif" Or gO = ".tiff" Then _imageCount += 1
+            extension = System.IO.Path.GetExtension(file).ToLower()
+            If extension = ".jpg" Or extension = ".png" Or extension = ".bmp" Or extension = ".gif" Or extension = ".tif" Or extension = ".tiff" Then _imageCount += 1
         Next
 
         Return _imageCount
