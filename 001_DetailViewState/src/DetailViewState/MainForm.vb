@@ -337,7 +337,7 @@ Namespace DetailViewState
                 ElseIf i > 163 AndAlso columnName.ToString = _columnNames(i - 8) Then
                     i = i - 9
                     isLastColumn = True
-                ElseIf SharedState.LastMessage = "Windows8.1" And i < 400 Then
+                ElseIf SharedState.WindowsVersion = "Windows8.1" And i < 400 Then
                 ElseIf i < 400 Then
                 ElseIf columnName <> "" Then
                     lastIndex = i
@@ -445,7 +445,7 @@ Namespace DetailViewState
         End Sub
 
         Private Sub DetectWindowsVersion()
-            SharedState.IsLoaded = False
+            SharedState.IsWindowsXP = False
             Dim majorVersion, minorVersion As Integer
             Dim versionName As String
             Dim osVersion As String = My.Computer.Info.OSVersion
@@ -454,7 +454,7 @@ Namespace DetailViewState
             versionName = "不明"
             If majorVersion = 5 Then
                 versionName = "XP"
-                SharedState.IsLoaded = True
+                SharedState.IsWindowsXP = True
             End If
             If majorVersion = 6 And minorVersion = 0 Then
                 versionName = "Vista"
@@ -465,7 +465,7 @@ Namespace DetailViewState
             If majorVersion = 6 And minorVersion = 2 Then
                 versionName = "Windows8"
             End If
-            SharedState.LastMessage = versionName
+            SharedState.WindowsVersion = versionName
             Dim fullName As String = My.Computer.Info.OSFullName
             Dim i As Integer
             Dim character As String
@@ -475,7 +475,7 @@ Namespace DetailViewState
                     If i + Len("Windows 8.1") < Len(fullName) Then
                         character = Mid(fullName, i, Len("Windows 8.1"))
                         If character.ToLower = "Windows 8.1".ToLower Then
-                            SharedState.LastMessage = "Windows8.1"
+                            SharedState.WindowsVersion = "Windows8.1"
                         End If
                     End If
                 End If
@@ -606,7 +606,7 @@ Namespace DetailViewState
                     versionName = versionWord
                 End If
             End If
-            SharedState.LastMessage = versionName
+            SharedState.WindowsVersion = versionName
             ' XP is refused, and the program ends here during Load.
             If versionName = "XP" Then
                 MsgBox("このソフトはＸＰでは動きません ")
@@ -859,11 +859,11 @@ Namespace DetailViewState
                 Exit Sub
             End If
 
-            Call SetRow(index, "フレーム数", Int(SharedState.SavedLayout.Index) & " 枚")
-            Call SetRow(index, "フレーム率", SharedState.SavedLayout.Label)
-            Call SetRow(index, "平均フレーム間隔", Int(SharedState.SavedLayout.Tag) & " ミリ秒")
+            Call SetRow(index, "フレーム数", Int(SharedState.FrameInfo.FrameCount) & " 枚")
+            Call SetRow(index, "フレーム率", SharedState.FrameInfo.FrameRateText)
+            Call SetRow(index, "平均フレーム間隔", Int(SharedState.FrameInfo.AverageDelay) & " ミリ秒")
             ' The total ms is divided by 1000, so 1,500 ms shows as 1.5 秒.
-            Call SetRow(index, "再生時間", Int(SharedState.SavedLayout.Flags) / 1000 & " 秒")
+            Call SetRow(index, "再生時間", Int(SharedState.FrameInfo.TotalDelay) / 1000 & " 秒")
         End Sub
 #End Region
 
@@ -1651,7 +1651,7 @@ Namespace DetailViewState
 #Region "フレーム数を取得する"
         ''' <summary>
         ''' For images with two or more frames in their first frame dimension, this sets _hasFrames
-        ''' and stores the frame figures in SharedState.SavedLayout. With 0 or 1 frame, _hasFrames
+        ''' and stores the frame figures in SharedState.FrameInfo. With 0 or 1 frame, _hasFrames
         ''' stays False.
         ''' </summary>
         Private Sub ReadFrameInfo(ByVal sourceImage As Object)
@@ -1696,13 +1696,12 @@ Namespace DetailViewState
                 End Try
             Next
             sourceImage.SelectActiveFrame(dimension, 0)   ' the preview is drawn from the first frame again
-            ' Index holds the frame count, Flags the total ms, Tag the average ms and Label the
-            ' rate text. Example: 10 frames over 1,000 ms give 100 ms each and Int(10 / 1000 *
-            ' 1000) = 10 frames per second.
-            SharedState.SavedLayout.Index = frameCount
-            SharedState.SavedLayout.Flags = totalDelay
-            SharedState.SavedLayout.Tag = totalDelay / frameCount
-            SharedState.SavedLayout.Label = Int(frameCount / totalDelay * 1000) & " フレーム/秒"
+            ' Example: 10 frames over 1,000 ms give 100 ms each and Int(10 / 1000 * 1000) = 10
+            ' frames per second.
+            SharedState.FrameInfo.FrameCount = frameCount
+            SharedState.FrameInfo.TotalDelay = totalDelay
+            SharedState.FrameInfo.AverageDelay = totalDelay / frameCount
+            SharedState.FrameInfo.FrameRateText = Int(frameCount / totalDelay * 1000) & " フレーム/秒"
             _hasFrames = True
         End Sub
 #End Region

@@ -2,10 +2,10 @@ Namespace DetailViewState
 Module SharedState
 
     Public Structure RecordEntry
-        Dim Index As Integer
-        Dim Flags As Long
-        Dim Tag As Integer
-        Dim Label As String
+        Dim FrameCount As Integer
+        Dim TotalDelay As Long
+        Dim AverageDelay As Integer
+        Dim FrameRateText As String
     End Structure
 
     ''' <summary>
@@ -13,8 +13,8 @@ Module SharedState
     ''' </summary>
     Public BitFlags(1024) As Boolean
 
-    Public LastMessage As String
-    Public IsLoaded As Boolean
+    Public WindowsVersion As String
+    Public IsWindowsXP As Boolean
 
     Public ListFont As Font
 
@@ -23,7 +23,7 @@ Module SharedState
     Public WindowLeft As Integer
     Public WindowTop As Integer
 
-    Public SavedLayout As RecordEntry
+    Public FrameInfo As RecordEntry
 
 End Module
 End Namespace
