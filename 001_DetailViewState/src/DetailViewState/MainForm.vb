@@ -120,8 +120,8 @@ Namespace DetailViewState
             'フォームの大きさを取得する
             _designWidth = Me.ClientSize.Width
             _designHeight = Me.ClientSize.Height
-            _designWidth = 313
-            _designHeight = 296
+            _designWidth = _baseWidth
+            _designHeight = _baseHeight
 
             _baseClientHeight = _designHeight ''フォームの大きさを取得
 
@@ -2288,7 +2288,7 @@ Namespace DetailViewState
             Dim measureBitmap As Bitmap
             Dim measureGraphics As Graphics
 
-            Me.ClientSize = New Size(313 * _uiScale, 296 * _uiScale)
+            Me.ClientSize = New Size(_baseWidth * _uiScale, _baseHeight * _uiScale)
 
             smallFont = New Font(DefaultFont.Name, 9 * SharedState.ScaleFactor * _uiScale)
             menuFont = New Font(DefaultFont.Name, 12 * SharedState.ScaleFactor * _uiScale)
