@@ -82,41 +82,40 @@ Public Class MainForm2
     Private Sub MainForm2_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                   Handles MyBase.Resize
 
-        Dim h As Integer
+        Dim widthChange As Integer
 
         ' Static guard: setting ClientSize below raises Resize again, and without the guard the
         ' handler would re-enter itself.
-        Static i As Boolean
-        Dim j As Integer
-        Dim k As Integer
+        Static isResizing As Boolean
+        Dim newWidth As Integer
+        Dim newHeight As Integer
 
-        Dim w As Integer
-        Dim w1 As Integer
-        Dim w2 As Integer
+        Dim heightChange As Integer
+        Dim clientWidth As Integer
+        Dim clientHeight As Integer
 
         If _isLoading = True Then Return         '読込中?
 
-        If i = True Then Return
-        i = True
+        If isResizing = True Then Return
+        isResizing = True
 
-        w1 = ClientSize.Width
-        w2 = ClientSize.Height
-        ' h holds the width change and w the height change since ResizeBegin.
-        h = Math.Abs(w1 - _lastClientWidth)
-        w = Math.Abs(w2 - _lastClientHeight)
+        clientWidth = ClientSize.Width
+        clientHeight = ClientSize.Height
+        widthChange = Math.Abs(clientWidth - _lastClientWidth)
+        heightChange = Math.Abs(clientHeight - _lastClientHeight)
         ' Whichever side was dragged further drives the other, and ties go to the width. For
         ' example, aspect 16:9 dragged to a width of 320 gives 320 x 180.
-        If h >= w Then
-            j = _aspectWidth / _aspectWidth * w1
-            k = _aspectHeight / _aspectWidth * w1
+        If widthChange >= heightChange Then
+            newWidth = _aspectWidth / _aspectWidth * clientWidth
+            newHeight = _aspectHeight / _aspectWidth * clientWidth
         Else
-            j = _aspectWidth / _aspectHeight * w2
-            k = _aspectHeight / _aspectHeight * w2
+            newWidth = _aspectWidth / _aspectHeight * clientHeight
+            newHeight = _aspectHeight / _aspectHeight * clientHeight
         End If
 
-        PictureBox1.Size = New Size(j, k)
-        ClientSize = New Size(j, k)
-        i = False
+        PictureBox1.Size = New Size(newWidth, newHeight)
+        ClientSize = New Size(newWidth, newHeight)
+        isResizing = False
     End Sub
     Private Sub MainForm2_ResizeBegin(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                  Handles Me.ResizeBegin
