@@ -135,7 +135,6 @@ Namespace DetailViewState
             System.Threading.Thread.Sleep(200)
 
             Dim screenBounds As Rectangle = My.Computer.Screen.Bounds
-            Dim heightRatio As Single = screenBounds.Height / 800
 
             ' Half the screen height divided by the client height: a 1080 px screen and a 296 px
             ' client give about 1.82.
@@ -176,7 +175,6 @@ Namespace DetailViewState
             Me.Show()
             Me.Width = _originalWidth * _uiScale
             Me.Height = _originalHeight * _uiScale
-            Dim workingArea As Rectangle = My.Computer.Screen.WorkingArea
 
             Me.Size = New Size(_originalWidth * _uiScale, _originalHeight * _uiScale)
 
@@ -208,7 +206,6 @@ Namespace DetailViewState
             Dim folder As Shell32.Folder
             Dim shell As Shell32.Shell
             Dim folderId As Long
-            Dim folderConstant As Shell32.ShellSpecialFolderConstants = Shell32.ShellSpecialFolderConstants.ssfWINDOWS
             folderId = Shell32.ShellSpecialFolderConstants.ssfWINDOWS
             shell = New Shell32.Shell
             folder = shell.NameSpace(folderId)
@@ -247,7 +244,6 @@ Namespace DetailViewState
             Dim folder As Shell32.Folder
             Dim shell As Shell32.Shell
             Dim folderId As Long
-            Dim folderConstant As Shell32.ShellSpecialFolderConstants = Shell32.ShellSpecialFolderConstants.ssfWINDOWS
             folderId = Shell32.ShellSpecialFolderConstants.ssfWINDOWS
             shell = New Shell32.Shell
             folder = shell.NameSpace(System.Windows.Forms.Application.StartupPath) 'Form1がみているフォルダ のオブジェクトを取得
@@ -1005,15 +1001,12 @@ Namespace DetailViewState
         Private Sub CalculateColumnWidths()
             Dim measureBitmap As Bitmap
             Dim measureGraphics As Graphics
-            Dim nameSize, secondSize, thirdSize As SizeF
-            Dim widestIndex, widestName, widestValue As String
+            Dim nameSize As SizeF
             Dim nameFont As New Font("HG明朝E", _lineHeight)
             nameFont = DefaultFont
             nameFont = New Font(_listFontName, 9 * SharedState.ScaleFactor * _uiScale)
 
             nameSize = Nothing
-            secondSize = Nothing
-            thirdSize = Nothing
             measureBitmap = New Bitmap(1000, 100)
             measureGraphics = Graphics.FromImage(measureBitmap)
 
@@ -1025,16 +1018,12 @@ Namespace DetailViewState
                     nameSize = measureGraphics.MeasureString(_columnNames(i), nameFont)
                     If _nameColumnWidth <= nameSize.Width Then
                         _nameColumnWidth = nameSize.Width
-                        widestIndex = CStr(i)
-                        widestName = _columnNames(i)
-                        widestValue = _columnValues(i)
                     End If
                 End If
             Next
 
             Dim valueFont As New Font(DefaultFont.Name, 9 * SharedState.ScaleFactor * _uiScale)
 
-            Dim longestIndex As Integer = 0
             Dim longestLength As Integer = 0
             Dim longestValue As String
             Dim j As Integer
@@ -1042,7 +1031,6 @@ Namespace DetailViewState
             For j = 0 To _columnValues.Length - 1
                 If longestLength < Len(_columnValues(j)) Then
                     longestLength = Len(_columnValues(j))
-                    longestIndex = j
                     longestValue = _columnValues(j)
                 End If
             Next
@@ -1222,10 +1210,8 @@ Namespace DetailViewState
             _ratingRow = -1
             Dim i As Integer
             Dim rowName, rowValue As String
-            Dim shadeOffset As Integer
             Dim rowTop As Integer
             For i = 0 To _visibleRows - 1
-                shadeOffset = (0 - _scrollX) * _lineHeight
                 rowTop = i * (_lineHeight + 3 + 3) ''1行の高さ
                 If 0 <= i + _topRow And i + _topRow <= _rowNames.Length - 1 Then
                     rowName = _rowNames(i + _topRow)
@@ -1293,7 +1279,6 @@ Namespace DetailViewState
             Dim linePen As Pen
             Dim stripeBrush, selectBrush As SolidBrush
             For i = 0 To _visibleRows - 1
-                shadeOffset = (0 - _scrollX) * _lineHeight
                 rowTop = i * (_lineHeight + 3 + 3) ''1行の高さ
 
                 If 0 <= i + _topRow And i + _topRow <= _rowNames.Length - 1 Then
@@ -1599,8 +1584,6 @@ Namespace DetailViewState
             Try
                 sourceBitmap = System.Drawing.Bitmap.FromFile(imagePath)
                 previewBitmap = New Bitmap(sourceBitmap.Width, sourceBitmap.Height)
-                Dim sourceWidth As Integer
-                sourceWidth = sourceBitmap.Width
             Catch ex As Exception
                 ' Either bitmap may still be Nothing when FromFile failed, hence the separate Try
                 ' around each Dispose.
@@ -1661,7 +1644,7 @@ Namespace DetailViewState
             Dim frameTotal, propertyItems As Object
             Dim totalDelay, frameIndex, valueIndex As Integer
             Dim lowByte, highByte As Object
-            Dim frameDelay, errorCode As Integer
+            Dim frameDelay As Integer
 
             dimension = New System.Drawing.Imaging.FrameDimension(sourceImage.FrameDimensionsList(0))
             frameCount = sourceImage.GetFrameCount(dimension)
@@ -1692,7 +1675,6 @@ Namespace DetailViewState
                     End If
                     totalDelay = totalDelay + frameDelay
                 Catch ex As Exception
-                    errorCode = 0
                 End Try
             Next
             sourceImage.SelectActiveFrame(dimension, 0)   ' the preview is drawn from the first frame again
@@ -1822,9 +1804,7 @@ Namespace DetailViewState
         Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
             Dim heightDelta As Integer
             Dim clientWidth As Integer
-            Dim formHeight As Integer
             clientWidth = Me.ClientSize.Width 'フォームの幅を取得
-            formHeight = Me.Height
             ImagePreview.Width = clientWidth ''幅を設定
             PreviewScrollBar.Width = clientWidth
             If _isInitializing = True Then Exit Sub
@@ -1835,12 +1815,9 @@ Namespace DetailViewState
         End Sub
 
         Public Sub ReadShortcutTarget(ByVal shortcutPath As String, ByRef linkTarget As String, ByRef targetExists As Boolean)
-            Dim shortcutFile As String
             Dim shell As Object = CreateObject("WScript.Shell")
             Dim shortcut, targetPath As Object
-            Dim pathCopy As String = shortcutPath
-            shortcutFile = pathCopy
-            shortcut = shell.createshortcut(shortcutFile)
+            shortcut = shell.createshortcut(shortcutPath)
             targetPath = shortcut.targetpath
             linkTarget = targetPath
             targetExists = False
@@ -1857,16 +1834,14 @@ Namespace DetailViewState
         ''' field is reset and the working folder becomes the shortcut's own folder.
         ''' </summary>
         Public Sub ReadShortcutDetails(ByVal shortcutPath As String, ByRef linkTarget As String, ByRef iconLocation As String, ByRef targetExists As Boolean)
-            Dim iconText, shortcutFile As String
+            Dim iconText As String
             Dim commaIndex As Integer
             Dim shell As Object = CreateObject("WScript.Shell")
             Dim shortcut As Object
             Dim target As String
-            Dim pathCopy As String = shortcutPath
-            shortcutFile = pathCopy
             Dim i As Integer
 
-            shortcut = shell.createshortcut(shortcutFile)
+            shortcut = shell.createshortcut(shortcutPath)
             Try
                 target = shortcut.targetpath
                 linkTarget = target
@@ -2283,7 +2258,7 @@ Namespace DetailViewState
 
             Dim smallFont As Font
             Dim menuFont As Font
-            Dim clientWidth, formHeight As Integer
+            Dim clientWidth As Integer
             Dim markSize As SizeF
             Dim measureBitmap As Bitmap
             Dim measureGraphics As Graphics
@@ -2353,7 +2328,6 @@ Namespace DetailViewState
             _lineHeight = 12 * _uiScale
 
             clientWidth = ClientSize.Width 'フォームの幅を取得
-            formHeight = Me.Height
             ImagePreview.Width = clientWidth ''幅を設定
             PreviewScrollBar.Width = clientWidth
 
@@ -2565,9 +2539,6 @@ Namespace DetailViewState
             If _originalHeight * _uiScale > _maxClientHeight Then
                 _uiScale = _maxClientHeight / _originalHeight
             End If
-
-            Dim scaledWidth As Integer = _originalWidth * _uiScale
-            Dim scaledHeight As Integer = _originalHeight * _uiScale
 
             _isLayouting = False
         End Sub

@@ -44,7 +44,6 @@ Public Class WaitForm
     End Sub
 
     Private Sub CreateStripeImage()
-        Dim cl As Integer
         Dim i As Integer
         Dim j As Integer
 
@@ -56,17 +55,9 @@ Public Class WaitForm
         Dim g As Graphics = Graphics.FromImage(_stripeImage)
         Dim k As Integer
         Dim l As Integer
-        Dim k0 As Integer
-        Dim l0 As Integer
 
         k = PictureBox1.Height + 1 * 4
         l = PictureBox1.Width + 1 * 4
-
-        k0 = 0
-        l0 = 25 * 3.6 * 1
-        cl = 180
-
-        cl0 = Color.Red
 
         ' 2 px pen at a step of 2 leaves no gaps. Each colour is drawn four times, l apart, across
         ' the bitmap.
@@ -133,7 +124,6 @@ Public Class WaitForm
         Dim g As Graphics
         Dim w2 As SizeF
         Dim w As Single
-        Dim hm As Single
         Dim hn As Single
 
         img2 = New Bitmap(96, 96)
@@ -145,7 +135,6 @@ Public Class WaitForm
         End Using
         g.Dispose()
         img2.Dispose()
-        hm = 312.7084 / 2
         hn = 156.35416
         w = w2.Width
         SharedState.ScaleFactor = hn / w
@@ -161,11 +150,6 @@ Public Class WaitForm
 
         ' Designer size 284x62 times _scale. For example, 1.5 gives 426x93.
         ClientSize = New Size(CInt(284.0F * _scale), CInt(62.0F * _scale))
-
-        Dim fnt As Font = New Font( _
-            Windows.Forms.Control.DefaultFont.Name, _
-            9 * SharedState.ScaleFactor * _scale)
-        fnt.Dispose()
 
         Label1.Font = New Font("MS UI Gothic", 20 * SharedState.ScaleFactor * _scale, FontStyle.Regular, GraphicsUnit.Point, CType((128), Byte))
         Me.Label1.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
