@@ -44,36 +44,36 @@ Public Class WaitForm
     End Sub
 
     Private Sub CreateStripeImage()
-        Dim i As Integer
+        Dim colorIndex As Integer
         Dim j As Integer
 
-        Dim cl0 As Color
+        Dim stripeColor As Color
 
         ' Three box widths plus 4. For example, 248x48 gives a 748x52 bitmap.
         _stripeImage = New Bitmap(PictureBox1.Width * 3 + 1 * 4, PictureBox1.Height + 1 * 4)
 
         Dim g As Graphics = Graphics.FromImage(_stripeImage)
-        Dim k As Integer
-        Dim l As Integer
+        Dim stripeHeight As Integer
+        Dim repeatWidth As Integer
 
-        k = PictureBox1.Height + 1 * 4
-        l = PictureBox1.Width + 1 * 4
+        stripeHeight = PictureBox1.Height + 1 * 4
+        repeatWidth = PictureBox1.Width + 1 * 4
 
-        ' 2 px pen at a step of 2 leaves no gaps. Each colour is drawn four times, l apart, across
-        ' the bitmap.
-        For j = -k To PictureBox1.Width * 1 Step 2
+        ' 2 px pen at a step of 2 leaves no gaps. Each colour is drawn four times, repeatWidth
+        ' apart, across the bitmap.
+        For j = -stripeHeight To PictureBox1.Width * 1 Step 2
             ' The Integer result is 0..12, and 8..12 fold to 1..5, so the index stays within the
             ' eight colours.
-            i = Rnd() * 12       'RND
-            If i > 7 Then
-                i = i - 7
+            colorIndex = Rnd() * 12       'RND
+            If colorIndex > 7 Then
+                colorIndex = colorIndex - 7
             End If
-            cl0 = _stripeColors(i)
-            Using p As New Pen(cl0, 2)
-                g.DrawLine(p, j - l, 0, j + k - l, k)
-                g.DrawLine(p, j, 0, j + k, k)
-                g.DrawLine(p, j + l, 0, j + k + l, k)
-                g.DrawLine(p, j + l * 2, 0, j + k + l * 2, k)
+            stripeColor = _stripeColors(colorIndex)
+            Using p As New Pen(stripeColor, 2)
+                g.DrawLine(p, j - repeatWidth, 0, j + stripeHeight - repeatWidth, stripeHeight)
+                g.DrawLine(p, j, 0, j + stripeHeight, stripeHeight)
+                g.DrawLine(p, j + repeatWidth, 0, j + stripeHeight + repeatWidth, stripeHeight)
+                g.DrawLine(p, j + repeatWidth * 2, 0, j + stripeHeight + repeatWidth * 2, stripeHeight)
             End Using
         Next
         g.Dispose()
@@ -92,13 +92,13 @@ Public Class WaitForm
 
         Static frameCount As Integer = 0
 
-        Dim w0 As Integer
+        Dim boxWidth As Integer
 
         ' Offset advances 1 px every fourth repaint.
         frameCount = (frameCount + 1) Mod 4
-        w0 = PictureBox1.Width
+        boxWidth = PictureBox1.Width
         ' Initializer runs only on the first paint, so later width changes do not reset it.
-        Static offsetX As Integer = -w0
+        Static offsetX As Integer = -boxWidth
 
         If frameCount = 0 Then
             offsetX = offsetX + 1
@@ -106,7 +106,7 @@ Public Class WaitForm
                 offsetX = 0
             End If
         End If
-        e.Graphics.DrawImage(_stripeImage, offsetX - w0, 0, _stripeImage.Width, _stripeImage.Height)
+        e.Graphics.DrawImage(_stripeImage, offsetX - boxWidth, 0, _stripeImage.Width, _stripeImage.Height)
         e.Graphics.DrawString(CStr(offsetX), Windows.Forms.Control.DefaultFont, Brushes.Red, 5, 5)
     End Sub
 
@@ -120,26 +120,26 @@ Public Class WaitForm
     End Sub
 
     Private Sub CalculateFontRatio()
-        Dim img2 As Bitmap
+        Dim measureBitmap As Bitmap
         Dim g As Graphics
-        Dim w2 As SizeF
-        Dim w As Single
-        Dim hn As Single
+        Dim markSize As SizeF
+        Dim fontSize As Single
+        Dim referenceWidth As Single
 
-        img2 = New Bitmap(96, 96)
-        g = Graphics.FromImage(img2)
-        ' ScaleFactor is the reference width hn divided by this system's measured glyph width.
+        measureBitmap = New Bitmap(96, 96)
+        g = Graphics.FromImage(measureBitmap)
+        ' ScaleFactor is referenceWidth divided by this system's measured glyph width.
         ' ListFont scales the default font by it: 9pt at 0.9 gives 8.1pt.
         Using measureFont As New Font(" ", 80)
-            w2 = g.MeasureString("■", measureFont)
+            markSize = g.MeasureString("■", measureFont)
         End Using
         g.Dispose()
-        img2.Dispose()
-        hn = 156.35416
-        w = w2.Width
-        SharedState.ScaleFactor = hn / w
-        w = Windows.Forms.Control.DefaultFont.Size * SharedState.ScaleFactor
-        SharedState.ListFont = New Font(Windows.Forms.Control.DefaultFont.Name, w)
+        measureBitmap.Dispose()
+        referenceWidth = 156.35416
+        fontSize = markSize.Width
+        SharedState.ScaleFactor = referenceWidth / fontSize
+        fontSize = Windows.Forms.Control.DefaultFont.Size * SharedState.ScaleFactor
+        SharedState.ListFont = New Font(Windows.Forms.Control.DefaultFont.Name, fontSize)
 
     End Sub
 
