@@ -7,7 +7,7 @@ Namespace DetailViewState
     Public Class MainForm
 #Region "変数の定義"
         Private _shell As New Shell32.ShellClass
-        Public _infoReader As New DetailViewSettings
+        Public _settings As New DetailViewSettings
 
         Private _shellDetails(1, 500) As Object
         ''' <summary>
@@ -111,7 +111,7 @@ Namespace DetailViewState
             End If
             Call GetWindowsVersionName()
 
-            _infoReader.SaveWindowPosition()
+            _settings.SaveWindowPosition()
             Me.Hide()
 
             '表示倍率を取得する
@@ -145,8 +145,8 @@ Namespace DetailViewState
             IconPreview.BackColor = Color.Black
 
             '全てのプロパティ情報を取得
-            _infoReader.InitializeStorage()
-            _infoReader.LoadSettings()
+            _settings.InitializeStorage()
+            _settings.LoadSettings()
 
             listFont = New Font("HG明朝E", _lineHeight)
             DetailsTextBox.Font = listFont
@@ -1373,7 +1373,7 @@ Namespace DetailViewState
             End If
 
             Call LoadTarget()
-            _infoReader.LoadSettings()
+            _settings.LoadSettings()
             ImagePreview.Refresh()
         End Sub
 
@@ -1402,7 +1402,7 @@ Namespace DetailViewState
             End If
 
             LoadTarget()
-            _infoReader.LoadSettings()
+            _settings.LoadSettings()
             ImagePreview.Refresh()
         End Sub
 #End Region
@@ -1917,10 +1917,10 @@ Namespace DetailViewState
         End Sub
 
         Private Sub StatusTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles StatusTimer.Tick
-            ' Reloads settings when _infoReader reports a change since _lastCheckedTime, so the
+            ' Reloads settings when _settings reports a change since _lastCheckedTime, so the
             ' marks shown follow the stored state.
-            If _infoReader.HasSettingsChanged(_lastCheckedTime) = True Then
-                _infoReader.LoadSettings()
+            If _settings.HasSettingsChanged(_lastCheckedTime) = True Then
+                _settings.LoadSettings()
                 ImagePreview.Refresh()
             End If
         End Sub
@@ -2221,7 +2221,7 @@ Namespace DetailViewState
             ' the next tick. _isSaving stops a second write from starting inside the first.
             _isSelectionChanged = False
             _isSaving = True
-            _infoReader.WriteSettingsFile()
+            _settings.WriteSettingsFile()
             _isSaving = False
         End Sub
 
