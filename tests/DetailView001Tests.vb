@@ -333,7 +333,7 @@ Public Class DetailView001Tests
     Public Sub WaitWindowTurnsToLoadingAndIsHiddenWhenTheListIsShown()
         Using form As MainForm = OpenOnPhoto()
             Dim wait As WaitForm = CType(GetField(form, "_waitForm"), WaitForm)
-            Assert.Equal("読込中", wait.Label1.Text)
+            Assert.Equal("読込中", wait.StatusLabel.Text)
             Assert.False(wait.Visible)
         End Using
     End Sub

@@ -446,11 +446,11 @@ Public Class DetailViewSettings
 
         Dim retryCount As Integer
 
-        ' The base point centres WaitForm.PictureBox1 on the working area, moved 100 px up and
+        ' The base point centres WaitForm.StripeBox on the working area, moved 100 px up and
         ' left.
         With My.Computer.Screen.WorkingArea
-            baseLeft = ((.Width - WaitForm.PictureBox1.Width) / 2) - 100
-            baseTop = ((.Height - WaitForm.PictureBox1.Height) / 2) - 100
+            baseLeft = ((.Width - WaitForm.StripeBox.Width) / 2) - 100
+            baseTop = ((.Height - WaitForm.StripeBox.Height) / 2) - 100
         End With
 
 

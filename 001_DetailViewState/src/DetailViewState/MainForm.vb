@@ -2155,7 +2155,7 @@ Namespace DetailViewState
             imageForm = New MainForm2
             imageForm.ClientSize = New Size(windowSize, windowSize)
 
-            imageForm.PictureBox1.Image = _imageBitmap.Clone
+            imageForm.ImageBox.Image = _imageBitmap.Clone
             imageForm.TopMost = TopMostCheck.Checked
 
             imageForm.Text = _imageFileName & sizeText

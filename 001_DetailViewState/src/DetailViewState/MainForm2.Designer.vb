@@ -25,42 +25,42 @@ Partial Class MainForm2
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MainForm2))
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.ImageBox = New System.Windows.Forms.PictureBox()
+        Me.RestoreSizeTimer = New System.Windows.Forms.Timer(Me.components)
+        CType(Me.ImageBox, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'PictureBox1
+        'ImageBox
         '
-        Me.PictureBox1.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.PictureBox1.Location = New System.Drawing.Point(0, 0)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(296, 296)
-        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.PictureBox1.TabIndex = 0
-        Me.PictureBox1.TabStop = False
+        Me.ImageBox.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.ImageBox.Location = New System.Drawing.Point(0, 0)
+        Me.ImageBox.Name = "PictureBox1"
+        Me.ImageBox.Size = New System.Drawing.Size(296, 296)
+        Me.ImageBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.ImageBox.TabIndex = 0
+        Me.ImageBox.TabStop = False
         '
-        'Timer1
+        'RestoreSizeTimer
         '
-        Me.Timer1.Enabled = True
+        Me.RestoreSizeTimer.Enabled = True
         '
         'FormCG
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(296, 296)
-        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.ImageBox)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.MinimumSize = New System.Drawing.Size(96, 96)
         Me.Name = "FormCG"
         Me.Text = "FormCG"
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.ImageBox, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents ImageBox As System.Windows.Forms.PictureBox
+    Friend WithEvents RestoreSizeTimer As System.Windows.Forms.Timer
 End Class
 End Namespace

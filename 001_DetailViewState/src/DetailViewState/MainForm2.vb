@@ -40,8 +40,8 @@ Public Class MainForm2
                   Handles MyBase.Load
 
         My.Forms.MainForm._isImageWindowDisabled = True
-        _widthMargin = Me.Width - Me.PictureBox1.Width
-        _heightMargin = Me.Height - Me.PictureBox1.Height
+        _widthMargin = Me.Width - Me.ImageBox.Width
+        _heightMargin = Me.Height - Me.ImageBox.Height
 
         Me._baseWidth = 200
         Me._baseHeight = 100
@@ -64,12 +64,12 @@ Public Class MainForm2
             _lastClientHeight = _aspectHeight / _aspectHeight * ClientSize.Height
         End If
 
-        PictureBox1.Size = New Size(_lastClientWidth, _lastClientHeight)
+        ImageBox.Size = New Size(_lastClientWidth, _lastClientHeight)
         ClientSize = New Size(_lastClientWidth, _lastClientHeight)
 
     End Sub
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-                 Handles Timer1.Tick
+    Private Sub RestoreSizeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+                 Handles RestoreSizeTimer.Tick
         If Me._isShrunk = True Then
             Size = New Size(_originalWidth, _originalHeight)
             System.Threading.Thread.Sleep(100)
@@ -113,7 +113,7 @@ Public Class MainForm2
             newHeight = _aspectHeight / _aspectHeight * clientHeight
         End If
 
-        PictureBox1.Size = New Size(newWidth, newHeight)
+        ImageBox.Size = New Size(newWidth, newHeight)
         ClientSize = New Size(newWidth, newHeight)
         isResizing = False
     End Sub

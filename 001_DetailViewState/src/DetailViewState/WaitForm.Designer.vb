@@ -24,30 +24,30 @@ Partial Class WaitForm
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.Label1 = New System.Windows.Forms.Label()
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.StatusLabel = New System.Windows.Forms.Label()
+        Me.StripeBox = New System.Windows.Forms.PictureBox()
+        Me.AnimationTimer = New System.Windows.Forms.Timer(Me.components)
+        CType(Me.StripeBox, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'Label1
+        'StatusLabel
         '
-        Me.Label1.Font = New System.Drawing.Font("MS UI Gothic", 20.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.Label1.Location = New System.Drawing.Point(16, 8)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(248, 48)
-        Me.Label1.TabIndex = 0
-        Me.Label1.Text = "準備中"
-        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.StatusLabel.Font = New System.Drawing.Font("MS UI Gothic", 20.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.StatusLabel.Location = New System.Drawing.Point(16, 8)
+        Me.StatusLabel.Name = "Label1"
+        Me.StatusLabel.Size = New System.Drawing.Size(248, 48)
+        Me.StatusLabel.TabIndex = 0
+        Me.StatusLabel.Text = "準備中"
+        Me.StatusLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'PictureBox1
+        'StripeBox
         '
-        Me.PictureBox1.BackColor = System.Drawing.Color.Red
-        Me.PictureBox1.Location = New System.Drawing.Point(16, 8)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(248, 48)
-        Me.PictureBox1.TabIndex = 1
-        Me.PictureBox1.TabStop = False
+        Me.StripeBox.BackColor = System.Drawing.Color.Red
+        Me.StripeBox.Location = New System.Drawing.Point(16, 8)
+        Me.StripeBox.Name = "PictureBox1"
+        Me.StripeBox.Size = New System.Drawing.Size(248, 48)
+        Me.StripeBox.TabIndex = 1
+        Me.StripeBox.TabStop = False
         '
         'FormWait
         '
@@ -55,8 +55,8 @@ Partial Class WaitForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(284, 62)
         Me.ControlBox = False
-        Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.StatusLabel)
+        Me.Controls.Add(Me.StripeBox)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -66,12 +66,12 @@ Partial Class WaitForm
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "詳細情報"
         Me.TopMost = True
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.StripeBox, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents StripeBox As System.Windows.Forms.PictureBox
+    Friend WithEvents AnimationTimer As System.Windows.Forms.Timer
 End Class
 End Namespace

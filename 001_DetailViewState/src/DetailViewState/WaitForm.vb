@@ -15,7 +15,7 @@ Public Class WaitForm
             Handles MyBase.Load
 
         ' Order matters: ScaleFactor must exist before the layout uses it, and the stripe bitmap
-        ' is sized from the laid-out PictureBox1.
+        ' is sized from the laid-out StripeBox.
         Call CalculateFontRatio()
         Call ApplyScaledLayout()
 
@@ -34,12 +34,12 @@ Public Class WaitForm
         isPrepared = True
 
         c = 2
-        PictureBox1.Left = PictureBox1.Left - 1 * c
-        PictureBox1.Top = PictureBox1.Top - 1 * c
-        PictureBox1.Width = PictureBox1.Width + 2 * c
-        PictureBox1.Height = PictureBox1.Height + 2 * c
-        Label1.Text = "読込中"
-        Label1.Refresh()
+        StripeBox.Left = StripeBox.Left - 1 * c
+        StripeBox.Top = StripeBox.Top - 1 * c
+        StripeBox.Width = StripeBox.Width + 2 * c
+        StripeBox.Height = StripeBox.Height + 2 * c
+        StatusLabel.Text = "読込中"
+        StatusLabel.Refresh()
 
     End Sub
 
@@ -50,18 +50,18 @@ Public Class WaitForm
         Dim stripeColor As Color
 
         ' Three box widths plus 4. For example, 248x48 gives a 748x52 bitmap.
-        _stripeImage = New Bitmap(PictureBox1.Width * 3 + 1 * 4, PictureBox1.Height + 1 * 4)
+        _stripeImage = New Bitmap(StripeBox.Width * 3 + 1 * 4, StripeBox.Height + 1 * 4)
 
         Dim g As Graphics = Graphics.FromImage(_stripeImage)
         Dim stripeHeight As Integer
         Dim repeatWidth As Integer
 
-        stripeHeight = PictureBox1.Height + 1 * 4
-        repeatWidth = PictureBox1.Width + 1 * 4
+        stripeHeight = StripeBox.Height + 1 * 4
+        repeatWidth = StripeBox.Width + 1 * 4
 
         ' 2 px pen at a step of 2 leaves no gaps. Each colour is drawn four times, repeatWidth
         ' apart, across the bitmap.
-        For j = -stripeHeight To PictureBox1.Width * 1 Step 2
+        For j = -stripeHeight To StripeBox.Width * 1 Step 2
             ' The Integer result is 0..12, and 8..12 fold to 1..5, so the index stays within the
             ' eight colours.
             colorIndex = Rnd() * 12       'RND
@@ -78,17 +78,17 @@ Public Class WaitForm
         Next
         g.Dispose()
 
-        PictureBox1.Image = _stripeImage.Clone
+        StripeBox.Image = _stripeImage.Clone
 
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-                 Handles Timer1.Tick
-        PictureBox1.Refresh()
+    Private Sub AnimationTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+                 Handles AnimationTimer.Tick
+        StripeBox.Refresh()
     End Sub
 
-    Private Sub PictureBox1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) _
-    Handles PictureBox1.Paint
+    Private Sub StripeBox_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) _
+    Handles StripeBox.Paint
 
         Static frameCount As Integer = 0
 
@@ -96,13 +96,13 @@ Public Class WaitForm
 
         ' Offset advances 1 px every fourth repaint.
         frameCount = (frameCount + 1) Mod 4
-        boxWidth = PictureBox1.Width
+        boxWidth = StripeBox.Width
         ' Initializer runs only on the first paint, so later width changes do not reset it.
         Static offsetX As Integer = -boxWidth
 
         If frameCount = 0 Then
             offsetX = offsetX + 1
-            If offsetX >= PictureBox1.Width * 1 Then
+            If offsetX >= StripeBox.Width * 1 Then
                 offsetX = 0
             End If
         End If
@@ -114,8 +114,8 @@ Public Class WaitForm
 
         PrepareLoadingDisplay()
 
-        PictureBox1.Image = New Bitmap(1, 1)
-        PictureBox1.Refresh()
+        StripeBox.Image = New Bitmap(1, 1)
+        StripeBox.Refresh()
 
     End Sub
 
@@ -151,12 +151,12 @@ Public Class WaitForm
         ' Designer size 284x62 times _scale. For example, 1.5 gives 426x93.
         ClientSize = New Size(CInt(284.0F * _scale), CInt(62.0F * _scale))
 
-        Label1.Font = New Font("MS UI Gothic", 20 * SharedState.ScaleFactor * _scale, FontStyle.Regular, GraphicsUnit.Point, CType((128), Byte))
-        Me.Label1.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
-        Me.Label1.Size = New System.Drawing.Size(CInt((248 * _scale)), CInt((48 * _scale)))
+        StatusLabel.Font = New Font("MS UI Gothic", 20 * SharedState.ScaleFactor * _scale, FontStyle.Regular, GraphicsUnit.Point, CType((128), Byte))
+        Me.StatusLabel.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
+        Me.StatusLabel.Size = New System.Drawing.Size(CInt((248 * _scale)), CInt((48 * _scale)))
 
-        Me.PictureBox1.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
-        Me.PictureBox1.Size = New System.Drawing.Size(CInt((248 * _scale)), CInt((48 * _scale)))
+        Me.StripeBox.Location = New System.Drawing.Point(CInt((16 * _scale)), CInt((8 * _scale)))
+        Me.StripeBox.Size = New System.Drawing.Size(CInt((248 * _scale)), CInt((48 * _scale)))
 
         _isLayouting = False
 
