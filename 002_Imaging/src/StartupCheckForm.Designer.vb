@@ -22,18 +22,18 @@ Partial Class StartupCheckForm
     'コード エディタを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Label1 = New System.Windows.Forms.Label()
+        Me.StatusLabel = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '
-        'Label1
+        'StatusLabel
         '
-        Me.Label1.Font = New System.Drawing.Font("MS UI Gothic", 24.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.Label1.Location = New System.Drawing.Point(8, 8)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(264, 56)
-        Me.Label1.TabIndex = 0
-        Me.Label1.Text = "起動動作確認"
-        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.StatusLabel.Font = New System.Drawing.Font("MS UI Gothic", 24.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.StatusLabel.Location = New System.Drawing.Point(8, 8)
+        Me.StatusLabel.Name = "Label1"
+        Me.StatusLabel.Size = New System.Drawing.Size(264, 56)
+        Me.StatusLabel.TabIndex = 0
+        Me.StatusLabel.Text = "起動動作確認"
+        Me.StatusLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Form動作確認各EXE用
         '
@@ -41,7 +41,7 @@ Partial Class StartupCheckForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(284, 70)
         Me.ControlBox = False
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.StatusLabel)
         Me.Name = "Form動作確認各EXE用"
         Me.Opacity = 0.01
         Me.ShowIcon = False
@@ -52,6 +52,6 @@ Partial Class StartupCheckForm
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
 
 End Class
