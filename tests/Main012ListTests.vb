@@ -269,6 +269,15 @@ Public Class Main012ListTests
     End Sub
 
     <Fact>
+    Public Sub ExeListEmptiedAndReadBack()
+        Dim f As Object = MainWindow()
+        SetS("ClickCount", 1)   ' the set-up's one EXE, removed
+        RemovedAfterYes(f, "RemoveSelectedEntry", "MenuItems", Base("exe"))
+        ReadLists()   ' the next start reads the list file of its header and END alone
+        Assert.Empty(Titles("MenuItems"))
+    End Sub
+
+    <Fact>
     Public Sub ExeDuplicatesFoundAndTheManagerOpened()
         Dim f As Object = MainWindow()
         StartedTaskbarForm()
