@@ -281,11 +281,11 @@ Public Class Main012ListTests
     Public Sub ExeDuplicatesFoundAndTheManagerOpened()
         Dim f As Object = MainWindow()
         StartedTaskbarForm()
-        ' Two copies of a real exe (the manager reads their version) in two folders.
-        For Each folder As String In {"x", "y"}
-            Assert.True(f.RegisterExecutable(RealExe(folder & "/dup.exe")))
-        Next
+        ' Two copies in two folders: a real exe (the manager reads its version) and a file with no version.
+        Assert.True(f.RegisterExecutable(RealExe("x/dup.exe")))
+        Assert.True(f.RegisterExecutable(MakeFile("y/dup.exe")))
         Answered(Sub() Invoke(f, "OnScanDuplicatesClick", f, EventArgs.Empty), "Yes", "DuplicateManagerForm")
+        Assert.False(S("AutoSaveEnabled"))   ' the manager's Load ran to its end, which clears it so that its list draws
     End Sub
 
     ''' <summary>
