@@ -563,6 +563,19 @@ Public Class Main012ListTests
         Assert.True(Invoke(f, "TryAddPrimaryOption"))
         Assert.Contains("前  /first", Saved("保存SwitchFile.dat"))
     End Sub
+
+    <Fact>
+    Public Sub TrayDropWithANewOptionAddsItsRecord()
+        Dim f As Object = MainWindow()
+        f.RegisterExecutable(MakeFile("tools/a.exe"))
+        SetS("AutoSaveEnabled", False)   ' as after the start
+        Ctl(f, "ThirdTextBox").Text = " /new"
+        Dim before As Integer = CType(S("SelectedEntries"), Array).Length
+        ' As the tray's drop: the option becomes the last rule, and the record is confirmed in 新規登録.
+        Answered(Sub() S("SettingsInstance").AddScheduleEntry("a", "", " /new", ""), "はい")
+        Assert.Equal(before + 1, CType(S("SelectedEntries"), Array).Length)
+    End Sub
+
     <Fact>
     Public Sub FileDroppedOnTheListIsRegistered()
         Dim f As Object = MainWindow()
