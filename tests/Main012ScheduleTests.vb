@@ -49,7 +49,7 @@ Public Class Main012ScheduleTests
 
     ''' <summary>
     ''' The main window as the program's start leaves it: lists loaded, the start time taken and
-    ''' the schedule switched on (RunStartup, MainForm2.5.vb).
+    ''' the schedule switched on (RunStartup, MainForm2.Startup.vb).
     ''' </summary>
     Private Shared Function Started() As Form
         Dim form As Form = DirectCast(GetState("MainFormInstance"), Form)
@@ -66,7 +66,7 @@ Public Class Main012ScheduleTests
         SetField(form, "Launched", True)
         Invoke(form, "CreateScaledFont")
         SetField(form, "_dpiScale", 1.0F)
-        ' The Windows programs that the start looks up (MainForm2.5.vb:50).
+        ' The Windows programs that the start looks up (MainForm2.Startup.vb:50).
         SetState("TimerCommandLine", "C:\Windows\system32\taskmgr.exe")
         SetState("ViewerCommandLine", "C:\Windows\explorer.exe")
         SetState("ShortcutFileName", "C:\Program Files\Windows Media Player\wmplayer.exe")
