@@ -3,7 +3,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' 起動時刻管理02.exe (012): the jobs that run through MainForm2's members that the other forms call
-''' (MainForm2.55.vb and the methods they were joined to), on the main window as Main012ListTests
+''' (MainForm2.MissingMembers.vb and the methods they were joined to), on the main window as Main012ListTests
 ''' sets it up.
 ''' </summary>
 Public Class Main012FormMembersTests
