@@ -1522,7 +1522,7 @@ Partial Public Class MainForm2
         Me.NextButton.Text = "次" : Me.QuestionButton.Text = "？" : Me.RunButton.Text = "実行" : Me.RunSelectedButton.Text = "選択実行" : Me.クリックして記録書き込み.Text = "クリックして記録書き込み"
         Me.予約を設定.Text = "予約を設定" : Me.実行.Text = "実行" : Me.起動時に選択再IEも開く.Text = "起動時に選択再IEも開く"
         Me.MainTabPage.AutoScroll = True : Me.SecondTabPage.AutoScroll = True
-        Me.Label1.Visible = False ' the tour's message line, shown while the tour runs (MainForm2.36.vb)
+        Me.Label1.Visible = False ' the tour's message line, shown while the tour runs (MainForm2.TourResetAndManuals.vb)
         Me.TrayIcon.ContextMenuStrip = Me.TrayMenu
         Me.TrayIcon.Icon = System.Drawing.SystemIcons.Application
         Me.TrayIcon.Text = "EXE起動時刻管理"
@@ -1548,7 +1548,7 @@ Partial Public Class MainForm2
         AddHandler Me.RefreshTimer.Tick, AddressOf RefreshDisplayState
         ' The close: the confirmation (ExitConfirmForm) before, the whistle and the saving after.
         AddHandler Me.FormClosing, AddressOf HandleFormClosing
-        AddHandler Me.MouseWheel, AddressOf HandleMouseWheel ' the lists' scrolling reads what it sets (MainForm2.22.vb)
+        AddHandler Me.MouseWheel, AddressOf HandleMouseWheel ' the lists' scrolling reads what it sets (MainForm2.PlacementAndLaunch.vb)
         AddHandler Me.FormClosed, AddressOf HandleFormClosed
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(964, 569)

@@ -104,7 +104,7 @@ Public Class OpenPopupForm
 
     ''' <summary>
     ''' The pop-up's time starts when it is first shown; the main window's tick hides it after a
-    ''' while (MainForm2.37).
+    ''' while (MainForm2.CleanupAndWindowOptions.vb).
     ''' </summary>
     Private Sub Form4隅Open_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         OpenedAt = Now
