@@ -250,8 +250,8 @@ Partial Class MainForm2
         AppState.ColumnCount = screenBounds.Height
         AppState.RowCount = workingArea.Width
         AppState.MinWidth = workingArea.Height
-        AppState.MinHeight = workingArea.X
-        AppState.MaxItems = workingArea.Y
+        AppState.WorkAreaLeft = workingArea.X
+        AppState.WorkAreaTop = workingArea.Y
         _screenWidth = AppState.ItemCount
         _screenHeight = AppState.ColumnCount
         _workAreaWidth = AppState.RowCount

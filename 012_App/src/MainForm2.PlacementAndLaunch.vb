@@ -52,17 +52,17 @@ Partial Public Class MainForm2
             dd = False '真なら最前面か
             dd = IsCursorNearEdge()
 
-            ' If the form's top plus 60 lies past MinWidth + MaxItems while the cursor is at or
+            ' If the form's top plus 60 lies past MinWidth + WorkAreaTop while the cursor is at or
             ' below TrayMenu.Top and at or left of TrayMenu.Left, Top is pulled back. For example,
             ' a sum of 1040 gives Top 980.
-            If Me.Top + 60 > AppState.MinWidth + AppState.MaxItems Then
+            If Me.Top + 60 > AppState.MinWidth + AppState.WorkAreaTop Then
                 Dim x As Integer = System.Windows.Forms.Cursor.Position.X
                 Dim y As Integer = System.Windows.Forms.Cursor.Position.Y
                 If y >= TrayMenu.Top Then
                     If x <= TrayMenu.Left Then
                         dd = False
                         Me._isRepositioned = False
-                        Me.Top = AppState.MinWidth + AppState.MaxItems - 60
+                        Me.Top = AppState.MinWidth + AppState.WorkAreaTop - 60
                     End If
                 End If
             End If
@@ -114,10 +114,10 @@ Partial Public Class MainForm2
                     Dim x As Integer, y As Integer
                     ' Values are Double and are rounded on assignment to Integer, with halves
                     ' going to the even number. For example, RowCount 1921, Width 800 and
-                    ' MinHeight 0 give 560.5, which becomes 560, so the form is placed at Left
+                    ' WorkAreaLeft 0 give 560.5, which becomes 560, so the form is placed at Left
                     ' 561.
-                    x = (AppState.RowCount / 2) - (Me.Width / 2) + AppState.MinHeight
-                    y = (AppState.MinWidth / 2) - (Me.Height / 2) + AppState.MaxItems
+                    x = (AppState.RowCount / 2) - (Me.Width / 2) + AppState.WorkAreaLeft
+                    y = (AppState.MinWidth / 2) - (Me.Height / 2) + AppState.WorkAreaTop
                     Me.Location = New Point(x + 1, y)
 
                     Me._lastShownAt = Now

@@ -214,8 +214,8 @@ Partial Public Class MainForm2
                 SeventhRadioButton.Checked = True
                 Dim posX As Single
                 Dim posY As Single
-                posX = CType(((AppState.TrayInstance.PositionX - AppState.MinHeight) / AppState.RowCount * AppState.RowCount + AppState.MinHeight), Single)
-                posY = CType(((AppState.TrayInstance.PositionY - AppState.MaxItems) / AppState.MinWidth * AppState.MinWidth + AppState.MaxItems), Single)
+                posX = CType(((AppState.TrayInstance.PositionX - AppState.WorkAreaLeft) / AppState.RowCount * AppState.RowCount + AppState.WorkAreaLeft), Single)
+                posY = CType(((AppState.TrayInstance.PositionY - AppState.WorkAreaTop) / AppState.MinWidth * AppState.MinWidth + AppState.WorkAreaTop), Single)
                 ' Clamps the meter so its far edge stays within RowCount by MinWidth, e.g.
                 ' RowCount 1920, width 100, posX 1900 becomes 1820.
                 If posX + AppState.TrayInstance.Width > AppState.RowCount Then

@@ -551,9 +551,9 @@ Partial Public Class MainForm2
         Enabled = True
         '最大化制限ここまで
         Dim ils0 As Integer
-        ils0 = (dwi2 - Width) / 2 + AppState.MinHeight
+        ils0 = (dwi2 - Width) / 2 + AppState.WorkAreaLeft
         Dim ils1 As Integer
-        ils1 = (dhi2 - Height) / 2 + AppState.MaxItems
+        ils1 = (dhi2 - Height) / 2 + AppState.WorkAreaTop
         Location = New Point(ils0, ils1)
 
         ApplyLayout() : _isRescaling = False : _isCentering = True : Opacity = 0.01 : Opacity = 1 : _isCentering = False

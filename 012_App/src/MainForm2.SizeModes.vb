@@ -66,8 +66,8 @@ Partial Public Class MainForm2
         _isCentering2 = True
         Dim sx, sy As Integer
         ' Same centring formula as in OnSmallChecked; the two must change together.
-        sx = AppState.RowCount / 2 + AppState.MinHeight - Me.Width / 2
-        sy = AppState.MinWidth / 2 + AppState.MaxItems - Me.Height / 2
+        sx = AppState.RowCount / 2 + AppState.WorkAreaLeft - Me.Width / 2
+        sy = AppState.MinWidth / 2 + AppState.WorkAreaTop - Me.Height / 2
         Me.Location = New Point(sx, sy)
         PreviewBox1.Refresh()
         PreviewBox2.Refresh()
@@ -518,8 +518,8 @@ EXIT_SIT:
 
             Dim sx, sy As Integer
             ' Same formula as CenterOnScreen2.
-            sx = (AppState.RowCount - Me.Width) / 2 + AppState.MinHeight
-            sy = (AppState.MinWidth - Me.Height) / 2 + AppState.MaxItems
+            sx = (AppState.RowCount - Me.Width) / 2 + AppState.WorkAreaLeft
+            sy = (AppState.MinWidth - Me.Height) / 2 + AppState.WorkAreaTop
 
             Me.Location = New Point(sx, sy)
 
