@@ -61,7 +61,7 @@ Partial Public Class Main012ToolsTests
         SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
         SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
         Directory.CreateDirectory(Path.Combine(Data, "保存設定", "old"))
-        SetS("RowCount", Screen.PrimaryScreen.WorkingArea.Width) : SetS("MinWidth", Screen.PrimaryScreen.WorkingArea.Height) ' as the start sets them
+        SetS("WorkAreaWidth", Screen.PrimaryScreen.WorkingArea.Width) : SetS("WorkAreaHeight", Screen.PrimaryScreen.WorkingArea.Height) ' as the start sets them
         Return f
     End Function
 

@@ -20,7 +20,7 @@ Public Class Main012WindowTests
         Try
             CType(Ctl(f, "CheckBox4"), CheckBox).Checked = True ' 大
             Application.DoEvents()
-            Assert.Equal(CInt(S("RowCount")), f.Width)
+            Assert.Equal(CInt(S("WorkAreaWidth")), f.Width)
             Dim scale As Single = CSng(CObj(f).ScaleFactor)
             Assert.True(scale > 1)
             Assert.Equal(CInt(79 * scale), CType(Ctl(f, "HeaderLabel"), Label).Width) ' the layout follows

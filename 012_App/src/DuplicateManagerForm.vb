@@ -47,7 +47,7 @@ Public Class DuplicateManagerForm
 
     Private Sub Formダブり管理_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Formダブり管理仮実行()
-        Me.Location = New Drawing.Point(AppState.RowCount / 2 - Me.Width / 2, AppState.MinWidth / 2 - Me.Height / 2)
+        Me.Location = New Drawing.Point(AppState.WorkAreaWidth / 2 - Me.Width / 2, AppState.WorkAreaHeight / 2 - Me.Height / 2)
 
         EXE一覧()
         ComboBoxExe設定()

@@ -58,10 +58,10 @@ Public Class ExitConfirmForm
                 Case 0
 
                     'ウィンドウ全体が画面外にはみ出すなら中央に表示
-                    If ._savedWidth + ._savedLeft >= AppState.RowCount Or ._savedHeight + ._savedTop >= AppState.MinWidth Then
+                    If ._savedWidth + ._savedLeft >= AppState.WorkAreaWidth Or ._savedHeight + ._savedTop >= AppState.WorkAreaHeight Then
 
-                        ._savedLeft = CInt(AppState.RowCount / 2 - ._savedWidth / 2)
-                        ._savedTop = CInt(AppState.MinWidth / 2 - ._savedHeight / 2)
+                        ._savedLeft = CInt(AppState.WorkAreaWidth / 2 - ._savedWidth / 2)
+                        ._savedTop = CInt(AppState.WorkAreaHeight / 2 - ._savedHeight / 2)
                     End If
 
                     '範囲内にあるなら指定位置に表示
@@ -115,7 +115,7 @@ Public Class ExitConfirmForm
         End If
 
         'ディスプレイの外にはみ出した場合表示可能な右端に移動する
-        If posX + Me.Width > AppState.RowCount Then posX = AppState.RowCount - Me.Width
+        If posX + Me.Width > AppState.WorkAreaWidth Then posX = AppState.WorkAreaWidth - Me.Width
 
         Me.Location = New Point(posX, posY)
 

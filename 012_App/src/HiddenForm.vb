@@ -85,14 +85,14 @@ Public Class HiddenForm
     End Sub
 
     Public Sub UpdateScale()
-        ' Reset on every call, so the scaling drops back to 1 once RowCount no longer qualifies.
+        ' Reset on every call, so the scaling drops back to 1 once WorkAreaWidth no longer qualifies.
         sfWイド = 1
 
         '基準
-        If AppState.RowCount < AppState.MinWidth AndAlso AppState.RowCount <= 800 Then
+        If AppState.WorkAreaWidth < AppState.WorkAreaHeight AndAlso AppState.WorkAreaWidth <= 800 Then
 
             'ベースのサイズで可変する画面のサイズを計算する
-            AppState.MainFormInstance.fk_ritu = AppState.RowCount / 800 * 0.7
+            AppState.MainFormInstance.fk_ritu = AppState.WorkAreaWidth / 800 * 0.7
 
             sfWイド = 1.0 * AppState.MainFormInstance.fk_ritu
         End If

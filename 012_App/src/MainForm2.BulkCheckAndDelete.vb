@@ -532,7 +532,7 @@ Partial Public Class MainForm2
             .DescriptionBox.WordWrap = True
 
             .WordWrapCheckBox.Checked = True
-            If Width >= AppState.RowCount - 16 Then
+            If Width >= AppState.WorkAreaWidth - 16 Then
                 .TopMostCheckBox.Checked = True
             End If
 

@@ -563,10 +563,10 @@ rv:     If Me._isCentered = True Then
                     Me._isCentered = False
                     Dim x As Integer
                     Dim y As Integer
-                    ' Centres on half of AppState.RowCount and AppState.MinWidth, shifted one
+                    ' Centres on half of AppState.WorkAreaWidth and AppState.WorkAreaHeight, shifted one
                     ' pixel right.
-                    x = CInt(AppState.RowCount / 2 - Me.Width / 2)
-                    y = CInt(AppState.MinWidth / 2 - Me.Height / 2)
+                    x = CInt(AppState.WorkAreaWidth / 2 - Me.Width / 2)
+                    y = CInt(AppState.WorkAreaHeight / 2 - Me.Height / 2)
                     Me.Location = New Point(x + 1, y)
                     _lastShownAt = DateAdd(DateInterval.Second, 1, Now)
                     Me._isCentered = False

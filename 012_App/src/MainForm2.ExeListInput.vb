@@ -419,10 +419,10 @@ Finish:
             MainTabControl.Refresh()
             MainTabPage.Refresh()
             Me.WindowState = FormWindowState.Normal
-            ' RowCount and MinWidth serve here as the horizontal and vertical extents. Example:
-            ' RowCount 1920 and Width 800 give x = 560.
-            x = AppState.RowCount / 2 - Me.Width / 2
-            y = AppState.MinWidth / 2 - Me.Height / 2
+            ' WorkAreaWidth and WorkAreaHeight serve here as the horizontal and vertical extents. Example:
+            ' WorkAreaWidth 1920 and Width 800 give x = 560.
+            x = AppState.WorkAreaWidth / 2 - Me.Width / 2
+            y = AppState.WorkAreaHeight / 2 - Me.Height / 2
             Me.Location = New Point(x, y)
             Thread.Sleep(500)
             matchIndex = -1

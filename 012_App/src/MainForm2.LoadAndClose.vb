@@ -248,14 +248,14 @@ Partial Class MainForm2
         ' height, work-area X and work-area Y, in that order, whatever their names say.
         AppState.ItemCount = screenBounds.Width
         AppState.ColumnCount = screenBounds.Height
-        AppState.RowCount = workingArea.Width
-        AppState.MinWidth = workingArea.Height
+        AppState.WorkAreaWidth = workingArea.Width
+        AppState.WorkAreaHeight = workingArea.Height
         AppState.WorkAreaLeft = workingArea.X
         AppState.WorkAreaTop = workingArea.Y
         _screenWidth = AppState.ItemCount
         _screenHeight = AppState.ColumnCount
-        _workAreaWidth = AppState.RowCount
-        _workAreaHeight = AppState.MinWidth
+        _workAreaWidth = AppState.WorkAreaWidth
+        _workAreaHeight = AppState.WorkAreaHeight
         ' A portrait or square screen sets IsGrouped. Nothing here ever sets it back to False.
         If AppState.ItemCount <= AppState.ColumnCount Then
             AppState.IsGrouped = True

@@ -52,17 +52,17 @@ Partial Public Class MainForm2
             dd = False '真なら最前面か
             dd = IsCursorNearEdge()
 
-            ' If the form's top plus 60 lies past MinWidth + WorkAreaTop while the cursor is at or
+            ' If the form's top plus 60 lies past WorkAreaHeight + WorkAreaTop while the cursor is at or
             ' below TrayMenu.Top and at or left of TrayMenu.Left, Top is pulled back. For example,
             ' a sum of 1040 gives Top 980.
-            If Me.Top + 60 > AppState.MinWidth + AppState.WorkAreaTop Then
+            If Me.Top + 60 > AppState.WorkAreaHeight + AppState.WorkAreaTop Then
                 Dim x As Integer = System.Windows.Forms.Cursor.Position.X
                 Dim y As Integer = System.Windows.Forms.Cursor.Position.Y
                 If y >= TrayMenu.Top Then
                     If x <= TrayMenu.Left Then
                         dd = False
                         Me._isRepositioned = False
-                        Me.Top = AppState.MinWidth + AppState.WorkAreaTop - 60
+                        Me.Top = AppState.WorkAreaHeight + AppState.WorkAreaTop - 60
                     End If
                 End If
             End If
@@ -113,11 +113,11 @@ Partial Public Class MainForm2
                     '中央へ移動
                     Dim x As Integer, y As Integer
                     ' Values are Double and are rounded on assignment to Integer, with halves
-                    ' going to the even number. For example, RowCount 1921, Width 800 and
+                    ' going to the even number. For example, WorkAreaWidth 1921, Width 800 and
                     ' WorkAreaLeft 0 give 560.5, which becomes 560, so the form is placed at Left
                     ' 561.
-                    x = (AppState.RowCount / 2) - (Me.Width / 2) + AppState.WorkAreaLeft
-                    y = (AppState.MinWidth / 2) - (Me.Height / 2) + AppState.WorkAreaTop
+                    x = (AppState.WorkAreaWidth / 2) - (Me.Width / 2) + AppState.WorkAreaLeft
+                    y = (AppState.WorkAreaHeight / 2) - (Me.Height / 2) + AppState.WorkAreaTop
                     Me.Location = New Point(x + 1, y)
 
                     Me._lastShownAt = Now
@@ -146,7 +146,7 @@ C:      '後片付け
     End Sub
     ''' <summary>
     ''' Returns False whenever the cursor is outside the form's bounds, edges included. Inside them,
-    ''' the cursor counts as being at an edge within 4 px of 0, RowCount or MinWidth, or at y &lt;=
+    ''' the cursor counts as being at an edge within 4 px of 0, WorkAreaWidth or WorkAreaHeight, or at y &lt;=
     ''' 0 when the form's top is at -5 or above it.
     ''' </summary>
     Private Function IsCursorNearEdge() As Boolean
@@ -170,16 +170,16 @@ C:      '後片付け
         If x <= LeftOff Then
             ret = True
         End If
-        If x >= AppState.RowCount - LeftOff Then
+        If x >= AppState.WorkAreaWidth - LeftOff Then
             ret = True
         End If
-        If x >= AppState.RowCount - LeftOff - TrayMenu.Width Then
+        If x >= AppState.WorkAreaWidth - LeftOff - TrayMenu.Width Then
             RightOff = True
         End If
         If y <= 0 And Me.Top <= -5 Then
             ret = True
         End If
-        If y >= AppState.MinWidth - LeftOff Then
+        If y >= AppState.WorkAreaHeight - LeftOff Then
             ret = True
             BottomOff = True
         End If
@@ -193,7 +193,7 @@ C:      '後片付け
                 ret = False
             ElseIf x < g.X + LeftOff Then
                 ret = True
-            ElseIf x > AppState.RowCount - LeftOff Then
+            ElseIf x > AppState.WorkAreaWidth - LeftOff Then
                 ret = True
             End If
         End If
@@ -202,11 +202,11 @@ C:      '後片付け
                 ret = False
             ElseIf y < g.Y Then
                 ret = True
-            ElseIf y > AppState.MinWidth - LeftOff Then
+            ElseIf y > AppState.WorkAreaHeight - LeftOff Then
                 ret = True
             End If
         Else
-            If y > AppState.MinWidth Then
+            If y > AppState.WorkAreaHeight Then
                 ret = False
             End If
         End If
@@ -217,13 +217,13 @@ C:      '後片付け
                 ret = False
             End If
         End If
-        ' Near the right end, at heights between TrayMenu.Top and MinWidth - 4, a hit counts only
-        ' when x is within 1 px of RowCount.
+        ' Near the right end, at heights between TrayMenu.Top and WorkAreaHeight - 4, a hit counts only
+        ' when x is within 1 px of WorkAreaWidth.
         If RightOff Then
             If y >= TrayMenu.Top Then
-                If y <= AppState.MinWidth - LeftOff Then
-                    If x >= AppState.RowCount - 1 Then
-                        If x <= AppState.RowCount + 1 Then
+                If y <= AppState.WorkAreaHeight - LeftOff Then
+                    If x >= AppState.WorkAreaWidth - 1 Then
+                        If x <= AppState.WorkAreaWidth + 1 Then
                             GoTo A
                         End If
                     End If

@@ -214,15 +214,15 @@ Partial Public Class MainForm2
                 SeventhRadioButton.Checked = True
                 Dim posX As Single
                 Dim posY As Single
-                posX = CType(((AppState.TrayInstance.PositionX - AppState.WorkAreaLeft) / AppState.RowCount * AppState.RowCount + AppState.WorkAreaLeft), Single)
-                posY = CType(((AppState.TrayInstance.PositionY - AppState.WorkAreaTop) / AppState.MinWidth * AppState.MinWidth + AppState.WorkAreaTop), Single)
-                ' Clamps the meter so its far edge stays within RowCount by MinWidth, e.g.
-                ' RowCount 1920, width 100, posX 1900 becomes 1820.
-                If posX + AppState.TrayInstance.Width > AppState.RowCount Then
-                    posX = AppState.RowCount - AppState.TrayInstance.Width
+                posX = CType(((AppState.TrayInstance.PositionX - AppState.WorkAreaLeft) / AppState.WorkAreaWidth * AppState.WorkAreaWidth + AppState.WorkAreaLeft), Single)
+                posY = CType(((AppState.TrayInstance.PositionY - AppState.WorkAreaTop) / AppState.WorkAreaHeight * AppState.WorkAreaHeight + AppState.WorkAreaTop), Single)
+                ' Clamps the meter so its far edge stays within WorkAreaWidth by WorkAreaHeight, e.g.
+                ' WorkAreaWidth 1920, width 100, posX 1900 becomes 1820.
+                If posX + AppState.TrayInstance.Width > AppState.WorkAreaWidth Then
+                    posX = AppState.WorkAreaWidth - AppState.TrayInstance.Width
                 End If
-                If posY + AppState.TrayInstance.Height > AppState.MinWidth Then
-                    posY = AppState.MinWidth - AppState.TrayInstance.Height
+                If posY + AppState.TrayInstance.Height > AppState.WorkAreaHeight Then
+                    posY = AppState.WorkAreaHeight - AppState.TrayInstance.Height
                 End If
 
                 AppState.TrayInstance.PositionX = CType(posX, Integer)
@@ -435,9 +435,9 @@ Partial Public Class MainForm2
         Dim newLeft, newTop As Integer
         Dim afterText As String
         ApplyLayout()
-        ' Centres on RowCount by MinWidth, e.g. 1920 wide with an 800-wide form gives left 560.
-        newLeft = CInt((AppState.RowCount - Me.Width) / 2)
-        newTop = CInt((AppState.MinWidth - Me.Height) / 2)
+        ' Centres on WorkAreaWidth by WorkAreaHeight, e.g. 1920 wide with an 800-wide form gives left 560.
+        newLeft = CInt((AppState.WorkAreaWidth - Me.Width) / 2)
+        newTop = CInt((AppState.WorkAreaHeight - Me.Height) / 2)
         Me.Location = New Point(newLeft, newTop)
         afterText = "後 Width " & Me.Width & " , FmX " & _savedWidth
         _isLayoutSuspended = False

@@ -446,7 +446,7 @@ Partial Public Class MainForm2
         End If
 
         With ClientSize
-            dwi2 = AppState.RowCount : dhi2 = AppState.MinWidth
+            dwi2 = AppState.WorkAreaWidth : dhi2 = AppState.WorkAreaHeight
             If _useAlternateSize Then dwi2 = AppState.ItemCount : dhi2 = AppState.ColumnCount
             MaximumSize = New Size(dwi2, dhi2) : BaseClientWidth = _baseWidth : BaseClientHeight = _designHeight : ScaleFactor = 1
             ClientSize = New Point(BaseClientWidth, BaseClientHeight)

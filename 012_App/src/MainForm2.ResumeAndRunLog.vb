@@ -298,9 +298,9 @@ Partial Public Class MainForm2
             範囲内 = True
         End If
         If 範囲内 Then
-            ' Centres on RowCount and MinWidth. For example, RowCount 1920 and Width 800 give Left
+            ' Centres on WorkAreaWidth and WorkAreaHeight. For example, WorkAreaWidth 1920 and Width 800 give Left
             ' = 960 - 400 = 560.
-            Me.Location = New System.Drawing.Point(CInt((AppState.RowCount / 2) - (Me.Width / 2)), CInt((AppState.MinWidth / 2) - (Me.Height / 2)))
+            Me.Location = New System.Drawing.Point(CInt((AppState.WorkAreaWidth / 2) - (Me.Width / 2)), CInt((AppState.WorkAreaHeight / 2) - (Me.Height / 2)))
         End If
     End Sub
 

@@ -49,10 +49,10 @@ Partial Public Class MainForm2
         probeFont.Dispose()
         gr.Dispose()
         btt.Dispose()
-        ' The ratio compares AppState.MinWidth with the height of one line of text at the scaled
-        ' size. The tray menu font below is 20 times this ratio. For example, a MinWidth of 60
+        ' The ratio compares AppState.WorkAreaHeight with the height of one line of text at the scaled
+        ' size. The tray menu font below is 20 times this ratio. For example, a WorkAreaHeight of 60
         ' against a 30-pixel line gives 2, so the tray font is 40.
-        _trayFontRatio = AppState.MinWidth / textSize.Height
+        _trayFontRatio = AppState.WorkAreaHeight / textSize.Height
         ' The ratio is floored at 1, so the tray menu font is never set below its base size of 20,
         ' however large the scaled text already is.
         If _trayFontRatio <= 1 Then _trayFontRatio = 1

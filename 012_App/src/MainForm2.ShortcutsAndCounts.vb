@@ -602,8 +602,8 @@ Partial Public Class MainForm2
         End If
         ' "/" yields a Double that is rounded to even when it becomes an Integer. For example,
         ' (1920 - 801) / 2 = 559.5 becomes 560.
-        Dim 左端 As Integer = (AppState.RowCount - Width) / 2 + AppState.WorkAreaLeft
-        Dim 上端 As Integer = (AppState.MinWidth - Height) / 2 + AppState.WorkAreaTop
+        Dim 左端 As Integer = (AppState.WorkAreaWidth - Width) / 2 + AppState.WorkAreaLeft
+        Dim 上端 As Integer = (AppState.WorkAreaHeight - Height) / 2 + AppState.WorkAreaTop
         Location = New System.Drawing.Point(左端, 上端)
         ' The saved bounds are taken after the move so that they hold the centred position. A
         ' minimized form exits above and leaves them unchanged.

@@ -66,8 +66,8 @@ Partial Public Class MainForm2
         _isCentering2 = True
         Dim sx, sy As Integer
         ' Same centring formula as in OnSmallChecked; the two must change together.
-        sx = AppState.RowCount / 2 + AppState.WorkAreaLeft - Me.Width / 2
-        sy = AppState.MinWidth / 2 + AppState.WorkAreaTop - Me.Height / 2
+        sx = AppState.WorkAreaWidth / 2 + AppState.WorkAreaLeft - Me.Width / 2
+        sy = AppState.WorkAreaHeight / 2 + AppState.WorkAreaTop - Me.Height / 2
         Me.Location = New Point(sx, sy)
         PreviewBox1.Refresh()
         PreviewBox2.Refresh()
@@ -178,7 +178,7 @@ Partial Public Class MainForm2
 
 
         If sit = "大" Then
-            rw = AppState.RowCount
+            rw = AppState.WorkAreaWidth
             rh = (rw - _borderWidth) / iw * ih + _borderHeight
             ScaleFactor = (rw - _borderWidth) / _baseWidth
             Me.Size = New Size(rw, rh)
@@ -194,22 +194,22 @@ Partial Public Class MainForm2
                 Exit Sub
             Else
                 ' Tries double the SoundInstance client size, but never wider than 85% of
-                ' RowCount.
+                ' WorkAreaWidth.
                 If AppState.ItemCount > AppState.ColumnCount Then
                     ScaleFactor = 1
                     rw = (iw * 2) * ScaleFactor + _borderWidth
                     rh = (ih * 2) * ScaleFactor + _borderHeight
-                    If rw > AppState.RowCount Then
-                        rw = AppState.RowCount * 0.85
+                    If rw > AppState.WorkAreaWidth Then
+                        rw = AppState.WorkAreaWidth * 0.85
                         rh = (rw - _borderWidth) / iw * ih + _borderHeight
                     End If
                 Else
-                    rw = AppState.RowCount * 0.85
+                    rw = AppState.WorkAreaWidth * 0.85
                     rh = (rw - _borderWidth) / iw * ih + _borderHeight
                 End If
                 ' On widths of 800 or less, 85% always wins.
-                If AppState.RowCount <= 800 Then
-                    rw = AppState.RowCount * 0.85
+                If AppState.WorkAreaWidth <= 800 Then
+                    rw = AppState.WorkAreaWidth * 0.85
                     rh = (rw - _borderWidth) / iw * ih + _borderHeight
                 End If
                 ScaleFactor = (rw - _borderWidth) / (iw * 2)
@@ -220,11 +220,11 @@ Partial Public Class MainForm2
         ElseIf sit = "小" Then
 
             Dim tWidth As Integer
-            ' For example, _baseWidth 960 and RowCount 1920 give 960 - 480 = 480. That is below
+            ' For example, _baseWidth 960 and WorkAreaWidth 1920 give 960 - 480 = 480. That is below
             ' 0.7 * 1920 = 1344, so the width becomes 480.
-            tWidth = _baseWidth - (AppState.RowCount - _baseWidth) / 2
-            rw = AppState.RowCount * 0.7
-            If AppState.RowCount >= 800 Then
+            tWidth = _baseWidth - (AppState.WorkAreaWidth - _baseWidth) / 2
+            rw = AppState.WorkAreaWidth * 0.7
+            If AppState.WorkAreaWidth >= 800 Then
                 If tWidth < rw Then rw = tWidth
             End If
             rh = (rw - _borderWidth) / iw * ih + _borderHeight
@@ -259,7 +259,7 @@ Partial Public Class MainForm2
         _isSizeLocked = False
         Me.Enabled = False
         ' If the screen metrics are unchanged, the cached scale is reapplied without resizing.
-        If _largeState.Value4 = AppState.RowCount And _largeState.Value5 = AppState.MinWidth Then
+        If _largeState.Value4 = AppState.WorkAreaWidth And _largeState.Value5 = AppState.WorkAreaHeight Then
             ScaleFactor = _largeState.Value1
             ApplyScaledLayout()
         Else
@@ -288,8 +288,8 @@ Partial Public Class MainForm2
             wp = AppHost.DisplayHelper.Screen.WorkingArea
             ' Centre of the working area; this overwrites the centre of the current window taken
             ' above.
-            psx = AppState.RowCount / 2 + wp.X
-            psy = AppState.MinWidth / 2 + wp.Y
+            psx = AppState.WorkAreaWidth / 2 + wp.X
+            psy = AppState.WorkAreaHeight / 2 + wp.Y
 
             _isMaximizing = True
 
@@ -339,8 +339,8 @@ Partial Public Class MainForm2
             _largeState.Value1 = ScaleFactor
             _largeState.Value2 = Me.Width
             _largeState.Value3 = Me.Height
-            _largeState.Value4 = AppState.RowCount
-            _largeState.Value5 = AppState.MinWidth
+            _largeState.Value4 = AppState.WorkAreaWidth
+            _largeState.Value5 = AppState.WorkAreaHeight
         End If
         _savedHeight = Me.Height
         _savedWidth = Me.Width
@@ -373,7 +373,7 @@ Partial Public Class MainForm2
         If _suppressResize = True Then
         Else
             If _isAnimating = False Then
-                If _mediumState.Value4 = AppState.RowCount And _mediumState.Value5 = AppState.MinWidth Then
+                If _mediumState.Value4 = AppState.WorkAreaWidth And _mediumState.Value5 = AppState.WorkAreaHeight Then
                     ScaleFactor = _mediumState.Value1
                     ApplyScaledLayout()
                     CenterOnScreen2()
@@ -390,8 +390,8 @@ Partial Public Class MainForm2
         psy = Me.Top + Me.Height / 2
         Dim wp As Rectangle
         wp = AppHost.DisplayHelper.Screen.WorkingArea
-        psx = AppState.RowCount / 2 + wp.X
-        psy = AppState.MinWidth / 2 + wp.Y
+        psx = AppState.WorkAreaWidth / 2 + wp.X
+        psy = AppState.WorkAreaHeight / 2 + wp.Y
         Dim cit As Boolean
 
         cit = False
@@ -443,10 +443,10 @@ Partial Public Class MainForm2
         Me.ResumeLayout()
 
 
-        ' Second centring, by RowCount and MinWidth without the working-area offset; this decides
+        ' Second centring, by WorkAreaWidth and WorkAreaHeight without the working-area offset; this decides
         ' the final position.
-        sx = (AppState.RowCount - Me.Width) / 2
-        sy = (AppState.MinWidth - Me.Height) / 2
+        sx = (AppState.WorkAreaWidth - Me.Width) / 2
+        sy = (AppState.WorkAreaHeight - Me.Height) / 2
         Me.Location = New Point(sx, sy)
 
 
@@ -459,8 +459,8 @@ Partial Public Class MainForm2
         _mediumState.Value1 = ScaleFactor
         _mediumState.Value2 = Me.Width
         _mediumState.Value3 = Me.Height
-        _mediumState.Value4 = AppState.RowCount
-        _mediumState.Value5 = AppState.MinWidth
+        _mediumState.Value4 = AppState.WorkAreaWidth
+        _mediumState.Value5 = AppState.WorkAreaHeight
 EXIT_SIT:
         _savedHeight = Me.Height
         _savedWidth = Me.Width
@@ -488,7 +488,7 @@ EXIT_SIT:
 
 
         ' Uses the cached "小" scale when the screen metrics are unchanged.
-        If _scaleState.Value4 = AppState.RowCount And _scaleState.Value5 = AppState.MinWidth Then
+        If _scaleState.Value4 = AppState.WorkAreaWidth And _scaleState.Value5 = AppState.WorkAreaHeight Then
             ScaleFactor = _scaleState.Value1
             ApplyScaledLayout()
         Else
@@ -518,8 +518,8 @@ EXIT_SIT:
 
             Dim sx, sy As Integer
             ' Same formula as CenterOnScreen2.
-            sx = (AppState.RowCount - Me.Width) / 2 + AppState.WorkAreaLeft
-            sy = (AppState.MinWidth - Me.Height) / 2 + AppState.WorkAreaTop
+            sx = (AppState.WorkAreaWidth - Me.Width) / 2 + AppState.WorkAreaLeft
+            sy = (AppState.WorkAreaHeight - Me.Height) / 2 + AppState.WorkAreaTop
 
             Me.Location = New Point(sx, sy)
 
@@ -528,8 +528,8 @@ EXIT_SIT:
             _scaleState.Value1 = ScaleFactor
             _scaleState.Value2 = Me.Width
             _scaleState.Value3 = Me.Height
-            _scaleState.Value4 = AppState.RowCount
-            _scaleState.Value5 = AppState.MinWidth
+            _scaleState.Value4 = AppState.WorkAreaWidth
+            _scaleState.Value5 = AppState.WorkAreaHeight
 
         End If
         _lastClientWidth = Me.ClientSize.Width
@@ -579,8 +579,8 @@ EXIT_SIT:
         Dim s0, s1, s2 As Single
         Dim wp As Rectangle
         wp = AppHost.DisplayHelper.Screen.WorkingArea
-        ptx = AppState.RowCount / 2 + wp.X
-        pty = AppState.MinWidth / 2 + wp.Y
+        ptx = AppState.WorkAreaWidth / 2 + wp.X
+        pty = AppState.WorkAreaHeight / 2 + wp.Y
         Dim z As Size
         z = AppState.SoundInstance.ClientSize
         ' Half the SoundInstance client area is set before ApplySizeMode, which measures the
@@ -738,7 +738,7 @@ EXIT_SIT:
         _fontApplied = False
     End Sub
     ''' <summary>
-    ''' Menu font size follows the shorter of MinWidth and RowCount. For example, with sq 1080 and a
+    ''' Menu font size follows the shorter of WorkAreaHeight and WorkAreaWidth. For example, with sq 1080 and a
     ''' "#" height of 46: 1080 / 46 / 20 * 1.5 ≈ 1.76, so 30 becomes about 52.8. Sizes of 1 or less
     ''' fall back to 9.
     ''' </summary>
@@ -758,8 +758,8 @@ EXIT_SIT:
         Dim sz As SizeF
         sz = gr.MeasureString("#", wtf)
         Dim sq As Integer
-        sq = AppState.MinWidth
-        If AppState.RowCount < AppState.MinWidth Then sq = AppState.RowCount
+        sq = AppState.WorkAreaHeight
+        If AppState.WorkAreaWidth < AppState.WorkAreaHeight Then sq = AppState.WorkAreaWidth
         Dim sqr As Single
         sqr = sq / sz.Height / 20 * 1.5
         wf = wf * sqr

@@ -90,10 +90,10 @@ Partial Public Class MainForm2
         If IsDataMissing Or fileck Then
             act.Show()
             act.WindowState = FormWindowState.Normal
-            ' Centres the wait form on (RowCount/2, MinWidth/2). With RowCount 1920 and a form 400
+            ' Centres the wait form on (WorkAreaWidth/2, WorkAreaHeight/2). With WorkAreaWidth 1920 and a form 400
             ' wide, ix is 760.
-            Dim ix As Integer = (AppState.RowCount / 2) - (act.Width / 2)
-            Dim iy As Integer = (AppState.MinWidth / 2) - (act.Height / 2)
+            Dim ix As Integer = (AppState.WorkAreaWidth / 2) - (act.Width / 2)
+            Dim iy As Integer = (AppState.WorkAreaHeight / 2) - (act.Height / 2)
             act.Location = New Point(CInt(ix), CInt(iy))
         End If
         If fileck = True Then '基本設定を作成
@@ -385,9 +385,9 @@ ele:    If _hasChanges = False Then
         System.Threading.Thread.Sleep(100)
         IsPostLoad = True
         AppState.HotKeyInstance.PopulateMenu()
-        ' Track position is ten times the ratio of base width to RowCount, clamped to the bar's
+        ' Track position is ten times the ratio of base width to WorkAreaWidth, clamped to the bar's
         ' range. For 960 / 1920 this gives 5.
-        Dim ima As Integer = Int((_baseWidth / AppState.RowCount) * 10)
+        Dim ima As Integer = Int((_baseWidth / AppState.WorkAreaWidth) * 10)
         If ima < ScrollTrackBar.Minimum Then ima = ScrollTrackBar.Minimum
         If ima > ScrollTrackBar.Maximum Then ima = ScrollTrackBar.Maximum
         ScrollTrackBar.Value = ima

@@ -671,8 +671,8 @@ Partial Public Class MainForm2
         Dim area As System.Drawing.Rectangle
 
         area = Global.App.Settings.AppHost.DisplayHelper.Screen.WorkingArea
-        centerX = CInt(AppState.RowCount / 2 + area.X)
-        centerY = CInt(AppState.MinWidth / 2 + area.Y)
+        centerX = CInt(AppState.WorkAreaWidth / 2 + area.X)
+        centerY = CInt(AppState.WorkAreaHeight / 2 + area.Y)
 
         newLeft = CInt(centerX - Me.Width / 2)
         newTop = CInt(centerY - Me.Height / 2)

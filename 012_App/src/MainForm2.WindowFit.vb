@@ -160,10 +160,10 @@ Partial Public Class MainForm2
         _borderWidth = AppState.SoundInstance.Width - cW
         _borderHeight = AppState.SoundInstance.Height - cH
         Dim v As Int32 = ScrollTrackBar.Value
-        ' Step v sets the outer width to v tenths of AppState.RowCount. The height keeps the
-        ' client aspect of SoundInstance plus its frame. Example: RowCount 1920, v 5, cW 400, cH
+        ' Step v sets the outer width to v tenths of AppState.WorkAreaWidth. The height keeps the
+        ' client aspect of SoundInstance plus its frame. Example: WorkAreaWidth 1920, v 5, cW 400, cH
         ' 300, borders 16 and 39 give 960 by 747.
-        Dim dw As Int32 = CInt(AppState.RowCount / 10 * v)
+        Dim dw As Int32 = CInt(AppState.WorkAreaWidth / 10 * v)
         Dim h As Int32 = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
         ScaleFactor = (dw - _borderWidth) / _baseWidth
         Me.Size = New Size(dw, h)
@@ -184,11 +184,11 @@ Partial Public Class MainForm2
         Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
         _borderWidth = AppState.SoundInstance.Width - cW
         _borderHeight = AppState.SoundInstance.Height - cH
-        ' Step 10 makes the width the full RowCount, clamped to the limits. The window is then
-        ' centred inside RowCount by MinWidth.
+        ' Step 10 makes the width the full WorkAreaWidth, clamped to the limits. The window is then
+        ' centred inside WorkAreaWidth by WorkAreaHeight.
         _targetStep = 10
         Dim v As Int32 = _targetStep
-        Dim dw As Int32 = CInt(AppState.RowCount / 10 * 10)
+        Dim dw As Int32 = CInt(AppState.WorkAreaWidth / 10 * 10)
         Dim h As Int32 = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
         ClampToLimits(dw, h)
         ScaleFactor = dw / (_baseWidth + _borderWidth)
@@ -197,8 +197,8 @@ Partial Public Class MainForm2
         Me.Size = New Size(dw, h)
         _currentWidth = dw
         _currentHeight = h
-        dw = CInt(AppState.RowCount / 2 - Me.Width / 2)
-        h = CInt(AppState.MinWidth / 2 - Me.Height / 2)
+        dw = CInt(AppState.WorkAreaWidth / 2 - Me.Width / 2)
+        h = CInt(AppState.WorkAreaHeight / 2 - Me.Height / 2)
         Me.Location = New Point(dw, h)
         _busy2 = False
         ' The saved bounds are read back after sizing, so they hold what the form actually
@@ -215,9 +215,9 @@ Partial Public Class MainForm2
 
     Private Sub FitToHalfSize()    '
 
-        ' When RowCount is not larger than MinWidth, this defers to the auto-fit path by ticking
+        ' When WorkAreaWidth is not larger than WorkAreaHeight, this defers to the auto-fit path by ticking
         ' FifthCheckBox2.
-        If AppState.RowCount <= AppState.MinWidth Then
+        If AppState.WorkAreaWidth <= AppState.WorkAreaHeight Then
             FifthCheckBox2.Checked = True
             Exit Sub
         End If
@@ -228,7 +228,7 @@ Partial Public Class MainForm2
         _borderHeight = AppState.SoundInstance.Height - cH
         _targetStep = 5
         Dim v As Int32 = _targetStep
-        Dim dw As Int32 = CInt(AppState.RowCount / 10 * 5)
+        Dim dw As Int32 = CInt(AppState.WorkAreaWidth / 10 * 5)
         Dim h As Int32 = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
         ClampToLimits(dw, h)
         ScaleFactor = dw / (_baseWidth + _borderWidth)
@@ -237,8 +237,8 @@ Partial Public Class MainForm2
         Me.Size = New Size(dw, h)
         _currentWidth = dw
         _currentHeight = h
-        dw = CInt(AppState.RowCount / 2 - Me.Width / 2)
-        h = CInt(AppState.MinWidth / 2 - Me.Height / 2)
+        dw = CInt(AppState.WorkAreaWidth / 2 - Me.Width / 2)
+        h = CInt(AppState.WorkAreaHeight / 2 - Me.Height / 2)
         Me.Location = New Point(dw, h)
         _busy2 = False
         _savedHeight = Me.Height
@@ -258,17 +258,17 @@ Partial Public Class MainForm2
         _borderWidth = AppState.SoundInstance.Width - cW
         _borderHeight = AppState.SoundInstance.Height - cH
 
-        ' The minimum size is half of RowCount at the client aspect. It drops to twice the client
+        ' The minimum size is half of WorkAreaWidth at the client aspect. It drops to twice the client
         ' size plus the frame when that is smaller in either direction. The maximum size is the
-        ' full RowCount width at the same aspect.
+        ' full WorkAreaWidth width at the same aspect.
         Dim dw As Int32 = cW * 2 + _borderWidth
         Dim h As Int32 = cH * 2 + _borderHeight
 
         Dim v As Int32 = _targetStep
-        Dim d As Int32 = AppState.RowCount
+        Dim d As Int32 = AppState.WorkAreaWidth
         Dim p As Int32 = CInt((d - _borderWidth) / cW * cH + _borderHeight)
         Me.MaximumSize = New Size(d, p)
-        d = CInt(AppState.RowCount / 2)
+        d = CInt(AppState.WorkAreaWidth / 2)
         p = CInt((d - _borderWidth) / cW * cH + _borderHeight)
         If dw < d Or h < p Then
             d = dw
@@ -326,8 +326,8 @@ Partial Public Class MainForm2
             h = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
 
             ScaleFactor = 1
-            If dw >= AppState.RowCount Then
-                dw = AppState.RowCount
+            If dw >= AppState.WorkAreaWidth Then
+                dw = AppState.WorkAreaWidth
                 h = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
                 ScaleFactor = (dw - _borderWidth) / _baseWidth
             End If
@@ -337,8 +337,8 @@ Partial Public Class MainForm2
             Else
                 Me.Size = New Size(dw, h)
             End If
-            Dim lx As Int32 = CInt(AppState.RowCount / 2 - dw / 2)
-            Dim ly As Int32 = CInt(AppState.MinWidth / 2 - h / 2)
+            Dim lx As Int32 = CInt(AppState.WorkAreaWidth / 2 - dw / 2)
+            Dim ly As Int32 = CInt(AppState.WorkAreaHeight / 2 - h / 2)
             Me.Location = New Point(lx, ly)
             _currentWidth = dw
             _currentHeight = h
@@ -354,9 +354,9 @@ Partial Public Class MainForm2
             _currentWidth = dw
             _currentHeight = h
             Me.Location = New Point(lx, ly)
-            ' The slider step is the base width in tenths of RowCount, truncated and clamped to
+            ' The slider step is the base width in tenths of WorkAreaWidth, truncated and clamped to
             ' the trackbar range. Example: 800 / 1920 * 10 = 4.16 gives 4.
-            Dim p1 As Int32 = CInt(Int(_baseWidth / AppState.RowCount * 10))
+            Dim p1 As Int32 = CInt(Int(_baseWidth / AppState.WorkAreaWidth * 10))
             If p1 < ScrollTrackBar.Minimum Then p1 = ScrollTrackBar.Minimum
             If p1 > ScrollTrackBar.Maximum Then p1 = ScrollTrackBar.Maximum
             ScrollTrackBar.Value = p1
@@ -448,11 +448,11 @@ Partial Public Class MainForm2
             Exit Sub
         End If
 
-        ' A Static local is initialised only on the first call, to the RowCount/MinWidth ratio of
+        ' A Static local is initialised only on the first call, to the WorkAreaWidth/WorkAreaHeight ratio of
         ' that moment. Later calls react only when that ratio changes.
-        Static _lastAspect As Single = CSng(AppState.RowCount / AppState.MinWidth)
+        Static _lastAspect As Single = CSng(AppState.WorkAreaWidth / AppState.WorkAreaHeight)
 
-        Dim cz As Single = CSng(AppState.RowCount / AppState.MinWidth)
+        Dim cz As Single = CSng(AppState.WorkAreaWidth / AppState.WorkAreaHeight)
         If _lastAspect <> cz Then
             _lastAspect = cz
             ' A failure to play the sound is ignored, so the slider is still resynced.
@@ -461,7 +461,7 @@ Partial Public Class MainForm2
             Catch ex As Exception
             End Try
 
-            Dim P1 As Int32 = CInt(Int(_baseWidth / AppState.RowCount * 10))
+            Dim P1 As Int32 = CInt(Int(_baseWidth / AppState.WorkAreaWidth * 10))
             If P1 < ScrollTrackBar.Minimum Then P1 = ScrollTrackBar.Minimum
             If P1 > ScrollTrackBar.Maximum Then P1 = ScrollTrackBar.Maximum
             ScrollTrackBar.Value = P1
@@ -578,31 +578,31 @@ Partial Public Class MainForm2
         StatusPictureBox.Refresh()
     End Sub
     ''' <summary>
-    ''' Shrinks W and H to fit within RowCount by MinWidth while keeping the client aspect. Capping
+    ''' Shrinks W and H to fit within WorkAreaWidth by WorkAreaHeight while keeping the client aspect. Capping
     ''' one side can push the other over, so that side is checked and capped again. Sizes already
     ''' inside both limits are left untouched.
     ''' </summary>
     Private Sub ClampToLimits(ByRef W As Int32, ByRef H As Int32)
-        If W <= AppState.RowCount And H <= AppState.MinWidth Then
+        If W <= AppState.WorkAreaWidth And H <= AppState.WorkAreaHeight Then
             Exit Sub
         End If
         Dim cW, cH, dw, ht As Int32
-        If W > AppState.RowCount Or H > AppState.MinWidth Then
+        If W > AppState.WorkAreaWidth Or H > AppState.WorkAreaHeight Then
             cW = AppState.SoundInstance.ClientSize.Width
             cH = AppState.SoundInstance.ClientSize.Height
 
-            If W > AppState.RowCount Then
-                dw = CInt(AppState.RowCount * 1.0)
+            If W > AppState.WorkAreaWidth Then
+                dw = CInt(AppState.WorkAreaWidth * 1.0)
                 ht = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
-                If ht > AppState.MinWidth Then
-                    ht = CInt(AppState.MinWidth * 1.0)
+                If ht > AppState.WorkAreaHeight Then
+                    ht = CInt(AppState.WorkAreaHeight * 1.0)
                     dw = CInt((ht - _borderHeight) / cH * cW + _borderWidth)
                 End If
-            ElseIf H > AppState.MinWidth Then
-                ht = CInt(AppState.MinWidth * 1.0)
+            ElseIf H > AppState.WorkAreaHeight Then
+                ht = CInt(AppState.WorkAreaHeight * 1.0)
                 dw = CInt((ht - _borderHeight) / cH * cW + _borderWidth)
-                If dw > AppState.RowCount Then
-                    dw = CInt(AppState.RowCount * 1.0)
+                If dw > AppState.WorkAreaWidth Then
+                    dw = CInt(AppState.WorkAreaWidth * 1.0)
                     ht = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
                 End If
 
@@ -642,7 +642,7 @@ Partial Public Class MainForm2
         Dim v As Int32 = _targetStep
         Dim dw As Int32
         For i As Int32 = 1 To 2
-            dw = CInt(AppState.RowCount / 10 * v)
+            dw = CInt(AppState.WorkAreaWidth / 10 * v)
             Dim h As Int32 = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
             ClampToLimits(dw, h)
             ScaleFactor = (dw - _borderWidth) / _baseWidth

@@ -39,7 +39,7 @@ Public Class RunNoticeForm
         If voffset >= shift_step * 3 Then
             voffset -= shift_step * 3
         End If
-        Me.Location = New Point(CInt(AppState.WorkAreaLeft + AppState.RowCount / 2 - Me.Width / 2 + hoffset), CInt(AppState.WorkAreaTop + AppState.MinWidth / 2 - Me.Height / 2 + voffset))
+        Me.Location = New Point(CInt(AppState.WorkAreaLeft + AppState.WorkAreaWidth / 2 - Me.Width / 2 + hoffset), CInt(AppState.WorkAreaTop + AppState.WorkAreaHeight / 2 - Me.Height / 2 + voffset))
         class_dotdotdot()
         AppState.RepeatCount += shift_step
         ' Adds 500 ms per stacked notice, e.g. RepeatCount 48 gives 6000 + 1000 = 7000 ms.

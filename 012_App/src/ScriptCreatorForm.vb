@@ -95,8 +95,8 @@ Public Class ScriptCreatorForm
 
         Me.Top = Me.Top - Me.Height * 0.5
 
-        ' Places the window's bottom edge at y = AppState.MinWidth.
-        Me.Top = AppState.MinWidth - Me.Height
+        ' Places the window's bottom edge at y = AppState.WorkAreaHeight.
+        Me.Top = AppState.WorkAreaHeight - Me.Height
 
         ' CreateDirectory also creates the missing parent mDir. Get拡張子 and the draft write at
         ' close both need that folder.
