@@ -415,7 +415,7 @@ Public Class Main012ToolsTests
     Private Function ShownWindow() As Form
         Dim f As Form = CType(RecorderWindow(), Form)
         Dim screen As Rectangle = Windows.Forms.Screen.PrimaryScreen.Bounds, area As Rectangle = Windows.Forms.Screen.PrimaryScreen.WorkingArea
-        SetS("ItemCount", screen.Width) : SetS("ColumnCount", screen.Height) : SetS("WorkAreaWidth", area.Width) : SetS("WorkAreaHeight", area.Height)
+        SetS("ScreenWidth", screen.Width) : SetS("ScreenHeight", screen.Height) : SetS("WorkAreaWidth", area.Width) : SetS("WorkAreaHeight", area.Height)
         SetS("ShortcutFileName", "wmplayer") : SetS("HelpFileName", "iexplore") ' the names of its Windows tools
         S("SoundInstance").ResizeForm() ' the measuring form at its design size
         f.Show()

@@ -103,7 +103,7 @@ Module AppState
     Public IsFiltered As Boolean = False, IsSorted As Boolean = False
 
     Public IsGrouped As Boolean = False
-    Public ItemCount As Integer, ColumnCount As Integer, WorkAreaWidth As Integer, WorkAreaHeight As Integer, WorkAreaLeft As Integer, WorkAreaTop As Integer, DefaultWidth As Integer = 30, DefaultHeight As Integer = 50, IconSize As Integer = 80, ScrollOffset As Integer = 0, ColorRed As Integer = 170, ColorGreen As Integer = 200, ColorBlue As Integer = 130, AccentRed As Integer = 215, AccentGreen As Integer = 20
+    Public ScreenWidth As Integer, ScreenHeight As Integer, WorkAreaWidth As Integer, WorkAreaHeight As Integer, WorkAreaLeft As Integer, WorkAreaTop As Integer, DefaultWidth As Integer = 30, DefaultHeight As Integer = 50, IconSize As Integer = 80, ScrollOffset As Integer = 0, ColorRed As Integer = 170, ColorGreen As Integer = 200, ColorBlue As Integer = 130, AccentRed As Integer = 215, AccentGreen As Integer = 20
 
     Public IsAccentVisible As Boolean = False, BorderAlpha As Integer = 191
     Public TooltipDelayMs As Integer = 1000

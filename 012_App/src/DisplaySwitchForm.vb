@@ -49,14 +49,14 @@ Public Class DisplaySwitchForm
                 y = 0
             Case "左下"
                 x = 0
-                ' Puts the popup's bottom edge at AppState.ColumnCount.
-                y = AppState.ColumnCount - class_fname.Height
+                ' Puts the popup's bottom edge at AppState.ScreenHeight.
+                y = AppState.ScreenHeight - class_fname.Height
             Case "右上"
-                x = AppState.ItemCount - class_fname.Width
+                x = AppState.ScreenWidth - class_fname.Width
                 y = 0
             Case "右下"
-                x = AppState.ItemCount - class_fname.Width
-                y = AppState.ColumnCount - class_fname.Height
+                x = AppState.ScreenWidth - class_fname.Width
+                y = AppState.ScreenHeight - class_fname.Height
         End Select
         class_fname.Location = New Point(x, y)
         class_fname.Show()

@@ -828,8 +828,8 @@ statusDone:
         Dim chonsa As Boolean = False
         Dim chonku As Boolean = False
         Dim keyadate As Integer
-        ' The corner zone reaches six pixels in from the edges at 0, AppState.ItemCount and
-        ' AppState.ColumnCount.
+        ' The corner zone reaches six pixels in from the edges at 0, AppState.ScreenWidth and
+        ' AppState.ScreenHeight.
         keyadate = 6
         Dim px As Integer
         Dim py As Integer
@@ -839,22 +839,22 @@ statusDone:
                 chonsa = True
                 px = 0
                 py = 0
-            ElseIf pos.Y >= AppState.ColumnCount - keyadate Then
+            ElseIf pos.Y >= AppState.ScreenHeight - keyadate Then
                 chonku = True
                 px = 0
-                py = AppState.ColumnCount - AppState.IconCacheInstance.Height
+                py = AppState.ScreenHeight - AppState.IconCacheInstance.Height
             End If
-        ElseIf pos.X >= AppState.ItemCount - keyadate Then
+        ElseIf pos.X >= AppState.ScreenWidth - keyadate Then
             If pos.Y <= keyadate Then
                 chonx = True
-                ' The popup sits flush in the corner, so ItemCount 1920 with a popup width of 300
+                ' The popup sits flush in the corner, so ScreenWidth 1920 with a popup width of 300
                 ' gives px 1620.
-                px = AppState.ItemCount - AppState.IconCacheInstance.Width
+                px = AppState.ScreenWidth - AppState.IconCacheInstance.Width
                 py = 0
-            ElseIf pos.Y >= AppState.ColumnCount - keyadate Then
+            ElseIf pos.Y >= AppState.ScreenHeight - keyadate Then
                 chony = True
-                px = AppState.ItemCount - AppState.IconCacheInstance.Width
-                py = AppState.ColumnCount - AppState.IconCacheInstance.Height
+                px = AppState.ScreenWidth - AppState.IconCacheInstance.Width
+                py = AppState.ScreenHeight - AppState.IconCacheInstance.Height
             End If
         End If
         ' Each corner triggers only when its own setting is on.

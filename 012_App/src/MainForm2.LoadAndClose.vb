@@ -244,20 +244,18 @@ Partial Class MainForm2
             workingArea.Height = 736
             Me.Size = New System.Drawing.Size(CInt(_baseWidth / 2), CInt(_designHeight / 2))
         End If
-        ' These AppState fields hold screen width, screen height, work-area width, work-area
-        ' height, work-area X and work-area Y, in that order, whatever their names say.
-        AppState.ItemCount = screenBounds.Width
-        AppState.ColumnCount = screenBounds.Height
+        AppState.ScreenWidth = screenBounds.Width
+        AppState.ScreenHeight = screenBounds.Height
         AppState.WorkAreaWidth = workingArea.Width
         AppState.WorkAreaHeight = workingArea.Height
         AppState.WorkAreaLeft = workingArea.X
         AppState.WorkAreaTop = workingArea.Y
-        _screenWidth = AppState.ItemCount
-        _screenHeight = AppState.ColumnCount
+        _screenWidth = AppState.ScreenWidth
+        _screenHeight = AppState.ScreenHeight
         _workAreaWidth = AppState.WorkAreaWidth
         _workAreaHeight = AppState.WorkAreaHeight
         ' A portrait or square screen sets IsGrouped. Nothing here ever sets it back to False.
-        If AppState.ItemCount <= AppState.ColumnCount Then
+        If AppState.ScreenWidth <= AppState.ScreenHeight Then
             AppState.IsGrouped = True
         End If
         If AppState.DefaultFlagObject = True Then

@@ -447,7 +447,7 @@ Partial Public Class MainForm2
 
         With ClientSize
             dwi2 = AppState.WorkAreaWidth : dhi2 = AppState.WorkAreaHeight
-            If _useAlternateSize Then dwi2 = AppState.ItemCount : dhi2 = AppState.ColumnCount
+            If _useAlternateSize Then dwi2 = AppState.ScreenWidth : dhi2 = AppState.ScreenHeight
             MaximumSize = New Size(dwi2, dhi2) : BaseClientWidth = _baseWidth : BaseClientHeight = _designHeight : ScaleFactor = 1
             ClientSize = New Point(BaseClientWidth, BaseClientHeight)
             ScaleFactor = 0.5

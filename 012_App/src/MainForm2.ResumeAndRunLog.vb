@@ -287,14 +287,14 @@ Partial Public Class MainForm2
 
     ''' <summary>
     ''' Despite its name, 範囲内 is True when the form sticks out past the left or top edge. It is also
-    ''' True past ItemCount on the right or ColumnCount at the bottom.
+    ''' True past ScreenWidth on the right or ScreenHeight at the bottom.
     ''' </summary>
     Public Sub keepFormOnScreen()
         Dim 範囲内 As Boolean = False
         If Me.Left < 0 Or Me.Top < 0 Then
             範囲内 = True
         End If
-        If Me.Left + Me.Width > AppState.ItemCount Or Me.Top + Me.Height > AppState.ColumnCount Then
+        If Me.Left + Me.Width > AppState.ScreenWidth Or Me.Top + Me.Height > AppState.ScreenHeight Then
             範囲内 = True
         End If
         If 範囲内 Then

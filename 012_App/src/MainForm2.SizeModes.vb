@@ -195,7 +195,7 @@ Partial Public Class MainForm2
             Else
                 ' Tries double the SoundInstance client size, but never wider than 85% of
                 ' WorkAreaWidth.
-                If AppState.ItemCount > AppState.ColumnCount Then
+                If AppState.ScreenWidth > AppState.ScreenHeight Then
                     ScaleFactor = 1
                     rw = (iw * 2) * ScaleFactor + _borderWidth
                     rh = (ih * 2) * ScaleFactor + _borderHeight
