@@ -302,7 +302,7 @@ Partial Public Class Main012ToolsTests
                              SetField(f, "_hasRecords", True) ' as the reset sets it: the helpers are registered too
                              Invoke(f, "ValidateRequiredFiles") ' the default EXEs, as the reset registers them
                              SetField(f, "_hasRecords", False)
-                             Dim scanner As Object = S("ScannerInstance")
+                             Dim scanner As Object = S("ScheduleEngineInstance")
                              scanner.GetType().GetMethod("LoadFilesAndBuildSchedule").Invoke(scanner, Nothing)
                          End Sub)
         Finally

@@ -209,7 +209,7 @@ Public Class Main012ToolsTests
     End Sub
     ''' <summary>Picks a task in the 何かしたいですか combo as the user does.</summary>
     Private Shared Sub PickTask(f As Object, text As String)
-        S("HotKeyInstance").PopulateMenu()
+        S("TrayMenuInstance").PopulateMenu()
         CType(Ctl(f, "FourthComboBox"), ComboBox).SelectedItem = text
     End Sub
 
@@ -440,7 +440,7 @@ Public Class Main012ToolsTests
             SetS("ConfirmDelete", True) ' the top-left corner switched on
             f.WindowState = FormWindowState.Minimized
             Assert.True(WindowManager.WaitFor(Function() f.WindowState = FormWindowState.Minimized))
-            Dim popup As Form = CType(S("IconCacheInstance"), Form)
+            Dim popup As Form = CType(S("OpenPopupInstance"), Form)
             popup.GetType().GetField("LastHoverAt").SetValue(popup, Now.AddSeconds(-10))
             XDo("mousemove 2 2")
             SetS("AutoSaveEnabled", False) : SetField(f, "IsExiting", True) ' as the start leaves them

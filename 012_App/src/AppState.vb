@@ -6,21 +6,21 @@ Module AppState
     ''' are created then, before MainFormInstance further down.
     ''' </summary>
     Public MainHelper As New SplashForm
-    Public ConfigStoreInstance As New MaximizeGuardForm
+    Public MaximizeGuardInstance As New MaximizeGuardForm
     Public LauncherInstance As New StartupSettings
     Public ShortcutBuilderInstance As New CpuMonitorForm
     Public IsInitialized As Boolean = False
 
     Public TrayInstance As New CpuGadgetForm
-    Public DialogInstance As New CpuMeterForm
+    Public CpuMeterInstance As New CpuMeterForm
     Public TimerInstance As New ScheduleManager
     Public SoundInstance As New HiddenForm
-    Public IconCacheInstance As New OpenPopupForm
-    Public ScannerInstance As New ScheduleEngine
-    Public RecordStoreInstance As New ShellFileInspector
+    Public OpenPopupInstance As New OpenPopupForm
+    Public ScheduleEngineInstance As New ScheduleEngine
+    Public FileInspectorInstance As New ShellFileInspector
     Public SettingsInstance As New CommandCatalog
     Public WindowTrackerInstance As New ListFileStore
-    Public HotKeyInstance As New TrayMenu
+    Public TrayMenuInstance As New TrayMenu
     Public UseSoundAlert As Boolean = True
     ''' <summary>
     ''' The number is the upper bound, so each (0) array holds one element and IconItems holds six.

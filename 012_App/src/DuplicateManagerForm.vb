@@ -322,7 +322,7 @@ Public Class DuplicateManagerForm
 
                 項目名 = Entries(EXE列ダブりSel, 列).FileName
                 e.Graphics.DrawString(項目名, sNameMGlid, BrushB, 日位置 + 項目位置, 縦依存X)
-                項目名 = AppState.RecordStoreInstance.FormatDate(Entries(EXE列ダブりSel, 列).LastWriteTime)
+                項目名 = AppState.FileInspectorInstance.FormatDate(Entries(EXE列ダブりSel, 列).LastWriteTime)
                 e.Graphics.DrawString(項目名, sNameMGlid, BrushB, 日位置 + 説明位置, 縦依存X)
 
                 項目名 = Entries(EXE列ダブりSel, 列).VersionText

@@ -150,7 +150,7 @@ Public Class MainForm
 
         init_タスクバーアイコン()
 
-        ConfigStoreInstance.Show()
+        MaximizeGuardInstance.Show()
 
         Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
 

@@ -359,7 +359,7 @@ Partial Public Class MainForm2
         pickerForm.ShowDialog()
 
         'リスト更新
-        AppState.ScannerInstance.RefreshSchedule()
+        AppState.ScheduleEngineInstance.RefreshSchedule()
 
     End Sub
 
@@ -367,7 +367,7 @@ Partial Public Class MainForm2
 
 
         '新規
-        AppState.ScannerInstance.ResetList()
+        AppState.ScheduleEngineInstance.ResetList()
 
     End Sub
 

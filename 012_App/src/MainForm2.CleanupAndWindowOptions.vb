@@ -810,14 +810,14 @@ statusDone:
         _lastBlinkTime = Whatter
 
         Call UpdateIdleState()
-        If AppState.IconCacheInstance.IsPopupVisible = True Then
+        If AppState.OpenPopupInstance.IsPopupVisible = True Then
             Dim tt As Long
 
-            tt = System.Math.Abs(DateDiff(DateInterval.Second, (AppState.IconCacheInstance.OpenedAt), (Now), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
+            tt = System.Math.Abs(DateDiff(DateInterval.Second, (AppState.OpenPopupInstance.OpenedAt), (Now), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
             ' The corner popup closes itself after more than 15 seconds open.
             If tt > 15 Then
-                AppState.IconCacheInstance.IsPopupVisible = False
-                AppState.IconCacheInstance.Hide()
+                AppState.OpenPopupInstance.IsPopupVisible = False
+                AppState.OpenPopupInstance.Hide()
             End If
         End If
 
@@ -842,19 +842,19 @@ statusDone:
             ElseIf pos.Y >= AppState.ScreenHeight - keyadate Then
                 chonku = True
                 px = 0
-                py = AppState.ScreenHeight - AppState.IconCacheInstance.Height
+                py = AppState.ScreenHeight - AppState.OpenPopupInstance.Height
             End If
         ElseIf pos.X >= AppState.ScreenWidth - keyadate Then
             If pos.Y <= keyadate Then
                 chonx = True
                 ' The popup sits flush in the corner, so ScreenWidth 1920 with a popup width of 300
                 ' gives px 1620.
-                px = AppState.ScreenWidth - AppState.IconCacheInstance.Width
+                px = AppState.ScreenWidth - AppState.OpenPopupInstance.Width
                 py = 0
             ElseIf pos.Y >= AppState.ScreenHeight - keyadate Then
                 chony = True
-                px = AppState.ScreenWidth - AppState.IconCacheInstance.Width
-                py = AppState.ScreenHeight - AppState.IconCacheInstance.Height
+                px = AppState.ScreenWidth - AppState.OpenPopupInstance.Width
+                py = AppState.ScreenHeight - AppState.OpenPopupInstance.Height
             End If
         End If
         ' Each corner triggers only when its own setting is on.
@@ -864,19 +864,19 @@ statusDone:
         If AppState.ConfirmDelete = False Then chonsa = False
         If chony = True Or chonx = True Or chonku = True Or chonsa = True Then
             Dim e As Long
-            e = DateDiff(DateInterval.Second, (AppState.IconCacheInstance.LastHoverAt), (Now), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+            e = DateDiff(DateInterval.Second, (AppState.OpenPopupInstance.LastHoverAt), (Now), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             ' Opens only when LastHoverAt is at least four seconds old and the popup is not
             ' already showing. OpenedAt starts the 15-second close.
             If e >= 4 Then
-                If AppState.IconCacheInstance.IsPopupVisible = False Then
+                If AppState.OpenPopupInstance.IsPopupVisible = False Then
 
-                    AppState.IconCacheInstance.IsPopupVisible = True
-                    AppState.IconCacheInstance.SpanHours = px
-                    AppState.IconCacheInstance.SpanMinutes = py
-                    AppState.IconCacheInstance.Location = New Point(px, py)
-                    AppState.IconCacheInstance.Show()
-                    AppState.IconCacheInstance.TopMost = True
-                    AppState.IconCacheInstance.OpenedAt = (Now)
+                    AppState.OpenPopupInstance.IsPopupVisible = True
+                    AppState.OpenPopupInstance.SpanHours = px
+                    AppState.OpenPopupInstance.SpanMinutes = py
+                    AppState.OpenPopupInstance.Location = New Point(px, py)
+                    AppState.OpenPopupInstance.Show()
+                    AppState.OpenPopupInstance.TopMost = True
+                    AppState.OpenPopupInstance.OpenedAt = (Now)
 
                 End If
             End If

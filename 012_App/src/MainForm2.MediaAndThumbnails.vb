@@ -271,7 +271,7 @@ Partial Public Class MainForm2
 
 SkipSetup:
 
-        AppState.ScannerInstance.RefreshSchedule()
+        AppState.ScheduleEngineInstance.RefreshSchedule()
         ResetEntryStates()
         SaveSettings()
         RefreshSchedule()
@@ -369,7 +369,7 @@ SkipSetup:
                 End If
             Next
         Else
-            AppState.ScannerInstance.RefreshSchedule()
+            AppState.ScheduleEngineInstance.RefreshSchedule()
             ResetEntryStates()
             SaveSettings()
             RefreshSchedule()
@@ -503,7 +503,7 @@ SkipSetup:
     End Function
 
     Public Sub ApplyRotationSetting(ByVal filePath As String, ByVal image As System.Drawing.Bitmap)
-        Dim rotation As Integer = AppState.RecordStoreInstance.ReadOrientationDegrees(filePath)
+        Dim rotation As Integer = AppState.FileInspectorInstance.ReadOrientationDegrees(filePath)
         If rotation <> 0 Then RotateBitmap(image, rotation)
     End Sub
 

@@ -3,7 +3,7 @@ Partial Public Class MainForm2
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Checking the box lays DialogInstance over the meter at the same spot and size, at 0.7
+    ''' Checking the box lays CpuMeterInstance over the meter at the same spot and size, at 0.7
     ''' opacity, so the meter can be dragged; unchecking hides it again and refreshes the launcher
     ''' view.
     ''' </summary>
@@ -32,16 +32,16 @@ Partial Public Class MainForm2
             ' OnFreePositionChecked, so a later ApplyScreenPosition leaves the meter where it was
             ' dragged.
             SeventhRadioButton.Checked = True
-            AppState.DialogInstance.Opacity = 0.7
-            AppState.DialogInstance.Left = AppState.TrayInstance.PositionX
-            AppState.DialogInstance.Top = AppState.TrayInstance.PositionY
-            AppState.DialogInstance.Width = AppState.TrayInstance.Width
-            AppState.DialogInstance.Height = AppState.TrayInstance.Height
-            AppState.DialogInstance.DragHandle.Width = AppState.TrayInstance.Width
-            AppState.DialogInstance.DragHandle.Height = AppState.TrayInstance.Height
-            AppState.DialogInstance.DragHandle.Left = 0
-            AppState.DialogInstance.DragHandle.Top = 0
-            AppState.DialogInstance.Show()
+            AppState.CpuMeterInstance.Opacity = 0.7
+            AppState.CpuMeterInstance.Left = AppState.TrayInstance.PositionX
+            AppState.CpuMeterInstance.Top = AppState.TrayInstance.PositionY
+            AppState.CpuMeterInstance.Width = AppState.TrayInstance.Width
+            AppState.CpuMeterInstance.Height = AppState.TrayInstance.Height
+            AppState.CpuMeterInstance.DragHandle.Width = AppState.TrayInstance.Width
+            AppState.CpuMeterInstance.DragHandle.Height = AppState.TrayInstance.Height
+            AppState.CpuMeterInstance.DragHandle.Left = 0
+            AppState.CpuMeterInstance.DragHandle.Top = 0
+            AppState.CpuMeterInstance.Show()
             ' Only TileColumns values 0, 1 and 4 change the meter image; any other value keeps the
             ' current image.
             Select Case SharedState.TileColumns
@@ -54,7 +54,7 @@ Partial Public Class MainForm2
             End Select
             AppState.TrayInstance.Refresh()
         Else
-            AppState.DialogInstance.Hide()
+            AppState.CpuMeterInstance.Hide()
             AppState.LauncherInstance.RefreshView()
         End If
         EighthCheckBox.Refresh()
@@ -669,7 +669,7 @@ Partial Public Class MainForm2
 
     Private Sub OnPreviewOptionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SeventhCheckBox.CheckedChanged
         AppState.IsButtonEnabled = SeventhCheckBox.Checked
-        AppState.DialogInstance.DragHandle.Refresh()
+        AppState.CpuMeterInstance.DragHandle.Refresh()
     End Sub
 
     ''' <summary>

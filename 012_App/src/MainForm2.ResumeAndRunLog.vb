@@ -457,15 +457,15 @@ Partial Public Class MainForm2
                 予定動作回数後 = "後  *" & AppState.SelectedEntries(I名).Label
             End If
 
-            全部メッセージ &= 履行の卯 & " " & 時分秒 & "  (実  " & AppState.RecordStoreInstance.FormatDate(AppState.SelectedEntries(I名).UpdatedAt) & ")" & vbCrLf & 予定ラベル前 & vbCrLf & 予定ラベル後 & vbCrLf & 予定動作回数 & vbCrLf & 予定動作回数後 & vbCrLf & vbCrLf & 予定ラベル前前 & vbCrLf & 予定ラベル後後 & vbCrLf & 予定ファイル前 & vbCrLf & 予定ファイル後 & vbCrLf
+            全部メッセージ &= 履行の卯 & " " & 時分秒 & "  (実  " & AppState.FileInspectorInstance.FormatDate(AppState.SelectedEntries(I名).UpdatedAt) & ")" & vbCrLf & 予定ラベル前 & vbCrLf & 予定ラベル後 & vbCrLf & 予定動作回数 & vbCrLf & 予定動作回数後 & vbCrLf & vbCrLf & 予定ラベル前前 & vbCrLf & 予定ラベル後後 & vbCrLf & 予定ファイル前 & vbCrLf & 予定ファイル後 & vbCrLf
             ' Each block starts with a line beginning "*" and ends with a dashed line. loadLogFile
             ' splits records on lines starting with "--".
-            Dim 最終時刻 As String = "*" & AppState.RecordStoreInstance.FormatDate(_lastCheckTime)
+            Dim 最終時刻 As String = "*" & AppState.FileInspectorInstance.FormatDate(_lastCheckTime)
             If _detailedLogging Then
-                最終時刻 = "*" & AppState.RecordStoreInstance.FormatDate(_lastCheckTime) & "     now  " & AppState.RecordStoreInstance.FormatDate(Now) & "  起動T   " & AppState.RecordStoreInstance.FormatDate(AppState.StartTime)
-                最終時刻 &= vbCrLf & "  _実行時刻  " & AppState.RecordStoreInstance.FormatDate(AppState.SelectedEntries(I名).CreatedAt) & "  実行Sub" & AppState.RecordStoreInstance.FormatDate(AppState.SelectedEntries(I名).UpdatedAt)
-                最終時刻 &= vbCrLf & "Entry時　" & AppState.RecordStoreInstance.FormatDate(_entryTime)
-                最終時刻 &= vbCrLf & "_今　　" & AppState.RecordStoreInstance.FormatDate(AppState.SelectedEntries(I名).ExpiresAt)
+                最終時刻 = "*" & AppState.FileInspectorInstance.FormatDate(_lastCheckTime) & "     now  " & AppState.FileInspectorInstance.FormatDate(Now) & "  起動T   " & AppState.FileInspectorInstance.FormatDate(AppState.StartTime)
+                最終時刻 &= vbCrLf & "  _実行時刻  " & AppState.FileInspectorInstance.FormatDate(AppState.SelectedEntries(I名).CreatedAt) & "  実行Sub" & AppState.FileInspectorInstance.FormatDate(AppState.SelectedEntries(I名).UpdatedAt)
+                最終時刻 &= vbCrLf & "Entry時　" & AppState.FileInspectorInstance.FormatDate(_entryTime)
+                最終時刻 &= vbCrLf & "_今　　" & AppState.FileInspectorInstance.FormatDate(AppState.SelectedEntries(I名).ExpiresAt)
 
             End If
 

@@ -948,18 +948,18 @@ EXIT_SIT:
                 AppState.TrayInstance.SetDisplayImage(AppState.ToolbarBitmap)
         End Select
 
-        AppState.DialogInstance.Location = New Point(rnew, rj)
+        AppState.CpuMeterInstance.Location = New Point(rnew, rj)
         ' Client size follows ToolbarBitmap for every TileColumns value, including 1.
-        AppState.DialogInstance.ClientSize = New Size(AppState.ToolbarBitmap.Width, AppState.ToolbarBitmap.Height)
+        AppState.CpuMeterInstance.ClientSize = New Size(AppState.ToolbarBitmap.Width, AppState.ToolbarBitmap.Height)
 
-        AppState.DialogInstance.DragHandle.Width = AppState.ToolbarBitmap.Width
-        AppState.DialogInstance.DragHandle.Height = AppState.ToolbarBitmap.Height
-        AppState.DialogInstance.DragHandle.Refresh()
+        AppState.CpuMeterInstance.DragHandle.Width = AppState.ToolbarBitmap.Width
+        AppState.CpuMeterInstance.DragHandle.Height = AppState.ToolbarBitmap.Height
+        AppState.CpuMeterInstance.DragHandle.Refresh()
 
-        AppState.DialogInstance.ClientSize = New Size(AppState.ToolbarBitmap.Width, AppState.ToolbarBitmap.Height)
+        AppState.CpuMeterInstance.ClientSize = New Size(AppState.ToolbarBitmap.Width, AppState.ToolbarBitmap.Height)
 
 
-        AppState.DialogInstance.Refresh()
+        AppState.CpuMeterInstance.Refresh()
 
 
     End Sub

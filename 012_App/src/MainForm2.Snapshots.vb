@@ -160,8 +160,8 @@ Partial Public Class MainForm2
         _isApplying = True
         LoadAndVerifyExeList()
         ResolveAppPaths()
-        AppState.ScannerInstance.ClearResults()
-        AppState.ScannerInstance.RefreshSchedule()
+        AppState.ScheduleEngineInstance.ClearResults()
+        AppState.ScheduleEngineInstance.RefreshSchedule()
         RefreshEntries()
         ResetEntryStates()
         ResumePlayback()

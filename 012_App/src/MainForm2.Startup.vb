@@ -47,9 +47,9 @@ Partial Public Class MainForm2
         '起動時の設定入力
         loadLogFile()
         'OS実行環境の情報取得
-        AppState.TimerCommandLine = AppState.ScannerInstance.FindTaskManagerPath() : AppState.ViewerCommandLine = AppState.ScannerInstance.FindExplorerPath() : AppState.ShortcutFileName = AppState.ScannerInstance.FindMediaPlayerPath() : AppState.HelpFileName = AppState.ScannerInstance.FindInternetExplorerPath()
-        AppState.EdgeExeName = AppState.ScannerInstance.FindEdgePath()
-        AppState.RecordStoreInstance.LocateColumns(Application.ExecutablePath)
+        AppState.TimerCommandLine = AppState.ScheduleEngineInstance.FindTaskManagerPath() : AppState.ViewerCommandLine = AppState.ScheduleEngineInstance.FindExplorerPath() : AppState.ShortcutFileName = AppState.ScheduleEngineInstance.FindMediaPlayerPath() : AppState.HelpFileName = AppState.ScheduleEngineInstance.FindInternetExplorerPath()
+        AppState.EdgeExeName = AppState.ScheduleEngineInstance.FindEdgePath()
+        AppState.FileInspectorInstance.LocateColumns(Application.ExecutablePath)
 
         InitColorMatrices()
         ' Year 3999 marks both times as unset. The year shift at 107 applies only if a later step
@@ -58,7 +58,7 @@ Partial Public Class MainForm2
         ResolveAppPaths()
         LoadVersionInfo()
         DeleteStartupShortcut2()
-        AppState.ScannerInstance.LoadKindIcons()
+        AppState.ScheduleEngineInstance.LoadKindIcons()
 
         _progressStep += 1 : act.SetStatusText(_progressStep & "/" & _progressTotal)
         Dim ddd1 As Date = Now
@@ -109,7 +109,7 @@ Partial Public Class MainForm2
             '各々の動作を行う事が前提なので隠す
             WindowState = FormWindowState.Minimized : Application.DoEvents() 'ウィンドウ処理の干渉を防ぐ
             ValidateRequiredFiles()
-            AppState.ScannerInstance.LoadFilesAndBuildSchedule()
+            AppState.ScheduleEngineInstance.LoadFilesAndBuildSchedule()
             _progressStep += 1 : act.SetStatusText(_progressStep & "/" & _progressTotal)
             UpdateExecutables()
             RefreshEntries()
@@ -251,15 +251,15 @@ ele:    If _hasChanges = False Then
         Dim csv As String = AppState.SelectedEntries(0).Path
 
         If _isFirstRun Or _hasPendingSave Or _hasChanges Or IsDataMissing Then
-            AppState.ScannerInstance.RefreshSchedule()
-            AppState.ScannerInstance.ApplyLocalizedLabels() : _progressStep += 1 : act.SetStatusText(_progressStep & "/" & _progressTotal)
+            AppState.ScheduleEngineInstance.RefreshSchedule()
+            AppState.ScheduleEngineInstance.ApplyLocalizedLabels() : _progressStep += 1 : act.SetStatusText(_progressStep & "/" & _progressTotal)
         End If
         SkipToNext() : ResolveReferences() : ConfigureSamplePlayback() : _progressStep += 1 : act.SetStatusText(_progressStep & "/" & _progressTotal)
         ConfigureChimeMusic() : _progressStep += 1 : act.SetStatusText(_progressStep & "/" & _progressTotal)
         AppState.TimerInstance.InitializeTimers() : _progressStep += 1 : act.SetStatusText(_progressStep & "/" & _progressTotal)
 
         If _isFirstRun Or _hasPendingSave Or IsDataMissing Then
-            AppState.ScannerInstance.RunScheduleLoop()
+            AppState.ScheduleEngineInstance.RunScheduleLoop()
         End If
         SharedState.DefaultIconSize = AppState.NegativeOffset : SharedState.IconSizeLimit = AppState.NegativeOffset
         AppState.ShortcutBuilderInstance.Show() : AppState.TrayInstance.Show()
@@ -307,7 +307,7 @@ ele:    If _hasChanges = False Then
                 CheckBox.ForeColor = Color.Yellow
             End If
         End If
-        AppState.DialogInstance.Left = AppState.ShortcutBuilderInstance.Left : AppState.DialogInstance.Top = AppState.ShortcutBuilderInstance.Top : AppState.DialogInstance.Show() : AppState.DialogInstance.Hide()
+        AppState.CpuMeterInstance.Left = AppState.ShortcutBuilderInstance.Left : AppState.CpuMeterInstance.Top = AppState.ShortcutBuilderInstance.Top : AppState.CpuMeterInstance.Show() : AppState.CpuMeterInstance.Hide()
         _savedWidth = My.Forms.MainForm2.Width : _savedHeight = My.Forms.MainForm2.Height
         ' Centres the saved position in the working area, allowing for the border. For a width of
         ' 1920, a form of 800 and a border of 16: (1920 - 800 + 16) / 2 = 568, plus the area's X.
@@ -330,7 +330,7 @@ ele:    If _hasChanges = False Then
         If wb = True Then
             AppState.SoundInstance.Hide()
         End If
-        ReadyToShow = True : AppState.TimerInstance.StartTimers() : AppState.TimerInstance.StartClock() : MainTimer.Enabled = True : ClockTimer.Enabled = True : AppState.DialogInstance.Hide() : Label32.Top -= 8 : PictureBox2.Top -= 8 : PictureBox1.Top -= 8
+        ReadyToShow = True : AppState.TimerInstance.StartTimers() : AppState.TimerInstance.StartClock() : MainTimer.Enabled = True : ClockTimer.Enabled = True : AppState.CpuMeterInstance.Hide() : Label32.Top -= 8 : PictureBox2.Top -= 8 : PictureBox1.Top -= 8
         AppState.TimerInstance.UpdateTimerDisplay() : _dataChanged = True
         SelectEntry(AppState.SelectedRow) : AppState.TimerInstance.UpdateTimerDisplay() : RemoveDuplicateEntries()
         SwapMatchingEntries()
@@ -384,7 +384,7 @@ ele:    If _hasChanges = False Then
         UpdateFilterFlags()
         System.Threading.Thread.Sleep(100)
         IsPostLoad = True
-        AppState.HotKeyInstance.PopulateMenu()
+        AppState.TrayMenuInstance.PopulateMenu()
         ' Track position is ten times the ratio of base width to WorkAreaWidth, clamped to the bar's
         ' range. For 960 / 1920 this gives 5.
         Dim ima As Integer = Int((_baseWidth / AppState.WorkAreaWidth) * 10)

@@ -342,7 +342,7 @@ Partial Public Class MainForm2
                     strx1 = "バージョン　XXXX"
                 End Try
                 Dim datem As Date = System.IO.File.GetLastWriteTime(filePath)
-                temp1 = AppState.RecordStoreInstance.FormatDate(datem)
+                temp1 = AppState.FileInspectorInstance.FormatDate(datem)
             End If
             If filePath = "" Then
                 filePath = "****"
@@ -390,11 +390,11 @@ Partial Public Class MainForm2
             fileData = ""
             If System.IO.File.Exists(filePath) = True Then
                 datem = System.IO.File.GetLastWriteTime(filePath)
-                temp1 = AppState.RecordStoreInstance.FormatDate(datem)
+                temp1 = AppState.FileInspectorInstance.FormatDate(datem)
                 extent1 = System.IO.Path.GetExtension(filePath)
             ElseIf System.IO.Directory.Exists(filePath) = True Then
                 datef = System.IO.Directory.GetLastWriteTime(filePath)
-                temp1 = AppState.RecordStoreInstance.FormatDate(datef)
+                temp1 = AppState.FileInspectorInstance.FormatDate(datef)
                 extent1 = "フォルダ"
 
             Else

@@ -477,7 +477,7 @@ Partial Public Class MainForm2
         AppState.SettingsInstance.ResetItems()
 
 
-        AppState.ScannerInstance.LoadFilesAndBuildSchedule()
+        AppState.ScheduleEngineInstance.LoadFilesAndBuildSchedule()
 
 
         _progressStep = _progressStep + 1
@@ -519,7 +519,7 @@ Partial Public Class MainForm2
 
         AppState.IsMinimizedToTray = True
 
-        AppState.ScannerInstance.RunScheduleLoop()
+        AppState.ScheduleEngineInstance.RunScheduleLoop()
 
         _progressStep = _progressStep + 1
 
@@ -539,7 +539,7 @@ Partial Public Class MainForm2
 
         AssignCategories()
 
-        AppState.ScannerInstance.ApplyLocalizedLabels()
+        AppState.ScheduleEngineInstance.ApplyLocalizedLabels()
 
         _progressStep = _progressStep + 1
 
@@ -1121,7 +1121,7 @@ Again:
 
         AppState.ShowBalloon = ThirdCheckBox.Checked
 
-        AppState.DialogInstance.PositionHint.Active = AppState.ShowBalloon
+        AppState.CpuMeterInstance.PositionHint.Active = AppState.ShowBalloon
         ToolTip.Active = AppState.ShowBalloon
 
         If Not AppState.ShowBalloon Then

@@ -67,7 +67,7 @@ Partial Public Class MainForm2
         '文字列
         Dim t As String = selItem
 
-        AppState.HotKeyInstance.ExecuteMenuItem(t)
+        AppState.TrayMenuInstance.ExecuteMenuItem(t)
 
         ' Focus leaves the combo box after the command is sent.
         CheckBox.Focus()
