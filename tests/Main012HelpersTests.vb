@@ -41,14 +41,14 @@ Partial Public Class Main012ToolsTests
         Dim f As Object = RecorderWindow()
         SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
         SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
-        S("WindowTrackerInstance").SaveRecords() : S("LauncherInstance").SaveSettings() ' all five files of a whole snapshot
+        S("ListFileStoreInstance").SaveRecords() : S("StartupSettingsInstance").SaveSettings() ' all five files of a whole snapshot
         SetS("AutoSaveEnabled", False) ' as after the start: the list's selection shows the snapshot's counts
         f.RefreshPresetList() ' none yet: the current settings are saved as the first
         Ctl(f, "NameTextBox").Text = "withRec"
         Answering(Sub() Invoke(f, "OnSaveAsNewClick", f, EventArgs.Empty), "Yes") ' no snapshot was loaded yet
         Assert.Contains("rec.exe", File.ReadAllText(Path.Combine(Data, "保存設定", "withRec", "保存ExeFile.dat"), Text.Encoding.Unicode))
         File.WriteAllText(Path.Combine(Data, "保存ExeFile.dat"), "ExeFile :2 _Version" & vbCrLf & Path.Combine(Work, "other.exe") & "/0/_" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
-        S("WindowTrackerInstance").LoadExeFiles()
+        S("ListFileStoreInstance").LoadExeFiles()
         CType(Ctl(f, "SelectionComboBox"), ComboBox).SelectedItem = "withRec"
         InMainFolder(Sub() Answering(Sub() Invoke(f, "OnLoadButtonClick", f, EventArgs.Empty), "Yes", "OK")) ' OK: the settings check (正常保存確認)
         Assert.Contains("rec.exe", File.ReadAllText(Path.Combine(Data, "保存ExeFile.dat"), Text.Encoding.Unicode))
@@ -78,7 +78,7 @@ Partial Public Class Main012ToolsTests
         Directory.CreateDirectory(Path.Combine(main, "ScriptFiles"))
         File.WriteAllText(Path.Combine(Data, "保存NormalFile.dat"), "NormalFile :3 _Version" & vbCrLf & Path.Combine(Work, "first.txt") & vbCrLf & kept & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
         InMainFolder(Sub()
-                         S("WindowTrackerInstance").LoadNormalFiles()
+                         S("ListFileStoreInstance").LoadNormalFiles()
                          Answering(Sub() Invoke(f, "OnCleanupClick", f, EventArgs.Empty), "Yes", "OK")
                      End Sub)
         Assert.False(File.Exists(unused))
@@ -133,7 +133,7 @@ Partial Public Class Main012ToolsTests
         SetS("RetentionDays", 50)
         Dim retention As Object = Nothing
         Reset(f, False, Sub() ' the settings read back before the shared state is given back
-                            S("LauncherInstance").ReloadSettings()
+                            S("StartupSettingsInstance").ReloadSettings()
                             retention = S("RetentionDays")
                         End Sub, "Yes", "OK", "OK") ' 予備保存設定はそのまま残して…初期状態に戻しますか, then the two media pickers
         Dim lists As String = SavedLists()
@@ -187,7 +187,7 @@ Partial Public Class Main012ToolsTests
         RecorderWindow()
         ' A folder right under the root (on Windows a drive's, as D:\Music) has no grandparent folder.
         File.WriteAllText(Path.Combine(Data, "保存NormalFile.dat"), "NormalFile :2 _Version" & vbCrLf & "/tmp" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
-        S("WindowTrackerInstance").LoadNormalFiles()
+        S("ListFileStoreInstance").LoadNormalFiles()
         Assert.Equal("/tmp", CStr(GetField(CType(S("AlternateMenuItems"), Array).GetValue(1), "Title")))
     End Sub
 

@@ -27,7 +27,7 @@ Public Class Main012ListTests
         SetS("AutoSaveEnabled", True)
         Directory.CreateDirectory(Data)
         SetS("StartTimeLogFolder", Data)
-        SetField(S("LauncherInstance"), "SettingsFileName", Path.Combine(Data, "起動時刻管理設定.dat")) ' as the start's LoadSettings
+        SetField(S("StartupSettingsInstance"), "SettingsFileName", Path.Combine(Data, "起動時刻管理設定.dat")) ' as the start's LoadSettings
         Dim f As Object = S("MainFormInstance")
         For Each timer As String In {"MainTimer", "ClockTimer", "RefreshTimer"}
             Ctl(f, timer).Enabled = False
@@ -50,7 +50,7 @@ Public Class Main012ListTests
 
     ''' <summary>The EXE, file and option list files read as the next start reads them (ListFileStore).</summary>
     Private Shared Sub ReadLists()
-        Dim store As Object = S("WindowTrackerInstance")
+        Dim store As Object = S("ListFileStoreInstance")
         store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
     End Sub
 

@@ -40,7 +40,7 @@ Public Class Main012MembersTests
         f.RegisterExecutable(ie) : f.RegisterExecutable(edge)
         SetS("EdgeExeName", edge) ' as the start finds it; HelpFileName (Internet Explorer) names no file
         SetItem("SelectedEntries", 0, "Width", ExeIndex(ie), "Arguments", ie, "Title", "iexplore")
-        Dim store As Object = S("WindowTrackerInstance")
+        Dim store As Object = S("ListFileStoreInstance")
         store.SaveRecords()
         store.LoadRecords()
         Assert.Equal(ExeIndex(edge), Item("SelectedEntries", 0).Width)
@@ -54,7 +54,7 @@ Public Class Main012MembersTests
         File.Copy(Path.Combine(HelperFolder, "休止.exe"), exe, True) ' a real exe (its version is read)
         f.RegisterExecutable(exe)
         SetS("AutoSaveEnabled", False) ' as after the start
-        Dim store As Object = S("WindowTrackerInstance")
+        Dim store As Object = S("ListFileStoreInstance")
         store.SaveRecords()
         Assert.True(Item("MenuItems", ExeIndex(exe)).IsSelected)
         File.Delete(exe)

@@ -56,7 +56,7 @@ Public Class Main012ScheduleTests
         ' The data folder of this HOME, which the start creates.
         SetState("StartTimeLogFolder", Path.Combine(AppData(), "Galrero", "起動時刻管理2"))
         Directory.CreateDirectory(CStr(GetState("StartTimeLogFolder")))
-        SetField(GetState("LauncherInstance"), "SettingsFileName", Path.Combine(CStr(GetState("StartTimeLogFolder")), "起動時刻管理設定.dat"))
+        SetField(GetState("StartupSettingsInstance"), "SettingsFileName", Path.Combine(CStr(GetState("StartTimeLogFolder")), "起動時刻管理設定.dat"))
         SetState("AutoSaveEnabled", False)
         SetState("IsEnabled", False)
         SetState("StartTime", Now)

@@ -21,7 +21,7 @@ Public Class Main012ToolsTests
         SetS("StartTimeLogFolder", Data)
         Dim f As Object = S("MainFormInstance")
         f.CreateScaledFont() ' as MainForm's Load does first
-        SetField(S("LauncherInstance"), "SettingsFileName", Path.Combine(Data, "起動時刻管理設定.dat"))
+        SetField(S("StartupSettingsInstance"), "SettingsFileName", Path.Combine(Data, "起動時刻管理設定.dat"))
         Return f
     End Function
 
@@ -67,7 +67,7 @@ Public Class Main012ToolsTests
     <Fact>
     Public Sub SettingsTakenFromACompleteSubCopy()
         MainWindow()
-        Dim settings As Object = S("LauncherInstance")
+        Dim settings As Object = S("StartupSettingsInstance")
         SetS("RetentionDays", 50)
         settings.SaveSettings()
         Dim file_ As String = Path.Combine(Data, "起動時刻管理設定.dat")
@@ -103,7 +103,7 @@ Public Class Main012ToolsTests
         always.Checked = False ' the status window no longer always shown: the corner switch opens
         Assert.True(S("ShowBottomRight"))
         SetS("ShowBottomRight", False) ' the saved settings give it back
-        S("LauncherInstance").ReloadSettings()
+        S("StartupSettingsInstance").ReloadSettings()
         Assert.True(S("ShowBottomRight"))
     End Sub
 
@@ -116,7 +116,7 @@ Public Class Main012ToolsTests
         ' start, one whose selection goes back to a name never loaded throws in ShowUsageSummary).
         SetS("AutoSaveEnabled", True)
         SetField(f, "LegacyBasePath", Path.Combine(Work, "legacy"))
-        S("LauncherInstance").SaveSettings()
+        S("StartupSettingsInstance").SaveSettings()
         For Each name As String In names
             Directory.CreateDirectory(Path.Combine(Data, "保存設定", name))
             File.WriteAllText(Path.Combine(Data, "保存設定", name, "起動時刻管理設定.dat"), name)
@@ -175,7 +175,7 @@ Public Class Main012ToolsTests
         File.WriteAllText(Path.Combine(Data, "保存ExeFile.dat"), "ExeFile :2 _Version" & vbCrLf & exe & "/0/_" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
         File.WriteAllText(Path.Combine(Data, "保存NormalFile.dat"), "NormalFile :2 _Version" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
         File.WriteAllText(Path.Combine(Data, "保存SwitchFile.dat"), "SwitchFile :2 _Version" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
-        Dim store As Object = S("WindowTrackerInstance")
+        Dim store As Object = S("ListFileStoreInstance")
         store.LoadExeFiles() : store.LoadNormalFiles() : store.LoadSwitchEntries()
         SetS("SelectedEntries", Array.CreateInstance(CType(S("SelectedEntries"), Array).GetType().GetElementType(), 1))
         SetS("WindowBoundsList", Array.CreateInstance(CType(S("WindowBoundsList"), Array).GetType().GetElementType(), 1)) ' the shown order of the one record
@@ -328,7 +328,7 @@ Public Class Main012ToolsTests
     <Fact>
     Public Sub EditedSettingsHeaderIsBackedUpFirst()
         MainWindow()
-        Dim settings As Object = S("LauncherInstance")
+        Dim settings As Object = S("StartupSettingsInstance")
         SetField(settings, "dataFolder", Data)
         settings.SaveSettings()
         Dim file_ As String = Path.Combine(Data, "起動時刻管理設定.dat")
@@ -361,7 +361,7 @@ Public Class Main012ToolsTests
             b.Save(picture, System.Drawing.Imaging.ImageFormat.Png)
         End Using
         File.WriteAllText(Path.Combine(Data, "保存NormalFile.dat"), "NormalFile :2 _Version" & vbCrLf & picture & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
-        S("WindowTrackerInstance").LoadNormalFiles()
+        S("ListFileStoreInstance").LoadNormalFiles()
         SetS("DragStartX", 1)
         Invoke(f, "OpenItem", "")
         Dim viewer As Form = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = "GifViewerForm")

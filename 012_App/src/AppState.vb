@@ -7,7 +7,7 @@ Module AppState
     ''' </summary>
     Public MainHelper As New SplashForm
     Public MaximizeGuardInstance As New MaximizeGuardForm
-    Public LauncherInstance As New StartupSettings
+    Public StartupSettingsInstance As New StartupSettings
     Public ShortcutBuilderInstance As New CpuMonitorForm
     Public IsInitialized As Boolean = False
 
@@ -19,7 +19,7 @@ Module AppState
     Public ScheduleEngineInstance As New ScheduleEngine
     Public FileInspectorInstance As New ShellFileInspector
     Public SettingsInstance As New CommandCatalog
-    Public WindowTrackerInstance As New ListFileStore
+    Public ListFileStoreInstance As New ListFileStore
     Public TrayMenuInstance As New TrayMenu
     Public UseSoundAlert As Boolean = True
     ''' <summary>

@@ -54,7 +54,7 @@ Public Class MainForm
         ElapsedSeconds = TrayInstance.ElapsedSeconds
         StepCount = TrayInstance.StepCount
 
-        LauncherInstance.SaveSettings()
+        StartupSettingsInstance.SaveSettings()
 
         MainFormInstance.ResetState()
 

@@ -97,13 +97,13 @@ Partial Public Class MainForm2
         Next
     End Sub
     Public Sub ResetEntryStates()
-        AppState.WindowTrackerInstance.SaveNormalFiles()
+        AppState.ListFileStoreInstance.SaveNormalFiles()
     End Sub
     Public Sub RefreshEntries()
-        AppState.WindowTrackerInstance.SaveExeFiles()
+        AppState.ListFileStoreInstance.SaveExeFiles()
     End Sub
     Public Sub ReloadEntries()
-        AppState.WindowTrackerInstance.LoadExeFiles()
+        AppState.ListFileStoreInstance.LoadExeFiles()
     End Sub
 
     Public Sub ResetState()

@@ -65,7 +65,7 @@ Partial Class MainForm2
         If ExitRequested Then
             Return
         End If
-        AppState.LauncherInstance.SaveSettings()
+        AppState.StartupSettingsInstance.SaveSettings()
         ResetState()
         My.Forms.MainForm.Close()
     End Sub
@@ -209,7 +209,7 @@ Partial Class MainForm2
         VerifyDriveLocation()
         CreateScaledFont()
         AppState.SettingsInstance.LoadCommandData()
-        AppState.LauncherInstance.LoadSettings()
+        AppState.StartupSettingsInstance.LoadSettings()
         RunProfileSelection()
         Dim commandFile As String
         Try

@@ -576,39 +576,39 @@ SkipSetup:
     End Sub
 
     ''' <summary>
-    ''' The methods below only pass the command to WindowTrackerInstance, which loads, saves and
+    ''' The methods below only pass the command to ListFileStoreInstance, which loads, saves and
     ''' sorts the four list files.
     ''' </summary>
     Public Sub StartPlayback()
-        AppState.WindowTrackerInstance.SortExeFiles()
+        AppState.ListFileStoreInstance.SortExeFiles()
     End Sub
 
     Public Sub StopPlayback()
-        AppState.WindowTrackerInstance.SortNormalFiles()
+        AppState.ListFileStoreInstance.SortNormalFiles()
     End Sub
 
     Public Sub PausePlayback()
-        AppState.WindowTrackerInstance.LoadSwitchEntries()
+        AppState.ListFileStoreInstance.LoadSwitchEntries()
     End Sub
 
     Public Sub ResumePlayback()
-        AppState.WindowTrackerInstance.SaveSwitchEntries()
+        AppState.ListFileStoreInstance.SaveSwitchEntries()
     End Sub
 
     Public Sub SkipToNext()
-        AppState.WindowTrackerInstance.SortSwitchEntries()
+        AppState.ListFileStoreInstance.SortSwitchEntries()
     End Sub
 
     Public Sub ResetSchedule()
-        AppState.WindowTrackerInstance.ReorderRecords()
+        AppState.ListFileStoreInstance.ReorderRecords()
     End Sub
 
     Public Sub RefreshSchedule()
-        AppState.WindowTrackerInstance.SaveRecords()
+        AppState.ListFileStoreInstance.SaveRecords()
     End Sub
 
     Public Sub ClearSchedule()
-        AppState.WindowTrackerInstance.LoadRecords()
+        AppState.ListFileStoreInstance.LoadRecords()
     End Sub
 
     ''' <summary>

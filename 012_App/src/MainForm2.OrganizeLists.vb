@@ -547,7 +547,7 @@ Partial Public Class MainForm2
     End Function
 
     Public Sub SaveSettings()
-        AppState.WindowTrackerInstance.LoadNormalFiles()
+        AppState.ListFileStoreInstance.LoadNormalFiles()
     End Sub
 
 End Class

@@ -55,7 +55,7 @@ Partial Public Class MainForm2
             AppState.TrayInstance.Refresh()
         Else
             AppState.CpuMeterInstance.Hide()
-            AppState.LauncherInstance.RefreshView()
+            AppState.StartupSettingsInstance.RefreshView()
         End If
         EighthCheckBox.Refresh()
     End Sub

@@ -697,7 +697,7 @@ Partial Public Class MainForm2
         FullScreenMenuItem.Enabled = AppState.ConfirmClose
         WindowMenuItem.Enabled = AppState.ConfirmClose
         _updatingRadios = False
-        AppState.LauncherInstance.SaveSettings()
+        AppState.StartupSettingsInstance.SaveSettings()
     End Sub
 
     Private Sub onLimit5Checked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomInMenuItem.Click
@@ -711,7 +711,7 @@ Partial Public Class MainForm2
 
         ZoomInMenuItem.Checked = True
         _updatingRadios = False
-        AppState.LauncherInstance.SaveSettings()
+        AppState.StartupSettingsInstance.SaveSettings()
     End Sub
 
     Private Sub onLimit10Checked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomOutMenuItem.Click
@@ -724,7 +724,7 @@ Partial Public Class MainForm2
         AppState.RetentionDays = 10
         _updatingRadios = False
 
-        AppState.LauncherInstance.SaveSettings()
+        AppState.StartupSettingsInstance.SaveSettings()
     End Sub
 
     Private Sub onLimit50Checked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetZoomMenuItem.Click
@@ -736,7 +736,7 @@ Partial Public Class MainForm2
         AppState.RetentionDays = 50
         ResetZoomMenuItem.Checked = True
         _updatingRadios = False
-        AppState.LauncherInstance.SaveSettings()
+        AppState.StartupSettingsInstance.SaveSettings()
     End Sub
 
     Private Sub onLimit100Checked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FullScreenMenuItem.Click
@@ -748,7 +748,7 @@ Partial Public Class MainForm2
         AppState.RetentionDays = 100
         FullScreenMenuItem.Checked = True
         _updatingRadios = False
-        AppState.LauncherInstance.SaveSettings()
+        AppState.StartupSettingsInstance.SaveSettings()
     End Sub
 
     Private Sub clearLimitChecks()

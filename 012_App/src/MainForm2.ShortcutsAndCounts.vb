@@ -650,7 +650,7 @@ Partial Public Class MainForm2
             ダイアログ初期値.Location = New System.Drawing.Point(x, y)
             ダイアログ初期値.ShowDialog()
             ' ShowDialog is modal, so the corners chosen are saved only after the dialog closes.
-            AppState.LauncherInstance.SaveSettings()
+            AppState.StartupSettingsInstance.SaveSettings()
         End If
     End Sub
 

@@ -140,7 +140,7 @@ Partial Public Class MainForm2
             ResetEntryStates()
             ResumePlayback()
             RefreshSchedule()
-            AppState.LauncherInstance.RestoreSettings()
+            AppState.StartupSettingsInstance.RestoreSettings()
             ShowMessageForm("名前読み込み", "「" & displayName & "」" & vbCrLf & vbCrLf & "読み込みに失敗しました")
             AppState.IsConfirmed = False
             Exit Sub
@@ -173,7 +173,7 @@ Partial Public Class MainForm2
         AppState.TimerInstance.StartTimers()
         _isInitialized = True : _isReady = True
         SharedState.TileColumns = 0
-        AppState.LauncherInstance.ReloadSettings()
+        AppState.StartupSettingsInstance.ReloadSettings()
         savedOpacity = AppState.TrayInstance.OpacityValue
         _isApplying = False
 
@@ -299,7 +299,7 @@ Partial Public Class MainForm2
         ResetEntryStates()
         ResumePlayback()
         RefreshSchedule()
-        AppState.LauncherInstance.RestoreSettings()
+        AppState.StartupSettingsInstance.RestoreSettings()
         _isRecovered = False
         DirtyFirstList = True : DirtySecondList = True : DirtyTimeList = True
         Dim firstLevel As Integer = AppState.MenuItems(0).Level

@@ -120,7 +120,7 @@ Partial Public Class MainForm2
         End If
 
         ReloadEntries() : SaveSettings() : PausePlayback() : ClearSchedule() : ValidateRequiredFiles()
-        AppState.LauncherInstance.LoadLauncher() : AppState.LauncherInstance.ArrangeLauncher() : AppState.ToolbarBitmap = New Drawing.Bitmap(AppState.NegativeOffset, AppState.NegativeOffset)
+        AppState.StartupSettingsInstance.LoadLauncher() : AppState.StartupSettingsInstance.ArrangeLauncher() : AppState.ToolbarBitmap = New Drawing.Bitmap(AppState.NegativeOffset, AppState.NegativeOffset)
         DrawIconImages()
         Dim forceRestore As Boolean = False
         Dim cccc As Integer
@@ -460,7 +460,7 @@ ele:    If _hasChanges = False Then
         AppState.StepCount = AppState.TrayInstance.StepCount
         ' Timers stay off while entries are rebuilt, so no tick runs against half-updated entries.
         ' They are switched back on afterwards.
-        AppState.LauncherInstance.SaveSettings() : MainTimer.Enabled = False : RefreshTimer.Enabled = False : ClockTimer.Enabled = False
+        AppState.StartupSettingsInstance.SaveSettings() : MainTimer.Enabled = False : RefreshTimer.Enabled = False : ClockTimer.Enabled = False
         RefreshEntries() : ResetEntryStates() : ResumePlayback() : RefreshSchedule()
         MainTimer.Enabled = True : RefreshTimer.Enabled = True : ClockTimer.Enabled = True
     End Sub

@@ -592,7 +592,7 @@ Partial Public Class MainForm2
 
         UpdateTrackFlags()
 
-        AppState.LauncherInstance.ResetDefaults()
+        AppState.StartupSettingsInstance.ResetDefaults()
 
         SyncControlsFromSettings()
 
@@ -730,7 +730,7 @@ Partial Public Class MainForm2
         ResumePlayback()
         RefreshSchedule()
 
-        AppState.LauncherInstance.SaveSettings()
+        AppState.StartupSettingsInstance.SaveSettings()
 
         If Not deleteFiles Then
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The steps that the forms call on AppState.LauncherInstance under names that this class
+''' The steps that the forms call on AppState.StartupSettingsInstance under names that this class
 ''' does not hold and that match none of its methods. Nothing in the program says what they
 ''' did beyond their callers' names, so they change nothing yet.
 ''' </summary>
