@@ -417,7 +417,7 @@ Public Class Main012ToolsTests
         Dim screen As Rectangle = Windows.Forms.Screen.PrimaryScreen.Bounds, area As Rectangle = Windows.Forms.Screen.PrimaryScreen.WorkingArea
         SetS("ScreenWidth", screen.Width) : SetS("ScreenHeight", screen.Height) : SetS("WorkAreaWidth", area.Width) : SetS("WorkAreaHeight", area.Height)
         SetS("ShortcutFileName", "wmplayer") : SetS("HelpFileName", "iexplore") ' the names of its Windows tools
-        S("SoundInstance").ResizeForm() ' the measuring form at its design size
+        S("HiddenFormInstance").ResizeForm() ' the measuring form at its design size
         f.Show()
         Application.DoEvents()
         Return f

@@ -8,13 +8,13 @@ Module AppState
     Public MainHelper As New SplashForm
     Public MaximizeGuardInstance As New MaximizeGuardForm
     Public StartupSettingsInstance As New StartupSettings
-    Public ShortcutBuilderInstance As New CpuMonitorForm
+    Public CpuMonitorInstance As New CpuMonitorForm
     Public IsInitialized As Boolean = False
 
     Public TrayInstance As New CpuGadgetForm
     Public CpuMeterInstance As New CpuMeterForm
     Public TimerInstance As New ScheduleManager
-    Public SoundInstance As New HiddenForm
+    Public HiddenFormInstance As New HiddenForm
     Public OpenPopupInstance As New OpenPopupForm
     Public ScheduleEngineInstance As New ScheduleEngine
     Public FileInspectorInstance As New ShellFileInspector

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The CPU view window (AppState.ShortcutBuilderInstance): written from its callers, which pick
+''' The CPU view window (AppState.CpuMonitorInstance): written from its callers, which pick
 ''' its view (graph, bar, usage graph in grid, small or wide form) and its flags. The program
 ''' holds no CPU sampling code, so the window keeps the chosen view and draws it on the bitmap
 ''' that the main window shares (AppState.ToolbarBitmap).

@@ -469,34 +469,34 @@ Partial Public Class MainForm2
         AppState.TickCount = 0
         AppState.TooltipDelayMs = 500
 
-        AppState.ShortcutBuilderInstance.IntervalChanged = True
+        AppState.CpuMonitorInstance.IntervalChanged = True
     End Sub
 
     Private Sub OnSetInterval1000Click(ByVal eu As Object, ByVal ev As EventArgs) _
         Handles Interval1000RadioButton.CheckedChanged
         AppState.TickCount = 1
         AppState.TooltipDelayMs = 1000
-        AppState.ShortcutBuilderInstance.IntervalChanged = True
+        AppState.CpuMonitorInstance.IntervalChanged = True
     End Sub
     Private Sub OnSetInterval2000Click(ByVal eu As Object, ByVal ev As EventArgs) _
             Handles Interval2000RadioButton.CheckedChanged
         AppState.TickCount = 2
         AppState.TooltipDelayMs = 2000
-        AppState.ShortcutBuilderInstance.IntervalChanged = True
+        AppState.CpuMonitorInstance.IntervalChanged = True
 
     End Sub
     Private Sub OnSetInterval4000Click(ByVal eu As Object, ByVal ev As EventArgs) _
            Handles Interval4000RadioButton.CheckedChanged
         AppState.TickCount = 3
         AppState.TooltipDelayMs = 4000
-        AppState.ShortcutBuilderInstance.IntervalChanged = True
+        AppState.CpuMonitorInstance.IntervalChanged = True
 
     End Sub
     Private Sub OnSetInterval8000Click(ByVal eu As Object, ByVal ev As EventArgs) _
            Handles FirstRadioButton2.CheckedChanged
         AppState.TickCount = 4
         AppState.TooltipDelayMs = 8000
-        AppState.ShortcutBuilderInstance.IntervalChanged = True
+        AppState.CpuMonitorInstance.IntervalChanged = True
 
     End Sub
     ''' <summary>

@@ -17,8 +17,8 @@ Partial Public Class MainForm2
         Dim ratio As Single
         Dim workArea As Rectangle, area As Rectangle
         ' Saved before AdjustWindowSize and ApplyScale change any sizes.
-        SavedClientWidth = AppState.SoundInstance.ClientSize.Width
-        SavedClientHeight = AppState.SoundInstance.ClientSize.Height
+        SavedClientWidth = AppState.HiddenFormInstance.ClientSize.Width
+        SavedClientHeight = AppState.HiddenFormInstance.ClientSize.Height
         AdjustWindowSize()
         ApplyScale()
         Me.Enabled = True

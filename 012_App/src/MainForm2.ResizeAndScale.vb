@@ -270,14 +270,14 @@ Partial Public Class MainForm2
 
         Else '変化していない場合は計算しない
             ' These are ratios of old to new client size, and a change within 1% counts as
-            ' none. dwPaint is one pixel relative to SoundInstance's width, e.g. 1.002 for
+            ' none. dwPaint is one pixel relative to HiddenFormInstance's width, e.g. 1.002 for
             ' width 500. Example: client width 1000 to 900 gives 1.111, and 900 to 1000 gives
             ' 0.9, whose inverse is 1.111; both set boDo. Height is checked only when width
             ' counts as unchanged.
             Dim dw, dwPaint, dw2, dhPaint As Single : Dim dw0 As Single
             dw = _lastClientWidth / ClientSize.Width
             dhPaint = _lastClientHeight / ClientSize.Height
-            dwPaint = (AppState.SoundInstance.Width + 1) / AppState.SoundInstance.Width
+            dwPaint = (AppState.HiddenFormInstance.Width + 1) / AppState.HiddenFormInstance.Width
             dw0 = dw : dw2 = dhPaint
             '間隔に余裕をもたせる
             If 1.01 >= dw And dw >= 0.99 Then dw0 = 1
@@ -363,12 +363,12 @@ Partial Public Class MainForm2
         w = Math.Abs(Width - _maximizedSize.Width) : h = Math.Abs(Height - _maximizedSize.Height)
 
         Dim i0, i1, i2, i3 As Integer
-        With AppState.SoundInstance.ClientSize : i0 = .Width : i1 = .Height
+        With AppState.HiddenFormInstance.ClientSize : i0 = .Width : i1 = .Height
         End With
 
-        _borderWidth = AppState.SoundInstance.Width - i0 : _borderHeight = AppState.SoundInstance.Height - i1
+        _borderWidth = AppState.HiddenFormInstance.Width - i0 : _borderHeight = AppState.HiddenFormInstance.Height - i1
         ' The axis that changed more drives the new size, and the other follows
-        ' SoundInstance's client aspect ratio plus the border. Example: client 800x400, border
+        ' HiddenFormInstance's client aspect ratio plus the border. Example: client 800x400, border
         ' 16x39 and a new Width of 1016 give height 1000 / 800 * 400 + 39 = 539.
         If w >= h Then
             i2 = Me.Width : i3 = (i2 - _borderWidth) / i0 * i1 + _borderHeight
@@ -456,7 +456,7 @@ Partial Public Class MainForm2
             ScaleFactor = 1
             MinimumSize = New Point(BaseClientWidth * 0.7 + AppState.RetryCount, BaseClientHeight * 0.7 + AppState.DelayMs)
         End With
-        With AppState.SoundInstance.ClientSize
+        With AppState.HiddenFormInstance.ClientSize
             Dim dw, dh As Integer : dw = .Width : dh = .Height
             Dim dws, dhs As Integer
             dws = dw * 2 * 0.7 : dhs = (dws - _borderWidth) / dw * dh + _borderHeight

@@ -160,7 +160,7 @@ Partial Public Class MainForm2
         AppState.AccentGreen = 20 * ScaleFactor * _dpiScale
     End Sub
     ''' <summary>
-    ''' sit selects the preset "大", "中" or "小". Height keeps the aspect ratio of SoundInstance's
+    ''' sit selects the preset "大", "中" or "小". Height keeps the aspect ratio of HiddenFormInstance's
     ''' client area. For example, with rw 1200, border 16 x 39, and client 960 x 540: rh = 1184 /
     ''' 960 * 540 + 39 = 705.
     ''' </summary>
@@ -169,12 +169,12 @@ Partial Public Class MainForm2
             Exit Sub
         End If
         Dim iw, ih, rw, rh As Integer
-        iw = AppState.SoundInstance.ClientSize.Width
-        ih = AppState.SoundInstance.ClientSize.Height
-        ' The border sizes come from SoundInstance, not from this form, and are reused by
+        iw = AppState.HiddenFormInstance.ClientSize.Width
+        ih = AppState.HiddenFormInstance.ClientSize.Height
+        ' The border sizes come from HiddenFormInstance, not from this form, and are reused by
         ' EnforceMinimumSize.
-        _borderWidth = AppState.SoundInstance.Width - iw
-        _borderHeight = AppState.SoundInstance.Height - ih
+        _borderWidth = AppState.HiddenFormInstance.Width - iw
+        _borderHeight = AppState.HiddenFormInstance.Height - ih
 
 
         If sit = "大" Then
@@ -193,7 +193,7 @@ Partial Public Class MainForm2
             If c <= 4 Then
                 Exit Sub
             Else
-                ' Tries double the SoundInstance client size, but never wider than 85% of
+                ' Tries double the HiddenFormInstance client size, but never wider than 85% of
                 ' WorkAreaWidth.
                 If AppState.ScreenWidth > AppState.ScreenHeight Then
                     ScaleFactor = 1
@@ -276,7 +276,7 @@ Partial Public Class MainForm2
 
             ' Measured after the jump to MaximumSize. This ratio replaces the ApplySizeMode scale
             ' further down.
-            rat = Me.Width / AppState.SoundInstance.Width
+            rat = Me.Width / AppState.HiddenFormInstance.Width
             psx = Me.Left + Me.Width / 2
             psy = Me.Top + Me.Height / 2
 
@@ -582,9 +582,9 @@ EXIT_SIT:
         ptx = AppState.WorkAreaWidth / 2 + wp.X
         pty = AppState.WorkAreaHeight / 2 + wp.Y
         Dim z As Size
-        z = AppState.SoundInstance.ClientSize
-        ' Half the SoundInstance client area is set before ApplySizeMode, which measures the
-        ' border from SoundInstance.
+        z = AppState.HiddenFormInstance.ClientSize
+        ' Half the HiddenFormInstance client area is set before ApplySizeMode, which measures the
+        ' border from HiddenFormInstance.
         ClientSize = New Size(z.Width / 2, z.Height / 2)
         ScaleFactor = 0.79 * _baseScale
         If ScaleFactor <= 0.4 Then ScaleFactor = 0.4
@@ -891,15 +891,15 @@ EXIT_SIT:
         SharedState.DefaultIconSize = r2
         SharedState.IconSizeLimit = r2
         AppState.TrayInstance.DisplaySize = r2
-        AppState.ShortcutBuilderInstance.ResetLayout()
+        AppState.CpuMonitorInstance.ResetLayout()
         ApplyScreenPosition()
         Select Case SharedState.TileColumns
             Case 0
-                AppState.ShortcutBuilderInstance.BuildGrid()
+                AppState.CpuMonitorInstance.BuildGrid()
             Case 1
-                AppState.ShortcutBuilderInstance.BuildSmall()
+                AppState.CpuMonitorInstance.BuildSmall()
             Case 4
-                AppState.ShortcutBuilderInstance.BuildWide()
+                AppState.CpuMonitorInstance.BuildWide()
         End Select
 
         ' With ButtonCount 4 the icon keeps its centre: growing from 192 to 216 moves it 12 pixels
@@ -929,11 +929,11 @@ EXIT_SIT:
 
         Select Case SharedState.TileColumns
             Case 0
-                AppState.ShortcutBuilderInstance.BuildGrid()
+                AppState.CpuMonitorInstance.BuildGrid()
             Case 1
-                AppState.ShortcutBuilderInstance.BuildSmall()
+                AppState.CpuMonitorInstance.BuildSmall()
             Case 4
-                AppState.ShortcutBuilderInstance.BuildWide()
+                AppState.CpuMonitorInstance.BuildWide()
         End Select
 
 

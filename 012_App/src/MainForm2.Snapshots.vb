@@ -304,7 +304,7 @@ Partial Public Class MainForm2
         DirtyFirstList = True : DirtySecondList = True : DirtyTimeList = True
         Dim firstLevel As Integer = AppState.MenuItems(0).Level
         ApplyOpacity()
-        AppState.ShortcutBuilderInstance.StopSampling()
+        AppState.CpuMonitorInstance.StopSampling()
         _isFullyOpaque = False
         ApplyOpacity()
         Threading.Thread.Sleep(100)

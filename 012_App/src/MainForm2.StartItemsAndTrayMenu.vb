@@ -834,99 +834,99 @@ Partial Public Class MainForm2
         Select Case selectedText
             Case "CPUグラフ"
                 SharedState.TileColumns = 0
-                AppState.ShortcutBuilderInstance.ShowCpuGraph()
+                AppState.CpuMonitorInstance.ShowCpuGraph()
                 AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
             Case "CPUバー"
                 SharedState.TileColumns = 1
-                AppState.ShortcutBuilderInstance.ShowCpuBar()
+                AppState.CpuMonitorInstance.ShowCpuBar()
                 AppState.TrayInstance.SetImage(SharedState.SmallPanelBitmap)
             Case "使用率グラフ"
                 SharedState.StartupIndex = 2
                 ' StartupIndex is saved even when locked. The display then falls back to the CPU
                 ' graph. Setting SelectedItem raises this event again, and the CPU graph case
                 ' runs.
-                If AppState.ShortcutBuilderInstance.IsLocked = True Then
+                If AppState.CpuMonitorInstance.IsLocked = True Then
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
-                    AppState.ShortcutBuilderInstance.ShowCpuGraph()
+                    AppState.CpuMonitorInstance.ShowCpuGraph()
                     AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
                 Else
                     ' All three mode flags are cleared before the usage graph is shown.
-                    If AppState.ShortcutBuilderInstance.ModeFlag1 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag1 = False
+                    If AppState.CpuMonitorInstance.ModeFlag1 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag1 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag2 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag2 = False
+                    If AppState.CpuMonitorInstance.ModeFlag2 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag2 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag3 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag3 = False
+                    If AppState.CpuMonitorInstance.ModeFlag3 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag3 = False
                     End If
 
                     SharedState.TileColumns = 4
-                    AppState.ShortcutBuilderInstance.ShowUsageGraph()
+                    AppState.CpuMonitorInstance.ShowUsageGraph()
                 End If
             Case "使用率グラフ大"
                 SharedState.StartupIndex = 0
-                If AppState.ShortcutBuilderInstance.IsLocked = True Then
+                If AppState.CpuMonitorInstance.IsLocked = True Then
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
-                    AppState.ShortcutBuilderInstance.ShowCpuGraph()
+                    AppState.CpuMonitorInstance.ShowCpuGraph()
                     AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
                 Else
-                    If AppState.ShortcutBuilderInstance.ModeFlag1 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag1 = False
+                    If AppState.CpuMonitorInstance.ModeFlag1 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag1 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag2 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag2 = False
+                    If AppState.CpuMonitorInstance.ModeFlag2 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag2 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag3 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag3 = False
+                    If AppState.CpuMonitorInstance.ModeFlag3 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag3 = False
                     End If
 
                     SharedState.TileColumns = 4
-                    AppState.ShortcutBuilderInstance.ShowUsageGraph()
+                    AppState.CpuMonitorInstance.ShowUsageGraph()
                 End If
             Case "使用率グラフ長"
                 SharedState.StartupIndex = 1
-                If AppState.ShortcutBuilderInstance.IsLocked = True Then
+                If AppState.CpuMonitorInstance.IsLocked = True Then
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
-                    AppState.ShortcutBuilderInstance.ShowCpuGraph()
+                    AppState.CpuMonitorInstance.ShowCpuGraph()
                     AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
                 Else
-                    If AppState.ShortcutBuilderInstance.ModeFlag1 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag1 = False
+                    If AppState.CpuMonitorInstance.ModeFlag1 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag1 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag2 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag2 = False
+                    If AppState.CpuMonitorInstance.ModeFlag2 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag2 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag3 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag3 = False
+                    If AppState.CpuMonitorInstance.ModeFlag3 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag3 = False
                     End If
 
                     SharedState.TileColumns = 4
-                    AppState.ShortcutBuilderInstance.ShowUsageGraph()
+                    AppState.CpuMonitorInstance.ShowUsageGraph()
                 End If
             Case "使用率グラフ詳"
                 SharedState.StartupIndex = 3
-                If AppState.ShortcutBuilderInstance.IsLocked = True Then
+                If AppState.CpuMonitorInstance.IsLocked = True Then
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
-                    AppState.ShortcutBuilderInstance.ShowCpuGraph()
+                    AppState.CpuMonitorInstance.ShowCpuGraph()
                     AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
                 Else
-                    If AppState.ShortcutBuilderInstance.ModeFlag1 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag1 = False
+                    If AppState.CpuMonitorInstance.ModeFlag1 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag1 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag2 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag2 = False
+                    If AppState.CpuMonitorInstance.ModeFlag2 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag2 = False
                     End If
-                    If AppState.ShortcutBuilderInstance.ModeFlag3 = True Then
-                        AppState.ShortcutBuilderInstance.ModeFlag3 = False
+                    If AppState.CpuMonitorInstance.ModeFlag3 = True Then
+                        AppState.CpuMonitorInstance.ModeFlag3 = False
                     End If
 
                     SharedState.TileColumns = 4
-                    AppState.ShortcutBuilderInstance.ShowUsageGraph()
+                    AppState.CpuMonitorInstance.ShowUsageGraph()
                 End If
         End Select
 
@@ -938,7 +938,7 @@ Partial Public Class MainForm2
         AppState.IsTooltipShown = True
         AppState.TrayInstance.TopMost = True
         AppState.TrayInstance.Refresh()
-        AppState.ShortcutBuilderInstance.NeedsRedraw = True
+        AppState.CpuMonitorInstance.NeedsRedraw = True
 
     End Sub
 

@@ -24,7 +24,7 @@ Partial Public Class MainForm2
         End If
 
         '操作卓ウィンドウサイズ
-        AppState.SoundInstance.ResizeForm() : AppState.RetryCount = AppState.SoundInstance.Size.Width - AppState.SoundInstance.ClientSize.Width : AppState.DelayMs = AppState.SoundInstance.Size.Height - AppState.SoundInstance.ClientSize.Height
+        AppState.HiddenFormInstance.ResizeForm() : AppState.RetryCount = AppState.HiddenFormInstance.Size.Width - AppState.HiddenFormInstance.ClientSize.Width : AppState.DelayMs = AppState.HiddenFormInstance.Size.Height - AppState.HiddenFormInstance.ClientSize.Height
         _initialWindowState = WindowState
         Dim state As FormWindowState = WindowState
         If state = FormWindowState.Minimized Then _wasMinimized = True
@@ -262,10 +262,10 @@ ele:    If _hasChanges = False Then
             AppState.ScheduleEngineInstance.RunScheduleLoop()
         End If
         SharedState.DefaultIconSize = AppState.NegativeOffset : SharedState.IconSizeLimit = AppState.NegativeOffset
-        AppState.ShortcutBuilderInstance.Show() : AppState.TrayInstance.Show()
+        AppState.CpuMonitorInstance.Show() : AppState.TrayInstance.Show()
         ' Each form is shown for 300 ms and then hidden, so its window exists before the settings
         ' are copied into its controls.
-        System.Threading.Thread.Sleep(300) : AppState.ShortcutBuilderInstance.Hide() : AppState.TrayInstance.Text = "CPU表示" : SyncControlsFromSettings() : AppState.TrayInstance.Hide()
+        System.Threading.Thread.Sleep(300) : AppState.CpuMonitorInstance.Hide() : AppState.TrayInstance.Text = "CPU表示" : SyncControlsFromSettings() : AppState.TrayInstance.Hide()
 
         ' The flags come from CheckRestartInterval and are tested in this order. Only when none is
         ' set and warnings are on does the non-run warning dialog appear.
@@ -307,7 +307,7 @@ ele:    If _hasChanges = False Then
                 CheckBox.ForeColor = Color.Yellow
             End If
         End If
-        AppState.CpuMeterInstance.Left = AppState.ShortcutBuilderInstance.Left : AppState.CpuMeterInstance.Top = AppState.ShortcutBuilderInstance.Top : AppState.CpuMeterInstance.Show() : AppState.CpuMeterInstance.Hide()
+        AppState.CpuMeterInstance.Left = AppState.CpuMonitorInstance.Left : AppState.CpuMeterInstance.Top = AppState.CpuMonitorInstance.Top : AppState.CpuMeterInstance.Show() : AppState.CpuMeterInstance.Hide()
         _savedWidth = My.Forms.MainForm2.Width : _savedHeight = My.Forms.MainForm2.Height
         ' Centres the saved position in the working area, allowing for the border. For a width of
         ' 1920, a form of 800 and a border of 16: (1920 - 800 + 16) / 2 = 568, plus the area's X.
@@ -328,7 +328,7 @@ ele:    If _hasChanges = False Then
         LoadSavedPresets() : RefreshEntries2()
         AppState.AutoSaveEnabled = False
         If wb = True Then
-            AppState.SoundInstance.Hide()
+            AppState.HiddenFormInstance.Hide()
         End If
         ReadyToShow = True : AppState.TimerInstance.StartTimers() : AppState.TimerInstance.StartClock() : MainTimer.Enabled = True : ClockTimer.Enabled = True : AppState.CpuMeterInstance.Hide() : Label32.Top -= 8 : PictureBox2.Top -= 8 : PictureBox1.Top -= 8
         AppState.TimerInstance.UpdateTimerDisplay() : _dataChanged = True
@@ -342,7 +342,7 @@ ele:    If _hasChanges = False Then
         End If
 
         ShowInTaskbar = False : Threading.Thread.Sleep(100) 'ログインして一秒たってもパソコンは動作が重いので
-        _currentWidth = AppState.SoundInstance.Width : _currentHeight = AppState.SoundInstance.Height
+        _currentWidth = AppState.HiddenFormInstance.Width : _currentHeight = AppState.HiddenFormInstance.Height
         ComboBox4.Text = "毎日" : AppState.OpenCount = 2 : SecondComboBox.Text = "全部均等"
         ComboBox3.SelectedIndex = DateAndTime.Now.Month : ComboBox2.SelectedIndex = DateAndTime.Now.Day : ShowDetailsCheckBox.Checked = AppState.IsTopmost
 

@@ -155,13 +155,13 @@ Partial Public Class MainForm2
     Private Sub ResizeByTrack(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ScrollTrackBar.MouseUp
 
 
-        Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
-        Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
-        _borderWidth = AppState.SoundInstance.Width - cW
-        _borderHeight = AppState.SoundInstance.Height - cH
+        Dim cW As Int32 = AppState.HiddenFormInstance.ClientSize.Width
+        Dim cH As Int32 = AppState.HiddenFormInstance.ClientSize.Height
+        _borderWidth = AppState.HiddenFormInstance.Width - cW
+        _borderHeight = AppState.HiddenFormInstance.Height - cH
         Dim v As Int32 = ScrollTrackBar.Value
         ' Step v sets the outer width to v tenths of AppState.WorkAreaWidth. The height keeps the
-        ' client aspect of SoundInstance plus its frame. Example: WorkAreaWidth 1920, v 5, cW 400, cH
+        ' client aspect of HiddenFormInstance plus its frame. Example: WorkAreaWidth 1920, v 5, cW 400, cH
         ' 300, borders 16 and 39 give 960 by 747.
         Dim dw As Int32 = CInt(AppState.WorkAreaWidth / 10 * v)
         Dim h As Int32 = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
@@ -180,10 +180,10 @@ Partial Public Class MainForm2
     Private Sub FitToFullSize()    '
 
         _busy2 = True
-        Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
-        Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
-        _borderWidth = AppState.SoundInstance.Width - cW
-        _borderHeight = AppState.SoundInstance.Height - cH
+        Dim cW As Int32 = AppState.HiddenFormInstance.ClientSize.Width
+        Dim cH As Int32 = AppState.HiddenFormInstance.ClientSize.Height
+        _borderWidth = AppState.HiddenFormInstance.Width - cW
+        _borderHeight = AppState.HiddenFormInstance.Height - cH
         ' Step 10 makes the width the full WorkAreaWidth, clamped to the limits. The window is then
         ' centred inside WorkAreaWidth by WorkAreaHeight.
         _targetStep = 10
@@ -222,10 +222,10 @@ Partial Public Class MainForm2
             Exit Sub
         End If
         _busy2 = True
-        Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
-        Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
-        _borderWidth = AppState.SoundInstance.Width - cW
-        _borderHeight = AppState.SoundInstance.Height - cH
+        Dim cW As Int32 = AppState.HiddenFormInstance.ClientSize.Width
+        Dim cH As Int32 = AppState.HiddenFormInstance.ClientSize.Height
+        _borderWidth = AppState.HiddenFormInstance.Width - cW
+        _borderHeight = AppState.HiddenFormInstance.Height - cH
         _targetStep = 5
         Dim v As Int32 = _targetStep
         Dim dw As Int32 = CInt(AppState.WorkAreaWidth / 10 * 5)
@@ -253,10 +253,10 @@ Partial Public Class MainForm2
 
     Private Sub UpdateSizeLimits()
 
-        Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
-        Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
-        _borderWidth = AppState.SoundInstance.Width - cW
-        _borderHeight = AppState.SoundInstance.Height - cH
+        Dim cW As Int32 = AppState.HiddenFormInstance.ClientSize.Width
+        Dim cH As Int32 = AppState.HiddenFormInstance.ClientSize.Height
+        _borderWidth = AppState.HiddenFormInstance.Width - cW
+        _borderHeight = AppState.HiddenFormInstance.Height - cH
 
         ' The minimum size is half of WorkAreaWidth at the client aspect. It drops to twice the client
         ' size plus the frame when that is smaller in either direction. The maximum size is the
@@ -318,10 +318,10 @@ Partial Public Class MainForm2
             AppState.TimerInstance.LoadFileIcons()
             AppState.TimerInstance.BuildDisplayLabels()
             RefreshEntries2()
-            Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
-            Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
-            _borderWidth = AppState.SoundInstance.Width - cW
-            _borderHeight = AppState.SoundInstance.Height - cH
+            Dim cW As Int32 = AppState.HiddenFormInstance.ClientSize.Width
+            Dim cH As Int32 = AppState.HiddenFormInstance.ClientSize.Height
+            _borderWidth = AppState.HiddenFormInstance.Width - cW
+            _borderHeight = AppState.HiddenFormInstance.Height - cH
             dw = cW * 2 + _borderWidth
             h = CInt((dw - _borderWidth) / cW * cH + _borderHeight)
 
@@ -588,8 +588,8 @@ Partial Public Class MainForm2
         End If
         Dim cW, cH, dw, ht As Int32
         If W > AppState.WorkAreaWidth Or H > AppState.WorkAreaHeight Then
-            cW = AppState.SoundInstance.ClientSize.Width
-            cH = AppState.SoundInstance.ClientSize.Height
+            cW = AppState.HiddenFormInstance.ClientSize.Width
+            cH = AppState.HiddenFormInstance.ClientSize.Height
 
             If W > AppState.WorkAreaWidth Then
                 dw = CInt(AppState.WorkAreaWidth * 1.0)
@@ -635,10 +635,10 @@ Partial Public Class MainForm2
         _busy2 = True
 
 
-        Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
-        Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
-        _borderWidth = AppState.SoundInstance.Width - cW
-        _borderHeight = AppState.SoundInstance.Height - cH
+        Dim cW As Int32 = AppState.HiddenFormInstance.ClientSize.Width
+        Dim cH As Int32 = AppState.HiddenFormInstance.ClientSize.Height
+        _borderWidth = AppState.HiddenFormInstance.Width - cW
+        _borderHeight = AppState.HiddenFormInstance.Height - cH
         Dim v As Int32 = _targetStep
         Dim dw As Int32
         For i As Int32 = 1 To 2
@@ -700,10 +700,10 @@ Partial Public Class MainForm2
         If AppState.AutoSaveEnabled Then Exit Sub
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
 
-        Dim cW As Int32 = AppState.SoundInstance.ClientSize.Width
-        Dim cH As Int32 = AppState.SoundInstance.ClientSize.Height
-        _borderWidth = AppState.SoundInstance.Width - cW
-        _borderHeight = AppState.SoundInstance.Height - cH
+        Dim cW As Int32 = AppState.HiddenFormInstance.ClientSize.Width
+        Dim cH As Int32 = AppState.HiddenFormInstance.ClientSize.Height
+        _borderWidth = AppState.HiddenFormInstance.Width - cW
+        _borderHeight = AppState.HiddenFormInstance.Height - cH
 
         Dim baseW As Int32 = cW * 2 + _borderWidth
         Dim baseH As Int32 = cH * 2 + _borderHeight
