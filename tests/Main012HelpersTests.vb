@@ -99,7 +99,7 @@ Partial Public Class Main012ToolsTests
             kept.Add(Tuple.Create(field, field.GetValue(If(field.IsStatic, Nothing, f))))
         Next
         Dim gadget As CheckBox = CType(Ctl(f, "NinthCheckBox"), CheckBox), shown As Boolean = gadget.Checked
-        If CType(S("TrayInstance"), Form).IsDisposed Then SetS("TrayInstance", Activator.CreateInstance(Main.GetType("App.CpuGadgetForm"))) ' the reset shows it: a fresh one, as AppState makes it, where one was disposed in this process
+        If CType(S("CpuGadgetInstance"), Form).IsDisposed Then SetS("CpuGadgetInstance", Activator.CreateInstance(Main.GetType("App.CpuGadgetForm"))) ' the reset shows it: a fresh one, as AppState makes it, where one was disposed in this process
         Dim window As Form = CType(f, Form), sizes() As Size = {window.MinimumSize, window.MaximumSize}, bounds As Rectangle = window.Bounds
         Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Try

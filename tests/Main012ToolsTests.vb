@@ -473,7 +473,7 @@ Public Class Main012ToolsTests
     <Fact>
     Public Sub CpuGadgetShownAtTheChosenOpacityAndHidden()
         Dim f As Form = ShownWindow()
-        Dim gadget As Form = CType(S("TrayInstance"), Form)
+        Dim gadget As Form = CType(S("CpuGadgetInstance"), Form)
         Dim shown As CheckBox = CType(Ctl(f, "NinthCheckBox"), CheckBox)
         shown.Checked = False
         shown.Checked = True

@@ -11,7 +11,7 @@ Module AppState
     Public CpuMonitorInstance As New CpuMonitorForm
     Public IsInitialized As Boolean = False
 
-    Public TrayInstance As New CpuGadgetForm
+    Public CpuGadgetInstance As New CpuGadgetForm
     Public CpuMeterInstance As New CpuMeterForm
     Public TimerInstance As New ScheduleManager
     Public HiddenFormInstance As New HiddenForm

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The CPU display window (AppState.TrayInstance): written from its callers. A small borderless
+''' The CPU display window (AppState.CpuGadgetInstance): written from its callers. A small borderless
 ''' window that shows the picture the main window hands it, at the position that the main
 ''' window and the 「移動」 handle (CpuMeterForm) give it. The program holds no CPU sampling code.
 ''' </summary>

@@ -102,15 +102,15 @@ Public Class CpuMeterForm
         ' same position.
         If newLeft < 0 Then newLeft = 0
         If newTop < 0 Then newTop = 0
-        If (newLeft + AppState.TrayInstance.Width) > m_deskW Then newLeft = m_deskW - AppState.TrayInstance.Width
-        If (newTop + AppState.TrayInstance.Height) > m_deskH Then newTop = m_deskH - AppState.TrayInstance.Height
+        If (newLeft + AppState.CpuGadgetInstance.Width) > m_deskW Then newLeft = m_deskW - AppState.CpuGadgetInstance.Width
+        If (newTop + AppState.CpuGadgetInstance.Height) > m_deskH Then newTop = m_deskH - AppState.CpuGadgetInstance.Height
 
         Me.Left = newLeft
         Me.Top = newTop
-        AppState.TrayInstance.Left = newLeft
-        AppState.TrayInstance.Top = newTop
-        AppState.TrayInstance.SavedLeft = newLeft
-        AppState.TrayInstance.SavedTop = newTop
+        AppState.CpuGadgetInstance.Left = newLeft
+        AppState.CpuGadgetInstance.Top = newTop
+        AppState.CpuGadgetInstance.SavedLeft = newLeft
+        AppState.CpuGadgetInstance.SavedTop = newTop
 
         AppState.ElapsedSeconds = newLeft
         AppState.StepCount = newTop

@@ -158,7 +158,7 @@ Public Class ExitConfirmForm
         Me.ContinueButton.Refresh()
 
         ' The tray must allow closing before the close starts.
-        AppState.TrayInstance.AllowClose = True
+        AppState.CpuGadgetInstance.AllowClose = True
 
         If AppState.MainFormInstance._isReadOnly Then
             AppState.MainFormInstance.HelpFormInstance.close()
@@ -222,9 +222,9 @@ Public Class ExitConfirmForm
                 .Show()
             End With
             If AppState.IsAccentVisible Then
-                AppState.TrayInstance.Show()
+                AppState.CpuGadgetInstance.Show()
             Else
-                AppState.TrayInstance.Hide()
+                AppState.CpuGadgetInstance.Hide()
             End If
             With AppState.MainFormInstance
                 .Button継続.Refresh()
@@ -507,7 +507,7 @@ Public Class ExitConfirmForm
         ' Makes the dialog pre-select Suspend and makes ResumeApp restart the timers.
         AppState.MinimizeOnStart = True
 
-        AppState.TrayInstance.Hide()
+        AppState.CpuGadgetInstance.Hide()
 
     End Sub
     Private Sub ExitConfirmForm_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove

@@ -49,10 +49,10 @@ Public Class MainForm
 
         End If
 
-        TrayInstance.IsStopped = True
+        CpuGadgetInstance.IsStopped = True
 
-        ElapsedSeconds = TrayInstance.ElapsedSeconds
-        StepCount = TrayInstance.StepCount
+        ElapsedSeconds = CpuGadgetInstance.ElapsedSeconds
+        StepCount = CpuGadgetInstance.StepCount
 
         StartupSettingsInstance.SaveSettings()
 

@@ -424,20 +424,20 @@ Partial Public Class MainForm2
     Private Sub ApplyOpacity()
         NinthCheckBox.BackColor = Color.Transparent
         If AppState.IsAccentVisible = True Then
-            AppState.TrayInstance.Show()
+            AppState.CpuGadgetInstance.Show()
         Else
-            AppState.TrayInstance.Hide()
+            AppState.CpuGadgetInstance.Hide()
         End If
         If _isFullyOpaque = True Then
-            AppState.TrayInstance.OpacityLevel = 255
+            AppState.CpuGadgetInstance.OpacityLevel = 255
         Else
             Select Case _opacityMode
                 Case 0
-                    AppState.TrayInstance.OpacityLevel = AppState.BorderAlpha
+                    AppState.CpuGadgetInstance.OpacityLevel = AppState.BorderAlpha
                 Case 1
-                    AppState.TrayInstance.OpacityLevel = 26
+                    AppState.CpuGadgetInstance.OpacityLevel = 26
                 Case 2
-                    AppState.TrayInstance.OpacityLevel = 204
+                    AppState.CpuGadgetInstance.OpacityLevel = 204
             End Select
         End If
         Dim rk As Integer
@@ -451,11 +451,11 @@ Partial Public Class MainForm2
         ' background.
         Select Case SharedState.TileColumns
             Case 0
-                AppState.TrayInstance.SetBackground(AppState.ToolbarBitmap)
+                AppState.CpuGadgetInstance.SetBackground(AppState.ToolbarBitmap)
             Case 1
-                AppState.TrayInstance.SetBackground(SharedState.SmallPanelBitmap)
+                AppState.CpuGadgetInstance.SetBackground(SharedState.SmallPanelBitmap)
             Case 4
-                AppState.TrayInstance.SetBackground(AppState.ToolbarBitmap)
+                AppState.CpuGadgetInstance.SetBackground(AppState.ToolbarBitmap)
         End Select
         SecondTabPage.Refresh()
     End Sub
@@ -680,9 +680,9 @@ positionDone:
                             Dim go As Integer
 
                             go = AppState.ColumnSpacing
-                            AppState.TrayInstance.TopMost = True
+                            AppState.CpuGadgetInstance.TopMost = True
 
-                            AppState.TrayInstance.Refresh()
+                            AppState.CpuGadgetInstance.Refresh()
 
                             ' For an Integer, comparing with Nothing tests against 0, so a
                             ' ColumnSpacing of 0 moves no focus.
@@ -725,11 +725,11 @@ skipFocus:
 
                 Select Case SharedState.TileColumns
                     Case 0
-                        AppState.TrayInstance.SetBackground(AppState.ToolbarBitmap)
+                        AppState.CpuGadgetInstance.SetBackground(AppState.ToolbarBitmap)
                     Case 1
-                        AppState.TrayInstance.SetBackground(SharedState.SmallPanelBitmap)
+                        AppState.CpuGadgetInstance.SetBackground(SharedState.SmallPanelBitmap)
                     Case 4
-                        AppState.TrayInstance.SetBackground(AppState.ToolbarBitmap)
+                        AppState.CpuGadgetInstance.SetBackground(AppState.ToolbarBitmap)
                 End Select
 
             End If

@@ -55,11 +55,11 @@ Partial Class MainForm2
             My.Computer.Audio.Play(Media.Assets.WhistleSound, AudioPlayMode.WaitToComplete)
         End If
         TrayIcon.Dispose()
-        AppState.TrayInstance.IsClosed = True
+        AppState.CpuGadgetInstance.IsClosed = True
         ' The elapsed seconds and step count are copied only after the tray instance is marked
         ' closed, so they hold its final values.
-        AppState.ElapsedSeconds = AppState.TrayInstance.ElapsedSeconds
-        AppState.StepCount = AppState.TrayInstance.StepCount
+        AppState.ElapsedSeconds = AppState.CpuGadgetInstance.ElapsedSeconds
+        AppState.StepCount = AppState.CpuGadgetInstance.StepCount
         ' When an exit was requested, the close skips SaveAll, ResetState and closing the startup
         ' window.
         If ExitRequested Then

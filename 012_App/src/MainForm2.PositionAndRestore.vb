@@ -33,12 +33,12 @@ Partial Public Class MainForm2
             ' dragged.
             SeventhRadioButton.Checked = True
             AppState.CpuMeterInstance.Opacity = 0.7
-            AppState.CpuMeterInstance.Left = AppState.TrayInstance.PositionX
-            AppState.CpuMeterInstance.Top = AppState.TrayInstance.PositionY
-            AppState.CpuMeterInstance.Width = AppState.TrayInstance.Width
-            AppState.CpuMeterInstance.Height = AppState.TrayInstance.Height
-            AppState.CpuMeterInstance.DragHandle.Width = AppState.TrayInstance.Width
-            AppState.CpuMeterInstance.DragHandle.Height = AppState.TrayInstance.Height
+            AppState.CpuMeterInstance.Left = AppState.CpuGadgetInstance.PositionX
+            AppState.CpuMeterInstance.Top = AppState.CpuGadgetInstance.PositionY
+            AppState.CpuMeterInstance.Width = AppState.CpuGadgetInstance.Width
+            AppState.CpuMeterInstance.Height = AppState.CpuGadgetInstance.Height
+            AppState.CpuMeterInstance.DragHandle.Width = AppState.CpuGadgetInstance.Width
+            AppState.CpuMeterInstance.DragHandle.Height = AppState.CpuGadgetInstance.Height
             AppState.CpuMeterInstance.DragHandle.Left = 0
             AppState.CpuMeterInstance.DragHandle.Top = 0
             AppState.CpuMeterInstance.Show()
@@ -46,13 +46,13 @@ Partial Public Class MainForm2
             ' current image.
             Select Case SharedState.TileColumns
                 Case 0
-                    AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
+                    AppState.CpuGadgetInstance.SetImage(AppState.ToolbarBitmap)
                 Case 1
-                    AppState.TrayInstance.SetImage(SharedState.SmallPanelBitmap)
+                    AppState.CpuGadgetInstance.SetImage(SharedState.SmallPanelBitmap)
                 Case 4
-                    AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
+                    AppState.CpuGadgetInstance.SetImage(AppState.ToolbarBitmap)
             End Select
-            AppState.TrayInstance.Refresh()
+            AppState.CpuGadgetInstance.Refresh()
         Else
             AppState.CpuMeterInstance.Hide()
             AppState.StartupSettingsInstance.RefreshView()
@@ -117,15 +117,15 @@ Partial Public Class MainForm2
         Dim workArea As Drawing.Rectangle
         screenBounds = My.Computer.Screen.Bounds
         workArea = My.Computer.Screen.WorkingArea
-        AppState.TrayInstance.Width = SharedState.DefaultIconSize
-        AppState.TrayInstance.Height = SharedState.IconSizeLimit
+        AppState.CpuGadgetInstance.Width = SharedState.DefaultIconSize
+        AppState.CpuGadgetInstance.Height = SharedState.IconSizeLimit
         Dim leftX As Integer = workArea.X
         Dim rightX As Integer, newX As Integer
         Dim topY As Integer = workArea.Y
         ' Right and bottom edges subtract the meter size from the far edge, e.g. work area X 0,
         ' width 1920, meter width 100 gives rightX 1820.
-        rightX = workArea.Width - AppState.TrayInstance.Width + leftX
-        Dim bottomY As Integer = workArea.Height - AppState.TrayInstance.Height + topY
+        rightX = workArea.Width - AppState.CpuGadgetInstance.Width + leftX
+        Dim bottomY As Integer = workArea.Height - AppState.CpuGadgetInstance.Height + topY
         Dim newY As Integer
         Select Case AppState.ButtonCount
             ' Mode 4 returns before anything moves, and opacity, refresh and the transparency
@@ -145,16 +145,16 @@ Partial Public Class MainForm2
                 newX = leftX
                 newY = bottomY
         End Select
-        AppState.TrayInstance.PositionX = newX
-        AppState.TrayInstance.PositionY = newY
-        AppState.TrayInstance.Left = newX
-        AppState.TrayInstance.Top = newY
+        AppState.CpuGadgetInstance.PositionX = newX
+        AppState.CpuGadgetInstance.PositionY = newY
+        AppState.CpuGadgetInstance.Left = newX
+        AppState.CpuGadgetInstance.Top = newY
         ' The corner position is also saved to ElapsedSeconds and StepCount, and
         ' SyncControlsFromSettings restores PositionX and PositionY from those two.
         AppState.ElapsedSeconds = newX
         AppState.StepCount = newY
         ApplyOpacity()
-        AppState.TrayInstance.Refresh()
+        AppState.CpuGadgetInstance.Refresh()
         ' Unchecking runs OnTransparencyToggled, which hides the drag overlay after a corner has
         ' been picked.
         EighthCheckBox.Checked = False
@@ -199,8 +199,8 @@ Partial Public Class MainForm2
         ' IconSizeLimit.
         SharedState.DefaultIconSize = AppState.NegativeOffset
         SharedState.IconSizeLimit = AppState.NegativeOffset
-        AppState.TrayInstance.Width = AppState.NegativeOffset
-        AppState.TrayInstance.Height = AppState.NegativeOffset
+        AppState.CpuGadgetInstance.Width = AppState.NegativeOffset
+        AppState.CpuGadgetInstance.Height = AppState.NegativeOffset
         Select Case AppState.ButtonCount
             Case 0
                 NinthRadioButton.Checked = True
@@ -214,35 +214,35 @@ Partial Public Class MainForm2
                 SeventhRadioButton.Checked = True
                 Dim posX As Single
                 Dim posY As Single
-                posX = CType(((AppState.TrayInstance.PositionX - AppState.WorkAreaLeft) / AppState.WorkAreaWidth * AppState.WorkAreaWidth + AppState.WorkAreaLeft), Single)
-                posY = CType(((AppState.TrayInstance.PositionY - AppState.WorkAreaTop) / AppState.WorkAreaHeight * AppState.WorkAreaHeight + AppState.WorkAreaTop), Single)
+                posX = CType(((AppState.CpuGadgetInstance.PositionX - AppState.WorkAreaLeft) / AppState.WorkAreaWidth * AppState.WorkAreaWidth + AppState.WorkAreaLeft), Single)
+                posY = CType(((AppState.CpuGadgetInstance.PositionY - AppState.WorkAreaTop) / AppState.WorkAreaHeight * AppState.WorkAreaHeight + AppState.WorkAreaTop), Single)
                 ' Clamps the meter so its far edge stays within WorkAreaWidth by WorkAreaHeight, e.g.
                 ' WorkAreaWidth 1920, width 100, posX 1900 becomes 1820.
-                If posX + AppState.TrayInstance.Width > AppState.WorkAreaWidth Then
-                    posX = AppState.WorkAreaWidth - AppState.TrayInstance.Width
+                If posX + AppState.CpuGadgetInstance.Width > AppState.WorkAreaWidth Then
+                    posX = AppState.WorkAreaWidth - AppState.CpuGadgetInstance.Width
                 End If
-                If posY + AppState.TrayInstance.Height > AppState.WorkAreaHeight Then
-                    posY = AppState.WorkAreaHeight - AppState.TrayInstance.Height
+                If posY + AppState.CpuGadgetInstance.Height > AppState.WorkAreaHeight Then
+                    posY = AppState.WorkAreaHeight - AppState.CpuGadgetInstance.Height
                 End If
 
-                AppState.TrayInstance.PositionX = CType(posX, Integer)
-                AppState.TrayInstance.PositionY = CType(posY, Integer)
-                AppState.TrayInstance.Left = CType(posX, Integer)
-                AppState.TrayInstance.Top = CType(posY, Integer)
+                AppState.CpuGadgetInstance.PositionX = CType(posX, Integer)
+                AppState.CpuGadgetInstance.PositionY = CType(posY, Integer)
+                AppState.CpuGadgetInstance.Left = CType(posX, Integer)
+                AppState.CpuGadgetInstance.Top = CType(posY, Integer)
                 ' PositionX and PositionY end up holding the saved ElapsedSeconds and StepCount,
                 ' while Left and Top keep the clamped values.
-                AppState.TrayInstance.PositionX = AppState.ElapsedSeconds
-                AppState.TrayInstance.PositionY = AppState.StepCount
+                AppState.CpuGadgetInstance.PositionX = AppState.ElapsedSeconds
+                AppState.CpuGadgetInstance.PositionY = AppState.StepCount
         End Select
         SharedState.DefaultIconSize = AppState.NegativeOffset
         SharedState.IconSizeLimit = AppState.NegativeOffset
-        AppState.TrayInstance.Width = AppState.NegativeOffset
-        AppState.TrayInstance.Height = AppState.NegativeOffset
+        AppState.CpuGadgetInstance.Width = AppState.NegativeOffset
+        AppState.CpuGadgetInstance.Height = AppState.NegativeOffset
         ' With ButtonCount 4 this returns at once, so the position set above stays.
         ApplyScreenPosition()
         NinthCheckBox.Checked = AppState.IsAccentVisible
         HorizontalScrollBar.Value = AppState.BorderAlpha
-        AppState.TrayInstance.IconSize = AppState.NegativeOffset
+        AppState.CpuGadgetInstance.IconSize = AppState.NegativeOffset
         ApplyOpacity()
     End Sub
 

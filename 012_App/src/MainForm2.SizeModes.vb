@@ -869,7 +869,7 @@ EXIT_SIT:
         psx = e.X
         psy = e.Y
 
-        ri = AppState.TrayInstance.DisplaySize
+        ri = AppState.CpuGadgetInstance.DisplaySize
         rsize = ri
         ' Click zones across the button: the left sixth adds 24, the next two sixths add 8, the
         ' next two subtract 8, and the last sixth subtracts 24. The result is always kept between
@@ -890,7 +890,7 @@ EXIT_SIT:
         AppState.NegativeOffset = r2
         SharedState.DefaultIconSize = r2
         SharedState.IconSizeLimit = r2
-        AppState.TrayInstance.DisplaySize = r2
+        AppState.CpuGadgetInstance.DisplaySize = r2
         AppState.CpuMonitorInstance.ResetLayout()
         ApplyScreenPosition()
         Select Case SharedState.TileColumns
@@ -905,11 +905,11 @@ EXIT_SIT:
         ' With ButtonCount 4 the icon keeps its centre: growing from 192 to 216 moves it 12 pixels
         ' left and up.
         If AppState.ButtonCount = 4 Then
-            rnew = AppState.TrayInstance.PositionX + rsize / 2 - r2 / 2
-            rj = AppState.TrayInstance.PositionY + rsize / 2 - r2 / 2
+            rnew = AppState.CpuGadgetInstance.PositionX + rsize / 2 - r2 / 2
+            rj = AppState.CpuGadgetInstance.PositionY + rsize / 2 - r2 / 2
         Else
-            rnew = AppState.TrayInstance.PositionX
-            rj = AppState.TrayInstance.PositionY
+            rnew = AppState.CpuGadgetInstance.PositionX
+            rj = AppState.CpuGadgetInstance.PositionY
         End If
 
 
@@ -923,9 +923,9 @@ EXIT_SIT:
 
         If rj < 0 Then rj = 0
 
-        AppState.TrayInstance.PositionX = rnew
-        AppState.TrayInstance.PositionY = rj
-        AppState.TrayInstance.Refresh()
+        AppState.CpuGadgetInstance.PositionX = rnew
+        AppState.CpuGadgetInstance.PositionY = rj
+        AppState.CpuGadgetInstance.Refresh()
 
         Select Case SharedState.TileColumns
             Case 0
@@ -938,14 +938,14 @@ EXIT_SIT:
 
 
 
-        AppState.TrayInstance.Refresh()
+        AppState.CpuGadgetInstance.Refresh()
         Select Case SharedState.TileColumns
             Case 0
-                AppState.TrayInstance.SetDisplayImage(AppState.ToolbarBitmap)
+                AppState.CpuGadgetInstance.SetDisplayImage(AppState.ToolbarBitmap)
             Case 1
-                AppState.TrayInstance.SetDisplayImage(SharedState.SmallPanelBitmap)
+                AppState.CpuGadgetInstance.SetDisplayImage(SharedState.SmallPanelBitmap)
             Case 4
-                AppState.TrayInstance.SetDisplayImage(AppState.ToolbarBitmap)
+                AppState.CpuGadgetInstance.SetDisplayImage(AppState.ToolbarBitmap)
         End Select
 
         AppState.CpuMeterInstance.Location = New Point(rnew, rj)

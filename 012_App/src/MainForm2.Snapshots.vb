@@ -87,7 +87,7 @@ Partial Public Class MainForm2
         Dim reloadManual As Boolean
         Dim fileIndex As Integer, folderName As String, isLegacy As Boolean, files As String()
         Dim folderPath As String, displayName As String, fileName As String, targetPath As String, message As String
-        Dim savedOpacity As Single = AppState.TrayInstance.OpacityValue
+        Dim savedOpacity As Single = AppState.CpuGadgetInstance.OpacityValue
         If _isRecovered = False Then
             ' A selected item is required here, since SelectedItem is read without a check.
             message = "現在の設定を消して「" & SelectionComboBox.SelectedItem.ToString & "」の設定を読み込みますか"
@@ -174,7 +174,7 @@ Partial Public Class MainForm2
         _isInitialized = True : _isReady = True
         SharedState.TileColumns = 0
         AppState.StartupSettingsInstance.ReloadSettings()
-        savedOpacity = AppState.TrayInstance.OpacityValue
+        savedOpacity = AppState.CpuGadgetInstance.OpacityValue
         _isApplying = False
 
         UpdateManualLink(reloadManual)
@@ -213,16 +213,16 @@ Partial Public Class MainForm2
             EnableOptionCheckBox.Checked = AppState.IsResizable
             VerboseCheckBox.Checked = AppState.ConfirmOnExit
             _isFullyOpaque = True
-            savedOpacity = AppState.TrayInstance.OpacityValue
+            savedOpacity = AppState.CpuGadgetInstance.OpacityValue
             ' While _isFullyOpaque is True the tray window is held at opacity 1. Clearing the flag
             ' before the final ApplyOpacity call ends this.
-            AppState.TrayInstance.OpacityValue = CType(1, Single)
+            AppState.CpuGadgetInstance.OpacityValue = CType(1, Single)
             SyncControlsFromSettings()
             ApplyScreenPosition()
             ApplyScreenPosition()
             SyncViewModeSelection()
-            AppState.TrayInstance.TopMost = True
-            AppState.TrayInstance.Refresh()
+            AppState.CpuGadgetInstance.TopMost = True
+            AppState.CpuGadgetInstance.Refresh()
         Catch ex1 As Exception
             folderPath = AppState.StartTimeLogFolder & "\予備"
             files = System.IO.Directory.GetFiles(folderPath)

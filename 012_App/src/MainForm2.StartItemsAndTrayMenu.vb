@@ -835,11 +835,11 @@ Partial Public Class MainForm2
             Case "CPUグラフ"
                 SharedState.TileColumns = 0
                 AppState.CpuMonitorInstance.ShowCpuGraph()
-                AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
+                AppState.CpuGadgetInstance.SetImage(AppState.ToolbarBitmap)
             Case "CPUバー"
                 SharedState.TileColumns = 1
                 AppState.CpuMonitorInstance.ShowCpuBar()
-                AppState.TrayInstance.SetImage(SharedState.SmallPanelBitmap)
+                AppState.CpuGadgetInstance.SetImage(SharedState.SmallPanelBitmap)
             Case "使用率グラフ"
                 SharedState.StartupIndex = 2
                 ' StartupIndex is saved even when locked. The display then falls back to the CPU
@@ -849,7 +849,7 @@ Partial Public Class MainForm2
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
                     AppState.CpuMonitorInstance.ShowCpuGraph()
-                    AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
+                    AppState.CpuGadgetInstance.SetImage(AppState.ToolbarBitmap)
                 Else
                     ' All three mode flags are cleared before the usage graph is shown.
                     If AppState.CpuMonitorInstance.ModeFlag1 = True Then
@@ -871,7 +871,7 @@ Partial Public Class MainForm2
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
                     AppState.CpuMonitorInstance.ShowCpuGraph()
-                    AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
+                    AppState.CpuGadgetInstance.SetImage(AppState.ToolbarBitmap)
                 Else
                     If AppState.CpuMonitorInstance.ModeFlag1 = True Then
                         AppState.CpuMonitorInstance.ModeFlag1 = False
@@ -892,7 +892,7 @@ Partial Public Class MainForm2
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
                     AppState.CpuMonitorInstance.ShowCpuGraph()
-                    AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
+                    AppState.CpuGadgetInstance.SetImage(AppState.ToolbarBitmap)
                 Else
                     If AppState.CpuMonitorInstance.ModeFlag1 = True Then
                         AppState.CpuMonitorInstance.ModeFlag1 = False
@@ -913,7 +913,7 @@ Partial Public Class MainForm2
                     FirstComboBox.SelectedItem = "CPUグラフ"
                     SharedState.TileColumns = 0
                     AppState.CpuMonitorInstance.ShowCpuGraph()
-                    AppState.TrayInstance.SetImage(AppState.ToolbarBitmap)
+                    AppState.CpuGadgetInstance.SetImage(AppState.ToolbarBitmap)
                 Else
                     If AppState.CpuMonitorInstance.ModeFlag1 = True Then
                         AppState.CpuMonitorInstance.ModeFlag1 = False
@@ -936,8 +936,8 @@ Partial Public Class MainForm2
         End If
 
         AppState.IsTooltipShown = True
-        AppState.TrayInstance.TopMost = True
-        AppState.TrayInstance.Refresh()
+        AppState.CpuGadgetInstance.TopMost = True
+        AppState.CpuGadgetInstance.Refresh()
         AppState.CpuMonitorInstance.NeedsRedraw = True
 
     End Sub

@@ -262,10 +262,10 @@ ele:    If _hasChanges = False Then
             AppState.ScheduleEngineInstance.RunScheduleLoop()
         End If
         SharedState.DefaultIconSize = AppState.NegativeOffset : SharedState.IconSizeLimit = AppState.NegativeOffset
-        AppState.CpuMonitorInstance.Show() : AppState.TrayInstance.Show()
+        AppState.CpuMonitorInstance.Show() : AppState.CpuGadgetInstance.Show()
         ' Each form is shown for 300 ms and then hidden, so its window exists before the settings
         ' are copied into its controls.
-        System.Threading.Thread.Sleep(300) : AppState.CpuMonitorInstance.Hide() : AppState.TrayInstance.Text = "CPU表示" : SyncControlsFromSettings() : AppState.TrayInstance.Hide()
+        System.Threading.Thread.Sleep(300) : AppState.CpuMonitorInstance.Hide() : AppState.CpuGadgetInstance.Text = "CPU表示" : SyncControlsFromSettings() : AppState.CpuGadgetInstance.Hide()
 
         ' The flags come from CheckRestartInterval and are tested in this order. Only when none is
         ' set and warnings are on does the non-run warning dialog appear.
@@ -349,7 +349,7 @@ ele:    If _hasChanges = False Then
         InputTextBox.Enabled = False : SharedState.EnableAnimation = True : AutoSaveCheckBox.Checked = True : SetAllExpiryDates() : AppState.TimerInstance.StartTimers() : _isIdle = False : _isReady = True
         If AppState.CachedFileName <> "XP" Then
             If AppState.IsAccentVisible Then
-                SharedState.DefaultIconSize = AppState.NegativeOffset : SharedState.IconSizeLimit = AppState.NegativeOffset : AppState.TrayInstance.Show()
+                SharedState.DefaultIconSize = AppState.NegativeOffset : SharedState.IconSizeLimit = AppState.NegativeOffset : AppState.CpuGadgetInstance.Show()
             End If
         End If
 
@@ -456,8 +456,8 @@ ele:    If _hasChanges = False Then
     End Sub
 
     Public Sub SaveStateAndRefresh()
-        AppState.ElapsedSeconds = AppState.TrayInstance.ElapsedSeconds
-        AppState.StepCount = AppState.TrayInstance.StepCount
+        AppState.ElapsedSeconds = AppState.CpuGadgetInstance.ElapsedSeconds
+        AppState.StepCount = AppState.CpuGadgetInstance.StepCount
         ' Timers stay off while entries are rebuilt, so no tick runs against half-updated entries.
         ' They are switched back on afterwards.
         AppState.StartupSettingsInstance.SaveSettings() : MainTimer.Enabled = False : RefreshTimer.Enabled = False : ClockTimer.Enabled = False

@@ -827,7 +827,7 @@ Again:
         End If
 
 
-        AppState.TrayInstance.TopMost = True
+        AppState.CpuGadgetInstance.TopMost = True
 
         AppState.IsMaximized = False
 
