@@ -404,7 +404,7 @@ Public Class Main012ListTests
         Using image As New Bitmap(300, 200), g As Graphics = Graphics.FromImage(image)
             Invoke(Ctl(f, "EntryListPicture"), "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 300, 200)))
         End Using
-        Dim click As New MouseEventArgs(MouseButtons.Left, 1, CInt(GetField(f, "_hitRegionStart")) + 1, 2 * CInt(S("Duration")) + CInt(S("Duration")) \ 2, 0)
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, CInt(GetField(f, "_hitRegionStart")) + 1, 2 * CInt(S("ExeRowHeight")) + CInt(S("ExeRowHeight")) \ 2, 0)
         For i As Integer = 1 To 2
             Invoke(f, "OnListMouseDown", f, click)
             Invoke(f, "OnListMouseUp", f, click)

@@ -167,6 +167,6 @@ Public Class Main012WiringTests
             Assert.Equal(Color.Blue.ToArgb(), image.GetPixel(295, 2).ToArgb()) ' the one EXE, selected (ClickCount 0)
         End Using
         Assert.Equal(CInt(30 * CSng(f._dpiScale)), CInt(GetField(f, "_hitRegionStart")))
-        Assert.Equal(S("Duration"), GetField(f, "_hitRegionWidth"))
+        Assert.Equal(S("ExeRowHeight"), GetField(f, "_hitRegionWidth"))
     End Sub
 End Class

@@ -17,8 +17,8 @@ Partial Public Class MainForm2
         RedrawTimer.Enabled = False
         WatchTimer.Enabled = False
         AppState.ClickCount = UBound(AppState.MenuItems)
-        ' The scroll starts from that row's offset, at one Duration per row.
-        AppState.ScaleFactor = (AppState.ClickCount + 0) * AppState.Duration
+        ' The scroll starts from that row's offset, at one ExeRowHeight per row.
+        AppState.ScaleFactor = (AppState.ClickCount + 0) * AppState.ExeRowHeight
         ' Walks from the last index down, so removing entry p and shifting the later entries left
         ' never moves an entry that is still to be visited.
         For p As Integer = UBound(AppState.MenuItems) To 0 Step -1
@@ -58,8 +58,8 @@ Partial Public Class MainForm2
             Dim joy As Integer
 
             ' The target offset puts the remembered row four rows below the top. For example,
-            ' ClickCount 10 and Duration 20 give 120, while rows 0 to 4 give 0 after clamping.
-            joy = (AppState.ClickCount - 4) * AppState.Duration
+            ' ClickCount 10 and ExeRowHeight 20 give 120, while rows 0 to 4 give 0 after clamping.
+            joy = (AppState.ClickCount - 4) * AppState.ExeRowHeight
             '0より小さくなったら、0にする
             If joy < 0 Then
                 joy = 0
@@ -74,10 +74,10 @@ Partial Public Class MainForm2
             '移動幅
             jeo = Math.Abs(fpm - joy)
             '(移動幅に応じて)変化率bを求める処理
-            If jeo < AppState.Duration * 2 Then
+            If jeo < AppState.ExeRowHeight * 2 Then
                 b = 1
-            ElseIf jeo < AppState.Duration * 10 Then
-                b = CInt(jeo / AppState.Duration)
+            ElseIf jeo < AppState.ExeRowHeight * 10 Then
+                b = CInt(jeo / AppState.ExeRowHeight)
             Else
                 b = CInt(jeo / 100)
             End If

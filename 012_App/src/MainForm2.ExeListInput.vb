@@ -491,12 +491,12 @@ Finish:
         If e.Button = MouseButtons.Right Then
             If AppState.Offset <> 0 Then
                 ' Snaps the scroll position down to a whole row. Example: ScaleFactor 130 and
-                ' Duration 40 give 120.
-                AppState.ScaleFactor = Int(AppState.ScaleFactor / AppState.Duration) * AppState.Duration
+                ' ExeRowHeight 40 give 120.
+                AppState.ScaleFactor = Int(AppState.ScaleFactor / AppState.ExeRowHeight) * AppState.ExeRowHeight
                 AppState.Offset = 0
             End If
             If AppState.Offset = 0 Then
-                row = Int((AppState.ScaleFactor + _mouseDownY) / AppState.Duration)
+                row = Int((AppState.ScaleFactor + _mouseDownY) / AppState.ExeRowHeight)
                 row = ComputeFrameIndex()
                 AppState.ClickCount = row
                 UpdateFilterFlags()
@@ -608,7 +608,7 @@ Finish:
         ' a drag.
         If _mouseDownX = e.X And _mouseDownY = e.Y Then
             If AppState.Offset = 0 Then
-                row = Int((AppState.ScaleFactor + _mouseDownY) / AppState.Duration)
+                row = Int((AppState.ScaleFactor + _mouseDownY) / AppState.ExeRowHeight)
                 row = ComputeFrameIndex()
                 AppState.ClickCount = row
                 UpdateFilterFlags()
@@ -636,9 +636,9 @@ Finish:
                 Else
                     _lastSelectedIndex2 = AppState.ClickCount
                 End If
-                ' A click within the last Duration pixels of the width opens the menu. Example:
-                ' width 400, Duration 40 and X 370 give overflow 10.
-                overflow = e.X - EntryListPicture.Width + AppState.Duration
+                ' A click within the last ExeRowHeight pixels of the width opens the menu. Example:
+                ' width 400, ExeRowHeight 40 and X 370 give overflow 10.
+                overflow = e.X - EntryListPicture.Width + AppState.ExeRowHeight
                 If overflow > 0 Then
                     EntryContextMenu.Show(Cursor.Position)
                 End If
@@ -673,7 +673,7 @@ Finish:
     ''' ScrollOffset and the record list (SelectedColumn) by HoverIndex, each stopping at its ends.
     ''' </summary>
     Private Sub ScrollLists(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollTimer.Tick
-        AppState.ScaleFactor = ScrollStep(AppState.ScaleFactor, AppState.Offset, AppState.MenuItems.Length, AppState.Duration, EntryListPicture)
+        AppState.ScaleFactor = ScrollStep(AppState.ScaleFactor, AppState.Offset, AppState.MenuItems.Length, AppState.ExeRowHeight, EntryListPicture)
         AppState.DragStartY = ScrollStep(AppState.DragStartY, AppState.DropIndex, AppState.AlternateMenuItems.Length, AppState.FontSize, ListPanel)
         AppState.SnapY = CInt(ScrollStep(AppState.SnapY, AppState.ScrollOffset, AppState.ScheduleRules.Length, AppState.PenWidth, TimelinePanel))
         AppState.SelectedColumn = CInt(ScrollStep(AppState.SelectedColumn, AppState.HoverIndex, AppState.SelectedEntries.Length, AppState.GridSize, PictureBoxRec))

@@ -170,22 +170,22 @@ Partial Public Class MainForm2
         PictureBox2.Refresh()
 
         If _isApplying = True Then
-            ' The target offset is the entry index times Duration. While _isApplying is set it
+            ' The target offset is the entry index times ExeRowHeight. While _isApplying is set it
             ' jumps there directly instead of animating.
-            Dim nnn As Integer = AppState.ClickCount * AppState.Duration
+            Dim nnn As Integer = AppState.ClickCount * AppState.ExeRowHeight
             AppState.ScaleFactor = nnn
             EntryListPicture.Refresh()
         Else
-            Dim nnnA As Integer = AppState.ClickCount * AppState.Duration
+            Dim nnnA As Integer = AppState.ClickCount * AppState.ExeRowHeight
             Dim nnnB As Integer = AppState.ScaleFactor
             Dim diffV As Integer = Math.Abs(nnnB - nnnA)
             Dim kazanV As Integer
-            ' Sets how often the scroll animation redraws. With Duration = 20, a distance of 30
+            ' Sets how often the scroll animation redraws. With ExeRowHeight = 20, a distance of 30
             ' redraws on every step, 100 on every 5th value and 1000 on every 10th value.
-            If diffV < AppState.Duration * 2 Then
+            If diffV < AppState.ExeRowHeight * 2 Then
                 kazanV = 1
-            ElseIf diffV < AppState.Duration * 10 Then
-                kazanV = CInt(diffV / AppState.Duration)
+            ElseIf diffV < AppState.ExeRowHeight * 10 Then
+                kazanV = CInt(diffV / AppState.ExeRowHeight)
             Else
                 kazanV = CInt(diffV / 100)
             End If

@@ -602,17 +602,17 @@ Partial Public Class MainForm2
             j = 10000
         Next
 
-        Dim targetX As Integer = AppState.ClickCount * AppState.Duration
+        Dim targetX As Integer = AppState.ClickCount * AppState.ExeRowHeight
         Dim currentX As Integer = CInt(AppState.ScaleFactor)
         Dim distanceX As Integer = Math.Abs(currentX - targetX)
 
         ' If the distance is under 2 rows, every pixel repaints. Under 10 rows, it repaints every
-        ' distance/Duration pixels. Otherwise the step is distance/100, about 100 repaints.
-        ' Example: Duration 20 and distance 100 give step 5.
-        If distanceX < AppState.Duration * 2 Then
+        ' distance/ExeRowHeight pixels. Otherwise the step is distance/100, about 100 repaints.
+        ' Example: ExeRowHeight 20 and distance 100 give step 5.
+        If distanceX < AppState.ExeRowHeight * 2 Then
             refreshStepX = 1
-        ElseIf distanceX < AppState.Duration * 10 Then
-            refreshStepX = distanceX / AppState.Duration
+        ElseIf distanceX < AppState.ExeRowHeight * 10 Then
+            refreshStepX = distanceX / AppState.ExeRowHeight
         Else
             refreshStepX = (distanceX / 100)
         End If

@@ -140,22 +140,22 @@ Partial Public Class MainForm2
     End Function
 
     ''' <summary>
-    ''' Paints the EXE list, for which no files hold a routine: the rows as the mouse handlers count them (Duration
+    ''' Paints the EXE list, for which no files hold a routine: the rows as the mouse handlers count them (ExeRowHeight
     ''' pixels each from the scroll offset AppState.ScaleFactor), the selected EXE (ClickCount) in blue, and the run
-    ''' column of a second click (_hitRegionStart, Duration wide), at 30 px as the file list's check column.
+    ''' column of a second click (_hitRegionStart, ExeRowHeight wide), at 30 px as the file list's check column.
     ''' </summary>
     Private Sub DrawEntryList(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles EntryListPicture.Paint
         If AppState.AutoSaveEnabled Or Hidden Then Exit Sub
         _hitRegionStart = CInt(30 * ScaleFactor * _dpiScale)
-        _hitRegionWidth = AppState.Duration
+        _hitRegionWidth = AppState.ExeRowHeight
         e.Graphics.Clear(EntryListPicture.BackColor)
-        Using nameFont As New Font(BaseFont.Name, AppState.Duration * 0.5F, GraphicsUnit.Pixel)
-            For row As Integer = CInt(Int(AppState.ScaleFactor / AppState.Duration)) To AppState.MenuItems.Length - 1
-                Dim top As Single = row * AppState.Duration - AppState.ScaleFactor
+        Using nameFont As New Font(BaseFont.Name, AppState.ExeRowHeight * 0.5F, GraphicsUnit.Pixel)
+            For row As Integer = CInt(Int(AppState.ScaleFactor / AppState.ExeRowHeight)) To AppState.MenuItems.Length - 1
+                Dim top As Single = row * AppState.ExeRowHeight - AppState.ScaleFactor
                 If top > EntryListPicture.Height Then Exit For
                 Dim textBrush As Brush = Brushes.Black
                 If row = AppState.ClickCount Then
-                    e.Graphics.FillRectangle(Brushes.Blue, 0, top, EntryListPicture.Width, AppState.Duration)
+                    e.Graphics.FillRectangle(Brushes.Blue, 0, top, EntryListPicture.Width, AppState.ExeRowHeight)
                     textBrush = Brushes.White
                 End If
                 e.Graphics.DrawString(CStr(row), nameFont, textBrush, 0, top)

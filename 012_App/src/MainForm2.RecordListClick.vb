@@ -311,11 +311,11 @@ Partial Public Class MainForm2
                         Dim currentValue As Integer
                         Dim stepValue As Integer
                         ' ScaleFactor steps one unit at a time from its current value to
-                        ' MenuIndex × Duration, repainting the menu at every multiple of 3.
-                        ' Example: value 4, MenuIndex 3 and Duration 5 give a target of 15,
+                        ' MenuIndex × ExeRowHeight, repainting the menu at every multiple of 3.
+                        ' Example: value 4, MenuIndex 3 and ExeRowHeight 5 give a target of 15,
                         ' with repaints at 6, 9, 12 and 15 and once more after the loop. The
                         ' redraw timer stays off for the whole loop.
-                        targetValue = AppState.ClickCount * AppState.Duration
+                        targetValue = AppState.ClickCount * AppState.ExeRowHeight
                         currentValue = CInt(AppState.ScaleFactor)
                         If AppState.ScaleFactor <= targetValue Then
                             stepValue = 1

@@ -671,8 +671,8 @@ Partial Public Class MainForm2
         AppState.Offset = 0
 
 
-        ' Each item spans Duration units, e.g. item 4 with Duration 50 targets 200.
-        targetPos = AppState.ClickCount * AppState.Duration
+        ' Each item spans ExeRowHeight units, e.g. item 4 with ExeRowHeight 50 targets 200.
+        targetPos = AppState.ClickCount * AppState.ExeRowHeight
         Dim startPos As Integer
 
         startPos = CInt(AppState.ScaleFactor)
@@ -683,15 +683,15 @@ Partial Public Class MainForm2
 
         distance = Math.Abs(startPos - targetPos)
 
-        ' Duration must be positive. A distance under two items repaints every step. Otherwise,
-        ' e.g. distance 300 with Duration 50 gives 6 / 3 = 2, and distance 1000 gives 20 / 2 = 10.
+        ' ExeRowHeight must be positive. A distance under two items repaints every step. Otherwise,
+        ' e.g. distance 300 with ExeRowHeight 50 gives 6 / 3 = 2, and distance 1000 gives 20 / 2 = 10.
         ' The result is never below 1.
-        If distance < AppState.Duration * 2 Then
+        If distance < AppState.ExeRowHeight * 2 Then
             refreshStep = 1
-        ElseIf distance < AppState.Duration * 10 Then
-            refreshStep = CInt(distance / AppState.Duration / 3)
+        ElseIf distance < AppState.ExeRowHeight * 10 Then
+            refreshStep = CInt(distance / AppState.ExeRowHeight / 3)
         Else
-            refreshStep = CInt(distance / AppState.Duration / 2)
+            refreshStep = CInt(distance / AppState.ExeRowHeight / 2)
         End If
 
         If AppState.ScaleFactor <= targetPos Then direction = 1 Else direction = -1

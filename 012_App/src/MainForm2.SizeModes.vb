@@ -109,19 +109,19 @@ Partial Public Class MainForm2
     Public Sub RecalculateMetrics()
         Dim vGC, vSC As Single
         Dim gcFontW, gcFontH, gcW, gcH As Single
-        vGC = AppState.Duration
-        vSC = AppState.Duration
+        vGC = AppState.ExeRowHeight
+        vSC = AppState.ExeRowHeight
         ' Each stored value is first turned into a whole count of the old unit, then rebuilt from
-        ' the new unit below. For example, 90 with Duration 30 gives 3; if the new Duration is
-        ' 22.5, it becomes 67.5. Duration, FontSize, PenWidth and GridSize must be non-zero on
+        ' the new unit below. For example, 90 with ExeRowHeight 30 gives 3; if the new ExeRowHeight is
+        ' 22.5, it becomes 67.5. ExeRowHeight, FontSize, PenWidth and GridSize must be non-zero on
         ' entry.
-        gcFontW = Int(AppState.ScaleFactor / AppState.Duration)
+        gcFontW = Int(AppState.ScaleFactor / AppState.ExeRowHeight)
         gcFontH = Int(AppState.DragStartY / AppState.FontSize)
         gcW = Int(AppState.SnapY / AppState.PenWidth)
         gcH = Int(AppState.SelectedColumn / AppState.GridSize)
         ' Units follow preview heights: 30 per 120 pixels of PreviewBox1, so a 90-pixel box gives
         ' 22.5.
-        AppState.Duration = 30 * PreviewBox1.Height / 120
+        AppState.ExeRowHeight = 30 * PreviewBox1.Height / 120
         AppState.FontSize = 24 * PreviewBox2.Height / 120
         AppState.PenWidth = 24 * PreviewBox3.Height / 120
         AppState.GridSize = 25 * PreviewBox4.Height / 152
@@ -144,7 +144,7 @@ Partial Public Class MainForm2
             Dim xxx As Integer
             xxx = 0
         End If
-        AppState.ScaleFactor = gcFontW * AppState.Duration
+        AppState.ScaleFactor = gcFontW * AppState.ExeRowHeight
         AppState.DragStartY = gcFontH * AppState.FontSize
         AppState.SnapY = gcW * AppState.PenWidth
         AppState.SelectedColumn = gcH * AppState.GridSize

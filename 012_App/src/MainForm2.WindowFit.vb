@@ -796,11 +796,11 @@ Partial Public Class MainForm2
     End Sub
     Private Function ComputeFrameIndex() As [Object]
         '
-        Dim m1 As Int32 = CInt(Int((AppState.ScaleFactor + _mouseDownY) / AppState.Duration))
+        Dim m1 As Int32 = CInt(Int((AppState.ScaleFactor + _mouseDownY) / AppState.ExeRowHeight))
         ' m2 is the fraction within the row. When sorted, a fraction above 0.6 or below 0.4 snaps
         ' one row toward the reference index if that neighbour is it. Example: (30 + 45) / 20 =
         ' 3.75 gives 4 when the reference is 4.
-        Dim m2 As [Single] = ((AppState.ScaleFactor + _mouseDownY) / AppState.Duration) - m1 'm2: 0～1(未満)'
+        Dim m2 As [Single] = ((AppState.ScaleFactor + _mouseDownY) / AppState.ExeRowHeight) - m1 'm2: 0～1(未満)'
         If AppState.IsSorted Then
             If 1 > m2 And m2 > (0.6) Then
                 If m1 + 1 = AppState.ClickCount Then m1 = m1 + 1
