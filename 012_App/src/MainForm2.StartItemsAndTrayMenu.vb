@@ -411,14 +411,14 @@ Partial Public Class MainForm2
         matchIndex = 0
 
         '登録項目が作成された時に起動時刻登録項目に登録する
-        If SharedState3._scratchText <> "" Then
-            Dim scriptFolder As String = System.IO.Path.GetDirectoryName(SharedState3._scratchText)
+        If SharedState3.SavedScriptPath <> "" Then
+            Dim scriptFolder As String = System.IO.Path.GetDirectoryName(SharedState3.SavedScriptPath)
             Dim isListed As Boolean
 
             ' The new script is handled only if it exists and its folder is exactly
             ' StartupPath\ScriptFiles. The folder name is compared with case.
             ' Either separator matches (Mono's GetDirectoryName gives "/" where the saved path has "\").
-            If System.IO.File.Exists(SharedState3._scratchText) AndAlso scriptFolder.Replace("\", "/") = (Application.StartupPath & "\ScriptFiles").Replace("\", "/") Then
+            If System.IO.File.Exists(SharedState3.SavedScriptPath) AndAlso scriptFolder.Replace("\", "/") = (Application.StartupPath & "\ScriptFiles").Replace("\", "/") Then
                 isListed = False
                 ' The loop does not stop at a match, so the last matching item sets matchIndex.
                 ' Item paths that no longer exist are ignored.
@@ -428,7 +428,7 @@ Partial Public Class MainForm2
                     itemPath = AppState.AlternateMenuItems(itemIndex).Title
                     If System.IO.File.Exists(itemPath) = True Then
                         itemPath = itemPath.ToLower
-                        If SharedState3._scratchText.ToLower = itemPath Then
+                        If SharedState3.SavedScriptPath.ToLower = itemPath Then
                             isListed = True
                             matchIndex = itemIndex
                         End If
@@ -439,14 +439,14 @@ Partial Public Class MainForm2
                     Dim message As String
                     Dim answer As MsgBoxResult
 
-                    fileName = Path.GetFileName(SharedState3._scratchText)
+                    fileName = Path.GetFileName(SharedState3.SavedScriptPath)
 
                     message = "「" & fileName & "」をファイル一覧に登録しますか"
                     answer = AppState.ShowMessage(message, MsgBoxStyle.YesNo)
                     If answer = MsgBoxResult.Yes Then
                         '時間項目一覧の「ファイル送り」ページにタブを移す 05/05/22
                         MainTabControl.SelectedTab = TabPage1
-                        RegisterItem(SharedState3._scratchText)
+                        RegisterItem(SharedState3.SavedScriptPath)
                         message = "「" & fileName & "」をファイル一覧に登録しました" & _
                                 "次は時間を設定してから「新規登録/書換登録」ボタンを押して" & _
                                 "時刻項目の登録を完了して下さい"

@@ -1,3 +1,3 @@
 Module SharedState3
-    Public _scratchText As String = ""
+    Public SavedScriptPath As String = ""
 End Module

@@ -158,7 +158,7 @@ Public Class ScriptCreatorForm
 
         Call Set_コンボボックス()
 
-        SharedState3._scratchText = ""    'ファイルを開ける様に
+        SharedState3.SavedScriptPath = ""    'ファイルを開ける様に
 
         Me.MainTabControl.SelectTab(Me.LoadTab)
 
@@ -383,7 +383,7 @@ Public Class ScriptCreatorForm
 
         Me.m_file = System.IO.Path.GetFileName(dF)
 
-        SharedState3._scratchText = dF
+        SharedState3.SavedScriptPath = dF
 
     End Sub
 
