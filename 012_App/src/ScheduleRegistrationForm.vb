@@ -12,7 +12,7 @@ Public Class ScheduleRegistrationForm
 
     End Sub
 
-    Private Sub Form_Closed() Handles Me.Load
+    Private Sub Form_CopyIcon() Handles Me.Load
         ' The form takes its own copy of the main form's icon.
         Me.Icon = CType(AppState.MainFormInstance.Icon.Clone, System.Drawing.Icon)
     End Sub
