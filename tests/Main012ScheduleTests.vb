@@ -572,6 +572,17 @@ Public Class Main012ScheduleTests
         Answering(Sub() ClickItem(form, "PopupItem20"), DialogResult.Yes)
         Assert.Equal(2, RecordCount())
         Assert.Equal(7, ItemField("SelectedEntries", 1, "UsageCount"))
+        ' The last two deleted as well: the empty list is drawn and its next record looked up.
+        For Each row As Integer In {1, 0}
+            SetState("SelectedRow", row)
+            Answering(Sub() ClickItem(form, "PopupItem20"), DialogResult.Yes)
+        Next
+        Assert.Equal(0, RecordCount())
+        CObj(form).Hidden = False : CObj(form).IsActive = True
+        Using image As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(image)
+            Raise(Ctl(form, "PictureBoxRec"), "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 400, 300)))
+        End Using
+        Invoke(form, "RefreshActiveIndex")
     End Sub
 
     <Fact>

@@ -393,9 +393,9 @@ RESETNUMBER0:
 
         ' The scroll thumb spans the first visible row plus three, as a share of the item
         ' count. Example: DragStartY 200, FontSize 20, 100 items and height 400 give 40 to 52
-        ' px.
-        Dim PosY使用開始行 As Integer = AppState.DragStartY / 行行高さ0 / AppState.AlternateMenuItems.Length * ListPanel.Height
-        Dim PosY使用終端行 As Integer = (AppState.DragStartY / 行行高さ0 + 3) / AppState.AlternateMenuItems.Length * ListPanel.Height
+        ' px. An empty list counts as one item.
+        Dim PosY使用開始行 As Integer = AppState.DragStartY / 行行高さ0 / Math.Max(AppState.AlternateMenuItems.Length, 1) * ListPanel.Height
+        Dim PosY使用終端行 As Integer = (AppState.DragStartY / 行行高さ0 + 3) / Math.Max(AppState.AlternateMenuItems.Length, 1) * ListPanel.Height
         ' The bar is 10 px wide but starts 5*ScaleFactor px from the right edge, so at scale 1
         ' only 5 px of it fall inside the box.
         Dim PosX使用率線 As Integer = ListPanel.Width + -5 * ScaleFactor

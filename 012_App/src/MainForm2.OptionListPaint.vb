@@ -654,10 +654,10 @@ LC0:
 
             ' The scroll thumb starts at the first visible row's share of the list and covers
             ' three rows. Example: row 10 of 100 on a 500 px panel gives y 50 to 65. An empty
-            ' ScheduleRules makes this divide by zero, and CInt then throws.
-            Dim LFt2 As Integer = CInt(AppState.SnapY / hh3 / AppState.ScheduleRules.Length * TimelinePanel.Height)
+            ' ScheduleRules counts as one row.
+            Dim LFt2 As Integer = CInt(AppState.SnapY / hh3 / Math.Max(AppState.ScheduleRules.Length, 1) * TimelinePanel.Height)
 
-            Dim LFt3 As Integer = CInt((AppState.SnapY / hh3 + 3) / AppState.ScheduleRules.Length * TimelinePanel.Height)
+            Dim LFt3 As Integer = CInt((AppState.SnapY / hh3 + 3) / Math.Max(AppState.ScheduleRules.Length, 1) * TimelinePanel.Height)
 
             Dim LRight1 As Integer = CInt(TimelinePanel.Width + -5 * ScaleFactor)
 

@@ -1140,10 +1140,9 @@ Partial Public Class MainForm2
         'スクロール位置
         thumbColor = Color.FromArgb(50, 0, 0, 0)
         ' The thumb always spans three rows' worth, whatever visibleRows is: 40 entries, 10
-        ' rows scrolled and a height of 400 give 100 to 130. With no entries the division has
-        ' no finite result and CInt throws OverflowException.
-        thumbTop = CInt(AppState.SelectedColumn / rowHeight / AppState.SelectedEntries.Length * PictureBoxRec.Height)
-        thumbBottom = CInt((AppState.SelectedColumn / rowHeight + 3) / AppState.SelectedEntries.Length * PictureBoxRec.Height)
+        ' rows scrolled and a height of 400 give 100 to 130. No entries count as one.
+        thumbTop = CInt(AppState.SelectedColumn / rowHeight / Math.Max(AppState.SelectedEntries.Length, 1) * PictureBoxRec.Height)
+        thumbBottom = CInt((AppState.SelectedColumn / rowHeight + 3) / Math.Max(AppState.SelectedEntries.Length, 1) * PictureBoxRec.Height)
         barWidth = CInt(5 * ScaleFactor)
         barX = PictureBoxRec.Width - barWidth
         ' Above a DPI scale of 1.0, the bar moves to the left edge.

@@ -356,8 +356,11 @@ Partial Public Class MainForm2
     Public Sub SelectEntry(ByVal index As Object)
         CurrentIndex = CInt(index)
         Call RefreshDisplay()
-        AppState.SelectedEntries(CInt(index)).SourcePath = AuxText
-        AppState.SelectedEntries(CInt(index)).TargetPath = AuxTitle
+        ' An emptied list is selected at -1, which holds no entry.
+        If CInt(index) >= 0 Then
+            AppState.SelectedEntries(CInt(index)).SourcePath = AuxText
+            AppState.SelectedEntries(CInt(index)).TargetPath = AuxTitle
+        End If
         AppState.TimerInstance.RebuildSortOrder()
         AppState.TimerInstance.ApplySortMode()
 

@@ -487,6 +487,8 @@ Partial Public Class MainForm2
         Static IsRefreshing As Boolean = False
         If IsRefreshing = True Then Exit Sub
         IsRefreshing = True
+        ' With no entries there is nothing to select, and the index kept below stays in range.
+        If AppState.SelectedEntries.Length = 0 Then IsRefreshing = False : Exit Sub
 
         Static CurrentIndex2 As Integer = 0      '指定された順番
         If CurrentIndex2 >= AppState.SelectedEntries.Length - 1 Then CurrentIndex2 = AppState.SelectedEntries.Length - 1
