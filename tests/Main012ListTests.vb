@@ -514,6 +514,24 @@ Public Class Main012ListTests
     End Sub
 
     <Fact>
+    Public Sub RootFolderNamedInItsMenu()
+        Dim f As Object = MainWindow()
+        f.RegisterItem("/")
+        GetType(ToolStripDropDown).GetMethod("OnOpening", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Ctl(f, "ItemContextMenu"), {New ComponentModel.CancelEventArgs()})
+        Assert.StartsWith("格納場所", Ctl(f, "MenuItem32").Text)
+    End Sub
+
+    <Fact>
+    Public Sub FileInAnOldDataFolderKeepsItsPathWhenTheMainFolderHasNone()
+        Dim f As Object = MainWindow()
+        Dim old As String = MakeFile("debug/Data/note.txt")
+        Assert.False(Directory.Exists(Path.Combine(Application.StartupPath, "Data")))
+        WriteList("保存NormalFile.dat", "NormalFile", old)
+        ReadLists()   ' the load's organising pass copies it into the main folder's Data, which is not there
+        Assert.Contains(old, Titles("AlternateMenuItems"))
+    End Sub
+
+    <Fact>
     Public Sub FileOpenedFromItsMenuByTheSystemsOpener()
         Dim f As Object = MainWindow()
         Dim doc As String = MakeFile("docs/note.txt")
@@ -668,8 +686,9 @@ Public Class Main012ListTests
         Directory.CreateDirectory(snapshot)
         SetField(f, "BasePath", Path.Combine(Data, "保存設定"))
         Dim exe As String = MakeFile("other/c.exe"), doc As String = MakeFile("other/c.txt")
-        File.WriteAllLines(Path.Combine(snapshot, "保存ExeFile.dat"), {"ExeFile :2 _Version1.130_20/03/07", exe & "/0/なし_", "END"}, Text.Encoding.Unicode)
-        File.WriteAllLines(Path.Combine(snapshot, "保存NormalFile.dat"), {"NormalFile :2 _Version1.100_19/02/01", doc, "END"}, Text.Encoding.Unicode)
+        ' Each list also names an entry right under the root, which has no folder above its own.
+        File.WriteAllLines(Path.Combine(snapshot, "保存ExeFile.dat"), {"ExeFile :3 _Version1.130_20/03/07", exe & "/0/なし_", "/c.exe/0/なし_", "END"}, Text.Encoding.Unicode)
+        File.WriteAllLines(Path.Combine(snapshot, "保存NormalFile.dat"), {"NormalFile :3 _Version1.100_19/02/01", doc, "/c.txt", "END"}, Text.Encoding.Unicode)
         File.WriteAllLines(Path.Combine(snapshot, "保存SwitchFile.dat"), {"SwitchFile :3 _Version1.120_18/09/25", "前  /imported", "END"}, Text.Encoding.Unicode)
         Dim choice As ComboBox = CType(Ctl(f, "SelectionComboBox"), ComboBox)
         choice.Items.Add("snap") : choice.SelectedItem = "snap"

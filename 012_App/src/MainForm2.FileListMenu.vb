@@ -64,7 +64,7 @@ Partial Public Class MainForm2
         FolderYourVideo = FolderYourVideo.ToLower
 
         sFolder = Path.GetDirectoryName(as_name)
-        sFolder2 = Path.GetFileName(sFolder)
+        sFolder2 = If(Path.GetFileName(sFolder), "")
         ' A path inside a "copyfiles" folder gets its own label only when the folder above
         ' copyfiles starts with one of the three listed prefixes.
         If sFolder2.ToLower = "copyfiles" Then
@@ -252,7 +252,7 @@ Partial Public Class MainForm2
     Private Sub OnBrowseFileClick(sender As Object, e As EventArgs)
         Dim sName As String
 
-        If FileOpenDialog.ShowDialog = DialogResult.None Then Exit Sub
+        If FileOpenDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
         sName = FileOpenDialog.FileName
         Call RegisterItem(sName)
 

@@ -232,8 +232,13 @@ Partial Public Class MainForm2
                             Directory.CreateDirectory(new_dir)
                         End If
                     End If
-                    ' This is a copy, not a move; the source file stays where it was.
-                    FileCopy(src_path, new_path)
+                    ' This is a copy, not a move; the source file stays where it was. A copy that
+                    ' fails (no such folder) leaves the entry at its old path.
+                    Try
+                        FileCopy(src_path, new_path)
+                    Catch ex As Exception
+                        Continue For
+                    End Try
                 End If
                 AppState.AlternateMenuItems(i).Title = new_path
                 Continue For
@@ -365,7 +370,11 @@ Partial Public Class MainForm2
                     If Not File.Exists(src_path) Then
                         Continue For
                     End If
-                    FileCopy(src_path, new_path)
+                    Try
+                        FileCopy(src_path, new_path)
+                    Catch ex As Exception
+                        Continue For
+                    End Try
                 End If
                 AppState.MenuItems(i).Title = new_path
                 Continue For
@@ -411,10 +420,7 @@ Partial Public Class MainForm2
                 Dim new_dir As String = Application.StartupPath & "\" & dir_name
                 If Directory.Exists(new_dir) Then
                     Dim new_path As String = new_dir & "\" & file_name
-                    If Not File.Exists(new_path) Then
-                        Continue For
-                    End If
-                    If Not Directory.Exists(new_path) Then
+                    If Not File.Exists(new_path) AndAlso Not Directory.Exists(new_path) Then
                         Continue For
                     End If
                     Dim found As Boolean = False

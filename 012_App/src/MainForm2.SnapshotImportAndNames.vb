@@ -121,7 +121,7 @@ Partial Public Class MainForm2
                 Dim tmp_dn As String = System.IO.Path.GetDirectoryName(tmp_str)
                 Dim tmp_dn2 As String = System.IO.Path.GetDirectoryName(tmp_dn)
                 Dim tmp_fdn As String = System.IO.Path.GetFileName(tmp_dn).ToLower
-                Dim tmp_fdn2 As String = System.IO.Path.GetFileName(tmp_dn2).ToLower
+                Dim tmp_fdn2 As String = If(System.IO.Path.GetFileName(tmp_dn2), "").ToLower
                 Dim tmp_baseA As String = tmp_str
                 ' The folder names are lowercased, so "Debug" also matches. A path whose parent is
                 ' one of these folders is re-based onto StartupPath: X\debug\tool.exe becomes
@@ -239,7 +239,7 @@ Partial Public Class MainForm2
                 Dim tmp_dn As String = System.IO.Path.GetDirectoryName(tmp_str)
                 Dim tmp_dn2 As String = System.IO.Path.GetDirectoryName(tmp_dn)
                 Dim tmp_fdn As String = System.IO.Path.GetFileName(tmp_dn).ToLower
-                Dim tmp_fdn2 As String = System.IO.Path.GetFileName(tmp_dn2).ToLower
+                Dim tmp_fdn2 As String = If(System.IO.Path.GetFileName(tmp_dn2), "").ToLower
                 Dim tmp_baseA As String = tmp_str
                 If tmp_fdn = "debug" Or tmp_fdn = "起動時刻管理" Then
                     tmp_baseA = System.Windows.Forms.Application.StartupPath + "\" + tmp_fn
