@@ -384,8 +384,9 @@ Module AppState
         MainFormInstance.Refresh()
         IsMessageShowing = False
         ' After load, the form is shown again in Normal state, which undoes a Hide done by
-        ' CheckTimeout. Only this info variant also shows MainForm.
-        If MainFormInstance.IsPostLoad Then
+        ' CheckTimeout; a form that CheckTimeout closed is not shown. Only this info variant also
+        ' shows MainForm.
+        If MainFormInstance.IsPostLoad AndAlso Not MainFormInstance.IsDisposed Then
             My.Forms.MainForm.Show()
             MainFormInstance.Show()
             MainFormInstance.WindowState = FormWindowState.Normal
@@ -418,7 +419,7 @@ Module AppState
         MainFormInstance.TopMost = IsTopmost
         MainFormInstance.Refresh()
         IsMessageShowing = False
-        If MainFormInstance.IsPostLoad Then
+        If MainFormInstance.IsPostLoad AndAlso Not MainFormInstance.IsDisposed Then
             MainFormInstance.Show()
             MainFormInstance.WindowState = FormWindowState.Normal
         End If
@@ -446,7 +447,7 @@ Module AppState
         MainFormInstance.TopMost = IsTopmost
         MainFormInstance.Refresh()
         IsMessageShowing = False
-        If MainFormInstance.IsPostLoad Then
+        If MainFormInstance.IsPostLoad AndAlso Not MainFormInstance.IsDisposed Then
             MainFormInstance.Show()
             MainFormInstance.WindowState = FormWindowState.Normal
         End If

@@ -384,9 +384,11 @@ GoSkipSendNext:
         Catch ex As System.Exception
             間隔_現在 = 80 * ScaleFactor
         End Try
-        CompositeFrame = New Bitmap(GifImage.Width, GifImage.Height) 'Dispose()された後はエラー
+        CompositeFrame.Dispose() ' the window shows a clone of it
+        CompositeFrame = New Bitmap(GifImage.Width, GifImage.Height)
         Dim e As Graphics = Graphics.FromImage(CompositeFrame)
         e.DrawImage(GifImage, 0, 0, GifImage.Width, GifImage.Height)
+        e.Dispose()
         FrameTimer.Enabled = True
         Dim 終了 As Date = Now
         Dim ms0 As Integer = 現在.Millisecond + 現在.Second * 1000
@@ -464,7 +466,9 @@ tag2:
             CancelRequested = True
             Try
                 Me.RenderNextFrame()
+                Dim shown As Image = PreviewBox.Image
                 PreviewBox.Image = CType(CompositeFrame.Clone, Image)
+                If shown IsNot Nothing Then shown.Dispose()
                 ' Animated images skip the fade-in in Load, so the first shown frame makes the
                 ' window visible.
                 If Opacity < 0.5 Then

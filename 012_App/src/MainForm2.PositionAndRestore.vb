@@ -289,10 +289,10 @@ Partial Public Class MainForm2
         Dim OSVersion As String
         Dim OSType As String
         OSVersion = My.Computer.Info.OSVersion
-        ' Reads the first and third characters of OSVersion, e.g. "6.1.7601" gives major 6, minor
-        ' 1, which is Windows7.
-        majorVersion = CInt(Mid(OSVersion, 1, 1))
-        minorVersion = CInt(Mid(OSVersion, 3, 1))
+        ' Reads the first two numbers of OSVersion, e.g. "6.1.7601" gives major 6, minor 1, which
+        ' is Windows7, and "10.0.19045" major 10.
+        majorVersion = CInt(Split(OSVersion, ".")(0))
+        minorVersion = CInt(Split(OSVersion, ".")(1))
         OSType = "不明"
         If majorVersion = 5 Then OSType = "XP"
         If majorVersion = 6 And minorVersion = 0 Then OSType = "Vista"

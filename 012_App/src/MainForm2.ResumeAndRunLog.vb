@@ -28,8 +28,8 @@ Partial Public Class MainForm2
         _isSettingEditorText = False
         ThirdDetailTextBox.Text = ""
 
-        Dim 有効方法 As String
-        有効方法 = AppState.ScheduleRules(AppState.ReadyCount).Name
+        Dim 有効方法 As String = ""
+        If n <> -1 Then 有効方法 = AppState.ScheduleRules(AppState.ReadyCount).Name
         SecondTextBox.Text = 有効方法
         FirstButton.Enabled = True
 
@@ -101,8 +101,8 @@ Partial Public Class MainForm2
         _isSettingAltText = False
         FourthDetailTextBox.Text = ""
 
-        Dim 有効方法 As String
-        有効方法 = AppState.ScheduleRules(AppState.ReadCount).Name
+        Dim 有効方法 As String = ""
+        If n <> -1 Then 有効方法 = AppState.ScheduleRules(AppState.ReadCount).Name
         FirstTextBox.Text = 有効方法
         SecondButton.Enabled = True
 

@@ -347,6 +347,9 @@ NIJI_DAIHYOU_04:
         '評価があるかチェックして
         If _ratingColumn < 0 Then
             _ratingValue = 0
+            ' The tags and size columns below still read the file's folder item.
+            F_Folder = objShell.NameSpace(Path.GetDirectoryName(FilePath))
+            F_FolderItem = F_Folder.ParseName(Path.GetFileName(FilePath))
         Else
             If Not File.Exists(FilePath) Then
                 _tagsText = ""
