@@ -316,7 +316,7 @@ Public Class Main012ListTests
     <Fact>
     Public Sub ExeAndFileDetailsShownByTheDetailsProgram()
         Dim f As Object = MainWindow()
-        Dim exe As String = MakeFile("tools/a.exe"), doc As String = MakeFile("docs/note.txt")
+        Dim exe As String = MakeFile("tools/a.exe"), doc As String = MakeFile("my docs/note.txt")
         f.RegisterExecutable(exe) : f.RegisterItem(doc)
         SetS("FileInfoExeName", Path.Combine(HelperFolder, "ファイル詳細情報表示.exe"))   ' the path that the start finds
         For Each pair As String() In {New String() {"RunSelectedExecutable", exe}, New String() {"OnRunItemClick", doc}}
@@ -334,7 +334,7 @@ Public Class Main012ListTests
 
     Private Shared Function CommandLine(p As Process) As String
         Try
-            Return File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(vbNullChar, " ")
+            Return File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(vbNullChar, vbLf) ' a line for each argument
         Catch ex As Exception
             Return ""
         End Try

@@ -103,4 +103,13 @@ Public Class Main012MembersTests
         Assert.Contains("/演奏秒20 abcdef", names)
         Assert.Contains("/演奏秒10 abcdef", names)
     End Sub
+
+    <Fact>
+    Public Sub ItemsRightUnderTheRootKeepTheirPathsWhenMovedPathsAreResolved()
+        Dim f As Object = Invoke(Lists, "MainWindow")
+        f.RegisterExecutable(Invoke(Lists, "MakeFile", "tools/a.exe")) : f.RegisterItem(Invoke(Lists, "MakeFile", "docs/a.txt"))
+        SetItem("MenuItems", 1, "Title", "/a.exe") : SetItem("AlternateMenuItems", 1, "Title", "/a.txt")
+        S("TimerInstance").ResolveMovedPaths() ' as the first organising pass after a load calls it
+        Assert.Equal({"/a.exe", "/a.txt"}, {Item("MenuItems", 1).Title, Item("AlternateMenuItems", 1).Title})
+    End Sub
 End Class

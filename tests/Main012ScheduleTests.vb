@@ -301,6 +301,35 @@ Public Class Main012ScheduleTests
     End Sub
 
     <Fact>
+    Public Sub RunLogReadBackARecordToASlotAsTheNextStartReadsIt()
+        Dim form As Form = Started()
+        SetState("RetentionDays", 10)
+        Dim entries() As String = {Nothing, "*first" & vbCrLf & "a" & vbCrLf & vbCrLf & "b" & vbCrLf & "-----" & vbCrLf & vbCrLf, "*second" & vbCrLf & "c" & vbCrLf & "-----" & vbCrLf & vbCrLf}
+        SetField(form, "_logLines", New String(10) {})
+        SetField(form, "_pendingLogEntries", entries)
+        SetField(form, "_pendingLogCount", 2)
+        Invoke(form, "flushLogToFile") ' as the schedule tick writes the queued entries
+        Dim written As String = File.ReadAllText(Path.Combine(Application.StartupPath, "保存実行結果.txt"), Text.Encoding.Unicode)
+        Invoke(form, "loadLogFile")
+        Dim slots() As String = DirectCast(GetField(form, "_logLines"), String())
+        Assert.Equal({entries(2), entries(1), ""}, slots.Skip(1).Take(3).ToArray())
+        Invoke(form, "flushLogToFile")
+        Assert.Equal(written, File.ReadAllText(Path.Combine(Application.StartupPath, "保存実行結果.txt"), Text.Encoding.Unicode))
+    End Sub
+
+    <Fact>
+    Public Sub EarlyHoursShownAsLateHoursOfTheDayBefore()
+        Dim form As Form = Started()
+        Dim extended As CheckBox = DirectCast(Ctl(form, "CheckBox7"), CheckBox)
+        extended.Checked = True
+        Try
+            Assert.Equal("2026/12/17 26:15:00", Invoke(form, "formatTimestamp", #12/18/2026 2:15:00 AM#))
+        Finally
+            extended.Checked = False
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NextRunOfEachStartMode()
         NewHome()
         Dim form As Form = Started()

@@ -79,6 +79,20 @@ Public Class Main012ToolsTests
         Assert.False(File.Exists(file_ & "Sub"))
     End Sub
 
+    <Fact>
+    Public Sub SettingsReadFromAFileCutShortBeforeItsEndLine()
+        MainWindow()
+        Dim settings As Object = S("StartupSettingsInstance")
+        SetS("RetentionDays", 50)
+        settings.SaveSettings()
+        Dim file_ As String = Path.Combine(Data, "起動時刻管理設定.dat")
+        Dim saved As String = File.ReadAllText(file_, Text.Encoding.Default)
+        File.WriteAllBytes(file_, Text.Encoding.Default.GetBytes(saved.Remove(saved.IndexOf("＊＊＊＊　　ＥＮＤ")))) ' the header and the items: no end line, count or "end"
+        SetS("RetentionDays", 10)
+        settings.ReloadSettings()
+        Assert.Equal(50, S("RetentionDays"))
+    End Sub
+
     ''' <summary>Acts on the named form once it shows, from a timer of this thread (it ticks in a dialog's modal loop).</summary>
     Private Shared Sub WhenShown(formName As String, act As Action(Of Form))
         Dim ticker As New System.Windows.Forms.Timer With {.Interval = 300}
@@ -242,7 +256,7 @@ Public Class Main012ToolsTests
 
     <Fact>
     Public Sub SnapshotNameCheckedAsTyped()
-        Dim f As Object = SnapshotWindow("first")
+        Dim f As Object = SnapshotWindow("First")
         SetS("AutoSaveEnabled", False) ' as at the end of the start
         Try
             Dim name As TextBox = CType(Ctl(f, "NameTextBox"), TextBox)
@@ -250,7 +264,7 @@ Public Class Main012ToolsTests
             Assert.Equal(Color.Black, name.ForeColor)
             name.Text = "a" & ChrW(&H201D) & "b"
             Assert.Equal(Color.Red, name.ForeColor)
-            name.Text = "first"
+            name.Text = "First" ' the name of a saved snapshot, capitals and all
             Assert.False(CType(Ctl(f, "SixthActionButton"), Button).Enabled)
         Finally
             SetS("AutoSaveEnabled", True)

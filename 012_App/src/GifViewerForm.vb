@@ -241,6 +241,7 @@ Public Class GifViewerForm
         ' the application data folder.
         FileCopy(fileName, files)
         CopiedFilePath = files
+        GifImage.Dispose() ' the original file, read for its frame count
         Try
             GifImage = Image.FromFile(System.IO.Path.GetFullPath(files))
         Catch
@@ -426,11 +427,11 @@ tag2:
     ''' only if it ends up empty.
     ''' </summary>
     Private Sub File削除()
+        ' The image is disposed first because Image.FromFile keeps its file open, which would
+        ' block the deletion, and keeps a still image's file open after the window is gone.
+        If GifImage IsNot Nothing Then GifImage.Dispose()
         ' IsLoaded is set only after an animated load, so still images leave nothing to delete.
         If Not IsLoaded Then Exit Sub
-        ' The image is disposed first because Image.FromFile keeps its file open, which would
-        ' block the deletion.
-        GifImage.Dispose()
         'CompositeFrameは破棄しない
         dimension = New System.Drawing.Imaging.FrameDimension(Global.Media.Assets.UntitledImage.FrameDimensionsList(0))
         Dim folderName As String = System.Environment.GetFolderPath( _

@@ -414,7 +414,7 @@ Partial Public Class MainForm2
             Exit Sub
         End If
 
-        Call Shell(AppState.FileInfoExeName + " " + targetFilename, AppWinStyle.NormalFocus, False)
+        Call Shell(AppState.FileInfoExeName + " " + """" + targetFilename + """", AppWinStyle.NormalFocus, False)
 
     End Sub
 

@@ -138,12 +138,13 @@ Partial Public Class MainForm2
             Loop While textSize.Height >= AppState.PenWidth / zoomScale
             fontSize = fontSize + 1 / 4
             ' Width fitting continues from the size the height loop settled on, so the result
-            ' meets both limits. The label must fit inside the panel width less both margins.
+            ' meets both limits. The label must fit inside the panel width less both margins; a
+            ' label that does not fit even then stops at a quarter point.
             Do
                 fontSize = fontSize - 1 / 4
                 labelFont = New System.Drawing.Font(BaseFont.Name, fontSize * _fontScale * ScaleFactor)
                 labelSize = measureGraphics.MeasureString(measureText, labelFont)
-            Loop While labelSize.Width + leftMargin + rightMargin >= TimelinePanel.Width / zoomScale
+            Loop While labelSize.Width + leftMargin + rightMargin >= TimelinePanel.Width / zoomScale And fontSize > 1 / 4
             '基本サイズを考慮して左上の座標を計算保存してく
             topOffset = CInt((AppState.PenAlpha - fontSize) / 2 * heightRatio)
             AppState.ScheduleRules(ruleIndex).Value = displayText

@@ -595,8 +595,12 @@ Partial Public Class MainForm2
             For ic = 1 To AppState.RetentionDays
                 Dim strTempフル As String = ""
                 strTemp = 読込み専用PCファイルオブジェクト.ReadLine
-                ' At end of file ReadLine returns Nothing, which VB compares equal to "", so the
-                ' remaining slots stay empty. A blank line also yields an empty slot.
+                ' The blank lines that follow each record as written are skipped. At end of file
+                ' ReadLine returns Nothing, which VB compares equal to "", so the remaining slots
+                ' stay empty.
+                Do While strTemp IsNot Nothing AndAlso strTemp = ""
+                    strTemp = 読込み専用PCファイルオブジェクト.ReadLine
+                Loop
                 If strTemp <> "" Then
                     Dim 項目項目の頭 As String = Mid(strTemp, 1, 2)
                     ' A record runs up to and including the first line starting with "--".
@@ -606,7 +610,8 @@ Partial Public Class MainForm2
                         If strTemp Is Nothing Then Exit Do
                         項目項目の頭 = Mid(strTemp, 1, 2)
                     Loop
-                    strTempフル &= strTemp
+                    ' The record keeps the two line ends that it was queued with.
+                    strTempフル &= strTemp & vbCrLf & vbCrLf
                 End If
                 _logLines(ic) = strTempフル
             Next
@@ -801,12 +806,12 @@ Partial Public Class MainForm2
         Try
             結果 = Strings.Right("0000" & 日時.Year, 4)
             結果 &= Format(日時, "/MM/dd HH:mm:ss")
-            ' Hours 0 to 5 are shown as 24 to 29 on the same calendar date, so 02:15 becomes
-            ' "26:15". Year 2000 is left as is, matching the fallback value.
+            ' Hours 0 to 5 are shown as 24 to 29 of the day before, so 02:15 on the 18th becomes
+            ' the 17th at "26:15". Year 2000 is left as is, matching the fallback value.
             If AppState.ExtendedHours Then
                 If 日時.Hour <= 5 And Not (日時.Year = 2000) Then
-                    結果 = Strings.Right("0000" & 日時.Year, 4)
-                    結果 &= Format(日時, "/MM/dd ")
+                    結果 = Strings.Right("0000" & 日時.AddDays(-1).Year, 4)
+                    結果 &= Format(日時.AddDays(-1), "/MM/dd ")
                     結果 &= Strings.Right("00" & (日時.Hour + 24).ToString, 2)
                     結果 &= Format(日時, ":mm:ss")
                 End If

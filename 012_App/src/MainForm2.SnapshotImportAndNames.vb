@@ -599,12 +599,12 @@ Partial Public Class MainForm2
                 NameTextBox.ForeColor = Color.Black
                 TwentiethStatusLabel.Visible = False
 
-                ' The name clash check runs only after the characters pass. The typed name is
-                ' lowercased and the items are compared as stored. A clash disables both buttons,
-                ' while the text stays black and the label stays hidden.
+                ' The name clash check runs only after the characters pass. The typed name and
+                ' the items are compared lowercased. A clash disables both buttons, while the
+                ' text stays black and the label stays hidden.
                 Dim tmp_index2 As Integer
                 For tmp_index2 = 0 To SelectionComboBox.Items.Count - 1
-                    If (tmp_str.ToLower = SelectionComboBox.Items(tmp_index2)) Then
+                    If (tmp_str.ToLower = CStr(SelectionComboBox.Items(tmp_index2)).ToLower) Then
                         red_flag = True
                     End If
                 Next

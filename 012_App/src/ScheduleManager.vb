@@ -1492,10 +1492,10 @@ Public Class ScheduleManager
                                 Kind1 = ClassifyPath(Path1)
                                 Kind2 = ClassifyPath(Path2)
                                 If Kind1 = "AppFolda" Or Kind2 = "AppFolda" Then
-                                    If Kind1 = "起動時刻管理" Or Kind2 = "AppFolda" Then
+                                    If Kind1 = "起動時刻管理" And Kind2 = "AppFolda" Then
                                         MergeFolderItems(I, I2)
                                         Merged = True
-                                    ElseIf Kind2 = "起動時刻管理" Or Kind1 = "AppFolda" Then
+                                    ElseIf Kind2 = "起動時刻管理" And Kind1 = "AppFolda" Then
                                         MergeFolderItems(I2, I)
                                         Merged = True
                                     End If
@@ -1607,13 +1607,14 @@ Public Class ScheduleManager
     ''' <summary>
     ''' Moves entries from file item FromNo to ToNo, then deletes FromNo. An entry in the old
     ''' folder is deleted when its Arguments, before/after commands and schedule fields equal
-    ''' those of entry ToNo; otherwise it is repointed.
+    ''' those of an entry of file item ToNo; otherwise it is repointed.
     ''' </summary>
     Private Sub MergeFolderItems(FromNo As Object, ToNo As Object)
         Dim OldPath As String = AppState.AlternateMenuItems(CInt(FromNo)).Title
         Dim NewPath As String = AppState.AlternateMenuItems(CInt(ToNo)).Title
         Dim Count As Integer = AppState.SelectedEntries.Length
         Dim I As Integer
+        Dim J As Integer
         Dim Removed As Boolean
         Dim Ftm_Dir As String
         Dim Ftm_Start As Integer
@@ -1624,19 +1625,23 @@ Public Class ScheduleManager
                 Ftm_Dir = AppState.SelectedEntries(I).WorkingFolder
                 Removed = False
                 If Ftm_Dir <> "" AndAlso OldPath.ToLower() = Ftm_Dir.ToLower() Then
-                    If AppState.SelectedEntries(I).Arguments = AppState.SelectedEntries(CInt(ToNo)).Arguments AndAlso
-                       AppState.SelectedEntries(I).IconFilePath = AppState.SelectedEntries(CInt(ToNo)).IconFilePath AndAlso
-                       AppState.SelectedEntries(I).Category = AppState.SelectedEntries(CInt(ToNo)).Category AndAlso
-                       AppState.SelectedEntries(I).AlphaLevel = AppState.SelectedEntries(CInt(ToNo)).AlphaLevel AndAlso
-                       AppState.SelectedEntries(I).UsageCount = AppState.SelectedEntries(CInt(ToNo)).UsageCount AndAlso
-                       AppState.SelectedEntries(I).Rank = AppState.SelectedEntries(CInt(ToNo)).Rank AndAlso
-                       AppState.SelectedEntries(I).SortIndex = AppState.SelectedEntries(CInt(ToNo)).SortIndex AndAlso
-                       AppState.SelectedEntries(I).Position = AppState.SelectedEntries(CInt(ToNo)).Position AndAlso
-                       AppState.SelectedEntries(I).RunDuration = AppState.SelectedEntries(CInt(ToNo)).RunDuration Then
-                        RemoveEntryAt(I)
-                        I = I - 1
-                        Removed = True
-                    End If
+                    For J = 0 To AppState.SelectedEntries.Length - 1
+                        If J <> I AndAlso AppState.SelectedEntries(J).Height = CInt(ToNo) AndAlso
+                           AppState.SelectedEntries(I).Arguments = AppState.SelectedEntries(J).Arguments AndAlso
+                           AppState.SelectedEntries(I).IconFilePath = AppState.SelectedEntries(J).IconFilePath AndAlso
+                           AppState.SelectedEntries(I).Category = AppState.SelectedEntries(J).Category AndAlso
+                           AppState.SelectedEntries(I).AlphaLevel = AppState.SelectedEntries(J).AlphaLevel AndAlso
+                           AppState.SelectedEntries(I).UsageCount = AppState.SelectedEntries(J).UsageCount AndAlso
+                           AppState.SelectedEntries(I).Rank = AppState.SelectedEntries(J).Rank AndAlso
+                           AppState.SelectedEntries(I).SortIndex = AppState.SelectedEntries(J).SortIndex AndAlso
+                           AppState.SelectedEntries(I).Position = AppState.SelectedEntries(J).Position AndAlso
+                           AppState.SelectedEntries(I).RunDuration = AppState.SelectedEntries(J).RunDuration Then
+                            RemoveEntryAt(I)
+                            I = I - 1
+                            Removed = True
+                            Exit For
+                        End If
+                    Next
                     If Not Removed Then
                         With AppState.SelectedEntries(I)
                             .Height = CInt(ToNo)
@@ -1727,16 +1732,18 @@ Public Class ScheduleManager
                             If Arg1.ToLower() <> Arg2.ToLower() Then
                                 Kind1 = ClassifyPath(Arg1)
                                 Kind2 = ClassifyPath(Arg2)
-                                If Kind1 = "起動時刻管理" Or Kind2 = "AppFolda" Then
+                                If Kind1 = "起動時刻管理" And Kind2 = "AppFolda" Then
                                     If RemoveIfSameEntry(I, I2) Then
                                         Merged = True
                                         I = I - 1
                                         I2 = 10000
                                     End If
-                                ElseIf Kind2 = "起動時刻管理" Or Kind1 = "AppFolda" Then
+                                ElseIf Kind2 = "起動時刻管理" And Kind1 = "AppFolda" Then
                                     If RemoveIfSameEntry(I2, I) Then
                                         ' After removing I2, the inner scan restarts from 0,
-                                        ' because Next raises −1 to 0.
+                                        ' because Next raises −1 to 0. Entry I moves down with
+                                        ' the entries after I2.
+                                        If I2 < I Then I = I - 1
                                         I2 = -1
                                         Merged = True
                                     End If
@@ -1965,7 +1972,7 @@ Public Class ScheduleManager
                 Dir2 = Path.GetDirectoryName(Dir1)
                 Dir2Full = Dir2
                 Dir1 = Path.GetFileName(Dir1)
-                Dir2 = Path.GetFileName(Dir2)
+                Dir2 = If(Path.GetFileName(Dir2), "")
                 ' Program items are repointed only from the old "EXE色々" subfolder. Folder
                 ' names compare ignoring case, full paths exactly.
                 If Dir1.ToLower() = "exe色々" AndAlso Dir2.ToLower() = AppDirName AndAlso Dir2Full <> AppDir Then
@@ -2009,7 +2016,7 @@ Public Class ScheduleManager
                 Dir2 = Path.GetDirectoryName(Dir1)
                 Dir2Full = Dir2
                 Dir1 = Path.GetFileName(Dir1)
-                Dir2 = Path.GetFileName(Dir2)
+                Dir2 = If(Path.GetFileName(Dir2), "")
                 Moved = False
                 ' A file two levels below the old folder keeps its subfolder:
                 ' X\<app>\Sub\a.wav becomes <AppDir>\Sub\a.wav. One level below, X\<app>\a.wav

@@ -372,6 +372,8 @@ Public Class StartupSettings
             ' line.
             If settingLines.Length - 1 < lineCount Then ReDim Preserve settingLines(lineCount + 100)
             settingLines(lineCount) = line
+            ' A file cut short before its end line ends the read at its last line.
+            If EOF(fileNum) Then Exit While
             Input(fileNum, line) 'リストを再読込み
         End While
 
