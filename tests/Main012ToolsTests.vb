@@ -65,32 +65,25 @@ Public Class Main012ToolsTests
     End Function
 
     <Fact>
-    Public Sub SettingsTakenFromACompleteSubCopy()
-        MainWindow()
-        Dim settings As Object = S("StartupSettingsInstance")
-        SetS("RetentionDays", 50)
-        settings.SaveSettings()
-        Dim file_ As String = Path.Combine(Data, "起動時刻管理設定.dat")
-        File.Copy(file_, file_ & "Sub")
-        File.WriteAllText(file_, File.ReadAllText(file_, Text.Encoding.Default).Replace(vbCrLf & "50" & vbCrLf, vbCrLf & "5" & vbCrLf), Text.Encoding.Default)
-        SetS("RetentionDays", 10)
-        settings.ReloadSettings()
-        Assert.Equal(50, S("RetentionDays"))
-        Assert.False(File.Exists(file_ & "Sub"))
-    End Sub
-
-    <Fact>
-    Public Sub SettingsReadFromAFileCutShortBeforeItsEndLine()
+    Public Sub SettingsReadBackAfterAnInterruptedSave()
         MainWindow()
         Dim settings As Object = S("StartupSettingsInstance")
         SetS("RetentionDays", 50)
         settings.SaveSettings()
         Dim file_ As String = Path.Combine(Data, "起動時刻管理設定.dat")
         Dim saved As String = File.ReadAllText(file_, Text.Encoding.Default)
-        File.WriteAllBytes(file_, Text.Encoding.Default.GetBytes(saved.Remove(saved.IndexOf("＊＊＊＊　　ＥＮＤ")))) ' the header and the items: no end line, count or "end"
+        ' Cut short before its end line: the items that it holds are read.
+        File.WriteAllBytes(file_, Text.Encoding.Default.GetBytes(saved.Remove(saved.IndexOf("＊＊＊＊　　ＥＮＤ"))))
         SetS("RetentionDays", 10)
         settings.ReloadSettings()
         Assert.Equal(50, S("RetentionDays"))
+        ' Changed beside a complete Sub copy: the copy is taken, and then gone.
+        File.WriteAllBytes(file_ & "Sub", Text.Encoding.Default.GetBytes(saved))
+        File.WriteAllBytes(file_, Text.Encoding.Default.GetBytes(saved.Replace(vbCrLf & "50" & vbCrLf, vbCrLf & "5" & vbCrLf)))
+        SetS("RetentionDays", 10)
+        settings.ReloadSettings()
+        Assert.Equal(50, S("RetentionDays"))
+        Assert.False(File.Exists(file_ & "Sub"))
     End Sub
 
     ''' <summary>Acts on the named form once it shows, from a timer of this thread (it ticks in a dialog's modal loop).</summary>
